@@ -1,0 +1,155 @@
+Imports GroupSequential.ArgumentBridge
+Imports ValueFormatter
+
+Partial Module BoundaryReport2
+
+    ''' <summary>
+    ''' Writes one table of iRows rows, numbered from 1, so every per-look array used here must
+    ''' reach index iRows. Row data comes from looks(iLook) and looks(0). The caller's rowValues
+    ''' ends up holding the last row written.
+    ''' </summary>
+    Private Sub WriteReport(ByRef iLook As Integer, ByRef iNoPrinted As Integer, ByRef iRows As Integer, ByRef looks As DesignTypes.LookType(), ByRef rulers As ReportTypes.RulerType(), ByRef dValue As Double, ByRef strValFmt As String, ByRef strFmt2 As String, ByRef strFmt3 As String, ByRef strPropFmt As String, ByRef rowValues As Object(), ByRef dAlpha As Double, ByRef strAlphaFmt As String, ByRef strNFmt As String, ByRef strSigFmt As String, ByRef report As ReportTypes.HeType)
+        Dim strCmd As String
+        Dim iJ As Integer
+        Dim iPrintCalc As Integer
+        Dim dSum As Double
+
+        ' iNoPrinted is reset here, so the caller sees the row count of this table only.
+        iNoPrinted = 0
+        iPrintCalc = 0
+        strCmd = ""
+        For iJ = 1 To iRows
+
+            ' Both flags are zero only on the first pass, so the title, subheadings and column
+            ' headers are written once, above row 1. If iRows is below 1, neither headers nor rows
+            ' are written.
+            If iNoPrinted = 0 Or iPrintCalc = 0 Then
+                iPrintCalc = 1
+                SetReportTitle(StringTable.GetResourceString(1109662), 0, report)
+                AddFirstSubheading(StringTable.GetResourceString(1941573), 0, FormatValue(looks(iLook).InfoMaxVal(iLook), strValFmt),
+                                   0, report, 3)
+                AddFirstSubheading(StringTable.GetResourceString(878214), 0, looks(0).AltHypoStr, 0, report, 3)
+                AddFirstSubheading(StringTable.GetResourceString(841731), 0, FormatValue(dAlpha, strAlphaFmt), 0, report, 3)
+                InvokeLateCall("", 0, StringTable.GetResourceString(247266), 0, "", 0, StringTable.GetResourceString(1970058), 0, report)
+                InvokeLateCall("", 0, StringTable.GetResourceString(74411), 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1970105), 0, report)
+                InvokeLateCall(StringTable.GetResourceString(74400), 0, StringTable.GetResourceString(1012407), 0, StringTable.GetResourceString(74411), 0, StringTable.GetResourceString(247324), 0,
+                               StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, report)
+            End If
+
+            ' ReDim without Preserve gives each row a fresh 11-slot array, so no value from the
+            ' previous row can leak into this one.
+            ReDim rowValues(10)
+
+            rowValues(1) = iJ.ToString() : rowValues(2) = FormatValue(looks(0).InfoPropsAct(iJ), strPropFmt) : rowValues(3) = FormatValue(looks(0).InfoPropsAct(iJ), strPropFmt)
+            ' Stays at -1.7E+308 unless the row's maximum is positive and its proportion is
+            ' non-negative. For example, proportion 0.5 times maximum 200 gives 100.
+            dSum = -1.7E+308
+            If looks(0).InfoMaxVal(iJ) > 0 And looks(0).InfoPropsAct(iJ) >= 0 Then
+                dSum = looks(0).InfoPropsAct(iJ) * looks(0).InfoMaxVal(iLook)
+            End If
+            rowValues(4) = FormatValue(dSum, strValFmt)
+            rowValues(5) = FormatValue(looks(iLook).InfoVal(iJ), strValFmt)
+            rowValues(6) = FormatValue(looks(iLook).N1(iJ), strNFmt)
+            rowValues(7) = FormatValue(looks(iLook).N2(iJ), strNFmt)
+            ' Both significance columns read index 0, so they show the same value on every row.
+            rowValues(8) = FormatValue(looks(0).Sig1K(0), strSigFmt)
+            rowValues(9) = FormatValue(looks(0).Sig2K(0), strSigFmt)
+
+            iNoPrinted = iNoPrinted + 1
+
+
+            AppendNumberedValues(rowValues(1), 0, rowValues(2), 0, rowValues(4), 0, rowValues(6), 0, rowValues(7), 0, rowValues(8), 0, rowValues(9), 0, report, "", 0)
+        Next iJ
+        ' Runs once after the loop, even when no rows were written.
+        ApplyReportSettings(report, MatrixPrinter.ReportLayout.Center, ArgumentBridge.DecimalFormatKind.Minus1, "",
+               "", ArgumentBridge.ReportTitleKind.Kind0, Pass2023.Enums._Precision.Double, 1.0!, 0.25!,
+                0.5!, 1, 0.5!, 0.5!, 0.5!, 0.5!, 0.25!, 0.25!, 0.25!, 0.5!, 0.5!)
+
+    End Sub
+
+
+    ''' <summary>
+    ''' Writes the group sections the design needs. Designs 3, 6 and 9 use groups 1 to 3, and the
+    ''' other listed designs use group 0. A GSDesign value outside 1 to 9 writes nothing.
+    ''' </summary>
+    Private Sub DispatchByDesign(ByRef iLook As Integer, ByRef iNoPrinted As Integer, ByRef looks As DesignTypes.LookType(),
+                                 ByRef iGroup As Integer, ByRef iGroupSel As Integer, ByRef dValue As Double, ByRef strFmt1 As String, ByRef strFmt2 As String,
+                                 ByRef strFmt3 As String, ByRef strFmt4 As String, ByRef strFmt5 As String, ByRef rowValues As Object(), ByRef rulers As ReportTypes.RulerType(), ByRef report As ReportTypes.HeType)
+
+
+        Dim bGr As Integer
+
+        Select Case looks(0).GSDesign
+            Case 1
+                bGr = 0
+                WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+
+            Case 2
+                bGr = 0
+                WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+
+            Case 3
+                ' Any nonzero iGroupSel writes group 1 alone, whatever its value, and zero writes
+                ' groups 1, 2 and 3 in that order.
+                If iGroupSel = 0 Then
+                    ' bGr is set again before every call, so a value the ByRef call leaves behind
+                    ' never carries into the next group.
+                    bGr = 1
+                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                    bGr = 2
+                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                    bGr = 3
+                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                Else
+                    bGr = 1
+                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                End If
+
+            Case 4
+                bGr = 0
+                WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+
+            Case 5
+                bGr = 0
+                WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+
+            Case 6
+                If iGroupSel = 0 Then
+                    bGr = 1
+                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                    bGr = 2
+                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                    bGr = 3
+                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                Else
+                    bGr = 1
+                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                End If
+
+            Case 7
+                bGr = 0
+                WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+
+            Case 8
+                bGr = 0
+                WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+
+            Case 9
+                If iGroupSel = 0 Then
+                    bGr = 1
+                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                    bGr = 2
+                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                    bGr = 3
+                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                Else
+                    bGr = 1
+                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                End If
+
+        End Select
+
+    End Sub
+
+
+End Module

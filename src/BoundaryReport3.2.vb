@@ -1,0 +1,112 @@
+Option Strict Off
+Option Explicit On
+
+Imports System.Math
+
+Partial Module BoundaryReport3
+    Private Sub InitializeStageState(ByRef N1 As Integer, ByRef N2 As Integer, ByRef T As Integer, ByRef Hi As Double, ByRef Lo As Double, ByRef Up As Double, ByRef Lp As Double, ByRef Beta As Double, ByRef Alpha As Double, ByRef AlphaTrunc As Double, ByRef L As Double, ByRef U As Double, ByRef C As Double, ByRef GAMMA As Double, ByRef X As Double(,), ByRef MeanXold As Double, ByRef PowerPro As PanelObjects.SettingsSetQ)
+        N1 = 0
+        N2 = 0
+        ' X must hold rows 1 to 6 at column T.
+        Up = X(1, T)
+        Lp = X(2, T)
+        L = X(3, T)
+        U = X(4, T)
+        C = MathHelper.AbsValue(X(5, T))
+        ' C is the absolute value clamped to at least 1. GAMMA takes the clamped value.
+        If C < 1.0 Then
+            C = 1.0
+        End If
+        GAMMA = C
+        Beta = Abs(X(6, T))
+        MeanXold = 1 - U
+        Hi = -1.7E+308
+        Lo = -1.7E+308
+    End Sub
+
+    Private Sub ComputeInformationLevels(ByRef look As DesignModel.LookType, ByRef T As Integer)
+        ' ReDim without Preserve discards any earlier values.
+        ReDim look.InfoVal(look.NumStages)
+        ReDim look.InfoMaxVal(look.NumStages)
+        For i = 1 To look.NumStages
+            look.N1(i) = look.N1(0) * look.InfoPropsAct(i)
+            look.N2(i) = look.N2(0) * look.InfoPropsAct(i)
+            ' Every stage gets the same maximum, N1(0)/Mean2Design. For instance, 100/4 = 25.
+            look.InfoMaxVal(i) = SafeReciprocalRatio(look.Mean2Design, look.N1(0))
+            ' With InfoPropsAct(i)=0.5 and a maximum of 25, InfoVal(i) is 12.5.
+            look.InfoVal(i) = look.InfoPropsAct(i) * look.InfoMaxVal(i)
+        Next
+        ' If NumStages is 0 the loop is skipped, and this copies the freshly cleared 0 into
+        ' itself.
+        look.InfoMaxVal(0) = look.InfoMaxVal(look.NumStages)
+    End Sub
+
+    Private Sub CopyLooks(ByVal j As Integer, ByVal Sides As Double, ByRef LOOKUP As DesignModel.LookType(), ByRef LooklookA As DesignModel.LookType())
+        For i = 0 To j
+            LooklookA(i) = LOOKUP(i).Clone
+        Next i
+    End Sub
+
+    Private Sub CopyLooksWithScaledAlpha(ByVal J As Integer, ByVal SIDES As Double, ByRef LOOKUP As DesignModel.LookType(), ByRef LooklookA As DesignModel.LookType())
+        For i = 0 To J
+            LooklookA(i) = LOOKUP(i).Clone
+            LooklookA(i).Sides = 1
+            ' For example, SIDES=2 turns 0.05 into 0.025 per side.
+            LooklookA(i).TestAlpha /= SIDES
+            LooklookA(i).AlternativeHypo = DesignModel.HypoType.GreaterSuccessLower
+        Next i
+    End Sub
+
+    Private Sub CopyLooksWithAlphaSpending(ByVal J As Integer, ByVal SIDES As Double, ByRef LOOKUP As DesignModel.LookType(), ByRef LooklookA As DesignModel.LookType())
+        ' LooklookA needs at least J+1 elements, because index 0 is included.
+        For i = 0 To J
+            LooklookA(i) = LOOKUP(i).Clone
+            LooklookA(i).Sides = 1
+            LooklookA(i).TestAlpha /= SIDES
+            LooklookA(i).AlternativeHypo = DesignModel.HypoType.GreaterSuccessLower
+            LooklookA(i).BE = LooklookA(i).BH.Clone
+        Next i
+    End Sub
+
+    Private Sub CopyLooksWithBetaSpending(ByVal J As Integer, ByVal SIDES As Double, ByRef LOOKUP As DesignModel.LookType(), ByRef LooklookA As DesignModel.LookType())
+        For i = 0 To J
+            LooklookA(i) = LOOKUP(i).Clone
+            LooklookA(i).Sides = 1
+            ' The beta is split by sides and placed in TestAlpha, so that the one-sided alpha
+            ' path spends beta instead.
+            LooklookA(i).TestAlpha = LooklookA(i).TestBeta / SIDES
+            LooklookA(i).AlternativeHypo = DesignModel.HypoType.GreaterSuccessLower
+            LooklookA(i).BE = LooklookA(i).BFE.Clone
+        Next i
+    End Sub
+
+    Private Sub CopyLooksWithFutilitySpending(ByVal J As Integer, ByVal SIDES As Double, ByRef LOOKUP As DesignModel.LookType(), ByRef LooklookA As DesignModel.LookType())
+        For i = 0 To J
+            LooklookA(i) = LOOKUP(i).Clone
+            LooklookA(i).Sides = 1
+            LooklookA(i).TestAlpha = LooklookA(i).TestBeta / SIDES
+            LooklookA(i).AlternativeHypo = DesignModel.HypoType.GreaterSuccessLower
+            LooklookA(i).BE = LooklookA(i).BFH.Clone
+        Next i
+    End Sub
+
+    ''' <summary>
+    ''' Returns v/esti when both are positive. Otherwise it returns the -1.7E+308 sentinel, so
+    ''' callers must test for it. Example: esti=4, v=100 gives 25.
+    ''' </summary>
+    Private Function SafeReciprocalRatio(ByVal esti As Double, ByVal v As Double) As Double
+        Dim Tmp As Double
+
+        If v > 0.0 Then
+            Tmp = esti / v
+        Else
+            Tmp = 0.0
+        End If
+        If Tmp > 0 Then
+            SafeReciprocalRatio = 1 / Tmp
+        Else
+            SafeReciprocalRatio = -1.7E+308
+        End If
+    End Function
+
+End Module

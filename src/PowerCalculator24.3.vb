@@ -1,0 +1,276 @@
+Imports Pass2023
+Imports System.Math
+Imports System.Drawing.Drawing2D
+Imports System.Drawing.Printing
+Imports System.Drawing.Imaging
+Imports System.Runtime.InteropServices
+
+Partial Module PowerCalculator24
+
+    Public Sub SetDirectedShortTitles(ByRef anTest As String, ByRef iWhich As Integer, ByRef iAltHypoDirection2 As Enums._AltHypoDirection2, ByRef ngWhichMean2 As Integer, ByRef T As WinRatioTypes.PASSP2TitleType, Optional ByVal bRatio As Boolean = False)
+        ' Only T9 is always cleared. The other fields are set only when iWhich is -1..3; for any
+        ' other value they keep what they held before.
+        T.T9 = ""
+        Select Case iWhich
+            Case -1, 0, 1
+                T.T1 = StringTable.GetResourceString(1046369)
+                T.T2 = StringTable.GetResourceString(2641798)
+                T.T3 = anTest & StringTable.GetResourceString(2675)
+                T.T4 = anTest & StringTable.GetResourceString(21503)
+                ' T7 must be set before the direction Select, because every T8 is built from it.
+                If ngWhichMean2 = 0 Then
+                    T.T7 = StringTable.GetResourceString(2675)
+                Else
+                    T.T7 = StringTable.GetResourceString(250573)
+                End If
+                Select Case iAltHypoDirection2
+                    Case Enums._AltHypoDirection2.Down
+                        T.T8 = StringTable.GetResourceString(2641813) & T.T7 & StringTable.GetResourceString(2641844) & T.T7 & StringTable.GetResourceString(39297)
+                    Case Enums._AltHypoDirection2.Up
+                        T.T8 = StringTable.GetResourceString(2641889) & T.T7 & StringTable.GetResourceString(2641920) & T.T7 & StringTable.GetResourceString(39297)
+                    Case Enums._AltHypoDirection2.UpAndDown
+                        T.T8 = StringTable.GetResourceString(2641889) & T.T7 & StringTable.GetResourceString(2641920) & T.T7 & StringTable.GetResourceString(2642303) & T.T7 & StringTable.GetResourceString(2640585) & T.T7 & StringTable.GetResourceString(39297)
+                    Case Enums._AltHypoDirection2.Equivalence
+                        ' Equivalence replaces T7 and adds T7U, and T8 then embeds both. T7U is
+                        ' set only in Equivalence branches. A direction not listed leaves T8
+                        ' unchanged.
+                        T.T7 = StringTable.GetResourceString(327906) & anTest & StringTable.GetResourceString(2642432)
+                        T.T7U = StringTable.GetResourceString(327906) & anTest & StringTable.GetResourceString(2642439)
+                        T.T8 = StringTable.GetResourceString(2641889) & T.T7 & StringTable.GetResourceString(2640883) & T.T7U & StringTable.GetResourceString(2641965) & T.T7 & StringTable.GetResourceString(2640912) & T.T7U & StringTable.GetResourceString(39297)
+                    Case Enums._AltHypoDirection2.TwoSided
+                        T.T8 = StringTable.GetResourceString(2641990) & T.T7 & StringTable.GetResourceString(2642021) & T.T7 & StringTable.GetResourceString(39297)
+                End Select
+            Case 2
+                ' bRatio affects only T1, and only when iWhich is 2.
+                If bRatio = True Then
+                    T.T1 = StringTable.GetResourceString(2642066)
+                Else
+                    T.T1 = StringTable.GetResourceString(126275)
+                End If
+                T.T2 = StringTable.GetResourceString(2641096)
+                T.T3 = StringTable.GetResourceString(1073082)
+                T.T4 = StringTable.GetResourceString(922085)
+                If ngWhichMean2 = 0 Then
+                    T.T7 = StringTable.GetResourceString(21503)
+                Else
+                    T.T7 = StringTable.GetResourceString(250573)
+                End If
+                Select Case iAltHypoDirection2
+                    Case Enums._AltHypoDirection2.Down
+                        T.T8 = StringTable.GetResourceString(2642075) & T.T7 & StringTable.GetResourceString(2642106) & T.T7 & StringTable.GetResourceString(39297)
+                    Case Enums._AltHypoDirection2.Up
+                        T.T8 = StringTable.GetResourceString(2642151) & T.T7 & StringTable.GetResourceString(2642182) & T.T7 & StringTable.GetResourceString(39297)
+                    Case Enums._AltHypoDirection2.UpAndDown
+                        T.T8 = StringTable.GetResourceString(2642151) & T.T7 & StringTable.GetResourceString(2642182) & T.T7 & StringTable.GetResourceString(2642387) & T.T7 & StringTable.GetResourceString(2642106) & T.T7 & StringTable.GetResourceString(39297)
+                    Case Enums._AltHypoDirection2.Equivalence
+                        T.T7 = StringTable.GetResourceString(327906) & anTest & StringTable.GetResourceString(2642432)
+                        T.T7U = StringTable.GetResourceString(327906) & anTest & StringTable.GetResourceString(2642439)
+                        T.T8 = StringTable.GetResourceString(2642151) & T.T7 & StringTable.GetResourceString(2641429) & T.T7U & StringTable.GetResourceString(2641965) & T.T7 & StringTable.GetResourceString(2641458) & T.T7U & StringTable.GetResourceString(39297)
+                    Case Enums._AltHypoDirection2.TwoSided
+                        T.T8 = StringTable.GetResourceString(2642227) & T.T7 & StringTable.GetResourceString(2642258) & T.T7 & StringTable.GetResourceString(39297)
+                End Select
+            Case 3
+                T.T1 = StringTable.GetResourceString(165012)
+                T.T2 = StringTable.GetResourceString(2641642)
+                T.T3 = StringTable.GetResourceString(1221074)
+                T.T4 = StringTable.GetResourceString(1083071)
+                If ngWhichMean2 = 0 Then
+                    T.T7 = StringTable.GetResourceString(21503)
+                Else
+                    T.T7 = StringTable.GetResourceString(250573)
+                End If
+                Select Case iAltHypoDirection2
+                    Case Enums._AltHypoDirection2.Down
+                        T.T8 = StringTable.GetResourceString(2640184) & T.T7 & StringTable.GetResourceString(2640205) & T.T7 & StringTable.GetResourceString(39297)
+                    Case Enums._AltHypoDirection2.Up
+                        T.T8 = StringTable.GetResourceString(2640240) & T.T7 & StringTable.GetResourceString(2640261) & T.T7 & StringTable.GetResourceString(39297)
+                    Case Enums._AltHypoDirection2.UpAndDown
+                        T.T8 = StringTable.GetResourceString(2640240) & T.T7 & StringTable.GetResourceString(2640261) & T.T7 & StringTable.GetResourceString(2639561) & T.T7 & StringTable.GetResourceString(2640205) & T.T7 & StringTable.GetResourceString(39297)
+                    Case Enums._AltHypoDirection2.Equivalence
+                        T.T7 = StringTable.GetResourceString(327906) & anTest & StringTable.GetResourceString(2642432)
+                        T.T7U = StringTable.GetResourceString(327906) & anTest & StringTable.GetResourceString(2642439)
+                        T.T8 = StringTable.GetResourceString(2640240) & T.T7 & StringTable.GetResourceString(2639596) & T.T7U & StringTable.GetResourceString(2641965) & T.T7 & StringTable.GetResourceString(2639615) & T.T7U & StringTable.GetResourceString(39297)
+                    Case Enums._AltHypoDirection2.TwoSided
+                        T.T8 = StringTable.GetResourceString(2640453) & T.T7 & StringTable.GetResourceString(2640474) & T.T7 & StringTable.GetResourceString(39297)
+                End Select
+        End Select
+    End Sub
+
+    Public Sub ComputeTrialPower(ByRef p2 As WinRatioTypes.P2Type, ByRef p1 As WinRatioTypes.PassP2Type, ByRef pn As PanelFrm)
+        Dim Ltar As Double
+        Dim UU As Double
+        Dim UUtar As Double
+        Dim Lvar As Double
+        Dim Uvar As Double
+        Dim UUdf As Double
+        Dim L As Double
+        Dim U As Double, LL1 As Double
+        Dim rU As Double, rL As Double
+        With p2
+                Dim n1 As Double
+                Dim n2 As Double
+                Dim lim1 As Double
+                Dim lim2 As Double
+                ' M1, M2, Alpha and the proportions must already be loaded, as InitFromTable does
+                ' through ComputeSampleSizeFactors.
+                n1 = .M1
+                n2 = .M2
+                ' Both critical values come from the one-sided Alpha. Ltar is forced positive and
+                ' UUtar negative, so Alpha 0.05 gives +1.645 and -1.645.
+                Ltar = DistributionFunctions.InverseNormalNewtonRefined(1 - .Alpha)
+                UUtar = DistributionFunctions.InverseNormalNewtonRefined(.Alpha)
+                Ltar = Abs(Ltar)
+                UUtar = Abs(UUtar) * -1
+                Select Case p1.WhichTest
+                    Case 0 ' equal
+                        Dim mmm As Double
+                        ' Pooled proportion weighted by group size feeds the null SE. For n1 = n2
+                        ' = 100, P1 = 0.3 and P2 = 0.2 it is 0.25. Both bounds share this value,
+                        ' so LL1 equals U.
+                        mmm = (n2 * .P2 + n1 * .P1H1.Value) / (n1 + n2)
+                        U = ComputeStandardError2(mmm, mmm, n1, n2, -1)
+                        LL1 = U
+                        rU = ComputeStandardError2(.P1H1.Value, .P2, n1, n2, -1)
+                        rL = rU
+                        UU = .P1H1.Value - .P2 - .P1H0U.Difference
+                        UUdf = .P1H1.Value - .P2 - .P1H0L.Difference
+                    Case 1 ' meta
+                        ' The unpooled SE from the alternative proportions serves as both the null
+                        ' and the alternative SE.
+                        U = ComputeStandardError2(.P1H1.Value, .P2, n1, n2, -1)
+                        LL1 = U
+                        rU = ComputeStandardError2(.P1H1.Value, .P2, n1, n2, -1)
+                        rL = rU
+                        UU = .P1H1.Value - .P2 - .P1H0U.Difference
+                        UUdf = .P1H1.Value - .P2 - .P1H0L.Difference
+                    Case Else ' multiple
+                        Dim MM As Double
+                        Dim N As Double
+                        Select Case p1.ParmType
+                            Case 0, 1
+                                ' Solves a proportion pair at each null bound from the difference
+                                ' margins. The SE at the upper bound goes to U and the one at the
+                                ' lower bound to LL1.
+                                SolveOddsRatioBounds(0, n1, n2, .P1H1.Value, .P2, .P1H0U.Difference, lim1, MM)
+                                SolveOddsRatioBounds(0, n1, n2, .P1H1.Value, .P2, .P1H0L.Difference, lim2, N)
+                                U = ComputeStandardError2(lim1, MM, n1, n2, -1)
+                                LL1 = ComputeStandardError2(lim2, N, n1, n2, -1)
+                                rU = ComputeStandardError2(.P1H1.Value, .P2, n1, n2, -1)
+                                rL = rU
+                                UU = .P1H1.Value - .P2 - .P1H0U.Difference
+                                UUdf = .P1H1.Value - .P2 - .P1H0L.Difference
+                            Case 2
+                                ' With ratio margins, each shift scales P2 by its bound's ratio.
+                                ' This is the only branch where rL can differ from rU.
+                                SolveOddsRatioBounds(1, n1, n2, .P1H1.Value, .P2, .P1H0U.Ratio, lim1, MM)
+                                SolveOddsRatioBounds(1, n1, n2, .P1H1.Value, .P2, .P1H0L.Ratio, lim2, N)
+                                U = ComputeStandardError2(lim1, MM, n1, n2, .P1H0U.Ratio)
+                                LL1 = ComputeStandardError2(lim2, N, n1, n2, .P1H0L.Ratio)
+                                rU = ComputeStandardError2(.P1H1.Value, .P2, n1, n2, .P1H0U.Ratio)
+                                rL = ComputeStandardError2(.P1H1.Value, .P2, n1, n2, .P1H0L.Ratio)
+                                UU = .P1H1.Value - .P2 * .P1H0U.Ratio
+                                UUdf = .P1H1.Value - .P2 * .P1H0L.Ratio
+                        End Select
+                End Select
+                ' Lvar pairs the upper-margin shift UU with the positive critical value and the
+                ' upper-bound null SE U. Uvar pairs the lower-margin shift UUdf with the negative
+                ' critical value and LL1. Both are scaled by the SE under the alternative (rU,
+                ' rL).
+                Lvar = (UU + Ltar * U) / rU
+                Uvar = (UUdf + UUtar * LL1) / rL
+                ' Power is the normal mass between Lvar and Uvar. When Lvar exceeds Uvar the
+                ' difference turns negative, and the clamps below keep L within 0..1.
+                L = DistributionFunctions.NormalCdf2(Uvar) - DistributionFunctions.NormalCdf2(Lvar)
+                If L < 0 Then
+                    L = 0
+                End If
+                If L > 1 Then
+                    L = 1
+                End If
+                ' The WhichTest entry must be written before p2 copies from it below. ActAlpha
+                ' gets the -1.7E+308 sentinel instead of a computed value.
+                p1.T(p1.WhichTest).BetaTrial = 1 - L
+                p1.T(p1.WhichTest).PowerTrial = L
+                p1.T(p1.WhichTest).ActAlpha = -1.7E+308
+                p2.PowerTrial = p1.T(p1.WhichTest).PowerTrial
+                p2.BetaTrial = p1.T(p1.WhichTest).BetaTrial
+        End With
+    End Sub
+
+    Public Sub InitFromTable(ByRef KFind As Integer, ByRef KNext As Integer, ByRef IBoth As Integer, ByRef zI1 As Double, ByRef z_I2 As Double, ByRef z_L As WinRatioTypes.P2Type, ByRef zX(,) As Double, ByRef zPassP2 As WinRatioTypes.PassP2Type)
+        KFind = 0
+        KNext = 0
+        z_L.AltHypo = zPassP2.AltHypo
+        z_L.P2 = zX(2, IBoth)
+        Dim Lim As Integer
+        Select Case zPassP2.SolveFor
+            Case 2
+                ' -1.7E+308 marks an empty upper-bound cell. It defaults to P2, and that default
+                ' is written back into the table.
+                If zX(7, IBoth) = -1.7E+308 Then
+                    zX(7, IBoth) = z_L.P2
+                End If
+                ' When solving for the H1 proportion, row 1 of the table is ignored. The start is
+                ' the midpoint of 0..P2 (Search 0) or of P2..1, so P2 = 0.4 gives 0.2 or 0.7. The
+                ' start is written back to row 1.
+                If (zPassP2.Search = 0) Then
+                    z_L.P1H1.Value = z_L.P2 / 2
+                Else
+                    z_L.P1H1.Value = (1 + z_L.P2) / 2
+                End If
+                zX(1, IBoth) = z_L.P1H1.Value
+                ProportionMath.TransformProportionPair(0, zPassP2.ParmType, zX(7, IBoth), z_L.P2, z_L.P1H0U.Value, Lim)
+                ProportionMath.TransformProportionPair(0, zPassP2.ParmType, zX(23, IBoth), z_L.P2, z_L.P1H0L.Value, Lim)
+            Case Else
+                If zX(7, IBoth) = -1.7E+308 Then
+                    zX(7, IBoth) = z_L.P2
+                End If
+                ' Mode 0 turns each entered value, read according to ParmType, into a proportion
+                ' given P2.
+                ProportionMath.TransformProportionPair(0, zPassP2.ParmType, zX(1, IBoth), z_L.P2, z_L.P1H1.Value, Lim)
+                ProportionMath.TransformProportionPair(0, zPassP2.ParmType, zX(7, IBoth), z_L.P2, z_L.P1H0U.Value, Lim)
+                ProportionMath.TransformProportionPair(0, zPassP2.ParmType, zX(23, IBoth), z_L.P2, z_L.P1H0L.Value, Lim)
+        End Select
+        ' Mode 2 derives the difference (1) and the ratio (2) from each proportion. All three
+        ' forms go back into the table whichever form was entered: rows 8-10 for H1, 12-14 for the
+        ' upper bound, 11, 19 and 15 for the lower.
+        ProportionMath.TransformProportionPair(2, 1, z_L.P1H1.Difference, z_L.P2, z_L.P1H1.Value, Lim)
+        ProportionMath.TransformProportionPair(2, 2, z_L.P1H1.Ratio, z_L.P2, z_L.P1H1.Value, Lim)
+        zX(8, IBoth) = z_L.P1H1.Value
+        zX(9, IBoth) = z_L.P1H1.Difference
+        zX(10, IBoth) = z_L.P1H1.Ratio
+        ProportionMath.TransformProportionPair(2, 1, z_L.P1H0U.Difference, z_L.P2, z_L.P1H0U.Value, Lim)
+        ProportionMath.TransformProportionPair(2, 2, z_L.P1H0U.Ratio, z_L.P2, z_L.P1H0U.Value, Lim)
+        zX(12, IBoth) = z_L.P1H0U.Value
+        zX(13, IBoth) = z_L.P1H0U.Difference
+        zX(14, IBoth) = z_L.P1H0U.Ratio
+        ProportionMath.TransformProportionPair(2, 1, z_L.P1H0L.Difference, z_L.P2, z_L.P1H0L.Value, Lim)
+        ProportionMath.TransformProportionPair(2, 2, z_L.P1H0L.Ratio, z_L.P2, z_L.P1H0L.Value, Lim)
+        zX(11, IBoth) = z_L.P1H0L.Value
+        zX(19, IBoth) = z_L.P1H0L.Difference
+        zX(15, IBoth) = z_L.P1H0L.Ratio
+        z_L.Alpha = zX(3, IBoth)
+        z_L.Beta = zX(4, IBoth)
+        ' ICC is taken as an absolute value and capped just below 1. The adjusted value is written
+        ' back to row 16.
+        z_L.ICC = Abs(zX(16, IBoth))
+        If z_L.ICC >= 1 Then
+            z_L.ICC = 0.9999999
+        End If
+        zX(16, IBoth) = z_L.ICC
+        ComputeSampleSizeFactors(zX(5, IBoth), -1, zX(6, IBoth), -1, z_L.ICC, z_L.K1, z_L.MM1, z_L.N1, z_L.M1)
+        ' The second group reads rows 21 and 22 where the first group passes -1.
+        ComputeSampleSizeFactors(zX(17, IBoth), (zX(21, IBoth)), zX(18, IBoth), (zX(22, IBoth)), z_L.ICC, z_L.K2, z_L.MM2, z_L.N2, z_L.M2)
+
+        z_L.Power = 1 - z_L.Beta
+        zPassP2.T(zPassP2.WhichTest).Active = 1
+        zPassP2.T(zPassP2.WhichTest).ActAlpha = 0
+        zPassP2.T(zPassP2.WhichTest).PowerTrial = 0
+        ' Must run after Alpha is set above.
+        PowerCalculator6.ComputeZCritical(z_L)
+        ' Outputs start as the -1.7E+308 unset marker.
+        zI1 = -1.7E+308
+        z_I2 = -1.7E+308
+    End Sub
+
+End Module
