@@ -45,42 +45,42 @@ Partial Module ArgumentBridge
     ''' Every call overwrites all three titles. A later SetReportTitle without tree text therefore
     ''' clears an earlier tree title and add text.
     ''' </summary>
-    Public Sub SetReportTitles(ByVal title, ByRef header As PanelObjects.HeType, Optional ByVal treeTitle As String = "", Optional ByVal treeAddText As String = "")
+    Public Sub SetReportTitles(ByVal title As Object, ByRef header As PanelObjects.HeType, Optional ByVal treeTitle As String = "", Optional ByVal treeAddText As String = "")
         header.AutoReport.ReportTitle = Trim(title)
         header.AutoReport.TreeReportTitle = Trim(treeTitle)
         header.AutoReport.TreeReportTitleAddText = Trim(treeAddText)
     End Sub
-    Public Sub SetReportSubTitle(ByVal subTitle, ByRef header As PanelObjects.HeType)
+    Public Sub SetReportSubTitle(ByVal subTitle As Object, ByRef header As PanelObjects.HeType)
         header.AutoReport.ReportSubTitle = Trim(subTitle)
     End Sub
-    Public Sub SetTableSubTitle(ByVal subTitle, ByRef header As PanelObjects.HeType)
+    Public Sub SetTableSubTitle(ByVal subTitle As Object, ByRef header As PanelObjects.HeType)
         header.AutoReport.TableSubTitle = Trim(subTitle)
     End Sub
     ''' <summary>
     ''' level is not used by any of these overloads.
     ''' </summary>
-    Public Sub SetReportTitle(ByVal title, ByVal level As Int32, ByRef header As PanelObjects.HeType)
+    Public Sub SetReportTitle(ByVal title As Object, ByVal level As Int32, ByRef header As PanelObjects.HeType)
         SetReportTitles(title, header, "", "")
     End Sub
-    Public Sub SetReportTitle(ByVal title, ByVal treeTitle As String, ByVal level As Int32, ByRef header As PanelObjects.HeType)
+    Public Sub SetReportTitle(ByVal title As Object, ByVal treeTitle As String, ByVal level As Int32, ByRef header As PanelObjects.HeType)
         SetReportTitles(title, header, treeTitle, "")
     End Sub
-    Public Sub SetReportTitleAddText2(ByVal title, ByVal level As Int32, ByRef header As PanelObjects.HeType)
+    Public Sub SetReportTitleAddText2(ByVal title As Object, ByVal level As Int32, ByRef header As PanelObjects.HeType)
         SetReportTitles(title, header, "", "")
     End Sub
-    Public Sub SetReportTitleAddText2(ByVal title, ByVal addText As String, ByVal level As Int32, ByRef header As PanelObjects.HeType)
+    Public Sub SetReportTitleAddText2(ByVal title As Object, ByVal addText As String, ByVal level As Int32, ByRef header As PanelObjects.HeType)
         SetReportTitles(title, header, "", addText)
     End Sub
-    Public Sub SetReportTitleAddText(ByVal title, ByVal level As Int32, ByRef header As PanelObjects.HeType)
+    Public Sub SetReportTitleAddText(ByVal title As Object, ByVal level As Int32, ByRef header As PanelObjects.HeType)
         SetReportTitles(title, header, "", "")
     End Sub
-    Public Sub SetReportTitleAddText(ByVal title, ByVal addText As String, ByVal level As Int32, ByRef header As PanelObjects.HeType)
+    Public Sub SetReportTitleAddText(ByVal title As Object, ByVal addText As String, ByVal level As Int32, ByRef header As PanelObjects.HeType)
         SetReportTitles(title, header, "", addText)
     End Sub
-    Public Sub SetReportSubTitle(ByVal subTitle, ByVal level As Int32, ByRef header As PanelObjects.HeType)
+    Public Sub SetReportSubTitle(ByVal subTitle As Object, ByVal level As Int32, ByRef header As PanelObjects.HeType)
         SetReportSubTitle(subTitle, header)
     End Sub
-    Public Sub SetTableSubTitle(ByVal subTitle, ByVal level As Int32, ByRef header As PanelObjects.HeType)
+    Public Sub SetTableSubTitle(ByVal subTitle As Object, ByVal level As Int32, ByRef header As PanelObjects.HeType)
         SetTableSubTitle(subTitle, header)
     End Sub
     ''' <summary>
@@ -103,7 +103,7 @@ Partial Module ArgumentBridge
         End If
     End Sub
 
-    Public Sub AddFirstSubheading2(ByVal text, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddFirstSubheading2(ByVal text As Object, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         ' The count is raised before the write, so subheadings are stored from index 1. The array
         ' is grown before the new index is written.
         header.AutoReport.NumSubheadings1 += 1
@@ -113,21 +113,21 @@ Partial Module ArgumentBridge
         ' The wrap indent is kept per level, not per subheading, so the last call wins.
         header.AutoReport.Subheading1WrapIndent = wrapIndent
     End Sub
-    Public Sub AddSecondSubheading2(ByVal text, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddSecondSubheading2(ByVal text As Object, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         header.AutoReport.NumSubheadings2 += 1
         DropoutTables.EnsureVectorSize(header.AutoReport.NumSubheadings2, header.AutoReport.Subheadings2, 5)
         SplitSubheadingText(text)
         header.AutoReport.Subheadings2(header.AutoReport.NumSubheadings2) = text
         header.AutoReport.Subheading2WrapIndent = wrapIndent
     End Sub
-    Public Sub AddThirdSubheading(ByVal text, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddThirdSubheading(ByVal text As Object, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         header.AutoReport.NumSubheadings3 += 1
         DropoutTables.EnsureVectorSize(header.AutoReport.NumSubheadings3, header.AutoReport.Subheadings3, 5)
         SplitSubheadingText(text)
         header.AutoReport.Subheadings3(header.AutoReport.NumSubheadings3) = text
         header.AutoReport.Subheading3WrapIndent = wrapIndent
     End Sub
-    Public Sub AddFourthSubheading(ByVal text, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddFourthSubheading(ByVal text As Object, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         header.AutoReport.NumSubheadings4 += 1
         DropoutTables.EnsureVectorSize(header.AutoReport.NumSubheadings4, header.AutoReport.Subheadings4, 5)
         SplitSubheadingText(text)
@@ -135,51 +135,51 @@ Partial Module ArgumentBridge
         header.AutoReport.Subheading4WrapIndent = wrapIndent
     End Sub
 
-    Public Sub AddFirstSubheading(ByVal text, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddFirstSubheading(ByVal text As Object, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         AddFirstSubheading2(text, header, wrapIndent)
     End Sub
 
-    Public Sub AddFirstSubheading(ByVal text1, ByVal text2, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddFirstSubheading(ByVal text1 As Object, ByVal text2 As Object, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         AddFirstSubheading2(text1 & StringTable.GetResourceString(102516) & text2, header, wrapIndent)
     End Sub
 
-    Public Sub AddFirstSubheading(ByVal text1, ByVal text2, ByVal text3, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddFirstSubheading(ByVal text1 As Object, ByVal text2 As Object, ByVal text3 As Object, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         AddFirstSubheading2(text1 & StringTable.GetResourceString(102516) & text2 & StringTable.GetResourceString(102516) & text3, header, wrapIndent)
     End Sub
 
-    Public Sub AddSecondSubheading(ByVal text, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddSecondSubheading(ByVal text As Object, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         AddSecondSubheading2(text, header, wrapIndent)
     End Sub
 
-    Public Sub AddSecondSubheading(ByVal text1, ByVal text2, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddSecondSubheading(ByVal text1 As Object, ByVal text2 As Object, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         AddSecondSubheading2(text1 & StringTable.GetResourceString(102516) & text2, header, wrapIndent)
     End Sub
 
-    Public Sub AddSecondSubheading(ByVal text1, ByVal text2, ByVal text3, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddSecondSubheading(ByVal text1 As Object, ByVal text2 As Object, ByVal text3 As Object, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         AddSecondSubheading2(text1 & StringTable.GetResourceString(102516) & text2 & StringTable.GetResourceString(102516) & text3, header, wrapIndent)
     End Sub
 
-    Public Sub AddThirdSubheading2(ByVal text, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddThirdSubheading2(ByVal text As Object, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         AddThirdSubheading(text, header, wrapIndent)
     End Sub
 
-    Public Sub AddThirdSubheading(ByVal text1, ByVal text2, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddThirdSubheading(ByVal text1 As Object, ByVal text2 As Object, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         AddThirdSubheading(text1 & StringTable.GetResourceString(102516) & text2, header, wrapIndent)
     End Sub
 
-    Public Sub AddThirdSubheading(ByVal text1, ByVal text2, ByVal text3, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddThirdSubheading(ByVal text1 As Object, ByVal text2 As Object, ByVal text3 As Object, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         AddThirdSubheading(text1 & StringTable.GetResourceString(102516) & text2 & StringTable.GetResourceString(102516) & text3, header, wrapIndent)
     End Sub
 
-    Public Sub AddFourthSubheading2(ByVal text, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddFourthSubheading2(ByVal text As Object, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         AddFourthSubheading(text, header, wrapIndent)
     End Sub
 
-    Public Sub AddFourthSubheading(ByVal text1, ByVal text2, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddFourthSubheading(ByVal text1 As Object, ByVal text2 As Object, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         AddFourthSubheading(text1 & StringTable.GetResourceString(102516) & text2, header, wrapIndent)
     End Sub
 
-    Public Sub AddFourthSubheading(ByVal text1, ByVal text2, ByVal text3, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddFourthSubheading(ByVal text1 As Object, ByVal text2 As Object, ByVal text3 As Object, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         AddFourthSubheading(text1 & StringTable.GetResourceString(102516) & text2 & StringTable.GetResourceString(102516) & text3, header, wrapIndent)
     End Sub
 
@@ -187,7 +187,7 @@ Partial Module ArgumentBridge
     ''' position is one-based. Entries from position up to the old count move up by one. A position
     ''' equal to the new count appends without any shift.
     ''' </summary>
-    Public Sub InsertFirstSubheading(ByVal text, ByVal position As Int32, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub InsertFirstSubheading(ByVal text As Object, ByVal position As Int32, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         header.AutoReport.NumSubheadings1 += 1
         DropoutTables.EnsureVectorSize(header.AutoReport.NumSubheadings1, header.AutoReport.Subheadings1, 5)
         SplitSubheadingText(text)
@@ -205,27 +205,27 @@ Partial Module ArgumentBridge
     ''' Numbers are formatted with FormatValue before they go through the text overloads, so they
     ''' also get the separator handling.
     ''' </summary>
-    Public Sub AddFirstSubheading(ByVal value1, ByVal decimals1 As Int32, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddFirstSubheading(ByVal value1 As Object, ByVal decimals1 As Int32, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         AddFirstSubheading(FormatValue(value1, decimals1), header, wrapIndent)
     End Sub
 
-    Public Sub AddFirstSubheading(ByVal value1, ByVal decimals1 As Int32, ByVal value2, ByVal decimals2 As Int32, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddFirstSubheading(ByVal value1 As Object, ByVal decimals1 As Int32, ByVal value2 As Object, ByVal decimals2 As Int32, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         AddFirstSubheading(FormatValue(value1, decimals1), FormatValue(value2, decimals2), header, wrapIndent)
     End Sub
 
-    Public Sub AddFirstSubheading(ByVal value1, ByVal decimals1 As Int32, ByVal value2, ByVal decimals2 As Int32, ByVal value3, ByVal decimals3 As Int32, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddFirstSubheading(ByVal value1 As Object, ByVal decimals1 As Int32, ByVal value2 As Object, ByVal decimals2 As Int32, ByVal value3 As Object, ByVal decimals3 As Int32, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         AddFirstSubheading(FormatValue(value1, decimals1), FormatValue(value2, decimals2), FormatValue(value3, decimals3), header, wrapIndent)
     End Sub
 
-    Public Sub AddSecondSubheading(ByVal value1, ByVal decimals1 As Int32, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddSecondSubheading(ByVal value1 As Object, ByVal decimals1 As Int32, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         AddSecondSubheading(FormatValue(value1, decimals1), header, wrapIndent)
     End Sub
 
-    Public Sub AddSecondSubheading(ByVal value1, ByVal decimals1 As Int32, ByVal value2, ByVal decimals2 As Int32, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddSecondSubheading(ByVal value1 As Object, ByVal decimals1 As Int32, ByVal value2 As Object, ByVal decimals2 As Int32, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         AddSecondSubheading(FormatValue(value1, decimals1), FormatValue(value2, decimals2), header, wrapIndent)
     End Sub
 
-    Public Sub AddSecondSubheading(ByVal value1, ByVal decimals1 As Int32, ByVal value2, ByVal decimals2 As Int32, ByVal value3, ByVal decimals3 As Int32, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
+    Public Sub AddSecondSubheading(ByVal value1 As Object, ByVal decimals1 As Int32, ByVal value2 As Object, ByVal decimals2 As Int32, ByVal value3 As Object, ByVal decimals3 As Int32, ByRef header As PanelObjects.HeType, Optional ByVal wrapIndent As Int32 = 3)
         AddSecondSubheading(FormatValue(value1, decimals1), FormatValue(value2, decimals2), FormatValue(value3, decimals3), header, wrapIndent)
     End Sub
 
@@ -316,7 +316,7 @@ Partial Module ArgumentBridge
     ''' CStr turns Nothing into "". If nothing is left, no row is added. For example, {Nothing, "A",
     ''' "B", ""} gives first 1, upper 2 and count 2, and is stored in columns 1 and 2.
     ''' </summary>
-    Public Sub AddColumnTitleRow(ByVal titles(), ByRef header As PanelObjects.HeType, Optional ByVal enabled As Boolean = True)
+    Public Sub AddColumnTitleRow(ByVal titles() As Object, ByRef header As PanelObjects.HeType, Optional ByVal enabled As Boolean = True)
         If titles Is Nothing Then Exit Sub
         Dim upper As Int32 = titles.GetUpperBound(0)
         Dim count, first As Int32
@@ -350,7 +350,7 @@ Partial Module ArgumentBridge
     ''' Each call adds one column, with titles going down the rows from row 1. Unlike the row
     ''' version, trailing empty titles are kept and still count.
     ''' </summary>
-    Public Sub AddColumnTitleColumn(ByVal titles(), ByRef header As PanelObjects.HeType)
+    Public Sub AddColumnTitleColumn(ByVal titles() As Object, ByRef header As PanelObjects.HeType)
         If titles Is Nothing Then Exit Sub
         Dim upper As Int32 = titles.GetUpperBound(0)
         Dim count, first As Int32

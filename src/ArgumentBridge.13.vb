@@ -17,7 +17,7 @@ Partial Module ArgumentBridge
                               ByVal Value16 As Object, ByVal Value17 As Object, ByVal Value18 As Object,
                               ByVal Value19 As Object, ByVal Value20 As Object, ByVal Value21 As Object,
                               ByVal Value22 As Object,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         ' Dim Values(22) gives 23 slots, indices 0 to 22. With 22 titles, Length is 23 and the
         ' upper bound is 22.
         Dim Values(22) As Object
@@ -64,7 +64,7 @@ Partial Module ArgumentBridge
                               ByVal Value16 As Object, ByVal Value17 As Object, ByVal Value18 As Object,
                               ByVal Value19 As Object, ByVal Value20 As Object, ByVal Value21 As Object,
                               ByVal Value22 As Object, ByVal Value23 As Object,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         ' 24 slots, indices 0 to 23. With 23 titles, Length is 24.
         Dim Values(23) As Object
         Values(0) = Nothing
@@ -99,7 +99,7 @@ Partial Module ArgumentBridge
     ''' reach the row, so changing a width has no effect here.
     ''' </summary>
     Public Sub InvokeLateCall(ByVal Value1 As Object, ByVal Width1 As Integer,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         ' Two slots: index 0 stays Nothing and the single title sits at index 1.
         Dim Values(1) As Object
         Values(0) = Nothing
@@ -112,7 +112,7 @@ Partial Module ArgumentBridge
     ''' </summary>
     Public Sub InvokeLateCall(ByVal Value1 As Object, ByVal Width1 As Integer,
                               ByVal Value2 As Object, ByVal Width2 As Integer,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         ' Three slots, titles at 1 and 2. The array size is the title count plus one.
         Dim Values(2) As Object
         Values(0) = Nothing
@@ -127,7 +127,7 @@ Partial Module ArgumentBridge
     Public Sub InvokeLateCall(ByVal Value1 As Object, ByVal Width1 As Integer,
                               ByVal Value2 As Object, ByVal Width2 As Integer,
                               ByVal Value3 As Object, ByVal Width3 As Integer,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         Dim Values(3) As Object
         Values(0) = Nothing
         Values(1) = Value1
@@ -143,7 +143,7 @@ Partial Module ArgumentBridge
                               ByVal Value2 As Object, ByVal Width2 As Integer,
                               ByVal Value3 As Object, ByVal Width3 As Integer,
                               ByVal Value4 As Object, ByVal Width4 As Integer,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         Dim Values(4) As Object
         Values(0) = Nothing
         Values(1) = Value1
@@ -161,7 +161,7 @@ Partial Module ArgumentBridge
                               ByVal Value3 As Object, ByVal Width3 As Integer,
                               ByVal Value4 As Object, ByVal Width4 As Integer,
                               ByVal Value5 As Object, ByVal Width5 As Integer,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         Dim Values(5) As Object
         Values(0) = Nothing
         Values(1) = Value1
@@ -181,7 +181,7 @@ Partial Module ArgumentBridge
                               ByVal Value4 As Object, ByVal Width4 As Integer,
                               ByVal Value5 As Object, ByVal Width5 As Integer,
                               ByVal Value6 As Object, ByVal Width6 As Integer,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         Dim Values(6) As Object
         Values(0) = Nothing
         Values(1) = Value1
@@ -203,7 +203,7 @@ Partial Module ArgumentBridge
                               ByVal Value5 As Object, ByVal Width5 As Integer,
                               ByVal Value6 As Object, ByVal Width6 As Integer,
                               ByVal Value7 As Object, ByVal Width7 As Integer,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         Dim Values(7) As Object
         Values(0) = Nothing
         Values(1) = Value1
@@ -227,7 +227,7 @@ Partial Module ArgumentBridge
                               ByVal Value6 As Object, ByVal Width6 As Integer,
                               ByVal Value7 As Object, ByVal Width7 As Integer,
                               ByVal Value8 As Object, ByVal Width8 As Integer,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         Dim Values(8) As Object
         Values(0) = Nothing
         Values(1) = Value1
@@ -253,7 +253,7 @@ Partial Module ArgumentBridge
                               ByVal Value7 As Object, ByVal Width7 As Integer,
                               ByVal Value8 As Object, ByVal Width8 As Integer,
                               ByVal Value9 As Object, ByVal Width9 As Integer,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         Dim Values(9) As Object
         Values(0) = Nothing
         Values(1) = Value1
@@ -281,7 +281,7 @@ Partial Module ArgumentBridge
                               ByVal Value8 As Object, ByVal Width8 As Integer,
                               ByVal Value9 As Object, ByVal Width9 As Integer,
                               ByVal Value10 As Object, ByVal Width10 As Integer,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         Dim Values(10) As Object
         Values(0) = Nothing
         Values(1) = Value1
@@ -313,7 +313,7 @@ Partial Module ArgumentBridge
                               ByVal Value9 As Object, ByVal Width9 As Integer,
                               ByVal Value10 As Object, ByVal Width10 As Integer,
                               ByVal Value11 As Object, ByVal Width11 As Integer,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         ' Twelve slots, indices 0 to 11. With 11 titles, Length is 12.
         Dim Values(11) As Object
         Values(0) = Nothing
@@ -346,7 +346,7 @@ Partial Module ArgumentBridge
                               ByVal Value10 As Object, ByVal Width10 As Integer,
                               ByVal Value11 As Object, ByVal Width11 As Integer,
                               ByVal Value12 As Object, ByVal Width12 As Integer,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         Dim Values(12) As Object
         Values(0) = Nothing
         Values(1) = Value1
@@ -380,7 +380,7 @@ Partial Module ArgumentBridge
                               ByVal Value11 As Object, ByVal Width11 As Integer,
                               ByVal Value12 As Object, ByVal Width12 As Integer,
                               ByVal Value13 As Object, ByVal Width13 As Integer,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         Dim Values(13) As Object
         Values(0) = Nothing
         Values(1) = Value1
@@ -416,7 +416,7 @@ Partial Module ArgumentBridge
                               ByVal Value12 As Object, ByVal Width12 As Integer,
                               ByVal Value13 As Object, ByVal Width13 As Integer,
                               ByVal Value14 As Object, ByVal Width14 As Integer,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         Dim Values(14) As Object
         Values(0) = Nothing
         Values(1) = Value1
@@ -454,7 +454,7 @@ Partial Module ArgumentBridge
                               ByVal Value13 As Object, ByVal Width13 As Integer,
                               ByVal Value14 As Object, ByVal Width14 As Integer,
                               ByVal Value15 As Object, ByVal Width15 As Integer,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         Dim Values(15) As Object
         Values(0) = Nothing
         Values(1) = Value1
@@ -494,7 +494,7 @@ Partial Module ArgumentBridge
                               ByVal Value14 As Object, ByVal Width14 As Integer,
                               ByVal Value15 As Object, ByVal Width15 As Integer,
                               ByVal Value16 As Object, ByVal Width16 As Integer,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         Dim Values(16) As Object
         Values(0) = Nothing
         Values(1) = Value1
@@ -536,7 +536,7 @@ Partial Module ArgumentBridge
                               ByVal Value15 As Object, ByVal Width15 As Integer,
                               ByVal Value16 As Object, ByVal Width16 As Integer,
                               ByVal Value17 As Object, ByVal Width17 As Integer,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         Dim Values(17) As Object
         Values(0) = Nothing
         Values(1) = Value1
@@ -581,7 +581,7 @@ Partial Module ArgumentBridge
                               ByVal Value16 As Object, ByVal Width16 As Integer,
                               ByVal Value17 As Object, ByVal Width17 As Integer,
                               ByVal Value18 As Object, ByVal Width18 As Integer,
-                              ByRef ReportLocn As ReportTypes.HeType)
+                              ByRef ReportLocn As PanelObjects.HeType)
         ' Nineteen slots, indices 0 to 18. With 18 titles, Length is 19.
         Dim Values(18) As Object
         ' A Nothing title passed by the caller is stored as given. Nothing here skips or replaces

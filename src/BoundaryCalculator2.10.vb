@@ -5,7 +5,7 @@ Partial Module BoundaryCalculator2
     ''' per-look array read here must have at least lookCount + 1 elements. The caller's rowCount,
     ''' rowValues and doc are changed through ByRef.
     ''' </summary>
-    Private Sub WriteSpendingTable(ByRef boundaryKind As Integer, ByVal currentLook As Integer, ByRef lookCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef alphaFormat As String, ByRef otherFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As ReportTypes.RulerType, ByRef doc As ReportTypes.HeType)
+    Private Sub WriteSpendingTable(ByRef boundaryKind As Integer, ByVal currentLook As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef alphaFormat As String, ByRef otherFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef doc As PanelObjects.HeType)
         ' When errorCode is nonzero, only an error title, a blank subheading and a note are
         ' written. rowCount and rowValues are left as the caller passed them.
         If errorCode = 0 Then

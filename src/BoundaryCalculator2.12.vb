@@ -5,7 +5,7 @@ Partial Module BoundaryCalculator2
 	''' Fills GroupSeq with a fixed 60-subject paired example, computes means, sums of squares,
 	''' correlation and limits of agreement, then draws each plot whose panel flag is set.
 	''' </summary>
-	Private Sub BuildCorrelationReport(ByRef Level As Integer, ByRef GroupSeq As DesignTypes.GroupSequentialType, ByRef SavedParms() As DesignTypes.GSSubjectType, ByRef SavedArray() As DesignTypes.LookType, ByRef Infinity As Double, ByRef maxZLookup As Integer, ByRef ModalForm As Pass2023.PanelFrm, ByRef FormArray2() As ReportTypes.PanelObjType, ByRef NumBounds() As Integer)
+	Private Sub BuildCorrelationReport(ByRef Level As Integer, ByRef GroupSeq As DesignModel.GroupSequentialType, ByRef SavedParms() As DesignModel.GSSubjectType, ByRef SavedArray() As DesignModel.LookType, ByRef Infinity As Double, ByRef maxZLookup As Integer, ByRef ModalForm As Pass2023.PanelFrm, ByRef FormArray2() As PanelObjects.PanelObjType, ByRef NumBounds() As Integer)
 
 		With GroupSeq
 			.Layout = 1
@@ -72,9 +72,9 @@ Partial Module BoundaryCalculator2
 			Dim Label(.NumRows) As String
 			Dim Cov As Double
 
-			DesignTypes.InitMeasurement(.M1)
-			DesignTypes.InitMeasurement(.M2)
-			DesignTypes.InitMeasurement(.Diff)
+			DesignModel.InitMeasurement(.M1)
+			DesignModel.InitMeasurement(.M2)
+			DesignModel.InitMeasurement(.Diff)
 			With .M1
 				.N = GroupSeq.NumRows
 			End With
@@ -152,9 +152,9 @@ Partial Module BoundaryCalculator2
 			' With no rows, statistics and all plots are skipped.
 			If .M1.N <= 0 Then Exit Sub
 
-			DesignTypes.ComputeMeanStatistics(.M1.N, TempX1, .M1.Mean, M1Report.Count, Fitx1, Esterrorx1, ModalForm)
-			DesignTypes.ComputeMeanStatistics(.M2.N, TempX2, .M2.Mean, M2Report.Count, Fitx2, Esterrorx2, ModalForm)
-			DesignTypes.ComputeMeanStatistics(.Diff.N, TempDif, .Diff.Mean, DiffReport.Count, FitDiff, ErrDiff, ModalForm)
+			DesignModel.ComputeMeanStatistics(.M1.N, TempX1, .M1.Mean, M1Report.Count, Fitx1, Esterrorx1, ModalForm)
+			DesignModel.ComputeMeanStatistics(.M2.N, TempX2, .M2.Mean, M2Report.Count, Fitx2, Esterrorx2, ModalForm)
+			DesignModel.ComputeMeanStatistics(.Diff.N, TempDif, .Diff.Mean, DiffReport.Count, FitDiff, ErrDiff, ModalForm)
 			.M1.SumSquares = Fitx1(2)
 			.M2.SumSquares = Fitx2(2)
 			.Diff.SumSquares = FitDiff(2)
@@ -162,9 +162,9 @@ Partial Module BoundaryCalculator2
 			' zero.
 			If Fitx1(2) > 0.0 And Fitx2(2) > 0.0 Then .Corr = Cov / Sqrt(Fitx1(2)) / Sqrt(Fitx2(2))
 
-			DesignTypes.FinalizeMeasurement(.M1)
-			DesignTypes.FinalizeMeasurement(.M2)
-			DesignTypes.FinalizeMeasurement(.Diff)
+			DesignModel.FinalizeMeasurement(.M1)
+			DesignModel.FinalizeMeasurement(.M2)
+			DesignModel.FinalizeMeasurement(.Diff)
 			ArrayHelpers.ComputeLimitsOfAgreement(.Diff.N, FitDiff, ErrDiff, DiffReport)
 
 			Dim ZType As ReportTypes.PanelCell
@@ -202,7 +202,7 @@ Partial Module BoundaryCalculator2
 	''' Plots the test statistic against information for every look, with efficacy and futility
 	''' bounds taken from the current look's plan.
 	''' </summary>
-	Private Sub BuildBoundaryPlot(ByRef Level As Integer, ByRef SavedArray() As DesignTypes.LookType, ByRef FormArray2() As ReportTypes.PanelObjType, ByRef GroupSeq As DesignTypes.GroupSequentialType, ByRef SavedParms() As DesignTypes.GSSubjectType, ByRef Infinity As Double, ByRef maxZLookup As Integer, ByRef NumBounds() As Integer, ByRef ModalForm As Pass2023.PanelFrm)
+	Private Sub BuildBoundaryPlot(ByRef Level As Integer, ByRef SavedArray() As DesignModel.LookType, ByRef FormArray2() As PanelObjects.PanelObjType, ByRef GroupSeq As DesignModel.GroupSequentialType, ByRef SavedParms() As DesignModel.GSSubjectType, ByRef Infinity As Double, ByRef maxZLookup As Integer, ByRef NumBounds() As Integer, ByRef ModalForm As Pass2023.PanelFrm)
 		Dim I As Integer
 		Dim NR As Integer
 		Dim DisplayNum As Integer
@@ -366,7 +366,7 @@ Partial Module BoundaryCalculator2
 			Next PointNum
 			If NR > 0 Then
 				.NumRows = NR
-				Call DesignTypes.BuildPanelOutput(0, SpInParms, XY, GroupSeq.NumPlots1, GroupSeq.WmfName1, FormArray2(I).Values2(0), ModalForm)
+				Call DesignModel.BuildPanelOutput(0, SpInParms, XY, GroupSeq.NumPlots1, GroupSeq.WmfName1, FormArray2(I).Values2(0), ModalForm)
 			End If
 		End With
 

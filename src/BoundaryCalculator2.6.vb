@@ -4,7 +4,7 @@ Partial Module BoundaryCalculator2
     ''' errorFlag is nonzero. rowCount is reset and comes back equal to the number of stages only on
     ''' the success path; on the error path it keeps the caller's value.
     ''' </summary>
-    Private Sub WriteBoundaryReport(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef errorFlag As Integer, ByRef looks() As DesignTypes.LookType, ByRef rulers() As ReportTypes.RulerType, ByRef infinity As Double, ByRef maxInfoFormat As String, ByRef spareFormat1 As String, ByRef spareFormat2 As String, ByRef infoFormat As String, ByRef probFormat As String, ByRef boundFormat As String, ByRef rowValues() As Object, ByRef output As ReportTypes.HeType)
+    Private Sub WriteBoundaryReport(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef errorFlag As Integer, ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType, ByRef infinity As Double, ByRef maxInfoFormat As String, ByRef spareFormat1 As String, ByRef spareFormat2 As String, ByRef infoFormat As String, ByRef probFormat As String, ByRef boundFormat As String, ByRef rowValues() As Object, ByRef output As PanelObjects.HeType)
         If errorFlag = 0 Then
             rowCount = 0
             Dim headerShown As Integer = 0

@@ -7,11 +7,11 @@ Partial Module BoundaryCalculator2
     ''' applied.
     ''' </summary>
     Private Sub WriteRows(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef stageCount As Integer,
-                          ByRef looks As DesignTypes.LookType(), ByRef rulers As ReportTypes.RulerType(),
+                          ByRef looks As DesignModel.LookType(), ByRef rulers As PanelObjects.RulerType(),
                           ByRef value As Double, ByRef valueFormat As String, ByRef format2 As String,
                           ByRef format3 As String, ByRef propFormat As String, ByRef rowValues As Object(),
                           ByRef summaryValue As Double, ByRef summaryFormat As String, ByRef sampleFormat As String,
-                          ByRef sigFormat As String, ByRef dfFormat As String, ByRef heading As ReportTypes.HeType)
+                          ByRef sigFormat As String, ByRef dfFormat As String, ByRef heading As PanelObjects.HeType)
 
         Dim headerWritten As Integer = 0
         Dim productValue As Double
@@ -66,11 +66,11 @@ Partial Module BoundaryCalculator2
     ''' boundarySelection is 0, and only boundary 1 otherwise. Any other GSDesign value writes
     ''' nothing. All passes share rowCount, rowValues and heading.
     ''' </summary>
-    Private Sub WriteDesignStages(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks As DesignTypes.LookType(),
+    Private Sub WriteDesignStages(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks As DesignModel.LookType(),
                                   ByRef stageCount As Integer, ByRef boundarySelection As Integer, ByRef value As Double,
                                   ByRef valueFormat As String, ByRef format2 As String, ByRef format3 As String,
                                   ByRef propFormat As String, ByRef format5 As String, ByRef rowValues As Object(),
-                                  ByRef rulers As ReportTypes.RulerType(), ByRef heading As ReportTypes.HeType)
+                                  ByRef rulers As PanelObjects.RulerType(), ByRef heading As PanelObjects.HeType)
         Dim boundary As Integer
         Select Case looks(0).GSDesign
             Case 1

@@ -5,7 +5,7 @@ Partial Module BoundaryCalculator2
     ''' array read below needs slots 1 through lookCount; slot 0 is never printed. rowCount is set
     ''' on return to the number of rows appended.
     ''' </summary>
-    Private Sub WriteBoundaryRows(ByRef powerKind As Integer, ByVal lookNumber As Integer, ByRef lookCount As Integer, ByRef looks As DesignTypes.LookType(), ByRef rowCount As Integer, ByRef statusFlag As Integer, ByRef testSlope As Double, ByRef spentFormat As String, ByRef labelFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef percentFormat As String, ByRef rowValues As Object(), ByRef rulers As ReportTypes.RulerType(), ByRef report As ReportTypes.HeType)
+    Private Sub WriteBoundaryRows(ByRef powerKind As Integer, ByVal lookNumber As Integer, ByRef lookCount As Integer, ByRef looks As DesignModel.LookType(), ByRef rowCount As Integer, ByRef statusFlag As Integer, ByRef testSlope As Double, ByRef spentFormat As String, ByRef labelFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef percentFormat As String, ByRef rowValues As Object(), ByRef rulers As PanelObjects.RulerType(), ByRef report As PanelObjects.HeType)
         ' A zero statusFlag writes the boundary table. Any other value writes only a title and a
         ' note, with no rows.
         If statusFlag = 0 Then

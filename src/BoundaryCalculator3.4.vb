@@ -5,7 +5,7 @@ Partial Module BoundaryCalculator3
     ''' information come from looks(designIndex). rowCount and rowValues are ByRef, so the caller
     ''' gets the final row count and the last row's values.
     ''' </summary>
-    Private Sub WriteBoundaryReport(ByRef designIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rulers() As ReportTypes.RulerType, ByRef boundScale As Double, ByRef maxInfoFormat As String, ByRef otherFormat As String, ByRef boundFormat As String, ByRef infoFormat As String, ByRef rowValues() As Object, ByRef report As ReportTypes.HeType)
+    Private Sub WriteBoundaryReport(ByRef designIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType, ByRef boundScale As Double, ByRef maxInfoFormat As String, ByRef otherFormat As String, ByRef boundFormat As String, ByRef infoFormat As String, ByRef rowValues() As Object, ByRef report As PanelObjects.HeType)
         Dim infoPrefix As String
         Dim lookNumber As Integer
         ' rowCount ends equal to lookCount, counting even a look whose design code is outside 1 to

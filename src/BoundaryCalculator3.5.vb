@@ -6,7 +6,7 @@ Partial Module BoundaryCalculator3
     ''' boundaries and information proportions come from looks(lookIndex). rowCount and values are
     ''' handed back to the caller, and looks(0).AlternativeHypo may be overwritten.
     ''' </summary>
-    Private Sub ComputeBoundaries(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef stageCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rulers() As ReportTypes.RulerType, ByRef boundLimit As Double, ByRef maxInfoFormat As String, ByRef extraFormat1 As String, ByRef extraFormat2 As String, ByRef infoFormat As String, ByRef probFormat As String, ByRef limitFormat As String, ByRef values() As Object, ByRef he As ReportTypes.HeType)
+    Private Sub ComputeBoundaries(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef stageCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType, ByRef boundLimit As Double, ByRef maxInfoFormat As String, ByRef extraFormat1 As String, ByRef extraFormat2 As String, ByRef infoFormat As String, ByRef probFormat As String, ByRef limitFormat As String, ByRef values() As Object, ByRef he As PanelObjects.HeType)
         rowCount = 0
 
         Dim titleDone As Integer = 0

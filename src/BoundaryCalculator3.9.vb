@@ -3,7 +3,7 @@ Partial Module BoundaryCalculator3
 #Region "From PASS"
 
 
-    Private Sub WriteSpentRows(ByRef section As Integer, ByVal lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rowCount As Integer, ByRef futilityType As Integer, ByRef alpha As Double, ByRef spentFormat As String, ByRef boundaryFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As ReportTypes.RulerType, ByRef report As ReportTypes.HeType)
+    Private Sub WriteSpentRows(ByRef section As Integer, ByVal lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef futilityType As Integer, ByRef alpha As Double, ByRef spentFormat As String, ByRef boundaryFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
 
 
         ' A nonzero futilityType skips the whole table and writes only a title, a blank subheading

@@ -9,8 +9,8 @@ Partial Module BoundaryCalculator4
     Private Sub WriteScenarioRows(ByRef lookIndex As Integer,
                                   ByRef rowCount As Integer,
                                   ByRef lastLook As Integer,
-                                  ByRef looks As DesignTypes.LookType(),
-                                  ByRef rulers As ReportTypes.RulerType(),
+                                  ByRef looks As DesignModel.LookType(),
+                                  ByRef rulers As PanelObjects.RulerType(),
                                   ByRef alpha As Double,
                                   ByRef valueFormat As String,
                                   ByRef effectLabel As String,
@@ -21,7 +21,7 @@ Partial Module BoundaryCalculator4
                                   ByRef sampleFormat As String,
                                   ByRef countFormat As String,
                                   ByRef meanFormat As String,
-                                  ByRef report As ReportTypes.HeType)
+                                  ByRef report As PanelObjects.HeType)
         ' This flag and the zeroed rowCount make the heading print exactly once, before the
         ' first row. After that first pass both values are nonzero, so the test fails on every
         ' later look.
@@ -77,7 +77,7 @@ Partial Module BoundaryCalculator4
     ''' </summary>
     Private Sub DispatchDesignCase(ByRef lookIndex As Integer,
                                    ByRef rowCount As Integer,
-                                   ByRef looks As DesignTypes.LookType(),
+                                   ByRef looks As DesignModel.LookType(),
                                    ByRef lookCount As Integer,
                                    ByRef sideOption As Integer,
                                    ByRef alpha As Double,
@@ -87,8 +87,8 @@ Partial Module BoundaryCalculator4
                                    ByRef proportionFormat As String,
                                    ByRef extraFormat As String,
                                    ByRef items As Object(),
-                                   ByRef rulers As ReportTypes.RulerType(),
-                                   ByRef report As ReportTypes.HeType)
+                                   ByRef rulers As PanelObjects.RulerType(),
+                                   ByRef report As PanelObjects.HeType)
 
         Select Case looks(0).GSDesign
             Case 1

@@ -7,7 +7,7 @@ Partial Module BoundaryCalculator4
     ''' reset and left holding the number of rows written, and rowValues is replaced for every
     ''' row.
     ''' </summary>
-    Private Sub WriteItemRows(ByRef section As Integer, ByVal currentLook As Integer, ByRef totalLooks As Integer, ByRef looks() As DesignTypes.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef spentFormat As String, ByRef boundFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As ReportTypes.RulerType, ByRef report As ReportTypes.HeType)
+    Private Sub WriteItemRows(ByRef section As Integer, ByVal currentLook As Integer, ByRef totalLooks As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef spentFormat As String, ByRef boundFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
         If errorCode = 0 Then
             Dim headerWritten As Integer = 0
             rowCount = 0

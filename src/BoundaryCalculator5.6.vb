@@ -5,13 +5,13 @@ Partial Module BoundaryCalculator5
     ''' returns the row count. Resultant returns the last row's array.
     ''' </summary>
     Private Sub ExportRows(ByRef ThisID As Integer, ByRef TotalVal As Integer, _
-                                        ByRef MaxStage As Integer, ByRef LookArr As DesignTypes.LookType(), _
-                                        ByRef Types() As ReportTypes.RulerType, ByRef MaxLen As Double, _
+                                        ByRef MaxStage As Integer, ByRef LookArr As DesignModel.LookType(), _
+                                        ByRef Types() As PanelObjects.RulerType, ByRef MaxLen As Double, _
                                         ByRef Head1 As String, ByRef Head2 As String, ByRef HeadVal As String, _
                                         ByRef HeadPortion As String, ByRef Resultant As Object(), _
                                         ByRef NumRel As Double, ByRef CurrStage As String, _
                                         ByRef N1ValStr As String, ByRef NextNVal As String, _
-                                        ByRef HtType As ReportTypes.HeType)
+                                        ByRef HtType As PanelObjects.HeType)
 
         Dim i As Integer
         Dim tempStr As String
@@ -72,12 +72,12 @@ Partial Module BoundaryCalculator5
     ''' Picks the spending tables from GSDesign. Any value outside 1 to 9 writes nothing.
     ''' </summary>
     Private Sub DispatchByDesignType(ByRef ThisID As Integer, ByRef TotalVal As Integer, _
-                                    ByRef LookArr As DesignTypes.LookType(), ByRef MaxStage As Integer, _
+                                    ByRef LookArr As DesignModel.LookType(), ByRef MaxStage As Integer, _
                                     ByRef ThisStage As Integer, ByRef MaxLen As Double, _
                                     ByRef Head1 As String, ByRef Head2 As String, _
                                     ByRef HeadVal As String, ByRef HeadPortion As String, _
                                     ByRef CurrStage As String, ByRef Resultant As Object(), _
-                                    ByRef Types() As ReportTypes.RulerType, ByRef HtType As ReportTypes.HeType)
+                                    ByRef Types() As PanelObjects.RulerType, ByRef HtType As PanelObjects.HeType)
 
         ' Types 1, 2, 4, 5, 7 and 8 all write table 0. Types 3, 6 and 9 write tables 1 to 3 at
         ' stage 0, and only table 1 at later stages.

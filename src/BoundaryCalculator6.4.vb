@@ -8,9 +8,9 @@ Partial Module BoundaryCalculator6
     ''' lookCount, or 0 when lookCount is below 1, in which case no heading or row is written.
     ''' </summary>
     Private Sub WriteDesignReport(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer,
-            ByRef looks() As DesignTypes.LookType, ByRef rulers() As ReportTypes.RulerType,
+            ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType,
             ByRef boundScale As Double, ByRef maxValueFormat As String, ByRef auxFormat As String, ByRef boundFormat As String, ByRef infoFormat As String,
-            ByRef rowValues() As Object, ByRef report As ReportTypes.HeType)
+            ByRef rowValues() As Object, ByRef report As PanelObjects.HeType)
         '--------------------------------------------------------------------------------------------
         ' Procedure   : WriteDesignReport
         ' Purpose     : Print a 1 sided analysis

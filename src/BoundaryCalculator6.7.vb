@@ -8,7 +8,7 @@ Partial Module BoundaryCalculator6
     ''' every row. Every per-look array read below is indexed 1 to lookCount, so each must have at
     ''' least lookCount + 1 elements.
     ''' </summary>
-    Private Sub WriteBoundaryTable(ByRef tableKind As Integer, ByVal currentLook As Integer, ByRef lookCount As Integer, ByRef looks As DesignTypes.LookType(), ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef spentFormat As String, ByRef extraFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef percentFormat As String, ByRef cells() As Object, ByRef rulers As ReportTypes.RulerType(), ByRef report As ReportTypes.HeType)
+    Private Sub WriteBoundaryTable(ByRef tableKind As Integer, ByVal currentLook As Integer, ByRef lookCount As Integer, ByRef looks As DesignModel.LookType(), ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef spentFormat As String, ByRef extraFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef percentFormat As String, ByRef cells() As Object, ByRef rulers As PanelObjects.RulerType(), ByRef report As PanelObjects.HeType)
         If errorCode = 0 Then
             Dim headerWritten As Integer = 0
             rowCount = 0

@@ -2,7 +2,7 @@ Partial Module BoundaryCalculator6
 
 #Region "Scaled Sample Space"
     'CYCLES......RULERS
-    Private Sub WriteSpendingRows(ByRef z As Integer, ByVal iSummary As Integer, ByRef Cycl As Integer, ByRef Strm() As DesignTypes.LookType, ByRef c As Integer, ByRef cLeft As Integer, ByRef dTargetPct As Double, ByRef S As String, ByRef RT As String, ByRef FS As String, ByRef SC As String, ByRef FP As String, ByRef Vl() As Object, ByRef Xx() As ReportTypes.RulerType, ByRef U As ReportTypes.HeType)
+    Private Sub WriteSpendingRows(ByRef z As Integer, ByVal iSummary As Integer, ByRef Cycl As Integer, ByRef Strm() As DesignModel.LookType, ByRef c As Integer, ByRef cLeft As Integer, ByRef dTargetPct As Double, ByRef S As String, ByRef RT As String, ByRef FS As String, ByRef SC As String, ByRef FP As String, ByRef Vl() As Object, ByRef Xx() As PanelObjects.RulerType, ByRef U As PanelObjects.HeType)
         ' Writes the error-spending table, one row per look from 1 to Cycl. Row values come
         ' from the stream at iSummary, while design code and boundary names come from Strm(0).
         ' z picks which boundary set is reported (0 to 3). When cLeft is nonzero no table is

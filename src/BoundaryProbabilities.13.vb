@@ -4,7 +4,7 @@ Partial Module BoundaryProbabilities
     ''' This builds a 60-row paired example, computes means, the correlation and limits of
     ''' agreement, then draws each boundary plot whose panel switch is nonzero.
     ''' </summary>
-    Private Sub BuildSequentialReport(ByRef currentLook As Integer, ByRef gsData As DesignTypes.GroupSequentialType, ByRef subjects As DesignTypes.GSSubjectType(), ByRef looks As DesignTypes.LookType(), ByRef boundLimit As Double, ByRef solveMethod As Integer, ByRef panel As Pass2023.PanelFrm, ByRef panelObjects As ReportTypes.PanelObjType(), ByRef zTypes As Integer())
+    Private Sub BuildSequentialReport(ByRef currentLook As Integer, ByRef gsData As DesignModel.GroupSequentialType, ByRef subjects As DesignModel.GSSubjectType(), ByRef looks As DesignModel.LookType(), ByRef boundLimit As Double, ByRef solveMethod As Integer, ByRef panel As Pass2023.PanelFrm, ByRef panelObjects As PanelObjects.PanelObjType(), ByRef zTypes As Integer())
         Dim row As Integer
         Dim sortedX1() As Double, measureCounts() As Integer, x1Values() As Double
         Dim devX1 As Double, sumCrossProducts As Double, sortedX2() As Double
@@ -87,9 +87,9 @@ Partial Module BoundaryProbabilities
         gsData.NumMeasurements = 2 * gsData.NumRows
         ReDim sortedX1(gsData.NumRows), sortedX2(gsData.NumRows), x1Values(gsData.NumRows), x2Values(gsData.NumRows), diffValues(gsData.NumRows)
         ReDim measureCounts(gsData.NumRows), rowLabels(gsData.NumRows)
-        DesignTypes.InitMeasurement(gsData.M1)
-        DesignTypes.InitMeasurement(gsData.M2)
-        DesignTypes.InitMeasurement(gsData.Diff)
+        DesignModel.InitMeasurement(gsData.M1)
+        DesignModel.InitMeasurement(gsData.M2)
+        DesignModel.InitMeasurement(gsData.Diff)
 
         gsData.M1.N = gsData.NumRows
         gsData.M2.N = gsData.NumRows
@@ -150,18 +150,18 @@ Partial Module BoundaryProbabilities
 
         'Tolerance limits and related parameters
         If gsData.M1.N > 0 Then
-            Call DesignTypes.ComputeMeanStatistics(gsData.M1.N, sortedX1, gsData.M1.Mean, x1Result.Count, x1Stats, x1Work, panel)
-            Call DesignTypes.ComputeMeanStatistics(gsData.M2.N, sortedX2, gsData.M2.Mean, x2Result.Count, x2Stats, x2Work, panel)
-            Call DesignTypes.ComputeMeanStatistics(gsData.Diff.N, diffValues, gsData.Diff.Mean, diffResult.Count, diffStats, diffWork, panel)
+            Call DesignModel.ComputeMeanStatistics(gsData.M1.N, sortedX1, gsData.M1.Mean, x1Result.Count, x1Stats, x1Work, panel)
+            Call DesignModel.ComputeMeanStatistics(gsData.M2.N, sortedX2, gsData.M2.Mean, x2Result.Count, x2Stats, x2Work, panel)
+            Call DesignModel.ComputeMeanStatistics(gsData.Diff.N, diffValues, gsData.Diff.Mean, diffResult.Count, diffStats, diffWork, panel)
             gsData.M1.SumSquares = x1Stats(2)
             gsData.M2.SumSquares = x2Stats(2)
             gsData.Diff.SumSquares = diffStats(2)
             If x1Stats(2) > 0.0# And x2Stats(2) > 0.0# Then
                 gsData.Corr = sumCrossProducts / Math.Sqrt(x1Stats(2)) / Math.Sqrt(x2Stats(2))
             End If
-            Call DesignTypes.FinalizeMeasurement(gsData.M1)
-            Call DesignTypes.FinalizeMeasurement(gsData.M2)
-            Call DesignTypes.FinalizeMeasurement(gsData.Diff)
+            Call DesignModel.FinalizeMeasurement(gsData.M1)
+            Call DesignModel.FinalizeMeasurement(gsData.M2)
+            Call DesignModel.FinalizeMeasurement(gsData.Diff)
             ' The limits of agreement are computed from the difference statistics after sorting.
             Call ArrayHelpers.ComputeLimitsOfAgreement(gsData.Diff.N, diffStats, diffWork, diffResult)
 
@@ -200,7 +200,7 @@ Partial Module BoundaryProbabilities
     ''' This plots the observed Z per look against information, together with the efficacy and
     ''' futility bounds from the current look.
     ''' </summary>
-    Private Sub AddBoundaryPlot(ByRef currentLook As Integer, ByRef looks As DesignTypes.LookType(), ByRef panelObjects As ReportTypes.PanelObjType(), ByRef gsData As DesignTypes.GroupSequentialType, ByRef subjects As DesignTypes.GSSubjectType(), ByRef boundLimit As Double, ByRef solveMethod As Integer, ByRef zTypes As Integer(), ByRef panel As Pass2023.PanelFrm)
+    Private Sub AddBoundaryPlot(ByRef currentLook As Integer, ByRef looks As DesignModel.LookType(), ByRef panelObjects As PanelObjects.PanelObjType(), ByRef gsData As DesignModel.GroupSequentialType, ByRef subjects As DesignModel.GSSubjectType(), ByRef boundLimit As Double, ByRef solveMethod As Integer, ByRef zTypes As Integer(), ByRef panel As Pass2023.PanelFrm)
         Dim plotParms As PlotDrawing.SpInParmsType2
         Dim points As PlotDrawing.PlotArrayType2()
         Dim editIndex As Integer
@@ -348,7 +348,7 @@ Partial Module BoundaryProbabilities
         Next look
         If numStages > 0 Then
             plotParms.NumRows = numStages
-            Call DesignTypes.BuildPanelOutput(0, plotParms, points, gsData.NumPlots1, gsData.WmfName1, panelObjects(plotIndex).Values2(0), panel)
+            Call DesignModel.BuildPanelOutput(0, plotParms, points, gsData.NumPlots1, gsData.WmfName1, panelObjects(plotIndex).Values2(0), panel)
         End If
     End Sub
 

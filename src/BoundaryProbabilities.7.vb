@@ -8,8 +8,8 @@ Partial Module BoundaryProbabilities
 		, ByRef rowCount As Integer _
 		, ByRef lookCount As Integer _
 		, ByRef errorCode As Integer _
-		, ByRef looks() As DesignTypes.LookType _
-		, ByRef rulers() As ReportTypes.RulerType _
+		, ByRef looks() As DesignModel.LookType _
+		, ByRef rulers() As PanelObjects.RulerType _
 		, ByRef infiniteBound As Double _
 		, ByRef infoFormat As String _
 		, ByRef secondFormat As String _
@@ -18,7 +18,7 @@ Partial Module BoundaryProbabilities
 		, ByRef probFormat As String _
 		, ByRef infinityFormat As String _
 		, ByRef cells() As Object _
-		, ByRef report As ReportTypes.HeType)
+		, ByRef report As PanelObjects.HeType)
 		
 		Dim prefix As String
 		

@@ -5,7 +5,7 @@ Partial Module BoundaryProbabilities
     ''' reset here and returned to the caller as the number of rows written. If lookCount is below
     ''' 1, no heading or rows are written, but the layout settings at the end are still applied.
     ''' </summary>
-    Private Sub WriteLookReport(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rulers() As ReportTypes.RulerType, ByRef alpha As Double, ByRef infoFormat As String, ByRef format2 As String, ByRef format3 As String, ByRef fractionFormat As String, ByRef values() As Object, ByRef criticalValue As Double, ByRef criticalFormat As String, ByRef sampleSizeFormat As String, ByRef sigmaFormat As String, ByRef dfFormat As String, ByRef report As ReportTypes.HeType)
+    Private Sub WriteLookReport(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType, ByRef alpha As Double, ByRef infoFormat As String, ByRef format2 As String, ByRef format3 As String, ByRef fractionFormat As String, ByRef values() As Object, ByRef criticalValue As Double, ByRef criticalFormat As String, ByRef sampleSizeFormat As String, ByRef sigmaFormat As String, ByRef dfFormat As String, ByRef report As PanelObjects.HeType)
 
         Dim headerWritten As Integer = 0
         rowCount = 0
@@ -72,7 +72,7 @@ Partial Module BoundaryProbabilities
     ''' section 1 otherwise. Designs 1, 2, 4, 5, 7 and 8 write section 0. Any other GSDesign value
     ''' writes nothing. rowCount ends up holding whatever the last WriteSpendRows call leaves in it.
     ''' </summary>
-    Private Sub DispatchByDesign(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef lookCount As Integer, ByRef analysisMode As Integer, ByRef alpha As Double, ByRef format1 As String, ByRef format2 As String, ByRef format3 As String, ByRef format4 As String, ByRef format5 As String, ByRef values() As Object, ByRef rulers() As ReportTypes.RulerType, ByRef report As ReportTypes.HeType)
+    Private Sub DispatchByDesign(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks() As DesignModel.LookType, ByRef lookCount As Integer, ByRef analysisMode As Integer, ByRef alpha As Double, ByRef format1 As String, ByRef format2 As String, ByRef format3 As String, ByRef format4 As String, ByRef format5 As String, ByRef values() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
 
         Dim section As Integer
 

@@ -6,7 +6,7 @@ Partial Module BoundaryProbabilities
     ''' must reach lookCount, and looks must reach both index 0 and currentLook. On the table path
     ''' rowCount and rowValues are overwritten for the caller.
     ''' </summary>
-    Private Sub WriteSpendRows(ByRef boundaryKind As Integer, currentLook As Integer, ByRef lookCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rowCount As Integer, ByRef status As Integer, ByRef headingValue As Double, ByRef spentFormat As String, ByRef extraFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As ReportTypes.RulerType, ByRef report As ReportTypes.HeType)
+    Private Sub WriteSpendRows(ByRef boundaryKind As Integer, currentLook As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef status As Integer, ByRef headingValue As Double, ByRef spentFormat As String, ByRef extraFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
 
         Dim headerShown, look As Integer
         Dim headerLine1(), headerLine2(), headerLine3(), headerLine4() As String

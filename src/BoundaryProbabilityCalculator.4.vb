@@ -10,15 +10,15 @@ Partial Module BoundaryProbabilityCalculator
 ByRef lookIndex As Integer, _
 ByRef rowCount As Integer, _
 ByRef stageCount As Integer, _
-ByRef looks As DesignTypes.LookType(), _
-ByRef rulers As ReportTypes.RulerType(), _
+ByRef looks As DesignModel.LookType(), _
+ByRef rulers As PanelObjects.RulerType(), _
 ByRef scaleFactor As Double, _
 ByRef maxFormat As String, _
 ByRef otherFormat As String, _
 ByRef boundFormat As String, _
 ByRef fractionFormat As String, _
 ByRef cells As Object(), _
-ByRef report As ReportTypes.HeType _
+ByRef report As PanelObjects.HeType _
 )
 
         Dim rowPrefix As String

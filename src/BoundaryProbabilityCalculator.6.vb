@@ -3,7 +3,7 @@ Partial Module BoundaryProbabilityCalculator
     ''' Writes the heading rows once, then one row per look from 1 to lookCount, and applies the
     ''' page layout last. On return, rowCount holds the number of rows written here.
     ''' </summary>
-    Private Sub WriteSimulationRows(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rulers() As ReportTypes.RulerType, ByRef designValue As Double, ByRef valueFormat As String, ByRef textFormat As String, ByRef labelFormat As String, ByRef proportionFormat As String, ByRef rowValues() As Object, ByRef power As Double, ByRef powerFormat As String, ByRef sampleSizeFormat As String, ByRef meanFormat As String, ByRef report As ReportTypes.HeType)
+    Private Sub WriteSimulationRows(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType, ByRef designValue As Double, ByRef valueFormat As String, ByRef textFormat As String, ByRef labelFormat As String, ByRef proportionFormat As String, ByRef rowValues() As Object, ByRef power As Double, ByRef powerFormat As String, ByRef sampleSizeFormat As String, ByRef meanFormat As String, ByRef report As PanelObjects.HeType)
         Dim headerWritten As Integer = 0
         ' Reset so that the header test below fires on the first look and rowCount counts only
         ' this table's rows.
@@ -60,7 +60,7 @@ Partial Module BoundaryProbabilityCalculator
     ''' and 9 write tables 1, 2 and 3 in that order when boundaryOption is 0, otherwise only table
     ''' 1. Any other design value writes nothing.
     ''' </summary>
-    Private Sub DispatchByDesign(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef lookCount As Integer, ByRef boundaryOption As Integer, ByRef designValue As Double, ByRef valueFormat As String, ByRef textFormat As String, ByRef labelFormat As String, ByRef proportionFormat As String, ByRef extraFormat As String, ByRef rowValues() As Object, ByRef rulers() As ReportTypes.RulerType, ByRef report As ReportTypes.HeType)
+    Private Sub DispatchByDesign(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks() As DesignModel.LookType, ByRef lookCount As Integer, ByRef boundaryOption As Integer, ByRef designValue As Double, ByRef valueFormat As String, ByRef textFormat As String, ByRef labelFormat As String, ByRef proportionFormat As String, ByRef extraFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
         Select Case looks(0).GSDesign
             Case 1
                 FillSpendingRows(0, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)

@@ -10,7 +10,7 @@ Partial Module BoundaryReport
     ''' If lookCount is below 1, no header or rows are written, but the closing layout settings
     ''' still apply.
     ''' </summary>
-    Private Sub WriteBoundTable(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef lookValues As Double(), ByRef looks As DesignTypes.LookType(), ByRef rulers As ReportTypes.RulerType(), ByRef boundScale As Double, ByRef maxInfoFormat As String, ByRef labelFormat As String, ByRef boundFormat As String, ByRef fractionFormat As String, ByRef valueFormat As String, ByRef cells As Object(), ByRef report As ReportTypes.HeType)
+    Private Sub WriteBoundTable(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef lookValues As Double(), ByRef looks As DesignModel.LookType(), ByRef rulers As PanelObjects.RulerType(), ByRef boundScale As Double, ByRef maxInfoFormat As String, ByRef labelFormat As String, ByRef boundFormat As String, ByRef fractionFormat As String, ByRef valueFormat As String, ByRef cells As Object(), ByRef report As PanelObjects.HeType)
         Dim cellPrefix As String
         Dim headerWritten As Integer
         rowCount = 0
@@ -31,7 +31,7 @@ Partial Module BoundaryReport
                 Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(878214), 0, looks(0).AltHypoStr, 0, report, 3)
                 ' Prepares looks(0) before any column titles are written, because the headings
                 ' below depend on its fields.
-                Call DesignTypes.PrepareLook(looks(0), report)
+                Call DesignModel.PrepareLook(looks(0), report)
                 ' Each design writes its own two or three heading rows. The number of titles in
                 ' the last heading row must match the number of cells its data rows append below.
                 ' For example, design 1 has 5 titles and 5 cells, and designs 5 and 6 have 8
@@ -93,9 +93,9 @@ Partial Module BoundaryReport
                     ' Design 1 has a single bound column. It takes the upper efficacy bound when
                     ' AlternativeHypo is 2 and the lower one otherwise.
                     If looks(0).AlternativeHypo = 2 Then
-                        cells(2) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundScale), boundFormat)
+                        cells(2) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundScale), boundFormat)
                     Else
-                        cells(2) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundScale), boundFormat)
+                        cells(2) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundScale), boundFormat)
                     End If
                     ' The last three columns of every design are, in this order: information
                     ' timing, the caller's look value and the information fraction.
@@ -113,11 +113,11 @@ Partial Module BoundaryReport
                     ' The two bound columns mirror each other. With AlternativeHypo 2, BE gives
                     ' its upper bound and BH its lower bound; otherwise the sides swap.
                     If looks(0).AlternativeHypo = 2 Then
-                        cells(2) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundScale), boundFormat)
-                        cells(3) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BH.LoBndZ(look), boundScale), boundFormat)
+                        cells(2) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundScale), boundFormat)
+                        cells(3) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.LoBndZ(look), boundScale), boundFormat)
                     Else
-                        cells(2) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundScale), boundFormat)
-                        cells(3) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BH.HiBndZ(look), boundScale), boundFormat)
+                        cells(2) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundScale), boundFormat)
+                        cells(3) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.HiBndZ(look), boundScale), boundFormat)
                     End If
                     cells(4) = cellPrefix & ValueFormatter.FormatValue(looks(lookIndex).InfoPropsActTime(look), fractionFormat)
                     cells(5) = cellPrefix & ValueFormatter.FormatValue(lookValues(look), valueFormat)
@@ -128,11 +128,11 @@ Partial Module BoundaryReport
                 Case 4
                     cells(0) = look.ToString()
                     If looks(0).AlternativeHypo = 2 Then
-                        cells(2) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundScale), boundFormat)
-                        cells(3) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BFE.LoBndZ(look), boundScale), boundFormat)
+                        cells(2) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundScale), boundFormat)
+                        cells(3) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(look), boundScale), boundFormat)
                     Else
-                        cells(2) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundScale), boundFormat)
-                        cells(3) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BFE.HiBndZ(look), boundScale), boundFormat)
+                        cells(2) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundScale), boundFormat)
+                        cells(3) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(look), boundScale), boundFormat)
                     End If
                     cells(4) = cellPrefix & ValueFormatter.FormatValue(looks(lookIndex).InfoPropsActTime(look), fractionFormat)
                     cells(5) = cellPrefix & ValueFormatter.FormatValue(lookValues(look), valueFormat)
@@ -149,15 +149,15 @@ Partial Module BoundaryReport
                     ' lower, BH lower, BFH upper, followed by the three information cells in slots
                     ' 6 to 8.
                     If looks(0).AlternativeHypo = 2 Then
-                        cells(2) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundScale), boundFormat)
-                        cells(3) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BFE.LoBndZ(look), boundScale), boundFormat)
-                        cells(4) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BH.LoBndZ(look), boundScale), boundFormat)
-                        cells(5) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BFH.HiBndZ(look), boundScale), boundFormat)
+                        cells(2) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundScale), boundFormat)
+                        cells(3) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(look), boundScale), boundFormat)
+                        cells(4) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.LoBndZ(look), boundScale), boundFormat)
+                        cells(5) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFH.HiBndZ(look), boundScale), boundFormat)
                     Else
-                        cells(2) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundScale), boundFormat)
-                        cells(3) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BFE.HiBndZ(look), boundScale), boundFormat)
-                        cells(4) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BH.HiBndZ(look), boundScale), boundFormat)
-                        cells(5) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BFH.LoBndZ(look), boundScale), boundFormat)
+                        cells(2) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundScale), boundFormat)
+                        cells(3) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(look), boundScale), boundFormat)
+                        cells(4) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.HiBndZ(look), boundScale), boundFormat)
+                        cells(5) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFH.LoBndZ(look), boundScale), boundFormat)
                     End If
                     cells(6) = cellPrefix & ValueFormatter.FormatValue(looks(lookIndex).InfoPropsActTime(look), fractionFormat)
                     cells(7) = cellPrefix & ValueFormatter.FormatValue(lookValues(look), valueFormat)
@@ -168,11 +168,11 @@ Partial Module BoundaryReport
                 Case 7
                     cells(0) = look.ToString()
                     If looks(0).AlternativeHypo = 2 Then
-                        cells(2) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundScale), boundFormat)
-                        cells(3) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BFE.LoBndZ(look), boundScale), boundFormat)
+                        cells(2) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundScale), boundFormat)
+                        cells(3) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(look), boundScale), boundFormat)
                     Else
-                        cells(2) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundScale), boundFormat)
-                        cells(3) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BFE.HiBndZ(look), boundScale), boundFormat)
+                        cells(2) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundScale), boundFormat)
+                        cells(3) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(look), boundScale), boundFormat)
                     End If
                     cells(4) = cellPrefix & ValueFormatter.FormatValue(looks(lookIndex).InfoPropsActTime(look), fractionFormat)
                     cells(5) = cellPrefix & ValueFormatter.FormatValue(lookValues(look), valueFormat)
@@ -184,15 +184,15 @@ Partial Module BoundaryReport
                         looks(0).AlternativeHypo = 2
                     End If
                     If looks(0).AlternativeHypo = 2 Then
-                        cells(2) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundScale), boundFormat)
-                        cells(3) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BFE.LoBndZ(look), boundScale), boundFormat)
-                        cells(4) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BH.LoBndZ(look), boundScale), boundFormat)
-                        cells(5) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BFH.HiBndZ(look), boundScale), boundFormat)
+                        cells(2) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundScale), boundFormat)
+                        cells(3) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(look), boundScale), boundFormat)
+                        cells(4) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.LoBndZ(look), boundScale), boundFormat)
+                        cells(5) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFH.HiBndZ(look), boundScale), boundFormat)
                     Else
-                        cells(2) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundScale), boundFormat)
-                        cells(3) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BFE.HiBndZ(look), boundScale), boundFormat)
-                        cells(4) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BH.HiBndZ(look), boundScale), boundFormat)
-                        cells(5) = ValueFormatter.FormatValue(DesignTypes.FormatBound(looks(lookIndex).BFH.LoBndZ(look), boundScale), boundFormat)
+                        cells(2) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundScale), boundFormat)
+                        cells(3) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(look), boundScale), boundFormat)
+                        cells(4) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.HiBndZ(look), boundScale), boundFormat)
+                        cells(5) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFH.LoBndZ(look), boundScale), boundFormat)
                     End If
                     cells(6) = cellPrefix & ValueFormatter.FormatValue(looks(lookIndex).InfoPropsActTime(look), fractionFormat)
                     cells(7) = cellPrefix & ValueFormatter.FormatValue(lookValues(look), valueFormat)

@@ -7,7 +7,7 @@ Partial Friend Module BoundaryReport10
     ''' but the layout settings at the end are still applied. cells is ByRef and gets a new array on
     ''' each look, so the caller is left holding the last row's array.
     ''' </summary>
-    Private Sub WriteLookRows(ByRef groupIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rulers() As ReportTypes.RulerType, ByRef alpha As Double, ByRef valueFormat As String, ByRef labelFormat As String, ByRef titleFormat As String, ByRef propFormat As String, ByRef cells() As Object, ByRef power As Double, ByRef powerFormat As String, ByRef sampleFormat As String, ByRef meanFormat As String, ByRef report As ReportTypes.HeType)
+    Private Sub WriteLookRows(ByRef groupIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType, ByRef alpha As Double, ByRef valueFormat As String, ByRef labelFormat As String, ByRef titleFormat As String, ByRef propFormat As String, ByRef cells() As Object, ByRef power As Double, ByRef powerFormat As String, ByRef sampleFormat As String, ByRef meanFormat As String, ByRef report As PanelObjects.HeType)
         Dim headerDone As Integer
         Dim scaled As Double
         headerDone = 0
@@ -87,7 +87,7 @@ Partial Friend Module BoundaryReport10
     Private Sub DispatchByGsDesign( _
         ByRef groupIndex As Integer, _
         ByRef rowCount As Integer, _
-        ByRef looks() As DesignTypes.LookType, _
+        ByRef looks() As DesignModel.LookType, _
         ByRef lookCount As Integer, _
         ByRef stageIndex As Integer, _
         ByRef alpha As Double, _
@@ -97,8 +97,8 @@ Partial Friend Module BoundaryReport10
         ByRef propFormat As String, _
         ByRef meanFormat As String, _
         ByRef cells() As Object, _
-        ByRef rulers() As ReportTypes.RulerType, _
-        ByRef report As ReportTypes.HeType _
+        ByRef rulers() As PanelObjects.RulerType, _
+        ByRef report As PanelObjects.HeType _
         )
         Dim mode As Integer
         ' Designs 3, 6 and 9 depend on stageIndex. All other handled designs always use mode 0.

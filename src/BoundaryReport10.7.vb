@@ -6,7 +6,7 @@ Partial Module BoundaryReport10
     ''' bound of at least lookCount. A nonzero errorCode skips the table and writes only a title and
     ''' a note. The settings call at the end runs on both paths.
     ''' </summary>
-    Private Sub FillSpendingRows(ByRef boundaryKind As Integer, ByVal lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef alphaFormat As String, ByRef extraFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef pctFormat As String, ByRef rowValues As Object(), ByRef rulers() As ReportTypes.RulerType, ByRef report As ReportTypes.HeType)
+    Private Sub FillSpendingRows(ByRef boundaryKind As Integer, ByVal lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef alphaFormat As String, ByRef extraFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef pctFormat As String, ByRef rowValues As Object(), ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
         Dim headerWritten As Integer
         Dim headRow3, headRow2, headRow1, spanRow As String()
 

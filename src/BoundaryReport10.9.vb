@@ -8,11 +8,11 @@ Partial Module BoundaryReport10
     ''' as it came in.
     ''' </summary>
     Private Sub BuildSpendingRows(ByRef reportKind As Integer, ByVal currentLook As Integer,
-                                  ByRef numLooks As Integer, ByRef looks() As DesignTypes.LookType,
+                                  ByRef numLooks As Integer, ByRef looks() As DesignModel.LookType,
                                   ByRef rowCount As Integer, ByRef errorFlag As Integer, ByRef alphaValue As Double, ByRef spentFormat As String,
                                   ByRef boundFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef pctFormat As String,
-                                  ByRef rowValues() As Object, ByRef rulers() As ReportTypes.RulerType,
-                                  ByRef report As ReportTypes.HeType)
+                                  ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType,
+                                  ByRef report As PanelObjects.HeType)
         '*****************************************************************************************
         '*  For looks(currentLook):  BE = Boundaries for each LoHi Interim Analysis
         '*             BFE = Efficacy Boundaries across LoHi IA's

@@ -4,7 +4,7 @@ Imports VB = Microsoft.VisualBasic
 Imports Pass2023.Enums
 Partial Module BoundaryReport2
 	
-	Private Sub WriteBoundaryTable(ByRef i As Integer, ByRef Restart As Integer, ByRef NSL As Integer, ByRef IsRand() As DesignTypes.LookType, ByRef ThisRule() As ReportTypes.RulerType, ByRef Sgn As Double, ByRef Label1 As String, ByRef Label2 As String, ByRef Label3 As String, ByRef PartOut As String, ByRef AllPartsAct() As Object, ByRef WhichOut As ReportTypes.HeType)
+	Private Sub WriteBoundaryTable(ByRef i As Integer, ByRef Restart As Integer, ByRef NSL As Integer, ByRef IsRand() As DesignModel.LookType, ByRef ThisRule() As PanelObjects.RulerType, ByRef Sgn As Double, ByRef Label1 As String, ByRef Label2 As String, ByRef Label3 As String, ByRef PartOut As String, ByRef AllPartsAct() As Object, ByRef WhichOut As PanelObjects.HeType)
 
 'Put in report the detail for each stage reflecting current ProbVals
 		Restart = 0

@@ -10,7 +10,7 @@ Partial Module BoundaryReport2
 			''' header or rows are written and rowCount stays 0, but the layout settings are still
 			''' applied.
 			''' </summary>
-			Private Sub WriteSequentialBoundsReport(ByRef designIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rulers() As ReportTypes.RulerType, ByRef infinityZ As Double, ByRef maxInfoFormat As String, ByRef extraFormat1 As String, ByRef extraFormat2 As String, ByRef infoFormat As String, ByRef probFormat As String, ByRef infiniteFormat As String, ByRef cells() As Object, ByRef report As ReportTypes.HeType)
+			Private Sub WriteSequentialBoundsReport(ByRef designIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType, ByRef infinityZ As Double, ByRef maxInfoFormat As String, ByRef extraFormat1 As String, ByRef extraFormat2 As String, ByRef infoFormat As String, ByRef probFormat As String, ByRef infiniteFormat As String, ByRef cells() As Object, ByRef report As PanelObjects.HeType)
 				Dim valuePrefix As String
 				rowCount = 0
 				Dim headerWritten As Integer = 0

@@ -8,7 +8,7 @@ Partial Module BoundaryReport2
     ''' reach index iRows. Row data comes from looks(iLook) and looks(0). The caller's rowValues
     ''' ends up holding the last row written.
     ''' </summary>
-    Private Sub WriteReport(ByRef iLook As Integer, ByRef iNoPrinted As Integer, ByRef iRows As Integer, ByRef looks As DesignTypes.LookType(), ByRef rulers As ReportTypes.RulerType(), ByRef dValue As Double, ByRef strValFmt As String, ByRef strFmt2 As String, ByRef strFmt3 As String, ByRef strPropFmt As String, ByRef rowValues As Object(), ByRef dAlpha As Double, ByRef strAlphaFmt As String, ByRef strNFmt As String, ByRef strSigFmt As String, ByRef report As ReportTypes.HeType)
+    Private Sub WriteReport(ByRef iLook As Integer, ByRef iNoPrinted As Integer, ByRef iRows As Integer, ByRef looks As DesignModel.LookType(), ByRef rulers As PanelObjects.RulerType(), ByRef dValue As Double, ByRef strValFmt As String, ByRef strFmt2 As String, ByRef strFmt3 As String, ByRef strPropFmt As String, ByRef rowValues As Object(), ByRef dAlpha As Double, ByRef strAlphaFmt As String, ByRef strNFmt As String, ByRef strSigFmt As String, ByRef report As PanelObjects.HeType)
         Dim strCmd As String
         Dim iJ As Integer
         Dim iPrintCalc As Integer
@@ -72,9 +72,9 @@ Partial Module BoundaryReport2
     ''' Writes the group sections the design needs. Designs 3, 6 and 9 use groups 1 to 3, and the
     ''' other listed designs use group 0. A GSDesign value outside 1 to 9 writes nothing.
     ''' </summary>
-    Private Sub DispatchByDesign(ByRef iLook As Integer, ByRef iNoPrinted As Integer, ByRef looks As DesignTypes.LookType(),
+    Private Sub DispatchByDesign(ByRef iLook As Integer, ByRef iNoPrinted As Integer, ByRef looks As DesignModel.LookType(),
                                  ByRef iGroup As Integer, ByRef iGroupSel As Integer, ByRef dValue As Double, ByRef strFmt1 As String, ByRef strFmt2 As String,
-                                 ByRef strFmt3 As String, ByRef strFmt4 As String, ByRef strFmt5 As String, ByRef rowValues As Object(), ByRef rulers As ReportTypes.RulerType(), ByRef report As ReportTypes.HeType)
+                                 ByRef strFmt3 As String, ByRef strFmt4 As String, ByRef strFmt5 As String, ByRef rowValues As Object(), ByRef rulers As PanelObjects.RulerType(), ByRef report As PanelObjects.HeType)
 
 
         Dim bGr As Integer

@@ -7,7 +7,7 @@ Partial Module BoundaryReport2
     ''' fill the columns. looks must hold index 0 and index lookIndex. On the table path, rowCount
     ''' returns the number of rows written.
     ''' </summary>
-    Private Sub WriteSpendingRows(ByRef boundType As Integer, ByVal lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rowCount As Integer, ByRef status As Integer, ByRef totalAlpha As Double, ByRef spentFormat As String, ByRef boundaryFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef pctFormat As String, ByRef rowValues() As Object, ByRef rulers() As ReportTypes.RulerType, ByRef report As ReportTypes.HeType)
+    Private Sub WriteSpendingRows(ByRef boundType As Integer, ByVal lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef status As Integer, ByRef totalAlpha As Double, ByRef spentFormat As String, ByRef boundaryFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef pctFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
 
         If status = 0 Then
 

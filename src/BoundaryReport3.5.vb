@@ -6,7 +6,7 @@ Partial Module BoundaryReport3
     ''' InfoPropsAct must hold indices up to NNN. Index 0 is never read for a row. On return, n
     ''' holds the number of rows written, NNN when NNN is at least 1.
     ''' </summary>
-    Private Sub WriteBoundaryReport(ByRef k As Integer, ByRef n As Integer, ByRef NNN As Integer, ByRef Looks() As DesignTypes.LookType, ByRef Rulers() As ReportTypes.RulerType, ByRef Eps As Double, ByRef cLE As String, ByRef cRE As String, ByRef cHE As String, ByRef cHRMV As String, ByRef cRD As String, ByRef cRI As String, ByRef Info() As Object, ByRef H As ReportTypes.HeType)
+    Private Sub WriteBoundaryReport(ByRef k As Integer, ByRef n As Integer, ByRef NNN As Integer, ByRef Looks() As DesignModel.LookType, ByRef Rulers() As PanelObjects.RulerType, ByRef Eps As Double, ByRef cLE As String, ByRef cRE As String, ByRef cHE As String, ByRef cHRMV As String, ByRef cRD As String, ByRef cRI As String, ByRef Info() As Object, ByRef H As PanelObjects.HeType)
         Dim ExactStr As String
         Dim z As Double
         ' n and v both start at zero so the heading block runs on the first pass only. After

@@ -1,8 +1,8 @@
 Partial Module BoundaryReport3
 
-    Private Sub FillLookTable(ByRef maxLook As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef looks() As DesignTypes.LookType,
-                              ByRef rulers() As ReportTypes.RulerType, ByRef level As Double, ByRef infoFormat As String, ByRef format1 As String, ByRef format2 As String, ByRef propFormat As String,
-                              ByRef cells() As Object, ByRef targetValue As Double, ByRef targetFormat As String, ByRef nFormat As String, ByRef meanFormat As String, ByRef report As ReportTypes.HeType)
+    Private Sub FillLookTable(ByRef maxLook As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType,
+                              ByRef rulers() As PanelObjects.RulerType, ByRef level As Double, ByRef infoFormat As String, ByRef format1 As String, ByRef format2 As String, ByRef propFormat As String,
+                              ByRef cells() As Object, ByRef targetValue As Double, ByRef targetFormat As String, ByRef nFormat As String, ByRef meanFormat As String, ByRef report As PanelObjects.HeType)
         Dim headerDone As Integer = 0
         Dim infoAmount As Double
         ' rowCount is ByRef, so the caller gets the number of rows written: lookCount when it is
@@ -57,9 +57,9 @@ Partial Module BoundaryReport3
         ArgumentBridge.ApplyReportSettings(report, MatrixPrinter.ReportLayout.Center, ArgumentBridge.DecimalFormatKind.Minus1, "", "", ArgumentBridge.ReportTitleKind.Kind0, Pass2023.Enums._Precision.[Double], 1.0F, 0.25F, 0.5F, 1, 0.5F, 0.5F, 0.5F, 0.5F, 0.25F, 0.25F, 0.25F, 0.5F, 0.5F)
     End Sub
 
-    Private Sub DispatchByDesign(ByRef index As Integer, ByRef rowCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef lookCount As Integer, ByRef sideOption As Integer,
+    Private Sub DispatchByDesign(ByRef index As Integer, ByRef rowCount As Integer, ByRef looks() As DesignModel.LookType, ByRef lookCount As Integer, ByRef sideOption As Integer,
                                  ByRef level As Double, ByRef format1 As String, ByRef format2 As String, ByRef format3 As String, ByRef format4 As String, ByRef format5 As String,
-                                 ByRef cells() As Object, ByRef rulers() As ReportTypes.RulerType, ByRef report As ReportTypes.HeType)
+                                 ByRef cells() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
         Dim section As Integer
         ' Designs 3, 6 and 9 with sideOption 0 write sections 1, 2 and 3 in that order. With any
         ' other sideOption they write only section 1. Designs 1, 2, 4, 5, 7 and 8 write section 0,

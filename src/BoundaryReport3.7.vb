@@ -11,7 +11,7 @@ Partial Module BoundaryReport3
     ''' number of rows written, which is Pan on the table path. RU is reallocated for each row, so
     ''' the caller's array is replaced and afterwards holds the last row.
     ''' </summary>
-    Private Sub WriteSpendingRows(ByRef TT As Integer, A As Integer, ByRef Pan As Integer, ByRef Lk() As DesignTypes.LookType, ByRef rr As Integer, ByRef oo As Integer, ByRef XLate As Double, ByRef Msg0 As String, ByRef Msg1 As String, ByRef Msg2 As String, ByRef Msg3 As String, ByRef Msg4 As String, ByRef RU() As Object, ByRef Rulers() As ReportTypes.RulerType, ByRef p As ReportTypes.HeType)
+    Private Sub WriteSpendingRows(ByRef TT As Integer, A As Integer, ByRef Pan As Integer, ByRef Lk() As DesignModel.LookType, ByRef rr As Integer, ByRef oo As Integer, ByRef XLate As Double, ByRef Msg0 As String, ByRef Msg1 As String, ByRef Msg2 As String, ByRef Msg3 As String, ByRef Msg4 As String, ByRef RU() As Object, ByRef Rulers() As PanelObjects.RulerType, ByRef p As PanelObjects.HeType)
         Const nn As Integer = 0
         If oo = 0 Then
             Dim y As Integer

@@ -6,7 +6,7 @@ Partial Module BoundaryReport3
     ''' the BFE bound, 2 reads BFH, and 3 shows both names with BFE totals. On return rowCount
     ''' equals lookCount.
     ''' </summary>
-    Private Sub BuildSpentRows(ByRef boundSide As Integer, ByVal lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef spentFormat As String, ByRef extraFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As ReportTypes.RulerType, ByRef report As ReportTypes.HeType)
+    Private Sub BuildSpentRows(ByRef boundSide As Integer, ByVal lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef spentFormat As String, ByRef extraFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
         Dim headerDone, look As Integer
         If errorCode = 0 Then
             headerDone = 0

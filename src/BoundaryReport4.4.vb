@@ -6,7 +6,7 @@ Partial Module BoundaryReport4
     ''' in the caller's array. On return, LineNum holds the number of stages walked and Values
     ''' holds the last row's array.
     ''' </summary>
-    Private Sub FillBoundaryReport(ByRef StageIDX1 As Integer, ByRef LineNum As Integer, ByRef LastInterimStageNum As Integer, ByRef Look() As DesignTypes.LookType, ByRef HeadingType() As ReportTypes.RulerType, ByRef FutilityZval As Double, ByRef MaxSig As String, ByRef MaxFutil As String, ByRef PrmVal As String, ByRef PrmVal2 As String, ByRef Values() As Object, ByRef Msg As ReportTypes.HeType)
+    Private Sub FillBoundaryReport(ByRef StageIDX1 As Integer, ByRef LineNum As Integer, ByRef LastInterimStageNum As Integer, ByRef Look() As DesignModel.LookType, ByRef HeadingType() As PanelObjects.RulerType, ByRef FutilityZval As Double, ByRef MaxSig As String, ByRef MaxFutil As String, ByRef PrmVal As String, ByRef PrmVal2 As String, ByRef Values() As Object, ByRef Msg As PanelObjects.HeType)
         Dim Line2 As String
         Dim TitleDone As Integer
 

@@ -7,7 +7,7 @@ Partial Module BoundaryReport4
     ''' back to the caller lineCount, cells and, for designs 2, 5 and 8, looks(0).AlternativeHypo. A
     ''' GSDesign outside 1 to 9 gets the title and subheadings but no column headings and no rows.
     ''' </summary>
-    Private Sub BuildBoundaryTable(ByRef lookIndex As Integer, ByRef lineCount As Integer, ByRef lookCount As Integer, ByRef looks As DesignTypes.LookType(), ByRef rulers As ReportTypes.RulerType(), ByRef infinity As Double, ByRef maxInfoFormat As String, ByRef extraFormat1 As String, ByRef extraFormat2 As String, ByRef infoFormat As String, ByRef probFormat As String, ByRef infinityFormat As String, ByRef cells As Object(), ByRef report As ReportTypes.HeType)
+    Private Sub BuildBoundaryTable(ByRef lookIndex As Integer, ByRef lineCount As Integer, ByRef lookCount As Integer, ByRef looks As DesignModel.LookType(), ByRef rulers As PanelObjects.RulerType(), ByRef infinity As Double, ByRef maxInfoFormat As String, ByRef extraFormat1 As String, ByRef extraFormat2 As String, ByRef infoFormat As String, ByRef probFormat As String, ByRef infinityFormat As String, ByRef cells As Object(), ByRef report As PanelObjects.HeType)
 
         ' lineCount is ByRef. After return it holds the number of looks processed, which is
         ' lookCount when that is at least 1 and 0 otherwise. Starting it at 0 is also what makes

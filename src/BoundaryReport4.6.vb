@@ -9,8 +9,8 @@ Partial Module BoundaryReport4
         ByRef lookIndex As Integer, _
         ByRef rowCount As Integer, _
         ByRef lookCount As Integer, _
-        ByRef looks() As DesignTypes.LookType, _
-        ByRef rulers() As ReportTypes.RulerType, _
+        ByRef looks() As DesignModel.LookType, _
+        ByRef rulers() As PanelObjects.RulerType, _
         ByRef value As Double, _
         ByRef valueFormat As String, _
         ByRef secondFormat As String, _
@@ -21,7 +21,7 @@ Partial Module BoundaryReport4
         ByRef totalFormat As String, _
         ByRef sampleFormat As String, _
         ByRef meanFormat As String, _
-        ByRef report As ReportTypes.HeType)
+        ByRef report As PanelObjects.HeType)
 
         ' The header block is gated by both headerDone and rowCount. rowCount is reset here
         ' and grows each pass, so the header is written once, before the first row.
@@ -78,7 +78,7 @@ Partial Module BoundaryReport4
     Private Sub DispatchDesignCase( _
         ByRef lookIndex As Integer, _
         ByRef rowCount As Integer, _
-        ByRef looks() As DesignTypes.LookType, _
+        ByRef looks() As DesignModel.LookType, _
         ByRef lookCount As Integer, _
         ByRef sideOption As Integer, _
         ByRef value As Double, _
@@ -88,8 +88,8 @@ Partial Module BoundaryReport4
         ByRef propFormat As String, _
         ByRef fifthFormat As String, _
         ByRef cells() As Object, _
-        ByRef rulers() As ReportTypes.RulerType, _
-        ByRef report As ReportTypes.HeType)
+        ByRef rulers() As PanelObjects.RulerType, _
+        ByRef report As PanelObjects.HeType)
         Dim boundarySide As Integer
         ' Designs 1, 2, 4, 5, 7 and 8 print one table with side 0. Designs 3, 6 and 9 use
         ' sides 1 to 3.

@@ -9,7 +9,7 @@ Partial Module BoundaryReport4
     ''' of the table. Layout settings are applied in both cases.
     ''' </summary>
     Private Sub WriteSpendingRows(ByRef ThisDesign As Integer, ByVal ThisItem As Integer, ByRef NumPeriods As Integer,
-                                ByRef LType() As DesignTypes.LookType, ByRef PCount As Integer, ByRef CountLev As Integer, ByRef SpacerRule As Double,
+                                ByRef LType() As DesignModel.LookType, ByRef PCount As Integer, ByRef CountLev As Integer, ByRef SpacerRule As Double,
                                 ByRef ValFormat As String, ByRef PctFormat As String, ByRef PCTSymbol As String,
                                 ByRef PerChange As String, ByRef PerCumPct As String, ByRef FirstCol() As Object,
                                 ByRef ThisRule() As RulerType, ByRef _HeType As HeType)

@@ -4,7 +4,7 @@ Partial Module BoundaryReport4
     ''' error note when errorCode is nonzero. Values are read from looks(currentLook), while design
     ''' and boundary names come from looks(0).
     ''' </summary>
-    Private Sub FillSpendingTable(ByRef boundaryKind As Integer, ByVal currentLook As Integer, ByRef lookCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alphaValue As Double, ByRef spentFormat As String, ByRef probFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As ReportTypes.RulerType, ByRef report As ReportTypes.HeType)
+    Private Sub FillSpendingTable(ByRef boundaryKind As Integer, ByVal currentLook As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alphaValue As Double, ByRef spentFormat As String, ByRef probFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
 
         If errorCode = 0 Then
             Dim cntrsThisStage As Integer = 0

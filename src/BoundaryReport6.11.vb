@@ -5,7 +5,7 @@ Partial Module BoundaryReport6
     ''' applied at the end. rowCount is reset only on the success path and then ends equal to the
     ''' number of rows written.
     ''' </summary>
-    Private Sub FillSpendingRows(ByRef boundaryKind As Integer, ByVal currentLook As Integer, ByRef lastLook As Integer, ByRef looks() As DesignTypes.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef spentFormat As String, ByRef lookFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As ReportTypes.RulerType, ByRef report As ReportTypes.HeType)
+    Private Sub FillSpendingRows(ByRef boundaryKind As Integer, ByVal currentLook As Integer, ByRef lastLook As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef spentFormat As String, ByRef lookFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
         If errorCode = 0 Then
             Dim headerDone As Integer = 0
             rowCount = 0 'this is a counter for the labels

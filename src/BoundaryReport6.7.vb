@@ -12,7 +12,7 @@ Partial Module BoundaryReport6
     ''' and BE.LoSpentCum(0) is zeroed. For three designs, looks(0).AlternativeHypo is also
     ''' overwritten.
     ''' </summary>
-    Private Sub WriteDesignReport(ByRef lookIndex As Integer, ByRef lineCount As Integer, ByRef lookCount As Integer, ByRef errorCode As Integer, ByRef looks As DesignTypes.LookType(), ByRef rulers As ReportTypes.RulerType(), ByRef boundLimit As Double, ByRef infoFormat As String, ByRef extraFormat1 As String, ByRef extraFormat2 As String, ByRef propFormat As String, ByRef probFormat As String, ByRef missingFormat As String, ByRef row As Object(), ByRef output As ReportTypes.HeType)
+    Private Sub WriteDesignReport(ByRef lookIndex As Integer, ByRef lineCount As Integer, ByRef lookCount As Integer, ByRef errorCode As Integer, ByRef looks As DesignModel.LookType(), ByRef rulers As PanelObjects.RulerType(), ByRef boundLimit As Double, ByRef infoFormat As String, ByRef extraFormat1 As String, ByRef extraFormat2 As String, ByRef propFormat As String, ByRef probFormat As String, ByRef missingFormat As String, ByRef row As Object(), ByRef output As PanelObjects.HeType)
 
         Dim boundZ As Double
 

@@ -5,7 +5,7 @@ Partial Module BoundaryReport7
     ''' layout settings. rowCount is reset here and on return holds the number of rows written. It
     ''' stays 0 when lookCount is below 1, and then no heading is written either.
     ''' </summary>
-    Private Sub FillLookTable(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rulers() As ReportTypes.RulerType, ByRef value As Double, ByRef valueFormat As String, ByRef textFormat As String, ByRef extraFormat As String, ByRef proportionFormat As String, ByRef cells() As Object, ByRef summaryValue As Double, ByRef summaryFormat As String, ByRef sampleFormat As String, ByRef sigFormat As String, ByRef he As ReportTypes.HeType)
+    Private Sub FillLookTable(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType, ByRef value As Double, ByRef valueFormat As String, ByRef textFormat As String, ByRef extraFormat As String, ByRef proportionFormat As String, ByRef cells() As Object, ByRef summaryValue As Double, ByRef summaryFormat As String, ByRef sampleFormat As String, ByRef sigFormat As String, ByRef he As PanelObjects.HeType)
 
 
         Dim headerWritten As Integer = 0
@@ -69,7 +69,7 @@ Partial Module BoundaryReport7
     ''' produce three tables; the other listed designs produce one table of kind 0. A GSDesign value
     ''' outside 1 to 9 matches no case, and nothing is written.
     ''' </summary>
-    Private Sub DispatchByDesign(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef section As Integer, ByRef tableMode As Integer, ByRef value As Double, ByRef valueFormat As String, ByRef textFormat As String, ByRef extraFormat As String, ByRef proportionFormat As String, ByRef sampleFormat As String, ByRef cells() As Object, ByRef rulers() As ReportTypes.RulerType, ByRef he As ReportTypes.HeType)
+    Private Sub DispatchByDesign(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks() As DesignModel.LookType, ByRef section As Integer, ByRef tableMode As Integer, ByRef value As Double, ByRef valueFormat As String, ByRef textFormat As String, ByRef extraFormat As String, ByRef proportionFormat As String, ByRef sampleFormat As String, ByRef cells() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef he As PanelObjects.HeType)
 
         Dim tableKind As Integer
 

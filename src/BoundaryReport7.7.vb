@@ -12,7 +12,7 @@ Partial Module BoundaryReport7
            ByRef section As Integer, _
            plannedLooks As Integer, _
            ByRef totalLooks As Integer, _
-           ByRef looks As DesignTypes.LookType(), _
+           ByRef looks As DesignModel.LookType(), _
            ByRef rowCount As Integer, _
            ByRef noChangeFlag As Integer, _
            ByRef changeSize As Double, _
@@ -22,8 +22,8 @@ Partial Module BoundaryReport7
            ByRef levelFormat As String, _
            ByRef pctFormat As String, _
            ByRef rowValues As Object(), _
-           ByRef rulers As ReportTypes.RulerType(), _
-           ByRef report As ReportTypes.HeType)
+           ByRef rulers As PanelObjects.RulerType(), _
+           ByRef report As PanelObjects.HeType)
 
         ' A nonzero noChangeFlag skips the whole table. In that case only a title and a message
         ' are written, and the layout below is still applied.

@@ -5,7 +5,7 @@ Partial Module BoundaryReport7
     ''' Every per-look array read here must hold at least lookCount + 1 entries. If lookCount is
     ''' below 1, no headings or rows are written.
     ''' </summary>
-    Private Sub BuildSpendingTable(ByRef analysisType As Integer, ByVal lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rowCount As Integer, ByRef skipOutput As Integer, ByRef value As Double, ByRef spendFormat As String, ByRef boundaryFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef percentFormat As String, ByRef row() As Object, ByRef rulers() As ReportTypes.RulerType, ByRef report As ReportTypes.HeType)
+    Private Sub BuildSpendingTable(ByRef analysisType As Integer, ByVal lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef skipOutput As Integer, ByRef value As Double, ByRef spendFormat As String, ByRef boundaryFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef percentFormat As String, ByRef row() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
         If skipOutput = 0 Then
             Dim headerWritten As Integer = 0
             rowCount = 0

@@ -4,7 +4,7 @@ Partial Module BoundaryReport8
     ''' designs 2, 5 and 8 it changes cmArrStage(0).AlternativeHypo. It returns the number of looks
     ''' in ckCounterII.
     ''' </summary>
-    Private Sub BuildBoundaryReport(ByRef ckLi As Integer, ByRef ckCounterII As Integer, ByRef ck As Integer, ByRef cmArrStage() As DesignTypes.LookType, ByRef cmArrStageR() As ReportTypes.RulerType, ByRef cmAccrLoopCnt As Double, ByRef cmNUO As Integer, ByRef cmForOut1 As String, ByRef cmForOut2 As String, ByRef cmForOut2New As String, ByRef cmStage As String, ByRef cob() As Object, ByRef he As ReportTypes.HeType)
+    Private Sub BuildBoundaryReport(ByRef ckLi As Integer, ByRef ckCounterII As Integer, ByRef ck As Integer, ByRef cmArrStage() As DesignModel.LookType, ByRef cmArrStageR() As PanelObjects.RulerType, ByRef cmAccrLoopCnt As Double, ByRef cmNUO As Integer, ByRef cmForOut1 As String, ByRef cmForOut2 As String, ByRef cmForOut2New As String, ByRef cmStage As String, ByRef cob() As Object, ByRef he As PanelObjects.HeType)
         Dim contStr As String
         ckCounterII = 0
         Dim ckFlag As Integer = 0

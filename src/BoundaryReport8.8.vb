@@ -8,7 +8,7 @@ Partial Module BoundaryReport8
     ''' nominal series. On success rowCount comes back equal to lookCount. On the error path it is
     ''' left as the caller passed it.
     ''' </summary>
-    Private Sub BuildSpendRows(ByRef tableKind As Integer, ByVal lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef levelValue As Double, ByRef spentFormat As String, ByRef otherFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef pctFormat As String, ByRef rowValues() As Object, ByRef rulers() As ReportTypes.RulerType, ByRef report As ReportTypes.HeType)
+    Private Sub BuildSpendRows(ByRef tableKind As Integer, ByVal lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef levelValue As Double, ByRef spentFormat As String, ByRef otherFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef pctFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
         Dim headerWritten As Integer
         Dim lookNo As Integer
         ' A nonzero errorCode skips all table content and writes only the error title and message.

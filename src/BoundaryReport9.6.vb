@@ -6,10 +6,10 @@ Partial Module BoundaryReport9
     ''' layout settings are still applied.
     ''' </summary>
     Private Sub UpdateLookTable(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer,
-        ByRef looks() As DesignTypes.LookType, ByRef rulers() As ReportTypes.RulerType,
+        ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType,
         ByRef amount As Double, ByRef format1 As String, ByRef format2 As String, ByRef format3 As String, ByRef format4 As String,
         ByRef cells() As Object, ByRef headerValue As Double, ByRef headerFormat As String, ByRef sizeFormat As String, ByRef meanFormat As String,
-        ByRef report As ReportTypes.HeType)
+        ByRef report As PanelObjects.HeType)
         Dim headerDone As Integer = 0
         rowCount = 0
         For lookNo As Integer = 1 To lookCount
@@ -57,10 +57,10 @@ Partial Module BoundaryReport9
     ''' 2, 4, 5, 7 and 8 run stage 0 only. Any GSDesign value outside 1 through 9 builds
     ''' nothing.
     ''' </summary>
-    Private Sub RunStages(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks As DesignTypes.LookType(),
+    Private Sub RunStages(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks As DesignModel.LookType(),
         ByRef lookCount As Integer, ByRef stageOption As Integer, ByRef amount As Double, ByRef format1 As String, ByRef format2 As String, ByRef format3 As String,
-        ByRef format4 As String, ByRef format5 As String, ByRef cells() As Object, ByRef rulers() As ReportTypes.RulerType,
-        ByRef report As ReportTypes.HeType)
+        ByRef format4 As String, ByRef format5 As String, ByRef cells() As Object, ByRef rulers() As PanelObjects.RulerType,
+        ByRef report As PanelObjects.HeType)
         Dim stage As Integer
         Select Case looks(0).GSDesign
             Case 1

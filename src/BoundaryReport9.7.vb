@@ -5,7 +5,7 @@ Partial Module BoundaryReport9
     ''' written. Every array read here must hold at least th + 1 entries, since looks are indexed
     ''' from 1 to th. ei is passed back as the number of rows written.
     ''' </summary>
-    Private Sub BuildSpendingRows(ByRef ff As Integer, ByVal mg As Integer, ByRef th As Integer, ByRef sh As DesignTypes.LookType(), ByRef ei As Integer, ByRef eg As Integer, ByRef ag As Double, ByRef c As String, ByRef ca As String, ByRef hg As String, ByRef bk As String, ByRef bl As String, ByRef w As Object(), ByRef x1 As ReportTypes.RulerType(), ByRef si As ReportTypes.HeType)
+    Private Sub BuildSpendingRows(ByRef ff As Integer, ByVal mg As Integer, ByRef th As Integer, ByRef sh As DesignModel.LookType(), ByRef ei As Integer, ByRef eg As Integer, ByRef ag As Double, ByRef c As String, ByRef ca As String, ByRef hg As String, ByRef bk As String, ByRef bl As String, ByRef w As Object(), ByRef x1 As PanelObjects.RulerType(), ByRef si As PanelObjects.HeType)
         'Output Delta Spent Information Criterion
         If eg = 0 Then
 

@@ -10,8 +10,8 @@ Partial Module BoundaryTableWriter
     Private Sub WriteSeriesSheet(ByRef lookIndex As Integer,
                                  ByRef rowCount As Integer,
                                  ByRef lookCount As Integer,
-                                 ByRef looks As DesignTypes.LookType(),
-                                 ByRef rulers As ReportTypes.RulerType(),
+                                 ByRef looks As DesignModel.LookType(),
+                                 ByRef rulers As PanelObjects.RulerType(),
                                  ByRef designValue As Double,
                                  ByRef infoFormat As String,
                                  ByRef format1 As String,
@@ -22,7 +22,7 @@ Partial Module BoundaryTableWriter
                                  ByRef alphaFormat As String,
                                  ByRef sizeFormat As String,
                                  ByRef meanFormat As String,
-                                 ByRef report As ReportTypes.HeType)
+                                 ByRef report As PanelObjects.HeType)
         Dim unusedText As String
         Dim headerShown As Integer = 0
         rowCount = 0
@@ -81,7 +81,7 @@ Partial Module BoundaryTableWriter
     ''' </summary>
     Private Sub DispatchDesignRows(ByRef lookIndex As Integer,
                                    ByRef rowCount As Integer,
-                                   ByRef looks As DesignTypes.LookType(),
+                                   ByRef looks As DesignModel.LookType(),
                                    ByRef lookCount As Integer,
                                    ByRef gsType As Integer,
                                    ByRef designValue As Double,
@@ -91,8 +91,8 @@ Partial Module BoundaryTableWriter
                                    ByRef format4 As String,
                                    ByRef format5 As String,
                                    ByRef cells() As Object,
-                                   ByRef rulers() As ReportTypes.RulerType,
-                                   ByRef report As ReportTypes.HeType)
+                                   ByRef rulers() As PanelObjects.RulerType,
+                                   ByRef report As PanelObjects.HeType)
 
 
         ' A design code outside 1 to 9 matches no case, so no table is written.

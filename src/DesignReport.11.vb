@@ -7,7 +7,7 @@ Partial Friend Module DesignReport
 	''' must reach index looks. Opt is reset here and returns to the caller as the number of rows
 	''' written.
 	''' </summary>
-	Private Sub WriteDesignReport(ByRef designMode As Integer, ByRef calcIndex As Integer, ByRef looks As Integer, ByRef ShortCalc() As DesignModel.LookType, ByRef Opt As Integer, ByRef Beta As Double, ByRef DeltaC As Double, ByRef Alpha As Double, ByRef DeltaV As Double, ByRef subjects As Integer, ByRef qin As Double, ByRef error2 As Boolean, ByRef panel As Pass2023.PanelFrm, ByRef meanType As DesignModel.GSMeanType, ByRef Noutput As Integer, ByRef nmean As Double, ByRef stopcase As Integer, ByRef alphaadj As Double, ByRef alphain As Double, ByRef body As String, ByRef body2 As String, ByRef body3 As String, ByRef body4 As String, ByRef args1 As Object(,), ByRef subs1() As Integer, ByRef ra() As ReportTypes.RulerType, ByRef heIndex As ReportTypes.HeType)
+	Private Sub WriteDesignReport(ByRef designMode As Integer, ByRef calcIndex As Integer, ByRef looks As Integer, ByRef ShortCalc() As DesignModel.LookType, ByRef Opt As Integer, ByRef Beta As Double, ByRef DeltaC As Double, ByRef Alpha As Double, ByRef DeltaV As Double, ByRef subjects As Integer, ByRef qin As Double, ByRef error2 As Boolean, ByRef panel As Pass2023.PanelFrm, ByRef meanType As DesignModel.GSMeanType, ByRef Noutput As Integer, ByRef nmean As Double, ByRef stopcase As Integer, ByRef alphaadj As Double, ByRef alphain As Double, ByRef body As String, ByRef body2 As String, ByRef body3 As String, ByRef body4 As String, ByRef args1 As Object(,), ByRef subs1() As Integer, ByRef ra() As PanelObjects.RulerType, ByRef heIndex As PanelObjects.HeType)
 		Dim grpbdy As String
 		Dim count As Integer = 1
 		Dim out As Integer = 0

@@ -5,7 +5,7 @@ Partial Module DesignReport
     ''' caller sees the final values. Every per-stage array read here needs an upper bound of at
     ''' least stageCount.
     ''' </summary>
-    Private Sub WriteDesignReport(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef stageCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rulers() As ReportTypes.RulerType, ByRef scale As Double, ByRef valueFormat As String, ByRef timeFormat As String, ByRef thirdFormat As String, ByRef fourthFormat As String, ByRef proportionFormat As String, ByRef rowValues() As Object, ByRef headerValue As Double, ByRef headerFormat As String, ByRef sampleFormat As String, ByRef meanFormat As String, ByRef report As ReportTypes.HeType)
+    Private Sub WriteDesignReport(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef stageCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType, ByRef scale As Double, ByRef valueFormat As String, ByRef timeFormat As String, ByRef thirdFormat As String, ByRef fourthFormat As String, ByRef proportionFormat As String, ByRef rowValues() As Object, ByRef headerValue As Double, ByRef headerFormat As String, ByRef sampleFormat As String, ByRef meanFormat As String, ByRef report As PanelObjects.HeType)
         Dim headerWritten As Integer = 0
 
         Dim stage As Integer
@@ -66,7 +66,7 @@ Partial Module DesignReport
     ''' parts 1, 2 and 3 in that order. With any other boundOption those types run part 1 only.
     ''' Types 1, 2, 4, 5, 7 and 8 use part 0. Any other GSDesign value writes nothing.
     ''' </summary>
-    Private Sub DispatchGroupSequentialStages(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef designOption As Integer, ByRef boundOption As Integer, ByRef scale As Double, ByRef valueFormat As String, ByRef timeFormat As String, ByRef thirdFormat As String, ByRef fourthFormat As String, ByRef proportionFormat As String, ByRef rowValues() As Object, ByRef rulers() As ReportTypes.RulerType, ByRef report As ReportTypes.HeType)
+    Private Sub DispatchGroupSequentialStages(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks() As DesignModel.LookType, ByRef designOption As Integer, ByRef boundOption As Integer, ByRef scale As Double, ByRef valueFormat As String, ByRef timeFormat As String, ByRef thirdFormat As String, ByRef fourthFormat As String, ByRef proportionFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
         Dim part As Integer
         Select Case looks(0).GSDesign
             Case 1

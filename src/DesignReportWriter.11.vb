@@ -16,8 +16,8 @@ Partial Module DesignReportWriter
                                  ByRef AccText As String,
                                  ByRef SpentText As String,
                                  ByRef FormatArray() As Object,
-                                 ByRef RulerArray() As ReportTypes.RulerType,
-                                 ByRef HE As ReportTypes.HeType)
+                                 ByRef RulerArray() As PanelObjects.RulerType,
+                                 ByRef HE As PanelObjects.HeType)
         ' This writes one report table of spending per look, from look 1 to Separator, for the
         ' design held in BE. Headings and column sources depend on GSDesign, TestDirection and
         ' InfoFracOptID. A nonzero Fnum replaces the table with a message.

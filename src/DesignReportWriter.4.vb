@@ -5,7 +5,7 @@ Partial Module DesignReportWriter
 ''' from designs(designIndex). Every array read per look must therefore hold index lookCount. On
 ''' return, rowCount holds lookCount, or 0 when lookCount is below 1.
 ''' </summary>
-Private Sub WriteBoundaryReport(ByRef designIndex As Integer,ByRef rowCount As Integer,ByRef lookCount As Integer,ByRef designs() As DesignTypes.LookType,ByRef rulers() As ReportTypes.RulerType,ByRef boundScale as Double,ByRef stepCount As Integer,ByRef maxInfoFormat As String,ByRef spareFormat As String,ByRef boundFormat As String,ByRef infoFormat As String,ByRef cells() As Object,ByRef report As ReportTypes.HeType)
+Private Sub WriteBoundaryReport(ByRef designIndex As Integer,ByRef rowCount As Integer,ByRef lookCount As Integer,ByRef designs() As DesignModel.LookType,ByRef rulers() As PanelObjects.RulerType,ByRef boundScale as Double,ByRef stepCount As Integer,ByRef maxInfoFormat As String,ByRef spareFormat As String,ByRef boundFormat As String,ByRef infoFormat As String,ByRef cells() As Object,ByRef report As PanelObjects.HeType)
 rowCount = 0
             Dim ccdc, xctr As Integer
             Dim strDF As String

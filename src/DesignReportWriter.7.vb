@@ -7,7 +7,7 @@ Partial Module DesignReportWriter
     ''' no-boundary marker. Changes the caller's hj2, Col, LT(0).AlternativeHypo and
     ''' LT(j).BE.LoSpentCum(0).
     ''' </summary>
-    Private Sub WriteBoundaryReport(ByRef j As Integer, ByRef hj2 As Integer, ByRef nn As Integer, ByRef hj As Integer, ByRef LT() As DesignTypes.LookType, ByRef RT() As ReportTypes.RulerType, ByRef tpzstar As Double, ByRef d As String, ByRef d2 As String, ByRef d3 As String, ByRef d4 As String, ByRef d5 As String, ByRef d6 As String, ByRef Col() As Object, ByRef HT As ReportTypes.HeType)
+    Private Sub WriteBoundaryReport(ByRef j As Integer, ByRef hj2 As Integer, ByRef nn As Integer, ByRef hj As Integer, ByRef LT() As DesignModel.LookType, ByRef RT() As PanelObjects.RulerType, ByRef tpzstar As Double, ByRef d As String, ByRef d2 As String, ByRef d3 As String, ByRef d4 As String, ByRef d5 As String, ByRef d6 As String, ByRef Col() As Object, ByRef HT As PanelObjects.HeType)
         If hj = 0 Then
             hj2 = 0
             Dim Prefix As String

@@ -11,7 +11,7 @@ Partial Module DesignReportWriter
     Private Sub FillSpentLevelRows(ByRef boundKind As Integer, _
                                    ByVal designIndex As Integer, _
                                    ByRef lookCount As Integer, _
-                                   ByRef looks() As DesignTypes.LookType, _
+                                   ByRef looks() As DesignModel.LookType, _
                                    ByRef rowCount As Integer, _
                                    ByRef errorCode As Integer, _
                                    ByRef alpha As Double, _
@@ -21,8 +21,8 @@ Partial Module DesignReportWriter
                                    ByRef levelFormat As String, _
                                    ByRef percentFormat As String, _
                                    ByRef rowValues() As Object, _
-                                   ByRef rulers() As ReportTypes.RulerType, _
-                                   ByRef output As ReportTypes.HeType)
+                                   ByRef rulers() As PanelObjects.RulerType, _
+                                   ByRef output As PanelObjects.HeType)
 
         If errorCode = 0 Then
 

@@ -292,20 +292,20 @@ Module Globals
 
     'Misc Strings to eliminate literal strings
     Public Const NullChar As String = ControlChars.NullChar
-    Public Const SohChar As String = ControlChars.SOH
-    Public Const StxChar As String = ControlChars.STX
-    Public Const EtxChar As String = ControlChars.ETX
-    Public Const EotChar As String = ControlChars.EOT
-    Public Const EnqChar As String = ControlChars.ENQ
-    Public Const AckChar As String = ControlChars.ACK
-    Public Const BellChar As String = ControlChars.BEL
+    Public Const SohChar As String = ChrW(1)
+    Public Const StxChar As String = ChrW(2)
+    Public Const EtxChar As String = ChrW(3)
+    Public Const EotChar As String = ChrW(4)
+    Public Const EnqChar As String = ChrW(5)
+    Public Const AckChar As String = ChrW(6)
+    Public Const BellChar As String = ChrW(7)
     ''' <summary>
     ''' This is LF alone, unlike ControlChars.NewLine and Environment.NewLine, which are CR+LF. Use
     ''' CrLf below for a Windows line break.
     ''' </summary>
     Public Const NewLine As String = ControlChars.LF
     Public Const CarriageReturn As String = ControlChars.CR
-    Public Const Space As String = ControlChars.Space
+    Public Const Space As String = " "
     ''' <summary>
     ''' This is two characters, NUL followed by a space.
     ''' </summary>

@@ -6,7 +6,7 @@ Partial Module GroupSequentialPlotBuilder
     ''' changed. For example, with N = 4 and design 5, four 8-value rows are appended, CalcNextLoop
     ''' ends at 4, and RowData holds the fourth row.
     ''' </summary>
-    Private Sub WriteBoundsTable(ByRef LookIndex As Integer, ByRef CalcNextLoop As Integer, ByRef N As Integer, ByRef InfoActTime() As Double, ByRef Look As DesignTypes.LookType(), ByRef Ruler() As ReportTypes.RulerType, ByRef Iterate As Double, ByRef MxSmg As String, ByRef BndType As String, ByRef Title3 As String, ByRef Title4 As String, ByRef Title5 As String, ByRef RowData() As Object, ByRef HeAn As ReportTypes.HeType)
+    Private Sub WriteBoundsTable(ByRef LookIndex As Integer, ByRef CalcNextLoop As Integer, ByRef N As Integer, ByRef InfoActTime() As Double, ByRef Look As DesignModel.LookType(), ByRef Ruler() As PanelObjects.RulerType, ByRef Iterate As Double, ByRef MxSmg As String, ByRef BndType As String, ByRef Title3 As String, ByRef Title4 As String, ByRef Title5 As String, ByRef RowData() As Object, ByRef HeAn As PanelObjects.HeType)
         Dim Spacer As String
         ' Reset so the heading block runs on the first pass; the loop then counts one per row
         ' written.

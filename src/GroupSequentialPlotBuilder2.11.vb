@@ -8,7 +8,7 @@ Partial Module GroupSequentialPlotBuilder2
     ''' Fills the design with 60 demonstration subjects and computes means, sums of squares,
     ''' correlation and limits of agreement. It then builds the charts the panel switches turn on.
     ''' </summary>
-    Private Sub PopulateGroupSequentialDesign(ByRef currentLook As Integer, ByRef design As DesignTypes.GroupSequentialType, ByRef subjects() As DesignTypes.GSSubjectType, ByRef looks() As DesignTypes.LookType, ByRef missingValue As Double, ByRef panel As Pass2023.PanelFrm, ByRef panelObjects() As ReportTypes.PanelObjType, ByRef zTypes() As Integer)
+    Private Sub PopulateGroupSequentialDesign(ByRef currentLook As Integer, ByRef design As DesignModel.GroupSequentialType, ByRef subjects() As DesignModel.GSSubjectType, ByRef looks() As DesignModel.LookType, ByRef missingValue As Double, ByRef panel As Pass2023.PanelFrm, ByRef panelObjects() As PanelObjects.PanelObjType, ByRef zTypes() As Integer)
 
 
         With design
@@ -92,9 +92,9 @@ Partial Module GroupSequentialPlotBuilder2
 
             ReDim RowName(.NumRows)
 
-            DesignTypes.InitMeasurement(.M1)
-            DesignTypes.InitMeasurement(.M2)
-            DesignTypes.InitMeasurement(.Diff)
+            DesignModel.InitMeasurement(.M1)
+            DesignModel.InitMeasurement(.M2)
+            DesignModel.InitMeasurement(.Diff)
             .M1.N = .NumRows
             .M2.N = .NumRows
             .Diff.N = .NumRows
@@ -179,9 +179,9 @@ Partial Module GroupSequentialPlotBuilder2
             Dim Moments1(), Moments2(), MomentsDiff() As Double
 
 
-            Call DesignTypes.ComputeMeanStatistics(.M1.N, XX1, .M1.Mean, M1Stats.Count, Moments1, temp1, panel)
-            Call DesignTypes.ComputeMeanStatistics(.M2.N, XX2, .M2.Mean, M2Stats.Count, Moments2, temp2, panel)
-            Call DesignTypes.ComputeMeanStatistics(.Diff.N, DD1, .Diff.Mean, DiffStats.Count, MomentsDiff, temp3, panel)
+            Call DesignModel.ComputeMeanStatistics(.M1.N, XX1, .M1.Mean, M1Stats.Count, Moments1, temp1, panel)
+            Call DesignModel.ComputeMeanStatistics(.M2.N, XX2, .M2.Mean, M2Stats.Count, Moments2, temp2, panel)
+            Call DesignModel.ComputeMeanStatistics(.Diff.N, DD1, .Diff.Mean, DiffStats.Count, MomentsDiff, temp3, panel)
 
             ' Element 2 of the moments array is used as the sum of squared deviations about the
             ' mean.
@@ -195,9 +195,9 @@ Partial Module GroupSequentialPlotBuilder2
                 ' set above.
                 .Corr = ss2 / Math.Sqrt(Moments1(2)) / Math.Sqrt(Moments2(2))
             End If
-            DesignTypes.FinalizeMeasurement(.M1)
-            DesignTypes.FinalizeMeasurement(.M2)
-            DesignTypes.FinalizeMeasurement(.Diff)
+            DesignModel.FinalizeMeasurement(.M1)
+            DesignModel.FinalizeMeasurement(.M2)
+            DesignModel.FinalizeMeasurement(.Diff)
 
             ' Limits of agreement are derived from the difference moments, so this must follow
             ' ComputeMeanStatistics for the differences.
@@ -249,7 +249,7 @@ Partial Module GroupSequentialPlotBuilder2
     ''' Builds the conditional power chart. It plots observed Z for looks up to currentLook against
     ''' information, with efficacy and futility bounds for every stage.
     ''' </summary>
-    Private Sub BuildConditionalPowerPlot(ByRef currentLook As Integer, ByRef looks() As DesignTypes.LookType, ByRef panelObjects() As ReportTypes.PanelObjType, ByRef design As DesignTypes.GroupSequentialType, ByRef subjects() As DesignTypes.GSSubjectType, ByRef missingValue As Double, ByRef zTypes() As Integer, ByRef panel As Pass2023.PanelFrm)
+    Private Sub BuildConditionalPowerPlot(ByRef currentLook As Integer, ByRef looks() As DesignModel.LookType, ByRef panelObjects() As PanelObjects.PanelObjType, ByRef design As DesignModel.GroupSequentialType, ByRef subjects() As DesignModel.GSSubjectType, ByRef missingValue As Double, ByRef zTypes() As Integer, ByRef panel As Pass2023.PanelFrm)
 
         Dim rsg As Integer
 
@@ -457,7 +457,7 @@ Partial Module GroupSequentialPlotBuilder2
                 SPI.NumRows = numrows
 
 
-                Call DesignTypes.BuildPanelOutput(0, SPI, Plt, design.NumPlots1, design.WmfName1, panelObjects(rsg).V(0), panel)
+                Call DesignModel.BuildPanelOutput(0, SPI, Plt, design.NumPlots1, design.WmfName1, panelObjects(rsg).V(0), panel)
 
             End If
         End With
@@ -469,7 +469,7 @@ Partial Module GroupSequentialPlotBuilder2
     ''' Builds the stopping boundary chart. It plots observed Z for looks up to currentLook against
     ''' look number, with efficacy and futility bounds for every stage.
     ''' </summary>
-    Private Sub BuildBoundaryPlot(ByRef currentLook As Integer, ByRef looks() As DesignTypes.LookType, ByRef panelObjects() As ReportTypes.PanelObjType, ByRef design As DesignTypes.GroupSequentialType, ByRef subjects() As DesignTypes.GSSubjectType, ByRef missingValue As Double, ByRef zTypes() As Integer, ByRef panel As Pass2023.PanelFrm)
+    Private Sub BuildBoundaryPlot(ByRef currentLook As Integer, ByRef looks() As DesignModel.LookType, ByRef panelObjects() As PanelObjects.PanelObjType, ByRef design As DesignModel.GroupSequentialType, ByRef subjects() As DesignModel.GSSubjectType, ByRef missingValue As Double, ByRef zTypes() As Integer, ByRef panel As Pass2023.PanelFrm)
 
         Dim rsg As Integer
 
@@ -656,7 +656,7 @@ Partial Module GroupSequentialPlotBuilder2
                 SPI.NumRows = numrows
 
 
-                Call DesignTypes.BuildPanelOutput(1, SPI, Plt, design.NumPlots1, design.WmfName1, panelObjects(rsg).V(0), panel)
+                Call DesignModel.BuildPanelOutput(1, SPI, Plt, design.NumPlots1, design.WmfName1, panelObjects(rsg).V(0), panel)
 
             End If
         End With

@@ -9,7 +9,7 @@ Partial Module GroupSequentialPlotBuilder2
     ''' and InfoMaxVal come from looks(lookIndex). looks is shared with the caller, so any
     ''' AlternativeHypo change made here persists after return.
     ''' </summary>
-    Private Sub WriteBoundaryTable(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef stageCount As Integer, ByRef looks As DesignTypes.LookType(), ByRef rulers As ReportTypes.RulerType(), ByRef infiniteZ As Double, ByRef maxValueFormat As String, ByRef auxFormat1 As String, ByRef auxFormat2 As String, ByRef infoFormat As String, ByRef probFormat As String, ByRef infinityFormat As String, ByRef cells As Object(), ByRef report As ReportTypes.HeType)
+    Private Sub WriteBoundaryTable(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef stageCount As Integer, ByRef looks As DesignModel.LookType(), ByRef rulers As PanelObjects.RulerType(), ByRef infiniteZ As Double, ByRef maxValueFormat As String, ByRef auxFormat1 As String, ByRef auxFormat2 As String, ByRef infoFormat As String, ByRef probFormat As String, ByRef infinityFormat As String, ByRef cells As Object(), ByRef report As PanelObjects.HeType)
 
         Dim prefix As String
 

@@ -6,10 +6,10 @@ Partial Module GroupSequentialPlotBuilder2
     ''' looks(lookIndex).BE.LoSpentCum are written here.
     ''' </summary>
     Private Sub BuildSpendRows( _
-        ByRef sectionType As Integer, ByVal lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignTypes.LookType, _
+        ByRef sectionType As Integer, ByVal lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, _
             ByRef rowCount As Integer, ByRef errorFlag As Integer, ByRef alpha As Double, ByRef spentFormat As String, ByRef otherFormat As String, _
-            ByRef infoFormat As String, ByRef nominalFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As ReportTypes.RulerType, _
-            ByRef report As ReportTypes.HeType)
+            ByRef infoFormat As String, ByRef nominalFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, _
+            ByRef report As PanelObjects.HeType)
         ' A zero errorFlag selects the table; any other value selects the failure message.
         If errorFlag = 0 Then
             Dim headerShown As Integer = 0

@@ -200,7 +200,7 @@ Partial Module GroupSequentialReport
             plotParms.NumRows = numStages
             ' Apart from the panel indexes, this first argument (0 here), GSPlotType and the X
             ' values are all that differ between the three chart builders.
-            DesignTypes.BuildPanelOutput(0, plotParms, plotArray, groupSeq.NumPlots1, groupSeq.WmfName1, panelObjects(panelIndex).Values2(0), panel)
+            DesignModel.BuildPanelOutput(0, plotParms, plotArray, groupSeq.NumPlots1, groupSeq.WmfName1, panelObjects(panelIndex).Values2(0), panel)
 
         End If
 
@@ -381,7 +381,7 @@ Partial Module GroupSequentialReport
 
             plotParms.NumRows = numStages
             ' Output code 3 goes with GSPlotType 4 in this chart.
-            DesignTypes.BuildPanelOutput(3, plotParms, plotArray, groupSeq.NumPlots1, groupSeq.WmfName1, panelObjects(panelIndex).Values2(0), panel)
+            DesignModel.BuildPanelOutput(3, plotParms, plotArray, groupSeq.NumPlots1, groupSeq.WmfName1, panelObjects(panelIndex).Values2(0), panel)
 
         End If
 
@@ -557,7 +557,7 @@ Partial Module GroupSequentialReport
 
             plotParms.NumRows = numStages
             ' Output code 1 goes with GSPlotType 1 in this chart.
-            DesignTypes.BuildPanelOutput(1, plotParms, plotArray, groupSeq.NumPlots1, groupSeq.WmfName1, panelObjects(panelIndex).Values2(0), panel)
+            DesignModel.BuildPanelOutput(1, plotParms, plotArray, groupSeq.NumPlots1, groupSeq.WmfName1, panelObjects(panelIndex).Values2(0), panel)
 
         End If
 

@@ -7,7 +7,7 @@ Partial Module GroupSequentialReport
 	''' LookType(nLook). LookType(nLook).BE.LoSpentCum(0) and LookType(0).AlternativeHypo may be
 	''' changed here, and the caller sees those changes.
 	''' </summary>
-	Private Sub WriteBoundaryReport(ByRef nLook As Integer, ByRef nAddInfo As Integer, ByRef nGSBH_Look As Integer, ByRef LookHiBndZ() As Double, ByRef LookType() As DesignTypes.LookType, ByRef RulerType() As ReportTypes.RulerType, ByRef dUBnd As Double, ByRef sHiBndZ As String, ByRef sLoBndZ As String, ByRef sInfo As String, ByRef sActSampleSize As String, ByRef sNxtBnd As String, ByRef sBndPow As String, ByRef sBndCumReject As String, ByRef sRepTxt() As Object, ByRef HeType As ReportTypes.HeType)
+	Private Sub WriteBoundaryReport(ByRef nLook As Integer, ByRef nAddInfo As Integer, ByRef nGSBH_Look As Integer, ByRef LookHiBndZ() As Double, ByRef LookType() As DesignModel.LookType, ByRef RulerType() As PanelObjects.RulerType, ByRef dUBnd As Double, ByRef sHiBndZ As String, ByRef sLoBndZ As String, ByRef sInfo As String, ByRef sActSampleSize As String, ByRef sNxtBnd As String, ByRef sBndPow As String, ByRef sBndCumReject As String, ByRef sRepTxt() As Object, ByRef HeType As PanelObjects.HeType)
 
 
 		Dim sssig As String

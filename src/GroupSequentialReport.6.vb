@@ -22,11 +22,11 @@ Partial Module GroupSequentialReport
     ''' <param name="timeFormat">Format for the information times and means</param>
     ''' <param name="lHand">Report handle</param>
     Private Sub FillTimingTable(ByRef Experiment As Integer, ByRef TempRow As Integer, ByRef ntimes As Integer,
-                                ByRef Look() As DesignTypes.LookType, ByRef RuleID() As ReportTypes.RulerType, ByRef Ratio As Double,
+                                ByRef Look() As DesignModel.LookType, ByRef RuleID() As PanelObjects.RulerType, ByRef Ratio As Double,
                                 ByRef value As String, ByRef result1 As String, ByRef result2 As String,
                                 ByRef result3 As String, ByRef result4 As String,
                                 ByRef xParams() As Object, ByRef timeRatio As Double, ByRef ratioFormat As String,
-                                ByRef countFormat As String, ByRef timeFormat As String, ByRef lHand As ReportTypes.HeType)
+                                ByRef countFormat As String, ByRef timeFormat As String, ByRef lHand As PanelObjects.HeType)
 
         Dim timeType1 As Double
         Dim rowNum As Integer = 0
@@ -95,11 +95,11 @@ Partial Module GroupSequentialReport
     ''' <param name="xParams">Values of the current row</param>
     ''' <param name="RuleID">Correction Rule</param>
     ''' <param name="lHand">Report handle</param>
-    Private Sub WriteDesignStages(ByRef Experiment As Integer, ByRef TempInf1 As Integer, ByRef Look() As DesignTypes.LookType,
+    Private Sub WriteDesignStages(ByRef Experiment As Integer, ByRef TempInf1 As Integer, ByRef Look() As DesignModel.LookType,
                                   ByRef nCum As Integer, ByRef TempInf2 As Integer, ByRef Ratio As Double,
                                   ByRef value As String, ByRef result1 As String, ByRef result2 As String,
                                   ByRef result3 As String, ByRef result4 As String, ByRef xParams() As Object,
-                                  ByRef RuleID() As ReportTypes.RulerType, ByRef lHand As ReportTypes.HeType)
+                                  ByRef RuleID() As PanelObjects.RulerType, ByRef lHand As PanelObjects.HeType)
 
         Dim TempInfoError As Integer
         ' The design type decides how many spending tables are written. A GSDesign value outside 1

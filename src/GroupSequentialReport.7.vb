@@ -7,7 +7,7 @@ Partial Module GroupSequentialReport
     ''' with the design type and test direction, rr also decides which spending series fill the
     ''' columns. ActualDoses returns the number of rows written.
     ''' </summary>
-    Private Sub FillSpendingTable(ByRef rr As Integer, ByVal TestPropRow As Integer, ByRef CRMCertMin As Integer, ByRef L As DesignTypes.LookType(), ByRef ActualDoses As Integer, ByRef PropRow As Integer, ByRef Last24Ofs As Double, ByRef cIncidences As String, ByRef cPctOfTotal As String, ByRef cPctAct As String, ByRef cPctNom As String, ByRef cPctLoSpent As String, ByRef sp() As Object, ByRef CT() As ReportTypes.RulerType, ByRef He As ReportTypes.HeType)
+    Private Sub FillSpendingTable(ByRef rr As Integer, ByVal TestPropRow As Integer, ByRef CRMCertMin As Integer, ByRef L As DesignModel.LookType(), ByRef ActualDoses As Integer, ByRef PropRow As Integer, ByRef Last24Ofs As Double, ByRef cIncidences As String, ByRef cPctOfTotal As String, ByRef cPctAct As String, ByRef cPctNom As String, ByRef cPctLoSpent As String, ByRef sp() As Object, ByRef CT() As PanelObjects.RulerType, ByRef He As PanelObjects.HeType)
         If PropRow = 0 Then
 
             Dim HeaderWritten As Integer

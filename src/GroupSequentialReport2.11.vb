@@ -17,7 +17,7 @@ Partial Module GroupSequentialReport2
          ByRef reportKind As Integer, _
          ByVal lookIndex As Integer, _
          ByRef lookCount As Integer, _
-         ByRef looks() As DesignTypes.LookType, _
+         ByRef looks() As DesignModel.LookType, _
          ByRef rowCount As Integer, _
          ByRef status As Integer, _
          ByRef curCVL As Double, _
@@ -27,8 +27,8 @@ Partial Module GroupSequentialReport2
          ByRef ByLkNML_ As String, _
          ByRef pctFormat As String, _
          ByRef rowValues() As Object, _
-         ByRef rot() As ReportTypes.RulerType, _
-         ByRef heDoc As ReportTypes.HeType)
+         ByRef rot() As PanelObjects.RulerType, _
+         ByRef heDoc As PanelObjects.HeType)
         If status = 0 Then
             Dim headerDone As Integer = 0
             rowCount = 0

@@ -6,7 +6,7 @@ Partial Friend Module GroupSequentialReport2
     ''' read from looks(index). Designs 2, 5 and 8 overwrite looks(0).AlternativeHypo in the
     ''' caller's array. On success rowCount is left equal to the number of looks written.
     ''' </summary>
-    Private Sub ComputeBoundaryReport(ByRef index As Integer, ByRef rowCount As Integer, ByRef numberOfLooks As Integer, ByRef errorCode As Integer, ByRef looks() As DesignTypes.LookType, ByRef rulers() As ReportTypes.RulerType, ByRef infiniteZ As Double, ByRef infoFormat As String, ByRef format2 As String, ByRef format3 As String, ByRef propFormat As String, ByRef probFormat As String, ByRef infiniteFormat As String, ByRef row() As Object, ByRef report As ReportTypes.HeType)
+    Private Sub ComputeBoundaryReport(ByRef index As Integer, ByRef rowCount As Integer, ByRef numberOfLooks As Integer, ByRef errorCode As Integer, ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType, ByRef infiniteZ As Double, ByRef infoFormat As String, ByRef format2 As String, ByRef format3 As String, ByRef propFormat As String, ByRef probFormat As String, ByRef infiniteFormat As String, ByRef row() As Object, ByRef report As PanelObjects.HeType)
         Dim prefix As String
         ' A nonzero errorCode skips the table. Only the title, a blank subheading and an error
         ' note are written. ApplyReportSettings after End If runs on both paths.

@@ -4,7 +4,7 @@ Partial Module GroupSequentialReport2
     ''' rowCount holds the number of rows written. With infoCount below 1, no heading and no rows
     ''' are written, but the report settings at the end are still applied.
     ''' </summary>
-    Private Sub WriteLookTable(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef infoCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rulers() As ReportTypes.RulerType, ByRef extraValue As Double, ByRef infoFormat As String, ByRef format1 As String, ByRef format2 As String, ByRef proportionFormat As String, ByRef cells() As Object, ByRef secondValue As Double, ByRef secondFormat As String, ByRef sampleFormat As String, ByRef significanceFormat As String, ByRef dfFormat As String, ByRef he As ReportTypes.HeType)
+    Private Sub WriteLookTable(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef infoCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType, ByRef extraValue As Double, ByRef infoFormat As String, ByRef format1 As String, ByRef format2 As String, ByRef proportionFormat As String, ByRef cells() As Object, ByRef secondValue As Double, ByRef secondFormat As String, ByRef sampleFormat As String, ByRef significanceFormat As String, ByRef dfFormat As String, ByRef he As PanelObjects.HeType)
         Dim headerDone As Integer = 0
         Dim infoIndex As Integer
         Dim infoValue As Double
@@ -58,7 +58,7 @@ Partial Module GroupSequentialReport2
     ''' 2 and 3 in that order when designOption is 0, and only kind 1 otherwise. Any other GSDesign
     ''' value prints nothing.
     ''' </summary>
-    Private Sub DispatchDesignStages(ByRef startRow As Integer, ByRef stageCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rowCount As Integer, ByRef designOption As Integer, ByRef value As Double, ByRef format1 As String, ByRef format2 As String, ByRef format3 As String, ByRef format4 As String, ByRef format5 As String, ByRef cells() As Object, ByRef rulers() As ReportTypes.RulerType, ByRef he As ReportTypes.HeType)
+    Private Sub DispatchDesignStages(ByRef startRow As Integer, ByRef stageCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef designOption As Integer, ByRef value As Double, ByRef format1 As String, ByRef format2 As String, ByRef format3 As String, ByRef format4 As String, ByRef format5 As String, ByRef cells() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef he As PanelObjects.HeType)
         Dim tableKind As Integer
         Select Case looks(0).GSDesign
             Case 1

@@ -19,7 +19,7 @@ Partial Module GroupSequentialReport2
         ByRef boundKind As Integer, _
         ByVal lookIndex As Integer, _
         ByRef lookCount As Integer, _
-        ByRef looks As DesignTypes.LookType(), _
+        ByRef looks As DesignModel.LookType(), _
         ByRef rowCount As Integer, _
         ByRef reportMode As Integer, _
         ByRef alpha As Double, _
@@ -29,8 +29,8 @@ Partial Module GroupSequentialReport2
         ByRef levelFormat As String, _
         ByRef percentFormat As String, _
         ByRef rowValues As Object(), _
-        ByRef rulers As ReportTypes.RulerType(), _
-        ByRef report As ReportTypes.HeType)
+        ByRef rulers As PanelObjects.RulerType(), _
+        ByRef report As PanelObjects.HeType)
 
         Select Case reportMode
 

@@ -5,7 +5,7 @@ Partial Module ReportWriter
     ''' stageCount is below 1, no heading or rows are written and rowCount stays 0, but the
     ''' layout is still applied.
     ''' </summary>
-    Private Sub WriteOutputTable(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef stageCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rulers() As ReportTypes.RulerType, ByRef value As Double, ByRef valueFormat As String, ByRef textFormat1 As String, ByRef textFormat2 As String, ByRef proportionFormat As String, ByRef cells() As Object, ByRef percent As Double, ByRef percentFormat As String, ByRef countFormat As String, ByRef sigFormat As String, ByRef report As ReportTypes.HeType)
+    Private Sub WriteOutputTable(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef stageCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType, ByRef value As Double, ByRef valueFormat As String, ByRef textFormat1 As String, ByRef textFormat2 As String, ByRef proportionFormat As String, ByRef cells() As Object, ByRef percent As Double, ByRef percentFormat As String, ByRef countFormat As String, ByRef sigFormat As String, ByRef report As PanelObjects.HeType)
         ' Starts at 0 so the heading block runs on the first stage only. After that, rowCount
         ' is at least 1 and ByteSeg is 1.
         Dim ByteSeg As Integer = 0
@@ -59,7 +59,7 @@ Partial Module ReportWriter
     ''' Chooses which boundary levels to write for the design type in looks(0).GSDesign. A
     ''' GSDesign outside 1 to 9 writes nothing and leaves rowCount untouched.
     ''' </summary>
-    Private Sub RunGsStages(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef stageCount As Integer, ByRef levelOption As Integer, ByRef value As Double, ByRef format1 As String, ByRef format2 As String, ByRef format3 As String, ByRef format4 As String, ByRef format5 As String, ByRef cells() As Object, ByRef rulers() As ReportTypes.RulerType, ByRef report As ReportTypes.HeType)
+    Private Sub RunGsStages(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks() As DesignModel.LookType, ByRef stageCount As Integer, ByRef levelOption As Integer, ByRef value As Double, ByRef format1 As String, ByRef format2 As String, ByRef format3 As String, ByRef format4 As String, ByRef format5 As String, ByRef cells() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
         Dim level As Integer
         ' Designs 1, 2, 4, 5, 7 and 8 write level 0 only. Designs 3, 6 and 9 depend on
         ' levelOption.

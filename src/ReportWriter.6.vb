@@ -8,13 +8,13 @@ Partial Module ReportWriter
     ''' changed in place and seen by the caller.
     ''' </summary>
     Private Sub WriteLevelRows(ByRef TestType As Integer, ByVal N1 As Integer, _
-                              ByRef NumCuts As Integer, ByRef Infos() As DesignTypes.LookType, _
+                              ByRef NumCuts As Integer, ByRef Infos() As DesignModel.LookType, _
                               ByRef NumItems As Integer, ByRef CurrentGroup As Integer, _
                               ByRef InfoMax As Double, _
                               ByRef FmtInfos As String, ByRef FmtPctInfos As String, _
                               ByRef FmtValues As String, ByRef FmtNomLevel As String, _
                               ByRef FmtPctValues As String, ByRef Values() As Object, _
-                              ByRef tR() As ReportTypes.RulerType, ByRef HE As ReportTypes.HeType)
+                              ByRef tR() As PanelObjects.RulerType, ByRef HE As PanelObjects.HeType)
 
         ' j is used only as a flag so the header block runs once.
         Dim j As Integer

@@ -11,7 +11,7 @@ Partial Module SpendingReport
     ''' When stageCount is below 1, no header and no rows are written, but the report settings are
     ''' still applied.
     ''' </summary>
-    Private Sub WriteDesignTable(ByRef index As Integer, ByRef rowCount As Integer, ByRef stageCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef rulers() As ReportTypes.RulerType, ByRef targetValue As Double, ByRef valueFormat As String, ByRef timeFormat As String, ByRef extraFormat1 As String, ByRef extraFormat2 As String, ByRef proportionFormat As String, ByRef values() As Object, ByRef costValue As Double, ByRef costFormat As String, ByRef countFormat As String, ByRef meanFormat As String, ByRef he As ReportTypes.HeType)
+    Private Sub WriteDesignTable(ByRef index As Integer, ByRef rowCount As Integer, ByRef stageCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType, ByRef targetValue As Double, ByRef valueFormat As String, ByRef timeFormat As String, ByRef extraFormat1 As String, ByRef extraFormat2 As String, ByRef proportionFormat As String, ByRef values() As Object, ByRef costValue As Double, ByRef costFormat As String, ByRef countFormat As String, ByRef meanFormat As String, ByRef he As PanelObjects.HeType)
         Dim first As Integer = 0
         rowCount = 0
         Dim cost As Double
@@ -65,7 +65,7 @@ Partial Module SpendingReport
     ''' to 9 write nothing. rowCount is passed through to every call, so the calls share one
     ''' counter.
     ''' </summary>
-    Private Sub WriteStageTables(ByRef index As Integer, ByRef rowCount As Integer, ByRef looks() As DesignTypes.LookType, ByRef stageCount As Integer, ByRef tableOption As Integer, ByRef targetValue As Double, ByRef valueFormat As String, ByRef timeFormat As String, ByRef extraFormat1 As String, ByRef extraFormat2 As String, ByRef proportionFormat As String, ByRef values() As Object, ByRef rulers() As ReportTypes.RulerType, ByRef he As ReportTypes.HeType)
+    Private Sub WriteStageTables(ByRef index As Integer, ByRef rowCount As Integer, ByRef looks() As DesignModel.LookType, ByRef stageCount As Integer, ByRef tableOption As Integer, ByRef targetValue As Double, ByRef valueFormat As String, ByRef timeFormat As String, ByRef extraFormat1 As String, ByRef extraFormat2 As String, ByRef proportionFormat As String, ByRef values() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef he As PanelObjects.HeType)
 
         Select Case (looks(0).GSDesign)
 

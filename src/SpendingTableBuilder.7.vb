@@ -8,7 +8,7 @@ Partial Module SpendingTableBuilder
     ''' MaxTotSampCal, or the loop fails with an index error partway through the table. On return
     ''' MaxCol holds the number of rows written and RecordArray holds the last row.
     ''' </summary>
-    Private Sub WriteSpendingTable(ByRef ActField As Integer, ByVal Lka As Integer, ByRef MaxTotSampCal As Integer, ByRef TstRstArray() As DesignTypes.LookType, ByRef MaxCol As Integer, ByRef IRow As Integer, ByRef LvlSpent As Double, ByRef CU As String, ByRef pCum As String, ByRef pColS As String, ByRef cSpent As String, ByRef nLevel As String, ByRef RecordArray() As Object, ByRef TitleArray() As ReportTypes.RulerType, ByRef fprow As ReportTypes.HeType)
+    Private Sub WriteSpendingTable(ByRef ActField As Integer, ByVal Lka As Integer, ByRef MaxTotSampCal As Integer, ByRef TstRstArray() As DesignModel.LookType, ByRef MaxCol As Integer, ByRef IRow As Integer, ByRef LvlSpent As Double, ByRef CU As String, ByRef pCum As String, ByRef pColS As String, ByRef cSpent As String, ByRef nLevel As String, ByRef RecordArray() As Object, ByRef TitleArray() As PanelObjects.RulerType, ByRef fprow As PanelObjects.HeType)
         If IRow = 0 Then
             Dim MsgIsPrinted As Integer
             Dim SampNum As Integer

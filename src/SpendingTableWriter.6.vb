@@ -7,7 +7,7 @@ Partial Module SpendingTableWriter
     ''' which equals lookCount when lookCount is positive. When lookCount is zero or negative, no
     ''' heading or rows are written, but the report settings at the end are still applied.
     ''' </summary>
-    Private Sub WriteSheet(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef looks As DesignTypes.LookType(), ByRef rulers As ReportTypes.RulerType(), ByRef value As Double, ByRef infoFormat As String, ByRef format2 As String, ByRef format3 As String, ByRef propFormat As String, ByRef values As Object(), ByRef boundValue As Double, ByRef boundFormat As String, ByRef sampleFormat As String, ByRef sigFormat As String, ByRef output As ReportTypes.HeType)
+    Private Sub WriteSheet(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef looks As DesignModel.LookType(), ByRef rulers As PanelObjects.RulerType(), ByRef value As Double, ByRef infoFormat As String, ByRef format2 As String, ByRef format3 As String, ByRef propFormat As String, ByRef values As Object(), ByRef boundValue As Double, ByRef boundFormat As String, ByRef sampleFormat As String, ByRef sigFormat As String, ByRef output As PanelObjects.HeType)
 
         Dim headerWritten As Integer = 0
 
@@ -77,7 +77,7 @@ Partial Module SpendingTableWriter
     ''' a sideOption of 0 writes three tables with keys 1, 2 and 3 in that order, and any other
     ''' sideOption writes only key 1. A design type not listed writes nothing.
     ''' </summary>
-    Private Sub RunByGsDesign(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks As DesignTypes.LookType(), ByRef lookCount As Integer, ByRef sideOption As Integer, ByRef value As Double, ByRef format1 As String, ByRef format2 As String, ByRef format3 As String, ByRef format4 As String, ByRef format5 As String, ByRef values As Object(), ByRef rulers As ReportTypes.RulerType(), ByRef output As ReportTypes.HeType)
+    Private Sub RunByGsDesign(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks As DesignModel.LookType(), ByRef lookCount As Integer, ByRef sideOption As Integer, ByRef value As Double, ByRef format1 As String, ByRef format2 As String, ByRef format3 As String, ByRef format4 As String, ByRef format5 As String, ByRef values As Object(), ByRef rulers As PanelObjects.RulerType(), ByRef output As PanelObjects.HeType)
 
         Select Case looks(0).GSDesign
             Case GSDesignType.NC

@@ -1,5 +1,5 @@
 Partial Module SpendingTableWriter
-    Private Sub WriteSpendingRows(ByRef M As Integer, ByVal I As Integer, ByRef J As Integer, ByRef Lk() As DesignTypes.LookType, ByRef KountK As Integer, ByRef GSSYES As Integer, ByRef SS As Double, ByRef dOutEqn As String, ByRef dOutInc As String, ByRef dOutObs As String, ByRef dOutCum As String, ByRef dOutAI As String, ByRef dOutData() As Object, ByRef rType() As ReportTypes.RulerType, ByRef hEM As ReportTypes.HeType)
+    Private Sub WriteSpendingRows(ByRef M As Integer, ByVal I As Integer, ByRef J As Integer, ByRef Lk() As DesignModel.LookType, ByRef KountK As Integer, ByRef GSSYES As Integer, ByRef SS As Double, ByRef dOutEqn As String, ByRef dOutInc As String, ByRef dOutObs As String, ByRef dOutCum As String, ByRef dOutAI As String, ByRef dOutData() As Object, ByRef rType() As PanelObjects.RulerType, ByRef hEM As PanelObjects.HeType)
         Dim LIM8091 As Integer
         Dim nn As Integer
         Dim r1VarName() As String

@@ -1,0 +1,7 @@
+Module ActivityLog
+
+    Public Enum DisplayMode
+        None
+    End Enum
+
+End Module

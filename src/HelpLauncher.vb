@@ -1,0 +1,7 @@
+Module HelpLauncher
+
+    Public Enum HelpTopic
+        PurchaseInfo
+    End Enum
+
+End Module

@@ -1,0 +1,7 @@
+Module LayoutModes
+
+    Public Enum LayoutMode
+        None
+    End Enum
+
+End Module

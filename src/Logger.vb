@@ -1,0 +1,7 @@
+Module Logger
+
+    Public Structure WorkflowState
+        Dim Placeholder_ As Integer
+    End Structure
+
+End Module

@@ -1,0 +1,8 @@
+Namespace Global.Pass2023
+
+Public Class PopupShownEventArgs
+    Inherits System.EventArgs
+
+End Class
+
+End Namespace

@@ -1,0 +1,7 @@
+Module PassPlotGenerator
+
+    Public Enum CalcMode
+        None
+    End Enum
+
+End Module

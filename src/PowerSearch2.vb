@@ -1,0 +1,7 @@
+Module PowerSearch2
+
+    Public Enum TestKind
+        None
+    End Enum
+
+End Module

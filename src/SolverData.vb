@@ -1,0 +1,7 @@
+Module SolverData
+
+    Public Structure SolverState
+        Dim Placeholder_ As Integer
+    End Structure
+
+End Module
