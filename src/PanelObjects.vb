@@ -289,6 +289,199 @@ Module PanelObjects
         Dim Iterations As Integer
         Dim Value16 As Double
 
+        ''' <summary>2x2 table: cells Iota, Kappa (row 1) and Lambda, Mu (row 2); row totals Cost, Ratio; column totals Rate, Offset; grand total Weight; row-1 and row-2 proportions Alpha, Delta; pooled proportion RowProbability. The properties below name the same fields as the callers do.</summary>
+        Dim IsComputed As Integer
+        Dim ZeroMode As Integer
+        Dim Iota As Double
+        Dim Kappa As Double
+        Dim Lambda As Double
+        Dim Mu As Double
+        Dim Cost As Double
+        Dim Ratio As Double
+        Dim Rate As Double
+        Dim Offset As Double
+        Dim Weight As Double
+        Dim Alpha As Double
+        Dim Delta As Double
+        Dim RowProbability As Double
+        Dim ZeroAdjustment As Double
+        Dim Continuity As Double
+        Property X1 As Double
+            Get
+                Return Iota
+            End Get
+            Set(value As Double)
+                Iota = value
+            End Set
+        End Property
+        Property aCasesCnt As Double
+            Get
+                Return Iota
+            End Get
+            Set(value As Double)
+                Iota = value
+            End Set
+        End Property
+        Property Y1 As Double
+            Get
+                Return Kappa
+            End Get
+            Set(value As Double)
+                Kappa = value
+            End Set
+        End Property
+        Property cControlsCnt As Double
+            Get
+                Return Kappa
+            End Get
+            Set(value As Double)
+                Kappa = value
+            End Set
+        End Property
+        Property X2 As Double
+            Get
+                Return Lambda
+            End Get
+            Set(value As Double)
+                Lambda = value
+            End Set
+        End Property
+        Property bCasesCnt As Double
+            Get
+                Return Lambda
+            End Get
+            Set(value As Double)
+                Lambda = value
+            End Set
+        End Property
+        Property Y2 As Double
+            Get
+                Return Mu
+            End Get
+            Set(value As Double)
+                Mu = value
+            End Set
+        End Property
+        Property dControlsCnt As Double
+            Get
+                Return Mu
+            End Get
+            Set(value As Double)
+                Mu = value
+            End Set
+        End Property
+        Property N1 As Double
+            Get
+                Return Cost
+            End Get
+            Set(value As Double)
+                Cost = value
+            End Set
+        End Property
+        Property N2 As Double
+            Get
+                Return Ratio
+            End Get
+            Set(value As Double)
+                Ratio = value
+            End Set
+        End Property
+        Property M1 As Double
+            Get
+                Return Rate
+            End Get
+            Set(value As Double)
+                Rate = value
+            End Set
+        End Property
+        Property M2 As Double
+            Get
+                Return Offset
+            End Get
+            Set(value As Double)
+                Offset = value
+            End Set
+        End Property
+        Property N As Double
+            Get
+                Return Weight
+            End Get
+            Set(value As Double)
+                Weight = value
+            End Set
+        End Property
+        Property M As Double
+            Get
+                Return Weight
+            End Get
+            Set(value As Double)
+                Weight = value
+            End Set
+        End Property
+        Property P1 As Double
+            Get
+                Return Alpha
+            End Get
+            Set(value As Double)
+                Alpha = value
+            End Set
+        End Property
+        Property P2 As Double
+            Get
+                Return Delta
+            End Get
+            Set(value As Double)
+                Delta = value
+            End Set
+        End Property
+        Property PBar As Double
+            Get
+                Return RowProbability
+            End Get
+            Set(value As Double)
+                RowProbability = value
+            End Set
+        End Property
+        Property pave As Double
+            Get
+                Return RowProbability
+            End Get
+            Set(value As Double)
+                RowProbability = value
+            End Set
+        End Property
+        Property ZeroValue As Double
+            Get
+                Return ZeroAdjustment
+            End Get
+            Set(value As Double)
+                ZeroAdjustment = value
+            End Set
+        End Property
+        Property Adjust As Double
+            Get
+                Return Continuity
+            End Get
+            Set(value As Double)
+                Continuity = value
+            End Set
+        End Property
+        Property DesignType As Double
+            Get
+                Return Continuity
+            End Get
+            Set(value As Double)
+                Continuity = value
+            End Set
+        End Property
+        Property ZeroMethod As Integer
+            Get
+                Return ZeroMode
+            End Get
+            Set(value As Integer)
+                ZeroMode = value
+            End Set
+        End Property
         ''' <summary>
         ''' Each field is copied by hand into R, which starts zero-initialised. A field added to the
         ''' structure but not to this list comes back as 0 in the clone, with no compile error.
@@ -321,6 +514,22 @@ Module PanelObjects
             R.Value15 = Me.Value15
             R.Iterations = Me.Iterations
             R.Value16 = Me.Value16
+            R.IsComputed = Me.IsComputed
+            R.ZeroMode = Me.ZeroMode
+            R.Iota = Me.Iota
+            R.Kappa = Me.Kappa
+            R.Lambda = Me.Lambda
+            R.Mu = Me.Mu
+            R.Cost = Me.Cost
+            R.Ratio = Me.Ratio
+            R.Rate = Me.Rate
+            R.Offset = Me.Offset
+            R.Weight = Me.Weight
+            R.Alpha = Me.Alpha
+            R.Delta = Me.Delta
+            R.RowProbability = Me.RowProbability
+            R.ZeroAdjustment = Me.ZeroAdjustment
+            R.Continuity = Me.Continuity
             Return R
         End Function
 
@@ -728,6 +937,88 @@ Module PanelObjects
             Call FillPlotData(NumJs, Num, iFmt, Indx, D, G, ParmIdStr, LabelIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
         End Sub
 
+
+        Property NP As Integer
+            Get
+                Return NumParameters
+            End Get
+            Set(value As Integer)
+                NumParameters = value
+            End Set
+        End Property
+        ''' <summary>The procedures fill a plot record under these names; each is the nine-argument FillPlotData.</summary>
+        Sub AlphaBetaArray(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub AssignPlotData(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub ComputeArrays1a(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub DataProb(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub DoSetup(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub FillInPlotArrays(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub FinishCurveWork(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub LoadCaseData(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub LoadData(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub LoadPlotArrays(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub LoadPlotValues(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub LoadResults(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub LoadUserParameters(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub MediationPlot(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub PassPlotSetup(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub PlotBuild(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub PreparePlot(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub ProcessPlotData(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub SetAnalyticOutput(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub SetPlotArrays(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub SetPlotData(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub SetPlotPoints(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub StorePlotData(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
+        Sub StoreResults(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
 
     End Structure
 
@@ -1332,6 +1623,13 @@ Module PanelObjects
 
         Dim EditPlotDuringRunIndex As Integer
 
+        ''' <summary>V is Values2 under the name some procedures use.</summary>
+        ReadOnly Property V As Object()
+            Get
+                Return Values2
+            End Get
+        End Property
+
     End Structure
 
     <Serializable()> Structure PassChartTitlesType
@@ -1402,6 +1700,7 @@ Module PanelObjects
 
         Dim LimitFlag As Integer
 
+        Dim Fmt As Integer
     End Structure
 
     <Serializable()> Structure PassChartType
@@ -1988,6 +2287,30 @@ Module PanelObjects
         Dim Setting45 As Integer
         Dim Flag1 As Boolean
         Dim Setting46 As Integer
+        Dim LayoutPrimary As Integer
+        Dim LayoutSecondary As Integer
+        Dim LayoutTertiary As Integer
+        Dim Height As Integer
+        Dim Margin As Integer
+        Dim PictureLines As Integer
+        Dim CurrentLineNo As Integer
+        Dim NumLines As Integer
+        Dim PendingOutput As Integer
+        Dim TopBlankLines As Integer
+        Dim ExitCode As Integer
+        Dim TitleLines As Integer
+        Dim PageBroken As Integer
+        Dim OutlineLevel As Integer
+        Dim LineMode As Integer
+        Dim LineColumn As Integer
+        Dim bContinuation As Integer
+        Dim CharScale As Double
+        Dim LinesPerInch As Double
+        Dim SuppressSectionBreak As Boolean
+        Dim bBlankLine As Boolean
+        Dim TitleDone As Boolean
+        Dim SkipDesign As Boolean
+        Dim NoFit As Boolean
     End Structure
 
     Structure SettingsSetF
@@ -2522,6 +2845,9 @@ Module PanelObjects
         Dim Setting171 As Integer
         Dim Element As Integer
         Dim Label58 As String
+        Dim RangeCaption As String
+        Dim GrNumber As Integer
+        Dim ValNumber As Integer
     End Structure
 
     Structure TextStyleEntry
@@ -2837,6 +3163,539 @@ Module PanelObjects
         Dim Cells(,,,,) As StatisticsModule.TableCell
         Dim IndexList6() As Integer
         Dim Setting113 As Integer
+        Dim ABType As Integer
+        Dim AfVar As String
+        Dim AllocationMode As Integer
+        Dim AllocationType As Integer
+        Dim AlphaDecimals As Integer
+        Dim AlphaDecPlaces As Integer
+        Dim AlphaPlotDecimals As Integer
+        Dim AlphaPowerDecimals As Integer
+        Dim AlphaPreference As String
+        Dim AlphaStr As String
+        Dim AlphaString As String
+        Dim Alt2DirectionType As Integer
+        Dim AlternativeType As Integer
+        Dim AltFlag As Integer
+        Dim AltHypo_In As String
+        Dim AltHypothesisType2 As Integer
+        Dim ArraySizeValue As Integer
+        Dim AutoStr As String
+        Dim AVar_Str As String
+        Dim AxisDecimals1 As Integer
+        Dim AxisDecimals3 As Integer
+        Dim AxisDecimals4 As Integer
+        Dim AxisDecimals6A As Integer
+        Dim AxisDecimals6B As Integer
+        Dim BCensor As Integer
+        Dim bE_N_or_Power As String
+        Dim BetaDecimals As Integer
+        Dim BetaPreference As String
+        Dim BetaStr As String
+        Dim BfVar As String
+        Dim BoundaryDecimals As Integer
+        Dim BoundDecimals As Integer
+        Dim BP_DecPlaces As Integer
+        Dim BRF As Integer
+        Dim BVar_Str As String
+        Dim CA_DecPlaces As Integer
+        Dim cCovD As Integer
+        Dim cCovN As Integer
+        Dim Chart As PassChartType
+        Dim ChartData As PassChartType
+        Dim ChartInfo As PassChartType
+        Dim ChartSettings As PassChartType
+        Dim ChartType As PassChartType
+        Dim CIReference As Integer
+        Dim ClineExt As Integer
+        Dim ClineInc As Integer
+        Dim ColumnSet As Integer
+        Dim ComputeStr As String
+        Dim ConsoleKey As String
+        Dim ControlClick As Integer
+        Dim CovDisplayType As Integer
+        Dim CovVParmType As Integer
+        Dim dDiffTAlphaValue As Integer
+        Dim dDiffTPowerValue As Integer
+        Dim DecimalAlpha As Integer
+        Dim DecimalAlphas As Integer
+        Dim DecimalAR1 As Integer
+        Dim DecimalAR1Pct As Integer
+        Dim DecimalAR1R As Integer
+        Dim DecimalAxisLabelsX As Integer
+        Dim DecimalCorrelation As Integer
+        Dim DecimalCrit As Integer
+        Dim DecimalCrit1 As Integer
+        Dim DecimalCrit2 As Integer
+        Dim DecimalDelta As Integer
+        Dim DecimalEffectSize As Integer
+        Dim DecimalIterate As Integer
+        Dim DecimalNcStr As Integer
+        Dim DecimalNP2 As Integer
+        Dim DecimalNP2R As Integer
+        Dim DecimalPlaces As Integer
+        Dim DecimalPlaces2 As Integer
+        Dim DecimalPlaces3 As Integer
+        Dim DecimalPlaces4 As Integer
+        Dim DecimalPlaces5 As Integer
+        Dim DecimalPlaces7 As Integer
+        Dim DecimalPlaces9 As Integer
+        Dim DecimalPowers As Integer
+        Dim DecimalProb1 As Integer
+        Dim DecimalProbs As Integer
+        Dim DecimalR2 As Integer
+        Dim DecimalRatioR2 As Integer
+        Dim Decimals1 As Integer
+        Dim Decimals3 As Integer
+        Dim DecimalsAllocation As Integer
+        Dim DecimalsAlpha As Integer
+        Dim DecimalSampleSize As Integer
+        Dim DecimalsBeta As Integer
+        Dim DecimalsBetween As Integer
+        Dim DecimalsBook As Integer
+        Dim DecimalsBound As Integer
+        Dim DecimalsBoundary As Integer
+        Dim DecimalsCorr As Integer
+        Dim DecimalsDiff As Integer
+        Dim DecimalsEffect As Integer
+        Dim DecimalSeriesLabel As Integer
+        Dim DecimalsEvents As Integer
+        Dim DecimalsExternal As Integer
+        Dim DecimalsIR As Integer
+        Dim DecimalsMax As Integer
+        Dim DecimalsMean As Integer
+        Dim DecimalsMeanDiff As Integer
+        Dim DecimalsMeanParm As Integer
+        Dim DecimalsMeanRatio As Integer
+        Dim DecimalsMeans As Integer
+        Dim DecimalsMin As Integer
+        Dim DecimalsMisc As Integer
+        Dim DecimalsN As Integer
+        Dim DecimalsN2 As Integer
+        Dim DecimalSolveFor As Integer
+        Dim DecimalsOther As Integer
+        Dim DecimalsPercent As Integer
+        Dim DecimalsPercentPlot As Integer
+        Dim DecimalsPlotAlpha As Integer
+        Dim DecimalsPlotMean As Integer
+        Dim DecimalsPlotN As Integer
+        Dim DecimalsPlotProbs As Integer
+        Dim DecimalsPlotSD As Integer
+        Dim DecimalsPower As Integer
+        Dim DecimalsPowerPlot As Integer
+        Dim DecimalsProb As Integer
+        Dim DecimalsProbability As Integer
+        Dim DecimalsProbs As Integer
+        Dim DecimalsProportion As Integer
+        Dim DecimalsRatio As Integer
+        Dim DecimalsRatioPlot As Integer
+        Dim DecimalsRho As Integer
+        Dim DecimalsRows As Integer
+        Dim DecimalsSampleSize As Integer
+        Dim DecimalsSD As Integer
+        Dim DecimalsSDRatio As Integer
+        Dim DecimalsSigma As Integer
+        Dim DecimalsSigmaParm As Integer
+        Dim DecimalsSize As Integer
+        Dim DecimalsSpending As Integer
+        Dim DecimalsStatistic As Integer
+        Dim DecimalsStdDev As Integer
+        Dim DecimalsTarget As Integer
+        Dim DecimalsTargetPower As Integer
+        Dim DecimalStd1 As Integer
+        Dim DecimalStd2 As Integer
+        Dim DecimalsTime As Integer
+        Dim DecimalsTotalN As Integer
+        Dim DecimalSum1 As Integer
+        Dim DecimalsVarianceRatio As Integer
+        Dim DecimalsWithin As Integer
+        Dim DecimalTotalN As Integer
+        Dim DecMax As Integer
+        Dim DecPlacesSampleSize As Integer
+        Dim DecPlcs12 As Integer
+        Dim DecPlcs2 As Integer
+        Dim DecPlcs3 As Integer
+        Dim DeltaDecimals As Integer
+        Dim DeltaPreference As String
+        Dim DesignType As Integer
+        Dim DetailReportCount As Integer
+        Dim DetailRowLimit As Integer
+        Dim DifferenceInputType As Integer
+        Dim DigBetas As Integer
+        Dim Digits4Beta As Integer
+        Dim Digits4Sig As Integer
+        Dim DigitsForGS As Integer
+        Dim DisplayDiffs As Integer
+        Dim dLPowerValue As Integer
+        Dim dR1Value As Integer
+        Dim dXAxisValue As Integer
+        Dim dYPowerValue As Integer
+        Dim dZAlphaValue As Integer
+        Dim dZBetaValue As Integer
+        Dim EffectDecimals As Integer
+        Dim EqualSigmas As Integer
+        Dim ExpectedNDecimals As Integer
+        Dim ExtraDecimals1 As Integer
+        Dim ExtraDecimals2 As Integer
+        Dim FindParm As Integer
+        Dim FindType As Integer
+        Dim FNum As String
+        Dim Format12 As Integer
+        Dim Format34 As Integer
+        Dim Format5 As Integer
+        Dim Format6 As Integer
+        Dim Format8Percent As Integer
+        Dim Format8Ratio As Integer
+        Dim GetGSInfo As Integer
+        Dim GraphType As Integer
+        Dim GroupAllocation As Integer
+        Dim GroupArray As PassChartType
+        Dim GroupSizeMode As Integer
+        Dim HypothesisType As Integer
+        Dim HypoType As Integer
+        Dim iCov As Integer
+        Dim iDrValue As Integer
+        Dim iDrValue2 As Integer
+        Dim iDsValue As Integer
+        Dim iDsValue2 As Integer
+        Dim iLegendParm As Integer
+        Dim IndexDecimals As Integer
+        Dim InfoSpendingMode As Integer
+        Dim IniTestType As Integer
+        Dim iNp As Integer
+        Dim Input1Text As String
+        Dim Input2Text As String
+        Dim Input3Text As String
+        Dim Input4Text As String
+        Dim Input5Text As String
+        Dim Input6Text As String
+        Dim Input7Text As String
+        Dim InputRatio As Integer
+        Dim iP As Integer
+        Dim iSim_Beta As Integer
+        Dim iSim_Max As Integer
+        Dim iT As Integer
+        Dim iV As Integer
+        Dim iVarPlots As Integer
+        Dim iXAxisParm As Integer
+        Dim JTAGDecimals As Integer
+        Dim Label1Title As String
+        Dim Label2Title As String
+        Dim Legend As Integer
+        Dim LegendEndOffset As Integer
+        Dim LegendFontSize As Integer
+        Dim LegendParm As Integer
+        Dim LegendVarNum As Integer
+        Dim LFEOffSetOverride As Integer
+        Dim LineLimit As Integer
+        Dim LookDecimals As Integer
+        Dim LookSetting As Integer
+        Dim LookType_In As String
+        Dim LookUp_Type As PassChartType
+        Dim LowerNTitle As String
+        Dim MaxCasesForOutput As Integer
+        Dim MaxDetailCount As Integer
+        Dim MaxDetailReports As Integer
+        Dim MaxNoteRows As Integer
+        Dim MaxReportRows As Integer
+        Dim MaxReports As Integer
+        Dim MaxStoredRows As Integer
+        Dim MaxSummaries As Integer
+        Dim MaxSummary As Integer
+        Dim MaxSummaryRows As Integer
+        Dim Mean1Str As String
+        Dim Mean2Str As String
+        Dim MeanDecimals As Integer
+        Dim MeanOptStr As String
+        Dim MeanPlotDecimals As Integer
+        Dim MinDiff_DecPlaces As Integer
+        Dim MinNumber As Integer
+        Dim N1Spec As String
+        Dim N1Str As String
+        Dim N1Text As String
+        Dim N1Val As Integer
+        Dim N2Decimals As Integer
+        Dim N2Spec As String
+        Dim N2Str As String
+        Dim N2Text As String
+        Dim NDecimals As Integer
+        Dim NIMMethod As Integer
+        Dim NMNum As String
+        Dim NMultDecimals As Integer
+        Dim NoteFNum As Integer
+        Dim NotesOption As Integer
+        Dim NSim As Integer
+        Dim NSpec As String
+        Dim NStr As String
+        Dim NString As String
+        Dim NTNum As String
+        Dim NTotalDecimals As Integer
+        Dim NullMean_In As String
+        Dim NullMeanVal As Integer
+        Dim NumBasePlots As Integer
+        Dim NumFoundStr As String
+        Dim NumOfGroups As Integer
+        Dim NumOfVarPlots As Integer
+        Dim NumPlots As Integer
+        Dim NumSim As Integer
+        Dim NumSkip As Integer
+        Dim NumSkipNote As Integer
+        Dim NumSPF_DecPlaces As Integer
+        Dim NumSummaries As Integer
+        Dim NumTimes_DecPlaces As Integer
+        Dim NumToReport As Integer
+        Dim NumTTests As Integer
+        Dim OrigN1Val As Integer
+        Dim OrigNVal As Integer
+        Dim OutcomeType As Integer
+        Dim OutputDecimals As Integer
+        Dim Param1Spec As String
+        Dim Param1Str As String
+        Dim Param1Text As String
+        Dim Param1Values As String
+        Dim Param2Spec As String
+        Dim Param2Str As String
+        Dim Param2Text As String
+        Dim Param2Values As String
+        Dim Param3Decimals As Integer
+        Dim Param3PlotDecimals As Integer
+        Dim Param3Spec As String
+        Dim Param3Str As String
+        Dim Param3Text As String
+        Dim Param3Values As String
+        Dim Param4Decimals As Integer
+        Dim Param4Fixed As Integer
+        Dim Param4Spec As String
+        Dim Param4Str As String
+        Dim Param4Text As String
+        Dim Param4Values As String
+        Dim Param5List As String
+        Dim Param5Spec As String
+        Dim Param5Str As String
+        Dim Param5Text As String
+        Dim Param5Values As String
+        Dim Param6List As String
+        Dim Param6PercentDecimals As Integer
+        Dim Param6RatioDecimals As Integer
+        Dim Param6Spec As String
+        Dim Param6Str As String
+        Dim Param6Text As String
+        Dim Param6Values As String
+        Dim Param7Str As String
+        Dim Param7Text As String
+        Dim Param8Str As String
+        Dim Param8Text As String
+        Dim Param9Str As String
+        Dim Param9Text As String
+        Dim ParamDecimals As Integer
+        Dim ParamFormatDecimals As Integer
+        Dim ParamList1 As String
+        Dim ParamList2 As String
+        Dim ParamList3 As String
+        Dim ParamList4 As String
+        Dim ParamText1 As String
+        Dim ParamText2 As String
+        Dim ParamText3 As String
+        Dim ParamText4 As String
+        Dim ParamText5 As String
+        Dim ParamText6 As String
+        Dim ParamText7 As String
+        Dim Parm3Decimals As Integer
+        Dim PassPlot As PassPlotType
+        Dim PercentDecimals As Integer
+        Dim PercentDecimals2 As Integer
+        Dim PercentParamDecimals As Integer
+        Dim PercentPlotDecimals As Integer
+        Dim PercentVarDecimals As Integer
+        Dim PIndex As Integer
+        Dim PlotAlphaDecimals As Integer
+        Dim PlotBoldLineWidth As Integer
+        Dim PlotData As PassPlotType
+        Dim PlotDecimals As Integer
+        Dim PlotHeightEnterPos As Integer
+        Dim PlotInfo As PassPlotType
+        Dim PlotMeanDecimals As Integer
+        Dim PlotPowerDecimals As Integer
+        Dim PlotPref As PassPlotType
+        Dim PlotProbDecimals As Integer
+        Dim PlotPtsAmt As Integer
+        Dim PlotSampleSizeType As Integer
+        Dim PlotSaveIndex As Integer
+        Dim PlotSettings As PassPlotType
+        Dim PlotSides As Integer
+        Dim Power_DecPlaces As Integer
+        Dim PowerDecimals As Integer
+        Dim PowerDecimalsPlot As Integer
+        Dim PowerId As Integer
+        Dim PowerPlotType As PassPlotType
+        Dim PowerSetting As Integer
+        Dim PowerString As String
+        Dim PrecisionStr As String
+        Dim PrintVerbose As Integer
+        Dim Priority As Integer
+        Dim Prob_DecPlaces As Integer
+        Dim ProbDecimals As Integer
+        Dim ProbPlotDecimals As Integer
+        Dim ProbStr As String
+        Dim ProcTitle As String
+        Dim ProportionDecimals As Integer
+        Dim QNpType As Integer
+        Dim QVarVParmType As Integer
+        Dim RatioApp As Integer
+        Dim RatioDecimals As Integer
+        Dim RatioDecimals2 As Integer
+        Dim RatioParamDecimals As Integer
+        Dim RatioPlotDecimals As Integer
+        Dim RatioText As String
+        Dim RatioVarDecimals As Integer
+        Dim rCovD As Integer
+        Dim rCovN As Integer
+        Dim RegVar As Integer
+        Dim ReportDecimals As Integer
+        Dim ReportDigits As Integer
+        Dim Rho_DecPlaces As Integer
+        Dim RowsForIList As Integer
+        Dim RPreference As String
+        Dim RString As String
+        Dim S0Type As Integer
+        Dim SameSigma As Integer
+        Dim SampleDecimals As Integer
+        Dim SampleMode As Integer
+        Dim SampleRatio As Integer
+        Dim SampleSizeCode As Integer
+        Dim SampleSizeInputMode As Integer
+        Dim SampleSizeInputType As Integer
+        Dim SampleSizeKind As Integer
+        Dim SampleSizeMax As Integer
+        Dim SampleSizeMode As Integer
+        Dim SampleSizeStr As String
+        Dim SampleSizeText As String
+        Dim SampleSizeType As Integer
+        Dim SampleSizeTypeFlag As Integer
+        Dim SampleSizeTypeValue As Integer
+        Dim SampleType As Integer
+        Dim SaveAlphaBeta As Integer
+        Dim SaveAlphaBetaDif As Integer
+        Dim SaveCovD As Integer
+        Dim SaveCovN As Integer
+        Dim SaveDiffs As Integer
+        Dim SaveNumTests As Integer
+        Dim SaveRelativeCovD As Integer
+        Dim SaveRelativeCovN As Integer
+        Dim SdDecimals As Integer
+        Dim SDStr As String
+        Dim SecondaryDecimals As Integer
+        Dim SecondPowerDecimals As Integer
+        Dim ShowBoundaryNotes As Integer
+        Dim ShowDefinitions As Integer
+        Dim ShowFooterNotes As Integer
+        Dim ShowFootnotes As Integer
+        Dim ShowIterationTable As Integer
+        Dim ShowNotes As Integer
+        Dim ShowNotesSection As Integer
+        Dim ShowNumericReport As Integer
+        Dim ShowNumericResults As Integer
+        Dim ShowQC As Integer
+        Dim ShowReferences As Integer
+        Dim ShowReport As Integer
+        Dim ShowSummaryStatements As Integer
+        Dim ShowZFrom As Integer
+        Dim Sides As Integer
+        Dim Sig1Rto As Integer
+        Dim SigmaDecimals As Integer
+        Dim Sim_Caption As Integer
+        Dim SizeType As Integer
+        Dim SkipParam4 As Integer
+        Dim Smax As Integer
+        Dim Solve4gPreference As String
+        Dim SolveFor As Integer
+        Dim SolveForIndex As Integer
+        Dim SolveForMode As Integer
+        Dim Spec1 As String
+        Dim Spec2 As String
+        Dim Spec3 As String
+        Dim Spec4 As String
+        Dim SpecText1 As String
+        Dim SpecText2 As String
+        Dim SpecText3 As String
+        Dim SpecText4 As String
+        Dim SpecText5 As String
+        Dim SSPType As Integer
+        Dim StatDecimals As Integer
+        Dim StdDevDecimals As Integer
+        Dim StdDevPopStr As Integer
+        Dim SummaryCount As Integer
+        Dim TableOption1 As Integer
+        Dim TableOption2 As Integer
+        Dim TargetDecimals As Integer
+        Dim TargetIsAverage As Integer
+        Dim TargetPowerDecimals As Integer
+        Dim TargetToVary As Integer
+        Dim TestDirection As Integer
+        Dim TestResultTitle As String
+        Dim TestString As String
+        Dim TestType As Integer
+        Dim TextFontSize As Integer
+        Dim TimeDecimals As Integer
+        Dim TimeInputType As Integer
+        Dim TNum As String
+        Dim TobitBf As Integer
+        Dim Top As Integer
+        Dim TotalN_DecPlaces As Integer
+        Dim TStatType As Integer
+        Dim TwoTailFlag As Integer
+        Dim UIDNum As String
+        Dim UpperNTitle As String
+        Dim UseAR1 As Integer
+        Dim UseComputedVarRatio As Integer
+        Dim UseNormal As Integer
+        Dim UsePredictedRatio As Integer
+        Dim UseR As Integer
+        Dim UseRatio As Integer
+        Dim UseRCode As Integer
+        Dim UseRFlag As Integer
+        Dim UseRIndex As Integer
+        Dim UseRKind As Integer
+        Dim UseRType As Integer
+        Dim UseRValue As Integer
+        Dim V1Name As String
+        Dim V2Name As String
+        Dim V3Name As String
+        Dim V4Name As String
+        Dim V5Name As String
+        Dim V6Name As String
+        Dim ValueDecimals As Integer
+        Dim VarDecimals1 As Integer
+        Dim VarDecimals3 As Integer
+        Dim VarDecimals4 As Integer
+        Dim Variability As Integer
+        Dim Variable_In As String
+        Dim VW1 As Integer
+        Dim WDS_1 As String
+        Dim WDS_2 As String
+        Dim WhichPower As Integer
+        Dim WhichVarToSolve As Integer
+        Dim Xaxis As String
+        Dim XAxisMax As Integer
+        Dim XAxisMin As Integer
+        Dim XAxisParm As Integer
+        Dim xCAxis As Integer
+        Dim xCntrlPct As String
+        Dim xColForCntl As String
+        Dim xColForPower As String
+        Dim xIAxis As Integer
+        Dim xLHypo1 As String
+        Dim xLHypo2 As String
+        Dim XP_Opt As Integer
+        Dim xPowerPct As String
+        Dim xRefCntrl As String
+        Dim xRefPower As String
+        Dim XTitleNum As Integer
+        Dim XType As Integer
+        Dim YAxis As String
+        Dim YAxisParm As Integer
+        Dim YType As Integer
+        Dim ZAxisParm As Integer
     End Structure
 
     Structure DensityParams
@@ -2856,6 +3715,46 @@ Module PanelObjects
         Dim Param74 As Double
         Dim Param75 As Double
         Dim Param76 As Double
+        Dim DensityType As Integer
+        Dim MaxIterations As Integer
+        Dim LowerLimit As Double
+        Dim UpperLimit As Double
+        Dim Tolerance As Double
+        Dim Intercept As Double
+        Dim Slope As Double
+        Dim Location1 As Double
+        Dim Location2 As Double
+        Dim Scale1 As Double
+        Dim Scale2 As Double
+        Dim Accrual As Double
+        Dim FollowUp As Double
+        Dim HazardScale As Double
+        Dim Rate As Double
+        Dim Shape As Double
+        Property FunctionId As Integer
+            Get
+                Return DensityType
+            End Get
+            Set(value As Integer)
+                DensityType = value
+            End Set
+        End Property
+        Property Mean As Double
+            Get
+                Return Intercept
+            End Get
+            Set(value As Double)
+                Intercept = value
+            End Set
+        End Property
+        Property Sigma As Double
+            Get
+                Return Slope
+            End Get
+            Set(value As Double)
+                Slope = value
+            End Set
+        End Property
     End Structure
 
     Structure SettingsSetR
@@ -3000,6 +3899,8 @@ Module PanelObjects
     Structure ArraySet
         Dim Numbers() As Double
         Dim Items() As Object
+        Dim Values() As Object
+        Dim Codes() As Integer
     End Structure
 
     Structure LongSet
@@ -3097,6 +3998,45 @@ Module PanelObjects
         Dim Param87 As Double
         Dim Param88 As Double
         Dim Flag10 As Boolean
+        Dim XDPI As Single
+        Dim YDPI As Single
+        Dim ScreenDpi_X As Single
+        Dim ScreenDpi_Y As Single
+        Dim XScreenToPrinterResol As Double
+        Dim YScreenToPrinterResol As Double
+        Dim DpiResolutionNonStandard As Boolean
+        Property DotPerCell2 As Single
+            Get
+                Return ScreenDpi_X
+            End Get
+            Set(value As Single)
+                ScreenDpi_X = value
+            End Set
+        End Property
+        Property DotPerCell4 As Single
+            Get
+                Return ScreenDpi_Y
+            End Get
+            Set(value As Single)
+                ScreenDpi_Y = value
+            End Set
+        End Property
+        Property ScreenWidth As Single
+            Get
+                Return ScreenDpi_X
+            End Get
+            Set(value As Single)
+                ScreenDpi_X = value
+            End Set
+        End Property
+        Property ScreenHeight As Single
+            Get
+                Return ScreenDpi_Y
+            End Get
+            Set(value As Single)
+                ScreenDpi_Y = value
+            End Set
+        End Property
     End Structure
 
     Structure StringSetB
@@ -3106,6 +4046,11 @@ Module PanelObjects
         Dim Label104 As String
         Dim Label105 As String
         Dim Label106 As String
+        Dim BeforeDecimalPlaceSetting As String
+        Dim FirstDecimalPlaceSetting As String
+        Dim SigFigsSetting As String
+        Dim LargeValuesSetting As String
+        Dim SmallValuesSetting As String
     End Structure
 
     Structure SettingsSetU
@@ -3199,6 +4144,9 @@ Module PanelObjects
         Dim Element As System.Drawing.Color
         Dim Setting326 As Integer
         Dim Setting327 As Integer
+        Dim Font As PlotStructures.FontType
+        Dim Color As System.Drawing.Color
+        Dim Decimals As Integer
     End Structure
 
     Structure SettingsSetV
@@ -3350,5 +4298,67 @@ Module PanelObjects
         Dim Label127 As String
         Dim Label128 As String
         Dim Label129 As String
+        Dim Alternative As Integer
+        Dim ColBase As Integer
+        Dim ColOffset As Integer
+        Dim ColumnCount As Integer
+        Dim ColumnOffset As Integer
+        Dim Columns As Integer
+        Dim Count As Integer
+        Dim DataVarNo As Integer
+        Dim DataVarType As Integer
+        Dim DecimalPlaces As Integer
+        Dim Decimals As Integer
+        Dim DF As Integer
+        Dim DisplayMode As Integer
+        Dim EndIndex As Integer
+        Dim EstimateFlag As Integer
+        Dim FirstCol As Integer
+        Dim FirstRow As Integer
+        Dim FrmType As Integer
+        Dim FromDist1 As Integer
+        Dim Group As Integer
+        Dim GroupCount As Integer
+        Dim GroupVarNo As Integer
+        Dim IndepVarType As Integer
+        Dim LabelCol As Integer
+        Dim LineType As Integer
+        Dim LookNumber As Integer
+        Dim MissingCode As Integer
+        Dim Mode As Integer
+        Dim ModelTesting As Integer
+        Dim N1 As Integer
+        Dim Ndx As Integer
+        Dim NumCols As Integer
+        Dim NumConnect As Integer
+        Dim NumDataPoints As Integer
+        Dim NumGroups As Integer
+        Dim NumInc1 As Integer
+        Dim NumParms As Integer
+        Dim NumRows As Integer
+        Dim NumSides As Integer
+        Dim NumStages As Integer
+        Dim Plot As Integer
+        Dim PlotPattern As Integer
+        Dim PointType As Integer
+        Dim RowCount As Integer
+        Dim RowEq As Integer
+        Dim RowOffset As Integer
+        Dim Rows As Integer
+        Dim Series As Integer
+        Dim StartVar As Integer
+        Dim Style As Integer
+        Dim Subgroup As Integer
+        Dim Tails As Integer
+        Dim Test As Integer
+        Dim TestType As Integer
+        Dim Type As Integer
+        Dim VariableCount As Integer
+        Dim VarIndex As Integer
+        Dim Visible As Integer
+        Dim N As Double
+        Dim Mean As Double
+        Dim MissingValue As Double
+        Dim ZMult As Double
     End Structure
 End Module
