@@ -200,9 +200,9 @@ Partial Module ArgumentBridge
     Public Sub WriteFieldLine(ByVal Values() As Object, ByVal Widths() As Integer, ByVal HeType As PanelObjects.HeType)
         Dim UpperIndex As Integer
         Dim Style As PanelObjects.FontEntry
-        Style.Font.Bold = HeType.Bold
-        Style.Font.FontName = Globals.FontSettings.Font.FontName
-        Style.Font.Size = Globals.FontSettings.Font.Size
+        Style.FontInfo.Bold = HeType.Bold
+        Style.FontInfo.FontName = Globals.FontSettings.Font.FontName
+        Style.FontInfo.Size = Globals.FontSettings.Font.Size
         Dim LineText As String
         ' HeType.Color equal to Nothing means no colour was given, so the default text colour is
         ' used.
@@ -218,9 +218,9 @@ Partial Module ArgumentBridge
     Public Sub WriteRedFieldLine(ByVal Values() As Object, ByVal Widths() As Integer, ByVal HeType As PanelObjects.HeType)
         Dim UpperIndex As Integer
         Dim Style As PanelObjects.FontEntry
-        Style.Font.Bold = HeType.Bold
-        Style.Font.FontName = Globals.FontSettings.Font.FontName
-        Style.Font.Size = Globals.FontSettings.Font.Size
+        Style.FontInfo.Bold = HeType.Bold
+        Style.FontInfo.FontName = Globals.FontSettings.Font.FontName
+        Style.FontInfo.Size = Globals.FontSettings.Font.Size
         ' This line is always red; HeType.Color is ignored.
         Style.Color = System.Drawing.Color.Red
         UpperIndex = Values.GetUpperBound(0)
@@ -242,9 +242,9 @@ Partial Module ArgumentBridge
         End If
         Dim UpperIndex As Integer
         Dim Style As PanelObjects.FontEntry
-        Style.Font.Bold = HeType.Bold
-        Style.Font.FontName = Globals.FontSettings.Font.FontName
-        Style.Font.Size = Globals.FontSettings.Font.Size
+        Style.FontInfo.Bold = HeType.Bold
+        Style.FontInfo.FontName = Globals.FontSettings.Font.FontName
+        Style.FontInfo.Size = Globals.FontSettings.Font.Size
         ' Clear the background colour set by AppendTopTitle so it does not carry into this row.
         Globals.SelectionBackColor = Nothing
         Dim LineText As String
@@ -278,9 +278,9 @@ Partial Module ArgumentBridge
         End If
         Dim UpperIndex As Integer
         Dim Style As PanelObjects.FontEntry
-        Style.Font.Bold = HeType.Bold
-        Style.Font.FontName = Globals.FontSettings.Font.FontName
-        Style.Font.Size = Globals.FontSettings.Font.Size
+        Style.FontInfo.Bold = HeType.Bold
+        Style.FontInfo.FontName = Globals.FontSettings.Font.FontName
+        Style.FontInfo.Size = Globals.FontSettings.Font.Size
         Globals.SelectionBackColor = Nothing
         Dim LineText As String
         ' Unlike WriteSectionRow, there is no minor-title case; the section title colour is always
@@ -301,9 +301,9 @@ Partial Module ArgumentBridge
     Public Sub WriteFooterLine(ByVal Values() As Object, ByVal Widths() As Integer, ByVal HeType As PanelObjects.HeType)
         Dim UpperIndex As Integer
         Dim Style As PanelObjects.FontEntry
-        Style.Font.Bold = HeType.Bold
-        Style.Font.FontName = Globals.FontSettings.Font.FontName
-        Style.Font.Size = Globals.FontSettings.Font.Size
+        Style.FontInfo.Bold = HeType.Bold
+        Style.FontInfo.FontName = Globals.FontSettings.Font.FontName
+        Style.FontInfo.Size = Globals.FontSettings.Font.Size
         Dim LineText As String
         Style.Color = If(Not HeType.Color = Nothing, HeType.Color, System.Drawing.Color.FromArgb(Globals.defTextColor))
         UpperIndex = Values.GetUpperBound(0)

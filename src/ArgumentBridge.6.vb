@@ -22,9 +22,9 @@ Partial Module ArgumentBridge
 
             Case MatrixPrinter.CellStyle.[Double]  'First
 
-                firstStyle.Font.Bold = report.Bold
-                firstStyle.Font.Italics = report.Italics
-                firstStyle.Font.Size = Globals.FontSettings.Font.Size
+                firstStyle.FontInfo.Bold = report.Bold
+                firstStyle.FontInfo.Italics = report.Italics
+                firstStyle.FontInfo.Size = Globals.FontSettings.Font.Size
                 ' zColor is never assigned, so it holds the default Color. A report colour equal
                 ' to it falls back to Globals.DefaultTextColor, in every branch below.
                 If report.Color = zColor Then
@@ -50,9 +50,9 @@ Partial Module ArgumentBridge
 
             Case MatrixPrinter.CellStyle.None, MatrixPrinter.CellStyle.Quad 'Sect or char first
 
-                sectStyle.Font.Bold = report.Bold
-                sectStyle.Font.Italics = report.Italics
-                sectStyle.Font.Size = Globals.FontSettings.Font.Size
+                sectStyle.FontInfo.Bold = report.Bold
+                sectStyle.FontInfo.Italics = report.Italics
+                sectStyle.FontInfo.Size = Globals.FontSettings.Font.Size
                 If report.Color = zColor Then
                     sectStyle.Color = Color.FromArgb(Globals.DefaultTextColor)
                 Else
@@ -66,9 +66,9 @@ Partial Module ArgumentBridge
 
             Case MatrixPrinter.CellStyle.Triple 'Table
 
-                tableStyle.Font.Bold = report.Bold
-                tableStyle.Font.Italics = report.Italics
-                tableStyle.Font.Size = Globals.FontSettings.Font.Size
+                tableStyle.FontInfo.Bold = report.Bold
+                tableStyle.FontInfo.Italics = report.Italics
+                tableStyle.FontInfo.Size = Globals.FontSettings.Font.Size
                 If report.Color = zColor Then
                     tableStyle.Color = Color.FromArgb(Globals.DefaultTextColor)
                 Else

@@ -4144,7 +4144,6 @@ Module PanelObjects
         Dim Element As System.Drawing.Color
         Dim Setting326 As Integer
         Dim Setting327 As Integer
-        Dim Font As PlotStructures.FontType
         Dim Color As System.Drawing.Color
         Dim Decimals As Integer
     End Structure
