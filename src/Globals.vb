@@ -341,6 +341,7 @@ Module Globals
     Public Enum PlotMode
         Disabled = 0
         Enabled = 1
+        Secondary = Enabled
     End Enum
 
     Public ReportPrefix As String
@@ -770,5 +771,632 @@ Module Globals
     Public ColumnOrder(20) As Integer
 
     Public ResourceText82 As String = StringTable.GetResourceString(268799)
+
+
+    'Settings, report and display state read and written across the program
+    Public HighResolution As Boolean
+    Public PageBreaks As Integer
+    Public NumberFormats(2) As String
+    Public CurrentFontSize As Single
+    Public LineWidth As Single
+    Public SavedOrientation As ArgumentBridge.Orientation
+    Public ColumnOffset As Integer
+    Public SavedColumnOffset As Integer
+    Public SavedFontSize As Single
+    Public FooterFontSize As Integer
+    Public TitleMode As Integer
+    Public nNonInteractivePrint As Integer
+    Public lColor As Integer
+    Public CurrentColor As System.Drawing.Color
+    Public lTextColor As Integer
+    Public OutputFontSize As Integer
+    Public ProcedureNumber As Integer
+    Public ReportNotes As String
+    Public FontSize As Integer
+    Public NoteFontSize As Integer
+    Public HeaderFontSize As Integer
+    Public ShowPrefix As Integer
+    Public ShowHeaderText As Integer
+    Public HeaderText As String
+    Public ShowPageNumbers As Integer
+    Public PageNumbering As Integer
+    Public ListNumber As Integer
+    Public defTextColor As Integer
+    Public BoldFlag As Integer
+    Public defTopTitleTextColor As Integer
+    Public SelectionBackColor As System.Drawing.Color
+    Public defSectionTitleColor As Integer
+    Public TitleTextEnabled As Integer
+    Public LastFontBoldCR As Integer
+    Public LastFontItalicsCR As Integer
+    Public LastFontUnderLineCR As Integer
+    Public LastFontColorCR As System.Drawing.Color
+    Public LastFontNameCR As String
+    Public LastFontSizeCR As Single
+    Public boolLastTextCR As Boolean
+    Public NumberSectionTitle As Integer
+    Public MyWordColor As Integer
+    Public DefaultTextColor As Integer
+    Public SectionNumberMode As Integer
+    Public EditorForm As Object
+    Public ShowRangeNote As Boolean
+    Public ScreenCount As Integer
+    Public ViewModeSetting As Integer
+    Public PrintSettings As String
+    Public OptIncludeInputData As Integer
+    Public OptIncludeSumChecks As Integer
+    Public OptIncludeOutputData As Integer
+    Public OutputShown As Boolean
+    Public SumCheckBox As Boolean
+    Public RunDate As String
+    Public AutoOpenFlag As Boolean
+    Public BatchMode As Boolean
+    Public OrientationSetting As ArgumentBridge.BorderStyle2
+    Public MultipleOutputCount As Integer
+    Public UnsetValue As Double
+    Public InterceptText As String
+    Public SlopeText As String
+    Public RSquaredText As String
+    Public FillColors As DropoutTables.ColorIndexSet
+    Public SymbolFontPresets As DropoutTables.SymbolSet
+    Public SymbolPresets As DropoutTables.SymbolSet
+    Public CustomSymbols As DropoutTables.SymbolSet
+    Public RemoveRibbonButtonTypes As ShapeCodeList
+    Public LineMarkerValue As Double
+    Public LogScaled As Integer
+    Public PunctuationChar As String
+    Public PowerChar As String
+    Public SubDownChar As String
+    Public ScreenScale As Single
+    Public FontDefault As PlotStructures.FontType
+    Public RecordLength As Integer
+    Public LogTableSize As Integer
+    Public LogValues() As Double
+    Public LogFactorials() As Double
+    Public cancelKeyPress As Integer
+    Public gColorProbability As System.Drawing.Color
+    Public Int_YearCutoff As Integer = 30
+    Public CalculationMode As Integer
+    Public NumProc As Integer
+    Public decimalSymbol As String
+    Public NumericFormat() As Integer
+    Public RangeInvertMode As Integer
+    Public DefaultMinBound As Double
+    Public LicenseFileName As String
+    Public CalcOption1 As Integer
+    Public CalcCounter As Integer
+    Public CalcOption2 As Double
+    Public CalcOption3 As Double
+    Public CalcOption4 As Double
+    Public CalcValue1 As Double
+    Public ReportFontName As String
+    Public OutputStyle As PlotStructures.FontType
+    Public ToleranceExponent2 As Integer
+    Public ToleranceExponent As Integer
+    Public IterationOption1 As Double
+    Public IterationOption2 As Double
+    Public IterationOption3 As Double
+    Public IterationOption4 As Double
+    Public CalcOption5 As Integer
+    Public CalcOption6 As Integer
+    Public CalcOption7 As Integer
+    Public CalcOption8 As Integer
+    Public CalcOption9 As Integer
+    Public PaletteIndex As Integer
+    Public CalcValue2 As Double
+    Public CalcValue3 As Double
+    Public CalcValue4 As Double
+    Public CalcValue5 As Double
+    Public CalcValue6 As Double
+    Public CalcValue7 As Double
+    Public CalcValue8 As Double
+    Public CalcOption10 As Double
+    Public SeriesCounts(0) As Integer
+    Public PanelSizes(8) As Double
+    Public ColumnLayout As ColumnLayoutSet
+    Public PanelLimit As Integer
+    Public OutputFormCount As Integer
+    Public AutoLoadRecent As Boolean
+    Public DisplayOption1 As Integer
+    Public DisplayOption2 As Integer
+    Public DefaultFolder As String
+    Public FontText As String
+    Public DisplayOption3 As Integer
+    Public DisplayOption4 As Integer
+    Public DisplayOption5 As Integer
+    Public DisplayOption6 As Integer
+    Public DisplayOption7 As Integer
+    Public GridColor As Integer
+    Public TextColor As Integer
+    Public LineColor As Integer
+    Public BorderColor As Integer
+    Public AxisColor As Integer
+    Public HeaderColor As Integer
+    Public DisplayOption8 As Integer
+    Public DisplayOption9 As Integer
+    Public DisplayOption10 As Integer
+    Public DisplayOption11 As Integer
+    Public DisplayOption12 As Integer
+    Public DisplayOption13 As Integer
+    Public DisplayOption14 As Integer
+    Public DisplayOption15 As Integer
+    Public DisplayOption16 As Integer
+    Public DisplayOption17 As Integer
+    Public DisplayOption18 As Integer
+    Public FrameStyle As ArgumentBridge.BorderStyle2
+    Public ReportOption1 As Integer
+    Public ReportOption2 As Integer
+    Public ReportDisplayMode As ActivityLog.DisplayMode
+    Public ReportStart As Double
+    Public ReportOption3 As Integer
+    Public ReportOption4 As Integer
+    Public ReportOption5 As Integer
+    Public ReportDecimals As Integer
+    Public PanelCounts(1) As PanelObjects.CountPair
+    Public DefaultFactor As Double
+    Public DefaultLevel As Integer
+    Public MaxPower As Integer
+    Public PowersOfTen() As Double
+    Public TitleLabels(16) As String
+    Public SubtitleLabels(16) As String
+    Public NoteLabels(16) As String
+    Public NormalityTestCount As Integer
+    Public VFBinDir As String
+    Public AvailableVariables() As String
+    Public DecimalSepLocal As String
+    Public SysStartCmdLine As String
+    Public AlarmDB As New DataStore
+    Public ReportDB As New DataStore
+    Public SchemaDB As New DataStore
+    Public ClsCDB As New DataStore
+    Public OutputState(0) As Integer
+    Public Ver As Integer
+    Public Iter As Integer
+    Public ProjectPath As String
+    Public WinDir As String
+    Public VFDir As String
+    Public myStr As String
+    Public EqpDBPrevName As String
+    Public pDirType As Boolean
+    Public BinDir2 As String
+    Public BinDir As String
+    Public CheckGen As Boolean
+    Public NormalTableIndex As Integer
+    Public RangeMode As Integer
+    Public LanguageIndex As Integer
+    Public SubscriptChar As String
+    Public GAlpha As Double
+    Public GOldRange As Pass2023.Enums._RangeType
+    Public LastSavedFile As String
+    Public NumberFormatCode As Integer
+    Public LayoutVersion As Integer
+    Public MaxSampleSize As Integer
+    Public FootnoteFontSize As Integer
+    Public ComboLists() As String
+    Public TableLineStyle As Integer
+    Public ReportOption6 As Integer
+    Public PageTitleColor As Integer
+    Public PageHeaderColor As Integer
+    Public TableTitleColor As Integer
+    Public TableLineColor As Integer
+    Public TableTextColor As Integer
+    Public HighlightSolveForColor As Integer
+    Public ReportOption7 As Integer
+    Public ReportOption8 As Integer
+    Public NoReportFormatMsg As Integer
+    Public ReportOption9 As Integer
+    Public AutosaveProcSettings As Integer
+    Public UpdateCheckFrequency As Integer
+    Public ReportOption10 As Integer
+    Public ReportOption11 As Integer
+    Public ListSelectionDefault As Integer
+    Public DefaultText As String
+    Public ExponentSetting1 As Integer
+    Public ExponentSetting2 As Integer
+    Public SpacingDefault As Double
+    Public PageSizeSetting As Integer
+    Public PageOrientationSetting As Integer
+    Public InfoText1 As String
+    Public InfoText2 As String
+    Public ReportPath As String
+    Public PathSetting2 As String
+    Public PathSetting3 As String
+    Public ExtraOption As Integer
+    Public OptionsForQuickReporting As Boolean
+    Public gNumActiveForms As Integer
+    Public FormAttr() As FormEntry
+    Public gTrialGrace As String
+    Public gTrialGradePlus As String
+    Public IsScreenUpdating As Boolean
+    Public HighlightSolvedForText As Integer
+    Public FontChangeText As String
+    Public SolveForTextColor As Integer
+    Public AddPageBreakBetweenScenarios As Integer
+    Public ProportionP0 As Double
+    Public ProportionP1 As Double
+    Public blnHold As Boolean
+    Public ComputeCancel As Boolean
+    Public CheckType As Integer
+    Public Specified As Double
+    Public Others As Double
+    Public TextHint As Integer
+    Public TextRenderingQuality As System.Drawing.Text.TextRenderingHint
+    Public PanelTexts() As String
+    Public LabelTitles() As String
+    Public OnePage As Integer
+    Public ReportNumLooks As Integer
+    Public ReportNumIncrement As Integer
+    Public RecentSlots(8) As Integer
+    Public Procedures(MaxReports + 50) As ProcedureEntry
+    Public PageLayouts() As PageLayoutEntry
+
+    ''' <summary>Names under which parts of the program read the same setting or table as a field above.</summary>
+    ReadOnly Property LogFactorial As Double()
+        Get
+            Return LogFactorials
+        End Get
+    End Property
+    ReadOnly Property ProcedureTable As ProcedureEntry()
+        Get
+            Return Procedures
+        End Get
+    End Property
+    ReadOnly Property ProcedureList As ProcedureEntry()
+        Get
+            Return Procedures
+        End Get
+    End Property
+    ReadOnly Property Tests As ProcedureEntry()
+        Get
+            Return Procedures
+        End Get
+    End Property
+    ReadOnly Property VarColl As ProcedureEntry()
+        Get
+            Return Procedures
+        End Get
+    End Property
+    ReadOnly Property Procs As ProcedureEntry()
+        Get
+            Return Procedures
+        End Get
+    End Property
+    ReadOnly Property PanelStatus As ProcedureEntry()
+        Get
+            Return Procedures
+        End Get
+    End Property
+    Property MaxPanelFrmsIndex As Integer
+        Get
+            Return NumProc
+        End Get
+        Set(value As Integer)
+            NumProc = value
+        End Set
+    End Property
+    Property MaxOleFrmsIndex As Integer
+        Get
+            Return OutputFormCount
+        End Get
+        Set(value As Integer)
+            OutputFormCount = value
+        End Set
+    End Property
+    ReadOnly Property TextItems As String()
+        Get
+            Return ComboLists
+        End Get
+    End Property
+    ReadOnly Property StringRows As String()
+        Get
+            Return ComboLists
+        End Get
+    End Property
+    ReadOnly Property ItemLists As String()
+        Get
+            Return ComboLists
+        End Get
+    End Property
+    Property SelectedPanels As Integer()
+        Get
+            Return SeriesCounts
+        End Get
+        Set(value As Integer())
+            SeriesCounts = value
+        End Set
+    End Property
+    Property SavedPanelList As Integer()
+        Get
+            Return SeriesCounts
+        End Get
+        Set(value As Integer())
+            SeriesCounts = value
+        End Set
+    End Property
+    Property CheckOption1 As Integer
+        Get
+            Return DisplayOption13
+        End Get
+        Set(value As Integer)
+            DisplayOption13 = value
+        End Set
+    End Property
+    Property CheckOption2 As Integer
+        Get
+            Return DisplayOption4
+        End Get
+        Set(value As Integer)
+            DisplayOption4 = value
+        End Set
+    End Property
+    Property CheckOption3 As Integer
+        Get
+            Return DisplayOption9
+        End Get
+        Set(value As Integer)
+            DisplayOption9 = value
+        End Set
+    End Property
+    Property CheckOption4 As Integer
+        Get
+            Return DisplayOption11
+        End Get
+        Set(value As Integer)
+            DisplayOption11 = value
+        End Set
+    End Property
+    Property CheckOption5 As Integer
+        Get
+            Return DisplayOption6
+        End Get
+        Set(value As Integer)
+            DisplayOption6 = value
+        End Set
+    End Property
+    Property CheckOption6 As Integer
+        Get
+            Return DisplayOption7
+        End Get
+        Set(value As Integer)
+            DisplayOption7 = value
+        End Set
+    End Property
+    Property CheckOption8 As Integer
+        Get
+            Return DisplayOption12
+        End Get
+        Set(value As Integer)
+            DisplayOption12 = value
+        End Set
+    End Property
+    Property CheckOption9 As Integer
+        Get
+            Return CalcOption5
+        End Get
+        Set(value As Integer)
+            CalcOption5 = value
+        End Set
+    End Property
+    Property CheckOption10 As Integer
+        Get
+            Return CalcOption6
+        End Get
+        Set(value As Integer)
+            CalcOption6 = value
+        End Set
+    End Property
+    Property CheckOption11 As Integer
+        Get
+            Return CalcOption7
+        End Get
+        Set(value As Integer)
+            CalcOption7 = value
+        End Set
+    End Property
+    Property CheckOption12 As Integer
+        Get
+            Return CalcOption8
+        End Get
+        Set(value As Integer)
+            CalcOption8 = value
+        End Set
+    End Property
+    Property CheckOption13 As Integer
+        Get
+            Return CalcOption9
+        End Get
+        Set(value As Integer)
+            CalcOption9 = value
+        End Set
+    End Property
+    Property CheckOption14 As Integer
+        Get
+            Return DisplayOption17
+        End Get
+        Set(value As Integer)
+            DisplayOption17 = value
+        End Set
+    End Property
+    Property CheckOption15 As Integer
+        Get
+            Return ReportOption2
+        End Get
+        Set(value As Integer)
+            ReportOption2 = value
+        End Set
+    End Property
+    Property ComboOption As Integer
+        Get
+            Return DisplayOption10
+        End Get
+        Set(value As Integer)
+            DisplayOption10 = value
+        End Set
+    End Property
+    Property SpinOption As Integer
+        Get
+            Return DisplayOption3
+        End Get
+        Set(value As Integer)
+            DisplayOption3 = value
+        End Set
+    End Property
+    Property Color1 As Integer
+        Get
+            Return GridColor
+        End Get
+        Set(value As Integer)
+            GridColor = value
+        End Set
+    End Property
+    Property Color2 As Integer
+        Get
+            Return TextColor
+        End Get
+        Set(value As Integer)
+            TextColor = value
+        End Set
+    End Property
+    Property Color3 As Integer
+        Get
+            Return LineColor
+        End Get
+        Set(value As Integer)
+            LineColor = value
+        End Set
+    End Property
+    Property Color4 As Integer
+        Get
+            Return BorderColor
+        End Get
+        Set(value As Integer)
+            BorderColor = value
+        End Set
+    End Property
+    Property Color5 As Integer
+        Get
+            Return AxisColor
+        End Get
+        Set(value As Integer)
+            AxisColor = value
+        End Set
+    End Property
+    Property Color6 As Integer
+        Get
+            Return HeaderColor
+        End Get
+        Set(value As Integer)
+            HeaderColor = value
+        End Set
+    End Property
+    Property ViewMode As ActivityLog.DisplayMode
+        Get
+            Return ReportDisplayMode
+        End Get
+        Set(value As ActivityLog.DisplayMode)
+            ReportDisplayMode = value
+        End Set
+    End Property
+    Property CustomText As String
+        Get
+            Return DefaultFolder
+        End Get
+        Set(value As String)
+            DefaultFolder = value
+        End Set
+    End Property
+    Property BorderOption As ArgumentBridge.BorderStyle2
+        Get
+            Return FrameStyle
+        End Get
+        Set(value As ArgumentBridge.BorderStyle2)
+            FrameStyle = value
+        End Set
+    End Property
+    Property FontDescription As String
+        Get
+            Return FontText
+        End Get
+        Set(value As String)
+            FontText = value
+        End Set
+    End Property
+
+    Property CurrentOrientation As ArgumentBridge.Orientation
+        Get
+            Return PageOrientation
+        End Get
+        Set(value As ArgumentBridge.Orientation)
+            PageOrientation = value
+        End Set
+    End Property
+    Property CurrentAlignment As ArgumentBridge.AlignmentMode
+        Get
+            Return Alignment
+        End Get
+        Set(value As ArgumentBridge.AlignmentMode)
+            Alignment = value
+        End Set
+    End Property
+    Property PaperSize As ArgumentBridge.AlignmentMode
+        Get
+            Return Alignment
+        End Get
+        Set(value As ArgumentBridge.AlignmentMode)
+            Alignment = value
+        End Set
+    End Property
+    Property RangeType As Pass2023.Enums._RangeType
+        Get
+            Return RangeKind
+        End Get
+        Set(value As Pass2023.Enums._RangeType)
+            RangeKind = value
+        End Set
+    End Property
+    ReadOnly Property Screens As PageLayoutEntry()
+        Get
+            Return PageLayouts
+        End Get
+    End Property
+
+    Structure ProcedureEntry
+        Dim Title As String
+        Dim SectionTitle As String
+        Dim Desc As String
+        Dim IsEnabled As Integer
+    End Structure
+
+    Structure FormEntry
+        Dim Title As String
+        Dim IsOpen As Integer
+    End Structure
+
+    Structure ColumnLayoutSet
+        Dim InputCount As Integer
+        Dim InputColumns() As Integer
+        Dim OutputCount As Integer
+        Dim OutputColumns() As Integer
+    End Structure
+
+    Structure PageLayoutEntry
+        Dim PageOrientation As ArgumentBridge.Orientation
+    End Structure
+
+    Structure ShapeCodeList
+        Dim CurrentCount As Integer
+        Dim Value() As Integer
+    End Structure
+
+    ''' <summary>The program keeps nothing in these stores; Setup only marks one ready, with the mode it was given.</summary>
+    Class DataStore
+        Public Ready As Boolean
+        Public Mode As Integer
+        Sub Setup(Optional ByVal Mode As Integer = 0)
+            Me.Mode = Mode
+            Ready = True
+        End Sub
+    End Class
+
 
 End Module

@@ -3696,6 +3696,19 @@ Module PanelObjects
         Dim YAxisParm As Integer
         Dim YType As Integer
         Dim ZAxisParm As Integer
+        Dim AlternativeInputType As Integer
+        Dim CalculationMode As Integer
+        Dim DesignKind As Integer
+        Dim EndpointType As Integer
+        Dim EventsInputType As Integer
+        Dim GroupSizeInput As Integer
+        Dim HazardInputMode As Integer
+        Dim ResponseInputType As Integer
+        Dim SampleSizeChangeType As Integer
+        Dim SampleSizeOption As Integer
+        Dim SizeInputType As Integer
+        Dim SolveForOption As Integer
+        Dim TDFCorrection As Integer
     End Structure
 
     Structure DensityParams
@@ -3834,6 +3847,8 @@ Module PanelObjects
     Structure CountPair
         Dim Extent4 As Integer
         Dim Extent3 As Integer
+        Dim First As Double
+        Dim Second As Double
     End Structure
 
     Structure IndexArrayEntry
@@ -4005,6 +4020,7 @@ Module PanelObjects
         Dim XScreenToPrinterResol As Double
         Dim YScreenToPrinterResol As Double
         Dim DpiResolutionNonStandard As Boolean
+        Dim CharsPerInch As Double
         Property DotPerCell2 As Single
             Get
                 Return ScreenDpi_X
@@ -4359,5 +4375,6 @@ Module PanelObjects
         Dim Mean As Double
         Dim MissingValue As Double
         Dim ZMult As Double
+        Dim Transform1 As Integer
     End Structure
 End Module
