@@ -1,55 +1,192 @@
 Module StatisticsModule
 
     Public Structure AnalysisState
-        Dim Placeholder_ As Integer
+        Dim ModelType As Integer
+        Dim RhoPatternType As Integer
+        Dim TimeSource As Integer
     End Structure
 
     Public Structure CalcState
-        Dim Placeholder_ As Integer
+        Dim Typ As Integer
+        Dim EMPtrn As Integer
+        Dim CorrType As Integer
     End Structure
 
     Public Structure DesignState
-        Dim Placeholder_ As Integer
+        Dim InputType As Integer
+        Dim MuInputType As Integer
+        Dim ContrastInputType As Integer
+        Dim GroupCount As Integer
+        Dim NiCount As Integer
+        Dim GeeNi() As GeeNiType
+        Dim RiCount As Integer
+        Dim GeeRi() As GeeRiType
+        Dim ErrorFlag As Integer
+        Dim ErrorMessage As String
+        Dim ParseStatus As Integer
     End Structure
 
     Public Structure DesignState2
-        Dim Placeholder_ As Integer
+        Dim GeeInType As Integer
+        Dim M As Integer
+        Dim Gee() As GeeTimeType
+        Dim StrList As Integer
+        Dim QijType As Integer
+        Dim CorrType As Integer
+        Dim [Error] As Integer
+        Dim ErrorMessage As String
     End Structure
 
     Public Structure GEEBinDetailType
-        Dim Placeholder_ As Integer
+        Dim AltHypo As Integer
+        Dim Alpha As Double
+        Dim N As Double
+        Dim NExact As Double
+        Dim Rbar As Double
+        Dim Tm As GeeTimeType
+        Dim Qs As GeeQType
+        Dim Rhoo As GeeRhoType
+        Dim ActualPower As Double
+        Dim Power As Double
+        Dim ErrFlag As Integer
+        Dim ErrMsg As String
+        Dim P10 As Double
+        Dim P20 As Double
+        Dim P11 As Double
+        Dim P21 As Double
+        Dim i10 As Double
+        Dim Slope1 As Double
+        Dim Slope2 As Double
+        Dim Intercept1 As Double
+        Dim Intercept2 As Double
+        Dim DiffSlope As Double
+        Dim P1() As Double
+        Dim P2() As Double
     End Structure
 
     Public Structure GEECntDetailType
-        Dim Placeholder_ As Integer
+        Dim AltHypo As Integer
+        Dim Alpha As Double
+        Dim N As Double
+        Dim NExact As Double
+        Dim Rbar As Double
+        Dim Tm As GeeTimeType
+        Dim Qs As GeeQType
+        Dim Rhoo As GeeRhoType
+        Dim ActualPower As Double
+        Dim Power As Double
+        Dim ErrFlag As Integer
+        Dim ErrMsg As String
+        Dim U10 As Double
+        Dim U20 As Double
+        Dim U11 As Double
+        Dim U21 As Double
+        Dim i10 As Double
+        Dim Slope1 As Double
+        Dim Slope2 As Double
+        Dim Intercept1 As Double
+        Dim Intercept2 As Double
+        Dim DiffSlope As Double
+        Dim U1() As Double
+        Dim U2() As Double
     End Structure
 
     Public Structure GEEColumnOfDataType
-        Dim Placeholder_ As Integer
+        Dim ColNum As Integer
+        Dim ColName As String
+        Dim NumValues As Integer
+        Dim Values() As Double
+        Dim DataRangeFlag As Integer
+        Dim ErrFlag As Integer
+        Dim ErrMsg As String
     End Structure
 
     Public Structure GEEContDetailType
-        Dim Placeholder_ As Integer
+        Dim AltHypo As Integer
+        Dim Alpha As Double
+        Dim N As Double
+        Dim NExact As Double
+        Dim Rbar As Double
+        Dim Tm As GeeTimeType
+        Dim Qs As GeeQType
+        Dim Rhoo As GeeRhoType
+        Dim ActualPower As Double
+        Dim Power As Double
+        Dim ErrFlag As Integer
+        Dim ErrMsg As String
+        Dim Sigma As Double
+        Dim Delta As Double
+    End Structure
+
+    ''' <summary>Contrast coefficients by group.</summary>
+    Public Structure GeeConType
+        Dim Coef() As Double
     End Structure
 
     Public Structure GeeMuiType
         Dim Placeholder_ As Integer
     End Structure
 
+    ''' <summary>One set of group sample sizes; N(0) holds their total.</summary>
+    Public Structure GeeNiType
+        Dim InType As Integer
+        Dim G As Integer
+        Dim N() As Double
+        Dim Mult() As Double
+        Dim NBase As Double
+        Dim VarIn As Integer
+        Dim VarName As String
+    End Structure
+
     Public Structure GeeQType
-        Dim Placeholder_ As Integer
+        Dim InType As Integer
+        Dim Qi() As Double
+        Dim Qij(,) As Double
     End Structure
 
     Public Structure GeeRhoType
-        Dim Placeholder_ As Integer
+        Dim InType As Integer
+        Dim RhoMat(,) As Double
+        Dim ErrFlag As Integer
+        Dim ErrMsg As String
+    End Structure
+
+    ''' <summary>One set of group allocation ratios.</summary>
+    Public Structure GeeRiType
+        Dim InType As Integer
+        Dim G As Integer
+        Dim R() As Double
+        Dim VarIn As Integer
+        Dim VarName As String
     End Structure
 
     Public Structure GeeTimeType
-        Dim Placeholder_ As Integer
+        Dim InType As Integer
+        Dim M As Integer
+        Dim Times() As Double
+        Dim VarIn As Integer
+        Dim VarName As String
     End Structure
 
     Public Structure OneWayDetailType
-        Dim Placeholder_ As Integer
+        Dim G As Integer
+        Dim Ni() As Double
+        Dim Mu() As Double
+        Dim Ri As GeeRiType
+        Dim Con As GeeConType
+        Dim NumCovars As Integer
+        Dim SDType As Integer
+        Dim SigmaM As Double
+        Dim SigmaE As Double
+        Dim Se As Double
+        Dim F1 As Double
+        Dim Delta As Double
+        Dim ContrastValue As Double
+        Dim Alpha As Double
+        Dim Power As Double
+        Dim ActualPower As Double
+        Dim NumIntNormal As Integer
+        Dim NumIntChi2 As Integer
     End Structure
 
     Public Structure SimulationSettingsType
@@ -57,11 +194,153 @@ Module StatisticsModule
     End Structure
 
     Public Structure TableCell
-        Dim Placeholder_ As Integer
+        ''' <summary>Column codes of one report table, in order. The procedures fill and read them under the names below.</summary>
+        Dim Order() As Integer
+        Property Codes As Integer()
+            Get
+                Return Order
+            End Get
+            Set(value As Integer())
+                Order = value
+            End Set
+        End Property
+        Property ColumnCodes As Integer()
+            Get
+                Return Order
+            End Get
+            Set(value As Integer())
+                Order = value
+            End Set
+        End Property
+        Property ColumnIndices As Integer()
+            Get
+                Return Order
+            End Get
+            Set(value As Integer())
+                Order = value
+            End Set
+        End Property
+        Property ColumnOrder As Integer()
+            Get
+                Return Order
+            End Get
+            Set(value As Integer())
+                Order = value
+            End Set
+        End Property
+        Property Columns As Integer()
+            Get
+                Return Order
+            End Get
+            Set(value As Integer())
+                Order = value
+            End Set
+        End Property
+        Property ItemCodes As Integer()
+            Get
+                Return Order
+            End Get
+            Set(value As Integer())
+                Order = value
+            End Set
+        End Property
+        Property ItemOrder As Integer()
+            Get
+                Return Order
+            End Get
+            Set(value As Integer())
+                Order = value
+            End Set
+        End Property
+        Property Items As Integer()
+            Get
+                Return Order
+            End Get
+            Set(value As Integer())
+                Order = value
+            End Set
+        End Property
+        Property ivar As Integer()
+            Get
+                Return Order
+            End Get
+            Set(value As Integer())
+                Order = value
+            End Set
+        End Property
+        Property KeyLines As Integer()
+            Get
+                Return Order
+            End Get
+            Set(value As Integer())
+                Order = value
+            End Set
+        End Property
+        Property Params As Integer()
+            Get
+                Return Order
+            End Get
+            Set(value As Integer())
+                Order = value
+            End Set
+        End Property
+        Property PanelID As Integer()
+            Get
+                Return Order
+            End Get
+            Set(value As Integer())
+                Order = value
+            End Set
+        End Property
+        Property TOrder As Integer()
+            Get
+                Return Order
+            End Get
+            Set(value As Integer())
+                Order = value
+            End Set
+        End Property
+        Property TrailObj As Integer()
+            Get
+                Return Order
+            End Get
+            Set(value As Integer())
+                Order = value
+            End Set
+        End Property
+        Property V As Integer()
+            Get
+                Return Order
+            End Get
+            Set(value As Integer())
+                Order = value
+            End Set
+        End Property
+        Property VariableList As Integer()
+            Get
+                Return Order
+            End Get
+            Set(value As Integer())
+                Order = value
+            End Set
+        End Property
+        Property VariableOrder As Integer()
+            Get
+                Return Order
+            End Get
+            Set(value As Integer())
+                Order = value
+            End Set
+        End Property
+    End Structure
+
+    ''' <summary>Title lines of one report column.</summary>
+    Public Structure TitleColumn
+        Dim T() As String
     End Structure
 
     Public Structure TitleArrayType
-        Dim Placeholder_ As Integer
+        Dim Num As Integer
+        Dim A() As TitleColumn
     End Structure
-
 End Module
