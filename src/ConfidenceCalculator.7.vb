@@ -13,10 +13,10 @@ Partial Module ConfidenceCalculator
         ' Normalization runs before the proportions are copied into X, so the solver receives the
         ' values it leaves.
         BrentSolver.NormalizeProbabilities(Power.Proportions)
-        X(1) = Power.Proportions.P1
-        X(2) = Power.Proportions.P2
-        X(3) = Power.Proportions.P3
-        X(4) = Power.Proportions.P4
+        X(1) = Power.Proportions.Iota
+        X(2) = Power.Proportions.Lambda
+        X(3) = Power.Proportions.Kappa
+        X(4) = Power.Proportions.Mu
         X(5) = Power.Parameter5
         X(6) = Power.Parameter6
         X(7) = Power.Alpha
@@ -32,8 +32,8 @@ Partial Module ConfidenceCalculator
             B = 0.9999999999
             Power.EffectSize.Upper = BrentSolver.BrentRoot(17, 0, A, B, Width, X, MaxIteration)
         Else
-            If Power.Proportions.P1 = 0 Then
-                If Power.Proportions.P2 = 0 Then
+            If Power.Proportions.Iota = 0 Then
+                If Power.Proportions.Lambda = 0 Then
                     Power.EffectSize.Lower = 0
                     Power.EffectSize.Upper = 9.876E+300
                     Power.EffectSize.Value = 9.8888E+300
@@ -45,7 +45,7 @@ Partial Module ConfidenceCalculator
                     Power.EffectSize.Upper = BrentSolver.BrentRoot(18, 0, A, B, Width, X, MaxIteration)
                 End If
             Else
-                If Power.Proportions.P2 = 0 Then
+                If Power.Proportions.Lambda = 0 Then
                     ' When P1 is not zero, the incoming EffectSize.Lower and Upper are the outer
                     ' ends of the solver brackets, so the caller must set them first.
                     A = Power.EffectSize.Lower

@@ -26,6 +26,8 @@ Module MixedModelTypes
         Dim i() As Integer
         Dim Perm As Integer
         Dim X() As Double
+        Dim Row As Integer
+        Dim Tm() As Double
     End Structure
 
     <Serializable()> Public Structure MxM_DerivType
@@ -57,6 +59,8 @@ Module MixedModelTypes
         Dim GUid As Integer
         Dim X(,) As Double
 
+        Dim NumVars As Integer
+        Dim Var() As MxM_IdLevelType
         ''' <summary>A deep copy: the copy shares no array or nested record with this one.</summary>
         Public Function Clone() As Object Implements ICloneable.Clone
             Return DataFileUtils.DeepClone(Me)
@@ -66,6 +70,7 @@ Module MixedModelTypes
     <Serializable()> Public Structure MxM_GnzType
         Dim NonZero() As MxM_NonZeroType
         Dim NumNonZero As Integer
+        Dim MaxNZ As Integer
     End Structure
 
     <Serializable()> Public Structure MxM_GrType : Implements ICloneable
@@ -83,6 +88,7 @@ Module MixedModelTypes
         Dim NumGUDiag As Integer
         Dim OffDiag As Integer
 
+        Dim MaxG As Integer
         ''' <summary>A deep copy: the copy shares no array or nested record with this one.</summary>
         Public Function Clone() As Object Implements ICloneable.Clone
             Return DataFileUtils.DeepClone(Me)
@@ -93,6 +99,7 @@ Module MixedModelTypes
         Dim Name As String
         Dim NumTrms As Integer
         Dim Trm() As MxM_GMatrixType
+        Dim GroupVar As MxM_VarType
     End Structure
 
     <Serializable()> Public Structure MxM_GVType
@@ -104,6 +111,11 @@ Module MixedModelTypes
         Dim Eps As Double
         Dim H(,) As Double
         Dim N As Integer
+    End Structure
+
+    <Serializable()> Public Structure MxM_IdLevelType
+        Dim Id As Integer
+        Dim Level As Integer
     End Structure
 
     <Serializable()> Public Structure MxM_InVarType
@@ -152,6 +164,7 @@ Module MixedModelTypes
         Dim NumTerms As Integer
         Dim OutModel As String
         Dim Terms() As MxM_RTermType
+        Dim SubjectVar As Integer
     End Structure
 
     <Serializable()> Public Structure MxM_MinType
@@ -187,6 +200,7 @@ Module MixedModelTypes
         Dim StartRow As Integer
         Dim VarInfo As ModelTypes.MdlModelType
         Dim VarOffset As Integer
+        Dim Ytot As Double
     End Structure
 
     <Serializable()> Public Structure MxM_NArrayType
@@ -216,6 +230,7 @@ Module MixedModelTypes
     <Serializable()> Public Structure MxM_ParmRType
         Dim Grp() As MxM_RpGrpType
         Dim NGrps As Integer
+        Dim Rp As MxM_RepeatedType
     End Structure
 
     <Serializable()> Public Structure MxM_PermType
@@ -230,9 +245,15 @@ Module MixedModelTypes
         Dim grp As Integer
         Dim Parm As Integer
         Dim Value As Double
+        Dim Name As String
+        Dim DiagType As Integer
+        Dim Pattern As Integer
+        Dim Hetero As Integer
+        Dim Guid1 As Integer
+        Dim Guid2 As Integer
     End Structure
 
-    <Serializable()> Public Structure MxM_PmatType
+    <Serializable()> Public Structure MxM_PmatType : Implements ICloneable
         Dim H1rs As Double
         Dim Hessian As Double
         Dim Hrs2(,) As Double
@@ -244,6 +265,18 @@ Module MixedModelTypes
         Dim VVrsV(,) As Double
         Dim VVrVVs(,) As Double
         Dim VVrVVsV(,) As Double
+        Dim H2rs As Double
+        Dim H3rs As Double
+
+        ''' <summary>A deep copy: the copy shares no array or nested record with this one.</summary>
+        Public Function Clone() As Object Implements ICloneable.Clone
+            Return DataFileUtils.DeepClone(Me)
+        End Function
+    End Structure
+
+    <Serializable()> Public Structure MxM_PoolSubjectType
+        Dim Ni As Integer
+        Dim VI(,) As Double
     End Structure
 
     <Serializable()> Public Structure MxM_PoolType : Implements ICloneable
@@ -271,6 +304,8 @@ Module MixedModelTypes
         Dim XVY() As Double
         Dim YVY As Double
 
+        Dim NumSubjectVis As Integer
+        Dim Subject() As MxM_PoolSubjectType
         ''' <summary>A deep copy: the copy shares no array or nested record with this one.</summary>
         Public Function Clone() As Object Implements ICloneable.Clone
             Return DataFileUtils.DeepClone(Me)
@@ -303,13 +338,14 @@ Module MixedModelTypes
         Dim Heterogeneous As Integer
         Dim Pattern As Integer
 
+        Dim PatternName As String
         ''' <summary>A deep copy: the copy shares no array or nested record with this one.</summary>
         Public Function Clone() As Object Implements ICloneable.Clone
             Return DataFileUtils.DeepClone(Me)
         End Function
     End Structure
 
-    <Serializable()> Public Structure MxM_RpGrpType
+    <Serializable()> Public Structure MxM_RpGrpType : Implements ICloneable
         Dim Corr() As Double
         Dim Diag() As Double
         Dim NCorr As Integer
@@ -317,6 +353,15 @@ Module MixedModelTypes
         Dim Pattern As Integer
         Dim RDim As Integer
         Dim V(,) As Double
+        Dim RMat(,) As Double
+        Dim Hetero As Integer
+        Dim PListDiag() As Integer
+        Dim PListCorr() As Integer
+
+        ''' <summary>A deep copy: the copy shares no array or nested record with this one.</summary>
+        Public Function Clone() As Object Implements ICloneable.Clone
+            Return DataFileUtils.DeepClone(Me)
+        End Function
     End Structure
 
     <Serializable()> Public Structure MxM_RTermType
@@ -348,6 +393,10 @@ Module MixedModelTypes
         Dim Vc(,) As Double
         Dim W(,) As Double
 
+        Dim GHG As Double
+        Dim ConvHAbs As Double
+        Dim ConvHRel As Double
+        Dim HessianSing As Integer
         ''' <summary>A deep copy: the copy shares no array or nested record with this one.</summary>
         Public Function Clone() As Object Implements ICloneable.Clone
             Return DataFileUtils.DeepClone(Me)
@@ -364,6 +413,10 @@ Module MixedModelTypes
         Dim zi() As MxM_ZrType
         Dim Zr() As MxM_ZrType
 
+        Dim Subject As Integer
+        Dim Row() As Integer
+        Dim nz As Integer
+        Dim Ri() As MxM_ZrType
         ''' <summary>A deep copy: the copy shares no array or nested record with this one.</summary>
         Public Function Clone() As Object Implements ICloneable.Clone
             Return DataFileUtils.DeepClone(Me)
@@ -378,6 +431,9 @@ Module MixedModelTypes
         Dim K() As Integer
         Dim N As Integer
         Dim Perm() As Integer
+        Dim Tm() As Double
+        Dim Tmi() As Integer
+        Dim Kus() As Integer
     End Structure
 
     <Serializable()> Public Structure MxM_TermType : Implements ICloneable
@@ -399,6 +455,10 @@ Module MixedModelTypes
         Dim TrmMdlF As Integer
         Dim TrmUsed As Integer
 
+        Dim Input_Renamed As Integer
+        Dim List As String
+        Dim NumItems As Integer
+        Dim Item() As Double
         ''' <summary>A deep copy: the copy shares no array or nested record with this one.</summary>
         Public Function Clone() As Object Implements ICloneable.Clone
             Return DataFileUtils.DeepClone(Me)
@@ -500,6 +560,9 @@ Module MixedModelTypes
         Dim UniformScaling As Integer
         Dim ZeroCorr As Double
         Dim ZeroVar As Double
+        Dim Combo As Integer
+        Dim NArray As Integer
+        Dim StartingValueTry As Integer
     End Structure
 
     <Serializable()> Public Structure MxM_VarType : Implements ICloneable
@@ -525,10 +588,12 @@ Module MixedModelTypes
     <Serializable()> Public Structure MxM_ViiDetailType
         Dim Formula As Integer
         Dim Parm() As Double
+        Dim D(,) As Double
     End Structure
 
     <Serializable()> Public Structure MxM_YType
         Dim Y() As Double
+        Dim Col As Integer
     End Structure
 
     <Serializable()> Public Structure MxM_ZHType
@@ -540,5 +605,8 @@ Module MixedModelTypes
     <Serializable()> Public Structure MxM_ZrType
         Dim grp() As Integer
         Dim H() As MxM_ZHType
+        Dim N As Integer
+        Dim i() As Integer
+        Dim Z() As Double
     End Structure
 End Module

@@ -5,6 +5,7 @@ Module ModelTypes
         Dim NCols As Integer
         Dim Nrows As Integer
         Dim X(,) As Double
+        Dim Rank As Integer
     End Structure
 
     <Serializable()> Public Structure DensityPoint
@@ -32,6 +33,7 @@ Module ModelTypes
         Dim NumBonferroni As Integer
         Dim SkipLine As Integer
 
+        Dim F As MLFTestType
         ''' <summary>A deep copy: the copy shares no array or nested record with this one.</summary>
         Public Function Clone() As Object Implements ICloneable.Clone
             Return DataFileUtils.DeepClone(Me)
@@ -68,6 +70,9 @@ Module ModelTypes
     <Serializable()> Public Structure MLCatType
         Dim C() As Integer
         Dim NumC As Integer
+        Dim RefIndex As Integer
+        Dim CI() As Integer
+        Dim CIS() As Integer
     End Structure
 
     <Serializable()> Public Structure MLCovType
@@ -89,15 +94,24 @@ Module ModelTypes
         Dim V As MLVarCCType
         Dim VarId() As Integer
 
+        Dim Term As Integer
+        Dim Type As Integer
+        Dim NameLevels() As String
         ''' <summary>A deep copy: the copy shares no array or nested record with this one.</summary>
         Public Function Clone() As Object Implements ICloneable.Clone
             Return DataFileUtils.DeepClone(Me)
         End Function
     End Structure
 
+    <Serializable()> Public Structure MLFTestType
+        Dim DenDF As Double
+        Dim ProbLevel As Double
+    End Structure
+
     <Serializable()> Public Structure MLLsType
         Dim Alpha As Double
         Dim Label As String
+        Dim Mean As Double
     End Structure
 
     <Serializable()> Public Structure MLTestInfoType
@@ -109,6 +123,7 @@ Module ModelTypes
         Dim V1 As Integer
         Dim V2 As Integer
         Dim VarId() As Integer
+        Dim Level2 As Integer
     End Structure
 
     <Serializable()> Public Structure MLVarCCType : Implements ICloneable
@@ -138,6 +153,13 @@ Module ModelTypes
         Dim Type As Integer
         Dim V As MLVarCCType
         Dim VarId() As Integer
+        Dim Name As String
+        Dim Active As Integer
+        Dim Order As Integer
+        Dim NumSubTerms As Integer
+        Dim SubTerms() As Integer
+        Dim NumTestVar1 As Integer
+        Dim NumTestVar2 As Integer
     End Structure
 
     <Serializable()> Public Structure ProbabilityResult

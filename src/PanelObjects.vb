@@ -98,6 +98,15 @@ Module PanelObjects
 
         Dim NumCat As Integer
 
+        ''' <summary>Cat is the Categories array under the name some procedures use.</summary>
+        Property Cat As String()
+            Get
+                Return Categories
+            End Get
+            Set(value As String())
+                Categories = value
+            End Set
+        End Property
         Public Function Clone() As Object Implements System.ICloneable.Clone
             Dim R As ClassItemType
             R = DirectCast(Me.MemberwiseClone, ClassItemType)
@@ -123,6 +132,15 @@ Module PanelObjects
 
         Dim Class_Item As ClassItemType
 
+        ''' <summary>COV is the Covariance field under the name some procedures use.</summary>
+        Property COV As CovItemType
+            Get
+                Return Covariance
+            End Get
+            Set(value As CovItemType)
+                Covariance = value
+            End Set
+        End Property
         Public Function Clone() As Object Implements System.ICloneable.Clone
             Dim R As MxM_InVarType
             R = DirectCast(Me.MemberwiseClone, MxM_InVarType)
@@ -215,6 +233,15 @@ Module PanelObjects
 
         Dim Values() As Double
 
+        ''' <summary>MxM is the MixedModel field under the name some procedures use.</summary>
+        Property MxM As MxM_InVarType
+            Get
+                Return MixedModel
+            End Get
+            Set(value As MxM_InVarType)
+                MixedModel = value
+            End Set
+        End Property
         Public Function Clone() As Object Implements System.ICloneable.Clone
             Dim R As FactorType
             ' MemberwiseClone copies every value field and the string fields UpperLimits, VarName
@@ -289,6 +316,94 @@ Module PanelObjects
         Dim Iterations As Integer
         Dim Value16 As Double
 
+        Property Success1 As Double
+            Get
+                Return Iota
+            End Get
+            Set(value As Double)
+                Iota = value
+            End Set
+        End Property
+        Property Failure1 As Double
+            Get
+                Return Kappa
+            End Get
+            Set(value As Double)
+                Kappa = value
+            End Set
+        End Property
+        Property Success2 As Double
+            Get
+                Return Lambda
+            End Get
+            Set(value As Double)
+                Lambda = value
+            End Set
+        End Property
+        Property Failure2 As Double
+            Get
+                Return Mu
+            End Get
+            Set(value As Double)
+                Mu = value
+            End Set
+        End Property
+        Property Total1 As Double
+            Get
+                Return Cost
+            End Get
+            Set(value As Double)
+                Cost = value
+            End Set
+        End Property
+        Property Total2 As Double
+            Get
+                Return Ratio
+            End Get
+            Set(value As Double)
+                Ratio = value
+            End Set
+        End Property
+        Property Marginal1 As Double
+            Get
+                Return Cost
+            End Get
+            Set(value As Double)
+                Cost = value
+            End Set
+        End Property
+        Property Marginal2 As Double
+            Get
+                Return Rate
+            End Get
+            Set(value As Double)
+                Rate = value
+            End Set
+        End Property
+        Property Initialized As Integer
+            Get
+                Return IsComputed
+            End Get
+            Set(value As Integer)
+                IsComputed = value
+            End Set
+        End Property
+        Property Normalized As Integer
+            Get
+                Return IsComputed
+            End Get
+            Set(value As Integer)
+                IsComputed = value
+            End Set
+        End Property
+        Property Adjustment As Integer
+            Get
+                Return IsComputed
+            End Get
+            Set(value As Integer)
+                IsComputed = value
+            End Set
+        End Property
         ''' <summary>2x2 table: cells Iota, Kappa (row 1) and Lambda, Mu (row 2); row totals Cost, Ratio; column totals Rate, Offset; grand total Weight; row-1 and row-2 proportions Alpha, Delta; pooled proportion RowProbability. The properties below name the same fields as the callers do.</summary>
         Dim IsComputed As Integer
         Dim ZeroMode As Integer
@@ -458,20 +573,20 @@ Module PanelObjects
                 ZeroAdjustment = value
             End Set
         End Property
-        Property Adjust As Double
+        Property Adjust As Integer
             Get
-                Return Continuity
+                Return IsComputed
             End Get
-            Set(value As Double)
-                Continuity = value
+            Set(value As Integer)
+                IsComputed = value
             End Set
         End Property
-        Property DesignType As Double
+        Property DesignType As Integer
             Get
-                Return Continuity
+                Return IsComputed
             End Get
-            Set(value As Double)
-                Continuity = value
+            Set(value As Integer)
+                IsComputed = value
             End Set
         End Property
         Property ZeroMethod As Integer

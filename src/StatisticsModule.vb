@@ -4,12 +4,44 @@ Module StatisticsModule
         Dim ModelType As Integer
         Dim RhoPatternType As Integer
         Dim TimeSource As Integer
+        Dim Errors As Integer
+        Dim ErrorFlag As Integer
+        Dim ErrorMessage As String
+        Dim work_field As String
+        Dim SequenceStatus As Integer
+        Dim SeqMax As Integer
+        Dim MTypes As Integer
+        Dim TimeVals() As GeeTimeType
+        Dim TermCount As Integer
+        Dim Terms() As GeeQType
+        Dim QValues() As Double
+        Dim NumRhoValues As Integer
+        Dim RhoValueFlag As Integer
+        Dim RhoValues() As Double
+        Dim RhoSets() As GeeRhoType
     End Structure
 
     Public Structure CalcState
         Dim Typ As Integer
         Dim EMPtrn As Integer
         Dim CorrType As Integer
+        Dim M As Integer
+        Dim Obj() As GeeTimeType
+        Dim SeqStatus As Integer
+        Dim ParseStatus As Integer
+        Dim EarlyExit As Integer
+        Dim NQ As Integer
+        Dim ndQ As Integer
+        Dim Q() As Double
+        Dim GeeQj() As GeeQType
+        Dim NumRho As Integer
+        Dim RhoValues() As Double
+        Dim GeeRho() As GeeRhoType
+        Dim ErrFnd As Integer
+        Dim ErrFlag As Integer
+        Dim ErrMsg As String
+        Dim msgQ As String
+        Dim Message As String
     End Structure
 
     Public Structure DesignState
@@ -24,6 +56,14 @@ Module StatisticsModule
         Dim ErrorFlag As Integer
         Dim ErrorMessage As String
         Dim ParseStatus As Integer
+        Dim NumGroups As Integer
+        Dim BaseMu As GeeMuiType
+        Dim NumMuSets As Integer
+        Dim MuSets() As GeeMuiType
+        Dim NumContrasts As Integer
+        Dim Contrasts() As GeeConType
+        Dim ErrFlag As Integer
+        Dim ErrMsg As String
     End Structure
 
     Public Structure DesignState2
@@ -35,6 +75,17 @@ Module StatisticsModule
         Dim CorrType As Integer
         Dim [Error] As Integer
         Dim ErrorMessage As String
+        Dim NSegus As Integer
+        Dim NLabels As Integer
+        Dim NumParsed As Integer
+        Dim QValues() As Double
+        Dim GeeQ() As GeeQType
+        Dim NumRho As Integer
+        Dim RhoValues() As Double
+        Dim Rho() As GeeRhoType
+        Dim ErrorCode As Integer
+        Dim ErrFlag As Integer
+        Dim ErrMsg As String
     End Structure
 
     Public Structure GEEBinDetailType
@@ -121,10 +172,15 @@ Module StatisticsModule
     ''' <summary>Contrast coefficients by group.</summary>
     Public Structure GeeConType
         Dim Coef() As Double
+        Dim InType As Integer
+        Dim G As Integer
     End Structure
 
     Public Structure GeeMuiType
-        Dim Placeholder_ As Integer
+        Dim InType As Integer
+        Dim G As Integer
+        Dim K As Double
+        Dim Mu() As Double
     End Structure
 
     ''' <summary>One set of group sample sizes; N(0) holds their total.</summary>
@@ -142,6 +198,16 @@ Module StatisticsModule
         Dim InType As Integer
         Dim Qi() As Double
         Dim Qij(,) As Double
+        Dim M As Integer
+        Dim IM_MM As Integer
+        Dim QValue As Double
+        Dim PMi() As Double
+        Dim CMP_IM As GEEColumnOfDataType
+        Dim CTm_IM As GEEColumnOfDataType
+        Dim VarIn_IM As Integer
+        Dim CMP_MM As GEEColumnOfDataType
+        Dim CTm_MM As GEEColumnOfDataType
+        Dim VarIn_MM As Integer
     End Structure
 
     Public Structure GeeRhoType
@@ -149,6 +215,10 @@ Module StatisticsModule
         Dim RhoMat(,) As Double
         Dim ErrFlag As Integer
         Dim ErrMsg As String
+        Dim M As Integer
+        Dim RhoValue As Double
+        Dim Theta As Double
+        Dim BasePct As Double
     End Structure
 
     ''' <summary>One set of group allocation ratios.</summary>
@@ -158,6 +228,7 @@ Module StatisticsModule
         Dim R() As Double
         Dim VarIn As Integer
         Dim VarName As String
+        Dim Pat() As Double
     End Structure
 
     Public Structure GeeTimeType
@@ -187,6 +258,8 @@ Module StatisticsModule
         Dim ActualPower As Double
         Dim NumIntNormal As Integer
         Dim NumIntChi2 As Integer
+        Dim SD As Double
+        Dim R2 As Double
     End Structure
 
     Public Structure SimulationSettingsType

@@ -1274,10 +1274,10 @@ Module TrialSimulator
         Dim QA As Double, QB As Double, QC As Double
         Dim Skew As Double
 
-        Success11 = Prob.Counts.Alpha
-        Success21 = Prob.Counts.Gamma
-        Success12 = Prob.Counts.Beta
-        Success22 = Prob.Counts.Delta
+        Success11 = Prob.Counts.Iota
+        Success21 = Prob.Counts.Lambda
+        Success12 = Prob.Counts.Kappa
+        Success22 = Prob.Counts.Mu
         Dim R1 As Double = Success11 + Success21
         Dim NTot As Double
         Dim N11 As Double = Success11 + Success12
@@ -1464,10 +1464,10 @@ Module TrialSimulator
         Dim Success11 As Double, Success12 As Double, Success21 As Double, Success22 As Double
         Dim QA As Double, QB As Double, QC As Double
 
-        Success11 = Prob.Counts.Alpha
-        Success21 = Prob.Counts.Gamma
-        Success12 = Prob.Counts.Beta
-        Success22 = Prob.Counts.Delta
+        Success11 = Prob.Counts.Iota
+        Success21 = Prob.Counts.Lambda
+        Success12 = Prob.Counts.Kappa
+        Success22 = Prob.Counts.Mu
         Dim R1 As Double = Success11 + Success21
         Dim NTot As Double
         Dim N11 As Double = Success11 + Success12
@@ -1539,10 +1539,10 @@ Module TrialSimulator
         Dim Success11 As Double, Success21 As Double, Success12 As Double, Success22 As Double
         Dim Skew As Double
 
-        Success11 = Prob.Counts.Alpha
-        Success21 = Prob.Counts.Gamma
-        Success12 = Prob.Counts.Beta
-        Success22 = Prob.Counts.Delta
+        Success11 = Prob.Counts.Iota
+        Success21 = Prob.Counts.Lambda
+        Success12 = Prob.Counts.Kappa
+        Success22 = Prob.Counts.Mu
         Dim CoefD As Double, CoefC As Double, CoefB As Double, L As Double, L3 As Double
         Dim R1 As Double = Success11 + Success21
         Dim NTot As Double
