@@ -8,12 +8,12 @@ Module MixedModelTypes
     <Serializable()> Public Structure HypoTestType
         Dim DMat(,) As Double
         Dim Levels() As Integer
-        Dim Mu(,) As Double
+        Dim Mu(,) As Integer
         Dim NumDfs As Integer
         Dim NumMuCols As Integer
         Dim NumMuRows As Integer
         Dim VarId() As Integer
-        Dim Vars() As Integer
+        Dim Vars() As PanelObjects.FactorType
     End Structure
 
     <Serializable()> Public Structure MxM_ComboType
@@ -27,7 +27,7 @@ Module MixedModelTypes
         Dim Perm As Integer
         Dim X() As Double
         Dim Row As Integer
-        Dim Tm() As Double
+        Dim Tm As Double
     End Structure
 
     <Serializable()> Public Structure MxM_DerivType
@@ -148,8 +148,8 @@ Module MixedModelTypes
         Dim NumTermsUsed As Integer
         Dim NumVCGrps As Integer
         Dim RowLevel() As MxM_LevelType
-        Dim Term() As MxM_TermType
-        Dim TermUsed() As MxM_TermUsedType
+        Dim Term() As ModelTypes.MTermType
+        Dim TermUsed() As ModelTypes.MTermType
         Dim Tm() As Double
         Dim TMin As Double
         Dim VCIn As String
@@ -352,7 +352,7 @@ Module MixedModelTypes
         Dim NDiag As Integer
         Dim Pattern As Integer
         Dim RDim As Integer
-        Dim V(,) As Double
+        Dim V(,) As MxM_ViiDetailType
         Dim RMat(,) As Double
         Dim Hetero As Integer
         Dim PListDiag() As Integer
@@ -434,40 +434,6 @@ Module MixedModelTypes
         Dim Tm() As Double
         Dim Tmi() As Integer
         Dim Kus() As Integer
-    End Structure
-
-    <Serializable()> Public Structure MxM_TermType : Implements ICloneable
-        Dim Active As Integer
-        Dim DDiff() As Integer
-        Dim DDiffCombo() As Integer
-        Dim Factor() As Integer
-        Dim InputLabel As String
-        Dim Lab() As String
-        Dim Label As String
-        Dim LabelNoStar As String
-        Dim LabExt() As String
-        Dim NumDDiffs As Integer
-        Dim NumFactors As Integer
-        Dim NumLevels As Integer
-        Dim NumLevelsExt As Integer
-        Dim Pattern() As Double
-        Dim PatternExt() As Double
-        Dim TrmMdlF As Integer
-        Dim TrmUsed As Integer
-
-        Dim Input_Renamed As Integer
-        Dim List As String
-        Dim NumItems As Integer
-        Dim Item() As Double
-        ''' <summary>A deep copy: the copy shares no array or nested record with this one.</summary>
-        Public Function Clone() As Object Implements ICloneable.Clone
-            Return DataFileUtils.DeepClone(Me)
-        End Function
-    End Structure
-
-    <Serializable()> Public Structure MxM_TermUsedType
-        Dim TrmMdlF As Integer
-        Dim TrmUsed As Integer
     End Structure
 
     <Serializable()> Public Structure MxM_Type
@@ -587,8 +553,15 @@ Module MixedModelTypes
 
     <Serializable()> Public Structure MxM_ViiDetailType
         Dim Formula As Integer
-        Dim Parm() As Double
+        Dim Parm() As MxM_ViiParmType
         Dim D(,) As Double
+    End Structure
+
+    <Serializable()> Public Structure MxM_ViiParmType
+        Dim PListId As Integer
+        Dim Coef As Double
+        Dim Power As Double
+        Dim Value As Double
     End Structure
 
     <Serializable()> Public Structure MxM_YType

@@ -68,7 +68,7 @@ Module ModelTypes
     End Structure
 
     <Serializable()> Public Structure MLCatType
-        Dim C() As Integer
+        Dim C() As Object
         Dim NumC As Integer
         Dim RefIndex As Integer
         Dim CI() As Integer
@@ -140,7 +140,7 @@ Module ModelTypes
         End Function
     End Structure
 
-    <Serializable()> Public Structure MTermType
+    <Serializable()> Public Structure MTermType : Implements ICloneable
         Dim df() As Integer
         Dim NameCase As String
         Dim NumDF As Integer
@@ -160,6 +160,31 @@ Module ModelTypes
         Dim SubTerms() As Integer
         Dim NumTestVar1 As Integer
         Dim NumTestVar2 As Integer
+        Dim DDiff() As Integer
+        Dim DDiffCombo() As Integer
+        Dim Factor() As Integer
+        Dim InputLabel As String
+        Dim Lab() As String
+        Dim Label As String
+        Dim LabelNoStar As String
+        Dim LabExt() As String
+        Dim NumDDiffs As Integer
+        Dim NumFactors As Integer
+        Dim NumLevels As Integer
+        Dim NumLevelsExt As Integer
+        Dim Pattern() As Double
+        Dim PatternExt() As Double
+        Dim TrmMdlF As Integer
+        Dim Input_Renamed As Integer
+        Dim List As String
+        Dim NumItems As Integer
+        Dim Item() As Double
+        Dim VarNum() As Integer
+
+        ''' <summary>A deep copy: the copy shares no array or nested record with this one.</summary>
+        Public Function Clone() As Object Implements ICloneable.Clone
+            Return DataFileUtils.DeepClone(Me)
+        End Function
     End Structure
 
     <Serializable()> Public Structure ProbabilityResult

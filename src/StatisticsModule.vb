@@ -174,6 +174,8 @@ Module StatisticsModule
         Dim Coef() As Double
         Dim InType As Integer
         Dim G As Integer
+        Dim VarIn As Integer
+        Dim VarName As String
     End Structure
 
     Public Structure GeeMuiType
@@ -181,6 +183,8 @@ Module StatisticsModule
         Dim G As Integer
         Dim K As Double
         Dim Mu() As Double
+        Dim VarIn As Integer
+        Dim VarName As String
     End Structure
 
     ''' <summary>One set of group sample sizes; N(0) holds their total.</summary>
@@ -208,6 +212,15 @@ Module StatisticsModule
         Dim CMP_MM As GEEColumnOfDataType
         Dim CTm_MM As GEEColumnOfDataType
         Dim VarIn_MM As Integer
+        Dim W As Double
+        Dim FirstIM As Double
+        Dim LastIM As Double
+        Dim NQiIMs As Integer
+        Dim PMi_IM() As Double
+        Dim FirstMM As Double
+        Dim LastMM As Double
+        Dim NQiMMs As Integer
+        Dim PMi_MM() As Double
     End Structure
 
     Public Structure GeeRhoType
