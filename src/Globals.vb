@@ -833,7 +833,6 @@ Module Globals
     Public BatchMode As Boolean
     Public OrientationSetting As ArgumentBridge.BorderStyle2
     Public MultipleOutputCount As Integer
-    Public UnsetValue As Double
     Public InterceptText As String
     Public SlopeText As String
     Public RSquaredText As String
@@ -842,7 +841,10 @@ Module Globals
     Public SymbolPresets As DropoutTables.SymbolSet
     Public CustomSymbols As DropoutTables.SymbolSet
     Public RemoveRibbonButtonTypes As ShapeCodeList
-    Public LineMarkerValue As Double
+    ''' <summary>An axis limit given as automatic; one sentinel under the names the plot code reads.</summary>
+    Public Const AutoValue As Double = SentinelValue
+    Public Const LineMarkerValue As Double = SentinelValue
+    Public Const UnsetValue As Double = SentinelValue
     Public LogScaled As Integer
     Public PunctuationChar As String
     Public PowerChar As String
@@ -1360,11 +1362,33 @@ Module Globals
         End Get
     End Property
 
+    Property PanelFormCount As Integer
+        Get
+            Return NumProc
+        End Get
+        Set(value As Integer)
+            NumProc = value
+        End Set
+    End Property
+    ReadOnly Property PanelStates As ProcedureEntry()
+        Get
+            Return Procedures
+        End Get
+    End Property
+
     Structure ProcedureEntry
         Dim Title As String
         Dim SectionTitle As String
         Dim Desc As String
         Dim IsEnabled As Integer
+        Property State As Integer
+            Get
+                Return IsEnabled
+            End Get
+            Set(value As Integer)
+                IsEnabled = value
+            End Set
+        End Property
     End Structure
 
     Structure FormEntry

@@ -281,6 +281,21 @@ Module ModelTypes
         Dim X1 As Double
         Dim X2 As Double
         Dim ZValue As Double
+        Dim Limits1 As ConfidenceLimitTypes.ConLimType
+        Dim Limits2 As ConfidenceLimitTypes.ConLimType
+        Dim Limits3 As ConfidenceLimitTypes.ConLimType
+        Dim Limits4 As ConfidenceLimitTypes.ConLimType
+        Dim Limits5 As ConfidenceLimitTypes.ConLimType
+        Dim Limits6 As ConfidenceLimitTypes.ConLimType
+        Dim Limits7 As ConfidenceLimitTypes.ConLimType
+        Dim Limits20 As ConfidenceLimitTypes.ConLimType
+        Dim Limits120 As ConfidenceLimitTypes.ConLimType
+        Dim LimitsMethod5 As ConfidenceLimitTypes.ConLimType
+        Dim LimitsMethod6 As ConfidenceLimitTypes.ConLimType
+        Dim LimitsMethod19 As ConfidenceLimitTypes.ConLimType
+        Dim LimitsMethod119 As ConfidenceLimitTypes.ConLimType
+        Dim LimitsMethod219 As ConfidenceLimitTypes.ConLimType
+        Dim Proportion1 As Double
     End Structure
 
     Public Structure SegmentBlock
