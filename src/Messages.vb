@@ -1,0 +1,7 @@
+Module Messages
+
+    Public Enum MessageIds
+        AddProcedure
+    End Enum
+
+End Module

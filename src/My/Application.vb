@@ -1,0 +1,15 @@
+Namespace My
+
+    ' The start: RunStartup builds the program's state (splash, settings, licence, registration,
+    ' tables, output windows), then the main window opens and the splash closes.
+    Partial Friend Class MyApplication
+
+        Protected Overrides Sub OnCreateMainForm()
+            KeyValidator.RunStartup()
+            Me.MainForm = My.Forms.Form_RunAnalysis
+            My.Forms.SplashScreenFrm.Close()
+        End Sub
+
+    End Class
+
+End Namespace
