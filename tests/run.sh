@@ -1,0 +1,20 @@
+#!/usr/bin/env bash
+# Builds the program, the stand-ins and the tests, runs the tests under Mono with a virtual display,
+# and ends with the line "N passed, N failed"; fails when a test fails.
+set -eu
+cd "$(dirname "$0")/.."
+dotnet build tests/GroupSequential.Tests/GroupSequential.Tests.vbproj -nologo -clp:NoSummary -v:q
+packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
+runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
+results=$(mktemp)
+set +e
+MONO_IOMAP=all xvfb-run -a mono "$runner" tests/GroupSequential.Tests/bin/Debug/net48/GroupSequential.Tests.dll \
+    -noappdomain -parallel none -xml "$results"
+status=$?
+set -e
+passed=$(grep -o 'passed="[0-9]*"' "$results" | head -1 | grep -o '[0-9]*' || echo 0)
+failed=$(grep -o 'failed="[0-9]*"' "$results" | head -1 | grep -o '[0-9]*' || echo 0)
+errors=$(grep -o 'errors="[0-9]*"' "$results" | head -1 | grep -o '[0-9]*' || echo 0)
+failed=$((failed + errors))
+echo "$passed passed, $failed failed"
+[ "$status" -eq 0 ] && [ "$failed" -eq 0 ] && [ "$passed" -gt 0 ]
