@@ -1,3 +1,0 @@
-' Stand-in for the Extreme Optimization numerical library (outside library, not served by any registry here).
-Namespace Extreme.Mathematics
-End Namespace
