@@ -1,7 +1,188 @@
+Imports GroupSequential
+Imports FarPoint.Win.Spread
+
 Namespace Global.Pass2023
 
+''' <summary>
+''' A data sheet: the grid (Spread, showing the sheet SS) and its column bookkeeping (cPrg). The
+''' default instance is the output sheet; each procedure panel makes its own input sheet.
+''' </summary>
 Public Class SpreadsheetFrm
     Inherits System.Windows.Forms.Form
+
+    Friend WithEvents Spread As New FpSpread() With {.Dock = DockStyle.Fill}
+    Friend SS As SheetView
+    Friend cPrg As GroupSequential.SheetData
+    Friend SheetType As SpreadsheetDataType
+    Friend SheetIndex As Integer
+    Friend Initialized As Boolean
+    ''' <summary>Sheet contents (names, cells, widths) that SetSpreadsheet puts into the grid.</summary>
+    Friend ExpVariableNamesValue As GroupSequential.SheetData
+    Private ExtScale As Boolean
+    Private SheetEventsOn As Boolean = True
+
+    Public Sub New()
+        Build(SpreadsheetDataType.Output, 0)
+        ' ConfigureSpread copies the skin from this default instance, so only the key maps are set here.
+        FormatSettings.ConfigureKeyMaps(Spread)
+    End Sub
+
+    Public Sub New(ByVal dataType As SpreadsheetDataType, ByVal index As Integer)
+        Build(dataType, index)
+        FormatSettings.ConfigureSpread(Spread, True)
+    End Sub
+
+    Private Sub Build(ByVal dataType As SpreadsheetDataType, ByVal index As Integer)
+        SheetType = dataType
+        SheetIndex = index
+        Controls.Add(Spread)
+        SS = Spread.ActiveSheet
+        FormatSettings.ConfigureSheetView(SS)
+        ShowSheetData(New GroupSequential.SheetData(FormatSettings.DefaultRowCount, FormatSettings.DefaultColumnCount))
+    End Sub
+
+    Private Sub ShowSheetData(ByVal d As GroupSequential.SheetData)
+        cPrg = d
+        SS.ClearRange(0, 0, SS.RowCount, SS.ColumnCount, True)
+        SS.RowCount = d.RowCount
+        SS.ColumnCount = d.LastColumn
+        For c As Integer = 1 To d.LastColumn
+            SS.Columns(c - 1).Label = d.ColumnNames(c)
+        Next
+    End Sub
+
+    Friend Property SheetDataType As SpreadsheetDataType
+        Get
+            Return SheetType
+        End Get
+        Set(ByVal value As SpreadsheetDataType)
+            SheetType = value
+        End Set
+    End Property
+
+    Friend Function GetSpreadControl() As FpSpread
+        Return Spread
+    End Function
+
+    ''' <summary>While off, edits in the grid do not revalidate the panel fields that read this sheet.</summary>
+    Friend Sub EnableSheetEvents(ByVal enable As Boolean)
+        SheetEventsOn = enable
+    End Sub
+
+    Private Sub Spread_CellChanged(ByVal sender As Object, ByVal row As Integer, ByVal column As Integer) Handles Spread.CellChanged
+        If SheetEventsOn Then PanelBuilder.ValidateInputFields(SheetType, SheetIndex)
+    End Sub
+
+    ''' <summary>With ExtScale on, SetSpreadsheet sizes columns by their stored widths times their scales.</summary>
+    Friend Sub SetExtScale(ByVal value As Boolean)
+        ExtScale = value
+    End Sub
+
+    ''' <summary>Puts ExpVariableNamesValue into the grid: column names, cells and column widths.</summary>
+    Friend Sub SetSpreadsheet()
+        Dim d As GroupSequential.SheetData = ExpVariableNamesValue
+        If d Is Nothing Then Exit Sub
+        EnableSheetEvents(False)
+        ShowSheetData(d)
+        For r As Integer = 1 To d.Capacity
+            For c As Integer = 1 To d.FirstRow
+                FormatSettings.WriteValue(d.Cells(r, c), r, c, Me, False)
+            Next
+        Next
+        For k As Integer = 1 To d.CurrentRow
+            Dim w As Single = d.ColumnWidths(k) * If(ExtScale AndAlso d.ColumnScales(k) > 0, d.ColumnScales(k), 1)
+            If w > 0 Then SS.Columns(k - 1).Width = w
+        Next
+        EnableSheetEvents(True)
+    End Sub
+
+    ' The form keeps its data when the user closes it; it is only hidden.
+    Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Hide()
+        End If
+        MyBase.OnFormClosing(e)
+    End Sub
+
+    ' Other names under which callers read the sheet's column bookkeeping.
+    Friend ReadOnly Property WorkbookData As GroupSequential.SheetData
+        Get
+            Return cPrg
+        End Get
+    End Property
+
+    Friend ReadOnly Property DataInfo As GroupSequential.SheetData
+        Get
+            Return cPrg
+        End Get
+    End Property
+
+    Friend ReadOnly Property Sheet As GroupSequential.SheetData
+        Get
+            Return cPrg
+        End Get
+    End Property
+
+    Friend ReadOnly Property SheetData As GroupSequential.SheetData
+        Get
+            Return cPrg
+        End Get
+    End Property
+
+    Friend ReadOnly Property VarList As GroupSequential.SheetData
+        Get
+            Return cPrg
+        End Get
+    End Property
+
+    Friend ReadOnly Property VarInfo As GroupSequential.SheetData
+        Get
+            Return cPrg
+        End Get
+    End Property
+
+    Friend ReadOnly Property Grid As GroupSequential.SheetData
+        Get
+            Return cPrg
+        End Get
+    End Property
+
+    Friend ReadOnly Property VariableData As GroupSequential.SheetData
+        Get
+            Return cPrg
+        End Get
+    End Property
+
+    Friend ReadOnly Property Variables As GroupSequential.SheetData
+        Get
+            Return cPrg
+        End Get
+    End Property
+
+    Friend ReadOnly Property Data As GroupSequential.SheetData
+        Get
+            Return cPrg
+        End Get
+    End Property
+
+    Friend ReadOnly Property VariableInfo As GroupSequential.SheetData
+        Get
+            Return cPrg
+        End Get
+    End Property
+
+    Friend ReadOnly Property ColumnHeaders As GroupSequential.SheetData
+        Get
+            Return cPrg
+        End Get
+    End Property
+
+    Friend ReadOnly Property TtModel As GroupSequential.SheetData
+        Get
+            Return cPrg
+        End Get
+    End Property
 
 End Class
 
