@@ -1,7 +1,11 @@
 ''' <summary>Cell types and editors of the data sheets.</summary>
 Partial Module ConfigValues
 
-    ''' <summary>Numeric cells: numbers show in the given format; typed text that reads as a number is kept as a Double.</summary>
+    ''' <summary>
+    ''' Numeric cells: numbers show in the given format; typed text that reads as a number is kept as a
+    ''' Double. A format without digit placeholders (0, #) or with literal digits shows no number, so
+    ''' the general format is used for it.
+    ''' </summary>
     Public Class NumberCellType
         Inherits FarPoint.Win.Spread.CellType.BaseCellType
         Private ReadOnly NumberFormat As String
@@ -12,7 +16,8 @@ Partial Module ConfigValues
 
         Public Overrides Function Format(ByVal value As Object) As String
             If value Is Nothing OrElse TypeOf value Is String Then Return MyBase.Format(value)
-            Return Microsoft.VisualBasic.Format(CDbl(value), NumberFormat)
+            Dim usable As Boolean = NumberFormat Like "*[0#]*" AndAlso Not NumberFormat Like "*[1-9]*"
+            Return Microsoft.VisualBasic.Format(CDbl(value), If(usable, NumberFormat, "General Number"))
         End Function
 
         Public Overrides Function Parse(ByVal text As String) As Object

@@ -42,7 +42,7 @@ Public Class OutputFrm
     Private Shared ReadOnly LastFiles As New Dictionary(Of ActivityLog.OutputKind, String)
     Private Loading As Boolean
 
-    Public Sub New(ByVal outputKind As ActivityLog.OutputKind, ByVal index As Integer)
+    Friend Sub New(ByVal outputKind As ActivityLog.OutputKind, ByVal index As Integer)
         Kind = outputKind
         FrameIndex = index
         Menu_Help.DropDownItems.AddRange({Menu_Help_PurchaseInfo, Menu_Help_DemoVideo, Menu_Help_FeaturesVideo})
@@ -80,7 +80,7 @@ Public Class OutputFrm
     End Sub
 
     Friend Sub UpdateWindowTitle()
-        Dim title As String = My.Application.Info.Title
+        Dim title As String = Application.ProductName
         If Kind = ActivityLog.OutputKind.Multiple Then title = title & " " & FrameIndex
         If Document_Renamed.FileName <> "" Then title = title & " - " & IO.Path.GetFileName(Document_Renamed.FileName)
         Text = title

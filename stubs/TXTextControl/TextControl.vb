@@ -119,8 +119,8 @@ Namespace TXTextControl
                 Dim stop_ As Integer = text.IndexOf(vbLf, start)
                 If stop_ < 0 Then stop_ = text.Length
                 Dim selStart As Integer = tc.SelectionStart, selLength As Integer = tc.SelectionLength
-                tc.Select(start, Math.Max(stop_ - start, 1))
-                Dim f As Font = If(tc.SelectionFont, tc.Font)
+                tc.Select(start, stop_ - start)
+                Dim f As Font = tc.CurrentFont
                 tc.Select(selStart, selLength)
                 Dim size As Size = TextRenderer.MeasureText(text.Substring(start, stop_ - start), f, Size.Empty, TextFormatFlags.NoPadding)
                 Using g As Graphics = tc.CreateGraphics()
@@ -244,7 +244,7 @@ Namespace TXTextControl
 
         Private ReadOnly Property Current As Font
             Get
-                Return If(tc.SelectionFont, tc.Font)
+                Return tc.CurrentFont
             End Get
         End Property
 
@@ -332,6 +332,17 @@ Namespace TXTextControl
             AcceptsTab = True
             DetectUrls = False
         End Sub
+
+        ''' <summary>Font of the selection, the control's font where the selection has none (mixed fonts, or none found at the text end).</summary>
+        Friend ReadOnly Property CurrentFont As Font
+            Get
+                Try
+                    Return If(SelectionFont, Font)
+                Catch ex As NullReferenceException
+                    Return Font
+                End Try
+            End Get
+        End Property
 
         Friend Function TwipsToPixels(ByVal twips As Integer) As Integer
             Using g As Graphics = CreateGraphics()
