@@ -30,6 +30,7 @@ Partial Module ArgumentBridge 'PASS OUTPUT
    Sub CreateEditorOutput()
 
       Globals.SecondaryOutputForm = New Pass2023.OutputFrm(ActivityLog.OutputKind.Secondary, 0)
+      Globals.EditorForm = Globals.SecondaryOutputForm
       Globals.SecondaryOutputForm.StartOutputFrm()
       AdjustPageText(Globals.SecondaryOutputForm)
 

@@ -141,6 +141,16 @@ Public Class OutputFrm
         textControl1.Selection.Text = ControlChars.FormFeed & ControlChars.Lf
     End Sub
 
+    ''' <summary>Puts the picture of an image or metafile at the input position, its size times ratio.</summary>
+    Public Sub WriteNewEMFImage(ByVal fileName As String, ByVal lang As Integer, ByVal ratio As Double)
+        Using img As System.Drawing.Image = System.Drawing.Image.FromFile(fileName), png As New IO.MemoryStream()
+            img.Save(png, Imaging.ImageFormat.Png)
+            Dim w As Integer = CInt(img.Width / img.HorizontalResolution * 1440 * ratio)
+            Dim h As Integer = CInt(img.Height / img.VerticalResolution * 1440 * ratio)
+            textControl1.SelectedRtf = "{\rtf1{\pict\pngblip\picw" & img.Width & "\pich" & img.Height & "\picwgoal" & w & "\pichgoal" & h & " " & BitConverter.ToString(png.ToArray()).Replace("-", "") & "}}"
+        End Using
+    End Sub
+
     ''' <summary>Sets the page fit and, when asked, zooms the document to it.</summary>
     Friend Sub SetPageFitState(ByVal fit As Integer, ByVal apply As Boolean)
         PageFit = fit

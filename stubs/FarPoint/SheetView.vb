@@ -215,10 +215,9 @@ Namespace FarPoint.Win.Spread
 
         ''' <summary>Empties a block of cells. Cells keep no own style here, so dataOnly changes nothing more.</summary>
         Public Sub ClearRange(ByVal row As Integer, ByVal column As Integer, ByVal rowCount As Integer, ByVal columnCount As Integer, ByVal dataOnly As Boolean)
-            For r As Integer = row To row + rowCount - 1
-                For c As Integer = column To column + columnCount - 1
-                    cells.Remove(Key(r, c))
-                Next
+            Dim block As New Rectangle(column, row, columnCount, rowCount)
+            For Each k As Long In cells.Keys.ToList()
+                If block.Contains(CInt(k And &HFFFFFFFFL), CInt(k >> 32)) Then cells.Remove(k)
             Next
             Changed()
         End Sub
