@@ -49,4 +49,22 @@ Partial Friend NotInheritable Class SheetData
             Return ColumnNames
         End Get
     End Property
+
+    Friend ReadOnly Property ColumnLabel As String()
+        Get
+            Return ColumnNames
+        End Get
+    End Property
+
+    Friend ReadOnly Property VN As String()
+        Get
+            Return ColumnNames
+        End Get
+    End Property
+
+    Friend ReadOnly Property VecDictionary As String()
+        Get
+            Return ColumnNames
+        End Get
+    End Property
 End Class

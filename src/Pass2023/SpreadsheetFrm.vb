@@ -13,6 +13,8 @@ Public Class SpreadsheetFrm
     Friend WithEvents Spread As New FpSpread() With {.Dock = DockStyle.Fill}
     Friend SS As SheetView
     Friend cPrg As GroupSequential.SheetData
+    ''' <summary>Other names under which callers read cPrg; ShowSheetData sets them with it.</summary>
+    Friend WorkbookData, DataInfo, Sheet, SheetData, VarList, VarInfo, Grid, VariableData, Variables, Data, VariableInfo, ColumnHeaders, TtModel, Vars, VectorArray, DName, Header As GroupSequential.SheetData
     Friend SheetType As SpreadsheetDataType
     Friend SheetIndex As Integer
     Friend Initialized As Boolean
@@ -43,6 +45,8 @@ Public Class SpreadsheetFrm
 
     Private Sub ShowSheetData(ByVal d As GroupSequential.SheetData)
         cPrg = d
+        WorkbookData = d : DataInfo = d : Sheet = d : SheetData = d : VarList = d : VarInfo = d : Grid = d : VariableData = d : Variables = d
+        Data = d : VariableInfo = d : ColumnHeaders = d : TtModel = d : Vars = d : VectorArray = d : DName = d : Header = d
         SS.ClearRange(0, 0, SS.RowCount, SS.ColumnCount, True)
         SS.RowCount = d.RowCount
         SS.ColumnCount = d.LastColumn
@@ -104,85 +108,6 @@ Public Class SpreadsheetFrm
         End If
         MyBase.OnFormClosing(e)
     End Sub
-
-    ' Other names under which callers read the sheet's column bookkeeping.
-    Friend ReadOnly Property WorkbookData As GroupSequential.SheetData
-        Get
-            Return cPrg
-        End Get
-    End Property
-
-    Friend ReadOnly Property DataInfo As GroupSequential.SheetData
-        Get
-            Return cPrg
-        End Get
-    End Property
-
-    Friend ReadOnly Property Sheet As GroupSequential.SheetData
-        Get
-            Return cPrg
-        End Get
-    End Property
-
-    Friend ReadOnly Property SheetData As GroupSequential.SheetData
-        Get
-            Return cPrg
-        End Get
-    End Property
-
-    Friend ReadOnly Property VarList As GroupSequential.SheetData
-        Get
-            Return cPrg
-        End Get
-    End Property
-
-    Friend ReadOnly Property VarInfo As GroupSequential.SheetData
-        Get
-            Return cPrg
-        End Get
-    End Property
-
-    Friend ReadOnly Property Grid As GroupSequential.SheetData
-        Get
-            Return cPrg
-        End Get
-    End Property
-
-    Friend ReadOnly Property VariableData As GroupSequential.SheetData
-        Get
-            Return cPrg
-        End Get
-    End Property
-
-    Friend ReadOnly Property Variables As GroupSequential.SheetData
-        Get
-            Return cPrg
-        End Get
-    End Property
-
-    Friend ReadOnly Property Data As GroupSequential.SheetData
-        Get
-            Return cPrg
-        End Get
-    End Property
-
-    Friend ReadOnly Property VariableInfo As GroupSequential.SheetData
-        Get
-            Return cPrg
-        End Get
-    End Property
-
-    Friend ReadOnly Property ColumnHeaders As GroupSequential.SheetData
-        Get
-            Return cPrg
-        End Get
-    End Property
-
-    Friend ReadOnly Property TtModel As GroupSequential.SheetData
-        Get
-            Return cPrg
-        End Get
-    End Property
 
 End Class
 
