@@ -276,9 +276,9 @@ Namespace FarPoint.Win.Spread
             Dim s As SheetView = ActiveSheet, r As Integer = s.ActiveRowIndex, c As Integer = s.ActiveColumnIndex
             If editBox IsNot Nothing Then
                 Select Case key
-                    Case Keys.Enter : EndEdit(True) : MoveTo(r + 1, c, False) : Return True
-                    Case Keys.Tab : EndEdit(True) : MoveTo(r, c + 1, False) : Return True
-                    Case Keys.Escape : EndEdit(False) : Return True
+                    Case Keys.Enter : Focus() : MoveTo(r + 1, c, False) : Return True
+                    Case Keys.Tab : Focus() : MoveTo(r, c + 1, False) : Return True
+                    Case Keys.Escape : EndEdit(False) : Focus() : Return True
                 End Select
                 Return MyBase.ProcessCmdKey(msg, keyData)
             End If
@@ -342,9 +342,11 @@ Namespace FarPoint.Win.Spread
                 s.SetValue(r, c, s.Columns(c).CellType.Parse(box.Text))
                 RaiseEvent CellChanged(Me, r, c)
             End If
-            Controls.Remove(box)
-            box.Dispose()
-            Focus()
+            box.Visible = False
+            BeginInvoke(New MethodInvoker(Sub()
+                                              Controls.Remove(box)
+                                              box.Dispose()
+                                          End Sub))
         End Sub
 
         Private Function SelectedBlock() As Rectangle
