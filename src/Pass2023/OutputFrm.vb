@@ -21,7 +21,7 @@ Public Class OutputFrm
     Private WithEvents BookmarkTree As New TreeView() With {.Dock = DockStyle.Left, .Width = 200, .HideSelection = False}
     Private ReadOnly BookmarkPanel As New Panel() With {.Dock = DockStyle.Fill}
     Private ReadOnly StatusLabel As New Label() With {.Dock = DockStyle.Bottom, .AutoSize = False, .Height = 20}
-    Friend Menu_Help As New ToolStripMenuItem()
+    Private ReadOnly Menu_Help As New ToolStripMenuItem()
     Friend Menu_Help_PurchaseInfo As New ToolStripMenuItem()
     Friend Menu_Help_DemoVideo As New ToolStripMenuItem()
     Friend Menu_Help_FeaturesVideo As New ToolStripMenuItem()
