@@ -1058,7 +1058,7 @@ Skip:
     ''' zero and 1 when they do not sum to zero. Empty text leaves the coefficients all zero and
     ''' sets no code.
     ''' </summary>
-    Private Sub ParseContrast(ByRef contrastText As String, ByRef meanCount As Double, ByRef coefficients() As Double, ByRef errorCode As Integer)
+    Public Sub ParseContrast(ByRef contrastText As String, ByRef meanCount As Double, ByRef coefficients() As Double, ByRef errorCode As Integer)
         'This sub changes the contrast string to a contrast vector
         Dim orthogonal(,) As Double
         Dim items() As String
