@@ -28,6 +28,7 @@ Partial Module BoundaryReport4
         Dim sorted1() As Double
         Dim sums1() As Double
         Dim sums2() As Double
+        Dim sumsDiff() As Double
         Dim sorted2() As Double
         Dim measure2() As Double
         Dim crossSum As Double
