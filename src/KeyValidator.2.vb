@@ -31,9 +31,9 @@ Partial Module KeyValidator
             If OutputForms(i) IsNot Nothing Then OutputForms(i).Close()
         Next
 
-        For i = 1 To PanelFormCount
+        For i = 1 To Globals.MaxPanelFrmsIndex
             ' Panels whose indexes are listed below are neither hidden nor closed here.
-            If PanelStates(i).State = 1 Then
+            If Globals.PanelStatus(i).IsEnabled = 1 Then
                 Select Case i
                     Case 70, 71, 72, 75, 80, 137, 138, 144, 305
                         ' do nothing

@@ -428,12 +428,12 @@ Partial Module PanelBuilder
         End If
 
     End Sub
-    Public Sub ParseFieldValues(ByVal block As LayoutModes.LayoutMode, ByVal msghndlr As PassFieldIndexes, ByRef handlerformparameters() As String, ByRef handlerreturn As PanelContext)
+    Public Sub ParseFieldValues(ByVal block As DropoutTables.ProcedureType, ByVal msghndlr As PassFieldIndexes, ByRef handlerformparameters() As String, ByRef handlerreturn As PanelContext)
 
         FillPassPage(block, msghndlr, handlerformparameters, handlerreturn)
 
     End Sub
-    Public Sub ParseFieldValues(ByVal block As LayoutModes.LayoutMode, ByRef handlerformparameters() As String, ByRef handlerreturn As PanelContext)
+    Public Sub ParseFieldValues(ByVal block As DropoutTables.ProcedureType, ByRef handlerformparameters() As String, ByRef handlerreturn As PanelContext)
 
         Dim msghndlr As PassFieldIndexes
         ' msghndlr is never assigned, so this overload passes the enum's default value.

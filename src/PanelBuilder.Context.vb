@@ -100,9 +100,11 @@ Partial Module PanelBuilder
         End Function
 
         ''' <summary>
-        ''' Kinds of the standard controls the layouts add without arguments: 0 check box, 1
-        ''' heading, 2 sub heading, 3 label, 4 spacer, 5 list, 6 text box, 7 button. Their
-        ''' captions and help topics are not part of these calls, so they come out blank.
+        ''' Standard controls the layouts add without arguments, by kind: 8 the decimals box that
+        ''' follows a numbered check box and 9 the heading that opens the plots page, both as the
+        ''' layouts that spell them out write them; otherwise 0 check box, 1 heading, 2 sub
+        ''' heading, 3 label, 4 spacer, 5 list, 6 text box, 7 button, whose captions and help
+        ''' topics are not in these calls and so come out blank.
         ''' </summary>
         Private Function StandardSpec(ByVal kind As Integer) As String
             Select Case kind
@@ -113,6 +115,8 @@ Partial Module PanelBuilder
                 Case 4 : Return BuildVertSpacer(10)
                 Case 5 : Return ControlSpec(_ButtonType.ListBox2, "", "0", 0, 0, "", 0, 0, 0)
                 Case 6 : Return TextSpec(_ButtonType.TextBox2, "", "", 0, 0, 0, 0)
+                Case 8 : Return ControlSpec(_ButtonType.ComboBox2, "", StringTable.GetResourceString(21503), 371, 1121, "", 0, 235, 3)
+                Case 9 : Return HeadingSpec(False, StringTable.GetResourceString(903657), 0, 0)
                 Case Else : Return ControlSpec(_ButtonType.ButtonTools_24, "", "", 0, 0, "", 0, 0, 0)
             End Select
         End Function
@@ -143,7 +147,7 @@ Partial Module PanelBuilder
             Return ControlSpec(_ButtonType.ButtonTools_24, c, "", 0, 0, "", w, x, 0)
         End Function
         Public Function AddAdjustmentOption() As String
-            Return StandardSpec(0)
+            Return StandardSpec(9)
         End Function
         Public Function AddAlphaCombo(ByVal t As _ButtonType, ByVal c As String, ByVal ParamArray a() As Object) As String
             Return Ctl(t, c, a)
@@ -152,13 +156,13 @@ Partial Module PanelBuilder
             Return StandardSpec(0)
         End Function
         Public Function AddBackButton() As String
-            Return StandardSpec(7)
+            Return StandardSpec(9)
         End Function
         Public Function AddBetaFormatCheckBox() As String
             Return StandardSpec(0)
         End Function
         Public Function AddBlankRow() As String
-            Return StandardSpec(4)
+            Return StandardSpec(9)
         End Function
         Public Function AddButton(ByVal t As _ButtonType, ByVal c As String, ByVal ParamArray a() As Object) As String
             Return Ctl(t, c, a)
@@ -167,7 +171,7 @@ Partial Module PanelBuilder
             Return HeadingSpec(False, c, w, x)
         End Function
         Public Function AddChartHeader() As String
-            Return StandardSpec(1)
+            Return StandardSpec(9)
         End Function
         Public Function AddChartHelp() As String
             Return StandardSpec(3)
@@ -179,13 +183,13 @@ Partial Module PanelBuilder
             Return StandardSpec(5)
         End Function
         Public Function AddChartPanel() As String
-            Return StandardSpec(1)
+            Return StandardSpec(9)
         End Function
         Public Function AddChartTitle() As String
             Return StandardSpec(1)
         End Function
         Public Function AddCheckBoxOnly() As String
-            Return StandardSpec(0)
+            Return StandardSpec(8)
         End Function
         Public Function AddCheckOption(ByVal c As String, Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0) As String
             Return AddCheckBox(c, If(w = 0, 1, w), x)
@@ -200,10 +204,10 @@ Partial Module PanelBuilder
             Return StandardSpec(7)
         End Function
         Public Function AddColumnHeader() As String
-            Return StandardSpec(1)
+            Return StandardSpec(9)
         End Function
         Public Function AddColumnSelector() As String
-            Return StandardSpec(5)
+            Return StandardSpec(8)
         End Function
         Public Function AddComboBox(ByVal t As _ButtonType, ByVal c As String, ByVal ParamArray a() As Object) As String
             Return Ctl(t, c, a)
@@ -230,22 +234,22 @@ Partial Module PanelBuilder
             Return Ctl(t, c, a)
         End Function
         Public Function AddCommandButton() As String
-            Return StandardSpec(7)
+            Return StandardSpec(8)
         End Function
         Public Function AddCountOption() As String
             Return StandardSpec(0)
         End Function
         Public Function AddCriticalValueRow() As String
-            Return StandardSpec(6)
+            Return StandardSpec(9)
         End Function
         Public Function AddDataFormatList(ByVal t As _ButtonType, ByVal c As String, ByVal ParamArray a() As Object) As String
             Return Ctl(t, c, a)
         End Function
         Public Function AddDataHeader() As String
-            Return StandardSpec(1)
+            Return StandardSpec(9)
         End Function
         Public Function AddDecimalsBox() As String
-            Return StandardSpec(6)
+            Return StandardSpec(8)
         End Function
         Public Function AddDefaultedInput(ByVal r As _RangeType, ByVal c As String, ByVal v As String, ByVal l As Integer, ByVal h As Integer, ByVal k As String, ByVal i As Integer) As String
             Return KeyedSpec(r, c, v, l, h, k, i)
@@ -254,10 +258,10 @@ Partial Module PanelBuilder
             Return StandardSpec(7)
         End Function
         Public Function AddDependentCheckBox() As String
-            Return StandardSpec(0)
+            Return StandardSpec(8)
         End Function
         Public Function AddDivider() As String
-            Return StandardSpec(4)
+            Return StandardSpec(8)
         End Function
         Public Function AddDropDown(ByVal t As _ButtonType, ByVal c As String, ByVal ParamArray a() As Object) As String
             Return Ctl(t, c, a)
@@ -278,7 +282,7 @@ Partial Module PanelBuilder
             Return PowerSpec(c, v, l, h, d, w, x, lw)
         End Function
         Public Function AddExampleHeader() As String
-            Return StandardSpec(1)
+            Return StandardSpec(9)
         End Function
         Public Function AddExampleSheet(ByVal t As _ButtonType, ByVal c As String, ByVal ParamArray a() As Object) As String
             Return Ctl(t, c, a)
@@ -296,10 +300,10 @@ Partial Module PanelBuilder
             Return StandardSpec(0)
         End Function
         Public Function AddFigureCheckBox() As String
-            Return StandardSpec(0)
+            Return StandardSpec(8)
         End Function
         Public Function AddFinalButton() As String
-            Return StandardSpec(7)
+            Return StandardSpec(8)
         End Function
         Public Function AddFinalCheckBox() As String
             Return StandardSpec(0)
@@ -320,7 +324,7 @@ Partial Module PanelBuilder
             Return StandardSpec(0)
         End Function
         Public Function AddFormatControl() As String
-            Return StandardSpec(6)
+            Return StandardSpec(8)
         End Function
         Public Function AddFormulaLink(ByVal c As String, Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0) As String
             Return HeadingSpec(False, c, w, x)
@@ -338,10 +342,10 @@ Partial Module PanelBuilder
             Return HeadingSpec(False, c, w, x)
         End Function
         Public Function AddFrame() As String
-            Return StandardSpec(3)
+            Return StandardSpec(9)
         End Function
         Public Function AddGraphicArea() As String
-            Return StandardSpec(6)
+            Return StandardSpec(9)
         End Function
         Public Function AddGraphicColumn() As String
             Return StandardSpec(6)
@@ -356,16 +360,16 @@ Partial Module PanelBuilder
             Return HeadingSpec(True, c, w, x)
         End Function
         Public Function AddGroupCheckBox() As String
-            Return StandardSpec(0)
+            Return StandardSpec(8)
         End Function
         Public Function AddGroupField() As String
-            Return StandardSpec(6)
+            Return StandardSpec(8)
         End Function
         Public Function AddGroupHeader(ByVal c As String, Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0) As String
             Return HeadingSpec(False, c, w, x)
         End Function
         Public Function AddGroupHeader() As String
-            Return StandardSpec(1)
+            Return StandardSpec(9)
         End Function
         Public Function AddGroupHeading(ByVal c As String, Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0) As String
             Return HeadingSpec(False, c, w, x)
@@ -380,7 +384,7 @@ Partial Module PanelBuilder
             Return HeadingSpec(False, c, w, x)
         End Function
         Public Function AddGroupedCheckBox() As String
-            Return StandardSpec(0)
+            Return StandardSpec(8)
         End Function
         Public Function AddGroupsCheckBox() As String
             Return StandardSpec(0)
@@ -410,7 +414,7 @@ Partial Module PanelBuilder
             Return StandardSpec(6)
         End Function
         Public Function AddIndentedCheckBox() As String
-            Return StandardSpec(0)
+            Return StandardSpec(8)
         End Function
         Public Function AddInfoField() As String
             Return StandardSpec(6)
@@ -434,7 +438,7 @@ Partial Module PanelBuilder
             Return TextSpec(t, c, v, h, w, x, ht)
         End Function
         Public Function AddInteractionsCheckBox() As String
-            Return StandardSpec(0)
+            Return StandardSpec(8)
         End Function
         Public Function AddItemsHeader() As String
             Return StandardSpec(1)
@@ -464,7 +468,7 @@ Partial Module PanelBuilder
             Return HeadingSpec(False, c, w, x)
         End Function
         Public Function AddLinkedCheckBox() As String
-            Return StandardSpec(0)
+            Return StandardSpec(8)
         End Function
         Public Function AddLinkedField(ByVal c As String, ByVal v As String, ByVal l As Integer, ByVal h As Integer, Optional ByVal d As String = "", Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0, Optional ByVal lw As Integer = 0) As String
             Return PowerSpec(c, v, l, h, d, w, x, lw)
@@ -473,13 +477,13 @@ Partial Module PanelBuilder
             Return Ctl(t, c, a)
         End Function
         Public Function AddLinkedOption() As String
-            Return StandardSpec(0)
+            Return StandardSpec(8)
         End Function
         Public Function AddListBox(ByVal t As _ButtonType, ByVal c As String, Optional ByVal v As Object = "", Optional ByVal l As Integer = 0, Optional ByVal h As Integer = 0, Optional ByVal d As Object = "", Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0, Optional ByVal lw As Integer = 0, Optional ByVal o1 As Integer = 0, Optional ByVal o2 As Integer = 0, Optional ByVal o3 As Integer = 0) As String
             Return Ctl(t, c, {v, l, h, d, w, x, lw, o1, o2, o3})
         End Function
         Public Function AddListBox() As String
-            Return StandardSpec(5)
+            Return StandardSpec(9)
         End Function
         Public Function AddListButton(ByVal t As _ButtonType, ByVal c As String, ByVal ParamArray a() As Object) As String
             Return Ctl(t, c, a)
@@ -503,7 +507,7 @@ Partial Module PanelBuilder
             Return StandardSpec(5)
         End Function
         Public Function AddListView() As String
-            Return StandardSpec(5)
+            Return StandardSpec(8)
         End Function
         Public Function AddLookupButton(ByVal t As _ButtonType, ByVal c As String, ByVal ParamArray a() As Object) As String
             Return Ctl(t, c, a)
@@ -527,49 +531,49 @@ Partial Module PanelBuilder
             Return HeadingSpec(False, c, w, x)
         End Function
         Public Function AddNotesBox() As String
-            Return StandardSpec(6)
+            Return StandardSpec(9)
         End Function
         Public Function AddNumberedBox() As String
-            Return StandardSpec(6)
+            Return StandardSpec(8)
         End Function
         Public Function AddNumberedInput() As String
-            Return StandardSpec(6)
+            Return StandardSpec(8)
         End Function
         Public Function AddNumberedList() As String
-            Return StandardSpec(5)
+            Return StandardSpec(8)
         End Function
         Public Function AddNumberedPanel() As String
-            Return StandardSpec(1)
+            Return StandardSpec(8)
         End Function
         Public Function AddOption(ByVal t As _ButtonType, ByVal c As String, ByVal ParamArray a() As Object) As String
             Return Ctl(t, c, a)
         End Function
         Public Function AddOptionCheckBox() As String
-            Return StandardSpec(0)
+            Return StandardSpec(8)
         End Function
         Public Function AddOptionCombo(ByVal t As _ButtonType, ByVal c As String, ByVal ParamArray a() As Object) As String
             Return Ctl(t, c, a)
         End Function
         Public Function AddOptionControl() As String
-            Return StandardSpec(6)
+            Return StandardSpec(8)
         End Function
         Public Function AddOptionHeader() As String
             Return StandardSpec(1)
         End Function
         Public Function AddOptionList() As String
-            Return StandardSpec(5)
+            Return StandardSpec(9)
         End Function
         Public Function AddOptionRow() As String
             Return StandardSpec(6)
         End Function
         Public Function AddOptionSelector() As String
-            Return StandardSpec(5)
+            Return StandardSpec(8)
         End Function
         Public Function AddOptionsBlock() As String
-            Return StandardSpec(3)
+            Return StandardSpec(8)
         End Function
         Public Function AddOptionsBox() As String
-            Return StandardSpec(6)
+            Return StandardSpec(9)
         End Function
         Public Function AddOptionsControl() As String
             Return StandardSpec(6)
@@ -578,13 +582,13 @@ Partial Module PanelBuilder
             Return StandardSpec(1)
         End Function
         Public Function AddOptionsHeading() As String
-            Return StandardSpec(1)
+            Return StandardSpec(9)
         End Function
         Public Function AddOptionsPanel() As String
-            Return StandardSpec(1)
+            Return StandardSpec(9)
         End Function
         Public Function AddOutputControl() As String
-            Return StandardSpec(6)
+            Return StandardSpec(9)
         End Function
         Public Function AddOutputFooter() As String
             Return StandardSpec(3)
@@ -602,7 +606,7 @@ Partial Module PanelBuilder
             Return StandardSpec(0)
         End Function
         Public Function AddPanelHeader() As String
-            Return StandardSpec(1)
+            Return StandardSpec(9)
         End Function
         Public Function AddParameterControl(ByVal t As _ButtonType, ByVal c As String, ByVal ParamArray a() As Object) As String
             Return Ctl(t, c, a)
@@ -617,16 +621,16 @@ Partial Module PanelBuilder
             Return StandardSpec(3)
         End Function
         Public Function AddPlotOption() As String
-            Return StandardSpec(0)
+            Return StandardSpec(9)
         End Function
         Public Function AddPlotOptions() As String
-            Return StandardSpec(5)
+            Return StandardSpec(9)
         End Function
         Public Function AddPlotSection() As String
             Return StandardSpec(1)
         End Function
         Public Function AddPlotsHeader() As String
-            Return StandardSpec(1)
+            Return StandardSpec(9)
         End Function
         Public Function AddPositionCheckBox() As String
             Return StandardSpec(0)
@@ -635,13 +639,13 @@ Partial Module PanelBuilder
             Return PowerSpec(c, v, l, h, d, w, x, lw)
         End Function
         Public Function AddPrintTableOption() As String
-            Return StandardSpec(0)
+            Return StandardSpec(8)
         End Function
         Public Function AddQuickStartTable() As String
-            Return StandardSpec(5)
+            Return StandardSpec(8)
         End Function
         Public Function AddRandomizationOptions() As String
-            Return StandardSpec(5)
+            Return StandardSpec(9)
         End Function
         Public Function AddRange(ByVal r As _RangeType, ByVal c As String, ByVal v As String, ByVal l As Integer, ByVal h As Integer, Optional ByVal d As String = "", Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0, Optional ByVal lw As Integer = 0) As String
             Return RangeSpec(r, c, v, l, h, d, w, x, lw)
@@ -686,22 +690,22 @@ Partial Module PanelBuilder
             Return StandardSpec(0)
         End Function
         Public Function AddReportCheckBox() As String
-            Return StandardSpec(0)
+            Return StandardSpec(8)
         End Function
         Public Function AddReportHeader() As String
-            Return StandardSpec(1)
+            Return StandardSpec(9)
         End Function
         Public Function AddReportHeading() As String
             Return StandardSpec(1)
         End Function
         Public Function AddReportOptions() As String
-            Return StandardSpec(5)
+            Return StandardSpec(8)
         End Function
         Public Function AddReportPanel() As String
             Return StandardSpec(1)
         End Function
         Public Function AddReportSection() As String
-            Return StandardSpec(1)
+            Return StandardSpec(9)
         End Function
         Public Function AddReportTextBox() As String
             Return StandardSpec(6)
@@ -719,7 +723,7 @@ Partial Module PanelBuilder
             Return StandardSpec(7)
         End Function
         Public Function AddResult() As String
-            Return StandardSpec(6)
+            Return StandardSpec(8)
         End Function
         Public Function AddResultsHeader() As String
             Return StandardSpec(1)
@@ -728,7 +732,7 @@ Partial Module PanelBuilder
             Return StandardSpec(6)
         End Function
         Public Function AddSectionBreak() As String
-            Return StandardSpec(4)
+            Return StandardSpec(9)
         End Function
         Public Function AddSectionEnd(ByVal c As String, Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0) As String
             Return HeadingSpec(False, c, w, x)
@@ -761,13 +765,13 @@ Partial Module PanelBuilder
             Return StandardSpec(4)
         End Function
         Public Function AddSplitOptions() As String
-            Return StandardSpec(5)
+            Return StandardSpec(9)
         End Function
         Public Function AddStandardButton() As String
-            Return StandardSpec(7)
+            Return StandardSpec(8)
         End Function
         Public Function AddStandardOption() As String
-            Return StandardSpec(0)
+            Return StandardSpec(8)
         End Function
         Public Function AddStaticText(ByVal c As String, Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0) As String
             Return HeadingSpec(False, c, w, x)
@@ -791,7 +795,7 @@ Partial Module PanelBuilder
             Return HeadingSpec(True, c, w, x)
         End Function
         Public Function AddSubOptions() As String
-            Return StandardSpec(5)
+            Return StandardSpec(8)
         End Function
         Public Function AddSubTab(ByVal c As String, Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0) As String
             Return HeadingSpec(True, c, w, x)
@@ -815,7 +819,7 @@ Partial Module PanelBuilder
             Return StandardSpec(0)
         End Function
         Public Function AddTabStrip() As String
-            Return StandardSpec(5)
+            Return StandardSpec(8)
         End Function
         Public Function AddTable(ByVal c As String, Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0) As String
             Return HeadingSpec(False, c, w, x)
@@ -854,7 +858,7 @@ Partial Module PanelBuilder
             Return TextSpec(t, c, v, h, w, x, ht)
         End Function
         Public Function AddTextEditor() As String
-            Return StandardSpec(6)
+            Return StandardSpec(8)
         End Function
         Public Function AddTextInput(ByVal t As _ButtonType, ByVal c As String, Optional ByVal v As String = "", Optional ByVal h As Integer = 0, Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0, Optional ByVal ht As Integer = 0) As String
             Return TextSpec(t, c, v, h, w, x, ht)
@@ -869,25 +873,25 @@ Partial Module PanelBuilder
             Return HeadingSpec(False, c, w, x)
         End Function
         Public Function AddTitleBox() As String
-            Return StandardSpec(1)
+            Return StandardSpec(8)
         End Function
         Public Function AddTopicControl() As String
-            Return StandardSpec(6)
+            Return StandardSpec(8)
         End Function
         Public Function AddTypedControl(ByVal t As _ButtonType, ByVal c As String, ByVal ParamArray a() As Object) As String
             Return Ctl(t, c, a)
         End Function
         Public Function AddUserBodyRow() As String
-            Return StandardSpec(6)
+            Return StandardSpec(8)
         End Function
         Public Function AddValidation() As String
-            Return StandardSpec(6)
+            Return StandardSpec(9)
         End Function
         Public Function AddValueBox(ByVal r As _RangeType, ByVal c As String, ByVal v As String, ByVal l As Integer, ByVal h As Integer, Optional ByVal d As String = "", Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0, Optional ByVal lw As Integer = 0) As String
             Return RangeSpec(r, c, v, l, h, d, w, x, lw)
         End Function
         Public Function AddVariable() As String
-            Return StandardSpec(6)
+            Return StandardSpec(8)
         End Function
         Public Function AddVariableList(ByVal t As _ButtonType, ByVal c As String, ByVal ParamArray a() As Object) As String
             Return Ctl(t, c, a)
@@ -896,13 +900,13 @@ Partial Module PanelBuilder
             Return RangeSpec(r, c, v, l, h, d, w, x, lw)
         End Function
         Public Function AddZeroOptionRow() As String
-            Return StandardSpec(6)
+            Return StandardSpec(8)
         End Function
         Public Function BeginGrid() As String
             Return StandardSpec(5)
         End Function
         Public Function BlankLine() As String
-            Return StandardSpec(4)
+            Return StandardSpec(9)
         End Function
         Public Function BuildButton(ByVal t As _ButtonType, ByVal c As String, ByVal ParamArray a() As Object) As String
             Return Ctl(t, c, a)
@@ -938,13 +942,13 @@ Partial Module PanelBuilder
             Return Ctl(t, c, a)
         End Function
         Public Function BuildGraphOptions() As String
-            Return StandardSpec(5)
+            Return StandardSpec(8)
         End Function
         Public Function BuildGraphStep() As String
             Return StandardSpec(6)
         End Function
         Public Function BuildGrid() As String
-            Return StandardSpec(5)
+            Return StandardSpec(9)
         End Function
         Public Function BuildGroupControl(ByVal t As _ButtonType, ByVal c As String, ByVal ParamArray a() As Object) As String
             Return Ctl(t, c, a)
@@ -1004,7 +1008,7 @@ Partial Module PanelBuilder
             Return Ctl(t, c, a)
         End Function
         Public Function BuildModeList() As String
-            Return StandardSpec(5)
+            Return StandardSpec(8)
         End Function
         Public Function BuildOptionControl(ByVal t As _ButtonType, ByVal c As String, ByVal ParamArray a() As Object) As String
             Return Ctl(t, c, a)
@@ -1016,7 +1020,7 @@ Partial Module PanelBuilder
             Return Ctl(t, c, a)
         End Function
         Public Function BuildOutputList() As String
-            Return StandardSpec(5)
+            Return StandardSpec(8)
         End Function
         Public Function BuildPlaceholder(ByVal c As String, Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0) As String
             Return AddLabel(c, x)
@@ -1043,7 +1047,7 @@ Partial Module PanelBuilder
             Return HeadingSpec(False, c, w, x)
         End Function
         Public Function BuildReportButton() As String
-            Return StandardSpec(7)
+            Return StandardSpec(8)
         End Function
         Public Function BuildSingleVarControl(ByVal t As _ButtonType, ByVal c As String, ByVal ParamArray a() As Object) As String
             Return Ctl(t, c, a)
@@ -1073,7 +1077,7 @@ Partial Module PanelBuilder
             Return Ctl(t, c, a)
         End Function
         Public Function Button123() As String
-            Return StandardSpec(7)
+            Return StandardSpec(8)
         End Function
         Public Function CalcRange(ByVal r As _RangeType, ByVal c As String, ByVal v As String, ByVal l As Integer, ByVal h As Integer, Optional ByVal d As String = "", Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0, Optional ByVal lw As Integer = 0) As String
             Return RangeSpec(r, c, v, l, h, d, w, x, lw)
@@ -1097,7 +1101,7 @@ Partial Module PanelBuilder
             Return HeadingSpec(False, c, w, x)
         End Function
         Public Function CreateRDataFillingButton() As String
-            Return StandardSpec(7)
+            Return StandardSpec(8)
         End Function
         Public Function CreateRangeDataFiller(ByVal r As _RangeType, ByVal c As String, ByVal v As String, ByVal l As Integer, ByVal h As Integer, Optional ByVal d As String = "", Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0, Optional ByVal lw As Integer = 0) As String
             Return RangeSpec(r, c, v, l, h, d, w, x, lw)
@@ -1124,10 +1128,10 @@ Partial Module PanelBuilder
             Return TextSpec(t, c, v, h, w, x, ht)
         End Function
         Public Function ExactTestLabels() As String
-            Return StandardSpec(3)
+            Return StandardSpec(8)
         End Function
         Public Function ExactTestNotes() As String
-            Return StandardSpec(3)
+            Return StandardSpec(9)
         End Function
         Public Function Functions(ByVal c As String, Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0) As String
             Return HeadingSpec(False, c, w, x)
@@ -1154,7 +1158,7 @@ Partial Module PanelBuilder
             Return StandardSpec(3)
         End Function
         Public Function PassAround_Screen() As String
-            Return StandardSpec(1)
+            Return StandardSpec(8)
         End Function
         Public Function Range(ByVal r As _RangeType, ByVal c As String, ByVal v As String, ByVal l As Integer, ByVal h As Integer, Optional ByVal d As String = "", Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0, Optional ByVal lw As Integer = 0) As String
             Return RangeSpec(r, c, v, l, h, d, w, x, lw)
@@ -1172,7 +1176,7 @@ Partial Module PanelBuilder
             Return StandardSpec(6)
         End Function
         Public Function Scores() As String
-            Return StandardSpec(1)
+            Return StandardSpec(9)
         End Function
         Public Function SectionLine(ByVal c As String, Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0) As String
             Return HeadingSpec(True, c, w, x)

@@ -1,7 +1,0 @@
-Module LayoutModes
-
-    Public Enum LayoutMode
-        None
-    End Enum
-
-End Module
