@@ -372,6 +372,7 @@ Partial Module PanelBuilder
     Public Enum FieldScope
         Disabled = 0
         Enabled = 1
+        AllFields = Disabled
     End Enum
 
 

@@ -9,8 +9,7 @@ Partial Module PanelBuilder
         ''' item ordinal, type, page, top, left edge, height, label width and box width, help tag
         ''' and default value (fields 1 to 9). List and range types go on with the list number,
         ''' caption, child definition and range options; type 45 puts its caption in 12 and 13
-        ''' after the marker in 11; text types carry the caption and definition in 10 and 11; spin
-        ''' boxes their limits in 11 to 14. A zero left, box width or label width takes BaseTop,
+        ''' after the marker in 11; text types carry the caption and definition in 10 and 11. A zero left, box width or label width takes BaseTop,
         ''' MarginRight or OffsetBase.
         ''' </summary>
         Public Function BuildControlString(ByVal buttonType As _ButtonType, ByVal caption As String, ByVal value As String, ByVal listId As Integer, ByVal helpId As Integer, ByVal definition As String, ByVal boxWidth As Integer, ByVal left As Integer, ByVal labelWidth As Integer, ByVal forcedTop As Integer, ByVal extraSpace As Integer, ByVal sectionSpace As Integer, ByVal rangeType As _RangeType, ByVal minValue As Double, ByVal maxValue As Double) As String
@@ -26,10 +25,6 @@ Partial Module PanelBuilder
             Select Case CInt(buttonType)
                 Case 45
                     f.AddRange({CStr(listId), StringTable.GetResourceString(311967), caption, caption, definition, options})
-                Case 7
-                    f.AddRange({caption, "0", CStr(listId), "1", CStr(If(labelWidth <> 0, labelWidth, OffsetBase)), definition})
-                Case 13
-                    f.AddRange({caption, "", "0", "", "", "", definition})
                 Case 0, 2, 3, 5, 8 To 12, 15, 30 To 33, 49
                     f.AddRange({caption, definition})
                 Case 6, 24, 46 To 48, 50, 60, 61, 72 To 74

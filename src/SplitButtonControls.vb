@@ -121,7 +121,8 @@ Namespace Global.SplitButtonControls
 
     ''' <summary>
     ''' Settings and cells of the gallery a SplitButton or DropDownButton drops down. Cells are
-    ''' numbered from 1; setting ButtonCount resizes B keeping the cells already filled.
+    ''' numbered from 1; setting ButtonCount resizes B, keeping the cells already filled, with one
+    ''' spare slot after the last (the icon loops run from 0 to the count and write slot i + 1).
     ''' </summary>
     Public Class DropDownWidget
         Public B() As GalleryItem
@@ -159,7 +160,7 @@ Namespace Global.SplitButtonControls
             End Get
             Set(ByVal value As Integer)
                 _buttonCount = Math.Max(0, value)
-                ReDim Preserve B(_buttonCount)
+                ReDim Preserve B(_buttonCount + 1)
             End Set
         End Property
 

@@ -255,6 +255,10 @@ Public Class PanelFrm
         For i As Integer = 1 To NumFields
             If FieldLines(i).Type >= 0 AndAlso FieldLines(i).Page >= 0 Then AddFieldControls(i)
         Next
+        ' A page is named by its first heading.
+        For i As Integer = NumFields To 1 Step -1
+            If FieldLines(i).Page >= 0 AndAlso FieldLines(i).NumControls > 0 AndAlso FieldLines(i).ControlType(1) = 12 AndAlso FieldLines(i).LblCaptionOut <> "" Then Tabs.TabPages(FieldLines(i).Page).Text = FieldLines(i).LblCaptionOut
+        Next
         ResumeLayout()
 
         PanelBuilder.PopulateControls(FieldLines, NumFields, Me)
@@ -289,7 +293,7 @@ Public Class PanelFrm
                         Combobox1.Add(i, combo)
                         AddHandler combo.SelectedIndexChanged, Sub() FieldEdited(i, If(combo.DropDownStyle = ComboBoxStyle.DropDownList, CObj(combo.SelectedIndex), combo.Text))
                         AddHandler combo.TextChanged, Sub() If combo.DropDownStyle <> ComboBoxStyle.DropDownList Then FieldEdited(i, combo.Text)
-                        AddHandler combo.Leave, Sub() PanelBuilder.MarkFieldValidity(combo, FieldLines(i), ProcIdNum)
+                        AddHandler combo.Leave, Sub() If CheckedType(i) Then PanelBuilder.MarkFieldValidity(combo, FieldLines(i), ProcIdNum)
                         c = combo
                     Case 2, 4, 5, 7, 8, 19
                         Dim box As New TextBox()
@@ -300,7 +304,7 @@ Public Class PanelFrm
                         End If
                         Textbox1.Add(i, box)
                         AddHandler box.TextChanged, Sub() FieldEdited(i, box.Text)
-                        AddHandler box.Leave, Sub() PanelBuilder.MarkFieldValidity(box, FieldLines(i), ProcIdNum)
+                        AddHandler box.Leave, Sub() If CheckedType(i) Then PanelBuilder.MarkFieldValidity(box, FieldLines(i), ProcIdNum)
                         c = box
                     Case 3
                         Dim check As New CheckBox() With {.Text = caption, .AutoSize = True, .Location = New Point(x, y)}
@@ -355,6 +359,14 @@ Public Class PanelFrm
             If .Type = 48 Then RTable1ColumnObjTypeIndex = i
         End With
     End Sub
+
+    ''' <summary>The entry types whose text is checked, as PanelBuilder.ValidateSectionFields checks them.</summary>
+    Private Function CheckedType(ByVal i As Integer) As Boolean
+        Select Case FieldLines(i).Type
+            Case 43, 44, 45, 80, 83, 81, 82 : Return True
+            Case Else : Return False
+        End Select
+    End Function
 
     Private Function MakeLabel(ByVal i As Integer, ByVal caption As String, ByVal x As Integer, ByVal y As Integer, ByVal width As Integer) As Label
         Dim label As New Label() With {.Text = caption, .Location = New Point(x, y), .AutoSize = width <= 0}
