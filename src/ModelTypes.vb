@@ -106,12 +106,15 @@ Module ModelTypes
     <Serializable()> Public Structure MLFTestType
         Dim DenDF As Double
         Dim ProbLevel As Double
+        Dim NumDF As Double
+        Dim Value As Double
     End Structure
 
     <Serializable()> Public Structure MLLsType
         Dim Alpha As Double
         Dim Label As String
         Dim Mean As Double
+        Dim SE As Double
     End Structure
 
     <Serializable()> Public Structure MLTestInfoType
