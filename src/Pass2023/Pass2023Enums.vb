@@ -3,33 +3,33 @@ Namespace Global.Pass2023
 Public Module Enums
 
     Public Enum ProcId
-        P157_MultComp
-        P185_WilliamsTest
+        P157_MultComp = 157
+        P185_WilliamsTest = 185
     End Enum
 
     Public Enum _AltHypo
-        Equivalence
-        OneSidedLeft
-        OneSidedRight
-        TwoSided
+        OneSidedRight = 1
+        OneSidedLeft = 2
+        TwoSided = 3
+        Equivalence = 4
     End Enum
 
     Public Enum _AltHypo2
-        OneSided
-        TwoSided
+        OneSided = 1
+        TwoSided = 2
     End Enum
 
     Public Enum _AltHypoDirection2
-        Down
-        Equivalence
-        TwoSided
-        Up
-        UpAndDown
+        Up = 1
+        Down = 2
+        TwoSided = 3
+        UpAndDown = 4
+        Equivalence = 5
     End Enum
 
     Public Enum _AltHypoDirection3
-        HigherBetter
-        HigherWorse
+        HigherBetter = 1
+        HigherWorse = 2
     End Enum
 
     Public Enum _ButtonType
@@ -42,7 +42,7 @@ Public Module Enums
         ButtonSpreadSheet_48 = 48
         ButtonTools_24 = 24
         CheckBox_2 = 2
-        ComboBox2
+        ComboBox2 = 3
         ComboMultValKM_83 = 83
         ComboMultVal_80 = 80
         ComboMultVal_Indexed_83 = 83
@@ -55,15 +55,15 @@ Public Module Enums
         HeadingPanel_36 = 36
         LabelTitle_72 = 72
         Label_6 = 6
-        ListBox2
+        ListBox2 = 4
         List_40 = 40
         List_42 = 42
-        MultiLineTextBox
+        MultiLineTextBox = 8
         RadioButton_25 = 25
         SolveForList_70 = 70
         Spin_7 = 7
         SubHeadingPanel_71 = 71
-        TextBox2
+        TextBox2 = 1
         TextBoxDataBaseName_32 = 32
         TextBoxScro1l_33 = 33
         TextBoxSingleVar_13 = 13
@@ -75,8 +75,42 @@ Public Module Enums
         VertSpacer_73 = 73
     End Enum
 
+    Public Enum ComponentKind
+        ImComponent = 0
+        MmComponent = 1
+        MIX = 2
+    End Enum
+
+    Public Enum FormOpenedorClosed
+        Closed = 0
+        Opened = 1
+    End Enum
+
     Public Enum _FormType
         ScatterPlot3DFrm
+    End Enum
+
+    Public Enum _GSample
+        AHWithNullSuccess = 1
+        SelHighWithNullSuccess = 2
+        SelLowWithNullSuccess = 3
+        AHWithExcludedSuccess = 4
+        SelHighAHexcSucc = 5
+        SelLowAHexcSucc = 6
+        SelHighWSExclSucc = 7
+        SelHighAHexcSelHigh = 8
+        SelLowAHexcSelLow = 9
+    End Enum
+
+    Public Enum _Justification
+        Center = 1
+        Right = 2
+    End Enum
+
+    Public Enum _ListInType
+        List = 0
+        Range = 1
+        Sequence = 2
     End Enum
 
     Public Enum _LRType
@@ -88,13 +122,13 @@ Public Module Enums
     End Enum
 
     Public Enum _PanelControlType
+        NoSet = 0
         CheckBox
         ComboBox
         Heading
         Label
         Label_Title
         MultValTextBox
-        NoSet
         PlotButton
         RadioButton
         SolveForSection
@@ -105,34 +139,44 @@ Public Module Enums
     End Enum
 
     Public Enum _ParmEntryType
+        Unknown = 0
         List
         Series
         [Single]
         Spreadsheet
         [Text]
         TextList
-        Unknown
     End Enum
 
     Public Enum _ParmType
-        Diff
-        Prop
-        Ratio
+        Prop = 0
+        Diff = 1
+        Ratio = 2
+        [OR] = 3
     End Enum
 
     Public Enum _PlotDataInputType
-        CategoricalGroups
-        Regular
+        Regular = 0
         TwoSample
         TwoSampleOld
+        CategoricalGroups
     End Enum
 
     Public Enum _Precision
-        [Double]
-        [Single]
+        [Single] = 0
+        [Double] = 1
+    End Enum
+
+    Public Enum _ProcedureNames_PASS2023
+        _ComparisonOtherGroup = 534
+        _ComparisonOtherGroupSignUnknown = 535
+        _ComparisonOtherGroupMedDurUnknown = 536
+        _ComparisonOtherGroupSignUnknownMedDurUnknown = 537
+        _ComparisonOtherGroupMedVarUnknown = 538
     End Enum
 
     Public Enum _RangeType
+        Unbounded
         AUC
         Alpha
         Alpha_LTE1
@@ -308,7 +352,6 @@ Public Module Enums
         Times_FollowUp
         Times_FollowUpCR
         Times_Total_Int
-        Unbounded
         Unbounded_0top4
         Unbounded_LL
         Unbounded_Not0
@@ -319,9 +362,9 @@ Public Module Enums
     End Enum
 
     Public Enum _SampleSizeType
-        N1andN2
-        N1andR
-        NandPercent
+        N1andN2 = 0
+        N1andR = 1
+        NandPercent = 2
     End Enum
 
     Public Enum _Search
@@ -355,13 +398,13 @@ Public Module Enums
     End Enum
 
     Public Enum _UseRType
-        N2
-        R
+        N2 = 0
+        R = 1
     End Enum
 
     Public Enum _YesNo
-        No2
-        Yes
+        No2 = 0
+        Yes = 1
     End Enum
 
 End Module
