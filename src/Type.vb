@@ -456,6 +456,13 @@ Module WinRatioTypes
         Dim GroupCounts() As Integer
         Dim FirstGrpInSet() As Integer
         Dim SetLab() As String
+        Dim N As Double
+        Dim SD As Double
+        Dim Ni() As Double
+        Dim Nc() As Double
+        Dim P() As Double
+        Dim Gcnt() As Integer
+        Dim SDi() As Double
         ''' <summary>
         ''' Every array copied here holds Double, Integer or String, so Array.Clone yields arrays
         ''' whose contents cannot be altered through the source.
@@ -572,6 +579,13 @@ Module WinRatioTypes
             If Pevi IsNot Nothing Then
                 Result.Pevi = CType(Pevi.Clone(), Double())
             End If
+            Result.N = N
+            Result.SD = SD
+            If Ni IsNot Nothing Then Result.Ni = CType(Ni.Clone(), Double())
+            If Nc IsNot Nothing Then Result.Nc = CType(Nc.Clone(), Double())
+            If P IsNot Nothing Then Result.P = CType(P.Clone(), Double())
+            If Gcnt IsNot Nothing Then Result.Gcnt = CType(Gcnt.Clone(), Integer())
+            If SDi IsNot Nothing Then Result.SDi = CType(SDi.Clone(), Double())
             Return Result
         End Function
     End Structure
@@ -584,7 +598,7 @@ Module WinRatioTypes
     Public Structure MALoopParmsType
         Dim Lower As Double
         Dim Upper As Double
-        Dim Iteration As Integer
+        Dim iter As Integer
         Dim Finish As Integer
         Dim LogicType As Integer
         Dim ParmDbl As Double
@@ -593,7 +607,7 @@ Module WinRatioTypes
         Dim MinPower As Double
         Dim TrialNt As Double
         ''' <summary>
-        ''' Resets Lower, Upper, Iteration, Finish, LogicType, Old1, Old2 and TrialNt. ParmDbl and
+        ''' Resets Lower, Upper, iter, Finish, LogicType, Old1, Old2 and TrialNt. ParmDbl and
         ''' MinPower are left as they are: 0 on a new record, their last values on a reused one.
         ''' </summary>
         Public Sub InitDefaults()
@@ -601,7 +615,7 @@ Module WinRatioTypes
             ' Reads Globals.MaxIterations2 once, when InitDefaults runs; a later change to that
             ' global does not reach this record until InitDefaults is called again.
             Upper = Globals.MaxIterations2
-            Iteration = 0
+            iter = 0
             Finish = 0
             LogicType = 2
             ' -1.7E+308 lies just above the most negative finite Double (about -1.797E+308), so
@@ -2136,6 +2150,7 @@ Module WinRatioTypes
         Dim DecimalSD As Integer
         Dim C As PanelObjects.PassChartType
         Dim P As PanelObjects.PassPlotType
+        Dim T() As Prop1TestType
     End Structure
 
     ''' <summary>
@@ -3479,6 +3494,13 @@ Module WinRatioTypes
         Dim UpperRejectCount As Double
         Dim Tests() As Prop1TestType
         Dim V As Double
+        Dim N As Double
+        Dim P0 As Double
+        Dim P1 As Double
+        Dim R0 As Double
+        Dim R01 As Double
+        Dim R02 As Double
+        Dim T() As Prop1TestType
     End Structure
 
     <Serializable()>
@@ -4592,6 +4614,7 @@ Module WinRatioTypes
         Dim SmFlag As Integer
         Dim SolveFor As Integer
         Dim Statement As Integer
+        Dim SR As RM1WaySRType
     End Structure
 
     <Serializable()>
@@ -4616,6 +4639,13 @@ Module WinRatioTypes
         Dim Coef() As Double
         Dim RhoType As Integer
         Dim TestType As Integer
+        Dim M As Integer
+        Dim N As Double
+        Dim S As Double
+        Dim H As Double
+        Dim Rho As Double
+        Dim CU As Double
+        Dim CVC As Double
     End Structure
 
     <Serializable()>
