@@ -500,6 +500,7 @@ Module ConfidenceCalculator
         '  Level 0 Response
         Dim ChartType As PanelObjects.PassChartType 'Not output to Quanto file
         Dim PlotType As PanelObjects.PassPlotType 'Not output to Quanto file
+        Dim EqualVariance As Integer
     End Structure
 
 
@@ -509,6 +510,9 @@ Module ConfidenceCalculator
         Dim Midpoint As Double
         Dim UpperBound As Double
         Dim StandardError As Double
+        Dim Value As Double
+        Dim LowerLimit As Double
+        Dim UpperLimit As Double
     End Structure
 
     ''' <summary>
@@ -594,6 +598,47 @@ Module ConfidenceCalculator
         '  Level 0 Response
         Dim ChartType As PanelObjects.PassChartType 'Not output to Quanto file
         Dim PlotType As PanelObjects.PassPlotType 'Not output to Quanto file
+        Dim PlotData As PanelObjects.PassPlotType
+        Dim ChartData As PanelObjects.PassChartType
+        Dim It As Integer
+        Dim TestID As Integer
+        Dim SetupType As Integer
+        Dim ParameterType As Pass2023.Enums._ParmType
+        Dim IntervalType As Integer
+        Dim CIMethod As Integer
+        Dim EqualVariances As Integer
+        Dim MinimumRegressionOrder As Integer
+        Dim MaximumRegressionOrder As Integer
+        Dim BetaTypeIndex As Integer
+        Dim SampleSizeType As Integer
+        Dim NumVars As Integer
+        Dim NumBetas As Integer
+        Dim NRange As Integer
+        Dim jStartAxes As Integer
+        Dim iCalcNLimits As Integer
+        Dim IncludeTypeOfLine As Integer
+        Dim iXAxisParm As Integer
+        Dim iLegendParm As Integer
+        Dim SigFmt As Integer
+        Dim SigEpsFmt As Integer
+        Dim RhoFmt As Integer
+        Dim NFmt As Integer
+        Dim NStopFmt As Integer
+        Dim NRegFmt As Integer
+        Dim RatioFmt As Integer
+        Dim NsType As Integer
+        Dim BetaiType As Integer
+        Dim Beta_BetaiType As Integer
+        Dim N_NiType As Integer
+        Dim RType As Integer
+        Dim AlternativeHypothesis As String
+        Dim SigmaType As String
+        Dim BetaType As String
+        Dim NStopTitle As String
+        Dim SubNStopTitle As String
+        Dim HypothesisTestingTitle As String
+        Dim BetaTestingTitle As String
+        Dim RTestingTitle As String
     End Structure
 
 End Module

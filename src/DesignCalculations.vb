@@ -249,6 +249,11 @@ Module DesignCalculations
         Dim UseR As Integer 'If rhos are multiplied by r (1) or not (0)
         Dim Iteration As Integer   'Iteration counter
         Dim RowIndex As Integer   'Do loop counter
+        Dim N1 As Double
+        Dim N2 As Double
+        Dim SD As Double
+        Dim J As Integer
+        Dim iter As Integer
 
     End Structure
 

@@ -8,18 +8,18 @@ Module ProportionIntervals
         '   the quadratic in the first cell
 
         DataFileUtils.HandleExpiredTrial()
-        ' A ratio of exactly 1 leaves all four cells unchanged, because the divisor 2 * (Ratio -
+        ' A ratio of exactly 1 leaves all four cells unchanged, because the divisor 2 * (Psi -
         ' 1) would be 0.
-        If (state.Ratio <> 1.0#) Then
-            state.BTerm = (state.Ratio * (state.RowTotal1 + state.ColumnTotal1)) + (state.RowTotal2 - state.ColumnTotal1)
+        If (state.Psi <> 1.0#) Then
+            state.QuadTerm = (state.Psi * (state.RowTotal1 + state.ColTotal1)) + (state.RowTotal2 - state.ColTotal1)
             ' A negative discriminant makes Sqrt return NaN, which then spreads to every cell.
-            state.RootTerm = Math.Sqrt(state.BTerm * state.BTerm - 4.0# * state.RowTotal1 * state.ColumnTotal1 * state.Ratio * (state.Ratio - 1.0#))
+            state.RootTerm = Math.Sqrt(state.QuadTerm * state.QuadTerm - 4.0# * state.RowTotal1 * state.ColTotal1 * state.Psi * (state.Psi - 1.0#))
             ' The root with -RootTerm is taken. The cells then sum to RowTotal1 in row 1,
-            ' ColumnTotal1 in column 1 and ColumnTotal2 in column 2.
-            state.Cell11 = (state.BTerm - state.RootTerm) / (state.Ratio + state.Ratio - 2.0#)
-            state.Cell12 = state.RowTotal1 - state.Cell11
-            state.Cell21 = state.ColumnTotal1 - state.Cell11
-            state.Cell22 = (state.ColumnTotal2 - state.RowTotal1) + state.Cell11
+            ' ColTotal1 in column 1 and ColTotal2 in column 2.
+            state.CellA = (state.QuadTerm - state.RootTerm) / (state.Psi + state.Psi - 2.0#)
+            state.CellB = state.RowTotal1 - state.CellA
+            state.CellC = state.ColTotal1 - state.CellA
+            state.CellD = (state.ColTotal2 - state.RowTotal1) + state.CellA
         End If
     End Sub
 

@@ -216,14 +216,14 @@ Partial Module PriorModule
     Partial Public Structure BAPSubType
 
         ''' <summary>
-        ''' ReDim makes P run from 0 to NP, so index 0 is unused and positions start at 1. Any
-        ''' earlier contents of P are discarded. With Xstart 10 the Weibull positions are 35 and 36.
+        ''' ReDim makes Points run from 0 to PointCount, so index 0 is unused and positions start at 1. Any
+        ''' earlier contents of Points are discarded. With Xstart 10 the Weibull positions are 35 and 36.
         ''' </summary>
         Public Sub SetWeibullParameters(ByVal buildText As Integer)
-            XWeibull.NP = 2
-            ReDim XWeibull.P(XWeibull.NP)
-            XWeibull.P(1) = 25 + Xstart
-            XWeibull.P(2) = 26 + Xstart
+            XWeibull.PointCount = 2
+            ReDim XWeibull.Points(XWeibull.PointCount)
+            XWeibull.Points(1) = 25 + Xstart
+            XWeibull.Points(2) = 26 + Xstart
             ' Only the value 1 builds the detail text; any other value leaves the text unchanged.
             If buildText = 1 Then
                 BuildDetailText(XWeibull)
@@ -234,10 +234,10 @@ Partial Module PriorModule
         ''' never share a position.
         ''' </summary>
         Public Sub SetCustomParameters(ByVal buildText As Integer)
-            XCustom1.NP = 2
-            ReDim XCustom1.P(XCustom1.NP)
-            XCustom1.P(1) = 27 + Xstart
-            XCustom1.P(2) = 28 + Xstart
+            XCustom1.PointCount = 2
+            ReDim XCustom1.Points(XCustom1.PointCount)
+            XCustom1.Points(1) = 27 + Xstart
+            XCustom1.Points(2) = 28 + Xstart
             If buildText = 1 Then
                 BuildDetailText(XCustom1)
             End If
@@ -247,9 +247,9 @@ Partial Module PriorModule
         ''' fill offsets 25 to 29 from Xstart.
         ''' </summary>
         Public Sub SetNoneParameters(ByVal buildText As Integer)
-            XNone.NP = 1
-            ReDim XNone.P(XNone.NP)
-            XNone.P(1) = 29 + Xstart
+            XNone.PointCount = 1
+            ReDim XNone.Points(XNone.PointCount)
+            XNone.Points(1) = 29 + Xstart
             If buildText = 1 Then
                 BuildDetailText(XNone)
             End If
@@ -257,15 +257,15 @@ Partial Module PriorModule
     End Structure
 
     ''' <summary>
-    ''' NP should match the upper bound of P, because P is sized from NP and filled from index 1 to
-    ''' NP.
+    ''' PointCount should match the upper bound of Points, because Points is sized from PointCount and filled from index 1 to
+    ''' PointCount.
     ''' </summary>
     <Serializable()> Public Structure BAPDetailType
-        Public NP As Integer
-        Public P() As Integer
-        Public H As String
-        Public H2 As String
-        Public HH As String
+        Public PointCount As Integer
+        Public Points() As Integer
+        Public Label As String
+        Public SecondLabel As String
+        Public CombinedLabel As String
 
     End Structure
 
