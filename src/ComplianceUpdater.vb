@@ -467,6 +467,12 @@ Module ComplianceUpdater
         Public Notes As String
         Public Reference As String
         Public Matched As Boolean
+        ''' <summary>Kind and LicenseState stay Nothing (never Compliant) until a check sets them.</summary>
+        Public Kind As ComplianceLevel?
+        Public LicenseState As ComplianceLevel?
+        Public Msg As String
+        Public ActivateFromOfflineKey As Boolean
+        Public ActivateErrorMessage As String
     End Structure
 
     ''' <summary>

@@ -578,7 +578,7 @@ Module MediationReport2
         'Display results from the analysis in the report
         Call DropoutTables.WriteRulerSection(1, StringTable.GetResourceString(252569), 1, 7, Dropouts, P.Statement, HeaderDone, Ruler(1), Title, Current)
 
-        Call P.Dropout.ConvergeIssue(Title, P.Statement, Current, 0)
+        Call P.Dropout.WriteResults(Title, P.Statement, Current, 0)
 
         If P.ShowRef <> 0 Then
             NumReps = 1

@@ -375,7 +375,7 @@ Module PowerReportModule7
 
         caseNum = 0
         headerDone = 0
-        rmAnova.Dropout.Setup(DropoutTables.ProcedureType.OneGroupNAlt, panelObjs(85).Values2(0), panelObjs(86).Values2(0),
+        rmAnova.Dropout.Configure(DropoutTables.ProcedureType.OneGroupNAlt, panelObjs(85).Values2(0), panelObjs(86).Values2(0),
                               rmAnova.SolveFor, 3, rmAnova.ShowDefs, totalCases, StringTable.GetResourceString(74384))
 
         ReDim rmContrast.Coef(0)
@@ -479,7 +479,7 @@ Module PowerReportModule7
 
                                     ' Every case's N goes to the dropout table, including the
                                     ' sentinel from a failed search.
-                                    rmAnova.Dropout.AddSampleSize(caseMatrix(3, caseNum))
+                                    rmAnova.Dropout.RecordN(caseMatrix(3, caseNum))
 
                                     If rmAnova.ShowReports = 1 Then
                                         If headerDone = 0 Then
@@ -716,7 +716,7 @@ Module PowerReportModule7
         ' Statements are written even when the numeric report is off. Only the first
         ' rmAnova.Statement entries were filled.
         DropoutTables.WriteRulerSection(1, StringTable.GetResourceString(252569), 1, 6, statements, rmAnova.Statement, headerDone, rulers(1), analysisName, heRes)
-        rmAnova.Dropout.Print_ReportsOnly(analysisName, rmAnova.Statement, heRes, 0)
+        rmAnova.Dropout.WriteResults(analysisName, rmAnova.Statement, heRes, 0)
 
         'Write References
         If rmAnova.ShowRef <> 0 Then

@@ -73,6 +73,8 @@ Module PowerSimulationCalculator
         Dim Padding As Integer
         Dim PlotType As PanelObjects.PassPlotType
         Dim Chart As PanelObjects.PassChartType
+        Dim HeaderText As String
+        Dim FooterText As String
     End Structure
 
 End Module

@@ -861,7 +861,7 @@ Partial Module RatioTestPowerFunctions
                         End Select
                         ' The dropout table gets the N1, N2 and total strings of every row,
                         ' whether or not the main report is on.
-                        TC.Dropout.AddRow(PS2Temps(7), PS2Temps(8), PS2Temps(9))
+                        TC.Dropout.RecordNTriple(PS2Temps(7), PS2Temps(8), PS2Temps(9))
                         If TC.Setting19 = 1 Then
                             ' Headings, prior descriptions and column titles are written once,
                             ' before the first row. FirstPass also goes to WriteRulerSection
@@ -1173,7 +1173,7 @@ Partial Module RatioTestPowerFunctions
             ' The detail section and the dropout table are written even when Setting19 turns
             ' the main report off.
             DropoutTables.WriteRulerSection(1, StringTable.GetResourceString(252569), 1, 6, DetailText, TC.Setting17, FirstPass, TDType(1), tRTest, H)
-            TC.Dropout.WriteTable(tRTest, TC.Setting17, H, 0)
+            TC.Dropout.WriteResults(tRTest, TC.Setting17, H, 0)
             If TC.Setting22 <> 0 Then
                 NLines = 5
                 ReDim TDt(NLines)

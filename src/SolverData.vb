@@ -5,6 +5,7 @@ Module SolverData
         Dim Name As String
         Dim LevelCount As Integer
         Dim IsCategorical As Integer
+        Dim LevelValues() As Double
     End Structure
 
     ''' <summary>One model term: its text and the factors it multiplies (names and factor numbers).</summary>
