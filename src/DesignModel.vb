@@ -310,10 +310,14 @@ Module DesignModel
         fn.TestDirection = If(altHypo = 1, 0, 1)
         fn.Binding = CInt(MathHelper.CDb(bindingItem.Values2(0)))
         fn.KeepOverlapped = CInt(MathHelper.CDb(overlapItem.Values2(0)))
+        fn.LoSpentInc = Nothing : fn.NominalLevel = Nothing : fn.LoBndZ = Nothing : fn.HiBndZ = Nothing
+        SizeSpending(fn, numStages)
         ' Looks listed in the skip item get no boundary; their error is carried to the next look.
         ReDim fn.Skipped(numStages)
         fn.NumSkipped = 0
-        SeriesSpecParser.ResearchLb(Trim(CStr(skipItem.Values2(0))), "", 1, numStages, count, values, msg)
+        Dim skipText As String = Trim(CStr(skipItem.Values2(0)))
+        count = 0
+        If skipText > "" Then SeriesSpecParser.ResearchLb(skipText, "", 1, numStages, count, values, msg)
         If msg > "" Then note = msg : Return
         For i As Integer = 1 To count
             Dim k As Integer = CInt(values(i))
