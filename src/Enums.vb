@@ -79,18 +79,6 @@ Module FisherTypes
         Public Signature As String
         Public MinimumValue As Double
         Public MaximumValue As Double
-        Public CountA As Double
-        Public CountB As Double
-        Public CountC As Double
-        Public CountD As Double
-        Public Table As TableCounts
-        Public Estimates As TableEstimates
-        Public Settings As Options2
-        Public LowerTest As TestResult
-        Public UpperTest As TestResult
-        Public LimitType As ConfidenceLimitTypes.ConLimType
-        Public ExactLower As Double
-        Public ExactUpper As Double
     End Structure
 
     Public Structure Record
@@ -305,23 +293,6 @@ Module FisherTypes
         Public Kappa As Double
         Public Lambda As Double
         Public Mu As Double
-    End Structure
-
-    ''' <summary>Cell counts of a 2x2 table: A and B the first row, C and D the second.</summary>
-    Public Structure TableCounts
-        Public CountA As Double
-        Public CountB As Double
-        Public CountC As Double
-        Public CountD As Double
-    End Structure
-
-    Public Structure TableEstimates
-        Public OddsRatio As Double
-    End Structure
-
-    ''' <summary>A one-sided test of the odds ratio against HypoValue.</summary>
-    Public Structure TestResult
-        Public HypoValue As Double
     End Structure
 
 End Module
