@@ -1169,6 +1169,11 @@ Module DropoutTables
     Public Structure SeriesGroup
         Public Count3 As Integer
         Public Series() As FloatSeries
+        Public ReadOnly Property Count As Integer
+            Get
+                Return Count3
+            End Get
+        End Property
     End Structure
 
     Public Structure SymbolSet
@@ -1206,6 +1211,114 @@ Module DropoutTables
         Public PrimaryItems() As PlotStructures.LineFormatStructure
         Public SecondaryItems() As PlotStructures.LineFormatStructure
         Public TertiaryItems() As PlotStructures.LineFormatStructure
+        ' The same three tables under the names the drawing code reads them by: Standard, Set1,
+        ' Values1, A and Base are the primary table, Default, 2, B and Object the secondary one,
+        ' Custom, 3, C and Dictionary the tertiary one.
+        Public ReadOnly Property StandardCount As Integer
+            Get
+                Return Primary
+            End Get
+        End Property
+        Public ReadOnly Property Count1 As Integer
+            Get
+                Return Primary
+            End Get
+        End Property
+        Public ReadOnly Property Set1Size As Integer
+            Get
+                Return Primary
+            End Get
+        End Property
+        Public ReadOnly Property StandardItems As PlotStructures.LineFormatStructure()
+            Get
+                Return PrimaryItems
+            End Get
+        End Property
+        Public ReadOnly Property Values1 As PlotStructures.LineFormatStructure()
+            Get
+                Return PrimaryItems
+            End Get
+        End Property
+        Public ReadOnly Property Set1 As PlotStructures.LineFormatStructure()
+            Get
+                Return PrimaryItems
+            End Get
+        End Property
+        Public ReadOnly Property LineStyleGroup As PlotStructures.LineFormatStructure()
+            Get
+                Return PrimaryItems
+            End Get
+        End Property
+        Public ReadOnly Property DefaultCount As Integer
+            Get
+                Return Secondary
+            End Get
+        End Property
+        Public ReadOnly Property Count2 As Integer
+            Get
+                Return Secondary
+            End Get
+        End Property
+        Public ReadOnly Property Set2Size As Integer
+            Get
+                Return Secondary
+            End Get
+        End Property
+        Public ReadOnly Property DefaultItems As PlotStructures.LineFormatStructure()
+            Get
+                Return SecondaryItems
+            End Get
+        End Property
+        Public ReadOnly Property Values2 As PlotStructures.LineFormatStructure()
+            Get
+                Return SecondaryItems
+            End Get
+        End Property
+        Public ReadOnly Property Set2 As PlotStructures.LineFormatStructure()
+            Get
+                Return SecondaryItems
+            End Get
+        End Property
+        Public ReadOnly Property LineStylePath As PlotStructures.LineFormatStructure()
+            Get
+                Return SecondaryItems
+            End Get
+        End Property
+        Public ReadOnly Property CustomCount As Integer
+            Get
+                Return Tertiary
+            End Get
+        End Property
+        Public ReadOnly Property Count3 As Integer
+            Get
+                Return Tertiary
+            End Get
+        End Property
+        Public ReadOnly Property Set3Size As Integer
+            Get
+                Return Tertiary
+            End Get
+        End Property
+        Public ReadOnly Property CustomItems As PlotStructures.LineFormatStructure()
+            Get
+                Return TertiaryItems
+            End Get
+        End Property
+        Public ReadOnly Property Values3 As PlotStructures.LineFormatStructure()
+            Get
+                Return TertiaryItems
+            End Get
+        End Property
+        Public ReadOnly Property Set3 As PlotStructures.LineFormatStructure()
+            Get
+                Return TertiaryItems
+            End Get
+        End Property
+        Public ReadOnly Property LineStyleArrow As PlotStructures.LineFormatStructure()
+            Get
+                Return TertiaryItems
+            End Get
+        End Property
     End Structure
 
     Public Structure ColorIndexSet
@@ -1217,6 +1330,94 @@ Module DropoutTables
         Public PrimaryIndexes() As Integer
         Public SecondaryIndexes() As Integer
         Public TertiaryIndexes() As Integer
+        ' The same three tables under the names the drawing code reads them by: Standard, Set1,
+        ' Values1, A and Base are the primary table, Default, 2, B and Object the secondary one,
+        ' Custom, 3, C and Dictionary the tertiary one.
+        Public ReadOnly Property StandardCount As Integer
+            Get
+                Return Primary
+            End Get
+        End Property
+        Public ReadOnly Property pd_Palette_Main_Background_Base_Count As Integer
+            Get
+                Return Primary
+            End Get
+        End Property
+        Public ReadOnly Property StandardItems As Integer()
+            Get
+                Return PrimaryIndexes
+            End Get
+        End Property
+        Public ReadOnly Property AutoColorA As Integer()
+            Get
+                Return PrimaryIndexes
+            End Get
+        End Property
+        Public ReadOnly Property ColorsPointsLime As Integer()
+            Get
+                Return PrimaryIndexes
+            End Get
+        End Property
+        Public ReadOnly Property NormalColors As Integer()
+            Get
+                Return PrimaryIndexes
+            End Get
+        End Property
+        Public ReadOnly Property pd_Palette_Main_Background_Base_Values As Integer()
+            Get
+                Return PrimaryIndexes
+            End Get
+        End Property
+        Public ReadOnly Property DefaultCount As Integer
+            Get
+                Return Secondary
+            End Get
+        End Property
+        Public ReadOnly Property pd_Palette_Main_Background_Object_Count As Integer
+            Get
+                Return Secondary
+            End Get
+        End Property
+        Public ReadOnly Property DefaultItems As Integer()
+            Get
+                Return SecondaryIndexes
+            End Get
+        End Property
+        Public ReadOnly Property AutoColorB As Integer()
+            Get
+                Return SecondaryIndexes
+            End Get
+        End Property
+        Public ReadOnly Property pd_Palette_Main_Background_Object_Values As Integer()
+            Get
+                Return SecondaryIndexes
+            End Get
+        End Property
+        Public ReadOnly Property CustomCount As Integer
+            Get
+                Return Tertiary
+            End Get
+        End Property
+        Public ReadOnly Property pd_Palette_Main_Background_Dictionary_Count As Integer
+            Get
+                Return Tertiary
+            End Get
+        End Property
+        Public ReadOnly Property CustomItems As Integer()
+            Get
+                Return TertiaryIndexes
+            End Get
+        End Property
+        Public ReadOnly Property AutoColorC As Integer()
+            Get
+                Return TertiaryIndexes
+            End Get
+        End Property
+        Public ReadOnly Property pd_Palette_Main_Background_Dictionary_Values As Integer()
+            Get
+                Return TertiaryIndexes
+            End Get
+        End Property
     End Structure
 
     Public Structure GroupedData
@@ -1242,6 +1443,119 @@ Module DropoutTables
         Public PrimaryItems() As PlotStructures.FillStructure
         Public SecondaryItems() As PlotStructures.FillStructure
         Public TertiaryItems() As PlotStructures.FillStructure
+        ' The same three tables under the names the drawing code reads them by: Standard, Set1,
+        ' Values1, A and Base are the primary table, Default, 2, B and Object the secondary one,
+        ' Custom, 3, C and Dictionary the tertiary one.
+        Public ReadOnly Property StandardCount As Integer
+            Get
+                Return Primary
+            End Get
+        End Property
+        Public ReadOnly Property Count1 As Integer
+            Get
+                Return Primary
+            End Get
+        End Property
+        Public ReadOnly Property pd_Palette_Main_Background_Base_Count As Integer
+            Get
+                Return Primary
+            End Get
+        End Property
+        Public ReadOnly Property StandardItems As PlotStructures.FillStructure()
+            Get
+                Return PrimaryItems
+            End Get
+        End Property
+        Public ReadOnly Property Values1 As PlotStructures.FillStructure()
+            Get
+                Return PrimaryItems
+            End Get
+        End Property
+        Public ReadOnly Property Fills As PlotStructures.FillStructure()
+            Get
+                Return PrimaryItems
+            End Get
+        End Property
+        Public ReadOnly Property AutoFillA As PlotStructures.FillStructure()
+            Get
+                Return PrimaryItems
+            End Get
+        End Property
+        Public ReadOnly Property pd_Palette_Main_Background_Base_Values As PlotStructures.FillStructure()
+            Get
+                Return PrimaryItems
+            End Get
+        End Property
+        Public ReadOnly Property DefaultCount As Integer
+            Get
+                Return Secondary
+            End Get
+        End Property
+        Public ReadOnly Property Count2 As Integer
+            Get
+                Return Secondary
+            End Get
+        End Property
+        Public ReadOnly Property pd_Palette_Main_Background_Object_Count As Integer
+            Get
+                Return Secondary
+            End Get
+        End Property
+        Public ReadOnly Property DefaultItems As PlotStructures.FillStructure()
+            Get
+                Return SecondaryItems
+            End Get
+        End Property
+        Public ReadOnly Property Values2 As PlotStructures.FillStructure()
+            Get
+                Return SecondaryItems
+            End Get
+        End Property
+        Public ReadOnly Property AutoFillB As PlotStructures.FillStructure()
+            Get
+                Return SecondaryItems
+            End Get
+        End Property
+        Public ReadOnly Property pd_Palette_Main_Background_Object_Values As PlotStructures.FillStructure()
+            Get
+                Return SecondaryItems
+            End Get
+        End Property
+        Public ReadOnly Property CustomCount As Integer
+            Get
+                Return Tertiary
+            End Get
+        End Property
+        Public ReadOnly Property Count3 As Integer
+            Get
+                Return Tertiary
+            End Get
+        End Property
+        Public ReadOnly Property pd_Palette_Main_Background_Dictionary_Count As Integer
+            Get
+                Return Tertiary
+            End Get
+        End Property
+        Public ReadOnly Property CustomItems As PlotStructures.FillStructure()
+            Get
+                Return TertiaryItems
+            End Get
+        End Property
+        Public ReadOnly Property Values3 As PlotStructures.FillStructure()
+            Get
+                Return TertiaryItems
+            End Get
+        End Property
+        Public ReadOnly Property AutoFillC As PlotStructures.FillStructure()
+            Get
+                Return TertiaryItems
+            End Get
+        End Property
+        Public ReadOnly Property pd_Palette_Main_Background_Dictionary_Values As PlotStructures.FillStructure()
+            Get
+                Return TertiaryItems
+            End Get
+        End Property
     End Structure
 
     Public Structure TripleCounter

@@ -167,6 +167,12 @@ Module PlotStructures
         Dim ShowPlotFill As Integer
         Dim ShowPlotFrame As Integer
         Dim Width As Integer
+        Dim N As Integer
+        Dim NumGroups As Integer
+        Dim XMin As Double
+        Dim XMax As Double
+        Dim Bound1 As Integer
+        Dim Bound2 As Integer
     End Structure
 
     <Serializable()> Public Structure BorderDotPlotType
@@ -196,6 +202,11 @@ Module PlotStructures
         Dim ShowFrame As Integer
         Dim Space As Integer
         Dim Width As Integer
+        Dim LeftOrTop As Integer
+        Dim TopEdge As Integer
+        Dim BottomEdge As Integer
+        Dim LeftEdge As Integer
+        Dim RightEdge As Integer
     End Structure
 
     <Serializable()> Public Structure BorderHistoType
@@ -233,6 +244,13 @@ Module PlotStructures
         Dim ShowPlotFill As Integer
         Dim ShowPlotFrame As Integer
         Dim Width As Integer
+        Dim Bound1 As Integer
+        Dim Bound2 As Integer
+        Dim LeftOrTop As Integer
+        Dim TopEdge As Integer
+        Dim BottomEdge As Integer
+        Dim LeftEdge As Integer
+        Dim RightEdge As Integer
     End Structure
 
     <Serializable()> Public Structure BrushType
@@ -265,7 +283,10 @@ Module PlotStructures
 
     <Serializable()> Public Structure ExtraLineStructure
         Dim Active As Integer
-        Dim Line As LineType
+        Dim Line As LineGroupsStructure
+        Dim LineDirection As Integer
+        Dim Value As Double
+        Dim Label As String
     End Structure
 
     <Serializable()> Public Structure FillStructure
@@ -392,6 +413,21 @@ Module PlotStructures
         Dim SLabDisplayAsSquares As Integer
         Dim NumSLab As Integer
         Dim SLab() As LegendGroupType
+        Dim ShowLegend As Integer
+        Dim NumEntries As Integer
+        Dim Entry() As LegendEntryStructure
+    End Structure
+
+    ''' <summary>One laid-out legend row: its kind (group, title, value or size label), the
+    ''' group it shows and the box of its symbol and text in plot pixels.</summary>
+    <Serializable()> Public Structure LegendEntryStructure
+        Dim Kind As Integer
+        Dim Group As Integer
+        Dim Text As TextLineStructure
+        Dim SymbolX As Integer
+        Dim TextX As Integer
+        Dim Y As Integer
+        Dim Height As Integer
     End Structure
 
     <Serializable()> Public Structure Line1Type
@@ -438,6 +474,7 @@ Module PlotStructures
         Dim DisplayOrientation As Integer
         Dim NumGroups As Integer
         Dim Group() As LineFormatStructure
+        Dim Active As Integer
     End Structure
 
     <Serializable()> Public Structure LinePointsStructure
@@ -515,6 +552,22 @@ Module PlotStructures
         Dim XMax As Double
         Dim YMin As Double
         Dim YMax As Double
+        Dim ShowAxisLeft As Integer
+        Dim ShowAxisRight As Integer
+        Dim ShowAxisTop As Integer
+        Dim ShowAxisBottom As Integer
+        Dim TitleTop1 As Integer
+        Dim TitleTop2 As Integer
+        Dim TitleBottom1 As Integer
+        Dim TitleBottom2 As Integer
+        Dim TitleLeft1 As Integer
+        Dim TitleLeft2 As Integer
+        Dim TitleRight1 As Integer
+        Dim TitleRight2 As Integer
+        Dim AxisLabelTop As Integer
+        Dim AxisLabelBottom As Integer
+        Dim AxisLabelLeft As Integer
+        Dim AxisLabelRight As Integer
     End Structure
 
     <Serializable()> Public Structure PenType
@@ -700,6 +753,10 @@ Module PlotStructures
         Dim X As String
         Dim Y As String
         Dim Z As String
+        Dim A As String
+        Dim B As String
+        Dim M As String
+        Dim R As String
     End Structure
 
     <Serializable()> Public Structure SpInParmsType
@@ -749,6 +806,7 @@ Module PlotStructures
         Dim BorderColor As Color
         Dim BorderColorTransparency As Integer
         Dim BorderWidth As Integer
+        Dim Text As String
     End Structure
 
     <Serializable()> Public Structure TextLabelPair
