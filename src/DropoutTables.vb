@@ -1183,6 +1183,67 @@ Module DropoutTables
         Public PrimaryItems() As PlotStructures.SymbolStructure
         Public SecondaryItems() As PlotStructures.SymbolStructure
         Public TertiaryItems() As PlotStructures.SymbolStructure
+        ' The three tables under the names the symbol menus read them by.
+        Public ReadOnly Property Count1 As Integer
+            Get
+                Return Primary
+            End Get
+        End Property
+        Public ReadOnly Property Set1Size As Integer
+            Get
+                Return Primary
+            End Get
+        End Property
+        Public ReadOnly Property Values1 As PlotStructures.SymbolStructure()
+            Get
+                Return PrimaryItems
+            End Get
+        End Property
+        Public ReadOnly Property Set1 As PlotStructures.SymbolStructure()
+            Get
+                Return PrimaryItems
+            End Get
+        End Property
+        Public ReadOnly Property Count2 As Integer
+            Get
+                Return Secondary
+            End Get
+        End Property
+        Public ReadOnly Property Set2Size As Integer
+            Get
+                Return Secondary
+            End Get
+        End Property
+        Public ReadOnly Property Values2 As PlotStructures.SymbolStructure()
+            Get
+                Return SecondaryItems
+            End Get
+        End Property
+        Public ReadOnly Property Set2 As PlotStructures.SymbolStructure()
+            Get
+                Return SecondaryItems
+            End Get
+        End Property
+        Public ReadOnly Property Count3 As Integer
+            Get
+                Return Tertiary
+            End Get
+        End Property
+        Public ReadOnly Property Set3Size As Integer
+            Get
+                Return Tertiary
+            End Get
+        End Property
+        Public ReadOnly Property Values3 As PlotStructures.SymbolStructure()
+            Get
+                Return TertiaryItems
+            End Get
+        End Property
+        Public ReadOnly Property Set3 As PlotStructures.SymbolStructure()
+            Get
+                Return TertiaryItems
+            End Get
+        End Property
     End Structure
 
     ''' <summary>

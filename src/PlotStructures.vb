@@ -757,6 +757,10 @@ Module PlotStructures
         Dim B As String
         Dim M As String
         Dim R As String
+        Dim XVar As String
+        Dim YVar As String
+        Dim XVarDataType As PlotDrawing.VariableDataType
+        Dim YVarDataType As PlotDrawing.VariableDataType
     End Structure
 
     <Serializable()> Public Structure SpInParmsType
@@ -797,7 +801,7 @@ Module PlotStructures
 
     <Serializable()> Public Structure SymbolStructure
         Dim Version As Integer
-        Dim Radius As Integer
+        Dim Radius As Single
         Dim PcntSize As Integer
         Dim FontSize As Integer
         Dim Shape As ShapeStructure
