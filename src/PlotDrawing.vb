@@ -1,12 +1,8 @@
 ''' <summary>
 ''' Records of the group-sequential plot, the dialog record wrappers, and the start-up presets:
-''' dash patterns, colour palettes, fills and line styles. A class rather than a module, so its
-''' ReplaceText does not shadow the formatter's one in unqualified calls.
+''' dash patterns, colour palettes, fills and line styles.
 ''' </summary>
-Public NotInheritable Class PlotDrawing
-
-    Private Sub New()
-    End Sub
+Module PlotDrawing
 
     ''' <summary>Dialog copies of the plot records; they are handed around only by Clone.</summary>
     <Serializable()> Public MustInherit Class PlotRecord2
@@ -169,12 +165,12 @@ Public NotInheritable Class PlotDrawing
         Dim GSParms As SPL_GSType
     End Structure
 
-    Public Shared Function ReplaceText(ByVal text As String, ByVal find As String, ByVal replacement As String) As String
+    Public Function ReplaceText(ByVal text As String, ByVal find As String, ByVal replacement As String) As String
         Return NumberFormatter.ReplaceText(text, find, replacement)
     End Function
 
     ''' <summary>Dash patterns 2 to 8 in pen-width units; 1 is the solid line.</summary>
-    Public Shared Sub InitializePresets()
+    Public Sub InitializePresets()
         Dim patterns()() As Single = {New Single() {1}, New Single() {1}, New Single() {4, 2}, New Single() {1, 2},
             New Single() {6, 2, 1, 2}, New Single() {6, 2, 1, 2, 1, 2}, New Single() {8, 4}, New Single() {2, 4}}
         With Globals.DashPresets
@@ -187,20 +183,20 @@ Public NotInheritable Class PlotDrawing
         End With
     End Sub
 
-    Private Shared ReadOnly StandardColors() As Color = {Color.Black, Color.White, Color.Red, Color.LimeGreen, Color.Blue,
+    Private ReadOnly StandardColors() As Color = {Color.Black, Color.White, Color.Red, Color.LimeGreen, Color.Blue,
         Color.Yellow, Color.Magenta, Color.Cyan, Color.Orange, Color.Purple, Color.Brown, Color.Gray, Color.DarkRed,
         Color.DarkGreen, Color.Navy, Color.Olive, Color.Teal, Color.Maroon, Color.Gold, Color.Pink, Color.LightBlue,
         Color.LightGreen, Color.Salmon, Color.SkyBlue, Color.Khaki, Color.Plum, Color.Tan, Color.SteelBlue,
         Color.DarkOrange, Color.Silver}
 
     ''' <summary>Mixes c with the target colour by the fraction t (0 keeps c).</summary>
-    Private Shared Function Blend(ByVal c As Color, ByVal target As Color, ByVal t As Double) As Color
+    Private Function Blend(ByVal c As Color, ByVal target As Color, ByVal t As Double) As Color
         Return Color.FromArgb(255, CInt(c.R + (CInt(target.R) - c.R) * t), CInt(c.G + (CInt(target.G) - c.G) * t), CInt(c.B + (CInt(target.B) - c.B) * t))
     End Function
 
     ''' <summary>70 colours: 30 standard ones, 20 light tints and 20 dark shades of colours 3 to
     ''' 22. Tables are used from index 1.</summary>
-    Public Shared Sub BuildPalettes()
+    Public Sub BuildPalettes()
         With Globals.ColorPalette
             .PrimaryColor = Color.Black
             .SecondaryColor = Color.White
@@ -218,7 +214,7 @@ Public NotInheritable Class PlotDrawing
 
     ''' <summary>100 fills: 30 solid standard colours and 30 colour-to-white gradients, then 20
     ''' solid tints and 20 colour-to-black gradients.</summary>
-    Public Shared Sub BuildFills()
+    Public Sub BuildFills()
         With Globals.PaletteColors
             .Primary = 60 : .Secondary = 20 : .Tertiary = 20
             ReDim .PrimaryItems(60) : ReDim .SecondaryItems(20) : ReDim .TertiaryItems(20)
@@ -236,7 +232,7 @@ Public NotInheritable Class PlotDrawing
     ''' <summary>Line styles: 60 plain lines (10 colours by widths 1 to 3, solid and dashed), 20
     ''' with arrow heads, 20 with dash patterns; the extended table holds 130 lines (13 colours by
     ''' 5 widths, solid and dashed).</summary>
-    Public Shared Sub BuildDefaultLines()
+    Public Sub BuildDefaultLines()
         With Globals.ArrowPresets
             .Primary = 60 : .Secondary = 20 : .Tertiary = 20
             ReDim .PrimaryItems(60) : ReDim .SecondaryItems(20) : ReDim .TertiaryItems(20)
@@ -259,4 +255,4 @@ Public NotInheritable Class PlotDrawing
         End With
     End Sub
 
-End Class
+End Module

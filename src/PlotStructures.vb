@@ -65,6 +65,7 @@ Module PlotStructures
         Dim Label As TextLineStructure
         Dim Ref As RefStructure
         Dim DataBar As BarType
+        Dim LabelPosition As Integer
     End Structure
 
     <Serializable()> Public Structure BarType
@@ -414,6 +415,10 @@ Module PlotStructures
         Dim NumSLab As Integer
         Dim SLab() As LegendGroupType
         Dim ShowLegend As Integer
+        Dim BoxLeft As Integer
+        Dim BoxTop As Integer
+        Dim BoxWidth As Integer
+        Dim BoxHeight As Integer
         Dim NumEntries As Integer
         Dim Entry() As LegendEntryStructure
     End Structure
