@@ -1,0 +1,47 @@
+Imports GroupSequential
+
+Namespace Global.Pass2023
+    ''' <summary>Picks a colour (MyColor) from the 70-colour palette, or any colour through the
+    ''' colour dialog opened by clicking the preview.</summary>
+    Public Class ColorChooserFrm
+        Inherits PlotDialog
+
+        Public MyColor As Color
+        Public cPrivate_FormTag As Integer
+
+        Public Sub New()
+            With Globals.ColorPalette
+                Dim n As Integer = .Primary + .Secondary + .Tertiary
+                AddSwatches(n, Function(i) AutoHideSwatch(PaletteColor(i)), Sub(i) MyColor = PaletteColor(i))
+            End With
+            AddHandler Preview.Click, Sub()
+                                          Using d As New ColorDialog With {.Color = MyColor, .FullOpen = True}
+                                              If d.ShowDialog(Me) = DialogResult.OK Then MyColor = d.Color : GhostReset()
+                                          End Using
+                                      End Sub
+        End Sub
+
+        Private Shared Function PaletteColor(ByVal i As Integer) As Color
+            With Globals.ColorPalette
+                If i <= .Primary Then Return Color.FromArgb(.PrimaryIndexes(i))
+                If i <= .Primary + .Secondary Then Return Color.FromArgb(.SecondaryIndexes(i - .Primary))
+                Return Color.FromArgb(.TertiaryIndexes(i - .Primary - .Secondary))
+            End With
+        End Function
+
+        Private Shared Function AutoHideSwatch(ByVal c As Color) As Image
+            Dim bmp As New Bitmap(18, 18)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.Clear(c)
+                g.DrawRectangle(Pens.Gray, 0, 0, 17, 17)
+            End Using
+            Return bmp
+        End Function
+
+        Protected Overrides Sub DrawPreview(ByVal g As Graphics, ByVal box As Rectangle)
+            Using b As New SolidBrush(MyColor)
+                g.FillRectangle(b, box)
+            End Using
+        End Sub
+    End Class
+End Namespace

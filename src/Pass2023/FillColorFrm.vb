@@ -1,0 +1,55 @@
+Imports GroupSequential
+Imports GroupSequential.PlotStructures
+
+Namespace Global.Pass2023
+    ''' <summary>Picks a fill (cPrivate_FillEffect, also read as FillParameters) from the
+    ''' 100-fill palette.</summary>
+    Public Class FillColorFrm
+        Inherits PlotDialog
+
+        Public cPrivate_FillEffect As FillStructure
+        Public cPrivate_FormTag As Integer
+
+        Public Sub New()
+            With Globals.PaletteColors
+                AddSwatches(.Primary + .Secondary + .Tertiary, AddressOf SwatchImage, Sub(i) cPrivate_FillEffect = PaletteFill(i))
+            End With
+        End Sub
+
+        Public Property FillParameters As FillStructure
+            Get
+                Return cPrivate_FillEffect
+            End Get
+            Set(value As FillStructure)
+                cPrivate_FillEffect = value
+            End Set
+        End Property
+
+        Public Property CancelClick As Boolean
+            Get
+                Return Cancelled
+            End Get
+            Set(value As Boolean)
+                Cancelled = value
+            End Set
+        End Property
+
+        Private Shared Function PaletteFill(ByVal i As Integer) As FillStructure
+            With Globals.PaletteColors
+                If i <= .Primary Then Return CType(DataFileUtils.DeepClone(.PrimaryItems(i)), FillStructure)
+                If i <= .Primary + .Secondary Then Return CType(DataFileUtils.DeepClone(.SecondaryItems(i - .Primary)), FillStructure)
+                Return CType(DataFileUtils.DeepClone(.TertiaryItems(i - .Primary - .Secondary)), FillStructure)
+            End With
+        End Function
+
+        Private Shared Function SwatchImage(ByVal i As Integer) As Image
+            Dim img As Image = Nothing
+            ArrowRenderer.RenderSwatchImage(0, 18, 18, Color.Gray, PaletteFill(i), img)
+            Return img
+        End Function
+
+        Protected Overrides Sub DrawPreview(ByVal g As Graphics, ByVal box As Rectangle)
+            If cPrivate_FillEffect.Initialized Then TextMeasure.FillRectangleArea(0, cPrivate_FillEffect, box.Left, box.Right, box.Top, box.Bottom, g)
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,9 @@
+Imports GroupSequential
+Imports GroupSequential.PlotStructures
+
+Namespace Global.Pass2023
+    ''' <summary>Palette fill picker preview (icolor, SFillStructure).</summary>
+    Public Class FillColorFrm2
+        Inherits PlotDialog
+    End Class
+End Namespace

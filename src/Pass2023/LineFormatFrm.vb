@@ -1,0 +1,41 @@
+Imports GroupSequential
+Imports GroupSequential.PlotStructures
+
+Namespace Global.Pass2023
+    ''' <summary>Edits a line group and its end extensions.</summary>
+    Public Class LineFormatFrm
+        Inherits PlotDialog
+        Public Groups As LineGroupsStructure
+        Public LineAddEnds As LineAddEndsType
+        Public SymbolGroups As SymbolGroupsStructure
+        Public Group As Integer
+        Public NoDefaultOption As Boolean
+        Public LineGroup As Object
+        Public Property LineGroups As LineGroupsStructure
+            Get
+                Return Groups
+            End Get
+            Set(value As LineGroupsStructure)
+                Groups = value
+            End Set
+        End Property
+        Public Property LineFormatCanceled As Boolean
+            Get
+                Return Cancelled
+            End Get
+            Set(value As Boolean)
+                Cancelled = value
+            End Set
+        End Property
+        Public WriteOnly Property FormText As String
+            Set(value As String)
+                CCaption = value
+            End Set
+        End Property
+
+        Protected Overrides Sub DrawPreview(ByVal g As Graphics, ByVal box As Rectangle)
+            Groups.Grp = Group
+            DrawLineSample(g, box, Groups, SymbolGroups)
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,93 @@
+Imports GroupSequential
+Imports GroupSequential.PlotStructures
+
+Namespace Global.Pass2023
+    ''' <summary>
+    ''' Frame shared by the plot editing dialogs: a preview of the setting being edited and OK and
+    ''' Cancel. Cancelled stays True unless OK closes the dialog; GhostReset redraws the preview
+    ''' from the current values; icolor and SFillStructure carry a picked palette colour and fill.
+    ''' </summary>
+    Public MustInherit Class PlotDialog
+        Inherits Form
+
+        Public Cancelled As Boolean = True
+        Public CCaption As String
+        Public icolor As Integer
+        Public SFillStructure As FillStructure
+        Protected ReadOnly Preview As New PictureBox With {.Dock = DockStyle.Fill, .BackColor = Color.White}
+        Protected ReadOnly Buttons As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .FlowDirection = FlowDirection.RightToLeft, .Height = 36}
+
+        Public Sub New()
+            FormBorderStyle = FormBorderStyle.FixedDialog
+            StartPosition = FormStartPosition.CenterParent
+            MaximizeBox = False : MinimizeBox = False : ShowInTaskbar = False
+            ClientSize = New Size(420, 300)
+            Dim cancelButton As New Button With {.Text = "Cancel", .DialogResult = DialogResult.Cancel}
+            Dim okButton As New Button With {.Text = "OK", .DialogResult = DialogResult.OK}
+            Buttons.Controls.Add(cancelButton)
+            Buttons.Controls.Add(okButton)
+            Controls.Add(Preview)
+            Controls.Add(Buttons)
+            AcceptButton = okButton
+            Me.CancelButton = cancelButton
+        End Sub
+
+        Protected Overrides Sub OnLoad(e As EventArgs)
+            If CCaption IsNot Nothing Then Text = CCaption
+            MyBase.OnLoad(e)
+            GhostReset()
+        End Sub
+
+        Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
+            Cancelled = DialogResult <> DialogResult.OK
+            MyBase.OnFormClosing(e)
+        End Sub
+
+        ''' <summary>Redraws the preview; each dialog draws its own setting in DrawPreview.</summary>
+        Public Sub GhostReset()
+            If Preview.Width <= 0 OrElse Preview.Height <= 0 Then Exit Sub
+            Dim bmp As New Bitmap(Preview.Width, Preview.Height)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
+                g.Clear(Color.White)
+                DrawPreview(g, New Rectangle(20, 20, bmp.Width - 40, bmp.Height - 40))
+            End Using
+            Dim old As Image = Preview.Image
+            Preview.Image = bmp
+            If old IsNot Nothing Then old.Dispose()
+        End Sub
+
+        Protected Overridable Sub DrawPreview(ByVal g As Graphics, ByVal box As Rectangle)
+            If SFillStructure.Initialized Then TextMeasure.FillRectangleArea(0, SFillStructure, box.Left, box.Right, box.Top, box.Bottom, g)
+        End Sub
+
+        ''' <summary>A scrolling row of swatch buttons above the preview; clicking button i runs
+        ''' pick(i) and redraws the preview.</summary>
+        Protected Sub AddSwatches(ByVal count As Integer, ByVal paint As Func(Of Integer, Image), ByVal pick As Action(Of Integer))
+            Dim panel As New FlowLayoutPanel With {.Dock = DockStyle.Top, .Height = 96, .AutoScroll = True}
+            For i As Integer = 1 To count
+                Dim k As Integer = i
+                Dim b As New Button With {.Size = New Size(26, 26), .Image = paint(k)}
+                AddHandler b.Click, Sub()
+                                        pick(k)
+                                        GhostReset()
+                                    End Sub
+                panel.Controls.Add(b)
+            Next
+            Controls.Add(panel)
+        End Sub
+
+        ''' <summary>A fill and an optional frame in the preview box.</summary>
+        Protected Shared Sub DrawFilledBox(ByVal g As Graphics, ByVal box As Rectangle, ByVal fill As FillStructure, ByVal transparency As Integer, ByVal frame As LineGroupsStructure)
+            If fill.Initialized Then TextMeasure.FillRectangleArea(transparency, fill, box.Left, box.Right, box.Top, box.Bottom, g)
+            If frame.Group IsNot Nothing Then TextMeasure.DrawFrameRectangle(frame.Group(0).Transparency, frame, box.Left, box.Right, box.Top, box.Bottom, g)
+        End Sub
+
+        ''' <summary>A horizontal sample of the current group's line.</summary>
+        Protected Shared Sub DrawLineSample(ByVal g As Graphics, ByVal box As Rectangle, ByVal lines As LineGroupsStructure, ByVal symbols As SymbolGroupsStructure)
+            If lines.Group Is Nothing Then Exit Sub
+            Dim y As Integer = box.Top + box.Height \ 2
+            AxisTickCalculator.DrawSegment(0, box.Left, y, box.Right, y, lines, symbols, g)
+        End Sub
+    End Class
+End Namespace

@@ -1,0 +1,41 @@
+Imports GroupSequential
+Imports GroupSequential.PlotStructures
+
+Namespace Global.Pass2023
+    ''' <summary>
+    ''' Members shared by the interactive plot windows (scatter, histogram, 3D surface): the piece
+    ''' of the plot a sub-dialog last handed back (a line group, symbol, tick mark, text, axis pair,
+    ''' border plot, bar or fill), which kind it was (iAskChanger, AddEndsMode, AxisNumber) and the
+    ''' plot frame geometry.
+    ''' </summary>
+    Public MustInherit Class PlotEditorDialog
+        Inherits PlotDialog
+
+        Public iAskChanger As Integer
+        Public AddEndsMode As Boolean
+        Public AxisNumber As Integer
+        Public Meta As MetaType
+        Public Symbol As SymbolStructure
+        Public Tickmark As TickmarkStructure
+        Public TextLine As TextLineStructure
+        Public LineGroups As LineGroupsStructure
+        Public LineAddEnds As LineAddEndsType
+        Public XaxisParams As AxisParmsType
+        Public YaxisParams As AxisParmsType
+        Public SBarType As BarType
+        Public SBorderBoxPlotType As BorderBoxPlotType
+        Public SBorderDotPlotType As BorderDotPlotType
+        Public SBorderDTraceType As BorderDTraceType
+        Public SBorderHistoType As BorderHistoType
+        Public FrameLeft As Integer
+        Public FrameTop As Integer
+        Public FrameWidth As Integer
+        Public FrameHeight As Integer
+        Public FrameRatio As Double
+
+        Public Sub New()
+            FormBorderStyle = FormBorderStyle.Sizable
+            ClientSize = New Size(700, 560)
+        End Sub
+    End Class
+End Namespace
