@@ -3,7 +3,7 @@ Imports GroupSequential.PlotStructures
 
 Namespace Global.Pass2023
     ''' <summary>Edits how far one axis line stands off the data area (Adjust, side AxisIndex).</summary>
-    Public Class AxisExtendFrm
+    Class AxisExtendFrm
         Inherits PlotDialog
         Public AxisName As String
         Public Adjust As MetaType

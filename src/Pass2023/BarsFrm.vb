@@ -3,7 +3,7 @@ Imports GroupSequential.PlotStructures
 
 Namespace Global.Pass2023
     ''' <summary>Edits a data bar style (Private_Type) of bar Private_No.</summary>
-    Public Class BarsFrm
+    Class BarsFrm
         Inherits PlotDialog
         Public Private_No As Integer
         Public Private_Type As BarType

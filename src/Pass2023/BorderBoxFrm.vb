@@ -3,7 +3,7 @@ Imports GroupSequential.PlotStructures
 
 Namespace Global.Pass2023
     ''' <summary>Edits the border box plot of a scatter plot (Private_Border).</summary>
-    Public Class BorderBoxFrm
+    Class BorderBoxFrm
         Inherits PlotDialog
         Public Private_Border As BorderBoxPlotType
         Public cPrivate_FormTag As Integer

@@ -3,7 +3,7 @@ Imports GroupSequential.PlotStructures
 
 Namespace Global.Pass2023
     ''' <summary>Edits the border density trace of a scatter plot (Private_Border).</summary>
-    Public Class BorderDTraceFrm
+    Class BorderDTraceFrm
         Inherits PlotDialog
         Public Private_Border As BorderDTraceType
         Public cPrivate_FormTag As Integer

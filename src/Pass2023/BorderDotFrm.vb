@@ -3,7 +3,7 @@ Imports GroupSequential.PlotStructures
 
 Namespace Global.Pass2023
     ''' <summary>Edits the border dot plot of a scatter plot (Private_Border).</summary>
-    Public Class BorderDotFrm
+    Class BorderDotFrm
         Inherits PlotDialog
         Public Private_Border As BorderDotPlotType
         Public cPrivate_FormTag As Integer

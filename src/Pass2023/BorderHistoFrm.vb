@@ -3,7 +3,7 @@ Imports GroupSequential.PlotStructures
 
 Namespace Global.Pass2023
     ''' <summary>Edits the border histogram of a scatter plot (Private_Border).</summary>
-    Public Class BorderHistoFrm
+    Class BorderHistoFrm
         Inherits PlotDialog
         Public Private_Border As BorderHistoType
         Public cPrivate_FormTag As Integer

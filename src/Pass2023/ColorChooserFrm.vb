@@ -3,7 +3,7 @@ Imports GroupSequential
 Namespace Global.Pass2023
     ''' <summary>Picks a colour (MyColor) from the 70-colour palette, or any colour through the
     ''' colour dialog opened by clicking the preview.</summary>
-    Public Class ColorChooserFrm
+    Class ColorChooserFrm
         Inherits PlotDialog
 
         Public MyColor As Color

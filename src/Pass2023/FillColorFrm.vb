@@ -4,7 +4,7 @@ Imports GroupSequential.PlotStructures
 Namespace Global.Pass2023
     ''' <summary>Picks a fill (cPrivate_FillEffect, also read as FillParameters) from the
     ''' 100-fill palette.</summary>
-    Public Class FillColorFrm
+    Class FillColorFrm
         Inherits PlotDialog
 
         Public cPrivate_FillEffect As FillStructure

@@ -3,7 +3,7 @@ Imports GroupSequential.PlotStructures
 
 Namespace Global.Pass2023
     ''' <summary>Palette fill picker preview (icolor, SFillStructure).</summary>
-    Public Class FillColorFrm2
+    Class FillColorFrm2
         Inherits PlotDialog
     End Class
 End Namespace

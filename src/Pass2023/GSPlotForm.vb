@@ -3,7 +3,7 @@ Imports GroupSequential
 Namespace Global.Pass2023
     ''' <summary>Group-sequential plot window: keeps the settings its sub-dialogs hand back and
     ''' the page shown (ndxMultiPage).</summary>
-    Public Class GSPlotForm
+    Class GSPlotForm
         Inherits PlotDialog
 
         Public ndxMultiPage As Integer

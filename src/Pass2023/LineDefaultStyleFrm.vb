@@ -3,7 +3,7 @@ Imports GroupSequential.PlotStructures
 
 Namespace Global.Pass2023
     ''' <summary>Edits the default line style of a line group.</summary>
-    Public Class LineDefaultStyleFrm
+    Class LineDefaultStyleFrm
         Inherits PlotDialog
         Public LineGroups As LineGroupsStructure
         Public LineAddEnds As LineAddEndsType

@@ -3,7 +3,7 @@ Imports GroupSequential.PlotStructures
 
 Namespace Global.Pass2023
     ''' <summary>Edits the line of one group (Group) of a line group set.</summary>
-    Public Class LineDetailFrm
+    Class LineDetailFrm
         Inherits PlotDialog
         Public Groups As LineGroupsStructure
         Public SymbolGroups As SymbolGroupsStructure

@@ -1,7 +1,7 @@
 Namespace Global.Pass2023
     ''' <summary>Edits the projection settings of a line estimate: years to go, years shown, base
     ''' year, periods per year and the rate time unit.</summary>
-    Public Class LineEstimationFrm
+    Class LineEstimationFrm
         Inherits PlotDialog
 
         Public EstimationType As Integer

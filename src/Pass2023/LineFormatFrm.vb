@@ -3,7 +3,7 @@ Imports GroupSequential.PlotStructures
 
 Namespace Global.Pass2023
     ''' <summary>Edits a line group and its end extensions.</summary>
-    Public Class LineFormatFrm
+    Class LineFormatFrm
         Inherits PlotDialog
         Public Groups As LineGroupsStructure
         Public LineAddEnds As LineAddEndsType

@@ -3,7 +3,7 @@ Imports GroupSequential.PlotStructures
 Namespace Global.Pass2023
     ''' <summary>Non-modal window that shows the plot file named in SpInParams; it also serves as
     ''' the reference device of new plot metafiles.</summary>
-    Public Class MetaDisplayFrm
+    Class MetaDisplayFrm
         Inherits Form
 
         Public SpInParams As SpInParmsType

@@ -7,7 +7,7 @@ Namespace Global.Pass2023
     ''' Cancel. Cancelled stays True unless OK closes the dialog; GhostReset redraws the preview
     ''' from the current values; icolor and SFillStructure carry a picked palette colour and fill.
     ''' </summary>
-    Public MustInherit Class PlotDialog
+    MustInherit Class PlotDialog
         Inherits Form
 
         Public Cancelled As Boolean = True

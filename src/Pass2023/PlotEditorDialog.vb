@@ -8,7 +8,7 @@ Namespace Global.Pass2023
     ''' border plot, bar or fill), which kind it was (iAskChanger, AddEndsMode, AxisNumber) and the
     ''' plot frame geometry.
     ''' </summary>
-    Public MustInherit Class PlotEditorDialog
+    MustInherit Class PlotEditorDialog
         Inherits PlotDialog
 
         Public iAskChanger As Integer

@@ -7,7 +7,7 @@ Namespace Global.Pass2023
     ''' names (PlotInput, SPI, InParms); the window draws the plot its settings string describes
     ''' and, when closed with OK, writes the settings back as InString in all three.
     ''' </summary>
-    Public Class ScatterPlotFrm1
+    Class ScatterPlotFrm1
         Inherits PlotEditorDialog
 
         Public PlotInput As ScatterPlotInType

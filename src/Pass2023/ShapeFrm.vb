@@ -3,7 +3,7 @@ Imports GroupSequential.PlotStructures
 
 Namespace Global.Pass2023
     ''' <summary>Edits a symbol shape (Symbol.Shape) shown on its preview symbol.</summary>
-    Public Class ShapeFrm
+    Class ShapeFrm
         Inherits PlotDialog
         Public Symbol As SymbolStructure
         Public IncludeTab As Integer

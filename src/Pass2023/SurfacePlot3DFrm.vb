@@ -8,7 +8,7 @@ Namespace Global.Pass2023
     ''' describes and, when closed with OK, writes the settings back. GradientsArrayIn is the
     ''' last surface gradient handed back by the gradient dialog.
     ''' </summary>
-    Public Class SurfacePlot3DFrm
+    Class SurfacePlot3DFrm
         Inherits PlotEditorDialog
 
         Public PlotInput As ScatterPlot3DBuilder.ScatterPlot3DInType

@@ -3,7 +3,7 @@ Imports GroupSequential.PlotStructures
 
 Namespace Global.Pass2023
     ''' <summary>Edits a plot symbol (CustomSymbol); Fill tells whether its fill may be changed.</summary>
-    Public Class SymbolFrm
+    Class SymbolFrm
         Inherits PlotDialog
         Public CustomSymbol As SymbolStructure
         Public Shape As ShapeStructure

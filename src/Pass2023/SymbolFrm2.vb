@@ -3,7 +3,7 @@ Imports GroupSequential.PlotStructures
 
 Namespace Global.Pass2023
     ''' <summary>Palette symbol picker preview (icolor, SFillStructure).</summary>
-    Public Class SymbolFrm2
+    Class SymbolFrm2
         Inherits PlotDialog
     End Class
 End Namespace

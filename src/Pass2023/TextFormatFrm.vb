@@ -5,7 +5,7 @@ Namespace Global.Pass2023
     ''' <summary>Edits a text line (TextLine): its text in the box above the preview, its font
     ''' and colour through the font dialog opened by clicking the preview. FormatMode 1 edits
     ''' the format only, so the text box is read-only.</summary>
-    Public Class TextFormatFrm
+    Class TextFormatFrm
         Inherits PlotDialog
 
         Public TextLine As TextLineStructure

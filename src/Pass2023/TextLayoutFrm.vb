@@ -1,7 +1,7 @@
 Namespace Global.Pass2023
     ''' <summary>The text line dialog for one line (LineNumber) or a whole group
     ''' (GroupNumber when ChangeEntireGroup) of a legend or title block.</summary>
-    Public Class TextLayoutFrm
+    Class TextLayoutFrm
         Inherits TextFormatFrm
 
         Public CallingGroup As Integer

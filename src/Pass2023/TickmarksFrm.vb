@@ -3,7 +3,7 @@ Imports GroupSequential.PlotStructures
 
 Namespace Global.Pass2023
     ''' <summary>Edits the tick marks (Tickmarks) of an axis line (LineGroups).</summary>
-    Public Class TickmarksFrm
+    Class TickmarksFrm
         Inherits PlotDialog
         Public LineGroups As LineGroupsStructure
         Public Tickmarks As TickmarkStructure

@@ -3,7 +3,7 @@ Imports GroupSequential.PlotStructures
 
 Namespace Global.Pass2023
     ''' <summary>Edits the scale, ticks and number format of an axis pair.</summary>
-    Public Class TicksScaleNumberFrm
+    Class TicksScaleNumberFrm
         Inherits PlotDialog
         Public PrimaryAxis As AxisParmsType
         Public SecondaryAxis As AxisParmsType
