@@ -174,7 +174,7 @@ Module ChartBuilder
 
     ''' <summary>Alignment and turn of a title or label: Y and Z axis titles read upward, right
     ''' alignment is the far side.</summary>
-    Public Sub SetTitleLayout(ByVal placement As LabelPlacement, ByRef line As TextLineStructure, ByVal alignment As LabelAlignment, ByVal horizontal As Enums._Justification, ByVal vertical As Enums._Justification)
+    Public Sub SetTitleLayout(ByVal placement As LabelPlacement, ByRef line As TextLineStructure, ByVal alignment As LabelAlignment, ByVal horizontal As Integer, ByVal vertical As Integer)
         line.HortAlign = If(alignment = LabelAlignment.RightAligned OrElse horizontal = Enums._Justification.Right, StringAlignment.Far, StringAlignment.Center)
         line.VertAlign = If(vertical = Enums._Justification.Right, StringAlignment.Far, StringAlignment.Center)
         line.Rotation = If(placement = LabelPlacement.YAxisLabel OrElse placement = LabelPlacement.ZAxisLabel, 90, 0)
