@@ -202,6 +202,43 @@ Module TextMeasure
         Return t
     End Function
 
+    ''' <summary>Reserves the strip of each active border plot on one side, in the order of
+    ''' BorderOrder (0 box, 1 dot, 2 density trace, 3 histogram), and gives the plot its place;
+    ''' returns the position after the strips. side is 0 for left/top and 1 for right/bottom.</summary>
+    Private Function PlaceBorderPlots(ByRef SPL As ScatterPlotType, ByVal vertical As Boolean, ByVal side As Integer, ByVal pos As Integer) As Integer
+        Dim order() As Integer = If(vertical, SPL.BorderOrderVert, SPL.BorderOrderHort)
+        If order Is Nothing Then order = New Integer() {0, 1, 2, 3}
+        For Each k As Integer In order
+            Select Case k
+                Case 0
+                    If vertical Then pos = PlaceBox(SPL.BorderBoxVert, side, pos, SPL.PD.NumGroups) Else pos = PlaceBox(SPL.BorderBoxHort, side, pos, SPL.PD.NumGroups)
+                Case 1
+                    If vertical Then pos = PlaceStrip(SPL.BorderDotVert.Active, SPL.BorderDotVert.Position, SPL.BorderDotVert.MarginInside, SPL.BorderDotVert.Width, SPL.BorderDotVert.MarginOutside, side, pos, SPL.BorderDotVert.LeftOrTop) Else pos = PlaceStrip(SPL.BorderDotHort.Active, SPL.BorderDotHort.Position, SPL.BorderDotHort.MarginInside, SPL.BorderDotHort.Width, SPL.BorderDotHort.MarginOutside, side, pos, SPL.BorderDotHort.LeftOrTop)
+                Case 2
+                    If vertical Then pos = PlaceStrip(SPL.BorderDTraceVert.Active, SPL.BorderDTraceVert.Position, SPL.BorderDTraceVert.MarginInside, SPL.BorderDTraceVert.Width, SPL.BorderDTraceVert.MarginOutside, side, pos, SPL.BorderDTraceVert.LeftOrTop) Else pos = PlaceStrip(SPL.BorderDTraceHort.Active, SPL.BorderDTraceHort.Position, SPL.BorderDTraceHort.MarginInside, SPL.BorderDTraceHort.Width, SPL.BorderDTraceHort.MarginOutside, side, pos, SPL.BorderDTraceHort.LeftOrTop)
+                Case 3
+                    If vertical Then pos = PlaceStrip(SPL.BorderHistoVert.Active, SPL.BorderHistoVert.Position, SPL.BorderHistoVert.MarginInside, SPL.BorderHistoVert.Width, SPL.BorderHistoVert.MarginOutside, side, pos, SPL.BorderHistoVert.LeftOrTop) Else pos = PlaceStrip(SPL.BorderHistoHort.Active, SPL.BorderHistoHort.Position, SPL.BorderHistoHort.MarginInside, SPL.BorderHistoHort.Width, SPL.BorderHistoHort.MarginOutside, side, pos, SPL.BorderHistoHort.LeftOrTop)
+            End Select
+        Next
+        Return pos
+    End Function
+
+    Private Function PlaceBox(ByRef bp As BorderBoxPlotType, ByVal side As Integer, ByVal pos As Integer, ByVal numGroups As Integer) As Integer
+        If bp.Active = 0 OrElse bp.Position <> side Then Return pos
+        Dim n As Integer = If(bp.GroupType = 0, Math.Max(numGroups, 1), 1)
+        Dim frameW As Integer = If(bp.BoxFrame.Group Is Nothing, 1, bp.BoxFrame.Group(0).Style.Width)
+        bp.FrameLeftOrTop = pos
+        bp.BoxLeftOrTop = pos + bp.MarginInside
+        bp.FrameRightOrBottom = bp.BoxLeftOrTop + n * (bp.BoxWidth + bp.MarginBetween + frameW) - bp.MarginBetween + bp.MarginInside
+        Return bp.FrameRightOrBottom + bp.MarginOutside
+    End Function
+
+    Private Function PlaceStrip(ByVal active As Integer, ByVal position As Integer, ByVal marginIn As Integer, ByVal width As Integer, ByVal marginOut As Integer, ByVal side As Integer, ByVal pos As Integer, ByRef leftOrTop As Integer) As Integer
+        If active = 0 OrElse position <> side Then Return pos
+        leftOrTop = pos + marginIn
+        Return leftOrTop + width + marginOut
+    End Function
+
     ''' <summary>Lays out the page around the data box: from each border inward come the titles,
     ''' the axis label, the tick labels and the outside ticks; the legend sits right of the plot
     ''' unless it is inside. Sets the Meta positions, each axis' LabelPosition, the legend box
@@ -220,6 +257,7 @@ Module TextMeasure
             m.TitleTop1 = pos : pos += LineHeight(.Labs.TitleTop1, g)
             m.TitleTop2 = pos : pos += LineHeight(.Labs.TitleTop2, g)
             m.AxisLabelTop = pos : pos += LineHeight(.AxisTop.Label, g)
+            pos = PlaceBorderPlots(SPL, False, 0, pos)
             .AxisTop.LabelPosition = pos + labHT \ 2
             pos += labHT + If(labHT > 0, Gap, 0) + TickOut(.AxisTop) + m.ExtendYBottom
             m.AxisTop = pos
@@ -228,6 +266,7 @@ Module TextMeasure
             m.TitleLeft1 = pos : pos += LineHeight(.Labs.TitleLeft1, g)
             m.TitleLeft2 = pos : pos += LineHeight(.Labs.TitleLeft2, g)
             m.AxisLabelLeft = pos : pos += LineHeight(.AxisLeft.Label, g)
+            pos = PlaceBorderPlots(SPL, True, 0, pos)
             .AxisLeft.LabelPosition = pos + labW \ 2
             pos += labW + If(labW > 0, Gap, 0) + TickOut(.AxisLeft) + m.ExtendXLeft
             m.AxisLeft = pos
@@ -238,6 +277,7 @@ Module TextMeasure
             pos = m.AxisBottom + m.ExtendYTop + TickOut(.AxisBottom) + If(labHB > 0, Gap, 0)
             .AxisBottom.LabelPosition = pos + labHB \ 2
             pos += labHB
+            pos = PlaceBorderPlots(SPL, False, 1, pos)
             m.AxisLabelBottom = pos : pos += LineHeight(.AxisBottom.Label, g)
             m.TitleBottom1 = pos : pos += LineHeight(.Labs.TitleBottom1, g)
             m.TitleBottom2 = pos : pos += LineHeight(.Labs.TitleBottom2, g)
@@ -246,6 +286,7 @@ Module TextMeasure
             pos = m.AxisRight + m.ExtendXRight + TickOut(.AxisRight) + If(labWR > 0, Gap, 0)
             .AxisRight.LabelPosition = pos + labWR \ 2
             pos += labWR
+            pos = PlaceBorderPlots(SPL, True, 1, pos)
             m.AxisLabelRight = pos : pos += LineHeight(.AxisRight.Label, g)
             m.TitleRight1 = pos : pos += LineHeight(.Labs.TitleRight1, g)
             m.TitleRight2 = pos : pos += LineHeight(.Labs.TitleRight2, g)
