@@ -43,6 +43,13 @@ Partial Module ArrowRenderer
         CreateFillBrush(PlotRenderer.TransparencyToAlpha(transparency), mode, fill, brush)
     End Sub
 
+    ''' <summary>Copies a preset's fill, style and transparency into a line format.</summary>
+    Public Sub ApplyLineFormat(ByRef format As LineFormatStructure, ByVal fill As FillStructure, ByVal style As LineStyleStructure, ByVal transparency As Integer)
+        format.Fill = CType(DataFileUtils.DeepClone(fill), FillStructure)
+        format.Style = CType(DataFileUtils.DeepClone(style), LineStyleStructure)
+        format.Transparency = transparency
+    End Sub
+
     ''' <summary>Sets flag to 1 for a checked box and 0 otherwise.</summary>
     Public Sub ReadCheckFlag(ByVal box As CheckBox, ByRef flag As Integer)
         flag = If(box.Checked, 1, 0)

@@ -174,6 +174,7 @@ Module PlotStructures
         Dim XMax As Double
         Dim Bound1 As Integer
         Dim Bound2 As Integer
+        Dim LeftOrTop As Integer
     End Structure
 
     <Serializable()> Public Structure BorderDotPlotType

@@ -21,14 +21,6 @@ Namespace Global.Pass2023
                                       End Sub
         End Sub
 
-        Private Shared Function PaletteColor(ByVal i As Integer) As Color
-            With Globals.ColorPalette
-                If i <= .Primary Then Return Color.FromArgb(.PrimaryIndexes(i))
-                If i <= .Primary + .Secondary Then Return Color.FromArgb(.SecondaryIndexes(i - .Primary))
-                Return Color.FromArgb(.TertiaryIndexes(i - .Primary - .Secondary))
-            End With
-        End Function
-
         Private Shared Function AutoHideSwatch(ByVal c As Color) As Image
             Dim bmp As New Bitmap(18, 18)
             Using g As Graphics = Graphics.FromImage(bmp)

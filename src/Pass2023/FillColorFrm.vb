@@ -34,14 +34,6 @@ Namespace Global.Pass2023
             End Set
         End Property
 
-        Private Shared Function PaletteFill(ByVal i As Integer) As FillStructure
-            With Globals.PaletteColors
-                If i <= .Primary Then Return CType(DataFileUtils.DeepClone(.PrimaryItems(i)), FillStructure)
-                If i <= .Primary + .Secondary Then Return CType(DataFileUtils.DeepClone(.SecondaryItems(i - .Primary)), FillStructure)
-                Return CType(DataFileUtils.DeepClone(.TertiaryItems(i - .Primary - .Secondary)), FillStructure)
-            End With
-        End Function
-
         Private Shared Function SwatchImage(ByVal i As Integer) As Image
             Dim img As Image = Nothing
             ArrowRenderer.RenderSwatchImage(0, 18, 18, Color.Gray, PaletteFill(i), img)

@@ -43,8 +43,11 @@ Namespace Global.Pass2023
             MyBase.OnFormClosing(e)
         End Sub
 
-        ''' <summary>Redraws the preview; each dialog draws its own setting in DrawPreview.</summary>
-        Public Sub GhostReset()
+        ''' <summary>Takes over a pick made elsewhere (changed 0: the fill in SFillStructure,
+        ''' otherwise the palette entry icolor) and redraws the preview, which each dialog draws
+        ''' in DrawPreview.</summary>
+        Public Sub GhostReset(Optional ByVal changed As Integer = -1)
+            If changed >= 0 Then ApplyPick(changed)
             If Preview.Width <= 0 OrElse Preview.Height <= 0 Then Exit Sub
             Dim bmp As New Bitmap(Preview.Width, Preview.Height)
             Using g As Graphics = Graphics.FromImage(bmp)
@@ -56,6 +59,27 @@ Namespace Global.Pass2023
             Preview.Image = bmp
             If old IsNot Nothing Then old.Dispose()
         End Sub
+
+        Protected Overridable Sub ApplyPick(ByVal changed As Integer)
+        End Sub
+
+        ''' <summary>Entry i (from 1) of the 70-colour palette.</summary>
+        Protected Shared Function PaletteColor(ByVal i As Integer) As Color
+            With Globals.ColorPalette
+                If i <= .Primary Then Return Color.FromArgb(.PrimaryIndexes(Math.Max(i, 1)))
+                If i <= .Primary + .Secondary Then Return Color.FromArgb(.SecondaryIndexes(i - .Primary))
+                Return Color.FromArgb(.TertiaryIndexes(Math.Min(i - .Primary - .Secondary, .Tertiary)))
+            End With
+        End Function
+
+        ''' <summary>A copy of entry i (from 1) of the 100-fill palette.</summary>
+        Protected Shared Function PaletteFill(ByVal i As Integer) As FillStructure
+            With Globals.PaletteColors
+                If i <= .Primary Then Return CType(DataFileUtils.DeepClone(.PrimaryItems(Math.Max(i, 1))), FillStructure)
+                If i <= .Primary + .Secondary Then Return CType(DataFileUtils.DeepClone(.SecondaryItems(i - .Primary)), FillStructure)
+                Return CType(DataFileUtils.DeepClone(.TertiaryItems(Math.Min(i - .Primary - .Secondary, .Tertiary))), FillStructure)
+            End With
+        End Function
 
         Protected Overridable Sub DrawPreview(ByVal g As Graphics, ByVal box As Rectangle)
             If SFillStructure.Initialized Then TextMeasure.FillRectangleArea(0, SFillStructure, box.Left, box.Right, box.Top, box.Bottom, g)

@@ -18,6 +18,14 @@ Namespace Global.Pass2023
             End Set
         End Property
 
+        Protected Overrides Sub ApplyPick(ByVal changed As Integer)
+            If changed = 0 Then
+                If SFillStructure.Initialized Then CustomSymbol.Fill = SFillStructure
+            Else
+                ArrowRenderer.SetSolidBrush(CustomSymbol.Fill, PaletteColor(icolor))
+            End If
+        End Sub
+
         Protected Overrides Sub DrawPreview(ByVal g As Graphics, ByVal box As Rectangle)
             ArrowRenderer.DrawSymbol(CustomSymbol, box.Left + box.Width / 2.0F, box.Top + box.Height / 2.0F, g)
         End Sub
