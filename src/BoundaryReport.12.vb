@@ -52,6 +52,27 @@ Partial Module BoundaryReport
     Public Sub CPMAssignGSLabels2(ByRef parms As PlotDrawing.SpInParmsType2, ByRef looks() As DesignModel.LookType)
         SetLineUpDown(parms, looks)
     End Sub
+    Public Sub AssignStageSettings(ByRef parms As PlotDrawing.SpInParmsType2, ByRef looks() As DesignModel.LookType)
+        SetLineUpDown(parms, looks)
+    End Sub
+    Public Sub LabelDire(ByRef parms As PlotDrawing.SpInParmsType2, ByRef looks() As DesignModel.LookType)
+        SetLineUpDown(parms, looks)
+    End Sub
+    Public Sub PlotForm(ByRef parms As PlotDrawing.SpInParmsType2, ByRef looks() As DesignModel.LookType)
+        SetLineUpDown(parms, looks)
+    End Sub
+    Public Sub GetBoundsLabels(ByRef parms As PlotDrawing.SpInParmsType2, ByRef looks() As DesignModel.LookType)
+        SetLineUpDown(parms, looks)
+    End Sub
+    Public Sub ApplyLookOptions(ByRef parms As PlotDrawing.SpInParmsType2, ByRef looks() As DesignModel.LookType)
+        SetLineUpDown(parms, looks)
+    End Sub
+    Public Sub LoadInfoFractions(ByRef parms As PlotDrawing.SpInParmsType2, ByRef looks() As DesignModel.LookType)
+        SetLineUpDown(parms, looks)
+    End Sub
+    Public Sub SetUpDefault(ByRef parms As PlotDrawing.SpInParmsType2, ByRef looks() As DesignModel.LookType)
+        SetLineUpDown(parms, looks)
+    End Sub
 
     ''' <summary>The third group-sequential chart (panel flag 1163): observed z and the bounds
     ''' against elapsed time. The nine-argument form carries a method flag it does not need.</summary>
@@ -59,6 +80,12 @@ Partial Module BoundaryReport
         BuildTimeBoundaryPlot(currentLook, looks, panelObjs, design, subjects, boundLimit, zTypes, panel)
     End Sub
     Public Sub BuildGroupSequentialPlot(ByRef currentLook As Integer, ByRef looks() As DesignModel.LookType, ByRef panelObjs() As PanelObjects.PanelObjType, ByRef design As DesignModel.GroupSequentialType, ByRef subjects() As DesignModel.GSSubjectType, ByRef boundLimit As Double, ByVal method As Integer, ByRef zTypes() As Integer, ByRef panel As Pass2023.PanelFrm)
+        BuildTimeBoundaryPlot(currentLook, looks, panelObjs, design, subjects, boundLimit, zTypes, panel)
+    End Sub
+    Public Sub BuildGroupSeqPanel(ByRef currentLook As Integer, ByRef looks() As DesignModel.LookType, ByRef panelObjs() As PanelObjects.PanelObjType, ByRef design As DesignModel.GroupSequentialType, ByRef subjects() As DesignModel.GSSubjectType, ByRef boundLimit As Double, ByRef zTypes() As Integer, ByRef panel As Pass2023.PanelFrm)
+        BuildTimeBoundaryPlot(currentLook, looks, panelObjs, design, subjects, boundLimit, zTypes, panel)
+    End Sub
+    Public Sub BuildGroupSequentialPanel(ByRef currentLook As Integer, ByRef looks() As DesignModel.LookType, ByRef panelObjs() As PanelObjects.PanelObjType, ByRef design As DesignModel.GroupSequentialType, ByRef subjects() As DesignModel.GSSubjectType, ByRef boundLimit As Double, ByRef zTypes() As Integer, ByRef panel As Pass2023.PanelFrm)
         BuildTimeBoundaryPlot(currentLook, looks, panelObjs, design, subjects, boundLimit, zTypes, panel)
     End Sub
     Public Sub BuildGroupSeqPlot(ByRef currentLook As Integer, ByRef looks() As DesignModel.LookType, ByRef panelObjs() As PanelObjects.PanelObjType, ByRef design As DesignModel.GroupSequentialType, ByRef subjects() As DesignModel.GSSubjectType, ByRef boundLimit As Double, ByRef zTypes() As Integer, ByRef panel As Pass2023.PanelFrm)
