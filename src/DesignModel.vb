@@ -198,8 +198,8 @@ Module DesignModel
         Dim Sig2StgIn() As Double
         Dim X1() As Double
         Dim X2() As Double
-        Dim X1Surv() As Double
-        Dim X2Surv() As Double
+        Dim X1Surv() As WinRatioTypes.SurvivalHazardType
+        Dim X2Surv() As WinRatioTypes.SurvivalHazardType
         Public Function Clone() As Object Implements ICloneable.Clone
             Dim c As LookType = Me
             If Del IsNot Nothing Then
@@ -238,6 +238,7 @@ Module DesignModel
         Dim NumPlots As Integer
         Dim NumPlots1 As Integer
         Dim WmfName1() As String
+        Dim GSParms As PlotDrawing.SPL_GSType
         Dim M1 As MeasureType
         Dim M2 As MeasureType
         Dim Diff As MeasureType
@@ -1041,6 +1042,68 @@ Module DesignModel
         If v <= 0 Then Return Missing
         Return num / Math.Sqrt(v)
     End Function
+
+    ''' <summary>
+    ''' Adds one group-sequential plot to the output: the observed z of each look (group 1) and the
+    ''' boundaries of every look (groups 2 to 5: efficacy 1 and 2, futility 1 and 2, named by the
+    ''' plot's active labels) are handed to the scatter plot, which the user may edit first when the
+    ''' plot asks for it; the image goes to a temp file numbered in wmfNames from 1.
+    ''' </summary>
+    Public Sub BuildPanelOutput(ByVal plotKind As Integer, ByRef spl As PlotDrawing.SpInParmsType2, ByRef xy() As PlotDrawing.PlotArrayType2, ByRef numPlots As Integer, ByRef wmfNames() As String, ByRef inString As Object, ByRef form As Pass2023.PanelFrm)
+        If spl.NumRows <= 0 Then Return
+        Dim sp As PlotStructures.SpInParmsType
+        sp.Labels = spl.Labels
+        sp.EditInteractive = spl.EditInteractive
+        sp.FormType = spl.Formtype
+        sp.NumGroups = 5
+        ReDim sp.GroupName(5)
+        If spl.GroupName IsNot Nothing AndAlso spl.GroupName.GetUpperBound(0) >= 1 Then sp.GroupName(1) = spl.GroupName(1)
+        For k As Integer = 2 To 5
+            If spl.GSParms.ActiveLabel IsNot Nothing AndAlso k <= spl.GSParms.ActiveLabel.GetUpperBound(0) Then sp.GroupName(k) = spl.GSParms.ActiveLabel(k)
+        Next
+        Dim pts As New List(Of PlotStructures.PlotArrayType)
+        pts.Add(Nothing)
+        For r As Integer = 1 To Math.Min(spl.NumRows, xy.GetUpperBound(0))
+            AddPoint(pts, xy(r).X, xy(r).Y, 1)
+            If xy(r).GS IsNot Nothing Then
+                With xy(r).GS(0)
+                    AddPoint(pts, xy(r).X, .Eff1, 2) : AddPoint(pts, xy(r).X, .Eff2, 3)
+                    AddPoint(pts, xy(r).X, .Fut1, 4) : AddPoint(pts, xy(r).X, .Fut2, 5)
+                End With
+            End If
+        Next
+        Dim data() As PlotStructures.PlotArrayType = pts.ToArray()
+        sp.NumRows = data.GetUpperBound(0)
+        numPlots += 1
+        ReDim Preserve wmfNames(numPlots)
+        wmfNames(numPlots) = FileNameHelper.BuildTempFileName(StringTable.GetResourceString(839441) & CStr(plotKind), StringTable.GetResourceString(839460))
+        sp.MetaFileName = wmfNames(numPlots)
+        spl.MetaFileName = sp.MetaFileName
+        If sp.EditInteractive <> 0 Then
+            With My.Forms.ScatterPlotFrm1
+                .InParms.SPL = CType(DataFileUtils.DeepClone(sp), PlotStructures.SpInParmsType)
+                .InParms.SPL.GraphicsInitType = 2
+                .InParms.InString = CStr(inString)
+                .InParms.XYData = CType(DataFileUtils.DeepClone(data), PlotStructures.PlotArrayType())
+                .ShowDialog()
+                If Not .Cancelled Then inString = .InParms.InString
+            End With
+            My.Forms.ScatterPlotFrm1.Dispose()
+        End If
+        PlotRenderer.RunScatterPlotWorker(sp, data, CStr(inString))
+    End Sub
+
+    ''' <summary>The same with the plot count given before the plot settings.</summary>
+    Public Sub BuildPanelOutput(ByVal plotKind As Integer, ByRef numPlots As Integer, ByRef spl As PlotDrawing.SpInParmsType2, ByRef xy() As PlotDrawing.PlotArrayType2, ByRef wmfNames() As String, ByRef inString As Object, ByRef form As Pass2023.PanelFrm)
+        BuildPanelOutput(plotKind, spl, xy, numPlots, wmfNames, inString, form)
+    End Sub
+
+    Private Sub AddPoint(ByVal pts As List(Of PlotStructures.PlotArrayType), ByVal x As Double, ByVal y As Double, ByVal group As Integer)
+        If y = Missing Then Return
+        Dim p As PlotStructures.PlotArrayType
+        p.X = x : p.Y = y : p.Group = group
+        pts.Add(p)
+    End Sub
 
     Private Function CopyOf(Of T)(ByVal a() As T) As T()
         If a Is Nothing Then Return Nothing
