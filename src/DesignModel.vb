@@ -995,6 +995,14 @@ Module DesignModel
         Return ComputeLookStatistic(n1, n2, nim, group1, group2, look, lookTimes, altHypo, hazard1, hazard2)
     End Function
 
+    Public Function ComputeTestStatistic(ByVal n As Integer, ByRef subjects() As WinRatioTypes.SurvivalHazardType, ByVal look As Integer, ByRef lookTimes() As Double, ByRef exposure As Double, ByVal mean0 As Double) As Double
+        Return TestStatistic(n, 0, subjects, look, lookTimes, 0, exposure, mean0)
+    End Function
+
+    Public Function ComputeTestStatistic(ByVal n1 As Integer, ByVal n2 As Integer, ByRef x1() As Double, ByRef x2() As Double) As Double
+        Return SimulateStatistic(n1, n2, x1, x2, 0, 0)
+    End Function
+
     Public Function LogRankStatistic(ByVal n1 As Integer, ByVal n2 As Integer, ByRef group1() As WinRatioTypes.SurvivalHazardType, ByRef group2() As WinRatioTypes.SurvivalHazardType, ByVal look As Integer, ByRef lookTimes() As Double, ByVal testType As Integer, ByRef events As Double, ByRef exposure As Double) As Double
         Return WeightedLogRankStatistic(n1, n2, group1, group2, look, lookTimes, testType, 0, 0, events, exposure)
     End Function
