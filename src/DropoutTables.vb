@@ -1635,6 +1635,8 @@ Module DropoutTables
         OneGroupRateAlt
         GroupSetRate
         GroupSetRateAlt
+        SingleGroup = OneGroupN
+        AverageGroups = GroupSetN
     End Enum
 
     Public Structure ReportOptions
