@@ -399,7 +399,7 @@ Partial Module RatioTestPowerFunctions
         End If
         RowCtr = 0
         FirstPass = 0
-        TC.Dropout.Initialize(DropoutTables.ProcedureType.TwoGroupN, d(102).Values2(0), d(103).Values2(0), d(104).Values2(0), d(105).Values2(0), d(106).Values2(0), TC.Setting11, 7, 7, TC.Setting20, TotalRows, StringTable.GetResourceString(74384), StringTable.GetResourceString(21503), StringTable.GetResourceString(9731))
+        TC.Dropout.Configure(DropoutTables.ProcedureType.TwoGroupN, d(102).Values2(0), d(103).Values2(0), d(104).Values2(0), d(105).Values2(0), d(106).Values2(0), TC.Setting11, 7, 7, TC.Setting20, TotalRows, StringTable.GetResourceString(74384), StringTable.GetResourceString(21503), StringTable.GetResourceString(9731))
         CompletedTrials = 0
         SpamCnt = 0
         ' ChainCount 0 gives four independent priors, each with its own value grid, crossed in
