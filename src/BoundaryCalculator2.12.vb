@@ -142,7 +142,7 @@ Partial Module BoundaryCalculator2
 			.M1.Alpha = .CIAlpha
 			.M2.Alpha = .CIAlpha
 			.Diff.Alpha = .CIAlpha
-			Dim M1Report, M2Report, DiffReport As ResultTypes.SampleStats
+			Dim M1Report, M2Report, DiffReport As FisherTypes.Record
 			Dim Fitx1(), Fitx2(), FitDiff() As Double
 			Dim Esterrorx1(), Esterrorx2(), ErrDiff() As Double
 			ArrayHelpers.ResetOutput(M1Report)

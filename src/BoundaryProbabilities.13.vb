@@ -9,9 +9,9 @@ Partial Module BoundaryProbabilities
         Dim sortedX1() As Double, measureCounts() As Integer, x1Values() As Double
         Dim devX1 As Double, sumCrossProducts As Double, sortedX2() As Double
         Dim x2Values() As Double, diffValues() As Double
-        Dim x1Result As ResultTypes.SampleStats
-        Dim x2Result As ResultTypes.SampleStats
-        Dim diffResult As ResultTypes.SampleStats
+        Dim x1Result As FisherTypes.Record
+        Dim x2Result As FisherTypes.Record
+        Dim diffResult As FisherTypes.Record
         Dim rowLabels() As String, outputText As String
         Dim rocCell As ReportTypes.PanelCell, x1Stats() As Double
         Dim x1Work() As Double, x2Stats() As Double

@@ -166,7 +166,7 @@ Partial Module GroupSequentialPlotBuilder2
             .M2.Alpha = .CIAlpha
             .Diff.Alpha = .CIAlpha
 
-            Dim M1Stats, M2Stats, DiffStats As ResultTypes.SampleStats
+            Dim M1Stats, M2Stats, DiffStats As FisherTypes.Record
             Call Global.ArrayHelpers.ResetOutput(M1Stats)
             Call Global.ArrayHelpers.ResetOutput(M2Stats)
             Call Global.ArrayHelpers.ResetOutput(DiffStats)
