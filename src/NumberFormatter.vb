@@ -56,13 +56,13 @@ Friend NotInheritable Class NumberFormatter
 
     ''' <summary>Adds label, value and the closing text to text: text &amp; label &amp; value &amp; closing.</summary>
     Friend Shared Function AppendText(ByVal text As String, ByVal label As String, ByVal value As Object, ByVal closing As String) As String
-        Return text & label & CStr(value) & closing
+        Return text & label & value & closing
     End Function
 
     ''' <summary>Puts value in place of token in text: mode 0 at its first place only, else everywhere.</summary>
     Friend Shared Function BuildIndexedLabel(ByVal mode As Integer, ByVal text As String, ByVal token As String, ByVal value As Object) As String
-        If Len(token) = 0 Then Return text
-        Return Replace(text, token, CStr(value), 1, If(mode = 0, 1, -1), CompareMethod.Binary)
+        If Len(token) = 0 OrElse Len(text) = 0 Then Return text
+        Return Replace(text, token, CStr(If(IsDBNull(value), "", value)), 1, If(mode = 0, 1, -1), CompareMethod.Binary)
     End Function
 
     Friend Shared Function ReplaceAll(ByVal text As String, ByVal find As String, ByVal replacement As String) As String
