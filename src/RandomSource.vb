@@ -151,3 +151,15 @@ Friend NotInheritable Class RandomSource
     End Function
 
 End Class
+
+''' <summary>The seed's report line under the name one report uses.</summary>
+Friend NotInheritable Class RandomIndex
+
+    Private Sub New()
+    End Sub
+
+    Friend Shared Function FormatFlagged(ByVal seed As Double, ByVal generated As Boolean, ByVal separator As String) As String
+        Return RandomSource.DescribeSeed(seed, generated, separator)
+    End Function
+
+End Class
