@@ -123,7 +123,7 @@ Module ArrayHelpers
     ''' are added to sums as sums(6) and sums(7) and, for a GroupSequential.FisherTypes.Record, go into its first and
     ''' second values with n as its count.
     ''' </summary>
-    Public Sub ComputeLimitsOfAgreement(Of T)(ByVal n As Double, ByRef sums() As Double, ByVal residuals() As Double, ByRef record As T)
+    Public Sub ComputeLimitsOfAgreement(Of T As Structure)(ByVal n As Double, ByRef sums() As Double, ByVal residuals() As Double, ByRef record As T)
         Dim m As Integer = CInt(n)
         If m < 2 OrElse sums Is Nothing OrElse sums.Length < 2 OrElse residuals Is Nothing OrElse residuals.Length <= m Then Exit Sub
         Dim squares As Double = 0.0#
@@ -135,14 +135,13 @@ Module ArrayHelpers
         If sums.Length < 8 Then ReDim Preserve sums(7)
         sums(6) = mean - 1.96 * sd
         sums(7) = mean + 1.96 * sd
-        Dim boxed As Object = record
-        If TypeOf boxed Is GroupSequential.FisherTypes.Record Then
-            Dim limits As GroupSequential.FisherTypes.Record = DirectCast(boxed, GroupSequential.FisherTypes.Record)
-            limits.FirstValue = sums(6)
-            limits.SecondValue = sums(7)
-            limits.Count = m
-            record = DirectCast(CObj(limits), T)
-        End If
+        ' The record's FirstValue, SecondValue and Count fields, where it has them, take the limits and n.
+        Dim box As System.ValueType = record
+        For Each item In {New KeyValuePair(Of String, Object)("FirstValue", sums(6)), New KeyValuePair(Of String, Object)("SecondValue", sums(7)), New KeyValuePair(Of String, Object)("Count", m)}
+            Dim field As Reflection.FieldInfo = box.GetType().GetField(item.Key)
+            If field IsNot Nothing Then field.SetValue(box, If(field.FieldType Is GetType(Object), item.Value, Convert.ChangeType(item.Value, field.FieldType)))
+        Next
+        record = DirectCast(box, T)
     End Sub
 
 End Module

@@ -43,15 +43,14 @@ Module FileNameHelper
         Return System.IO.Path.GetDirectoryName(path)
     End Function
 
-    ''' <summary>
-    ''' A file name in the data folder not yet on disk: baseName, the next number of the shared name
-    ''' counter, then extension.
-    ''' </summary>
+    Private NameCounter As Integer
+
+    ''' <summary>A file name in the data folder not yet on disk: baseName, the next number, then extension.</summary>
     Public Function BuildFileName(ByVal baseName As String, ByVal extension As String) As String
         Dim fileName As String
         Do
-            Smoothing.NameCounter += 1
-            fileName = PlotRenderer.BuildFilePath(baseName & Smoothing.NameCounter.ToString() & extension)
+            NameCounter += 1
+            fileName = System.IO.Path.Combine(Globals.DataFolder, baseName & NameCounter.ToString() & extension)
         Loop While FileExists(fileName) <> 0
         Return fileName
     End Function

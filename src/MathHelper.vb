@@ -345,14 +345,16 @@ Friend NotInheritable Class MathHelper
     Public Shared Function NaturalLog(ByVal value As Double) As Double
         Return Math.Log(value)
     End Function
+    ''' <summary>The logarithm of value to base; 0 when value or base is not positive (as AxisTickCalculator.LogBase).</summary>
     Public Shared Function LogBase(ByVal value As Double, ByVal base As Double) As Double
-        Return AxisTickCalculator.LogBase(value, base)
+        If value > 0 AndAlso base > 0 Then Return Math.Log(value) / Math.Log(base)
+        Return 0.0#
     End Function
     Public Shared Function LogN(ByVal value As Double, ByVal base As Double) As Double
-        Return AxisTickCalculator.LogBase(value, base)
+        Return LogBase(value, base)
     End Function
     Public Shared Function LogToBase(ByVal value As Double, ByVal base As Double) As Double
-        Return AxisTickCalculator.LogBase(value, base)
+        Return LogBase(value, base)
     End Function
     Public Shared Function SquareRoot(ByVal value As Double) As Double
         Return Math.Sqrt(value)

@@ -31,15 +31,13 @@ Module RankSearch
     End Function
 
     ''' <summary>
-    ''' A cell value as a number: a date as its Julian day number (as DateToJulianDay gives it), a
-    ''' number as it is, other text as Val reads it.
+    ''' A cell value as a number: a date as its Julian day number (its day serial plus 2415020, as
+    ''' ParseDateByFormat counts it), a number as it is, other text as Val reads it.
     ''' </summary>
     Public Function DateToNumber(ByVal value As Object) As Double
         If value Is Nothing OrElse IsDBNull(value) Then Return 0.0#
         If TypeOf value Is Date OrElse (TypeOf value Is String AndAlso Not IsNumeric(value) AndAlso IsDate(value)) Then
-            Dim d As Date = CDate(value)
-            Dim m As Double = d.Month, dd As Double = d.Day, y As Double = d.Year
-            Return DataFileUtils.DateToJulianDay(m, dd, y)
+            Return Math.Floor(CDate(value).ToOADate()) + 2415020
         End If
         Return MathHelper.ReadDouble(value)
     End Function
