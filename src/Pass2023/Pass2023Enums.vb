@@ -32,6 +32,10 @@ Public Module Enums
         HigherWorse = 2
     End Enum
 
+    ''' <summary>
+    ''' A field's type in a layout record. ParsePanelRecord reads ListBox2 (1) like List_40, TextBox2
+    ''' (3) like TextBoxScro1l_33 in one line, ComboBox2 (4) like Combo_41, and MultiLineTextBox as 33.
+    ''' </summary>
     Public Enum _ButtonType
         Button3DScatterPlot_61 = 61
         ButtonGrpSeq_74 = 74
@@ -42,7 +46,7 @@ Public Module Enums
         ButtonSpreadSheet_48 = 48
         ButtonTools_24 = 24
         CheckBox_2 = 2
-        ComboBox2 = 3
+        ComboBox2 = 4
         ComboMultValKM_83 = 83
         ComboMultVal_80 = 80
         ComboMultVal_Indexed_83 = 83
@@ -55,15 +59,15 @@ Public Module Enums
         HeadingPanel_36 = 36
         LabelTitle_72 = 72
         Label_6 = 6
-        ListBox2 = 4
+        ListBox2 = 1
         List_40 = 40
         List_42 = 42
-        MultiLineTextBox = 8
+        MultiLineTextBox = 33
         RadioButton_25 = 25
         SolveForList_70 = 70
         Spin_7 = 7
         SubHeadingPanel_71 = 71
-        TextBox2 = 1
+        TextBox2 = 3
         TextBoxDataBaseName_32 = 32
         TextBoxScro1l_33 = 33
         TextBoxSingleVar_13 = 13
