@@ -399,7 +399,7 @@ Partial Module RatioTestPowerFunctions
         End If
         RowCtr = 0
         FirstPass = 0
-        TC.Dropout.Initialize(DropoutTables.ProcedureType.TwoGroupN, d(102).Values2(0), d(103).Values2(0), d(104).Values2(0), d(105).Values2(0), d(106).Values2(0), TC.Setting11, 7, 7, TC.Setting20, TotalRows, StringTable.GetResourceString(74384), StringTable.GetResourceString(21503), StringTable.GetResourceString(9731))
+        TC.Dropout.Configure(DropoutTables.ProcedureType.TwoGroupN, d(102).Values2(0), d(103).Values2(0), d(104).Values2(0), d(105).Values2(0), d(106).Values2(0), TC.Setting11, 7, 7, TC.Setting20, TotalRows, StringTable.GetResourceString(74384), StringTable.GetResourceString(21503), StringTable.GetResourceString(9731))
         CompletedTrials = 0
         SpamCnt = 0
         ' ChainCount 0 gives four independent priors, each with its own value grid, crossed in
@@ -861,7 +861,7 @@ Partial Module RatioTestPowerFunctions
                         End Select
                         ' The dropout table gets the N1, N2 and total strings of every row,
                         ' whether or not the main report is on.
-                        TC.Dropout.AddRow(PS2Temps(7), PS2Temps(8), PS2Temps(9))
+                        TC.Dropout.RecordNTriple(PS2Temps(7), PS2Temps(8), PS2Temps(9))
                         If TC.Setting19 = 1 Then
                             ' Headings, prior descriptions and column titles are written once,
                             ' before the first row. FirstPass also goes to WriteRulerSection
@@ -1173,7 +1173,7 @@ Partial Module RatioTestPowerFunctions
             ' The detail section and the dropout table are written even when Setting19 turns
             ' the main report off.
             DropoutTables.WriteRulerSection(1, StringTable.GetResourceString(252569), 1, 6, DetailText, TC.Setting17, FirstPass, TDType(1), tRTest, H)
-            TC.Dropout.WriteTable(tRTest, TC.Setting17, H, 0)
+            TC.Dropout.WriteResults(tRTest, TC.Setting17, H, 0)
             If TC.Setting22 <> 0 Then
                 NLines = 5
                 ReDim TDt(NLines)
