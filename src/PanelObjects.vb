@@ -1080,6 +1080,9 @@ Module PanelObjects
         Sub FillInPlotArrays(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
             FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
         End Sub
+        Sub FillDefaultPlotDataInput(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
+            FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
+        End Sub
         Sub FinishCurveWork(ByVal NumJs As Double, ByVal Num() As Integer, ByVal iFmt() As Integer, ByVal Indx(,) As Integer, ByVal D(,) As Double, ByVal ParmIdStr() As String, ByVal Ct As PassChartTitlesType, ByVal TargetBetaPower() As Double, ByVal UseTargetBetaPower As Boolean)
             FillPlotData(NumJs, Num, iFmt, Indx, D, ParmIdStr, Ct, TargetBetaPower, UseTargetBetaPower)
         End Sub
@@ -4268,6 +4271,9 @@ Module PanelObjects
         Dim Param41 As Double
         Dim Param42 As Double
         Dim Setting325 As Integer
+        Dim Intercept As Double
+        Dim Slope As Double
+        Dim Pending As Integer
     End Structure
 
     Structure FontEntry
