@@ -314,9 +314,9 @@ Partial Module BoundaryTableWriter
         NameArray(PanelSettings.Plot.PowerId) = NameArray(PanelSettings.Plot.NumParameters + 1)
 
         Call ArgumentBridge.ResetDocument(Hdr)
-        Options2.LayoutPrimary = -1
-        Options2.LayoutSecondary = 0
-        Options2.LayoutTertiary = 0
+        Globals.Options2.LayoutPrimary = -1
+        Globals.Options2.LayoutSecondary = 0
+        Globals.Options2.LayoutTertiary = 0
 
         Call ArgumentBridge.ResetPageTitle(Hdr.PageTitle)
 
