@@ -47,6 +47,7 @@ Module ConfigValues
     ''' shaped (InternalType 0 as read, 2 as text), its data type, the user's missing codes
     ''' (Missing(1..NumMissing)) and whether the last read was missing.
     ''' </summary>
+    <Serializable()>
     Public Structure ValueType
         Implements ICloneable
         Public VarNo As Integer
