@@ -5,6 +5,8 @@
 ''' callers working that convert a lone stored or default value with CInt or CDbl (VB reads "&amp;H"
 ''' text as a number), and Val stops at it where a placeholder joins numbers.
 ''' </summary>
+Namespace Global
+
 Module StringTable
 
     Public Function GetResourceString(ByVal key As Integer) As String
@@ -16,3 +18,5 @@ Module StringTable
     End Function
 
 End Module
+
+End Namespace

@@ -43,13 +43,13 @@ Partial Public NotInheritable Class OptionsFrm
 		InitCheckBox(CheckBox4, GroupSequential.Globals.ReportOption9, CheckSetting11)
 		InitCheckBox(Check_AutosaveProcSettings, GroupSequential.Globals.AutosaveProcSettings, CheckSetting14)
 		InitCheckBox(Check_CheckForUpdates, GroupSequential.Globals.CheckForUpdates, CheckSetting15)
-		InitComboBoxIndex(DropDown_UpdateCheckFreq, GroupSequential.StringTable.GetString(135445), GroupSequential.Globals.UpdateCheckFrequency, CheckSetting16)
+		InitComboBoxIndex(DropDown_UpdateCheckFreq, StringTable.GetString(135445), GroupSequential.Globals.UpdateCheckFrequency, CheckSetting16)
 		LabelNC19.Enabled = CheckSetting15 <> 0
 		DropDown_UpdateCheckFreq.Enabled = CheckSetting15 <> 0
 		HookButtonClick(Btn_Update)
 		InitCheckBox(CheckBox2, GroupSequential.Globals.ReportOption10, CheckSetting12)
 		InitCheckBox(CheckBox1, GroupSequential.Globals.ReportOption11, CheckSetting13)
-		itemList = GroupSequential.StringTable.GetString(135761)
+		itemList = StringTable.GetString(135761)
 		InitComboBoxIndex(ComboBox0, itemList, CInt(GroupSequential.Globals.ListSelectionDefault), ListSelection)
 		InitTextBox(1, TextBox0, GroupSequential.Globals.DefaultText, TextBoxValue)
 		InitSpinBoxInt(SpinBox5, GroupSequential.FormatSettings.DefaultColumnCount, NumberSetting3)
@@ -60,9 +60,9 @@ Partial Public NotInheritable Class OptionsFrm
 		' The label combines string 116314 with the exponent just loaded into LabelIndex2. The
 		' spin box must therefore be initialised first, and the same pairing applies to SpinBox0
 		' and Label5.
-		SetLabelText(Label42, GroupSequential.StringTable.GetString(116314) & FormatPowerOfTen(LabelIndex2), "")
+		SetLabelText(Label42, StringTable.GetString(116314) & FormatPowerOfTen(LabelIndex2), "")
 		InitSpinBoxInt(SpinBox0, GroupSequential.Globals.ExponentSetting2, LabelIndex1)
-		SetLabelText(Label5, GroupSequential.StringTable.GetString(116314) & FormatPowerOfTen(LabelIndex1), "")
+		SetLabelText(Label5, StringTable.GetString(116314) & FormatPowerOfTen(LabelIndex1), "")
 		InitSpinBoxDouble(SpinBox4, GroupSequential.Globals.SpacingDefault, SpacingValue)
 		InitSpinBoxDouble(SpinBox2, GroupSequential.Globals.MaxIterations2, ScaleValue)
 		InitComboBoxIndex(DropDown_PageSize, GroupSequential.Globals.TextItems(3363), GroupSequential.Globals.PageSizeSetting, AlignmentSetting)
@@ -73,7 +73,7 @@ Partial Public NotInheritable Class OptionsFrm
 		SetLabelText(Label9, GroupSequential.Globals.HelpUrl, "")
 		' The displayed report location is the path, then string 23199, then the prefix. The
 		' combined text is passed with LabelText2.
-		SetLabelText(Label14, GroupSequential.Globals.ReportPath & GroupSequential.StringTable.GetString(23199) & GroupSequential.Globals.ReportPrefix, LabelText2)
+		SetLabelText(Label14, GroupSequential.Globals.ReportPath & StringTable.GetString(23199) & GroupSequential.Globals.ReportPrefix, LabelText2)
 		HookButtonClick(Button4)
 		HookButtonClick(Button7)
 		HookButtonClick(Button10)
