@@ -10,7 +10,7 @@ Partial Module ComplianceUpdater
 
     Dim checkResult As Boolean = Await CheckAsync()
 
-    Select Case Globals.LicenseStatus.SessionFlags.Status
+    Select Case Globals.LicenseStatus.Options.Status
       Case ComplianceLevel.Compliant, ComplianceLevel.Pending
 
       Case ComplianceLevel.Warning, ComplianceLevel.Expired, ComplianceLevel.Invalid, ComplianceLevel.Failed
@@ -19,9 +19,9 @@ Partial Module ComplianceUpdater
 
         ' Warning only gets the title notice. The other three also show registration, but only
         ' when the licence did not match.
-        Select Case Globals.LicenseStatus.SessionFlags.Status
+        Select Case Globals.LicenseStatus.Options.Status
           Case ComplianceLevel.Expired, ComplianceLevel.Invalid, ComplianceLevel.Failed
-            If Not Globals.LicenseStatus.SessionFlags.Matched Then
+            If Not Globals.LicenseStatus.Options.Matched Then
               Dim RegistrationPresenter As AppHost.FormsCollection = AppHost.Forms
               Dim regForm As Form = RegistrationPresenter.GetRegistrationForm()
               ' Centre the form before storing it back, so the form that is shown is already
@@ -54,9 +54,9 @@ Partial Module ComplianceUpdater
 
       ' Set only after parsing succeeds. A download or parse exception goes to the catch block and
       ' leaves it False.
-      Globals.LicenseStatus.SessionFlags.Downloaded = True
+      Globals.LicenseStatus.Options.Downloaded = True
     Catch ex As Exception
-      Globals.LicenseStatus.SessionFlags.Downloaded = False
+      Globals.LicenseStatus.Options.Downloaded = False
       ProcessStep(0, Globals.LicenseStatus)
     End Try
 

@@ -45,7 +45,8 @@ Module ConfigValues
     ''' <summary>
     ''' A reference to a data-sheet variable: its column (VarNo), the row read, how the value is
     ''' shaped (InternalType 0 as read, 2 as text), its data type, the user's missing codes
-    ''' (Missing(1..NumMissing)) and whether the last read was missing.
+    ''' (Missing(1..NumMissing)), whether the last read was missing, the limits a value must keep
+    ''' (gvs), a constant added to it and the format it is shown in (with formatflag).
     ''' </summary>
     <Serializable()>
     Public Structure ValueType
@@ -57,6 +58,10 @@ Module ConfigValues
         Public IsMissing As Boolean
         Public NumMissing As Integer
         Public Missing() As String
+        Public gvs As GetValueSelectType
+        Public addconstant As Double
+        Public formatflag As Boolean
+        Public Format_Str As String
 
         Public Function Clone() As Object Implements ICloneable.Clone
             Dim copy As ValueType = Me

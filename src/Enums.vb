@@ -461,6 +461,47 @@ Module LicenseModel
         Public IsLocked As Boolean
         Public IsDefault As Boolean
         Public Options As ComplianceUpdater.ComplianceRecord
+        ''' <summary>Set when the report's trial notice is not to be written.</summary>
+        Public SuppressNotice As Boolean
+
+        ''' <summary>The licence kind, as the report and settings code names it.</summary>
+        Public ReadOnly Property Kind As myLicense
+            Get
+                Return License
+            End Get
+        End Property
+
+        Public ReadOnly Property LicenseKind As myLicense
+            Get
+                Return License
+            End Get
+        End Property
+
+        Public ReadOnly Property Current As myLicense
+            Get
+                Return License
+            End Get
+        End Property
+
+        ''' <summary>The day the licence or trial ends (MinValue) and the days left to it (Level).</summary>
+        Public ReadOnly Property ExpirationDate As Double
+            Get
+                Return MinValue
+            End Get
+        End Property
+
+        Public ReadOnly Property DaysLeft As Integer
+            Get
+                Return Level
+            End Get
+        End Property
+
+        ''' <summary>The licence version shown after the program's name in reports.</summary>
+        Public ReadOnly Property ReportSuffix As String
+            Get
+                Return Version
+            End Get
+        End Property
     End Structure
 
     ''' <summary>

@@ -91,5 +91,8 @@ Partial Module KeyValidator
         Primary
         Secondary
         Tertiary
+        Full = Primary
+        Limited = Secondary
+        Unlicensed = Tertiary
     End Enum
 End Module
