@@ -27,7 +27,7 @@ Partial Module BoundaryTableWriter
                      showDenominators, extraDesign, testAlpha, testBeta, designNote)
         If designNote > "" Then Exit Sub
         mean1 = m1
-        ComputeStageInformation(design(0), 1)
+        ComputeStageInformation(design(0), meanType.VarEstType)
         GSSolveBounds(design, multPower, minBndZ, ind, panelForm, nSt)
         firstPanel = 0 : panNoOBF = 0 : ja = 0
         ComputeBoundaryProbabilities(1, ja, nSt, design, ist, powerA, powerB, stat1, stat2, cPow, panelForm, meanType, drugRateFlag, minBndZ, sdFormat, meanFormat, betaFormat, powerFormat, designTable, rulers, header)
