@@ -3,12 +3,11 @@ Option Explicit On
 
 Partial Module BoundaryReport
     ''' <summary>
-    ''' Two-group survival design with hazards m1 and m2, dropout hazards, accrual and follow-up:
-    ''' reads the design of the panel, spreads the looks over the study time (lookTimes returns the
-    ''' look times), computes the boundaries and simulates the log-rank test (weighted for
-    ''' testType 11) for power and actual alpha. When solveFor is 0, or checkPower is 1 and the
-    ''' power exceeds targetPower, it writes the report sections. A message in designNote means it
-    ''' stopped early.
+    ''' Two-group survival design with hazards m1 and m2, dropout hazards, accrual and study time: reads the
+    ''' design of the panel, spreads the looks over the study time (lookTimes returns the look
+    ''' times), computes the boundaries and simulates the log-rank test (weighted for testType 11)
+    ''' for power and actual alpha. When solveFor is 0, or checkPower is 1 and the power exceeds
+    ''' targetPower, it writes the report sections. A message in designNote means it stopped early.
     ''' </summary>
     Private Sub RunGroupSequentialDesign(ByRef solveFor As Integer, ByRef targetPower As Double, ByRef checkPower As Integer, ByRef reportOption As Integer, _
             ByRef loss1 As Double, ByRef loss2 As Double, ByRef accrualTime As Double, ByRef totalTime As Double, ByRef accrualMode As Integer, _
@@ -26,16 +25,15 @@ Partial Module BoundaryReport
             ByRef testAlpha As Double, ByRef testBeta As Double, ByRef rows() As String, ByRef subjects() As DesignModel.GSSubjectType, _
             ByRef groupSeq As DesignModel.GroupSequentialType, ByRef meanType As DesignModel.GSMeanType, ByRef rulers() As PanelObjects.RulerType, _
             ByRef panelForm As Pass2023.PanelFrm, ByRef header As PanelObjects.HeType)
-        Dim stat1, stat2, p1, p2 As Double, designTable(,), finalTable(,) As Object, ist, written As Integer
-        Dim fails() As Integer, delay(), delaySpent() As Double
+        Dim stat1, stat2, fin1, fin2 As Double, designTable(,), finalTable(,) As Object, ist As Integer
+        Dim fails1(), fails0() As Integer, delay(), delaySpent() As Double
         GSReadDesign(panel, alpha, m1, m2, sigma1, sigma2, n1, n2, nudgePVal, minBndZ, design, meanType, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, _
                      deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, multPower, cPow, drugRateFlag, testDirs, testThreeZn, extraBoundaries, erParms, _
                      showDenominators, extraDesign, testAlpha, testBeta, designNote)
         If designNote > "" Then Exit Sub
         fractionFormat = infoFormat
         mean1 = m1
-        ' The panel's fractions are fractions of the study time; ComputeInformation turns them into
-        ' information fractions.
+        ' The panel's fractions are fractions of the study time; the information fractions follow from them.
         With design(0)
             .InfoPropsActTime = CType(.InfoPropsAct.Clone(), Double())
             ReDim .TimeVal(.NumStages)
@@ -44,23 +42,16 @@ Partial Module BoundaryReport
         lookTimes = CType(design(0).TimeVal.Clone(), Double())
         GSSolveBounds(design, multPower, minBndZ, ind, panelForm, nSt)
         firstPanel = 0 : panNoOBF = 0 : ja = 0
-        ComputeBoundaryProbabilities(1, ja, nSt, design, ist, p1, p2, stat1, stat2, cPow, panelForm, meanType, accrualShape, accrualTime, loss1, loss2, lookTimes, _
-                                     drugRateFlag, minBndZ, testType, weight1, weight2, sdFormat, meanFormat, betaFormat, powerFormat, designTable, fails, delay, delaySpent, rulers, header)
-        powerA = p1 : powerB = p2
+        ComputeBoundaryProbabilities(1, ja, nSt, design, ist, powerA, powerB, stat1, stat2, cPow, panelForm, meanType, accrualShape, accrualTime, loss1, loss2, lookTimes, _
+            drugRateFlag, minBndZ, testType, weight1, weight2, sdFormat, meanFormat, betaFormat, powerFormat, designTable, fails1, delay, delaySpent, rulers, header)
         power = If(drugRateFlag = 0, powerA, powerB)
         If solveFor = 0 OrElse (checkPower = 1 AndAlso power > targetPower) Then
-            WriteDesignReport(1, ja, nSt, design, written, 0, 0, 0, 0, cPow, seed, seedFlag, panelForm, meanType, multPower, 0, testType, weight1, weight2, _
-                              "", "", "", "", designTable, fails, rulers, header)
-            stat1 = 0 : stat2 = 0
-            ComputeBoundaryProbabilities(0, ja, nSt, design, ist, p1, p2, stat1, stat2, cPow, panelForm, meanType, accrualShape, accrualTime, loss1, loss2, lookTimes, _
-                                         drugRateFlag, minBndZ, testType, weight1, weight2, sdFormat, meanFormat, betaFormat, powerFormat, finalTable, fails, delay, delaySpent, rulers, header)
-            finalPowerA = p1 : finalPowerB = p2
+            ComputeBoundaryProbabilities(0, ja, nSt, design, ist, finalPowerA, finalPowerB, fin1, fin2, cPow, panelForm, meanType, accrualShape, accrualTime, loss1, loss2, lookTimes, _
+                drugRateFlag, minBndZ, testType, weight1, weight2, sdFormat, meanFormat, betaFormat, powerFormat, finalTable, fails0, delay, delaySpent, rulers, header)
             finalPower = If(drugRateFlag = 0, finalPowerA, finalPowerB)
-            WriteDesignReport(0, ja, nSt, design, written, 0, 0, 0, 0, cPow, seed, seedFlag, panelForm, meanType, multPower, 0, testType, weight1, weight2, _
-                              "", "", "", "", finalTable, fails, rulers, header)
             ja = design(0).NumStagesFinal
             WriteBoundaryReport(reportRow, reportOption, solveFor, targetPower, n1, n2, power, finalPower, ja, ist, design, testAlpha, multPower, accrualTime, _
-                                accrualMode, accrualShape, accrualRate, totalTime, loss1, loss2, nFormat, alphaFormat, rulers, panel, header)
+                accrualMode, accrualShape, accrualRate, totalTime, loss1, loss2, nFormat, alphaFormat, rulers, panel, header)
             header.PageTitle.Title = StringTable.GetResourceString(1940567)
             ja = 0
             If testThreeZn <> 0 Then WriteBoundTable(ja, ist, nSt, lookTimes, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, timeFormat, reportCells, header)
@@ -75,6 +66,10 @@ Partial Module BoundaryReport
             If erParms <> 0 Then ExportSheet(ja, ist, nSt, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, fractionFormat, reportCells, testAlpha, nFormat, powerFormat, infoFormat, header)
             If showDenominators <> 0 Then WriteDesignByType(ja, nSt, design, ist, multPower, testAlpha, nFormat, alphaFormat, sdFormat, zFormat, timeFormat, reportCells, rulers, header)
             If extraDesign <> 0 Then ApplyDesignLayout(ja, nSt, design, ist, multPower, testBeta, nFormat, alphaFormat, sdFormat, zFormat, timeFormat, reportCells, rulers, header)
+            WriteDesignReport(1, ja, nSt, design, ist, powerA, powerB, stat1, stat2, cPow, seed, seedFlag, panelForm, meanType, drugRateFlag, minBndZ, testType, weight1, weight2, _
+                sdFormat, meanFormat, betaFormat, powerFormat, designTable, fails1, rulers, header)
+            WriteDesignReport(0, ja, nSt, design, ist, finalPowerA, finalPowerB, fin1, fin2, cPow, seed, seedFlag, panelForm, meanType, drugRateFlag, minBndZ, testType, weight1, weight2, _
+                sdFormat, meanFormat, betaFormat, powerFormat, finalTable, fails0, rulers, header)
         End If
     End Sub
 End Module

@@ -58,4 +58,10 @@ Partial Module BoundaryReport6
             If extraDesign <> 0 Then DispatchDesign(ja, nSt, design, ist, multPower, testBeta, nFormat, alphaFormat, sdFormat, zFormat, timeFormat, reportCells, rulers, header)
         End If
     End Sub
+
+    ''' <summary>A look's crossing probability as the report shows it: blank for looks up to the current one, which are not simulated.</summary>
+    Private Function sub_Power_Load_SDsProbs(ByVal look As Integer, ByVal currentLook As Integer, ByVal probability As Double, ByVal probFormat As String) As String
+        If look <= currentLook Then Return ""
+        Return NumberFormatter.FormatValue(probability, probFormat)
+    End Function
 End Module

@@ -1,0 +1,76 @@
+Option Strict Off
+Option Explicit On
+
+Partial Module GroupSequentialReport
+    ''' <summary>
+    ''' Two-group survival design with margin nim with hazards m1 and m2, dropout hazards, accrual and study time: reads the
+    ''' design of the panel, spreads the looks over the study time (lookTimes returns the look
+    ''' times), computes the boundaries and simulates the log-rank test (weighted for testType 11)
+    ''' for power and actual alpha. When solveFor is 0, or checkPower is 1 and the power exceeds
+    ''' targetPower, it writes the report sections. A message in designNote means it stopped early.
+    ''' </summary>
+    Private Sub BuildGroupSequentialDesign(ByRef solveFor As Integer, ByRef targetPower As Double, ByRef checkPower As Integer, ByRef reportOption As Integer, _
+            ByRef loss1 As Double, ByRef loss2 As Double, ByRef accrualTime As Double, ByRef totalTime As Double, ByRef accrualMode As Integer, _
+            ByRef accrualShape As Double, ByRef accrualRate As Double, ByRef lookTimes() As Double, _
+            ByRef m1 As Double, ByRef m2 As Double, ByRef nim As Double, ByRef sigma1 As Double, ByRef sigma2 As Double, ByRef alpha As Double, ByRef n1 As Double, ByRef n2 As Double, _
+            ByRef finalPowerA As Double, ByRef finalPowerB As Double, ByRef powerA As Double, ByRef powerB As Double, ByRef power As Double, ByRef finalPower As Double, _
+            ByRef minBndZ As Double, ByRef testType As Integer, ByRef weight1 As Double, ByRef weight2 As Double, ByRef nudgePVal As Double, ByRef mean1 As Double, _
+            ByRef design() As DesignModel.LookType, ByRef nSt As Integer, ByRef firstPanel As Integer, _
+            ByRef ja As Integer, ByRef panNoOBF As Integer, ByRef cPow As Integer, ByRef seed As Double, ByRef seedFlag As Boolean, ByRef ind() As Integer, ByRef stageCounts() As Integer, _
+            ByRef designNote As String, ByRef testDirs As Integer, ByRef testThreeZn As Integer, ByRef extraBoundaries As Integer, ByRef erParms As Integer, _
+            ByRef showDenominators As Integer, ByRef extraDesign As Integer, ByRef panel() As PanelObjects.PanelObjType, ByRef reportCells() As Object, _
+            ByRef indexNum As Integer, ByRef reportRow As Double, ByRef sectionList() As PanelObjects.SectionListType, ByRef multPower As Integer, ByRef drugRateFlag As Integer, _
+            ByRef nFormat As String, ByRef alphaFormat As String, ByRef betaFormat As String, ByRef meanFormat As String, ByRef sdFormat As String, ByRef deltaFormat As String, _
+            ByRef zFormat As String, ByRef powerFormat As String, ByRef infoFormat As String, ByRef timeFormat As String, ByRef fractionFormat As String, _
+            ByRef testAlpha As Double, ByRef testBeta As Double, ByRef rows() As String, ByRef subjects() As DesignModel.GSSubjectType, _
+            ByRef groupSeq As DesignModel.GroupSequentialType, ByRef meanType As DesignModel.GSMeanType, ByRef rulers() As PanelObjects.RulerType, _
+            ByRef panelForm As Pass2023.PanelFrm, ByRef header As PanelObjects.HeType)
+        Dim stat1, stat2, fin1, fin2 As Double, designTable(,), finalTable(,) As Object, ist As Integer
+        Dim fails1(), fails0() As Integer, delay(), delaySpent() As Double
+        GSReadDesign(panel, alpha, m1, m2, sigma1, sigma2, n1, n2, nudgePVal, minBndZ, design, meanType, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, _
+                     deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, multPower, cPow, drugRateFlag, testDirs, testThreeZn, extraBoundaries, erParms, _
+                     showDenominators, extraDesign, testAlpha, testBeta, designNote)
+        If designNote > "" Then Exit Sub
+        fractionFormat = infoFormat
+        mean1 = m1
+        design(0).NIM = nim
+        ' The panel's fractions are fractions of the study time; the information fractions follow from them.
+        With design(0)
+            .InfoPropsActTime = CType(.InfoPropsAct.Clone(), Double())
+            ReDim .TimeVal(.NumStages)
+        End With
+        ComputeStageInformation(design(0), 0, loss1, loss2, accrualTime, totalTime, accrualMode, accrualShape, accrualRate)
+        lookTimes = CType(design(0).TimeVal.Clone(), Double())
+        GSSolveBounds(design, multPower, minBndZ, ind, panelForm, nSt)
+        firstPanel = 0 : panNoOBF = 0 : ja = 0
+        ComputeGroupSequentialBoundaries(1, ja, nSt, design, ist, powerA, powerB, stat1, stat2, cPow, panelForm, meanType, accrualShape, accrualTime, loss1, loss2, lookTimes, _
+            drugRateFlag, minBndZ, testType, weight1, weight2, sdFormat, meanFormat, betaFormat, powerFormat, designTable, fails1, delay, delaySpent, rulers, header)
+        power = If(drugRateFlag = 0, powerA, powerB)
+        If solveFor = 0 OrElse (checkPower = 1 AndAlso power > targetPower) Then
+            ComputeGroupSequentialBoundaries(0, ja, nSt, design, ist, finalPowerA, finalPowerB, fin1, fin2, cPow, panelForm, meanType, accrualShape, accrualTime, loss1, loss2, lookTimes, _
+                drugRateFlag, minBndZ, testType, weight1, weight2, sdFormat, meanFormat, betaFormat, powerFormat, finalTable, fails0, delay, delaySpent, rulers, header)
+            finalPower = If(drugRateFlag = 0, finalPowerA, finalPowerB)
+            ja = design(0).NumStagesFinal
+            WriteDesignReport(reportRow, reportOption, solveFor, targetPower, n1, n2, power, finalPower, ja, ist, design, testAlpha, multPower, accrualTime, _
+                accrualMode, accrualShape, accrualRate, totalTime, loss1, loss2, nFormat, alphaFormat, rulers, panel, header)
+            header.PageTitle.Title = StringTable.GetResourceString(1940567)
+            ja = 0
+            If testThreeZn <> 0 Then BuildDesignTable(ja, ist, nSt, lookTimes, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, timeFormat, reportCells, header)
+            ReDim stageCounts(nSt)
+            groupSeq.NumPlots = 0
+            groupSeq.NumPlots1 = 0
+            If panel(1166).Values2(0) <> 0 Then BuildEfficacyPlot(ja, design, panel, groupSeq, subjects, minBndZ, stageCounts, panelForm)
+            If panel(1109).Values2(0) <> 0 Then BuildBoundaryPlot(ja, design, panel, groupSeq, subjects, minBndZ, stageCounts, panelForm)
+            If panel(1163).Values2(0) <> 0 Then BuildTimePlot(ja, design, panel, groupSeq, subjects, minBndZ, stageCounts, panelForm)
+            GSPlotParagraphs(groupSeq, indexNum, rows, sectionList, header)
+            If extraBoundaries <> 0 Then WriteBoundaryReport(ja, ist, nSt, lookTimes, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, timeFormat, deltaFormat, zFormat, reportCells, header)
+            If erParms <> 0 Then FillTimingTable(ja, ist, nSt, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, fractionFormat, reportCells, testAlpha, nFormat, powerFormat, infoFormat, header)
+            If showDenominators <> 0 Then WriteDesignStages(ja, nSt, design, ist, multPower, testAlpha, nFormat, alphaFormat, sdFormat, zFormat, timeFormat, reportCells, rulers, header)
+            If extraDesign <> 0 Then RunDesignSteps(ja, nSt, design, ist, multPower, testBeta, nFormat, alphaFormat, sdFormat, zFormat, timeFormat, reportCells, rulers, header)
+            WriteGroupSequentialReport(1, ja, nSt, design, ist, powerA, powerB, stat1, stat2, cPow, seed, seedFlag, panelForm, meanType, drugRateFlag, minBndZ, testType, weight1, weight2, _
+                sdFormat, meanFormat, betaFormat, powerFormat, designTable, fails1, rulers, header)
+            WriteGroupSequentialReport(0, ja, nSt, design, ist, finalPowerA, finalPowerB, fin1, fin2, cPow, seed, seedFlag, panelForm, meanType, drugRateFlag, minBndZ, testType, weight1, weight2, _
+                sdFormat, meanFormat, betaFormat, powerFormat, finalTable, fails0, rulers, header)
+        End If
+    End Sub
+End Module
