@@ -3,10 +3,10 @@ Option Explicit On
 
 Partial Module BoundaryReport4
     ''' <summary>
-    ''' One-rate (count data) design: reads the design of the panel, computes its boundaries and simulates the power
-    ''' (under the alternative m1) and the actual alpha (under the null). When solveFor is 0, or
-    ''' checkPower is 1 and the power exceeds targetPower, it writes the report sections. A
-    ''' message in designNote means it stopped early.
+    ''' One-rate (count data) design: reads the design of the panel, computes its boundaries and
+    ''' simulates the power (under the alternative m1) and the actual alpha (under the null). When
+    ''' solveFor is 0, or checkPower is 1 and the power exceeds targetPower, it writes the report
+    ''' sections. A message in designNote means it stopped early.
     ''' </summary>
     Private Sub BuildDesignReport(ByRef solveFor As Integer, ByRef targetPower As Double, ByRef checkPower As Integer, ByRef reportOption As Integer, _
             ByRef m1 As Double, ByRef m2 As Double, ByRef sigma1 As Double, ByRef sigma2 As Double, ByRef alpha As Double, ByRef n1 As Double, ByRef n2 As Double, _

@@ -3,9 +3,9 @@ Option Explicit On
 
 Partial Module DesignReportWriter
     ''' <summary>
-    ''' Two-mean t-test design: reads the design of the panel, computes its boundaries and simulates the power
-    ''' (under the alternative m1) and the actual alpha (under the null). When solveFor is 0, or
-    ''' checkPower is 1 and the power exceeds targetPower, it writes the report sections. A
+    ''' Two-mean t-test design: reads the design of the panel, computes its boundaries and simulates
+    ''' the power (under the alternative m1) and the actual alpha (under the null). When solveFor is
+    ''' 0, or checkPower is 1 and the power exceeds targetPower, it writes the report sections. A
     ''' message in designNote means it stopped early.
     ''' </summary>
     Private Sub BuildDesign(ByRef solveFor As Integer, ByRef targetPower As Double, ByRef checkPower As Integer, ByRef reportOption As Integer, _

@@ -3,11 +3,12 @@ Option Explicit On
 
 Partial Module GroupSequentialPlotBuilder
     ''' <summary>
-    ''' Two-group survival design with margin nim with hazards m1 and m2, dropout hazards, accrual and study time: reads the
-    ''' design of the panel, spreads the looks over the study time (lookTimes returns the look
-    ''' times), computes the boundaries and simulates the log-rank test (weighted for testType 11)
-    ''' for power and actual alpha. When solveFor is 0, or checkPower is 1 and the power exceeds
-    ''' targetPower, it writes the report sections. A message in designNote means it stopped early.
+    ''' Two-group survival design with margin nim with hazards m1 and m2, dropout hazards, accrual
+    ''' and study time: reads the design of the panel, spreads the looks over the study time
+    ''' (lookTimes returns the look times), computes the boundaries and simulates the log-rank test
+    ''' (weighted for testType 11) for power and actual alpha. When solveFor is 0, or checkPower is
+    ''' 1 and the power exceeds targetPower, it writes the report sections. A message in designNote
+    ''' means it stopped early.
     ''' </summary>
     Private Sub BuildDesignReport(ByRef solveFor As Integer, ByRef targetPower As Double, ByRef checkPower As Integer, ByRef reportOption As Integer, _
             ByRef loss1 As Double, ByRef loss2 As Double, ByRef accrualTime As Double, ByRef totalTime As Double, ByRef accrualMode As Integer, _

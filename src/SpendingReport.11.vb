@@ -3,10 +3,10 @@ Option Explicit On
 
 Partial Module SpendingReport
     ''' <summary>
-    ''' Two-group survival design with hazards m1 and m2, dropout hazards, accrual and study time: reads the
-    ''' design of the panel, spreads the looks over the study time (lookTimes returns the look
-    ''' times), computes the boundaries and simulates the log-rank test (weighted for testType 11)
-    ''' for power and actual alpha. When solveFor is 0, or checkPower is 1 and the power exceeds
+    ''' Two-group survival design with hazards m1 and m2, dropout hazards, accrual and study time:
+    ''' reads the design of the panel, spreads the looks over the study time (lookTimes returns the
+    ''' look times), computes the boundaries and simulates the log-rank test (weighted for testType
+    ''' 11) for power and actual alpha. When solveFor is 0, or checkPower is 1 and the power exceeds
     ''' targetPower, it writes the report sections. A message in designNote means it stopped early.
     ''' </summary>
     Private Sub BuildDesign(ByRef solveFor As Integer, ByRef targetPower As Double, ByRef checkPower As Integer, ByRef reportOption As Integer, _
