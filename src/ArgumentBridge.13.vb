@@ -608,4 +608,20 @@ Partial Module ArgumentBridge
         AddColumnTitleRow(Values, ReportLocn, True)
     End Sub
 
+    ''' <summary>Nine titles with no widths, added as one title row (as the 22-value InvokeLateCall).</summary>
+    Public Sub LateCall(ByVal Value1 As Object, ByVal Value2 As Object, ByVal Value3 As Object,
+                        ByVal Value4 As Object, ByVal Value5 As Object, ByVal Value6 As Object,
+                        ByVal Value7 As Object, ByVal Value8 As Object, ByVal Value9 As Object,
+                        ByRef ReportLocn As PanelObjects.HeType)
+        AddColumnTitleRow(New Object() {Nothing, Value1, Value2, Value3, Value4, Value5, Value6, Value7, Value8, Value9}, ReportLocn, True)
+    End Sub
+
+    ''' <summary>Ten titles with no widths, added as one title row.</summary>
+    Public Sub LateCall(ByVal Value1 As Object, ByVal Value2 As Object, ByVal Value3 As Object,
+                        ByVal Value4 As Object, ByVal Value5 As Object, ByVal Value6 As Object,
+                        ByVal Value7 As Object, ByVal Value8 As Object, ByVal Value9 As Object,
+                        ByVal Value10 As Object, ByRef ReportLocn As PanelObjects.HeType)
+        AddColumnTitleRow(New Object() {Nothing, Value1, Value2, Value3, Value4, Value5, Value6, Value7, Value8, Value9, Value10}, ReportLocn, True)
+    End Sub
+
 End Module

@@ -175,6 +175,11 @@ Partial Module ArgumentBridge
         End If
         Return
     End Sub
+    ''' <summary>A table cell: value as given, led by the markup text formatText when there is one.</summary>
+    Private Function FormatCell(ByVal value As Object, ByVal formatText As String) As Object
+        If formatText = "" Then Return value
+        Return formatText & CStr(value)
+    End Function
     ''' <summary>
     ''' The AddRow overloads put their values in slots 1 to n and leave slot 0 as Nothing, which
     ''' makes AddRowValues read them as 1-based. This one-value form always passes width 0, so its

@@ -74,7 +74,7 @@ Partial Module ArgumentBridge
 					 values(argOrder(8)), 0, values(argOrder(9)), 0, values(argOrder(10)), 0, values(argOrder(11)), 0, _
 					 values(argOrder(12)), 0, values(argOrder(13)), 0, values(argOrder(14)), 0, values(argOrder(15)), 0, _
 					 values(argOrder(16)), 0, values(argOrder(17)), 0, target, "", 0)
-			Case 18 : InvokeLateBound(values(argOrder(0)), 0, values(argOrder(1)), 0, values(argOrder(2)), 0, values(argOrder(3)), 0, _
+			Case 18 : InvokeLateCall(values(argOrder(0)), 0, values(argOrder(1)), 0, values(argOrder(2)), 0, values(argOrder(3)), 0, _
 					 values(argOrder(4)), 0, values(argOrder(5)), 0, values(argOrder(6)), 0, values(argOrder(7)), 0, _
 					 values(argOrder(8)), 0, values(argOrder(9)), 0, values(argOrder(10)), 0, values(argOrder(11)), 0, _
 					 values(argOrder(12)), 0, values(argOrder(13)), 0, values(argOrder(14)), 0, values(argOrder(15)), 0, _

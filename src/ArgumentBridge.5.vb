@@ -160,7 +160,7 @@ Partial Module ArgumentBridge
 		AppendFormattedText(lineText, LineFontStyle)
 		' With a Test license and ShowDetails = 1 the title is written but gets no bookmark or
 		' outline entry.
-		If Globals.LicenseStatus.myLicense = LicenseModel.myLicense.Test And Globals.ShowDetails = 1 Then Exit Sub
+		If Globals.LicenseStatus.License = LicenseModel.myLicense.Test And Globals.ShowDetails = 1 Then Exit Sub
 		cSaveTime = Date.Now()
 		cSectionName = SectionName.Trim
 		If LineHeType.FirstSectionTitle = 1 Then

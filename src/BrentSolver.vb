@@ -298,6 +298,15 @@ Partial Module BrentSolver
     End Function
 
     ''' <summary>
+    ''' 1 when the iterations of a search run for context (a procedure window) are to be traced into
+    ''' its notes box: the diagnostic detail setting, which only a Test licence reads as other than 0.
+    ''' </summary>
+    Private Function GetTraceFlag(ByVal context As Object) As Integer
+        If context Is Nothing Then Return 0
+        Return Globals.ShowDetails
+    End Function
+
+    ''' <summary>
     ''' Same method as BrentRootWithContext, applied to EvaluateObjective, with no tracing and no
     ''' final re-evaluation for integer searches.
     ''' </summary>

@@ -62,10 +62,10 @@ Partial Module ConfidenceCalculator
         table.CellB = (1.0 - p1) * n1
         table.CellC = p2 * n2
         table.CellD = (1.0 - p2) * n2
-        table.CellCounts.CellA = table.CellA
-        table.CellCounts.CellB = table.CellB
-        table.CellCounts.CellC = table.CellC
-        table.CellCounts.CellD = table.CellD
+        table.CellCounts.Alpha = table.CellA
+        table.CellCounts.Beta = table.CellB
+        table.CellCounts.Gamma = table.CellC
+        table.CellCounts.Delta = table.CellD
         table.N1 = n1
         table.N2 = n2
 

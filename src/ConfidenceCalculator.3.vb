@@ -24,10 +24,10 @@ Partial Friend Module ConfidenceCalculator
         Dat.Events2 = P2 * N2
         Dat.NonEvents2 = (1 - P2) * N2
         Dat.P2 = P2
-        Dat.Table.Events1 = Dat.Events1
-        Dat.Table.NonEvents1 = Dat.NonEvents1
-        Dat.Table.Events2 = Dat.Events2
-        Dat.Table.NonEvents2 = Dat.NonEvents2
+        Dat.Table.Alpha = Dat.Events1
+        Dat.Table.Beta = Dat.NonEvents1
+        Dat.Table.Gamma = Dat.Events2
+        Dat.Table.Delta = Dat.NonEvents2
         Dat.N1 = N1
         Dat.N2 = N2
         Dat.TotalEvents = Dat.Events1 + Dat.Events2

@@ -30,10 +30,10 @@ Partial Module ConfidenceCalculator
         results.P2 = p2
         ' The table copies must be filled before the CI step, because CiMethod 5 reads only
         ' results.Table.
-        results.Table.X1 = results.X1
-        results.Table.NonEvents1 = results.NonEvents1
-        results.Table.X2 = results.X2
-        results.Table.NonEvents2 = results.NonEvents2
+        results.Table.Alpha = results.X1
+        results.Table.Beta = results.NonEvents1
+        results.Table.Gamma = results.X2
+        results.Table.Delta = results.NonEvents2
         results.N1 = n1
         results.N2 = n2
         results.TotalEvents = results.X1 + results.X2
@@ -52,7 +52,7 @@ Partial Module ConfidenceCalculator
                 zProb = 1 - (1 - confLevel) / 2
                 ' Abs keeps z positive whichever tail the inverse returns.
                 results.ZValue = Math.Abs(DistributionFunctions.InverseNormalNewtonRefined(zProb))
-                results.Table.Alpha = 1 - confLevel
+                results.Table.Temperature = 1 - confLevel
 
                 ' CiMethod 0 to 5 maps to method codes 19, 119, 219, 5, 6 and 3. Any other value
                 ' leaves upper and lower as passed in.
@@ -89,11 +89,11 @@ Partial Module ConfidenceCalculator
 
                     Case 5
                         methodCode = 3
-                        ' This path ignores ZValue and depends on Table.Alpha and the table counts
+                        ' This path ignores ZValue and depends on Table.Temperature and the table counts
                         ' set above.
                         ComputeTableEstimates(methodCode, results.Table)
-                        upper = results.Table.UpperLimit
-                        lower = results.Table.LowerLimit
+                        upper = results.Table.NuLimit
+                        lower = results.Table.XiLimit
                 End Select
 
                 width = upper - lower
@@ -106,7 +106,7 @@ Partial Module ConfidenceCalculator
                 results.ZValue = Math.Abs(DistributionFunctions.InverseNormalNewtonRefined(zProb))
                 ' The doubled alpha makes a two-sided table routine return the one-sided limit.
                 ' For example, 0.95 gives 0.10.
-                results.Table.Alpha = 2 * (1 - confLevel)
+                results.Table.Temperature = 2 * (1 - confLevel)
 
                 Select Case options.CiMethod
                     Case 0
@@ -142,8 +142,8 @@ Partial Module ConfidenceCalculator
                     Case 5
                         methodCode = 3
                         ComputeTableEstimates(methodCode, results.Table)
-                        upper = results.Table.UpperLimit
-                        lower = results.Table.LowerLimit
+                        upper = results.Table.NuLimit
+                        lower = results.Table.XiLimit
                 End Select
 
                 ' A zero P2 gives Infinity or NaN here rather than an error.
@@ -157,7 +157,7 @@ Partial Module ConfidenceCalculator
 
                 zProb = confLevel
                 results.ZValue = Math.Abs(DistributionFunctions.InverseNormalNewtonRefined(zProb))
-                results.Table.Alpha = 2 * (1 - confLevel)
+                results.Table.Temperature = 2 * (1 - confLevel)
 
                 Select Case options.CiMethod
                     Case 0
@@ -193,8 +193,8 @@ Partial Module ConfidenceCalculator
                     Case 5
                         methodCode = 3
                         ComputeTableEstimates(methodCode, results.Table)
-                        upper = results.Table.UpperLimit
-                        lower = results.Table.LowerLimit
+                        upper = results.Table.NuLimit
+                        lower = results.Table.XiLimit
                 End Select
 
                 ratioEstimate = results.P1 / results.P2

@@ -54,10 +54,10 @@ Partial Module ConfidenceCalculator
 
         ' The table-based estimators read their counts from results.Table, so these copies
         ' must be made before any ComputeTableEstimates call.
-        results.Table.Successes1 = results.Successes1
-        results.Table.Failures1 = results.Failures1
-        results.Table.Successes2 = results.Successes2
-        results.Table.Failures2 = results.Failures2
+        results.Table.Alpha = results.Successes1
+        results.Table.Beta = results.Failures1
+        results.Table.Gamma = results.Successes2
+        results.Table.Delta = results.Failures2
 
         results.N1 = n1
         results.N2 = n2
@@ -84,13 +84,13 @@ Partial Module ConfidenceCalculator
                 results.ZValue = Abs(DistributionFunctions.InverseNormalNewtonRefined(quantileProb))
                 ' The table estimators take alpha, while methods 20 and 120 take ZValue
                 ' instead. Both must be set before the Select below.
-                results.Table.Alpha = 1.0# - confLevel
+                results.Table.Temperature = 1.0# - confLevel
                 Select Case options.CiMethod
                     Case 0
                         method = 5
                         ComputeTableEstimates(method, results.Table)
-                        upperLimit = results.Table.Interval5.Upper
-                        lowerLimit = results.Table.Interval5.Lower
+                        upperLimit = results.Table.DeltaLimit.Upper
+                        lowerLimit = results.Table.DeltaLimit.Lower
                     Case 1
                         method = 20
                         ComputeConfidenceLimits(method, results.Successes1, results.Failures1, results.Successes2, results.Failures2, results.ZValue, results.Limits20)
@@ -104,28 +104,28 @@ Partial Module ConfidenceCalculator
                     Case 3
                         method = 3
                         ComputeTableEstimates(method, results.Table)
-                        upperLimit = results.Table.Upper3
-                        lowerLimit = results.Table.Lower3
+                        upperLimit = results.Table.NuLimit
+                        lowerLimit = results.Table.XiLimit
                     Case 4
                         method = 2
                         ComputeTableEstimates(method, results.Table)
-                        upperLimit = results.Table.Interval2.Upper
-                        lowerLimit = results.Table.Interval2.Lower
+                        upperLimit = results.Table.GammaLimit.Upper
+                        lowerLimit = results.Table.GammaLimit.Lower
                     Case 5
                         method = 6
                         ComputeTableEstimates(method, results.Table)
-                        upperLimit = results.Table.Interval6.Upper
-                        lowerLimit = results.Table.Interval6.Lower
+                        upperLimit = results.Table.EpsilonLimit.Upper
+                        lowerLimit = results.Table.EpsilonLimit.Lower
                     Case 6
                         method = 0
                         ComputeTableEstimates(method, results.Table)
-                        upperLimit = results.Table.Interval0.Upper
-                        lowerLimit = results.Table.Interval0.Lower
+                        upperLimit = results.Table.AlphaLimit.Upper
+                        lowerLimit = results.Table.AlphaLimit.Lower
                     Case 7
                         method = 1
                         ComputeTableEstimates(method, results.Table)
-                        upperLimit = results.Table.Interval1.Upper
-                        lowerLimit = results.Table.Interval1.Lower
+                        upperLimit = results.Table.BetaLimit.Upper
+                        lowerLimit = results.Table.BetaLimit.Lower
                 End Select
 
                 ' For a two-sided interval the width is the full distance between the limits.
@@ -138,13 +138,13 @@ Partial Module ConfidenceCalculator
                 ' Doubling alpha makes a two-sided method produce a bound at the one-sided
                 ' level. For example, 0.95 gives alpha = 0.10, whose upper limit is the
                 ' one-sided 95% bound.
-                results.Table.Alpha = 2.0# * (1.0# - confLevel)
+                results.Table.Temperature = 2.0# * (1.0# - confLevel)
                 Select Case options.CiMethod
                     Case 0
                         method = 5
                         ComputeTableEstimates(method, results.Table)
-                        upperLimit = results.Table.Interval5.Upper
-                        lowerLimit = results.Table.Interval5.Lower
+                        upperLimit = results.Table.DeltaLimit.Upper
+                        lowerLimit = results.Table.DeltaLimit.Lower
                     Case 1
                         method = 20
                         ComputeConfidenceLimits(method, results.Successes1, results.Failures1, results.Successes2, results.Failures2, results.ZValue, results.Limits20)
@@ -158,28 +158,28 @@ Partial Module ConfidenceCalculator
                     Case 3
                         method = 3
                         ComputeTableEstimates(method, results.Table)
-                        upperLimit = results.Table.Upper3
-                        lowerLimit = results.Table.Lower3
+                        upperLimit = results.Table.NuLimit
+                        lowerLimit = results.Table.XiLimit
                     Case 4
                         method = 2
                         ComputeTableEstimates(method, results.Table)
-                        upperLimit = results.Table.Interval2.Upper
-                        lowerLimit = results.Table.Interval2.Lower
+                        upperLimit = results.Table.GammaLimit.Upper
+                        lowerLimit = results.Table.GammaLimit.Lower
                     Case 5
                         method = 6
                         ComputeTableEstimates(method, results.Table)
-                        upperLimit = results.Table.Interval6.Upper
-                        lowerLimit = results.Table.Interval6.Lower
+                        upperLimit = results.Table.EpsilonLimit.Upper
+                        lowerLimit = results.Table.EpsilonLimit.Lower
                     Case 6
                         method = 0
                         ComputeTableEstimates(method, results.Table)
-                        upperLimit = results.Table.Interval0.Upper
-                        lowerLimit = results.Table.Interval0.Lower
+                        upperLimit = results.Table.AlphaLimit.Upper
+                        lowerLimit = results.Table.AlphaLimit.Lower
                     Case 7
                         method = 1
                         ComputeTableEstimates(method, results.Table)
-                        upperLimit = results.Table.Interval1.Upper
-                        lowerLimit = results.Table.Interval1.Lower
+                        upperLimit = results.Table.BetaLimit.Upper
+                        lowerLimit = results.Table.BetaLimit.Lower
                 End Select
 
                 ' A one-sided width is measured from the true odds ratio, not from the other
@@ -201,13 +201,13 @@ Partial Module ConfidenceCalculator
                 ' quantile and alpha as the upper case.
                 quantileProb = confLevel
                 results.ZValue = Abs(DistributionFunctions.InverseNormalNewtonRefined(quantileProb))
-                results.Table.Alpha = 2.0# * (1.0# - confLevel)
+                results.Table.Temperature = 2.0# * (1.0# - confLevel)
                 Select Case options.CiMethod
                     Case 0
                         method = 5
                         ComputeTableEstimates(method, results.Table)
-                        upperLimit = results.Table.Interval5.Upper
-                        lowerLimit = results.Table.Interval5.Lower
+                        upperLimit = results.Table.DeltaLimit.Upper
+                        lowerLimit = results.Table.DeltaLimit.Lower
                     Case 1
                         method = 20
                         ComputeConfidenceLimits(method, results.Successes1, results.Failures1, results.Successes2, results.Failures2, results.ZValue, results.Limits20)
@@ -221,28 +221,28 @@ Partial Module ConfidenceCalculator
                     Case 3
                         method = 3
                         ComputeTableEstimates(method, results.Table)
-                        upperLimit = results.Table.Upper3
-                        lowerLimit = results.Table.Lower3
+                        upperLimit = results.Table.NuLimit
+                        lowerLimit = results.Table.XiLimit
                     Case 4
                         method = 2
                         ComputeTableEstimates(method, results.Table)
-                        upperLimit = results.Table.Interval2.Upper
-                        lowerLimit = results.Table.Interval2.Lower
+                        upperLimit = results.Table.GammaLimit.Upper
+                        lowerLimit = results.Table.GammaLimit.Lower
                     Case 5
                         method = 6
                         ComputeTableEstimates(method, results.Table)
-                        upperLimit = results.Table.Interval6.Upper
-                        lowerLimit = results.Table.Interval6.Lower
+                        upperLimit = results.Table.EpsilonLimit.Upper
+                        lowerLimit = results.Table.EpsilonLimit.Lower
                     Case 6
                         method = 0
                         ComputeTableEstimates(method, results.Table)
-                        upperLimit = results.Table.Interval0.Upper
-                        lowerLimit = results.Table.Interval0.Lower
+                        upperLimit = results.Table.AlphaLimit.Upper
+                        lowerLimit = results.Table.AlphaLimit.Lower
                     Case 7
                         method = 1
                         ComputeTableEstimates(method, results.Table)
-                        upperLimit = results.Table.Interval1.Upper
-                        lowerLimit = results.Table.Interval1.Lower
+                        upperLimit = results.Table.BetaLimit.Upper
+                        lowerLimit = results.Table.BetaLimit.Lower
                 End Select
 
                 Select Case options.ParameterType

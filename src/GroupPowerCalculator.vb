@@ -417,4 +417,9 @@ Partial Module GroupPowerCalculator
         Next g
     End Sub
 
+    ''' <summary>Set label held in the hidden string table under key.</summary>
+    Private Function v(ByVal key As Integer) As String
+        Return StringTable.GetResourceString(key)
+    End Function
+
 End Module

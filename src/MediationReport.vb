@@ -151,7 +151,7 @@ Friend Module MediationReport
         NumRulers = 2
         ReDim Rulers(2)
         ArgumentBridge.SetRulerTabs10(Rulers(2), 11, 0.5, 1.7, 2.5, 3.3, 3.7, 4.4, 4.8, 5.5, 5.9, 6.6, 7.0, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1)
-        ArgumentBridge.SetRuler(Rulers(1), 4, 0.5, 4.4, 5.5, 6.6, 0.0, 0.0, 0.0, 0, 1, 1, 1, 0, 0, 0)
+        ArgumentBridge.SetRulerTabs(Rulers(1), 4, 0.5, 4.4, 5.5, 6.6, 0.0, 0.0, 0.0, 0, 1, 1, 1, 0, 0, 0)
 
         ParmLabels(0) = PanelObjs(150).Values2(0)
         ParmLabels(3) = PanelObjs(152).Values2(0)

@@ -130,7 +130,7 @@ Module MediationReport2
 
         ReDim Ruler(2)
         ArgumentBridge.SetRulerTabs10(Ruler(2), 11, 0.5, 1.7, 2.5, 3.3, 3.7, 4.4, 4.8, 5.5, 5.9, 6.6, 7.0, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1)
-        ArgumentBridge.SetRuler(Ruler(1), 4, 0.5, 4.4, 5.5, 6.6, 0.0, 0.0, 0.0, 0, 1, 1, 1, 0, 0, 0)
+        ArgumentBridge.SetRulerTabs(Ruler(1), 4, 0.5, 4.4, 5.5, 6.6, 0.0, 0.0, 0.0, 0, 1, 1, 1, 0, 0, 0)
 
         'Sets up titles in report for power table
         ReportSN(0) = Lev(150).Values2(0) 'Table Name

@@ -488,4 +488,11 @@ Partial Module MultiGroupPower
 
 #End Region
 
+    ''' <summary>InputPower tag: which quantity the search solves for.</summary>
+    Private Enum qty
+        Nnn = -1
+        Power = 0
+        Delta = 1
+    End Enum
+
 End Module

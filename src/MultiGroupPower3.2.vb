@@ -15,7 +15,7 @@ Partial Module MultiGroupPower3
         ' Sets are read from index 5 up to MaxSets, and each set adds its NGroups to the
         ' total. A set with NGroups of 0 or less adds nothing. For example, NGroups(5)=1 and
         ' NGroups(6)=2 give NumGroups=3.
-        For lset = 5 To Dset1.MaxSets
+        For lset As Integer = 5 To Dset1.MaxSets
 
             If Dset1.NGroups(lset) >= 1 Then
                 Dset1.NumGroups = Dset1.NumGroups + Dset1.NGroups(lset)
@@ -342,7 +342,7 @@ Partial Module MultiGroupPower3
 
         ' Group counts come from sets 5..MaxSets, and sets with NGroups below 1 add nothing.
         Dset1.NumGroups = 0
-        For lset = 5 To Dset1.MaxSets
+        For lset As Integer = 5 To Dset1.MaxSets
 
             If Dset1.NGroups(lset) >= 1 Then
                 Dset1.NumGroups = Dset1.NumGroups + Dset1.NGroups(lset)

@@ -19,7 +19,7 @@ Module PairwiseComparison
     End Structure
 
     Public Structure PASSM1SimType
-        Dim N() As Integer
+        Dim N() As Double
         Dim N1 As Double
         Dim N2 As Double
         Dim MaxN As Integer

@@ -107,7 +107,7 @@ ByRef isPercent As Integer, ByRef total As Double, ByRef amount As Double) As In
             props.Statement = 0
         End If
         ReDim rulers(2)
-        ArgumentBridge.SetRuler(rulers(1), 4L, 0.5R, 2.5R, 4.5R, 6.0R, 0.0R, 0.0R, 0.0R, 0, 0, 0, 0, 0, 0, 0)
+        ArgumentBridge.SetRulerTabs(rulers(1), 4L, 0.5R, 2.5R, 4.5R, 6.0R, 0.0R, 0.0R, 0.0R, 0, 0, 0, 0, 0, 0, 0)
         ArgumentBridge.ResetDocument(header)
         Globals.Options2.LayoutPrimary = -1
         Globals.Options2.LayoutSecondary = 0

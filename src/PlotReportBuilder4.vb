@@ -128,7 +128,7 @@ Module PlotReportBuilder4
             ReDim RulerList(2)
             ' Ruler 1 lays out the run-text section and ruler 2 the results table, whose tab stops
             ' depend on .Offset.
-            Call ArgumentBridge.SetRuler(RulerList(1), 5, 0.5, 2.5, 4.5, 6, 8.5, 0, 0, 0, 0, 0, 0, 0, 0, 0)
+            Call ArgumentBridge.SetRulerTabs(RulerList(1), 5, 0.5, 2.5, 4.5, 6, 8.5, 0, 0, 0, 0, 0, 0, 0, 0, 0)
             Select Case .Offset
                 Case 0
                     Call ArgumentBridge.SetRulerTabs7(RulerList(2), 8, 0.5, 2, 2.75, 3.5, 4.35, 5.3, 5.75, 6.2, 1, 1, 1, 1, 1, 1, 1, 1)

@@ -31,7 +31,7 @@ Partial Module PowerCalculations2
     ''' then stores in PowerCalc(j) the approximate power of each group j from 2 up against group 1,
     ''' the control. Entries that are not computed, including PowerCalc(1), hold -1.7E+308 or zero.
     ''' </summary>
-    Private Sub ComputeGroupPowers(ByRef settings As WinRatioTypes.MCcntlPropType, ByRef detail As WinRatioTypes.MCcntlPropDetailType)
+    Private Sub ComputeGroupPower(ByRef settings As WinRatioTypes.MCcntlPropType, ByRef detail As WinRatioTypes.MCcntlPropDetailType)
         '********* N is total number of patients in system **********
         Dim Pow As Double
         ' detail.Ni is read right after this call, so the group sizes must be in place once it
@@ -168,7 +168,7 @@ Partial Module PowerCalculations2
         Next
     End Sub
     ''' <summary>
-    ''' Runs the same steps as ComputeGroupPowers and gives the same results in detail.PowerCalc and
+    ''' Runs the same steps as ComputeGroupPower and gives the same results in detail.PowerCalc and
     ''' settings.
     ''' </summary>
     Private Sub ComputeGroupPowers2(ByRef settings As WinRatioTypes.MCcntlPropType, ByRef detail As WinRatioTypes.MCcntlPropDetailType)
@@ -284,7 +284,7 @@ Partial Module PowerCalculations2
     ''' ComputeGroupSizes or ReDim PowerCalc, so Ni and PowerCalc must already be sized to cover
     ''' groupIndex. Unlike the methods above, it does not write to settings.T.
     ''' </summary>
-    Private Sub ComputeGroupPower(ByRef groupIndex As Integer, ByRef settings As WinRatioTypes.MCcntlPropType, ByRef detail As WinRatioTypes.MCcntlPropDetailType)
+    Private Sub ComputePairPower(ByRef groupIndex As Integer, ByRef settings As WinRatioTypes.MCcntlPropType, ByRef detail As WinRatioTypes.MCcntlPropDetailType)
         '********* N is total number of patients in system **********
         detail.N = detail.Ni(1) + detail.Ni(groupIndex)
         '********* Set values of power or sets of P's *********
@@ -369,7 +369,7 @@ Partial Module PowerCalculations2
             If settings.WhichTest = 6 Then
                 Q1Var = Q1Var * System.Math.Sqrt(Math.Abs((n2 + n1) / (n2 + n1 - 1)))
             End If
-            ' Gives the same tail formulas as ComputeGroupPowers, but only the power is kept and
+            ' Gives the same tail formulas as ComputeGroupPower, but only the power is kept and
             ' no beta is stored.
             Select Case settings.AltHypo
                 Case 1

@@ -13,7 +13,7 @@ Partial Module PowerCalculations3
     Private Sub ComputeGroupPowers(ByRef prop As WinRatioTypes.MCcntlPropType, ByRef detail As WinRatioTypes.MCcntlPropDetailType)
 
         Dim groupIndex As Integer
-        LayoutBuilder5.InitializeDefaults(5, detail)
+        LayoutBuilder5.ComputeGroupSizes(5, detail)
 
         detail.N = 0
 
@@ -104,7 +104,7 @@ Partial Module PowerCalculations3
     Private Sub ComputeGroupPowersVariant(ByRef prop As WinRatioTypes.MCcntlPropType, ByRef detail As WinRatioTypes.MCcntlPropDetailType)
 
         Dim groupIndex As Integer
-        LayoutBuilder5.InitializeDefaults(5, detail)
+        LayoutBuilder5.ComputeGroupSizes(5, detail)
 
         detail.N = 0
         For g = 1 To detail.NumGroups

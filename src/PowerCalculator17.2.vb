@@ -780,4 +780,15 @@ Partial Module PowerCalculator17
                 Next K
         End Select
     End Sub
+    ''' <summary>GeeQ segment input form, the InType cases of PanelCalc.BuildQuantities.</summary>
+    Private Enum InputType
+        [Const] = 0
+        Sequence = 1
+        R_variable = 2
+        Omega = 3
+        R_Matrix = 4
+        Rate = 5
+        Metric = 6
+        Cov = 7
+    End Enum
 End Module

@@ -168,7 +168,7 @@ Module PowerReportModule4
         ' Rule(1) is passed to the summary section and the whole Rule array to the chart
         ' layout. Rule(0) is never set.
         ReDim Rule(2)
-        ArgumentBridge.SetRuler(Rule(1), 5, 0.5, 2.5, 4.5, 6, 8.5, 0, 0, 0, 0, 0, 0, 0, 0, 0)
+        ArgumentBridge.SetRulerTabs(Rule(1), 5, 0.5, 2.5, 4.5, 6, 8.5, 0, 0, 0, 0, 0, 0, 0, 0, 0)
         ArgumentBridge.SetRulerTabs7(Rule(2), 8, 0.5, 2, 3, 4, 5, 6, 6.5, 6.75, 1, 1, 1, 1, 1, 1, 1, 1)
 
         ' Chart titles 0 to 4 come from panels 150 to 154. Title 5 comes from panel 309.

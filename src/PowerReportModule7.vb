@@ -252,7 +252,7 @@ Module PowerReportModule7
 
         chartIndex = 2
         ReDim rulers(3)
-        ArgumentBridge.SetRuler(rulers(3), 7, 0.5, 1.4, 2.2, 3.2, 4.2, 5.2, 7, 1, 1, 1, 1, 1, 1, 1)
+        ArgumentBridge.SetRulerTabs(rulers(3), 7, 0.5, 1.4, 2.2, 3.2, 4.2, 5.2, 7, 1, 1, 1, 1, 1, 1, 1)
 
         plotNotes(0) = CStr(panelObjs(102).Values2(0))
         plotNotes(3) = CStr(panelObjs(104).Values2(0))

@@ -183,7 +183,7 @@ Module PowerSeriesHelpers
         columnCount = 2
         ReDim rulers(3)
 
-        ArgumentBridge.SetRuler(rulers(3), 7, 0.5, 1.4, 2.2, 3.2, 4.2, 5.2, 7, 1, 1, 1, 1, 1, 1, 1)
+        ArgumentBridge.SetRulerTabs(rulers(3), 7, 0.5, 1.4, 2.2, 3.2, 4.2, 5.2, 7, 1, 1, 1, 1, 1, 1, 1)
 
         Select Case design.TestType
             Case 1 : labels(0) = panelValues(102).Values2(0)

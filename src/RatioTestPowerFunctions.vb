@@ -281,7 +281,7 @@ Partial Module RatioTestPowerFunctions
         PlotHelpers.SetChartDisplayFlags(2, TC.ChartType, TC.PlotType, d)
         PCnt = 2
         ReDim TDType(2)
-        ArgumentBridge.SetRuler(TDType(1), 4L, 0.5R, 2.5R, 4.5R, 6.0R, 0R, 0R, 0R, 0, 0, 0, 0, 0, 0, 0)
+        ArgumentBridge.SetRulerTabs(TDType(1), 4L, 0.5R, 2.5R, 4.5R, 6.0R, 0R, 0R, 0R, 0, 0, 0, 0, 0, 0, 0)
         PTitle(0) = CStr(d(150).Values2(0))
         ' Only when the title panel still holds resource string 246394 is the title replaced
         ' by one picked from P1.WhichTest. Any other text is kept as typed.

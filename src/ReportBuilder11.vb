@@ -158,7 +158,7 @@ Module ReportBuilder11
 
         Call ArgumentBridge.SetRulerTabs10(Rulers(2), 11, 0.5, 1.7, 2.5, 3.3, 3.7, 4.4, 4.8, 5.5, 5.9, 6.6, 7, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1)
 
-        Call ArgumentBridge.SetRuler(Rulers(1), 4, 0.5, 4.4, 5.5, 6.6, 0, 0, 0, 0, 1, 1, 1, 0, 0, 0)
+        Call ArgumentBridge.SetRulerTabs(Rulers(1), 4, 0.5, 4.4, 5.5, 6.6, 0, 0, 0, 0, 1, 1, 1, 0, 0, 0)
 
         ScenarioTitle(0) = Obj(150).Values2(0)
         ScenarioTitle(1) = Obj(155).Values2(0)

@@ -519,7 +519,7 @@ Module ReportBuilder18
 
         ' Summary is sized from totalRows before the loop. It receives rowValues 2, 3 and 11 for
         ' every row, whether or not the table is printed.
-        opts.Summary.Initialize(DropoutTables.ProcedureType.TwoGroupNAlt, panelItems(102).Values2(0), panelItems(103).Values2(0), panelItems(104).Values2(0), panelItems(105).Values2(0), panelItems(106).Values2(0), opts.It, 7, 8, opts.NumBetas, totalRows, StringTable.GetResourceString(74384), StringTable.GetResourceString(21503), StringTable.GetResourceString(9731))
+        opts.Dropout.Configure(DropoutTables.ProcedureType.TwoGroupNAlt, panelItems(102).Values2(0), panelItems(103).Values2(0), panelItems(104).Values2(0), panelItems(105).Values2(0), panelItems(106).Values2(0), opts.It, 7, 8, opts.NumBetas, totalRows, StringTable.GetResourceString(74384), StringTable.GetResourceString(21503), StringTable.GetResourceString(9731))
 
         ' Eight nested loops visit every combination, with the betaList index changing fastest.
         ' rowCount runs from 1 to totalRows in that order.
@@ -898,7 +898,7 @@ Module ReportBuilder18
                                             rowValues(7) = ValueFormatter.FormatValue(nStarList(nStarIndex), opts.NRegFmt)
                                         End If
 
-                                        opts.Summary.AddValues(rowValues(2), rowValues(3), rowValues(11))
+                                        opts.Dropout.RecordNTriple(rowValues(2), rowValues(3), rowValues(11))
 
                                         ' Table rows are written only when NumVars is 1.
                                         ' headerDone makes the heading block run once, before the
@@ -1438,7 +1438,7 @@ Module ReportBuilder18
             End If
 
             DropoutTables.WriteRulerSection(1, StringTable.GetResourceString(252569), 1, 6, plotNotes, opts.NRange, headerDone, rulers(1), subtitle, report)
-            opts.Summary.WriteReport(subtitle, opts.NRange, report, 0)
+            opts.Dropout.WriteResults(subtitle, opts.NRange, report, 0)
 
             ' Group definitions are added only for a nonzero MaximumRegressionOrder. Here too,
             ' defCount is the last index.

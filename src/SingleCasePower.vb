@@ -200,7 +200,7 @@ Module SingleCasePower
         ReDim rulers(2)
 
         ArgumentBridge.SetRulerTabs10(rulers(2), 11, 0.5, 1.7, 2.5, 3.3, 3.7, 4.4, 4.8, 5.5, 5.9, 6.6, 7, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1, 1)
-        ArgumentBridge.SetRuler(rulers(1), 4, 0.5, 4.4, 5.5, 6.6, 0, 0, 0, 0, 1, 1, 1, 0, 0, 0)
+        ArgumentBridge.SetRulerTabs(rulers(1), 4, 0.5, 4.4, 5.5, 6.6, 0, 0, 0, 0, 1, 1, 1, 0, 0, 0)
 
         labels(0) = objects(150).Values2(0)
         labels(1) = objects(151).Values2(0)
