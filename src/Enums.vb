@@ -496,6 +496,13 @@ Module LicenseModel
             End Get
         End Property
 
+        ''' <summary>The status line shown in window titles (the owner line).</summary>
+        Public ReadOnly Property StatusText As String
+            Get
+                Return Owner
+            End Get
+        End Property
+
         ''' <summary>The licence version shown after the program's name in reports.</summary>
         Public ReadOnly Property ReportSuffix As String
             Get

@@ -16,7 +16,7 @@ Module Globals
     ''' <summary>
     ''' DefaultPrecision must not exceed MaxPrecision.
     ''' </summary>
-    Public Const DefaultPrecision As Short = 8
+    Public DefaultPrecision As Short = 8
     Public Const MaxPrecision As Short = 10
 
 
