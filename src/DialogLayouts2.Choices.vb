@@ -14,6 +14,20 @@ Partial Module DialogLayouts2
         Return RowChoices(440, 480, 460, 500)
     End Function
 
+    ''' <summary>GetListChoices and GetListChoices2 under the names the stage and screen layouts use.</summary>
+    Public Function GetUpperListText() As String
+        Return GetListChoices()
+    End Function
+    Public Function GetTableNames() As String
+        Return GetListChoices()
+    End Function
+    Public Function GetLowerListText() As String
+        Return GetListChoices2()
+    End Function
+    Public Function GetTableNames2() As String
+        Return GetListChoices2()
+    End Function
+
     Private Function RowChoices(ByVal labels As Integer, ByVal first As Integer, ByVal middle As Integer, ByVal last As Integer) As String
         Const rows As Integer = 20
         Dim sections(rows - 1) As String

@@ -336,13 +336,13 @@ Partial Module FormLauncher
 
 
         If Len(capstr) > 0 Then
-            If InStr(capstr, GrDelimiter, CompareMethod.Binary) <> 0 Then
+            If InStr(capstr, Delimiter, CompareMethod.Binary) <> 0 Then
                 ' The code must be the last five characters, with the first two equal to
                 ' GrDelimiter. A trailing 105 gives ValNumber 5 and GrNumber 0; 205 gives
                 ' ValNumber 5 and GrNumber -1.
                 temp = Right(capstr, 5)
-                If Left(temp, 2) = GrDelimiter Then
-                    ValueFormatter.EraseString(temp, GrNumber)
+                If Left(temp, 2) = Delimiter Then
+                    ValueFormatter.EraseString(temp, Delimiter)
                     ' The last five characters are removed from the shown caption even when what
                     ' follows is not a valid code.
                     Style.RangeCaption = Left(capstr, Len(capstr) - 5)

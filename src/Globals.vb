@@ -822,7 +822,7 @@ Module Globals
     Public ShowRangeNote As Boolean
     Public ScreenCount As Integer
     Public ViewModeSetting As Integer
-    Public PrintSettings As String
+    Public PrintSettings As PlotStructures.TextLineStructure
     Public OptIncludeInputData As Integer
     Public OptIncludeSumChecks As Integer
     Public OptIncludeOutputData As Integer

@@ -116,7 +116,7 @@ Module PageLayouts2
             items(14) = panel.AddListItem(StringTable.GetResourceString(1079769), 5, 3361, 2331)
             items(6) = panel.AddListItem(StringTable.GetResourceString(1129815), 5, 3361, 2331)
 
-            panel.SetSecondaryBase()
+            panel.SetSecondaryBase(0)
 
             items(147) = panel.AddGroupHeader(StringTable.GetResourceString(846160))
             items(163) = panel.AddTextBox(_ButtonType.TextBox2, StringTable.GetResourceString(846192), "", 1034, 510, , 80)
@@ -223,7 +223,7 @@ Module PageLayouts2
             items(14) = panel.AddListItem(StringTable.GetResourceString(1077823), 5, 3361, 2331)
             items(6) = panel.AddListItem(StringTable.GetResourceString(1129815), 5, 3361, 2331)
 
-            panel.SetSecondaryBase()
+            panel.SetSecondaryBase(0)
 
             items(147) = panel.AddGroupHeader(StringTable.GetResourceString(846160))
             items(163) = panel.AddTextBox(_ButtonType.TextBox2, StringTable.GetResourceString(846192), "", 1034, 510, , 80)
@@ -356,7 +356,7 @@ Module PageLayouts2
             ' totHH7 is used twice: as the second AddPanel argument and as the seventh argument of
             ' the AddListBox call for items(6). Both get 290 and change together.
             Dim totHH7 As Integer = 290
-            panel.AddPanel(235, totHH7, , True)
+            panel.AddPanel(235, totHH7, 0, True)
 
 
             Dim hcrit1 As String = StringTable.GetResourceString(1044410)
@@ -367,8 +367,8 @@ Module PageLayouts2
             Dim myTmp As String = panel.FormatList(hcrit2 & StringTable.GetResourceString(39637) & hcrit1 & StringTable.GetResourceString(39637) & hcrit3, "")
 
             items(1) = panel.BuildSummary(1, 2208, myTmp, 230)
-            items(40) = panel.AddLabel(StringTable.GetResourceString(1044513), 500, -3, , 1)
-            items(41) = panel.AddLabel(StringTable.GetResourceString(1044554), 500, 17, , 1)
+            items(40) = panel.AddLabel(StringTable.GetResourceString(1044513), 500, -3, 0, 1)
+            items(41) = panel.AddLabel(StringTable.GetResourceString(1044554), 500, 17, 0, 1)
             items(120) = panel.AddGroupHeader(StringTable.GetResourceString(177716))
 
             items(7) = panel.AddListBox(_ButtonType.ListBox2, StringTable.GetResourceString(878214), 0, 1224, 3529, , 120)
@@ -456,7 +456,7 @@ Module PageLayouts2
             panel.PopState(True)
 
             items(129) = panel.AddGroupHeader(StringTable.GetResourceString(846160))
-            items(13) = panel.BuildControl(_ButtonType.TextBox2, StringTable.GetResourceString(846181), StringTable.GetResourceString(846192), 510, , 80)
+            items(13) = panel.BuildControl(_ButtonType.TextBox2, StringTable.GetResourceString(846181), StringTable.GetResourceString(846192), 510, 0, 80)
 
 
             ' Only these two fields of lAttrRng are assigned before it goes to AddCompactButtons.
@@ -468,7 +468,7 @@ Module PageLayouts2
             PanelBuilder.AddCompactButtons(3500, lAttrRng, items, panel, 150)
 
 
-            panel.AddPanel(110, 160, )
+            panel.AddPanel(110, 160, 0)
 
             Dim hcrit As Integer = 60
             Dim dataysurv As Integer = 130
@@ -604,7 +604,7 @@ Module PageLayouts2
 
 
             items(300) = panel.AddGroupHeader(StringTable.GetResourceString(846160))
-            items(13) = panel.BuildControl(_ButtonType.TextBox2, StringTable.GetResourceString(846181), StringTable.GetResourceString(846192), 510, , 80)
+            items(13) = panel.BuildControl(_ButtonType.TextBox2, StringTable.GetResourceString(846181), StringTable.GetResourceString(846192), 510, 0, 80)
 
             PanelBuilder.AddSmallButtons(3506, items, panel, 150)
 
@@ -702,7 +702,7 @@ Module PageLayouts2
 
 
             items(300) = panel.AddGroupHeader(StringTable.GetResourceString(846160))
-            items(13) = panel.BuildControl(_ButtonType.TextBox2, StringTable.GetResourceString(846181), StringTable.GetResourceString(846192), 510, , 80)
+            items(13) = panel.BuildControl(_ButtonType.TextBox2, StringTable.GetResourceString(846181), StringTable.GetResourceString(846192), 510, 0, 80)
 
             PanelBuilder.AddSmallButtons(3507, items, panel, 150)
 
@@ -744,8 +744,8 @@ Module PageLayouts2
             Dim lgnd As String = panel.FormatList(part1 & part2 & part3 & part4, "")
             items(2) = panel.BuildSummary(0, 3510, lgnd, 200)
 
-            items(178) = panel.AddLabel(StringTable.GetResourceString(1132635), 520, -3, , 1)
-            items(179) = panel.AddLabel(StringTable.GetResourceString(1132664), 520, 17, , 1)
+            items(178) = panel.AddLabel(StringTable.GetResourceString(1132635), 520, -3, 0, 1)
+            items(179) = panel.AddLabel(StringTable.GetResourceString(1132664), 520, 17, 0, 1)
 
             items(302) = panel.AddGroupHeader(StringTable.GetResourceString(1099063))
             Dim s1 As String = StringTable.GetResourceString(1132699)
@@ -811,7 +811,7 @@ Module PageLayouts2
             items(30) = panel.AddListItem(StringTable.GetResourceString(975102), 5, 3361, 2331)
 
             items(300) = panel.AddGroupHeader(StringTable.GetResourceString(846160))
-            items(13) = panel.BuildControl(_ButtonType.TextBox2, StringTable.GetResourceString(846181), StringTable.GetResourceString(846192), 510, , 80)
+            items(13) = panel.BuildControl(_ButtonType.TextBox2, StringTable.GetResourceString(846181), StringTable.GetResourceString(846192), 510, 0, 80)
 
             PanelBuilder.AddSmallButtons(3509, items, panel, 150)
 
@@ -855,8 +855,8 @@ Module PageLayouts2
             Dim lgnd As String = panel.FormatList(part1 & part2 & part3 & part4, "")
             items(2) = panel.BuildSummary(0, 3510, lgnd, 200)
 
-            items(178) = panel.AddLabel(StringTable.GetResourceString(1132635), 520, -3, , 1)
-            items(179) = panel.AddLabel(StringTable.GetResourceString(1132664), 520, 17, , 1)
+            items(178) = panel.AddLabel(StringTable.GetResourceString(1132635), 520, -3, 0, 1)
+            items(179) = panel.AddLabel(StringTable.GetResourceString(1132664), 520, 17, 0, 1)
 
             items(302) = panel.AddGroupHeader(StringTable.GetResourceString(1099063))
             Dim s1 As String = StringTable.GetResourceString(1133280)
@@ -916,7 +916,7 @@ Module PageLayouts2
             items(30) = panel.AddListItem(StringTable.GetResourceString(975102), 5, 3361, 2331)
 
             items(300) = panel.AddGroupHeader(StringTable.GetResourceString(846160))
-            items(13) = panel.BuildControl(_ButtonType.TextBox2, StringTable.GetResourceString(846181), StringTable.GetResourceString(846192), 510, , 80)
+            items(13) = panel.BuildControl(_ButtonType.TextBox2, StringTable.GetResourceString(846181), StringTable.GetResourceString(846192), 510, 0, 80)
 
             PanelBuilder.AddSmallButtons(3509, items, panel, 150)
 

@@ -289,7 +289,7 @@ Partial Module PanelBuilder
                     Exit Do
                 Case Is = 44, 43, 82, 81
                     Try
-                        ValueSeriesParser.ParseValueList(Trim(DataStr), "", LineObj.RangeMax, LineObj.RangeMin, 1, 2, "", vals, startcnt, 0, Errmsg, Globals.PanelForms(Spsht), False)
+                        startcnt = FormLauncher.ParseSequence(Trim(DataStr), LineObj.RangeMax, LineObj.RangeMin, vals, 1, 2, Errmsg, "", False, 0)
                         If Errmsg = "" Then
                             ' The spreadsheet marker is tested before the series keywords, so a
                             ' reference that also contains a keyword is reported as Spreadsheet.

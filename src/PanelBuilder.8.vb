@@ -3,6 +3,18 @@ Imports Pass2023.Enums
 
 Partial Friend Module PanelBuilder
 
+    ' Texts of the measuring-protocol panel that BuildPanel lays out; the key names are the
+    ' list keys of its width selectors.
+    Private Const STR_Messmittel_Protokoll As String = "Messmittel-Protokoll"
+    Private Const STR_Kalibrier_Tabelle As String = "Kalibrier-Tabelle"
+    Private Const STR_Ident As String = "Ident"
+    Private Const STR_Produktionsdatum As String = "Produktionsdatum"
+    Private Const STR_DK_Identifikation_u_Charge As String = "DK-Identifikation u. Charge"
+    Private Const STR_C_Width_Kopf As String = "C_Width_Kopf"
+    Private Const STR_C_Width_Key1 As String = "C_Width_Key1"
+    Private Const STR_C_Width_Key2 As String = "C_Width_Key2"
+    Private Const STR_C_Width_Key3 As String = "C_Width_Key3"
+
     ''' <summary>
     ''' Every index field picks a slot in captions, and the control built there is stored in it.
     ''' If two fields hold the same value, the later assignment overwrites the earlier one. A
@@ -271,6 +283,8 @@ Partial Friend Module PanelBuilder
             Code4
             Code5
             Code6
+            ''' <summary>The section kind no layout names by number: title and check box of kind 4.</summary>
+            Header = Code4
         End Enum
     End Structure
 

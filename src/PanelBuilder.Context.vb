@@ -450,6 +450,10 @@ Partial Module PanelBuilder
         Public Function AddKeyedValueBox(ByVal r As _RangeType, ByVal c As String, ByVal v As String, ByVal l As Integer, ByVal h As Integer, ByVal k As String, ByVal i As Integer) As String
             Return KeyedSpec(r, c, v, l, h, k, i)
         End Function
+        ''' <summary>A label with no caption, as the standard controls write it.</summary>
+        Public Function AddLabel() As String
+            Return StandardSpec(3)
+        End Function
         Public Function AddLabelsRow() As String
             Return StandardSpec(6)
         End Function
@@ -1022,6 +1026,10 @@ Partial Module PanelBuilder
         End Function
         Public Function BuildPositionedControl(ByVal t As _ButtonType, ByVal c As String, ByVal ParamArray a() As Object) As String
             Return Ctl(t, c, a)
+        End Function
+        ''' <summary>The nine-argument range box: caption, default, list, help topic, definition, box width, left edge, label width.</summary>
+        Public Function BuildRangeControl(ByVal r As _RangeType, ByVal c As String, ByVal v As String, ByVal l As Integer, ByVal h As Integer, ByVal d As String, ByVal w As Integer, ByVal x As Integer, ByVal lw As Integer) As String
+            Return RangeSpec(r, c, v, l, h, d, w, x, lw)
         End Function
         Public Function BuildRange(ByVal r As _RangeType, ByVal c As String, ByVal v As String, ByVal l As Integer, ByVal h As Integer, Optional ByVal d As String = "", Optional ByVal w As Integer = 0, Optional ByVal x As Integer = 0, Optional ByVal lw As Integer = 0) As String
             Return RangeSpec(r, c, v, l, h, d, w, x, lw)

@@ -24,7 +24,7 @@ Module StepTable
                 ' GR840_A5 is 153 in every case. The same variable goes to AddPanel and to
                 ' BuildButtonPanel, PopulateVariantButtons and FillStateRows, so all of those
                 ' calls always get one shared value.
-                f.AddPanel(GR840_A5, 270, , True)
+                f.AddPanel(GR840_A5, 270, 0, True)
 
                 'title
                 Dim text As String = StringTable.GetResourceString(1186740)
@@ -83,7 +83,7 @@ Module StepTable
                 Dim GR840_A5 As Integer = 153
                 ' The layout calls add to f in the order they run, so moving a call moves its
                 ' place in the sequence applied to the panel.
-                f.AddPanel(GR840_A5, 270, , True)
+                f.AddPanel(GR840_A5, 270, 0, True)
 
                 'title
                 Dim text As String = StringTable.GetResourceString(1186740)
@@ -167,7 +167,7 @@ Module StepTable
                 d = 250
                 ReDim e(d)
                 Dim GR840_A5 As Integer = 153
-                f.AddPanel(GR840_A5, 270, , True)
+                f.AddPanel(GR840_A5, 270, 0, True)
 
                 'title
                 Dim text As String = StringTable.GetResourceString(1186740)
@@ -211,7 +211,7 @@ Module StepTable
 
                 'initialize column
                 Dim GR840_A5 As Integer = 153
-                f.AddPanel(GR840_A5, 270, , True)
+                f.AddPanel(GR840_A5, 270, 0, True)
 
                 'title
                 Dim text As String = StringTable.GetResourceString(1186740)
@@ -255,7 +255,7 @@ Module StepTable
 
                 'initialize column
                 Dim GR840_A5 As Integer = 153
-                f.AddPanel(GR840_A5, 270, , True)
+                f.AddPanel(GR840_A5, 270, 0, True)
 
                 'title
                 Dim text As String = StringTable.GetResourceString(1186740)
@@ -339,7 +339,7 @@ Module StepTable
 
                 'initialize column
                 Dim GR840_A5 As Integer = 153
-                f.AddPanel(GR840_A5, 270, , True)
+                f.AddPanel(GR840_A5, 270, 0, True)
 
                 'title
                 Dim text As String = StringTable.GetResourceString(1186740)
@@ -386,7 +386,7 @@ Module StepTable
 
                 'initialize column
                 Dim GR840_A5 As Integer = 153
-                f.AddPanel(GR840_A5, 270, , True)
+                f.AddPanel(GR840_A5, 270, 0, True)
 
                 'title
                 Dim text As String = StringTable.GetResourceString(1186740)
@@ -430,7 +430,7 @@ Module StepTable
 
                 'initialize column
                 Dim GR840_A5 As Integer = 153
-                f.AddPanel(GR840_A5, 270, , True)
+                f.AddPanel(GR840_A5, 270, 0, True)
 
                 'title
                 Dim text As String = StringTable.GetResourceString(1186740)

@@ -192,6 +192,21 @@ Public Class PanelFrm
             Return SpreadsheetForm
         End Get
     End Property
+    Public ReadOnly Property PanelData As SpreadsheetFrm
+        Get
+            Return SpreadsheetForm
+        End Get
+    End Property
+    Public ReadOnly Property VariableDef As SpreadsheetFrm
+        Get
+            Return SpreadsheetForm
+        End Get
+    End Property
+    Public ReadOnly Property Frame As SpreadsheetFrm
+        Get
+            Return SpreadsheetForm
+        End Get
+    End Property
 #End Region
 
     ''' <summary>FieldLines under the name the licence code uses.</summary>

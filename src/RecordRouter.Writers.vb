@@ -1,0 +1,47 @@
+''' <summary>
+''' Report labels of the procedure families RecordRouter sends here: the procedure's title and
+''' the standard column labels, as LabelBuilder gives them (classes, so WriteReport stays
+''' qualified).
+''' </summary>
+Friend NotInheritable Class ReportWriterB
+    Public Shared Sub WriteReport(ByRef procedureId As Integer, ByRef labels As String())
+        LabelBuilder.BuildLabels(procedureId, labels)
+    End Sub
+End Class
+
+Friend NotInheritable Class ReportWriterD
+    Public Shared Sub WriteReport(ByRef procedureId As Integer, ByRef labels As String())
+        LabelBuilder.BuildLabels(procedureId, labels)
+    End Sub
+End Class
+
+Friend NotInheritable Class ReportWriterE
+    Public Shared Sub WriteReport(ByRef procedureId As Integer, ByRef labels As String())
+        LabelBuilder.BuildLabels(procedureId, labels)
+    End Sub
+End Class
+
+Friend NotInheritable Class ReportWriterF
+    Public Shared Sub WriteReport(ByRef procedureId As Integer, ByRef labels As String())
+        LabelBuilder.BuildLabels(procedureId, labels)
+    End Sub
+End Class
+
+Friend NotInheritable Class ReportWriterG
+    Public Shared Sub WriteReport(ByRef procedureId As Integer, ByRef labels As String())
+        LabelBuilder.BuildLabels(procedureId, labels)
+    End Sub
+End Class
+
+Friend NotInheritable Class ReportWriterH
+    Public Shared Sub WriteReport(ByRef procedureId As Integer, ByRef labels As String())
+        LabelBuilder.BuildLabels(procedureId, labels)
+    End Sub
+End Class
+
+''' <summary>Gives a procedure that no branch of RecordRouter labelled the standard labels, which the reports read.</summary>
+Friend NotInheritable Class ReportFinalizer
+    Public Shared Sub FinishReport(ByRef procedureId As Integer, ByRef labels As String())
+        If labels Is Nothing OrElse labels.GetUpperBound(0) < 6 Then LabelBuilder.BuildLabels(procedureId, labels)
+    End Sub
+End Class
