@@ -289,12 +289,12 @@ Partial Module BoundaryReport10
                     ' supplies futility. A direction other than Lower or Upper leaves all four
                     ' boundaries unassigned.
                     Select Case Looks(CurrentLook).BE.TestDirection
-                        Case clsTwoGroupSurvDataset.TestDirectionType.Lower
+                        Case DesignModel.CRITICALVALUE1SIDEDTYPE.LOWER
                             .Eff1 = Looks(CurrentLook).BE.HiBndZ(B)
                             .Eff2 = Looks(CurrentLook).BH.LoBndZ(B)
                             .Fut1 = Looks(CurrentLook).BFE.LoBndZ(B)
                             .Fut2 = Looks(CurrentLook).BFH.HiBndZ(B)
-                        Case clsTwoGroupSurvDataset.TestDirectionType.Upper
+                        Case DesignModel.CRITICALVALUE1SIDEDTYPE.UPPER
                             .Eff1 = Looks(CurrentLook).BE.LoBndZ(B)
                             .Eff2 = Looks(CurrentLook).BH.HiBndZ(B)
                             .Fut1 = Looks(CurrentLook).BFE.HiBndZ(B)
@@ -418,12 +418,12 @@ Partial Module BoundaryReport10
                     ' from Looks(B). A direction other than Lower or Upper leaves all four
                     ' boundaries unassigned.
                     Select Case Looks(CurrentLook).BE.TestDirection
-                        Case clsTwoGroupSurvDataset.TestDirectionType.Lower
+                        Case DesignModel.CRITICALVALUE1SIDEDTYPE.LOWER
                             .Eff1 = Looks(CurrentLook).BE.HiBndZ(B)
                             .Eff2 = Looks(CurrentLook).BH.LoBndZ(B)
                             .Fut1 = Looks(CurrentLook).BFE.LoBndZ(B)
                             .Fut2 = Looks(CurrentLook).BFH.HiBndZ(B)
-                        Case clsTwoGroupSurvDataset.TestDirectionType.Upper
+                        Case DesignModel.CRITICALVALUE1SIDEDTYPE.UPPER
                             .Eff1 = Looks(CurrentLook).BE.LoBndZ(B)
                             .Eff2 = Looks(CurrentLook).BH.HiBndZ(B)
                             .Fut1 = Looks(CurrentLook).BFE.HiBndZ(B)

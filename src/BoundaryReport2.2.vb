@@ -1375,11 +1375,11 @@ Partial Module BoundaryReport2
 
                 ReDim rulerLayout(2)
 
-                ArgumentBridge.SetRuler(rulerLayout(1), 2, 0.5, 4.0, 0.0, _
+                ArgumentBridge.SetRulerTabs(rulerLayout(1), 2, 0.5, 4.0, 0.0, _
                                         0.0, 0.0, 0.0, 0.0, 0, _
                                         0, 0, 0, 0, 0, 0)
 
-                ArgumentBridge.SetRuler(rulerLayout(2), 7, 0.75, 1.6, 2.6, _
+                ArgumentBridge.SetRulerTabs(rulerLayout(2), 7, 0.75, 1.6, 2.6, _
                                         3.5, 4.4, 5.3, 6.2, 0, _
                                         0, 0, 0, 0, 0, 0)
 

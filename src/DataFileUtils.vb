@@ -184,6 +184,11 @@ Module DataFileUtils
         End If
     End Sub
 
+    ' The same step under the name some report loops call it by.
+    Public Sub ReleaseCalcBuffers()
+        HandleExpiredTrial()
+    End Sub
+
     ''' <summary>
     ''' Arrays are 1-based and element 0 is unused. Entries equal to -1.7E+308 are left out, and
     ''' x_unique ends with upper bound count.

@@ -256,7 +256,7 @@ Partial Module GroupSequentialReport3
         ' With CILevel 95 this gives CIAlpha = 1 - 95/100 = 0.05. The quantile at 0.025 is about
         ' -1.96, so ZCIAlpha is about 1.96.
         GSValues.CIAlpha = 1.0# - GSValues.CILevel / 100.0#
-        GSValues.D.ZCIAlpha = Math.Abs(DistributionFunctions.ComputeNormalQuantile(GSValues.CIAlpha / 2.0#))
+        GSValues.D.ZCIAlpha = Math.Abs(DistributionFunctions.InverseNormalNewtonRefined(GSValues.CIAlpha / 2.0#))
         GSValues.X.ZCIAlpha = GSValues.D.ZCIAlpha
         GSValues.Y.ZCIAlpha = GSValues.D.ZCIAlpha
         GSValues.CLAlphaStr = Format(GSValues.CILevel, StringTable.GetResourceString(27325))
