@@ -19,9 +19,4 @@ Partial Module DataFileUtils
         tip.Active = True
     End Sub
 
-    ''' <summary>Hands the memory of the arrays a finished calculation step dropped back before the next one.</summary>
-    Public Sub ReleaseCalcBuffers()
-        GC.Collect()
-    End Sub
-
 End Module
