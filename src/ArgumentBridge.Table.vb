@@ -5,8 +5,10 @@ Partial Module ArgumentBridge
     ''' none on the continued pages Kind8 and Kind10), the table subtitle, subheadings 1 to 4, the
     ''' table (bold column titles and the rows on tab stops measured from the cells, between rules
     ''' unless DontPrintFirstPageLine / DontPrintLastPageLine), then footers 1 to 4, bottom notes 1
-    ''' and 2 and the definitions. Numbers in the table are formatted by column (AutoDecimalFormat,
-    ''' else DefaultAutoDecimalFormat); highlighted columns print bold.
+    ''' and 2 and the definitions. Cell tags are taken off as ExtractTaggedPrefix does; numbers get
+    ''' FormatMatrixValues' fixed decimals, the others the general form (through Single for Single
+    ''' precision); wrap-tagged cells are spread over rows (ExpandReportRows); highlighted columns
+    ''' print bold.
     ''' </summary>
     Public Sub WriteTable(ByVal report As AutoReportType, ByRef he As PanelObjects.HeType)
         If report.ReportTitle <> "" AndAlso report.ReportTitleType <> ReportTitleKind.Kind8 AndAlso report.ReportTitleType <> ReportTitleKind.Kind10 Then
@@ -39,10 +41,10 @@ Partial Module ArgumentBridge
             MergeColumnTitles(report)
             Dim nTitles As Integer = report.NumColumnTitleRows
             Dim titles(nTitles, nCols) As Object, titleTags(nTitles, nCols) As String
-            Dim cells(nRows, nCols) As Object, cellTags(nRows, nCols) As String
+            Dim cells(,) As Object = New Object(nRows, nCols) {}, cellTags(,) As String = New String(nRows, nCols) {}
             For r = 1 To nTitles
                 For c = 1 To nCols
-                    v = report.ColumnTitles(r, c) : ExtractTaggedPrefix(v, tag, False, False)
+                    v = report.ColumnTitles(r, c) : ExtractTaggedPrefix(v, tag)
                     titles(r, c) = CStr(v) : titleTags(r, c) = tag
                 Next
             Next
@@ -50,7 +52,7 @@ Partial Module ArgumentBridge
                 For c = 1 To Math.Min(nCols, report.TableData.GetUpperBound(1))
                     v = report.TableData(r, c)
                     If TypeOf v Is String Then
-                        ExtractTaggedPrefix(v, tag, False, False) : cellTags(r, c) = tag
+                        ExtractTaggedPrefix(v, tag) : cellTags(r, c) = tag
                         If report.ConvertNumericStringsToDouble AndAlso tag = "" AndAlso IsNumeric(v) Then v = CDbl(v)
                     End If
                     cells(r, c) = v
@@ -59,8 +61,11 @@ Partial Module ArgumentBridge
             FormatMatrixValues(nRows, nCols, report.AutoDecimalFormat, report.DefaultAutoDecimalFormat, report.VariableDecimalsWithinColumns, cells)
             For r = 1 To nRows
                 For c = 1 To nCols
-                    cells(r, c) = CStr(cells(r, c))
-                    If IsHighlighted(report, c) Then cellTags(r, c) = StringTable.GetResourceString(308381) & cellTags(r, c)
+                    v = cells(r, c)
+                    If Not (v Is Nothing OrElse TypeOf v Is String) AndAlso IsNumeric(v) Then
+                        cells(r, c) = If(CDbl(v) = -1.7E+308, "", Format(If(report.Precision = Pass2023.Enums._Precision.Single, CSng(v), v), ""))
+                    End If
+                    If IsHighlighted(report, c) Then cellTags(r, c) = StringTable.GetResourceString(308381) & If(cellTags(r, c) <> "", StringTable.GetResourceString(86663) & cellTags(r, c), "")
                 Next
             Next
 
@@ -71,6 +76,7 @@ Partial Module ArgumentBridge
             End If
             Dim widths() As Single = Nothing, ruler As PanelObjects.RulerType, gap As Single
             Dim tableWidth As Double = ComputeRulerExtent(nRows, nCols, titles, cells, cellTags, report.ColumnJustification, report.DefaultColumnJustification, report.TableColumnSpacingMultFactor, spacings, True, True, widths, ruler, gap)
+            ExpandReportRows(1, nCols, cells, cellTags, nRows, widths, gap, ruler, he)
 
             If Not report.DontPrintFirstPageLine Then WriteFittedText(ParagraphStyles.Level3, tableWidth, he)
             For r = 1 To nTitles
@@ -105,21 +111,29 @@ Partial Module ArgumentBridge
         style.FontInfo.FontName = Globals.FontSettings.Font.FontName
         style.FontInfo.Size = If(size > 0, size, Globals.FontSettings.Font.Size)
         style.FontInfo.Bold = If(bold, 1, he.Bold)
+        style.FontInfo.Italics = he.Italics
         style.Color = If(he.Color = Nothing, Color.FromArgb(Globals.defTextColor), he.Color)
         Return style
     End Function
 
     ''' <summary>
     ''' One table row on tab stops: marked section cells adjust the stops (FormatMarkedRows), else the
-    ''' table ruler is applied; each cell is written in bold when its tag asks for it (titles always).
+    ''' table ruler is applied. Each cell's tag (ApplyFormatTags) gives its style and, for wrapped
+    ''' and spanning cells, its text; titles are bold.
     ''' </summary>
     Private Sub WriteTableRow(ByVal row As Integer, ByVal nCols As Integer, ByRef values(,) As Object, ByRef tags(,) As String, ByRef widths() As Single, ByVal gap As Single, ByVal ruler As PanelObjects.RulerType, ByVal bold As Boolean, ByRef he As PanelObjects.HeType)
         If FormatMarkedRows(row, nCols, values, tags, widths, gap, ruler, he, True) = 0 Then ApplyTabStops(ruler, he)
-        Dim last As Integer = nCols
-        Do While last > 1 AndAlso CStr(values(row, last)) = "" : last -= 1 : Loop
+        Dim texts(nCols) As String, styles(nCols) As PanelObjects.FontEntry, last As Integer = 1
+        For c As Integer = 1 To nCols
+            Dim value As Object = values(row, c), format As String = tags(row, c)
+            Dim cellHe As PanelObjects.HeType = CType(he.Clone(), PanelObjects.HeType)
+            If format <> "" Then ApplyFormatTags(value, format, cellHe, True)
+            texts(c) = CStr(value)
+            styles(c) = ReportStyle(cellHe, bold OrElse cellHe.Bold <> 0)
+            If texts(c) <> "" Then last = c
+        Next
         For c As Integer = 1 To last
-            Dim text As String = CStr(values(row, c)) & If(c < last, StringTable.GetResourceString(102516), StringTable.GetResourceString(154864))
-            AppendFormattedText(text, ReportStyle(he, bold OrElse ContainsIgnoreCase(tags(row, c), StringTable.GetResourceString(308381))), c = last)
+            AppendFormattedText(texts(c) & If(c < last, StringTable.GetResourceString(102516), StringTable.GetResourceString(154864)), styles(c), c = last)
         Next
     End Sub
 
@@ -159,35 +173,6 @@ Partial Module ArgumentBridge
     End Sub
 
     ''' <summary>
-    ''' Formats the numbers of matrix(0..rowUpper, 1..colUpper) in place by their column's format
-    ''' (formats(column), else defaultFormat): Zero to Ten fixed decimals (at most that many when
-    ''' variable is set), Minus1 the general number form, Minus2 and Minus3 left as they are. Text
-    ''' is left alone and the missing value -1.7E+308 becomes blank.
-    ''' </summary>
-    Public Sub FormatMatrixValues(ByVal rowUpper As Integer, ByVal colUpper As Integer, ByVal formats() As DecimalFormatKind, ByVal defaultFormat As DecimalFormatKind, ByVal variable As Boolean, ByRef matrix(,) As Object)
-        Dim f As DecimalFormatKind, v As Object, x As Double
-        For c As Integer = 1 To Math.Min(colUpper, matrix.GetUpperBound(1))
-            f = If(formats IsNot Nothing AndAlso c <= formats.GetUpperBound(0), formats(c), defaultFormat)
-            For r As Integer = 0 To Math.Min(rowUpper, matrix.GetUpperBound(0))
-                v = matrix(r, c)
-                If v Is Nothing OrElse TypeOf v Is String OrElse TypeOf v Is Boolean OrElse Not IsNumeric(v) Then Continue For
-                x = CDbl(v)
-                If x = -1.7E+308 Then
-                    matrix(r, c) = ""
-                ElseIf f >= DecimalFormatKind.Zero Then
-                    matrix(r, c) = Format(x, If(f = DecimalFormatKind.Zero, "0", "0." & New String(If(variable, "#"c, "0"c), CInt(f))))
-                ElseIf f = DecimalFormatKind.Minus1 Then
-                    matrix(r, c) = Format(x, "")
-                End If
-            Next
-        Next
-    End Sub
-
-    Public Sub PrepareGridValues(ByVal rowUpper As Integer, ByVal colUpper As Integer, ByVal formats() As DecimalFormatKind, ByVal defaultFormat As DecimalFormatKind, ByVal variable As Boolean, ByRef matrix(,) As Object)
-        FormatMatrixValues(rowUpper, colUpper, formats, defaultFormat, variable, matrix)
-    End Sub
-
-    ''' <summary>
     ''' Lays a spanning cell over its columns: the span is read from the tag part of formatText
     ''' (ParseColumnRange), the tab stop of column is set centred between the span's left and right
     ''' edges (widths in twips, index 0 for column 1), lastColumn returns the span's last column and
@@ -218,17 +203,5 @@ Partial Module ArgumentBridge
             Case Else : Return ruler.TabPositions(column - 2)
         End Select
     End Function
-
-    ''' <summary>
-    ''' Adds value (with decimals) to the report table as one-cell rows, wrapped to the page at
-    ''' delimiter; continuation rows are indented by wrapIndent spaces. bold measures it bold.
-    ''' </summary>
-    Public Sub AddReportLine(ByVal value As Object, ByVal decimals As Integer, ByRef report As PanelObjects.HeType, ByVal bold As Boolean, ByVal formatText As String, ByVal delimiter As String, ByVal wrapIndent As Integer)
-        Dim count As Integer, lines() As String = Nothing
-        WrapText(FormatValue(value, decimals), count, lines, 0, If(bold, FontStyle.Bold, FontStyle.Regular), delimiter, 0)
-        For i As Integer = 1 To count
-            AddRow(If(i > 1, Space(wrapIndent), "") & lines(i), report, formatText)
-        Next
-    End Sub
 
 End Module

@@ -2,8 +2,8 @@ Partial Module ArgumentBridge
 
     ''' <summary>
     ''' Splits text into its CrLf lines and wraps each at the report column width (maxWidth pixels
-    ''' when positive; a negative maxWidth is the tab position the text starts at, taken off the
-    ''' page width), less indent, measured in the report font with the given style and broken at
+    ''' when given, less indent; a negative maxWidth is the offset of the text's tab stop, which
+    ''' shortens the column width), measured in the report font with the given style and broken at
     ''' the delimiter. lines is filled from 1 and count is the number of lines.
     ''' </summary>
     Public Sub WrapText(ByVal text As String, ByRef count As Integer, ByRef lines() As String, ByVal indent As Integer, ByVal style As FontStyle, ByVal delimiter As String, ByVal maxWidth As Integer)
@@ -32,19 +32,19 @@ Partial Module ArgumentBridge
         End Using
     End Sub
 
-    ''' <summary>Lays a paragraph out into report lines; the same as WrapText.</summary>
-    Public Sub LayoutPara(ByVal text As String, ByRef count As Integer, ByRef lines() As String, ByVal indent As Integer, ByVal style As FontStyle, ByVal delimiter As String, ByVal maxWidth As Integer)
-        WrapText(text, count, lines, indent, style, delimiter, maxWidth)
-    End Sub
-
-    ''' <summary>WrapText at width pixels.</summary>
+    ''' <summary>WrapText for a cell with width pixels of room up to the next tab stop.</summary>
     Public Sub WrapTextToWidth(ByVal text As String, ByVal width As Single, ByRef count As Integer, ByRef lines() As String, ByVal indent As Integer, ByVal style As FontStyle, ByVal delimiter As String)
         WrapText(text, count, lines, indent, style, delimiter, CInt(width))
     End Sub
 
-    ''' <summary>WrapText on the page width less the tab position -offset the text starts at.</summary>
-    Public Sub WrapTextWithIndent(ByVal text As String, ByRef count As Integer, ByRef lines() As String, ByVal indent As Integer, ByVal style As FontStyle, ByVal delimiter As String, ByVal offset As Integer)
-        WrapText(text, count, lines, indent, style, delimiter, offset)
+    ''' <summary>WrapText for a cell that starts tabOffset (zero or negative) into the line.</summary>
+    Public Sub WrapTextWithIndent(ByVal text As String, ByRef count As Integer, ByRef lines() As String, ByVal indent As Integer, ByVal style As FontStyle, ByVal delimiter As String, ByVal tabOffset As Integer)
+        WrapText(text, count, lines, indent, style, delimiter, tabOffset)
+    End Sub
+
+    ''' <summary>Lays a paragraph out into report lines; the same as WrapText.</summary>
+    Public Sub LayoutPara(ByVal text As String, ByRef count As Integer, ByRef lines() As String, ByVal indent As Integer, ByVal style As FontStyle, ByVal delimiter As String, ByVal maxWidth As Integer)
+        WrapText(text, count, lines, indent, style, delimiter, maxWidth)
     End Sub
 
 End Module

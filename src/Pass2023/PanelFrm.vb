@@ -192,12 +192,17 @@ Public Class PanelFrm
             Return SpreadsheetForm
         End Get
     End Property
-    Public ReadOnly Property Frame As SpreadsheetFrm
+    Public ReadOnly Property PanelData As SpreadsheetFrm
         Get
             Return SpreadsheetForm
         End Get
     End Property
     Public ReadOnly Property VariableDef As SpreadsheetFrm
+        Get
+            Return SpreadsheetForm
+        End Get
+    End Property
+    Public ReadOnly Property Frame As SpreadsheetFrm
         Get
             Return SpreadsheetForm
         End Get
