@@ -20,7 +20,7 @@ Partial Module ArgumentBridge
         WriteInfoLines(report.Subheadings3, report.NumSubheadings3, report.Subheading3ColumnSpacingMultFactor, report.Subheading3ColumnJustification, report.DefaultSubheading3ColumnJustification, False, he)
         WriteInfoLines(report.Subheadings4, report.NumSubheadings4, report.Subheading4ColumnSpacingMultFactor, report.Subheading4ColumnJustification, report.DefaultSubheading4ColumnJustification, False, he)
 
-        Dim nRows As Integer = If(report.TableData Is Nothing, 0, If(report.NumRows > 0, report.NumRows, report.TableData.GetUpperBound(0)))
+        Dim nRows As Integer = If(report.TableData Is Nothing, 0, If(report.NumRows > 0, Math.Min(report.NumRows, report.TableData.GetUpperBound(0)), report.TableData.GetUpperBound(0)))
         Dim nCols As Integer = Math.Max(report.NumColumns, If(report.TableData Is Nothing, 0, report.TableData.GetUpperBound(1)))
         If report.ColumnTitles Is Nothing Then
             report.NumColumnTitleRows = 0
