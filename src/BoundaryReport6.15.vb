@@ -59,9 +59,8 @@ Partial Module BoundaryReport6
         End If
     End Sub
 
-    ''' <summary>A look's crossing probability as the report shows it: blank for looks up to the current one, which are not simulated.</summary>
+    ''' <summary>The look probability cell (BoundaryReport.FormatProbability) under the name this report calls it by.</summary>
     Private Function sub_Power_Load_SDsProbs(ByVal look As Integer, ByVal currentLook As Integer, ByVal probability As Double, ByVal probFormat As String) As String
-        If look <= currentLook Then Return ""
-        Return NumberFormatter.FormatValue(probability, probFormat)
+        Return FormatProbability(look, currentLook, probability, probFormat)
     End Function
 End Module
