@@ -221,7 +221,12 @@ Module PlotSerializer
 
     ''' <summary>The user symbol slots start as copies of the standard presets.</summary>
     Public Sub InitializeDefaults()
-        Globals.CustomSymbols = CType(DataFileUtils.DeepClone(Globals.SymbolPresets), DropoutTables.SymbolSet)
+        Globals.CustomSymbols = Globals.SymbolPresets
+        With Globals.CustomSymbols
+            If .PrimaryItems IsNot Nothing Then .PrimaryItems = CType(.PrimaryItems.Clone, PlotStructures.SymbolStructure())
+            If .SecondaryItems IsNot Nothing Then .SecondaryItems = CType(.SecondaryItems.Clone, PlotStructures.SymbolStructure())
+            If .TertiaryItems IsNot Nothing Then .TertiaryItems = CType(.TertiaryItems.Clone, PlotStructures.SymbolStructure())
+        End With
     End Sub
 
 End Module
