@@ -394,7 +394,6 @@ Module Globals
     ''' This array is Nothing until it is sized. PanelCount is a separate field and is not tied to
     ''' the array's length.
     ''' </summary>
-    Public PanelForms() As Pass2023.PanelFrm
     Public CurrentStage As LicenseModel.Stage
     Public MaxIterations As Double
     Public PanelCount As Integer
@@ -859,7 +858,7 @@ Module Globals
     Public gColorProbability As System.Drawing.Color
     Public Int_YearCutoff As Integer = 30
     Public CalculationMode As Integer
-    Public NumProc As Integer
+    Public NumProc As Integer = MaxReports
     Public decimalSymbol As String
     Public NumericFormat() As Integer
     Public RangeInvertMode As Integer
@@ -1030,6 +1029,7 @@ Module Globals
     Public ReportNumIncrement As Integer
     Public RecentSlots(8) As Integer
     Public Procedures(MaxReports + 50) As ProcedureEntry
+    Public PanelForms(MaxReports + 50) As Pass2023.PanelFrm
     Public PageLayouts() As PageLayoutEntry
 
     ''' <summary>Names under which parts of the program read the same setting or table as a field above.</summary>

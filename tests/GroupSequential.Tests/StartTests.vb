@@ -2,7 +2,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub Placeholder()
-        Assert.Equal("&H273794", GroupSequential.StringTable.GetResourceString(273794))
+        Assert.Equal("(273794)", GroupSequential.StringTable.GetResourceString(273794))
     End Sub
 
 End Class
