@@ -76,12 +76,12 @@ Partial Friend Module FormLauncher
 
         'Look for DDL instructions <v10.3c> <v7.0.1p>
         If PanelObj(ItemNum).NChild > 0 Then '<v110r9>
-            ' A leading Chr(14814) marks the first part as the child type rather than an option.
+            ' A leading ChrW(14814) marks the first part as the child type rather than an option.
             ' It is removed and the remaining options are shifted down to start at 1.
-            If Left(SpecToParse, 1) = Chr(14814) Then '<v113ac>
+            If Left(SpecToParse, 1) = ChrW(14814) Then '<v113ac>
                 'Find Child Type
-                NumberFormatter.ReplaceToken(ChildTemp(1), Chr(14814)) '<v113ac>
-                NumberFormatter.ReplaceToken(ChildTemp(1), Chr(14811)) '<v113ac>
+                NumberFormatter.ReplaceToken(ChildTemp(1), ChrW(14814)) '<v113ac>
+                NumberFormatter.ReplaceToken(ChildTemp(1), ChrW(14811)) '<v113ac>
                 PanelObj(ItemNum).ChildType = Val(ChildTemp(1))
                 PanelObj(ItemNum).NChild = PanelObj(ItemNum).NChild - 1
                 ' ChildIndex was sized before this decrement, so it keeps one slot more than
