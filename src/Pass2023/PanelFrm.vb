@@ -397,6 +397,8 @@ Public Class PanelFrm
     Private Shared Function ListChoices(ByVal line As PanelObjects.PanelObjType) As Object()
         If line.QuickListVals IsNot Nothing Then Return line.QuickListVals.Select(Function(v) CObj(CStr(v))).ToArray()
         Dim items(0) As String
+        ' The shared lists are hidden resources; without them a field has no choices to offer.
+        If Globals.ComboLists Is Nothing OrElse line.ComboList < 0 OrElse line.ComboList > UBound(Globals.ComboLists) Then Return New Object() {}
         Dim count As Integer = SeriesSpecParser.SplitList(Globals.ComboLists(line.ComboList), StringTable.GetResourceString(86663), items)
         Return items.Skip(1).Take(count).Cast(Of Object)().ToArray()
     End Function
