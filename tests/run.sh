@@ -1,14 +1,15 @@
 #!/usr/bin/env bash
 # Builds the program, the stand-ins and the tests, runs the tests under Mono with a virtual display,
-# and ends with the line "N passed, N failed"; fails when a test fails.
+# with a fresh home folder (so settings start empty), and ends with the line "N passed, N failed";
+# fails when a test fails.
 set -eu
 cd "$(dirname "$0")/.."
-dotnet build tests/GroupSequential.Tests/GroupSequential.Tests.vbproj -nologo -clp:NoSummary -v:q
+dotnet build tests/GroupSequential.Tests/GroupSequential.Tests.vbproj -nologo -v:q -clp:ErrorsOnly
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 results=$(mktemp)
 set +e
-MONO_IOMAP=all xvfb-run -a mono "$runner" tests/GroupSequential.Tests/bin/Debug/net48/GroupSequential.Tests.dll \
+HOME=$(mktemp -d) MONO_IOMAP=all xvfb-run -a mono "$runner" tests/GroupSequential.Tests/bin/Debug/net48/GroupSequential.Tests.dll \
     -noappdomain -parallel none -xml "$results"
 status=$?
 set -e
