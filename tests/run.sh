@@ -9,7 +9,7 @@ packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //'
 runner="$packages/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 results=$(mktemp)
 set +e
-HOME=$(mktemp -d) MONO_IOMAP=all xvfb-run -a mono "$runner" tests/GroupSequential.Tests/bin/Debug/net48/GroupSequential.Tests.dll \
+HOME=$(mktemp -d) MONO_IOMAP=all xvfb-run -a mono --debug "$runner" tests/GroupSequential.Tests/bin/Debug/net48/GroupSequential.Tests.dll \
     -noappdomain -parallel none -xml "$results"
 status=$?
 set -e
