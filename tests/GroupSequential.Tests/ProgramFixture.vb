@@ -2,12 +2,14 @@ Imports GroupSequential
 
 ''' <summary>
 ''' Starts the program once for all tests, the way its start does (My.MyApplication.OnCreateMainForm),
-''' and answers the registration window with its own OK button as a user would.
+''' and answers the registration window with its own OK button as a user would. While tests run,
+''' message boxes are answered with OK and their texts kept in Messages.
 ''' </summary>
 Public Class ProgramFixture
     Public ReadOnly MainForm As Form
     Public RegistrationShown As Boolean
     Public RegistrationText As String = ""
+    Public ReadOnly Messages As New List(Of String)
 
     Private Class TestApplication
         Inherits GroupSequential.My.MyApplication
@@ -18,19 +20,42 @@ Public Class ProgramFixture
     End Class
 
     Public Sub New()
-        AddHandler Application.Idle, AddressOf CloseRegistration
+        AddHandler Application.Idle, AddressOf AnswerDialogs
         MainForm = New TestApplication().StartMainForm()
-        RemoveHandler Application.Idle, AddressOf CloseRegistration
         MainForm.Show()
         Application.DoEvents()
     End Sub
 
-    Private Sub CloseRegistration(sender As Object, e As EventArgs)
+    ''' <summary>
+    ''' Opens procedure procNum from the main window as a user would (number, then Open). The
+    ''' program allows six procedures open at once, so the ones opened before are closed first.
+    ''' </summary>
+    Public Function Open(ByVal procNum As Integer) As Pass2023.PanelFrm
+        For i As Integer = 1 To Globals.NumProc
+            If Globals.Procs(i).IsEnabled <> 0 AndAlso i <> procNum Then
+                Globals.Procs(i).IsEnabled = 0
+                If Globals.PanelForms(i) IsNot Nothing Then Globals.PanelForms(i).Hide()
+                Globals.PanelForms(i) = Nothing
+            End If
+        Next
+        Dim main = CType(MainForm, Pass2023.Form_RunAnalysis)
+        main.ProcedureNumber.Value = procNum
+        main.Btn_Open.PerformClick()
+        Application.DoEvents()
+        Return Globals.PanelForms(procNum)
+    End Function
+
+    Private Sub AnswerDialogs(sender As Object, e As EventArgs)
         For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            If TypeOf f Is Pass2023.RegistrationFrm AndAlso f.Visible Then
+            If Not f.Visible Then Continue For
+            If TypeOf f Is Pass2023.RegistrationFrm Then
                 RegistrationShown = True
                 RegistrationText = String.Join("|", AllText(f))
                 CType(f, Pass2023.RegistrationFrm).ButtonClose.PerformClick()
+            ElseIf f.Modal Then
+                ' Mono's message box keeps its text in a private field.
+                Messages.Add(String.Join("|", f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))))
+                f.Close()
             End If
         Next
     End Sub
