@@ -21,6 +21,7 @@ Partial Module PanelBuilder
                 FormatNumberWithSeparator(If(labelWidth <> 0, labelWidth, OffsetBase), If(boxWidth <> 0, boxWidth, MarginRight)),
                 CStr(helpId), value}
             Dim sep As String = StringTable.GetResourceString(71756)
+            If minValue = Double.MinValue AndAlso maxValue = Double.MaxValue Then GetRangeLimits(rangeType, minValue, maxValue)
             Dim options As String = CStr(CInt(rangeType)) & sep & minValue.ToString("R", Globalization.CultureInfo.InvariantCulture) & sep & maxValue.ToString("R", Globalization.CultureInfo.InvariantCulture)
             Select Case CInt(buttonType)
                 Case 45
