@@ -859,8 +859,14 @@ Module Globals
     Public Int_YearCutoff As Integer = 30
     Public CalculationMode As Integer
     Public NumProc As Integer = MaxReports
-    Public decimalSymbol As String
-    Public NumericFormat() As Integer
+    ''' <summary>The user's decimal separator (read at start as DecimalSepLocal).</summary>
+    Public ReadOnly Property decimalSymbol As String
+        Get
+            Return DecimalSepLocal
+        End Get
+    End Property
+    ''' <summary>Number formats by count of decimals, 0 to 16.</summary>
+    Public NumericFormat() As String = Enumerable.Range(0, 17).Select(Function(d) If(d = 0, "0", "0." & New String("0"c, d))).ToArray()
     Public RangeInvertMode As Integer
     Public DefaultMinBound As Double
     Public LicenseFileName As String

@@ -82,8 +82,12 @@ Module SeriesSpecParser
         Return SplitWords(text, separators.ToArray(), items)
     End Function
     ''' <summary>The non-blank lines of text, trimmed.</summary>
+    ''' <summary>
+    ''' The values of a typed list or of a generated one (one per line): line breaks and the usual
+    ''' list separators split it.
+    ''' </summary>
     Public Function GetCrLfElements(ByVal text As String, ByRef items() As String) As Integer
-        Return SplitWords(text, {ControlChars.Cr, ControlChars.Lf}, items)
+        Return SplitWords(text, ListSeparators, items)
     End Function
     ''' <summary>The comma-separated parts of text, trimmed.</summary>
     Public Function GetCommaElements(ByVal text As String, ByRef items() As String) As Integer
