@@ -309,6 +309,8 @@ Public Class PanelFrm
                         AddHandler combo.SelectedIndexChanged, Sub() FieldEdited(i, If(combo.DropDownStyle = ComboBoxStyle.DropDownList, CObj(combo.SelectedIndex), combo.Text))
                         AddHandler combo.TextChanged, Sub() If combo.DropDownStyle <> ComboBoxStyle.DropDownList Then FieldEdited(i, combo.Text)
                         AddHandler combo.Leave, Sub() If CheckedType(i) Then PanelBuilder.MarkFieldValidity(combo, FieldLines(i), ProcIdNum)
+                        ' A list holds its choice's index; one whose choices are hidden keeps its default index.
+                        If combo.Items.Count = 0 AndAlso combo.DropDownStyle = ComboBoxStyle.DropDownList Then FieldLines(i).Values2(0) = CInt(Val(FieldLines(i).Values2(0)))
                         c = combo
                     Case 2, 4, 5, 7, 8, 19
                         Dim box As New TextBox()
