@@ -69,7 +69,7 @@ NotInheritable Class AppHost
 
     Public Class FormsCollection
         Public Function MainForm() As Form
-            Return My.Application.ApplicationContext.MainForm
+            Return My.Forms.MainScreenFrm
         End Function
         Public Function GetPASSForm() As Form
             Return My.Forms.PASSFrm
@@ -178,7 +178,7 @@ NotInheritable Class AppHost
     ''' <summary>The plot editing dialogs, under the names the dialog helpers use.</summary>
     Public Class AxisDialogsCollection
         Public Function GetMainForm() As Form
-            Return My.Application.ApplicationContext.MainForm
+            Return My.Forms.MainScreenFrm
         End Function
         Public Function DD() As OptionsFrm
             Return My.Forms.OptionsFrm

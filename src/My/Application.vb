@@ -6,7 +6,7 @@ Namespace My
 
         Protected Overrides Sub OnCreateMainForm()
             KeyValidator.RunStartup()
-            Me.MainForm = My.Forms.Form_RunAnalysis
+            Me.MainForm = My.Forms.MainScreenFrm
             My.Forms.SplashScreenFrm.Close()
         End Sub
 

@@ -38,7 +38,7 @@ Public Class ProgramFixture
                 Globals.PanelForms(i) = Nothing
             End If
         Next
-        Dim main = CType(MainForm, Pass2023.Form_RunAnalysis)
+        Dim main = CType(MainForm, Pass2023.MainScreenFrm)
         main.ProcedureNumber.Value = procNum
         main.Btn_Open.PerformClick()
         Application.DoEvents()

@@ -11,11 +11,12 @@ Public Class StartTests
     <Fact>
     Public Sub StartShowsRegistrationThenMainWindow()
         Assert.True(Program.RegistrationShown)
-        Assert.IsType(Of Pass2023.Form_RunAnalysis)(Program.MainForm)
+        Assert.IsType(Of Pass2023.MainScreenFrm)(Program.MainForm)
         Assert.True(Program.MainForm.Visible)
         Assert.False(Application.OpenForms.Cast(Of Form).Any(Function(f) TypeOf f Is Pass2023.SplashScreenFrm AndAlso f.Visible))
         Assert.NotNull(Globals.MainOutputForm)
         Assert.NotNull(Globals.SecondaryOutputForm)
+        Assert.Equal(Globals.ReportPrefix, Program.MainForm.Text)
     End Sub
 
     <Fact>
