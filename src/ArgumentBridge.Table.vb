@@ -11,6 +11,8 @@ Partial Module ArgumentBridge
     ''' print bold.
     ''' </summary>
     Public Sub WriteTable(ByVal report As AutoReportType, ByRef he As PanelObjects.HeType)
+        ' The run's first output starts the page with its title, as PrintReport does.
+        If Globals.Options2.LayoutSecondary = 0 Then BuildHeaderRuler(he, 0)
         If report.ReportTitle <> "" AndAlso report.ReportTitleType <> ReportTitleKind.Kind8 AndAlso report.ReportTitleType <> ReportTitleKind.Kind10 Then
             PrintReportSection(report.ReportTitle, report.ReportSubTitle, report.TreeReportTitle, report.TreeReportTitleAddText, he)
         End If
