@@ -868,7 +868,15 @@ Module Globals
     ''' <summary>Number formats by count of decimals, 0 to 16.</summary>
     Public NumericFormat() As String = Enumerable.Range(0, 17).Select(Function(d) If(d = 0, "0", "0." & New String("0"c, d))).ToArray()
     Public RangeInvertMode As Integer
-    Public DefaultMinBound As Double
+    ''' <summary>The searches' iteration limit (FormLauncher.ClampSampleSize): the Options window's maximum iterations.</summary>
+    Property DefaultMinBound As Double
+        Get
+            Return MaxIterations
+        End Get
+        Set(value As Double)
+            MaxIterations = value
+        End Set
+    End Property
     Public LicenseFileName As String
     Public CalcOption1 As Integer
     Public CalcCounter As Integer

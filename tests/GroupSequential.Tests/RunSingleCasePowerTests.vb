@@ -1,0 +1,41 @@
+Imports GroupSequential
+
+<Collection("Program")>
+Public Class RunSingleCasePowerTests
+    Private ReadOnly Program As ProgramFixture
+
+    Public Sub New(program As ProgramFixture)
+        Me.Program = program
+    End Sub
+
+    ''' <summary>
+    ''' Procedure 861 (solve-for list at its default, N; two-sided) searches N for power 0.8 with
+    ''' φ 0.5, ρ 0.2, δ 0.5, M 2, K 1, α 0.05. Its t approximation (df 2b²/c, λ = δ√(b/a)) worked
+    ''' out independently gives power 0.78951 at N 31 and 0.80239 at N 32, so N = 32, 2·K·M = 4.
+    ''' </summary>
+    <Fact>
+    Public Sub SearchFindsTheSmallestNReachingThePower()
+        ' The precision and iteration options (Options window); fresh settings hold hidden defaults.
+        Globals.ToleranceExponent = -12
+        Globals.Tolerance = Math.Pow(10.0, Globals.ToleranceExponent)
+        Globals.MaxIterations = 500
+        Dim frm = Program.Open(861)
+        For Each entry In {({1, "0.5"}), ({2, "0.2"}), ({3, "0.5"}), ({4, "2"}), ({6, "1"}), ({7, "10"}), ({8, "0.05"}), ({9, "0.8"})}
+            frm.Textbox1(CInt(entry(0))).Text = CStr(entry(1))
+        Next
+        ' Line ends are hidden strings, so each table rule rewrites the document's one "line":
+        ' the rows are read as they are written.
+        Dim output = Globals.SecondaryOutputForm.textControl1, written As New List(Of String)
+        Dim keep As EventHandler = Sub() written.Add(output.Text)
+        AddHandler output.TextChanged, keep
+        Program.Messages.Clear()
+
+        frm.RunProcedure()
+        RemoveHandler output.TextChanged, keep
+
+        Assert.DoesNotContain(Program.Messages, Function(m) Text.RegularExpressions.Regex.IsMatch(m, "^\d+: "))
+        Dim sep = StringTable.GetResourceString(102516)
+        Dim row = String.Join(sep, {"0.80000", "0.80239", "32", "1", "2", "4", "0.50000", "0.20000", "0.50000", "0.05000"})
+        Assert.Contains(written, Function(t) t.Contains(row))
+    End Sub
+End Class
