@@ -31,8 +31,8 @@ Partial Public NotInheritable Class OptionsFrm
 	Private Sub SaveOnFormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
 		ActivityLog.SaveFormDataPosition(Me, CStr(GetTabControl().SelectedIndex))
 		IsSettingsLoaded = False
-		' Settings are saved only when IsFormReady is False.
-		If Not IsFormReady Then SaveSettings()
+		' Settings are saved only when IsFormReady is True (OK; Cancel sets it False).
+		If IsFormReady Then SaveSettings()
 
 		' Each output document is handled separately, and only when it is not already dirty.
 		If Not Globals.MainOutputForm.Document_Renamed.DocumentDirty Then ArgumentBridge.AdjustPageText(Globals.MainOutputForm)
