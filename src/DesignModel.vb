@@ -528,7 +528,8 @@ Module DesignModel
             Dim inc(n) As Double
             For k As Integer = 1 To n
                 Dim t As Double = L.InfoPropsAct(k)
-                Dim target As Double = SpendIncrement(L.BE, k, t, L.TestAlpha, spent, IsSkipped(L.BE, k))
+                ' A two-sided test spends the function of alpha / 2 on each side, as one-sided tests of alpha / 2 do.
+                Dim target As Double = If(twoSided, 2, 1) * SpendIncrement(L.BE, k, t, L.TestAlpha / If(twoSided, 2, 1), spent / If(twoSided, 2, 1), IsSkipped(L.BE, k))
                 Dim b As Double = SolveBound(g, dens, k = 1, t, 0, target, True, twoSided)
                 Dim p As Double = CrossProb(g, dens, k = 1, t, 0, b, True)
                 If twoSided Then p += CrossProb(g, dens, k = 1, t, 0, -b, False)
