@@ -170,8 +170,9 @@ Module ActivityLog
         Return Val(Replace(text, "-", ""))
     End Function
 
-    ' The three combo settings and the equipment data have no stored lists in this program, so
-    ' there is nothing to show or refresh at start.
+    ' Nothing in this program stores what these would load at start (the earlier version's data,
+    ' Globals.EqpDBPrevName, is named by hidden strings), so there is nothing to show, flag or
+    ' refresh.
     Public Sub VisSetComboCtrl(ByVal text As String, ByVal visible As Boolean)
     End Sub
 

@@ -190,6 +190,7 @@ Partial Module KeyValidator
         ArgumentBridge.InitializeOutputs()
         Application.DoEvents()
         FormLauncher.ShowWaitCursor()
+        AsyncHelpers.CheckAtStart()
 
     End Sub
 

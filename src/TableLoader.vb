@@ -1,5 +1,6 @@
 ''' <summary>
-''' Loads stored test tables at start. The program ships none, so Globals.NormalityTestCount stays
+''' Loads the normality-test tables (Globals.NormalityTests) at start. They are data that is not
+''' part of this source, and nothing in the program writes them, so Globals.NormalityTestCount stays
 ''' 0 and KeyValidator.Initialize adds the default set.
 ''' </summary>
 Module TableLoader
