@@ -9,6 +9,8 @@ Module ProcedureRuns
             Case 18, 21 : PlotReportBuilder4.RunRatioLimitReport(procNum, objs, frm)
             Case 22, 23, 24 : ReportBuilder18.BuildPlotReport(procNum, objs, frm)
             Case 69 : CompetingRisksReport.BuildReport(procNum, objs, frm)
+            Case 92, 94, 95, 96, 97, 98, 99, 119, 120, 121, 123, 441, 442, 151, 152 : BoundaryReport4.BuildPanelReport(procNum, objs, frm)
+            Case 93 : BoundaryCalculator5.GeneratePowerPlotReport(procNum, objs, frm)
             Case 162 : PassCalculator3.GenerateReport(procNum, objs, frm)
             Case 319, 320 : ExperimentRunner.ExecuteAnalysis(procNum, objs, frm)
             Case 350, 358 : PowerSeriesHelpers.RunAnalysisFromPanel(procNum, objs, frm)
