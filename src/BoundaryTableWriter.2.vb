@@ -11,7 +11,7 @@ Partial Module BoundaryTableWriter
         Value3 = Table(3, Col)
         Value4 = Table(4, Col)
 
-        Select Case Settings.GroupSizeMode
+        Select Case Settings.UseRType
             Case 0
                 GroupN1 = MathHelper.AbsValue(Table(5, Col))
                 If GroupN1 < 1.0 Then GroupN1 = 1.0
@@ -22,7 +22,7 @@ Partial Module BoundaryTableWriter
                 ' Column 6 is the group 2 to group 1 ratio. 50 with a ratio of 1.5 gives 75.
                 GroupN2 = Abs(MathHelper.AbsValue(GroupN1 * Table(6, Col)))
             Case 2
-                If Settings.GroupSizeInput = 4 Then
+                If Settings.SolveFor = 4 Then
                     ' Column 5 is the total and column 6 the percent in group 1. A total of 200 at
                     ' 40% gives 80 and 120.
                     GroupN1 = Abs(MathHelper.AbsValue(MathHelper.AbsValue(Table(5, Col)) * Table(6, Col) / 100.0))

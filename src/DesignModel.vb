@@ -231,7 +231,8 @@ Module DesignModel
         Dim CLAlphaStr As String
         Dim AlphaAssumptions As Double
         Dim Alpha As Double
-        Dim Corr As Double
+        ''' <summary>Null (Globals.NullValue) until both measurements have spread.</summary>
+        Dim Corr As Object
         Dim NumSubjects As Integer
         Dim NumMeasurements As Integer
         Dim NumRows As Integer
@@ -309,8 +310,9 @@ Module DesignModel
         End Select
         fn.Name = SpendingName(fn.FuncID, fn.FuncParm)
         fn.TestDirection = If(altHypo = 1, 0, 1)
-        fn.Binding = CInt(MathHelper.CDb(bindingItem.Values2(0)))
-        fn.KeepOverlapped = CInt(MathHelper.CDb(overlapItem.Values2(0)))
+        ' Only futility tables (errorKind 2) have binding and overlap items; the others pass item 0.
+        fn.Binding = If(errorKind = 2, CInt(MathHelper.CDb(bindingItem.Values2(0))), 0)
+        fn.KeepOverlapped = If(errorKind = 2, CInt(MathHelper.CDb(overlapItem.Values2(0))), 0)
         fn.LoSpentInc = Nothing : fn.NominalLevel = Nothing : fn.LoBndZ = Nothing : fn.HiBndZ = Nothing
         SizeSpending(fn, numStages)
         ' Looks listed in the skip item get no boundary; their error is carried to the next look.

@@ -186,59 +186,134 @@ Module PanelRecordHandler670
     End Sub
 End Module
 
+''' <summary>The fields of the two-group procedures (field sets T1 to T8) besides the shared ones.</summary>
+Module TwoGroupSequentialLayout
+    ''' <summary>
+    ''' Builds the shared fields and the two-group sizes (block B2 of screen 139): for power, 313
+    ''' chooses how the sizes are entered (index 1: N1 317 and N2 117); for the N search, 323
+    ''' chooses the size searched (index 3: N1, with N2 = R * N1 and R in 322). sd adds the standard
+    ''' deviations (10, 11) and their decimals (309, 312).
+    ''' </summary>
+    Public Sub AddTwoGroupFields(ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef O As PanelBuilder.PanelContext, ByVal sd As Boolean)
+        title = StringTable.GetResourceString(1000749)
+        itemCount = 1382
+        ReDim lines(itemCount)
+        GroupSequentialLayout.AddGroupSequentialFields(lines, O)
+        O.AddPanel(150, 270)
+        lines(313) = O.AddComboBox(Enums._ButtonType.ListBox2, StringTable.GetResourceString(841909), "1", 0, 0)
+        lines(6) = O.AddRangeField(Enums._RangeType.NGroup, StringTable.GetResourceString(841969), "100", 1794, 3282)
+        lines(117) = O.AddRangeField(Enums._RangeType.NGroup, StringTable.GetResourceString(842021), "100", 1794, 3284)
+        lines(118) = O.AddRangeField(Enums._RangeType.Ratio_Alloc, StringTable.GetResourceString(842028), "1", 1795, 3283)
+        lines(329) = O.AddRangeField(Enums._RangeType.N_GE3, StringTable.GetResourceString(842033), "200", 1794, 3288)
+        lines(330) = O.AddRangeField(Enums._RangeType.Percent, StringTable.GetResourceString(842078), "50", 1877, 3289)
+        lines(323) = O.AddComboBox(Enums._ButtonType.ListBox2, StringTable.GetResourceString(920177), "3", 0, 0)
+        lines(320) = O.AddRangeField(Enums._RangeType.NGroup, StringTable.GetResourceString(842014), "100", 1794, 1064)
+        lines(321) = O.AddRangeField(Enums._RangeType.NGroup, StringTable.GetResourceString(842021), "100", 1794, 3284)
+        lines(322) = O.AddRangeField(Enums._RangeType.Ratio_Alloc, StringTable.GetResourceString(842028), "1", 1795, 3285)
+        lines(328) = O.AddRangeField(Enums._RangeType.Percent, StringTable.GetResourceString(842078), "50", 1877, 3287)
+        lines(337) = O.BuildControl(Enums._ButtonType.ComboBox2, StringTable.GetResourceString(846644), StringTable.GetResourceString(842028))
+        lines(338) = O.BuildControl(Enums._ButtonType.ComboBox2, StringTable.GetResourceString(846667), StringTable.GetResourceString(846694))
+        If sd Then
+            lines(10) = O.AddRangeField(Enums._RangeType.StdDevRange, StringTable.GetResourceString(877691), "1", 308, 1062)
+            lines(11) = O.AddRangeField(Enums._RangeType.SD_S1, StringTable.GetResourceString(877819), "1", 575, 15)
+            lines(309) = O.AddListItem(StringTable.GetResourceString(202501), 5, 3361, 2331, 0, 0, 0)
+            lines(312) = O.AddListOption(StringTable.GetResourceString(202501), 5, 3361, 2332, 0, 0, 0)
+        End If
+    End Sub
+
+    ''' <summary>A value list (the margin or another design value) and its column title.</summary>
+    Public Sub AddValueList(ByRef lines() As String, ByRef O As PanelBuilder.PanelContext, ByVal listId As Integer, ByVal titleId As Integer, ByVal value As String)
+        lines(listId) = O.AddTextBox(Enums._ButtonType.TextBox2, "", value)
+        lines(titleId) = O.AddTextBox(Enums._ButtonType.TextBox2, "", "")
+    End Sub
+
+    ''' <summary>
+    ''' The survival fields: hazards of loss to follow-up (1010, 1118), accrual time (1004) and
+    ''' total time (1112), accrual pattern (1330, index 0 uniform) with its shape (1105) and rate
+    ''' (1331).
+    ''' </summary>
+    Public Sub AddSurvivalFields(ByRef lines() As String, ByRef O As PanelBuilder.PanelContext)
+        lines(1010) = O.AddRangeField(Enums._RangeType.GE0, "", "0", 0, 0)
+        lines(1118) = O.AddRangeField(Enums._RangeType.GE0, "", "0", 0, 0)
+        lines(1004) = O.AddRangeField(Enums._RangeType.GT0, "", "12", 0, 0)
+        lines(1112) = O.AddRangeField(Enums._RangeType.GT0, "", "24", 0, 0)
+        lines(1330) = O.AddComboBox(Enums._ButtonType.ListBox2, "", "0", 0, 0)
+        lines(1105) = O.AddRangeField(Enums._RangeType.Unbounded, "", "0", 0, 0)
+        lines(1331) = O.AddRangeField(Enums._RangeType.GE0, "", "0", 0, 0)
+    End Sub
+End Module
+
 ''' <summary>Procedures 720, 721, 722, 723, 724, 725, 727, 728, 729, 732, 733, 734, 736, 737, 738, 740, 742, 743, 744, 746.</summary>
 Module PanelRecordHandler720
     Public Sub c1f2c71aa384198f743fb7b9de09397e7(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        itemCount = 0
+        ' Field set T1: the shared fields and the two-group sizes.
+        TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, False)
     End Sub
 End Module
 
 ''' <summary>Procedures 731, 735, 739, 741, 745, 751, 753, 759.</summary>
 Module PanelRecordHandler731
     Public Sub c7f1ed8f3c734b49a4d10ee95dcd23ee9(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        itemCount = 0
+        ' Field set T2 (two proportions): T1 and a margin list (1329) with its title (1330).
+        TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, False)
+        TwoGroupSequentialLayout.AddValueList(lines, context, 1329, 1330, "0")
     End Sub
 End Module
 
 ''' <summary>Procedures 760, 761, 762, 763, 764, 765.</summary>
 Module PanelRecordHandler760
     Public Sub c3f7d35bbffb2bb00ed1e3f49a31999c8(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        itemCount = 0
+        ' Field set T4: T1 and the standard deviations.
+        TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, True)
     End Sub
 End Module
 
 ''' <summary>Procedures 770, 771, 772, 773, 774, 775, 776, 777, 778, 779.</summary>
 Module PanelRecordHandler770
     Public Sub c1a18df66678695fce4de957cf602fac2(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        itemCount = 0
+        ' Field set T5: T4 and a margin list (1324) with its title (1325).
+        TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, True)
+        TwoGroupSequentialLayout.AddValueList(lines, context, 1324, 1325, "0")
     End Sub
 End Module
 
 ''' <summary>Procedures 780, 781, 782, 783, 784, 785, 786, 787, 788, 789.</summary>
 Module PanelRecordHandler780
     Public Sub c91ab98a79c897c25634cda0a705269a5(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        itemCount = 0
+        ' Field set T6: T4 and a margin list (1328) with its title (1329).
+        TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, True)
+        TwoGroupSequentialLayout.AddValueList(lines, context, 1328, 1329, "0")
     End Sub
 End Module
 
 ''' <summary>Procedures 790, 791, 792, 793, 794, 795, 796, 797, 798, 799.</summary>
 Module PanelRecordHandler790
     Public Sub c207930307416e6b25b7b5e1a8afa3927(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        itemCount = 0
+        ' Field set T7 (survival): T1, the survival fields and a margin list (1381) with its title (1382).
+        TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, False)
+        TwoGroupSequentialLayout.AddSurvivalFields(lines, context)
+        TwoGroupSequentialLayout.AddValueList(lines, context, 1381, 1382, "0")
     End Sub
 End Module
 
 ''' <summary>Procedures 800, 801, 802, 803, 804, 805, 806, 807, 808, 809.</summary>
 Module PanelRecordHandler800
     Public Sub c663aba381e69f292b97d343dfe6c4b9e(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        itemCount = 0
+        ' Field set T8 (survival): T1, the survival fields, the test type (1310) and the two values
+        ' its type 11 reads (1379, 1380).
+        TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, False)
+        TwoGroupSequentialLayout.AddSurvivalFields(lines, context)
+        lines(1310) = context.AddComboBox(Enums._ButtonType.ListBox2, "", "0", 0, 0)
+        TwoGroupSequentialLayout.AddValueList(lines, context, 1379, 1380, "0")
     End Sub
 End Module
 
 ''' <summary>Procedures 810, 811, 812, 813, 814, 815, 816, 817, 818, 819.</summary>
 Module PanelRecordHandler810
     Public Sub c31de51c2879de625feaa0b35137d30e7(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        itemCount = 0
+        ' Field set T2 again, for the two-rate entries (the spare loader).
+        TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, False)
+        TwoGroupSequentialLayout.AddValueList(lines, context, 1329, 1330, "0")
     End Sub
 End Module
 ' Run entries of procedure 511 for its two design states (PanelRouter.RoutePanelByState). The
