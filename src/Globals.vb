@@ -582,7 +582,15 @@ Module Globals
     ''' </summary>
     Public Const CheckForUpdatesInitMessageShown As String = "CheckForUpdatesInitMessageShown"
 
-    Public CheckForUpdatesSetting As Integer
+    ''' <summary>The update check, read at the start as ReportOption2 and saved by the Options window as CheckOption15.</summary>
+    Property CheckForUpdatesSetting As Integer
+        Get
+            Return ReportOption2
+        End Get
+        Set(value As Integer)
+            ReportOption2 = value
+        End Set
+    End Property
 
     Public Const CheckForUpdates As String = "CheckForUpdates"
 
@@ -898,7 +906,15 @@ Module Globals
     Public CalcOption8 As Integer
     Public CalcOption9 As Integer
     Public PaletteIndex As Integer
-    Public CalcValue2 As Double
+    ''' <summary>The maximum iterations as the start reads them back from where the Options window saves them.</summary>
+    Property CalcValue2 As Double
+        Get
+            Return MaxIterations
+        End Get
+        Set(value As Double)
+            MaxIterations = value
+        End Set
+    End Property
     Public CalcValue3 As Double
     Public CalcValue4 As Double
     Public CalcValue5 As Double
@@ -1006,9 +1022,6 @@ Module Globals
     Public ReportOption11 As Integer
     Public ListSelectionDefault As Integer
     Public DefaultText As String
-    Public ExponentSetting1 As Integer
-    Public ExponentSetting2 As Integer
-    Public SpacingDefault As Double
     Public PageSizeSetting As Integer
     Public PageOrientationSetting As Integer
     Public InfoText1 As String

@@ -280,7 +280,7 @@ Partial Public NotInheritable Class OptionsFrm
 		End If
 		DataFileUtils.LoadComboFromString(combo, items)
 		' target takes the requested index directly, not the one the combo ends up with.
-		combo.SelectedIndex = index
+		If index < combo.Items.Count Then combo.SelectedIndex = index
 		target = index
 	End Sub
 

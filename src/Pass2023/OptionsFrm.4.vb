@@ -42,7 +42,7 @@ Partial Public NotInheritable Class OptionsFrm
 		InitCheckBox(Check_NoReportFormatMsg, GroupSequential.Globals.NoReportFormatMsg, CheckSetting10)
 		InitCheckBox(CheckBox4, GroupSequential.Globals.ReportOption9, CheckSetting11)
 		InitCheckBox(Check_AutosaveProcSettings, GroupSequential.Globals.AutosaveProcSettings, CheckSetting14)
-		InitCheckBox(Check_CheckForUpdates, GroupSequential.Globals.CheckForUpdates, CheckSetting15)
+		InitCheckBox(Check_CheckForUpdates, GroupSequential.Globals.CheckForUpdatesSetting, CheckSetting15)
 		InitComboBoxIndex(DropDown_UpdateCheckFreq, StringTable.GetString(135445), GroupSequential.Globals.UpdateCheckFrequency, CheckSetting16)
 		LabelNC19.Enabled = CheckSetting15 <> 0
 		DropDown_UpdateCheckFreq.Enabled = CheckSetting15 <> 0
@@ -56,14 +56,14 @@ Partial Public NotInheritable Class OptionsFrm
 		InitSpinBoxInt(SpinBox42, GroupSequential.FormatSettings.DefaultRowCount, NumberSetting4)
 		InitSpinBoxInt(SpinBox22, GroupSequential.FormatSettings.RecordHandle, NumberSetting1)
 		InitSpinBoxInt(SpinBox32, GroupSequential.FormatSettings.EnvironmentHandle, NumberSetting2)
-		InitSpinBoxInt(SpinBox3, GroupSequential.Globals.ExponentSetting1, LabelIndex2)
+		InitSpinBoxInt(SpinBox3, GroupSequential.Globals.ToleranceExponent2, LabelIndex2)
 		' The label combines string 116314 with the exponent just loaded into LabelIndex2. The
 		' spin box must therefore be initialised first, and the same pairing applies to SpinBox0
 		' and Label5.
 		SetLabelText(Label42, StringTable.GetString(116314) & FormatPowerOfTen(LabelIndex2), "")
-		InitSpinBoxInt(SpinBox0, GroupSequential.Globals.ExponentSetting2, LabelIndex1)
+		InitSpinBoxInt(SpinBox0, GroupSequential.Globals.ToleranceExponent, LabelIndex1)
 		SetLabelText(Label5, StringTable.GetString(116314) & FormatPowerOfTen(LabelIndex1), "")
-		InitSpinBoxDouble(SpinBox4, GroupSequential.Globals.SpacingDefault, SpacingValue)
+		InitSpinBoxDouble(SpinBox4, GroupSequential.Globals.MaxIterations, SpacingValue)
 		InitSpinBoxDouble(SpinBox2, GroupSequential.Globals.MaxIterations2, ScaleValue)
 		InitComboBoxIndex(DropDown_PageSize, GroupSequential.Globals.TextItems(3363), GroupSequential.Globals.PageSizeSetting, AlignmentSetting)
 		InitComboBoxIndex(DropDown_PageOrientation, GroupSequential.Globals.TextItems(3362), GroupSequential.Globals.PageOrientationSetting, BorderSetting)

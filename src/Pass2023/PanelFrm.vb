@@ -84,6 +84,7 @@ Public Class PanelFrm
     Friend WithEvents RichTextBox_Notes As RichTextBox
     Friend WithEvents lblPanelName As Label
     Friend WithEvents Btn_Purchase As Button
+    Friend WithEvents Btn_Options As Button
     Friend WithEvents RecentFilesMenu As ToolStripMenuItem
     Friend WithEvents Menu_Help_PurchaseInfo As ToolStripMenuItem
     Friend WithEvents Menu_Help_DemoVideo As ToolStripMenuItem
@@ -110,8 +111,9 @@ Public Class PanelFrm
         menu.Items.AddRange({RecentFilesMenu, help, Menu_Alpha})
         lblPanelName = New Label() With {.Dock = DockStyle.Fill, .Font = New Font(Font, FontStyle.Bold), .TextAlign = ContentAlignment.MiddleLeft}
         Btn_Purchase = New Button() With {.Dock = DockStyle.Right, .Width = 90}
+        Btn_Options = New Button() With {.Dock = DockStyle.Right, .Width = 90, .Text = "Options"}
         Dim top As New Panel() With {.Dock = DockStyle.Top, .Height = 28, .Padding = New Padding(6, 2, 6, 2)}
-        top.Controls.AddRange({lblPanelName, Btn_Purchase})
+        top.Controls.AddRange({lblPanelName, Btn_Options, Btn_Purchase})
         RichTextBox_Notes = New RichTextBox() With {.Dock = DockStyle.Bottom, .Height = 64, .ReadOnly = True}
         Tabs = New TabControl() With {.Dock = DockStyle.Fill}
         Controls.AddRange({Tabs, RichTextBox_Notes, top, menu})
@@ -435,6 +437,20 @@ Public Class PanelFrm
         Dim fileName As String = DirectCast(sender, ToolStripMenuItem).ToolTipText
         PanelBuilder.LoadPanelObjects(fileName, NumFields, ProcIdNum, FieldLines)
         PanelBuilder.PopulateControls(FieldLines, NumFields, Me)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the report-options popup under its button, hosted by popupHelper as the popup's colour
+    ''' handlers expect; its button opens the Options window. Closing the popup, whichever way,
+    ''' runs its FormClosing, which keeps the changed values.
+    ''' </summary>
+    Private Sub Btn_Options_Click(sender As Object, e As EventArgs) Handles Btn_Options.Click
+        Dim popup As New ToolbarPopupFrm(ToolbarPopupFrm.PopupState.Default, Me) With {.TopLevel = False}
+        popupHelper = New PopupHelper(popup)
+        AddHandler popupHelper.Closed, Sub() If Not popup.IsDisposed Then popup.Close()
+        AddHandler popup.FormClosed, Sub() popupHelper.Close()
+        popup.Show()
+        popupHelper.ShowPopup(Btn_Options)
     End Sub
 
     ''' <summary>

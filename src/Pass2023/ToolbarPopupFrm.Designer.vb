@@ -390,7 +390,6 @@ Partial Class ToolbarPopupFrm
         '
         'ToolTip1
         '
-        Me.ToolTip1.BackColor = System.Drawing.Color.Transparent
         Me.ToolTip1.ForeColor = System.Drawing.Color.Transparent
         '
         'ToolbarPopupFrm

@@ -39,12 +39,12 @@ Public NotInheritable Class ToolbarPopupFrm
                 DataFileUtils.LoadComboFromString(DropDown_PageOrientation, Globals.StringRows(3362))
                 ' The orientation value is used as the list index, so the items in the string row
                 ' must follow the enum order.
-                DropDown_PageOrientation.SelectedIndex = CInt(Globals.PageOrientation)
+                If CInt(Globals.PageOrientation) < DropDown_PageOrientation.Items.Count Then DropDown_PageOrientation.SelectedIndex = CInt(Globals.PageOrientation)
                 CheckBox_PageBreaks.Checked = Globals.HighlightSolvedForText
                 CheckBox_AutosaveProcSettings.Checked = Globals.AddPageBreakBetweenScenarios
                 ' The stored sizes must fall within the 2–72 range set in the designer.
                 Spin_ReportFontSize.Value = Globals.FontSettings.Font.Size
-                Spin_FooterFontSize.Value = Globals.FooterFontSize
+                Spin_FooterFontSize.Value = If(Globals.FooterFontSize > 0, Globals.FooterFontSize, Globals.FontSettings.Font.Size)
                 CheckBox_HighlightSolveFor.Checked = Globals.ReportEnabled
                 Call SetupSplitButton(Btn_HighlightSolveForColor, Globals.SolveForTextColor, sb_selected_color)
                 Call Dealwithas()
@@ -170,7 +170,7 @@ Public NotInheritable Class ToolbarPopupFrm
     Private Sub DoAfterClose(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles MyBase.FormClosing
         Select Case PopupType
             Case PopupState.Default
-                If Me.DropDown_PageOrientation.SelectedIndex <> Globals.PageOrientation Then Globals.PageOrientation = CType(Me.DropDown_PageOrientation.SelectedIndex, ArgumentBridge.BorderStyle2) : ArgumentBridge.UpdateOrientation(0) : ActivityLog.WriteEntry(ActivityLog.LogLevel.Settings, "Settings", "PageOrientation", CStr(CInt(Globals.PageOrientation)), True)
+                If Me.DropDown_PageOrientation.SelectedIndex >= 0 AndAlso Me.DropDown_PageOrientation.SelectedIndex <> Globals.PageOrientation Then Globals.PageOrientation = CType(Me.DropDown_PageOrientation.SelectedIndex, ArgumentBridge.BorderStyle2) : ArgumentBridge.UpdateOrientation(0) : ActivityLog.WriteEntry(ActivityLog.LogLevel.Settings, "Settings", "PageOrientation", CStr(CInt(Globals.PageOrientation)), True)
                 If Math.Abs(CInt(Me.CheckBox_PageBreaks.Checked)) <> Globals.HighlightSolvedForText Then Globals.HighlightSolvedForText = Math.Abs(CInt(Me.CheckBox_PageBreaks.Checked)) : ActivityLog.WriteEntry(ActivityLog.LogLevel.Settings, "Settings", "Highlight_Result_Text", CStr(Globals.HighlightSolvedForText), True)
                 ' Either a new size or a new trimmed font name applies both values in one font
                 ' update.

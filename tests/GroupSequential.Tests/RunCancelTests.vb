@@ -15,6 +15,7 @@ Public Class RunCancelTests
     <Fact>
     Public Sub EscapeDuringTheSearchStopsTheRun()
         Dim frm = Program.Open(861)
+        Program.SetOptions(frm, -12, 500)
         For Each entry In {({1, "0.2"}), ({2, "0.5"}), ({3, "1"}), ({4, "5"}), ({6, "2"}), ({7, "10"}), ({8, "0.05"}), ({9, "0.8"})}
             frm.Textbox1(CInt(entry(0))).Text = CStr(entry(1))
         Next

@@ -17,14 +17,9 @@ Public Class RunMediationReport2Tests
     <InlineData(536, "35")>
     <InlineData(538, "35.0")>
     Public Sub SearchFindsTheSmallestNReachingThePower(ByVal procNum As Integer, ByVal nPsi As String)
-        ' The precision, iteration and largest-N options (Options window); fresh settings hold hidden defaults.
-        Globals.ToleranceExponent = -12
-        Globals.Tolerance = Math.Pow(10.0, Globals.ToleranceExponent)
-        Globals.ToleranceExponent2 = -12
-        Globals.Tolerance2 = Math.Pow(10.0, Globals.ToleranceExponent2)
-        Globals.MaxIterations = 500
-        Globals.MaxIterations2 = 100000
         Dim frm = Program.Open(procNum)
+        ' The precision, iteration and largest-N options; fresh settings hold hidden defaults.
+        Program.SetOptions(frm, -12, 500, 100000)
         For Each entry In {({1, "0.5"}), ({2, "0.3"}), ({4, "1"}), ({5, "0.5"}), ({7, "50"}), ({8, "0.05"}), ({9, "0.8"})}
             frm.Textbox1(CInt(entry(0))).Text = CStr(entry(1))
         Next

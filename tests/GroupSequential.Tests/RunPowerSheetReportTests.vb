@@ -14,11 +14,9 @@ Public Class RunPowerSheetReportTests
     ''' </summary>
     <Fact>
     Public Sub PowerAndSizeFollowTheTypedValues()
-        ' The precision option (Options window, stored as a power of ten); fresh settings hold a
-        ' hidden default, read as 10^0.
-        Globals.ToleranceExponent = -12
-        Globals.Tolerance = Math.Pow(10.0, Globals.ToleranceExponent)
         Dim frm = Program.Open(484)
+        ' The precision option (a power of ten); fresh settings hold a hidden default, read as 10^0.
+        Program.SetOptions(frm, -12, 500)
         For Each entry In {({118, "0.5"}), ({2, "1"}), ({8, "0.05"}), ({9, "0.8"}), ({6, "0"}), ({4, "2"}), ({3, "10"}), ({117, "5"}), ({163, "5"})}
             frm.Textbox1(CInt(entry(0))).Text = CStr(entry(1))
         Next

@@ -15,11 +15,9 @@ Public Class RunSingleCasePowerTests
     ''' </summary>
     <Fact>
     Public Sub SearchFindsTheSmallestNReachingThePower()
-        ' The precision and iteration options (Options window); fresh settings hold hidden defaults.
-        Globals.ToleranceExponent = -12
-        Globals.Tolerance = Math.Pow(10.0, Globals.ToleranceExponent)
-        Globals.MaxIterations = 500
         Dim frm = Program.Open(861)
+        ' The precision and iteration options; fresh settings hold hidden defaults.
+        Program.SetOptions(frm, -12, 500)
         For Each entry In {({1, "0.5"}), ({2, "0.2"}), ({3, "0.5"}), ({4, "2"}), ({6, "1"}), ({7, "10"}), ({8, "0.05"}), ({9, "0.8"})}
             frm.Textbox1(CInt(entry(0))).Text = CStr(entry(1))
         Next
