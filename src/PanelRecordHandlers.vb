@@ -154,35 +154,85 @@ End Module
 ''' <summary>Procedures 100, 101, 102, 103, 104, 105, 106, 107, 108, 520, 521, 522, 523, 524, 525, 526, 527, 528, 529, 530, 531, 532, 533, 553, 554, 555, 575, 578, 582.</summary>
 Module PanelRecordHandler100
     Public Sub c63a5a84aab87f4eac86beadedc606ed2(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        itemCount = 0
+        ' Field set F2: a sixth value list (1329) and its title (1330).
+        title = StringTable.GetResourceString(1000749)
+        itemCount = 1382
+        ReDim lines(itemCount)
+        GroupSequentialLayout.AddGroupSequentialFields(lines, context)
+        context.AddPanel(150, 270)
+        lines(1329) = context.AddRangeField(Enums._RangeType.Unbounded, "", "1", 0, 0)
+        lines(1330) = context.BuildControl(Enums._ButtonType.ComboBox2, "", "")
     End Sub
 End Module
 
 ''' <summary>Procedures 550, 618, 625, 626, 627, 628, 629, 659.</summary>
 Module PanelRecordHandler550
     Public Sub cdcbfaf12a75b3ce3b619335db9faaf60(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        itemCount = 0
+        ' Field set F3: standard deviations (10) with their decimals (309, 312).
+        title = StringTable.GetResourceString(1000749)
+        itemCount = 1382
+        ReDim lines(itemCount)
+        GroupSequentialLayout.AddGroupSequentialFields(lines, context)
+        context.AddPanel(150, 270)
+        lines(10) = context.AddRangeField(Enums._RangeType.StdDevRange, StringTable.GetResourceString(877691), "1", 308, 1062)
+        lines(309) = context.AddListItem(StringTable.GetResourceString(202501), 5, 3361, 2331, 0, 0, 0)
+        lines(312) = context.AddListOption(StringTable.GetResourceString(202501), 5, 3361, 2332, 0, 0, 0)
     End Sub
 End Module
 
 ''' <summary>Procedures 660, 661, 662, 663.</summary>
 Module PanelRecordHandler660
     Public Sub cbd12c5c7ef91a8de8d94a687f80c6d14(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        itemCount = 0
+        ' Field set F4: F3 and a seventh value list (1324) with its title (1325).
+        title = StringTable.GetResourceString(1000749)
+        itemCount = 1382
+        ReDim lines(itemCount)
+        GroupSequentialLayout.AddGroupSequentialFields(lines, context)
+        context.AddPanel(150, 270)
+        lines(10) = context.AddRangeField(Enums._RangeType.StdDevRange, StringTable.GetResourceString(877691), "1", 308, 1062)
+        lines(309) = context.AddListItem(StringTable.GetResourceString(202501), 5, 3361, 2331, 0, 0, 0)
+        lines(312) = context.AddListOption(StringTable.GetResourceString(202501), 5, 3361, 2332, 0, 0, 0)
+        lines(1324) = context.AddRangeField(Enums._RangeType.Unbounded, "", "1", 0, 0)
+        lines(1325) = context.BuildControl(Enums._ButtonType.ComboBox2, "", "")
     End Sub
 End Module
 
 ''' <summary>Procedures 664, 665, 726, 730.</summary>
 Module PanelRecordHandler664
     Public Sub cd8d4ae8e7ac61d40a394434064a73c1c(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        itemCount = 0
+        ' Field set F5: reference and alternative values (1004, 1112), 1010, 1105 and two lists (1330, 1331).
+        title = StringTable.GetResourceString(1000749)
+        itemCount = 1382
+        ReDim lines(itemCount)
+        GroupSequentialLayout.AddGroupSequentialFields(lines, context)
+        context.AddPanel(150, 270)
+        lines(1004) = context.AddRangeField(Enums._RangeType.GT0, "", "1", 0, 0)
+        lines(1112) = context.AddRangeField(Enums._RangeType.GT0, "", "2", 0, 0)
+        lines(1010) = context.AddRangeField(Enums._RangeType.GE0, "", "1", 0, 0)
+        lines(1105) = context.AddRangeField(Enums._RangeType.GT0, "", "0.5", 0, 0)
+        lines(1330) = context.AddComboBox(Enums._ButtonType.ListBox2, "", "0", 0, 0)
+        lines(1331) = context.AddComboBox(Enums._ButtonType.ListBox2, "", "0", 0, 0)
     End Sub
 End Module
 
 ''' <summary>Procedures 670, 672, 673, 674, 675, 676, 677.</summary>
 Module PanelRecordHandler670
     Public Sub c78d7d2742310f8722cdc5bf445f97feb(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        itemCount = 0
+        ' Field set F6: F5, an upper value (1118) and a sixth value list (1381) with its title (1382).
+        title = StringTable.GetResourceString(1000749)
+        itemCount = 1382
+        ReDim lines(itemCount)
+        GroupSequentialLayout.AddGroupSequentialFields(lines, context)
+        context.AddPanel(150, 270)
+        lines(1004) = context.AddRangeField(Enums._RangeType.GT0, "", "1", 0, 0)
+        lines(1112) = context.AddRangeField(Enums._RangeType.GT0, "", "2", 0, 0)
+        lines(1010) = context.AddRangeField(Enums._RangeType.GE0, "", "1", 0, 0)
+        lines(1105) = context.AddRangeField(Enums._RangeType.GT0, "", "0.5", 0, 0)
+        lines(1330) = context.AddComboBox(Enums._ButtonType.ListBox2, "", "0", 0, 0)
+        lines(1331) = context.AddComboBox(Enums._ButtonType.ListBox2, "", "0", 0, 0)
+        lines(1118) = context.AddRangeField(Enums._RangeType.GT0, "", "2", 0, 0)
+        lines(1381) = context.AddRangeField(Enums._RangeType.Unbounded, "", "1", 0, 0)
+        lines(1382) = context.BuildControl(Enums._ButtonType.ComboBox2, "", "")
     End Sub
 End Module
 
