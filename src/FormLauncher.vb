@@ -34,24 +34,31 @@ Partial Module FormLauncher
                 Case 72 'Discrete Probability
                     Globals.Procs(ProcNum).IsEnabled = 1
                     DataFileUtils.ActivateForm(My.Forms.ProbCalcFrm)
+                    ReleaseOnClose(My.Forms.ProbCalcFrm, ProcNum)
                 Case 137 'Normal Distribution
                     Globals.Procs(ProcNum).IsEnabled = 1
                     DataFileUtils.ActivateForm(My.Forms.SigmaFrm)
+                    ReleaseOnClose(My.Forms.SigmaFrm, ProcNum)
                 Case 138
                     Globals.Procs(ProcNum).IsEnabled = 1
                     DataFileUtils.ActivateForm(My.Forms.ChiSquareFrm)
+                    ReleaseOnClose(My.Forms.ChiSquareFrm, ProcNum)
                 Case 80 'Cohen's Kappa
                     Globals.Procs(ProcNum).IsEnabled = 1
                     DataFileUtils.ActivateForm(My.Forms.KappaFrm)
+                    ReleaseOnClose(My.Forms.KappaFrm, ProcNum)
                 Case 144 'Odds Ratio for 2 groups
                     Globals.Procs(ProcNum).IsEnabled = 1
                     DataFileUtils.ActivateForm(My.Forms.OddsRatioFrm)
+                    ReleaseOnClose(My.Forms.OddsRatioFrm, ProcNum)
                 Case 305  'Cox regression
                     Globals.Procs(ProcNum).IsEnabled = 1
                     DataFileUtils.ActivateForm(My.Forms.SurviveFrm)
+                    ReleaseOnClose(My.Forms.SurviveFrm, ProcNum)
                 Case 75 'Random Sample of t-Tests for Means
                     Globals.Procs(ProcNum).IsEnabled = 1
                     DataFileUtils.ActivateForm(My.Forms.Means2SmFrm)
+                    ReleaseOnClose(My.Forms.Means2SmFrm, ProcNum)
                 Case 70 'Add New Parameter
                     ScreenActions.AddParameter()
                 Case 71 'Insert a New Parameter
@@ -84,6 +91,14 @@ Partial Module FormLauncher
             End Select
             System.Windows.Forms.Application.DoEvents()
         End If
+    End Sub
+
+    ''' <summary>
+    ''' A tool window counts among the open procedures until it is closed: then its flag is cleared,
+    ''' as for a procedure that was never opened.
+    ''' </summary>
+    Private Sub ReleaseOnClose(ByVal frm As Form, ByVal procNum As Integer)
+        AddHandler frm.FormClosed, Sub() Globals.Procs(procNum).IsEnabled = 0
     End Sub
 
     Public Sub ShowWaitCursor()

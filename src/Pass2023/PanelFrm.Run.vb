@@ -11,7 +11,7 @@ Partial Public Class PanelFrm
 
     Protected Overrides Sub OnLoad(ByVal e As EventArgs)
         Menu_Run = New ToolStripMenuItem("Run") With {.ShortcutKeys = Keys.F9}
-        MainMenuStrip.Items.Insert(0, Menu_Run)
+        MainMenuStrip.Items.Insert(1, Menu_Run)
         KeyPreview = True
         MyBase.OnLoad(e)
     End Sub

@@ -86,6 +86,8 @@ Public Class PanelFrm
     Friend WithEvents Btn_Purchase As Button
     Friend WithEvents Btn_Options As Button
     Friend WithEvents RecentFilesMenu As ToolStripMenuItem
+    Friend WithEvents Menu_Open As ToolStripMenuItem
+    Friend WithEvents Menu_Save As ToolStripMenuItem
     Friend WithEvents Menu_Help_PurchaseInfo As ToolStripMenuItem
     Friend WithEvents Menu_Help_DemoVideo As ToolStripMenuItem
     Friend WithEvents Menu_Help_FeaturesVideo As ToolStripMenuItem
@@ -102,13 +104,17 @@ Public Class PanelFrm
             RecentFileItems.Add(i, item)
             RecentFilesMenu.DropDownItems.Add(item)
         Next
+        Menu_Open = New ToolStripMenuItem("Open") With {.ShortcutKeys = Keys.Control Or Keys.O}
+        Menu_Save = New ToolStripMenuItem("Save") With {.ShortcutKeys = Keys.Control Or Keys.S}
+        Dim file As New ToolStripMenuItem("File")
+        file.DropDownItems.AddRange({Menu_Open, Menu_Save, RecentFilesMenu})
         Menu_Help_PurchaseInfo = New ToolStripMenuItem()
         Menu_Help_DemoVideo = New ToolStripMenuItem()
         Menu_Help_FeaturesVideo = New ToolStripMenuItem()
         Menu_Alpha = New ToolStripMenuItem() With {.Visible = False}
         Dim help As New ToolStripMenuItem("?")
         help.DropDownItems.AddRange({Menu_Help_PurchaseInfo, Menu_Help_DemoVideo, Menu_Help_FeaturesVideo})
-        menu.Items.AddRange({RecentFilesMenu, help, Menu_Alpha})
+        menu.Items.AddRange({file, help, Menu_Alpha})
         lblPanelName = New Label() With {.Dock = DockStyle.Fill, .Font = New Font(Font, FontStyle.Bold), .TextAlign = ContentAlignment.MiddleLeft}
         Btn_Purchase = New Button() With {.Dock = DockStyle.Right, .Width = 90}
         Btn_Options = New Button() With {.Dock = DockStyle.Right, .Width = 90, .Text = "Options"}
@@ -434,9 +440,31 @@ Public Class PanelFrm
 
     ''' <summary>Loads the settings file of a recent-files entry into the fields.</summary>
     Private Sub RecentFile_Click(sender As Object, e As EventArgs)
-        Dim fileName As String = DirectCast(sender, ToolStripMenuItem).ToolTipText
+        OpenValues(DirectCast(sender, ToolStripMenuItem).ToolTipText)
+    End Sub
+
+    ''' <summary>Loads the field values saved in fileName into the fields.</summary>
+    Private Sub OpenValues(ByVal fileName As String)
         PanelBuilder.LoadPanelObjects(fileName, NumFields, ProcIdNum, FieldLines)
         PanelBuilder.PopulateControls(FieldLines, NumFields, Me)
+    End Sub
+
+    Private Sub Menu_Open_Click(sender As Object, e As EventArgs) Handles Menu_Open.Click
+        Dim fileName As String = FileNameHelper.GetFileName(Menu_Open.Text, "")
+        If fileName <> "" Then OpenValues(fileName)
+    End Sub
+
+    ''' <summary>The interactive save (SavePanelObjects' SpZero 0): the fields to a file the user picks, which enters the recent files.</summary>
+    Private Sub Menu_Save_Click(sender As Object, e As EventArgs) Handles Menu_Save.Click
+        Using dialog As New SaveFileDialog()
+            If dialog.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            Dim saved As Integer, fileName As String = dialog.FileName
+            PanelBuilder.SavePanelObjects(saved, 0, fileName, NumFields, FieldLines, ProcIdNum)
+        End Using
+    End Sub
+
+    Private Sub Purchase_Click(sender As Object, e As EventArgs) Handles Btn_Purchase.Click, Menu_Help_PurchaseInfo.Click
+        HelpLauncher.ShowHelp(HelpLauncher.HelpTopic.PurchaseInfo)
     End Sub
 
     ''' <summary>
