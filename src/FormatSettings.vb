@@ -556,15 +556,15 @@ CheckName:
    End Function
 
    ''' <summary>
-   ''' Asks only when the column has data below row 1. Otherwise it returns 0, which is neither Yes
-   ''' nor No.
+   ''' Asks only when the column of sheet (the data sheet when none is given) has data below row 1.
+   ''' Otherwise it returns 0, which is neither Yes nor No.
    ''' </summary>
-   Public Function ConfirmOverwrite(ByRef Var As Integer, ByRef Index As Integer, ByRef VarName As String) As MsgBoxResult
+   Public Function ConfirmOverwrite(ByRef Var As Integer, ByRef Index As Integer, ByRef VarName As String, Optional ByVal sheet As SpreadsheetFrm = Nothing) As MsgBoxResult
       Dim retVal As MsgBoxResult
 
       If Var > 0 Then
 
-         Dim R As Integer = FindLastNonEmptyRow(My.Forms.SpreadsheetFrm, Var)
+         Dim R As Integer = FindLastNonEmptyRow(If(sheet, My.Forms.SpreadsheetFrm), Var)
          If R > 1 Then
             retVal = MsgBox("Do you really want to delete " & VarName & "?", vbYesNo, "Delete Variable?")
          End If
@@ -719,10 +719,10 @@ CheckName:
    Public Sub AutoFitColumn(ByVal C As Integer, ByRef sp As SpreadsheetFrm)
       Dim eWidth, aWidth As Single
 
-      With My.Forms.SpreadsheetFrm.SS.Columns(C - 1)
+      With sp.SS.Columns(C - 1)
          ' Preferred width plus 10 points, but never wider than the default column width.
          eWidth = .GetPreferredWidth + ActivityLog.FpPoints(10)
-         aWidth = MathHelper.MinOfTwoVals(eWidth, My.Forms.SpreadsheetFrm.SS.Columns.Default.Width)
+         aWidth = MathHelper.MinOfTwoVals(eWidth, sp.SS.Columns.Default.Width)
          .Width = aWidth
       End With
    End Sub

@@ -343,6 +343,8 @@ Public Class PanelFrm
                     Case 11, 23
                         Dim button As New Button() With {.Text = caption, .Location = New Point(x, y), .AutoSize = True}
                         Button1.Add(i, button)
+                        ' The input-table field's button shows the procedure's input sheet.
+                        If .Type = 48 Then AddHandler button.Click, Sub() FormatSettings.ShowPanel(Me)
                         host.Controls.Add(button)
                     Case 14
                         Dim button As New Button() With {.Text = "...", .Size = New Size(24, 22), .Location = New Point(boxRight + 2, y)}

@@ -38,6 +38,7 @@ Public Class SpreadsheetFrm
         SheetType = dataType
         SheetIndex = index
         Controls.Add(Spread)
+        Controls.Add(MakeMenu())
         SS = Spread.ActiveSheet
         FormatSettings.ConfigureSheetView(SS)
         ShowSheetData(New GroupSequential.SheetData(FormatSettings.DefaultRowCount, FormatSettings.DefaultColumnCount))
@@ -53,6 +54,36 @@ Public Class SpreadsheetFrm
         For c As Integer = 1 To d.LastColumn
             SS.Columns(c - 1).Label = d.ColumnNames(c)
         Next
+    End Sub
+
+    ''' <summary>
+    ''' The sheet's commands: open and save a workbook (SpreadsheetOpener, SheetImporter), and the
+    ''' commands on the active column.
+    ''' </summary>
+    Private Function MakeMenu() As MenuStrip
+        Dim menu As New MenuStrip() With {.Dock = DockStyle.Top}
+        Dim file As New ToolStripMenuItem("File")
+        file.DropDownItems.Add("Open workbook...", Nothing, Sub() Call New SpreadsheetOpener(Me).Open())
+        file.DropDownItems.Add("Save workbook...", Nothing, Sub() Call New SheetImporter(Me).Save())
+        Dim column As New ToolStripMenuItem("Column")
+        column.DropDownItems.Add("Delete", Nothing, Sub() DeleteColumn(SS.ActiveColumnIndex + 1))
+        column.DropDownItems.Add("Fit width", Nothing, Sub() FormatSettings.AutoFitColumn(SS.ActiveColumnIndex + 1, Me))
+        column.DropDownItems.Add("Numeric", Nothing, Sub() FormatSettings.SetColumnCellType(SS.ActiveColumnIndex + 1, PlotDrawing.VariableDataType.Numeric, Me))
+        column.DropDownItems.Add("Text", Nothing, Sub() FormatSettings.SetColumnCellType(SS.ActiveColumnIndex + 1, PlotDrawing.VariableDataType.Alphanumeric, Me))
+        menu.Items.AddRange({file, column})
+        Return menu
+    End Function
+
+    ''' <summary>
+    ''' Deletes the variable of column c once ConfirmOverwrite has not been answered No: its cells are
+    ''' emptied and it takes back the placeholder name a new sheet gives it.
+    ''' </summary>
+    Private Sub DeleteColumn(ByVal c As Integer)
+        If c < 1 OrElse c > cPrg.LastColumn Then Exit Sub
+        If FormatSettings.ConfirmOverwrite(c, SheetIndex, cPrg.ColumnNames(c), Me) = MsgBoxResult.No Then Exit Sub
+        SS.ClearRange(0, c - 1, SS.RowCount, 1, True)
+        FormatSettings.SetColumnLabel(c, Me, StringTable.GetResourceString(3465) & CStr(c), False)
+        PanelBuilder.ValidateInputFields(SheetType, SheetIndex)
     End Sub
 
     Friend Property SheetDataType As SpreadsheetDataType
