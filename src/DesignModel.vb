@@ -309,8 +309,9 @@ Module DesignModel
         End Select
         fn.Name = SpendingName(fn.FuncID, fn.FuncParm)
         fn.TestDirection = If(altHypo = 1, 0, 1)
-        fn.Binding = CInt(MathHelper.CDb(bindingItem.Values2(0)))
-        fn.KeepOverlapped = CInt(MathHelper.CDb(overlapItem.Values2(0)))
+        ' The efficacy bound passes item 0, which holds no value: no binding, no overlap kept.
+        fn.Binding = If(bindingItem.Values2 Is Nothing, 0, CInt(MathHelper.CDb(bindingItem.Values2(0))))
+        fn.KeepOverlapped = If(overlapItem.Values2 Is Nothing, 0, CInt(MathHelper.CDb(overlapItem.Values2(0))))
         fn.LoSpentInc = Nothing : fn.NominalLevel = Nothing : fn.LoBndZ = Nothing : fn.HiBndZ = Nothing
         SizeSpending(fn, numStages)
         ' Looks listed in the skip item get no boundary; their error is carried to the next look.
