@@ -355,7 +355,9 @@ Public Class PanelFrm
                         If .Type = 48 Then AddHandler button.Click, Sub() FormatSettings.ShowPanel(Me)
                         host.Controls.Add(button)
                     Case 14
+                        ' The variable-selection button of a field that names input-sheet columns.
                         Dim button As New Button() With {.Text = "...", .Size = New Size(24, 22), .Location = New Point(boxRight + 2, y)}
+                        AddHandler button.Click, Sub() FormatSettings.ShowPanel(Me)
                         Button1.Add(i, button)
                         host.Controls.Add(button)
                     Case 15
@@ -363,8 +365,11 @@ Public Class PanelFrm
                         Button2.Add(i, button)
                         host.Controls.Add(button)
                     Case 18
-                        Dim more As New Button() With {.Text = "+", .Size = New Size(22, 22), .Location = New Point(boxRight + 2, y)}
-                        Dim less As New Button() With {.Text = "-", .Size = New Size(22, 22), .Location = New Point(boxRight + 26, y)}
+                        ' The drop-downs of a multi-value field: the values its entry holds, and its choices.
+                        Dim more As New Button() With {.Text = "▾", .Size = New Size(22, 22), .Location = New Point(boxRight + 2, y)}
+                        Dim less As New Button() With {.Text = "…", .Size = New Size(22, 22), .Location = New Point(boxRight + 26, y)}
+                        AddHandler more.Click, Sub() ShowValueList(i, more)
+                        AddHandler less.Click, Sub() ShowDropDown(i, less, ListChoices(FieldLines(i)), "")
                         ButtonMV1.Add(i, more)
                         ButtonMV2.Add(i, less)
                         host.Controls.AddRange({more, less})
@@ -414,6 +419,27 @@ Public Class PanelFrm
         Dim count As Integer = SeriesSpecParser.SplitList(Globals.ComboLists(line.ComboList), StringTable.GetResourceString(86663), items)
         Return items.Skip(1).Take(count).Cast(Of Object)().ToArray()
     End Function
+
+    ''' <summary>
+    ''' The values a multi-value field's entry holds, sorted (PanelBuilder.ClassifyParameterEntry),
+    ''' or its error when it holds none.
+    ''' </summary>
+    Private Sub ShowValueList(ByVal i As Integer, ByVal button As Button)
+        Dim count As Integer, values() As String = Nothing, message As String = ""
+        PanelBuilder.ClassifyParameterEntry(Textbox1(i).Text, FieldLines(i), count, values, message, ProcIdNum)
+        ShowDropDown(i, button, values.Skip(1).Take(count).Cast(Of Object)().ToArray(), message)
+    End Sub
+
+    ''' <summary>A drop-down under the button; the item chosen becomes the field's entry. Without items it shows the message.</summary>
+    Private Sub ShowDropDown(ByVal i As Integer, ByVal button As Button, ByVal items() As Object, ByVal message As String)
+        Dim menu As New ContextMenuStrip()
+        For Each item As Object In items
+            menu.Items.Add(CStr(item), Nothing, Sub() Textbox1(i).Text = CStr(item))
+        Next
+        If items.Length = 0 Then menu.Items.Add(message).Enabled = False
+        button.ContextMenuStrip = menu
+        menu.Show(button, New Point(0, button.Height))
+    End Sub
 
     ''' <summary>Stores an edit in the field and lets its dependent fields follow.</summary>
     Private Sub FieldEdited(ByVal i As Integer, ByVal value As Object)
