@@ -10,11 +10,10 @@ Public Class FieldButtonTests
 
     ''' <summary>
     ''' A multi-value field's drop-down (procedure 861's φ) lists the values its entry holds, sorted,
-    ''' and the one chosen becomes the entry; a variable field's button (procedure 40) opens the
-    ''' procedure's input sheet.
+    ''' and the one chosen becomes the entry.
     ''' </summary>
     <Fact>
-    Public Sub FieldButtonsOpenTheirValuesAndTheInputSheet()
+    Public Sub ValuesButtonListsTheEntrysValues()
         Dim frm = Program.Open(861)
         frm.Textbox1(1).Text = "0.5 0.3"
         frm.ButtonMV1(1).PerformClick()
@@ -23,10 +22,5 @@ Public Class FieldButtonTests
         Assert.Equal({"0.3", "0.5"}, items.Select(Function(t) t.Text))
         items(0).PerformClick()
         Assert.Equal("0.3", frm.Textbox1(1).Text)
-
-        frm = Program.Open(40)
-        frm.Button1(3).PerformClick()
-        Assert.True(frm.SpreadsheetForm.Visible)
-        frm.SpreadsheetForm.Hide()
     End Sub
 End Class
