@@ -785,9 +785,20 @@ Module Globals
     Public FooterFontSize As Integer
     Public TitleMode As Integer
     Public nNonInteractivePrint As Integer
-    Public lColor As Integer
+    ' The report's colours are the Options window's (Color1-6): table rules in the table line colour,
+    ' text in the table text colour, the top title in the page title colour and section titles in
+    ' the table title colour.
+    ReadOnly Property lColor As Integer
+        Get
+            Return LineColor
+        End Get
+    End Property
     Public CurrentColor As System.Drawing.Color
-    Public lTextColor As Integer
+    ReadOnly Property lTextColor As Integer
+        Get
+            Return AxisColor
+        End Get
+    End Property
     Public OutputFontSize As Integer
     Public ProcedureNumber As Integer
     Public ReportNotes As String
@@ -800,11 +811,23 @@ Module Globals
     Public ShowPageNumbers As Integer
     Public PageNumbering As Integer
     Public ListNumber As Integer
-    Public defTextColor As Integer
+    ReadOnly Property defTextColor As Integer
+        Get
+            Return AxisColor
+        End Get
+    End Property
     Public BoldFlag As Integer
-    Public defTopTitleTextColor As Integer
+    ReadOnly Property defTopTitleTextColor As Integer
+        Get
+            Return BorderColor
+        End Get
+    End Property
     Public SelectionBackColor As System.Drawing.Color
-    Public defSectionTitleColor As Integer
+    ReadOnly Property defSectionTitleColor As Integer
+        Get
+            Return TextColor
+        End Get
+    End Property
     Public TitleTextEnabled As Integer
     Public LastFontBoldCR As Integer
     Public LastFontItalicsCR As Integer
@@ -815,7 +838,11 @@ Module Globals
     Public boolLastTextCR As Boolean
     Public NumberSectionTitle As Integer
     Public MyWordColor As Integer
-    Public DefaultTextColor As Integer
+    ReadOnly Property DefaultTextColor As Integer
+        Get
+            Return AxisColor
+        End Get
+    End Property
     Public SectionNumberMode As Integer
     Public EditorForm As Object
     Public ShowRangeNote As Boolean
@@ -831,7 +858,12 @@ Module Globals
     Public AutoOpenFlag As Boolean
     Public BatchMode As Boolean
     Public OrientationSetting As ArgumentBridge.BorderStyle2
-    Public MultipleOutputCount As Integer
+    ' The numbered output windows' slots (OutputForms 1 to OutputFormCount).
+    ReadOnly Property MultipleOutputCount As Integer
+        Get
+            Return OutputFormCount
+        End Get
+    End Property
     Public InterceptText As String
     Public SlopeText As String
     Public RSquaredText As String
@@ -990,12 +1022,37 @@ Module Globals
     Public ComboLists() As String
     Public TableLineStyle As Integer
     Public ReportOption6 As Integer
-    Public PageTitleColor As Integer
-    Public PageHeaderColor As Integer
-    Public TableTitleColor As Integer
-    Public TableLineColor As Integer
-    Public TableTextColor As Integer
-    Public HighlightSolveForColor As Integer
+    ' The Options window shows the colours it saves (Color1-6).
+    ReadOnly Property PageTitleColor As Integer
+        Get
+            Return BorderColor
+        End Get
+    End Property
+    ReadOnly Property PageHeaderColor As Integer
+        Get
+            Return GridColor
+        End Get
+    End Property
+    ReadOnly Property TableTitleColor As Integer
+        Get
+            Return TextColor
+        End Get
+    End Property
+    ReadOnly Property TableLineColor As Integer
+        Get
+            Return LineColor
+        End Get
+    End Property
+    ReadOnly Property TableTextColor As Integer
+        Get
+            Return AxisColor
+        End Get
+    End Property
+    ReadOnly Property HighlightSolveForColor As Integer
+        Get
+            Return HeaderColor
+        End Get
+    End Property
     Public ReportOption7 As Integer
     Public ReportOption8 As Integer
     Public NoReportFormatMsg As Integer

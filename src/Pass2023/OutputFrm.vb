@@ -5,7 +5,8 @@ Namespace Global.Pass2023
 
 ''' <summary>
 ''' Report output window: the document (textControl1) with the bookmark tree beside it in one panel,
-''' a status line, and the help and purchase items the licence code shows or hides.
+''' a status line, the File commands (new numbered window, open a saved report in one, save, print
+''' layout), and the help and purchase items the licence code shows or hides.
 ''' </summary>
 Public Class OutputFrm
     Inherits System.Windows.Forms.Form
@@ -21,12 +22,17 @@ Public Class OutputFrm
     Private WithEvents BookmarkTree As New TreeView() With {.Dock = DockStyle.Left, .Width = 200, .HideSelection = False}
     Private ReadOnly BookmarkPanel As New Panel() With {.Dock = DockStyle.Fill}
     Private ReadOnly StatusLabel As New Label() With {.Dock = DockStyle.Bottom, .AutoSize = False, .Height = 20}
-    Private ReadOnly Menu_Help As New ToolStripMenuItem()
-    Friend Menu_Help_PurchaseInfo As New ToolStripMenuItem()
+    Private ReadOnly Menu_File As New ToolStripMenuItem("File")
+    Friend WithEvents Menu_File_New As New ToolStripMenuItem("New", Nothing, Nothing, Keys.Control Or Keys.N)
+    Friend WithEvents Menu_File_Open As New ToolStripMenuItem("Open...", Nothing, Nothing, Keys.Control Or Keys.O)
+    Friend WithEvents Menu_File_Save As New ToolStripMenuItem("Save", Nothing, Nothing, Keys.Control Or Keys.S)
+    Friend WithEvents Menu_File_PrintLayout As New ToolStripMenuItem("Print Layout")
+    Private ReadOnly Menu_Help As New ToolStripMenuItem("?")
+    Friend WithEvents Menu_Help_PurchaseInfo As New ToolStripMenuItem()
     Friend Menu_Help_DemoVideo As New ToolStripMenuItem()
     Friend Menu_Help_FeaturesVideo As New ToolStripMenuItem()
     Friend Menu_Alpha As New ToolStripMenuItem()
-    Friend Btn_Purchase As New ToolStripButton()
+    Friend WithEvents Btn_Purchase As New ToolStripButton()
 
     Friend ReadOnly Kind As ActivityLog.OutputKind
     Friend ReadOnly FrameIndex As Integer
@@ -45,9 +51,10 @@ Public Class OutputFrm
     Friend Sub New(ByVal outputKind As ActivityLog.OutputKind, ByVal index As Integer)
         Kind = outputKind
         FrameIndex = index
+        Menu_File.DropDownItems.AddRange({Menu_File_New, Menu_File_Open, Menu_File_Save, Menu_File_PrintLayout})
         Menu_Help.DropDownItems.AddRange({Menu_Help_PurchaseInfo, Menu_Help_DemoVideo, Menu_Help_FeaturesVideo})
         Dim menu As New MenuStrip()
-        menu.Items.AddRange({Menu_Help, Menu_Alpha})
+        menu.Items.AddRange({Menu_File, Menu_Help, Menu_Alpha})
         Dim tools As New ToolStrip()
         tools.Items.Add(Btn_Purchase)
         BookmarkPanel.Controls.Add(textControl1)
@@ -190,6 +197,23 @@ Public Class OutputFrm
         Return True
     End Function
 
+    ''' <summary>Saves the document under its name, asking for one when it has none; False when cancelled.</summary>
+    Friend Function FileSave() As Boolean
+        Dim fileName As String = Document_Renamed.FileName
+        If fileName = "" Then
+            Using dlg As New SaveFileDialog() With {.Filter = "RTF (*.rtf)|*.rtf|TXT (*.txt)|*.txt", .InitialDirectory = Globals.LastFolder}
+                If dlg.ShowDialog() <> DialogResult.OK Then Return False
+                fileName = dlg.FileName
+            End Using
+        End If
+        textControl1.SaveFile(fileName, If(fileName.EndsWith(".txt", StringComparison.OrdinalIgnoreCase), RichTextBoxStreamType.PlainText, RichTextBoxStreamType.RichText))
+        Document_Renamed.FileName = fileName
+        Document_Renamed.DocumentDirty = False
+        LastFiles(Kind) = fileName
+        UpdateWindowTitle()
+        Return True
+    End Function
+
     ''' <summary>Opens again the last file saved or opened in an output window of the given kind.</summary>
     Friend Sub ReopenFile(ByVal outputKind As ActivityLog.OutputKind)
         If LastFiles.ContainsKey(outputKind) Then FileOpen(LastFiles(outputKind))
@@ -202,24 +226,36 @@ Public Class OutputFrm
     Friend Function PromptForSave() As DialogResult
         If Not Document_Renamed.DocumentDirty Then Return DialogResult.No
         Dim answer As DialogResult = MessageBox.Show(Me, Text & "?", Text, MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question)
-        If answer <> DialogResult.Yes Then Return answer
-        Dim fileName As String = Document_Renamed.FileName
-        If fileName = "" Then
-            Using dlg As New SaveFileDialog() With {.Filter = "RTF (*.rtf)|*.rtf|TXT (*.txt)|*.txt", .InitialDirectory = Globals.LastFolder}
-                If dlg.ShowDialog() <> DialogResult.OK Then Return DialogResult.Cancel
-                fileName = dlg.FileName
-            End Using
-        End If
-        textControl1.SaveFile(fileName, If(fileName.EndsWith(".txt", StringComparison.OrdinalIgnoreCase), RichTextBoxStreamType.PlainText, RichTextBoxStreamType.RichText))
-        Document_Renamed.FileName = fileName
-        Document_Renamed.DocumentDirty = False
-        LastFiles(Kind) = fileName
-        UpdateWindowTitle()
+        If answer = DialogResult.Yes AndAlso Not FileSave() Then Return DialogResult.Cancel
         Return answer
     End Function
 
+    Private Sub Menu_File_New_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Menu_File_New.Click
+        ArgumentBridge.AddOutputFrame(False)
+    End Sub
+
+    Private Sub Menu_File_Open_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Menu_File_Open.Click
+        ArgumentBridge.AddOutputFrame(True)
+    End Sub
+
+    Private Sub Menu_File_Save_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Menu_File_Save.Click
+        FileSave()
+    End Sub
+
+    ''' <summary>Shows the document in the print layout window, laid out with the printing page setup.</summary>
+    Private Sub Menu_File_PrintLayout_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Menu_File_PrintLayout.Click
+        Dim frm As New PrintingFrm() With {.Viewmode = CInt(ViewMode), .Text = Text}
+        frm.textControl1.Rtf = textControl1.Rtf
+        ArgumentBridge.ApplyPrintingLayout(frm)
+        frm.Show()
+    End Sub
+
+    Private Sub Purchase_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Btn_Purchase.Click, Menu_Help_PurchaseInfo.Click
+        HelpLauncher.ShowHelp(HelpLauncher.HelpTopic.PurchaseInfo)
+    End Sub
+
     ' The main and editor windows are kept for the whole session: closing only hides them. A window
-    ' of the numbered set gives its slot back when it closes.
+    ' of the numbered set gives its slot back when it closes (see Dispose).
     Protected Overrides Sub OnFormClosing(ByVal e As FormClosingEventArgs)
         If Kind <> ActivityLog.OutputKind.Multiple AndAlso Visible AndAlso e.CloseReason = CloseReason.UserClosing Then
             e.Cancel = True
@@ -228,11 +264,13 @@ Public Class OutputFrm
         MyBase.OnFormClosing(e)
     End Sub
 
-    Protected Overrides Sub OnFormClosed(ByVal e As FormClosedEventArgs)
+    ' The slot is given back when the window is disposed: closing disposes it, and a window that was
+    ' never shown (an Open whose file dialog was cancelled) raises no FormClosed under Mono.
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
         If Kind = ActivityLog.OutputKind.Multiple AndAlso Globals.OutputForms IsNot Nothing AndAlso FrameIndex <= Globals.OutputForms.GetUpperBound(0) Then
             If Globals.OutputForms(FrameIndex) Is Me Then Globals.OutputForms(FrameIndex) = Nothing
         End If
-        MyBase.OnFormClosed(e)
+        MyBase.Dispose(disposing)
     End Sub
 
 End Class

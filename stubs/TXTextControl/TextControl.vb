@@ -200,9 +200,32 @@ Namespace TXTextControl
     ''' <summary>The selection; with length 0 its formats apply to the text typed or set next.</summary>
     Public Class Selection
         Private ReadOnly tc As TextControl
+        ' Formats set with nothing selected, kept for the text set next at that caret position: the
+        ' RichTextBox underneath keeps them only in an empty document.
+        Private pendingAt As Integer = -1
+        Private pendingColor As Color
+        Private pendingFont As Font
 
         Friend Sub New(ByVal owner As TextControl)
             tc = owner
+        End Sub
+
+        Private ReadOnly Property Pending As Boolean
+            Get
+                Return pendingAt = tc.SelectionStart AndAlso tc.SelectionLength = 0
+            End Get
+        End Property
+
+        Private Sub Keep()
+            If Not Pending Then
+                pendingColor = tc.CurrentColor
+                pendingFont = tc.CurrentFont
+                pendingAt = tc.SelectionStart
+            End If
+        End Sub
+
+        Friend Sub Forget()
+            pendingAt = -1
         End Sub
 
         Public Property Start As Integer
@@ -229,29 +252,44 @@ Namespace TXTextControl
                 Return tc.SelectedText
             End Get
             Set(ByVal value As String)
+                Dim start As Integer = tc.SelectionStart, apply As Boolean = Pending
+                Dim stop_ As Integer = tc.TextLength - tc.SelectionLength
                 tc.SelectedText = If(value, "")
+                ' Mono's caret can lag behind text set after a font change; the length tells the end.
+                stop_ = start + tc.TextLength - stop_
+                tc.Select(stop_, 0)
+                If apply AndAlso stop_ > start Then
+                    tc.Select(start, stop_ - start)
+                    tc.SelectionColor = pendingColor
+                    tc.SelectionFont = pendingFont
+                    tc.Select(stop_, 0)
+                    pendingAt = stop_
+                End If
             End Set
         End Property
 
         Public Property ForeColor As Color
             Get
-                Return tc.SelectionColor
+                Return If(Pending, pendingColor, tc.CurrentColor)
             End Get
             Set(ByVal value As Color)
                 tc.SelectionColor = value
+                If tc.SelectionLength = 0 Then Keep() : pendingColor = value
             End Set
         End Property
 
         Private ReadOnly Property Current As Font
             Get
-                Return tc.CurrentFont
+                Return If(Pending, pendingFont, tc.CurrentFont)
             End Get
         End Property
 
         Private Sub SetFont(ByVal name As String, ByVal points As Single, ByVal style As FontStyle)
             If String.IsNullOrEmpty(name) Then name = Current.FontFamily.Name
             If points <= 0 Then points = Current.SizeInPoints
-            tc.SelectionFont = New Font(name, points, style)
+            Dim f As New Font(name, points, style)
+            tc.SelectionFont = f
+            If tc.SelectionLength = 0 Then Keep() : pendingFont = f
         End Sub
 
         Private Sub SetStyle(ByVal flag As FontStyle, ByVal isOn As Boolean)
@@ -344,6 +382,17 @@ Namespace TXTextControl
             End Get
         End Property
 
+        ''' <summary>Colour of the selection, the control's colour where Mono finds none (text replaced under a selection).</summary>
+        Friend ReadOnly Property CurrentColor As Color
+            Get
+                Try
+                    Return SelectionColor
+                Catch ex As NullReferenceException
+                    Return ForeColor
+                End Try
+            End Get
+        End Property
+
         Friend Function TwipsToPixels(ByVal twips As Integer) As Integer
             Using g As Graphics = CreateGraphics()
                 Return CInt(twips * g.DpiX / 1440)
@@ -384,6 +433,7 @@ Namespace TXTextControl
         ''' <summary>Empties the document: text, targets, formats and undo history.</summary>
         Public Sub ResetContents()
             Clear()
+            Selection.Forget()
             DocumentTargets.Clear()
             SelectionFont = Font
             SelectionColor = ForeColor
