@@ -865,7 +865,12 @@ Module Globals
     Public RunDate As String
     Public AutoOpenFlag As Boolean
     Public BatchMode As Boolean
-    Public OrientationSetting As ArgumentBridge.BorderStyle2
+    ' The orientation choice the Options window saves (BorderOption).
+    ReadOnly Property OrientationSetting As ArgumentBridge.BorderStyle2
+        Get
+            Return FrameStyle
+        End Get
+    End Property
     ' The numbered output windows' slots (OutputForms 1 to OutputFormCount).
     ReadOnly Property MultipleOutputCount As Integer
         Get
@@ -1079,8 +1084,17 @@ Module Globals
     Public ReportOption11 As Integer
     Public ListSelectionDefault As Integer
     Public DefaultText As String
-    Public PageSizeSetting As Integer
-    Public PageOrientationSetting As Integer
+    ' The Options window shows the page size and orientation it saves (PaperSize, BorderOption).
+    ReadOnly Property PageSizeSetting As Integer
+        Get
+            Return Alignment
+        End Get
+    End Property
+    ReadOnly Property PageOrientationSetting As Integer
+        Get
+            Return FrameStyle
+        End Get
+    End Property
     Public InfoText1 As String
     Public InfoText2 As String
     Public ReportPath As String

@@ -8,9 +8,14 @@ Public Class ReportWindowTests
         Me.Program = program
     End Sub
 
-    ''' <summary>Runs procedure 484 from its window (Δ 0.4, σ 1.5, α 0.05, K 3, C 8, M1 6, M2 4); returns the report window.</summary>
+    ''' <summary>
+    ''' Runs procedure 484 from its window (Δ 0.4, σ 1.5, α 0.05, K 3, C 8, M1 6, M2 4) after OK in
+    ''' its Options window (precision 1E-12, 500 iterations; the page size list is hidden, so the
+    ''' page stays the one kept: letter); returns the report window.
+    ''' </summary>
     Private Function Run484() As Pass2023.OutputFrm
         Dim frm = Program.Open(484)
+        Program.SetOptions(frm, -12, 500)
         For Each entry In {({118, "0.4"}), ({2, "1.5"}), ({8, "0.05"}), ({4, "3"}), ({3, "8"}), ({117, "6"}), ({163, "4"})}
             frm.Textbox1(CInt(entry(0))).Text = CStr(entry(1))
         Next
