@@ -72,7 +72,7 @@ Partial Module ArrowRenderer
 
     End Sub
 
-    Public Sub DrawScatterSymbol(ByRef wmf As System.Drawing.Graphics, ByVal xleft As Integer, ByVal ytop As Integer, ByVal plotType As ScatterPlotType)
+    Public Sub DrawScatterSymbol(ByRef wmf As System.Drawing.Graphics, ByVal xleft As Integer, ByVal ytop As Integer, ByRef plotType As ScatterPlotType)
         ' draw a default symbol at the given position
         Dim ct_pt As Point = New Point(xleft, ytop)
         Dim ct_symb As SymbolStructure

@@ -4,7 +4,9 @@ Partial Module ArrowRenderer
     ''' Draws the lower and upper confidence curves of a least-squares fit of y on x. CLGroup 1
     ''' gives the band for a new observation; any other value gives the band for the mean.
     ''' </summary>
-    Public Sub DrawConfidenceLimits(ByVal CLGroup As Integer, ByVal grp As Integer, ByRef o As FillDefinitions.FitState, ByRef g As Graphics, ByVal ptype As PlotStructures.ScatterPlotType)
+    Public Sub DrawConfidenceLimits(ByVal CLGroup As Integer, ByVal grp As Integer, ByRef o As FillDefinitions.FitState, ByRef g As Graphics, ByRef ptypeArg As PlotStructures.ScatterPlotType)
+        ' Mono refuses value arguments of 10000 bytes or more: the plot comes by reference and is copied here.
+        Dim ptype As PlotStructures.ScatterPlotType = ptypeArg
         Dim x() As Double
         Dim top() As Double
         Dim bot() As Double
@@ -283,7 +285,9 @@ Partial Module ArrowRenderer
         pn.Dispose()
     End Sub
 
-    Public Sub DrawSeriesSegments(ByVal n As Integer, ByVal grp As Integer, ByVal xa() As Double, ByVal ya() As Double, ByVal LineGrpSym As PlotStructures.LineGroupsStructure, ByRef g As Graphics, ByVal ptype As PlotStructures.ScatterPlotType)
+    Public Sub DrawSeriesSegments(ByVal n As Integer, ByVal grp As Integer, ByVal xa() As Double, ByVal ya() As Double, ByVal LineGrpSym As PlotStructures.LineGroupsStructure, ByRef g As Graphics, ByRef ptypeArg As PlotStructures.ScatterPlotType)
+        ' Mono refuses value arguments of 10000 bytes or more: the plot comes by reference and is copied here.
+        Dim ptype As PlotStructures.ScatterPlotType = ptypeArg
         Dim x, y, orix, oriy, x0 As Integer
         Dim lasty, tot As Integer
 
@@ -329,7 +333,9 @@ Partial Module ArrowRenderer
     End Sub
 
 
-    Public Sub DrawRegressionLine(ByVal grp As Integer, ByRef g As Graphics, ByVal o As FillDefinitions.FitState, ByVal ptype As PlotStructures.ScatterPlotType)
+    Public Sub DrawRegressionLine(ByVal grp As Integer, ByRef g As Graphics, ByVal o As FillDefinitions.FitState, ByRef ptypeArg As PlotStructures.ScatterPlotType)
+        ' Mono refuses value arguments of 10000 bytes or more: the plot comes by reference and is copied here.
+        Dim ptype As PlotStructures.ScatterPlotType = ptypeArg
         Dim y1 As Double
         Dim y2 As Double
         Dim yy1 As Double

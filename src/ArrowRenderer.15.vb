@@ -14,7 +14,9 @@ Partial Module ArrowRenderer
     ''' symbols, 20/21 mean lines, 22–25 smoothing curves. Most modes exit right after their own
     ''' drawing. plotData is read from index 1 to plot.PD.N.
     ''' </summary>
-    Public Sub RenderScatterPlot(ByVal mode As Integer, ByVal plotData() As PlotStructures.PlotArrayType, ByVal plot As PlotStructures.ScatterPlotType, ByRef gr As Graphics, ByRef worker As BackgroundWorker)
+    Public Sub RenderScatterPlot(ByVal mode As Integer, ByVal plotData() As PlotStructures.PlotArrayType, ByRef plotArg As PlotStructures.ScatterPlotType, ByRef gr As Graphics, ByRef worker As BackgroundWorker)
+        ' Mono refuses value arguments of 10000 bytes or more: the plot comes by reference and is copied here.
+        Dim plot As PlotStructures.ScatterPlotType = plotArg
 
 
         'mode = Plot Mode

@@ -39,7 +39,9 @@ Partial Module ArrowRenderer
     '
     'Draw the extra symbols
     '
-    Public Sub DrawExtraSymbols(ByVal oLayer As PlotStructures.ScatterPlotType, ByRef oGrf As Graphics)
+    Public Sub DrawExtraSymbols(ByRef oLayerArg As PlotStructures.ScatterPlotType, ByRef oGrf As Graphics)
+        ' Mono refuses value arguments of 10000 bytes or more: the plot comes by reference and is copied here.
+        Dim oLayer As PlotStructures.ScatterPlotType = oLayerArg
         Dim nRef As Integer
         Dim nXloc As Double
         Dim nYloc As Double

@@ -48,6 +48,7 @@ Module FileNameHelper
     ''' <summary>A file name in the data folder not yet on disk: baseName, the next number, then extension.</summary>
     Public Function BuildFileName(ByVal baseName As String, ByVal extension As String) As String
         Dim fileName As String
+        CreateFolder(Globals.DataFolder)
         Do
             NameCounter += 1
             fileName = System.IO.Path.Combine(Globals.DataFolder, baseName & NameCounter.ToString() & extension)

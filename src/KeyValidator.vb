@@ -85,6 +85,7 @@ Partial Module KeyValidator
         If Not FileNameHelper.FolderExists(Globals.VFDir) Then FileNameHelper.CreateFolder(Globals.VFDir)
 
         Globals.VFDir = Globals.VFDir & Left(Globals.ReportPrefix, 1) & StringTable.GetResourceString(259206) & ActivityLog.ShowVersionString(Globals.ReportPrefix) & StringTable.GetResourceString(274042)
+        Globals.DataFolder = Globals.VFDir
 
         LoadLicense()
         Globals.myStr = Replace(Globals.myStr, StringTable.GetResourceString(274074), LCase(Replace(Globals.ReportPrefix, StringTable.GetResourceString(71756), StringTable.GetResourceString(168505))))

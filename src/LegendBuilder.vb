@@ -31,7 +31,7 @@ Module LegendBuilder
 
     ''' <summary>Rows of the legend in order: the two titles, the groups in GroupOrder, then the
     ''' shown text, value and size labels. kind 0 is a title, 1 a group, 2 to 4 the labels.</summary>
-    Private Sub CollectRows(ByVal SPL As ScatterPlotType, ByVal kinds As List(Of Integer), ByVal items As List(Of Integer), ByVal texts As List(Of TextLineStructure))
+    Private Sub CollectRows(ByRef SPL As ScatterPlotType, ByVal kinds As List(Of Integer), ByVal items As List(Of Integer), ByVal texts As List(Of TextLineStructure))
         With SPL.Legend
             If Visible(.Label) Then kinds.Add(0) : items.Add(0) : texts.Add(.Label)
             If Visible(.Label2) Then kinds.Add(0) : items.Add(0) : texts.Add(.Label2)
@@ -88,7 +88,7 @@ Module LegendBuilder
         End With
     End Sub
 
-    Private Function SymbolSize(ByVal SPL As ScatterPlotType, ByVal grp As Integer) As Integer
+    Private Function SymbolSize(ByRef SPL As ScatterPlotType, ByVal grp As Integer) As Integer
         If SPL.Symbols.Group Is Nothing OrElse grp > SPL.Symbols.Group.GetUpperBound(0) Then Return 0
         With SPL.Symbols.Group(grp)
             Dim r As Single = If(SPL.Legend.GLabUseActualSymSize <> 0 AndAlso .PcntSize > 0, .Radius * .PcntSize * 0.01F, Globals.DefaultRadius)

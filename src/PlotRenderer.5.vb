@@ -44,12 +44,15 @@ Partial Module PlotRenderer
         End If
         SPL.MFName = SPIN.SPL.MetaFileName
 
+        ' Mono's GDI+ records nothing into a metafile, so the plot is drawn on a bitmap that is
+        ' saved under the metafile's name once drawn.
+        Dim Canvas As New Bitmap(PlotCanvasSize, PlotCanvasSize)
         Using MF As Metafile = CreateMetafile(SPL.MFName)
 
             ' No label has been expanded yet, so leaving here needs no restore.
             If IsNothing(MF) Then Exit Sub
 
-            Using G As Graphics = Graphics.FromImage(MF)
+            Using G As Graphics = Graphics.FromImage(Canvas)
                 G.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
                 G.TextRenderingHint = CType(Globals.TextHint, TextRenderingHint)
 
@@ -584,6 +587,7 @@ endloop:
 
             End Using
         End Using
+        SavePlotCanvas(Canvas, SPL.Meta.RightEdge, SPL.Meta.Bottom, SPL.MFName)
 
         ' Undoes the ExpandLabelTokens calls above one for one. A label added to one list needs
         ' the same entry in the other.

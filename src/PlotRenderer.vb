@@ -173,6 +173,20 @@ Partial Module PlotRenderer
         gr.Dispose()
         Return meta
     End Function
+    ''' <summary>Width and height of the bitmap a plot is drawn on before it is cut to its edges.</summary>
+    Public Const PlotCanvasSize As Integer = 2000
+    ''' <summary>Saves the drawn part of the plot bitmap (right and bottom edges in pixels) as a PNG
+    ''' file under the plot file's name, on white.</summary>
+    Public Sub SavePlotCanvas(ByVal canvas As System.Drawing.Bitmap, ByVal rightEdge As Integer, ByVal bottom As Integer, ByVal fileName As String)
+        Using image As New System.Drawing.Bitmap(Math.Min(Math.Max(rightEdge, 1) + 1, PlotCanvasSize), Math.Min(Math.Max(bottom, 1) + 1, PlotCanvasSize))
+            Using g As System.Drawing.Graphics = System.Drawing.Graphics.FromImage(image)
+                g.Clear(System.Drawing.Color.White)
+                g.DrawImageUnscaled(canvas, 0, 0)
+            End Using
+            image.Save(fileName, System.Drawing.Imaging.ImageFormat.Png)
+        End Using
+        canvas.Dispose()
+    End Sub
     Public Sub ApplyAxisParams(ByVal apply As Boolean, ByVal graphType As Integer, ByVal xAxis As PlotStructures.AxisParmsType, ByVal yAxis As PlotStructures.AxisParmsType)
         If apply = True Then
             Select Case (graphType)

@@ -98,7 +98,7 @@ Module PlotSerializer
 
     ''' <summary>The settings string of a whole scatter plot and back; a string that is not one
     ''' gives the default plot.</summary>
-    Public Function SerializeScatterPlot(ByVal plot As ScatterPlotType) As String
+    Public Function SerializeScatterPlot(ByRef plot As ScatterPlotType) As String
         Return ToText(plot)
     End Function
     Public Sub DeserializeScatterPlot(ByVal text As String, ByRef plot As ScatterPlotType)

@@ -530,7 +530,9 @@ Partial Module PlotStatistics
     ''' each sorted position as Symbols, and the statistics rely on that ascending order. Plots
     ''' drawn later paint over earlier ones on g, in the order dot, density, histogram, box.
     ''' </summary>
-    Public Sub DrawScatterPlot(ByVal SP As PlotStructures.ScatterPlotType, ByVal PointArray() As PlotStructures.PlotArrayType, ByRef g As System.Drawing.Graphics)
+    Public Sub DrawScatterPlot(ByRef SPArg As PlotStructures.ScatterPlotType, ByVal PointArray() As PlotStructures.PlotArrayType, ByRef g As System.Drawing.Graphics)
+        ' Mono refuses value arguments of 10000 bytes or more: the plot comes by reference and is copied here.
+        Dim SP As PlotStructures.ScatterPlotType = SPArg
         Dim GroupArrayX(), GroupArrayY() As Integer
         Dim sX() As Double
         Dim sGroupX() As Integer

@@ -12,7 +12,7 @@ Namespace Global.Pass2023
         Public Sub New()
             With Globals.ColorPalette
                 Dim n As Integer = .Primary + .Secondary + .Tertiary
-                AddSwatches(n, Function(i) AutoHideSwatch(PaletteColor(i)), Sub(i) MyColor = PaletteColor(i))
+                AddSwatches(n, AddressOf ColorSwatch, Sub(i) MyColor = PaletteColor(i))
             End With
             AddHandler Preview.Click, Sub()
                                           Using d As New ColorDialog With {.Color = MyColor, .FullOpen = True}
@@ -20,15 +20,6 @@ Namespace Global.Pass2023
                                           End Using
                                       End Sub
         End Sub
-
-        Private Shared Function AutoHideSwatch(ByVal c As Color) As Image
-            Dim bmp As New Bitmap(18, 18)
-            Using g As Graphics = Graphics.FromImage(bmp)
-                g.Clear(c)
-                g.DrawRectangle(Pens.Gray, 0, 0, 17, 17)
-            End Using
-            Return bmp
-        End Function
 
         Protected Overrides Sub DrawPreview(ByVal g As Graphics, ByVal box As Rectangle)
             Using b As New SolidBrush(MyColor)

@@ -12,7 +12,7 @@ Namespace Global.Pass2023
 
         Public Sub New()
             With Globals.PaletteColors
-                AddSwatches(.Primary + .Secondary + .Tertiary, AddressOf SwatchImage, Sub(i) cPrivate_FillEffect = PaletteFill(i))
+                AddSwatches(.Primary + .Secondary + .Tertiary, AddressOf FillSwatch, Sub(i) cPrivate_FillEffect = PaletteFill(i))
             End With
         End Sub
 
@@ -33,12 +33,6 @@ Namespace Global.Pass2023
                 Cancelled = value
             End Set
         End Property
-
-        Private Shared Function SwatchImage(ByVal i As Integer) As Image
-            Dim img As Image = Nothing
-            ArrowRenderer.RenderSwatchImage(0, 18, 18, Color.Gray, PaletteFill(i), img)
-            Return img
-        End Function
 
         Protected Overrides Sub DrawPreview(ByVal g As Graphics, ByVal box As Rectangle)
             If cPrivate_FillEffect.Initialized Then TextMeasure.FillRectangleArea(0, cPrivate_FillEffect, box.Left, box.Right, box.Top, box.Bottom, g)

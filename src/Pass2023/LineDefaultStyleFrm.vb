@@ -19,6 +19,10 @@ Namespace Global.Pass2023
             End Set
         End Property
 
+        Protected Overrides Sub AddFields()
+            AddLineFields(LineGroups.Group, Group)
+        End Sub
+
         Protected Overrides Sub DrawPreview(ByVal g As Graphics, ByVal box As Rectangle)
             Dim noSymbols As SymbolGroupsStructure
             DrawLineSample(g, box, LineGroups, noSymbols)

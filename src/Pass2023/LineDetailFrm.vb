@@ -23,6 +23,10 @@ Namespace Global.Pass2023
             End Set
         End Property
 
+        Protected Overrides Sub AddFields()
+            AddLineFields(Groups.Group, Group)
+        End Sub
+
         Protected Overrides Sub DrawPreview(ByVal g As Graphics, ByVal box As Rectangle)
             Groups.Grp = Group
             DrawLineSample(g, box, Groups, SymbolGroups)

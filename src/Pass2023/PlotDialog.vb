@@ -34,9 +34,87 @@ Namespace Global.Pass2023
 
         Protected Overrides Sub OnLoad(e As EventArgs)
             If CCaption IsNot Nothing Then Text = CCaption
+            AddFields()
             MyBase.OnLoad(e)
             GhostReset()
         End Sub
+
+        ''' <summary>Adds the dialog's fields (AddTool, AddNumber, AddCheck) once its values are set.</summary>
+        Protected Overridable Sub AddFields()
+        End Sub
+
+        Private Tools As FlowLayoutPanel
+
+        ''' <summary>Puts c, after its caption, in the row of fields and buttons above the preview.</summary>
+        Protected Function AddTool(Of T As Control)(ByVal c As T, Optional ByVal caption As String = Nothing) As T
+            If Tools Is Nothing Then
+                Tools = New FlowLayoutPanel With {.Dock = DockStyle.Top, .AutoSize = True}
+                Controls.Add(Tools)
+            End If
+            If caption IsNot Nothing Then Tools.Controls.Add(New Label With {.Text = caption, .AutoSize = True, .Margin = New Padding(6, 8, 0, 0)})
+            Tools.Controls.Add(c)
+            Return c
+        End Function
+
+        ''' <summary>A whole-number field from min to max; each change goes to setValue and redraws.</summary>
+        Protected Function AddNumber(ByVal caption As String, ByVal min As Integer, ByVal max As Integer, ByVal value As Integer, ByVal setValue As Action(Of Integer)) As NumericUpDown
+            Dim n As NumericUpDown = AddTool(New NumericUpDown With {.Minimum = min, .Maximum = max, .Width = 56, .Value = Math.Max(min, Math.Min(max, value))}, caption)
+            AddHandler n.ValueChanged, Sub()
+                                           setValue(CInt(n.Value))
+                                           GhostReset()
+                                       End Sub
+            Return n
+        End Function
+
+        ''' <summary>A text field; each change goes to setValue and redraws.</summary>
+        Protected Function AddText(ByVal caption As String, ByVal value As String, ByVal setValue As Action(Of String)) As TextBox
+            Dim t As TextBox = AddTool(New TextBox With {.Text = value, .Width = 64}, caption)
+            AddHandler t.TextChanged, Sub()
+                                          setValue(t.Text)
+                                          GhostReset()
+                                      End Sub
+            Return t
+        End Function
+
+        ''' <summary>Width, dash pattern and palette colour of line format i of formats, edited in place.</summary>
+        Protected Sub AddLineFields(ByVal formats() As LineFormatStructure, ByVal i As Integer)
+            If formats Is Nothing OrElse i < 0 OrElse i > formats.GetUpperBound(0) Then Exit Sub
+            AddNumber("Width", 1, 20, formats(i).Style.Width, Sub(v) formats(i).Style.Width = v)
+            AddNumber("Pattern", 1, 8, formats(i).Style.Pattern.PatternChoice, Sub(v) formats(i).Style.Pattern.PatternChoice = v)
+            With Globals.ColorPalette
+                AddSwatches(.Primary + .Secondary + .Tertiary, AddressOf ColorSwatch, Sub(k)
+                                                                                          formats(i).FillType = FillTypes.FILL_INIT
+                                                                                          ArrowRenderer.SetSolidBrush(formats(i).Fill, PaletteColor(k))
+                                                                                      End Sub)
+            End With
+        End Sub
+
+        ''' <summary>A swatch of entry i of the colour palette.</summary>
+        Protected Shared Function ColorSwatch(ByVal i As Integer) As Image
+            Dim bmp As New Bitmap(18, 18)
+            Using g As Graphics = Graphics.FromImage(bmp)
+                g.Clear(PaletteColor(i))
+                g.DrawRectangle(Pens.Gray, 0, 0, 17, 17)
+            End Using
+            Return bmp
+        End Function
+
+        ''' <summary>A swatch of entry i of the fill palette.</summary>
+        Protected Shared Function FillSwatch(ByVal i As Integer) As Image
+            Dim img As Image = Nothing
+            ArrowRenderer.RenderSwatchImage(0, 18, 18, Color.Gray, PaletteFill(i), img)
+            Return img
+        End Function
+
+        ''' <summary>A check box for a 0/1 switch; each change goes to setValue and redraws.</summary>
+        Protected Function AddCheck(ByVal caption As String, ByVal value As Integer, ByVal setValue As Action(Of Integer)) As CheckBox
+            Dim c As CheckBox = AddTool(New CheckBox With {.Text = caption, .AutoSize = True, .Checked = value <> 0})
+            AddHandler c.CheckedChanged, Sub()
+                                             setValue(If(c.Checked, 1, 0))
+                                             GhostReset()
+                                         End Sub
+            Return c
+        End Function
 
         Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
             Cancelled = DialogResult <> DialogResult.OK
@@ -48,6 +126,7 @@ Namespace Global.Pass2023
         ''' in DrawPreview.</summary>
         Public Sub GhostReset(Optional ByVal changed As Integer = -1)
             If changed >= 0 Then ApplyPick(changed)
+            TakeHandedBack()
             If Preview.Width <= 0 OrElse Preview.Height <= 0 Then Exit Sub
             Dim bmp As New Bitmap(Preview.Width, Preview.Height)
             Using g As Graphics = Graphics.FromImage(bmp)
@@ -61,6 +140,10 @@ Namespace Global.Pass2023
         End Sub
 
         Protected Overridable Sub ApplyPick(ByVal changed As Integer)
+        End Sub
+
+        ''' <summary>Takes in what a sub-dialog's applier last handed to this window, before each redraw.</summary>
+        Protected Overridable Sub TakeHandedBack()
         End Sub
 
         ''' <summary>Entry i (from 1) of the 70-colour palette.</summary>

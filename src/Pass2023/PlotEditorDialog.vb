@@ -33,9 +33,27 @@ Namespace Global.Pass2023
         Public FrameHeight As Integer
         Public FrameRatio As Double
 
+        ''' <summary>Puts the piece an applier handed back into the plot; set by the button that
+        ''' opened the sub-dialog and run before each redraw.</summary>
+        Protected TakeBack As Action
+
         Public Sub New()
             FormBorderStyle = FormBorderStyle.Sizable
-            ClientSize = New Size(700, 560)
+            ClientSize = New Size(760, 620)
+        End Sub
+
+        Protected Overrides Sub TakeHandedBack()
+            If TakeBack IsNot Nothing Then TakeBack()
+        End Sub
+
+        ''' <summary>A button above the plot that runs edit with itself; a split button for the
+        ''' openers that paint their button.</summary>
+        Protected Sub AddEdit(ByVal caption As String, ByVal edit As Action(Of Button), Optional ByVal split As Boolean = False)
+            Dim b As Button = AddTool(If(split, New SplitButtonControls.SplitButton(), New Button()))
+            b.Text = caption
+            b.AutoSize = True
+            If split Then b.MinimumSize = New Size(96, 26)
+            AddHandler b.Click, Sub() edit(b)
         End Sub
     End Class
 End Namespace

@@ -16,6 +16,10 @@ Namespace Global.Pass2023
             End Set
         End Property
 
+        Protected Overrides Sub AddFields()
+            AddNumber("Shape", -15, -3, Symbol.Shape.Value, Sub(v) Symbol.Shape.Value = v)
+        End Sub
+
         Protected Overrides Sub DrawPreview(ByVal g As Graphics, ByVal box As Rectangle)
             ArrowRenderer.DrawSymbol(Symbol, box.Left + box.Width / 2.0F, box.Top + box.Height / 2.0F, g)
         End Sub

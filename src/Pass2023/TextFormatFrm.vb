@@ -47,6 +47,16 @@ Namespace Global.Pass2023
             MyBase.OnLoad(e)
         End Sub
 
+        ''' <summary>Font size, and the colour through the colour chooser (its button shows the colour).</summary>
+        Protected Overrides Sub AddFields()
+            AddNumber("Size", 4, 96, CInt(TextLine.Font.Size), Sub(v) TextLine.Font.Size = v)
+            Dim colorButton As Button = AddTool(New Button With {.Text = "Color", .AutoSize = True})
+            AddHandler colorButton.Click, Sub()
+                                              ArrowRenderer.ChooseColor(colorButton, TextLine.Color, 17)
+                                              GhostReset()
+                                          End Sub
+        End Sub
+
         Protected Overrides Sub DrawPreview(ByVal g As Graphics, ByVal box As Rectangle)
             If Len(TextLine.Text) = 0 Then Exit Sub
             Dim w, h As Single

@@ -47,6 +47,13 @@ Namespace Global.Pass2023
             End Set
         End Property
 
+        Protected Overrides Sub AddFields()
+            AddCheck("Show", Tickmarks.Active, Sub(v) Tickmarks.Active = v)
+            AddNumber("Length", 0, 50, Tickmarks.Length, Sub(v) Tickmarks.Length = v)
+            AddNumber("Width", 1, 20, Tickmarks.Width, Sub(v) Tickmarks.Width = v)
+            AddNumber("Position", 0, 2, Tickmarks.Position, Sub(v) Tickmarks.Position = v)
+        End Sub
+
         Protected Overrides Sub DrawPreview(ByVal g As Graphics, ByVal box As Rectangle)
             If LineGroups.Group Is Nothing Then Exit Sub
             Using bmp As New Bitmap(box.Width, box.Height)

@@ -24,6 +24,23 @@ Namespace Global.Pass2023
             End Set
         End Property
 
+        ''' <summary>Minimum and maximum (blank: from the data) and the major tick count, the same on
+        ''' the axis and its opposite.</summary>
+        Protected Overrides Sub AddFields()
+            AddText("Minimum", PrimaryAxis.Ref.MinHold, Sub(v)
+                                                            PrimaryAxis.Ref.MinHold = v
+                                                            SecondaryAxis.Ref.MinHold = v
+                                                        End Sub)
+            AddText("Maximum", PrimaryAxis.Ref.MaxHold, Sub(v)
+                                                            PrimaryAxis.Ref.MaxHold = v
+                                                            SecondaryAxis.Ref.MaxHold = v
+                                                        End Sub)
+            AddNumber("Ticks", 1, 50, PrimaryAxis.Ref.MajorCountIn, Sub(v)
+                                                                        PrimaryAxis.Ref.MajorCountIn = v
+                                                                        SecondaryAxis.Ref.MajorCountIn = v
+                                                                    End Sub)
+        End Sub
+
         Protected Overrides Sub DrawPreview(ByVal g As Graphics, ByVal box As Rectangle)
             If PrimaryAxis.Ref.RefLab Is Nothing Then Exit Sub
             Dim y As Integer = box.Top

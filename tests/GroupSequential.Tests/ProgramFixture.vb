@@ -10,6 +10,8 @@ Public Class ProgramFixture
     Public RegistrationShown As Boolean
     Public RegistrationText As String = ""
     Public ReadOnly Messages As New List(Of String)
+    ''' <summary>A test's own answer to a modal window: True when it has taken the window.</summary>
+    Public Answer As Func(Of Form, Boolean)
 
     Private Class TestApplication
         Inherits GroupSequential.My.MyApplication
@@ -52,6 +54,7 @@ Public Class ProgramFixture
                 RegistrationShown = True
                 RegistrationText = String.Join("|", AllText(f))
                 CType(f, Pass2023.RegistrationFrm).ButtonClose.PerformClick()
+            ElseIf Answer IsNot Nothing AndAlso Answer(f) Then
             ElseIf f.Modal Then
                 ' Mono's message box keeps its text in a private field.
                 Messages.Add(String.Join("|", f.GetType().GetFields(Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Where(Function(fi) fi.FieldType Is GetType(String)).Select(Function(fi) CStr(fi.GetValue(f)))))
