@@ -25,12 +25,12 @@ Module AsyncHelpers
     End Sub
 
     ''' <summary>
-    ''' Runs the check at start when it is switched on (Globals.ReportOption2) and the frequency
-    ''' chosen (Globals.ReportDisplayMode, an index into Globals.UpdateCheckFreqOptions) has passed
-    ''' since the last check; index 0 checks at every start.
+    ''' Runs the check at start when it is switched on (Globals.CheckForUpdatesSetting) and the
+    ''' frequency the Options window saved (read at start as Globals.ReportDisplayMode, an index into
+    ''' Globals.UpdateCheckFreqOptions) has passed since the last check; index 0 checks at every start.
     ''' </summary>
     Public Sub CheckAtStart()
-        If Globals.ReportOption2 = 0 Then Exit Sub
+        If Globals.CheckForUpdatesSetting = 0 Then Exit Sub
         Dim last As Date = Date.FromOADate(Val(ActivityLog.ReadSetting(ActivityLog.LogLevel.Main, Globals.CheckForUpdates, LastCheck, "0")))
         Dim due() As Date = {last, last.AddDays(1), last.AddDays(7), last.AddDays(14), last.AddMonths(1), last.AddMonths(2), last.AddMonths(3), last.AddMonths(6), last.AddYears(1)}
         Dim frequency As Integer = CInt(Globals.ReportDisplayMode)

@@ -35,20 +35,50 @@ Public Class StartLoaderTests
         Assert.Equal(1, Globals.AddPageBreakBetweenScenarios)
     End Sub
 
+    Private Function LastCheck() As String
+        Return ActivityLog.ReadSetting(ActivityLog.LogLevel.Main, Globals.CheckForUpdates, "LastCheck", "")
+    End Function
+
+    ''' <summary>
+    ''' Procedure 861, Options, the update button: the program's check is not made for a copy that
+    ''' is not a running trial, the licence stays as it was, the day is recorded and the version in
+    ''' use is shown.
+    ''' </summary>
     <Fact>
-    Public Sub CheckForUpdatesAtEveryStartRunsTheCheckWithoutTouchingTheLicence()
-        ' As the Options window saves "check for updates" on, at every start (frequency index 0).
-        ActivityLog.SaveValue(ActivityLog.LogLevel.Default, StringTable.GetString(31298), StringTable.GetString(31403), "1", True)
-        ActivityLog.SaveValue(ActivityLog.LogLevel.Default, StringTable.GetString(31298), StringTable.GetString(135905), "0", True)
+    Public Sub UpdateButtonRunsTheCheckAndShowsItsOutcome()
+        Dim before = Globals.LicenseStatus
         ActivityLog.WriteSetting(ActivityLog.LogLevel.Main, Globals.CheckForUpdates, "LastCheck", "0", True)
-        Try
-            Call New Restart().Start()
-            Assert.Equal(CStr(CInt(Today.ToOADate)), ActivityLog.ReadSetting(ActivityLog.LogLevel.Main, Globals.CheckForUpdates, "LastCheck", ""))
-            Assert.Equal(LicenseModel.myLicense.Trial_ExpiredDate, Globals.LicenseStatus.License)
-            Assert.False(Globals.LicenseStatus.IsTrial)
-            Assert.Equal(Globals.ReportPrefix, Program.MainForm.Text)
-        Finally
-            ActivityLog.SaveValue(ActivityLog.LogLevel.Default, StringTable.GetString(31298), StringTable.GetString(31403), "0", True)
-        End Try
+        Dim frm = Program.Open(861)
+        Program.Messages.Clear()
+        Program.OpenOptions(frm, Sub(options)
+                                     Dim page = options.Btn_Update.Parent
+                                     While Not TypeOf page Is TabPage
+                                         page = page.Parent
+                                     End While
+                                     CType(page.Parent, TabControl).SelectedTab = CType(page, TabPage)
+                                     options.Btn_Update.PerformClick()
+                                     options.Btn_Cancel.PerformClick()
+                                 End Sub)
+        Assert.Contains(Program.Messages, Function(m) m.StartsWith(Globals.ReportPrefix & " "))
+        Assert.Equal(CStr(CInt(Today.ToOADate)), LastCheck())
+        Assert.Equal(before.License, Globals.LicenseStatus.License)
+        Assert.Equal(before.IsTrial, Globals.LicenseStatus.IsTrial)
+        Assert.Equal(before.IsEnabled, Globals.LicenseStatus.IsEnabled)
+    End Sub
+
+    ''' <summary>
+    ''' "Check for updates" switched on in the Options window (its frequency list is hidden, so the
+    ''' first frequency, every start, is kept): the next start runs the check.
+    ''' </summary>
+    <Fact>
+    Public Sub CheckForUpdatesSwitchedOnRunsTheCheckAtTheNextStart()
+        Program.OpenOptions(Program.Open(861), Sub(options)
+                                                   options.Check_CheckForUpdates.Checked = True
+                                                   options.Btn_OK.PerformClick()
+                                               End Sub)
+        ActivityLog.WriteSetting(ActivityLog.LogLevel.Main, Globals.CheckForUpdates, "LastCheck", "0", True)
+        Call New Restart().Start()
+        Assert.Equal(CStr(CInt(Today.ToOADate)), LastCheck())
+        Assert.Equal(LicenseModel.myLicense.Trial_ExpiredDate, Globals.LicenseStatus.License)
     End Sub
 End Class
