@@ -102,12 +102,10 @@ Public NotInheritable Class ToolbarPopupFrm
 
         ' If focus went to another window when the drop-down closed, the popup closes, which also
         ' saves its settings.
-        If GetActiveWindow() <> Me.Handle Then
+        If Not Me.ContainsFocus Then
             Me.Close()
         End If
     End Sub
-
-    Private Declare Function GetActiveWindow Lib "user32" Alias "GetActiveWindow" () As IntPtr
 
     Private Sub DoClose(sender As Object, e As EventArgs) Handles Btn_Close.Click
         Me.Close()

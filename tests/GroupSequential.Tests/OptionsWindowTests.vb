@@ -55,4 +55,22 @@ Public Class OptionsWindowTests
         Dim row = String.Join(StringTable.GetResourceString(102516), {"0.90000", "0.92862", "8", "2", "3", "12", "0.80000", "0.40000", "0.30000", "0.05000"})
         Assert.Contains(written, Function(t) t.Contains(row))
     End Sub
+
+    ''' <summary>The popup closes by its Close button, and stays usable through its colour drop-down (no Windows call).</summary>
+    <Fact>
+    Public Sub PopupClosesByItsButtonAndAfterItsColourDropDown()
+        Dim frm = Program.Open(861)
+        Dim popup = Function() CType(CType(frm.popupHelper.Items(0), ToolStripControlHost).Control, Pass2023.ToolbarPopupFrm)
+        frm.Btn_Options.PerformClick()
+        Dim first = popup()
+        first.Btn_Close.PerformClick()
+        Assert.True(first.IsDisposed)
+
+        frm.Btn_Options.PerformClick()
+        popup().CheckBox_HighlightSolveFor.Checked = True
+        popup().Btn_HighlightSolveForColor.ShowDropDown()
+        popup().Btn_HighlightSolveForColor.popupHelper.Close()
+        frm.popupHelper.Close()
+        Assert.True(popup().IsDisposed)
+    End Sub
 End Class
