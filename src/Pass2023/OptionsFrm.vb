@@ -26,6 +26,7 @@ Partial Public NotInheritable Class OptionsFrm
 		' controls are being filled.
 		FontNameFlag = True
 		IsSettingsLoaded = True
+		ActivityLog.SetFormRedraw(Me, True)
 	End Sub
 
 	Private Sub SaveOnFormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
