@@ -310,9 +310,9 @@ Module DesignModel
         End Select
         fn.Name = SpendingName(fn.FuncID, fn.FuncParm)
         fn.TestDirection = If(altHypo = 1, 0, 1)
-        ' Only futility tables (errorKind 2) have binding and overlap items; the others pass item 0.
-        fn.Binding = If(errorKind = 2, CInt(MathHelper.CDb(bindingItem.Values2(0))), 0)
-        fn.KeepOverlapped = If(errorKind = 2, CInt(MathHelper.CDb(overlapItem.Values2(0))), 0)
+        ' The efficacy bound passes item 0, which holds no value: no binding, no overlap kept.
+        fn.Binding = If(bindingItem.Values2 Is Nothing, 0, CInt(MathHelper.CDb(bindingItem.Values2(0))))
+        fn.KeepOverlapped = If(overlapItem.Values2 Is Nothing, 0, CInt(MathHelper.CDb(overlapItem.Values2(0))))
         fn.LoSpentInc = Nothing : fn.NominalLevel = Nothing : fn.LoBndZ = Nothing : fn.HiBndZ = Nothing
         SizeSpending(fn, numStages)
         ' Looks listed in the skip item get no boundary; their error is carried to the next look.

@@ -84,7 +84,10 @@ Public Class PanelFrm
     Friend WithEvents RichTextBox_Notes As RichTextBox
     Friend WithEvents lblPanelName As Label
     Friend WithEvents Btn_Purchase As Button
+    Friend WithEvents Btn_Options As Button
     Friend WithEvents RecentFilesMenu As ToolStripMenuItem
+    Friend WithEvents Menu_Open As ToolStripMenuItem
+    Friend WithEvents Menu_Save As ToolStripMenuItem
     Friend WithEvents Menu_Help_PurchaseInfo As ToolStripMenuItem
     Friend WithEvents Menu_Help_DemoVideo As ToolStripMenuItem
     Friend WithEvents Menu_Help_FeaturesVideo As ToolStripMenuItem
@@ -101,17 +104,22 @@ Public Class PanelFrm
             RecentFileItems.Add(i, item)
             RecentFilesMenu.DropDownItems.Add(item)
         Next
+        Menu_Open = New ToolStripMenuItem("Open") With {.ShortcutKeys = Keys.Control Or Keys.O}
+        Menu_Save = New ToolStripMenuItem("Save") With {.ShortcutKeys = Keys.Control Or Keys.S}
+        Dim file As New ToolStripMenuItem("File")
+        file.DropDownItems.AddRange({Menu_Open, Menu_Save, RecentFilesMenu})
         Menu_Help_PurchaseInfo = New ToolStripMenuItem()
         Menu_Help_DemoVideo = New ToolStripMenuItem()
         Menu_Help_FeaturesVideo = New ToolStripMenuItem()
         Menu_Alpha = New ToolStripMenuItem() With {.Visible = False}
         Dim help As New ToolStripMenuItem("?")
         help.DropDownItems.AddRange({Menu_Help_PurchaseInfo, Menu_Help_DemoVideo, Menu_Help_FeaturesVideo})
-        menu.Items.AddRange({RecentFilesMenu, help, Menu_Alpha})
+        menu.Items.AddRange({file, help, Menu_Alpha})
         lblPanelName = New Label() With {.Dock = DockStyle.Fill, .Font = New Font(Font, FontStyle.Bold), .TextAlign = ContentAlignment.MiddleLeft}
         Btn_Purchase = New Button() With {.Dock = DockStyle.Right, .Width = 90}
+        Btn_Options = New Button() With {.Dock = DockStyle.Right, .Width = 90, .Text = "Options"}
         Dim top As New Panel() With {.Dock = DockStyle.Top, .Height = 28, .Padding = New Padding(6, 2, 6, 2)}
-        top.Controls.AddRange({lblPanelName, Btn_Purchase})
+        top.Controls.AddRange({lblPanelName, Btn_Options, Btn_Purchase})
         RichTextBox_Notes = New RichTextBox() With {.Dock = DockStyle.Bottom, .Height = 64, .ReadOnly = True}
         Tabs = New TabControl() With {.Dock = DockStyle.Fill}
         Controls.AddRange({Tabs, RichTextBox_Notes, top, menu})
@@ -343,9 +351,13 @@ Public Class PanelFrm
                     Case 11, 23
                         Dim button As New Button() With {.Text = caption, .Location = New Point(x, y), .AutoSize = True}
                         Button1.Add(i, button)
+                        ' The input-table field's button shows the procedure's input sheet.
+                        If .Type = 48 Then AddHandler button.Click, Sub() FormatSettings.ShowPanel(Me)
                         host.Controls.Add(button)
                     Case 14
+                        ' The variable-selection button of a field that names input-sheet columns.
                         Dim button As New Button() With {.Text = "...", .Size = New Size(24, 22), .Location = New Point(boxRight + 2, y)}
+                        AddHandler button.Click, Sub() FormatSettings.ShowPanel(Me)
                         Button1.Add(i, button)
                         host.Controls.Add(button)
                     Case 15
@@ -353,8 +365,11 @@ Public Class PanelFrm
                         Button2.Add(i, button)
                         host.Controls.Add(button)
                     Case 18
-                        Dim more As New Button() With {.Text = "+", .Size = New Size(22, 22), .Location = New Point(boxRight + 2, y)}
-                        Dim less As New Button() With {.Text = "-", .Size = New Size(22, 22), .Location = New Point(boxRight + 26, y)}
+                        ' The drop-downs of a multi-value field: the values its entry holds, and its choices.
+                        Dim more As New Button() With {.Text = "▾", .Size = New Size(22, 22), .Location = New Point(boxRight + 2, y)}
+                        Dim less As New Button() With {.Text = "…", .Size = New Size(22, 22), .Location = New Point(boxRight + 26, y)}
+                        AddHandler more.Click, Sub() ShowValueList(i, more)
+                        AddHandler less.Click, Sub() ShowDropDown(i, less, ListChoices(FieldLines(i)), "")
                         ButtonMV1.Add(i, more)
                         ButtonMV2.Add(i, less)
                         host.Controls.AddRange({more, less})
@@ -405,6 +420,27 @@ Public Class PanelFrm
         Return items.Skip(1).Take(count).Cast(Of Object)().ToArray()
     End Function
 
+    ''' <summary>
+    ''' The values a multi-value field's entry holds, sorted (PanelBuilder.ClassifyParameterEntry),
+    ''' or its error when it holds none.
+    ''' </summary>
+    Private Sub ShowValueList(ByVal i As Integer, ByVal button As Button)
+        Dim count As Integer, values() As String = Nothing, message As String = ""
+        PanelBuilder.ClassifyParameterEntry(Textbox1(i).Text, FieldLines(i), count, values, message, ProcIdNum)
+        ShowDropDown(i, button, values.Skip(1).Take(count).Cast(Of Object)().ToArray(), message)
+    End Sub
+
+    ''' <summary>A drop-down under the button; the item chosen becomes the field's entry. Without items it shows the message.</summary>
+    Private Sub ShowDropDown(ByVal i As Integer, ByVal button As Button, ByVal items() As Object, ByVal message As String)
+        Dim menu As New ContextMenuStrip()
+        For Each item As Object In items
+            menu.Items.Add(CStr(item), Nothing, Sub() Textbox1(i).Text = CStr(item))
+        Next
+        If items.Length = 0 Then menu.Items.Add(message).Enabled = False
+        button.ContextMenuStrip = menu
+        menu.Show(button, New Point(0, button.Height))
+    End Sub
+
     ''' <summary>Stores an edit in the field and lets its dependent fields follow.</summary>
     Private Sub FieldEdited(ByVal i As Integer, ByVal value As Object)
         If GDisableOnInput Then Exit Sub
@@ -432,9 +468,45 @@ Public Class PanelFrm
 
     ''' <summary>Loads the settings file of a recent-files entry into the fields.</summary>
     Private Sub RecentFile_Click(sender As Object, e As EventArgs)
-        Dim fileName As String = DirectCast(sender, ToolStripMenuItem).ToolTipText
+        OpenValues(DirectCast(sender, ToolStripMenuItem).ToolTipText)
+    End Sub
+
+    ''' <summary>Loads the field values saved in fileName into the fields.</summary>
+    Private Sub OpenValues(ByVal fileName As String)
         PanelBuilder.LoadPanelObjects(fileName, NumFields, ProcIdNum, FieldLines)
         PanelBuilder.PopulateControls(FieldLines, NumFields, Me)
+    End Sub
+
+    Private Sub Menu_Open_Click(sender As Object, e As EventArgs) Handles Menu_Open.Click
+        Dim fileName As String = FileNameHelper.GetFileName(Menu_Open.Text, "")
+        If fileName <> "" Then OpenValues(fileName)
+    End Sub
+
+    ''' <summary>The interactive save (SavePanelObjects' SpZero 0): the fields to a file the user picks, which enters the recent files.</summary>
+    Private Sub Menu_Save_Click(sender As Object, e As EventArgs) Handles Menu_Save.Click
+        Using dialog As New SaveFileDialog()
+            If dialog.ShowDialog(Me) <> DialogResult.OK Then Exit Sub
+            Dim saved As Integer, fileName As String = dialog.FileName
+            PanelBuilder.SavePanelObjects(saved, 0, fileName, NumFields, FieldLines, ProcIdNum)
+        End Using
+    End Sub
+
+    Private Sub Purchase_Click(sender As Object, e As EventArgs) Handles Btn_Purchase.Click, Menu_Help_PurchaseInfo.Click
+        HelpLauncher.ShowHelp(HelpLauncher.HelpTopic.PurchaseInfo)
+    End Sub
+
+    ''' <summary>
+    ''' Shows the report-options popup under its button, hosted by popupHelper as the popup's colour
+    ''' handlers expect; its button opens the Options window. Closing the popup, whichever way,
+    ''' runs its FormClosing, which keeps the changed values.
+    ''' </summary>
+    Private Sub Btn_Options_Click(sender As Object, e As EventArgs) Handles Btn_Options.Click
+        Dim popup As New ToolbarPopupFrm(ToolbarPopupFrm.PopupState.Default, Me) With {.TopLevel = False}
+        popupHelper = New PopupHelper(popup)
+        AddHandler popupHelper.Closed, Sub() If Not popup.IsDisposed Then popup.Close()
+        AddHandler popup.FormClosed, Sub() popupHelper.Close()
+        popup.Show()
+        popupHelper.ShowPopup(Btn_Options)
     End Sub
 
     ''' <summary>
