@@ -9,7 +9,7 @@ Partial Module BoundaryReport10
         alpha = x(3, col)
         power = x(4, col)
 
-        Select Case settings.SampleSizeInputType
+        Select Case settings.UseR
             Case 0
 
                 n1 = MathHelper.AbsValue(x(5, col))
@@ -29,7 +29,7 @@ Partial Module BoundaryReport10
 
             Case 2
 
-                If settings.DesignType = 4 Then
+                If settings.SolveFor = 4 Then
 
                     n1 = Math.Abs(MathHelper.AbsValue(MathHelper.AbsValue(x(5, col)) * x(6, col) / 100))
                     If n1 < 1 Then

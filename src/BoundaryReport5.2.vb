@@ -27,7 +27,7 @@ Partial Module BoundaryReport5
         Sig1Hat = DesignData(5, IntDesIndx)
         R1 = DesignData(6, IntDesIndx)
 
-        Select Case clsLU.Sig1Rto
+        Select Case clsLU.UseR
             Case 0      'Both sizes entered
                 N1Size = MathHelper.AbsValue(DesignData(7, IntDesIndx))
                 If N1Size < 1 Then N1Size = 1
@@ -38,7 +38,7 @@ Partial Module BoundaryReport5
                 ' Row 8 is the ratio N2/N1, e.g. 50 * 2 gives N2 = 100.
                 N2Size = Math.Abs(MathHelper.AbsValue(N1Size * DesignData(8, IntDesIndx)))
             Case 2      'Percentage
-                If clsLU.SizeInputType = 6 Then
+                If clsLU.SolveFor = 6 Then
                     ' Row 7 is the total size and row 8 is group 1's percent of it, e.g. 200 at
                     ' 30% gives N1 = 60 and N2 = 140.
                     N1Size = Math.Abs(MathHelper.AbsValue(MathHelper.AbsValue(DesignData(7, IntDesIndx)) * DesignData(8, IntDesIndx) / 100))

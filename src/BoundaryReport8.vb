@@ -17,7 +17,7 @@ Partial Module BoundaryReport8
         fifthValue = values(5, column)
         power = values(6, column)
 
-        Select Case settings.GroupSizeMode
+        Select Case settings.UseR
             Case 0
                 sampleSize1 = MathHelper.AbsValue(values(7, column))
                 If sampleSize1 < 1.0# Then
@@ -34,7 +34,7 @@ Partial Module BoundaryReport8
                 sampleSize2 = System.Math.Abs(MathHelper.AbsValue(sampleSize1 * values(8, column)))
 
             Case 2
-                If settings.CalculationMode = 6 Then
+                If settings.SolveFor = 6 Then
                     ' Here values(7) is the total and values(8) the percent in group 1: total 100
                     ' at 40 percent gives 40 and 60.
                     sampleSize1 = System.Math.Abs(MathHelper.AbsValue(MathHelper.AbsValue(values(7, column)) * values(8, column) / 100.0#))

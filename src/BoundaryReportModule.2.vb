@@ -7,7 +7,7 @@ Partial Module BoundaryReportModule
         input2 = inputs(2, col)
         input3 = inputs(3, col)
         input4 = inputs(4, col)
-        Select Case settings.GroupAllocation
+        Select Case settings.SampleSizeMode
             Case 0
 
                 n1 = MathHelper.AbsValue(inputs(5, col))
@@ -26,7 +26,7 @@ Partial Module BoundaryReportModule
                 n2 = Math.Abs(MathHelper.AbsValue(n1 * inputs(6, col)))
 
             Case 2
-                If (settings.SolveFor = 4) Then
+                If (settings.SolveForIndex = 4) Then
                     ' Here inputs(5) is the total and inputs(6) is the percent in group 1. A total
                     ' of 200 at 30 gives n1 = 60, and the rest, 140, goes to n2.
                     n1 = Math.Abs(MathHelper.AbsValue(MathHelper.AbsValue(inputs(5, col)) * inputs(6, col) / 100))

@@ -6,7 +6,7 @@ Partial Module GroupSequentialPlotBuilder
         secondInput = inputGrid(2, column)
         thirdInput = inputGrid(3, column)
         survivalProb = inputGrid(4, column)
-        Select Case settings.SampleSizeMode
+        Select Case settings.S0Type
             Case 0
                 sampleSize1 = MathHelper.AbsValue(inputGrid(5, column))
                 ' Group sizes are kept at least 1 because ComputeVariance divides by them.
@@ -23,7 +23,7 @@ Partial Module GroupSequentialPlotBuilder
                 ' of 150.
                 sampleSize2 = Math.Abs(MathHelper.AbsValue(sampleSize1 * inputGrid(6, column)))
             Case 2
-                If (settings.SampleSizeOption = 4) Then
+                If (settings.ABType = 4) Then
                     ' Here column 5 is the total and column 6 a percent for group 1. For example,
                     ' 200 and 30 give 60 and 140.
                     sampleSize1 = Math.Abs(MathHelper.AbsValue(MathHelper.AbsValue(inputGrid(5, column)) * inputGrid(6, column) / 100))

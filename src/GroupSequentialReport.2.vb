@@ -12,7 +12,7 @@ Partial Module GroupSequentialReport
         alpha = settings(3, column)
         power = settings(4, column)
 
-        Select Case options.TimeInputType
+        Select Case options.UseRKind
             Case 0
                 'Stage Duration and Loss Rate
                 stageDuration = MathHelper.AbsValue(settings(5, column))
@@ -31,7 +31,7 @@ Partial Module GroupSequentialReport
                 followUp = Math.Abs(MathHelper.AbsValue(stageDuration * settings(6, column)))
             Case 2
                 'Total Events and Loss Rate
-                If options.EventsInputType = 4 Then
+                If options.SolveFor = 4 Then
                     'Accrual Rate and Total Events
                     stageDuration = Math.Abs(MathHelper.AbsValue(MathHelper.AbsValue(settings(5, column)) * settings(6, column) / 100))
                     If stageDuration < 1 Then

@@ -15,7 +15,7 @@ Partial Module GroupSequentialReport2
 		End If
 		RPred = X(5, kH)
 		pR = X(6, kH)
-		Select Case a.DifferenceInputType
+		Select Case a.AllocationMode
 			Case 0
 				rR = MathHelper.AbsValue(X(7, kH))
 				If rR < 1 Then
@@ -29,7 +29,7 @@ Partial Module GroupSequentialReport2
 				End If
 				qR = Math.Abs(MathHelper.AbsValue(rR * X(8, kH)))
 			Case 2
-				If a.ResponseInputType = 6 Then
+				If a.SolveFor = 6 Then
 					' Here rR is a percentage of X7 and qR is the rest: X7 200 and X8 30 give 60
 					' and 140.
 					rR = Math.Abs(MathHelper.AbsValue(MathHelper.AbsValue(X(7, kH)) * X(8, kH) / 100))

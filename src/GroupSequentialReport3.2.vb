@@ -9,7 +9,7 @@ Partial Module GroupSequentialReport3
     Private Sub ComputeInterimValues(ByRef resultCode As Integer, ByRef errorCode As Integer, ByRef stageIndex As Integer, ByRef lowerBound As Double, ByRef upperBound As Double, ByRef row1Value As Double, ByRef row2Value As Double, ByRef unusedValue1 As Double, ByRef unusedValue2 As Double, ByRef row3Value As Double, ByRef row4Value As Double, ByRef events1 As Double, ByRef events2 As Double, ByRef inputTable(,) As Double, ByRef complement As Double, ByRef settings As PanelObjects.SettingsSetQ)
         resultCode = 0 : errorCode = 0
         row1Value = inputTable(1, stageIndex) : row2Value = inputTable(2, stageIndex) : row3Value = inputTable(3, stageIndex) : row4Value = inputTable(4, stageIndex)
-        Select Case settings.OutcomeType
+        Select Case settings.VW1
             Case 0 'exact number of events
                 events1 = CDbl(MathHelper.AbsValue(inputTable(5, stageIndex)))
                 If events1 < 1.0# Then events1 = 1.0#
@@ -19,7 +19,7 @@ Partial Module GroupSequentialReport3
                 If events1 < 1.0# Then events1 = 1.0#
                 events2 = Math.Abs(CDbl(MathHelper.AbsValue(events1 * inputTable(6, stageIndex))))
             Case 2 'hazard ratio
-                If settings.HazardInputMode = 4 Then
+                If settings.SolveFor = 4 Then
                     ' inputTable(5) is the total event count and inputTable(6) a percentage of it.
                     ' For example, 200 events at 40 gives events1 = 80 and events2 = 120.
                     events1 = Math.Abs(CDbl(MathHelper.AbsValue(MathHelper.AbsValue(inputTable(5, stageIndex)) * inputTable(6, stageIndex) / 100)))

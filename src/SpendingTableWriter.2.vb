@@ -12,7 +12,7 @@ Partial Module SpendingTableWriter
             sigma2 = inputValues(4, column)
         End If
         alpha = inputValues(5, column) : beta = inputValues(6, column)
-        Select Case settings.SampleSizeInputMode
+        Select Case settings.UseRatio
             Case 0
                 n1 = MathHelper.AbsValue(inputValues(7, column))
                 If n1 < 1.0# Then n1 = 1.0#
