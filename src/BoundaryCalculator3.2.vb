@@ -18,7 +18,7 @@ Partial Module BoundaryCalculator3
         maxFollow = settings(4, column) 'Max Follow
 
         'If the information level isnt being spent proportional to the Actual Information then doing the plan that is affordable is done else it is done proportional to the actual.
-        Select Case options.InfoSpendingMode
+        Select Case options.NumTTests
             Case 0
                 'infoSoFar = Info so far.
                 infoSoFar = MathHelper.AbsValue(settings(5, column)) 'Info so far
@@ -34,7 +34,7 @@ Partial Module BoundaryCalculator3
                 'sampleSizeSoFar = SS so far
                 sampleSizeSoFar = Math.Abs(MathHelper.AbsValue(infoSoFar * settings(6, column))) 'Sample Size So Far
             Case 2
-                If options.EndpointType = 4 Then
+                If options.NumOfGroups = 4 Then
                     'infoSoFar = X count to so far
                     infoSoFar = Math.Abs(MathHelper.AbsValue(MathHelper.AbsValue(settings(5, column)) * settings(6, column) / 100)) 'X count So Far
                     If infoSoFar < 1 Then infoSoFar = 1

@@ -11,7 +11,7 @@ Partial Module BoundaryCalculator6
         value3 = inputs(3, column)
         beta = inputs(4, column)
 
-        Select Case [options].AlternativeType
+        Select Case [options].UseR
             Case 0 ' Mean Type To mean change 
                 controlMean = MathHelper.AbsValue(inputs(5, column))
                 If controlMean < 1 Then
@@ -27,7 +27,7 @@ Partial Module BoundaryCalculator6
                 difference = Abs(MathHelper.AbsValue(controlMean * inputs(6, column)))
 
             Case 2 ' Relative to control alternative
-                If [options].AlternativeInputType = 4 Then
+                If [options].SolveFor = 4 Then
                     ' The control mean becomes ctrl * input/100, floored at 1; e.g. 40 and 150
                     ' give 60, difference |40 - 60| = 20.
                     controlMean = Abs(MathHelper.AbsValue(MathHelper.AbsValue(inputs(5, column)) * inputs(6, column) / 100)) ' max(1,[ctrl]*[variance]/100), alt = max(1,[ctrl])-max(1,[variance]/100*[ctrl])

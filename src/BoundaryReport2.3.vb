@@ -43,7 +43,7 @@ Partial Module BoundaryReport2
 
 		standardDeviation = parms(5, itemNo)
 		nuisance = parms(6, itemNo)
-		Select Case settings.SampleSizeInputType
+		Select Case settings.InputRatio
 
 			Case 0
 
@@ -71,7 +71,7 @@ Partial Module BoundaryReport2
 				arg2 = Abs(MathHelper.AbsValue(arg1 * parms(8, itemNo)))
 
 			Case 2
-				If settings.SampleSizeChangeType = 6 Then
+				If settings.SolveFor = 6 Then
 
 					' percent change
 					arg1 = Abs(MathHelper.AbsValue(MathHelper.AbsValue(parms(7, itemNo)) * parms(8, itemNo) / 100.0))

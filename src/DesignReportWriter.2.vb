@@ -16,7 +16,7 @@ Partial Module DesignReportWriter
         End If
         value5 = values(5, column)
         beta = values(6, column)
-        Select Case settings.SampleSizeInputType
+        Select Case settings.GroupAllocation
             Case 0
                 n1 = MathHelper.AbsValue(values(7, column))
                 If n1 < 1# Then n1 = 1#
@@ -27,7 +27,7 @@ Partial Module DesignReportWriter
                 ' Row 8 is the ratio of n2 to n1.
                 n2 = System.Math.Abs(MathHelper.AbsValue(n1 * values(8, column)))
             Case 2
-                If settings.SolveForOption = 6 Then
+                If settings.SolveFor = 6 Then
                     ' Row 7 is the total and row 8 is group 1's percentage. For example, 200 at
                     ' 40% gives n1 80 and n2 120.
                     n1 = System.Math.Abs(MathHelper.AbsValue(MathHelper.AbsValue(values(7, column)) * values(8, column) / 100#))

@@ -130,6 +130,9 @@ Module GSDesignEngine
                 Next
                 .InfoPropsAct(n) = 1.0
             End If
+            ' The looks' times, as the time plot reads them: the information fractions, unless a
+            ' survival entry spreads the looks over the study time.
+            .TimeVal = CType(.InfoPropsAct.Clone(), Double())
         End With
     End Sub
 
