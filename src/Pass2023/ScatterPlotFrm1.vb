@@ -75,7 +75,7 @@ Namespace Global.Pass2023
                               End Sub)
             AddEdit("Lines", Sub(b)
                                  Dim lines As LineGroupsStructure = Plot.ConnLine.Line, ends As LineAddEndsType = Plot.ConnLine.LineAddEnds
-                                 ArrowRenderer.EditLineFormat(b.Text, lines, ends, Plot.Symbols, 1)
+                                 ArrowRenderer.EditLineFormat(b.Text, lines, ends, Plot.Symbols, FirstGroup)
                                  TakeBack = Sub()
                                                 If AddEndsMode Then Plot.ConnLine.LineAddEnds = LineAddEnds Else Plot.ConnLine.Line = LineGroups
                                             End Sub
@@ -98,9 +98,10 @@ Namespace Global.Pass2023
                                 PlotRenderer.ApplyLineGroupsToFrame(True, FormId, lines)
                             End Sub, True)
             AddEdit("Symbol", Sub(b)
-                                  Dim edited As SymbolStructure = Plot.Symbols.Group(1)
-                                  PlotRenderer.EditSymbol(edited, b.Text, 1, True)
-                                  TakeBack = Sub() Plot.Symbols.Group(1) = Symbol
+                                  Dim g As Integer = FirstGroup
+                                  Dim edited As SymbolStructure = Plot.Symbols.Group(g)
+                                  PlotRenderer.EditSymbol(edited, b.Text, g, True)
+                                  TakeBack = Sub() Plot.Symbols.Group(g) = Symbol
                                   PlotRenderer.ApplySymbol(True, FormId, edited)
                               End Sub)
             AddEdit("Fill", Sub(b)
@@ -111,6 +112,13 @@ Namespace Global.Pass2023
                             End Sub, True)
             AddEdit("Show", Sub(b) PlotRenderer.ShowMetaDisplay(PlotInput.SPL))
         End Sub
+
+        ''' <summary>The lowest group that has points: the one the line and symbol dialogs edit.</summary>
+        Private ReadOnly Property FirstGroup As Integer
+            Get
+                Return Math.Max(1, PlotInput.XYData.Where(Function(p) p.Group > 0).Select(Function(p) p.Group).DefaultIfEmpty(1).Min())
+            End Get
+        End Property
 
         Protected Overrides Sub OnFormClosing(e As FormClosingEventArgs)
             MyBase.OnFormClosing(e)
