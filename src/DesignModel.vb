@@ -231,7 +231,8 @@ Module DesignModel
         Dim CLAlphaStr As String
         Dim AlphaAssumptions As Double
         Dim Alpha As Double
-        Dim Corr As Double
+        ''' <summary>Null (Globals.NullValue) until both measurements have spread.</summary>
+        Dim Corr As Object
         Dim NumSubjects As Integer
         Dim NumMeasurements As Integer
         Dim NumRows As Integer
