@@ -204,7 +204,8 @@ Partial Module ArgumentBridge
 				Width = Width / 4
 			End If
 		Else
-			Dim img As Metafile = New Metafile(M.WmfName)
+			' Read as any image: a plot file holds a PNG image under Mono, which records no metafiles.
+			Dim img As System.Drawing.Image = System.Drawing.Image.FromFile(M.WmfName)
 
 			Height = DataFileUtils.UnscaleXFromDevice(img.Height)
 			Width = DataFileUtils.UnscaleXFromDevice(img.Width)
