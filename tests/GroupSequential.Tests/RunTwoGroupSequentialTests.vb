@@ -37,11 +37,9 @@ Public Class RunTwoGroupSequentialTests
     ''' </summary>
     <Fact>
     Public Sub TwoSidedSpendingBoundariesOfTheTypedDesign()
-        ' The precision options (Options window); fresh settings hold hidden defaults.
-        Globals.ToleranceExponent = -12
-        Globals.Tolerance = Math.Pow(10.0, Globals.ToleranceExponent)
-        Globals.MaxIterations = 500
         Dim frm = Program.Open(720)
+        ' The precision options (Options window); fresh settings hold hidden defaults.
+        Program.SetOptions(frm, -12, 500)
         frm.Textbox1(1054).Text = "5"
         For Each fn In {1, 2}
             frm.FieldLines(1085).Values2(0) = fn
