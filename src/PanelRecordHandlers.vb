@@ -9,14 +9,17 @@ Imports Pass2023
 ''' <summary>The fields every group-sequential run entry reads, numbered alike in every procedure.</summary>
 Module GroupSequentialLayout
     ''' <summary>
-    ''' Builds the shared fields on O into lines (sized by the caller to at least 1382): the
-    ''' design, sizes, report and plot fields below 1000 as screen 139 builds them, the random
+    ''' Sets the title and the field count (1382), sizes lines and builds the shared fields on O:
+    ''' the design, sizes, report and plot fields below 1000 as screen 139 builds them, the random
     ''' seed (40), the largest N searched (1045) and the design block that GSDesignEngine.GSReadDesign
     ''' reads (looks 1054, design 1041, hypotheses 1064/1065, spending of each bound, report options,
     ''' decimals 1152 to 1161), with the plot flags 1109, 1163, 1166 and their plot buttons.
     ''' </summary>
-    Public Sub AddGroupSequentialFields(ByRef lines() As String, ByRef O As PanelBuilder.PanelContext)
+    Public Sub AddGroupSequentialFields(ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef O As PanelBuilder.PanelContext)
         Dim sItems As String
+        title = StringTable.GetResourceString(1000749)
+        itemCount = 1382
+        ReDim lines(itemCount)
         O.AddPanel(150, 270, -2, True)
         sItems = StringTable.GetResourceString(948323) & StringTable.GetResourceString(39637) & StringTable.GetResourceString(948354) & StringTable.GetResourceString(39637) & StringTable.GetResourceString(948385) & StringTable.GetResourceString(39637) & StringTable.GetResourceString(948426) & StringTable.GetResourceString(39637) & StringTable.GetResourceString(965688)
         ' Index 1 of the solve-for list: the entries search N (index 0 computes power).
@@ -138,137 +141,13 @@ Module GroupSequentialLayout
         lines(153) = O.BuildControl(Enums._ButtonType.ComboBox2, StringTable.GetResourceString(1002621), StringTable.GetResourceString(1002644))
         lines(154) = O.BuildControl(Enums._ButtonType.ComboBox2, StringTable.GetResourceString(1002655), StringTable.GetResourceString(1002678))
     End Sub
-End Module
 
-''' <summary>Procedures 92, 93, 94, 95, 96, 97, 98, 99, 119, 120, 121, 123, 441, 442, 151, 152.</summary>
-Module PanelRecordHandler92
-    Public Sub c3906261323e9dd4f5c04bd392f9a852a(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        ' Field set F1: the shared fields alone.
-        title = StringTable.GetResourceString(1000749)
-        itemCount = 1382
-        ReDim lines(itemCount)
-        GroupSequentialLayout.AddGroupSequentialFields(lines, context)
-    End Sub
-End Module
-
-''' <summary>Procedures 100, 101, 102, 103, 104, 105, 106, 107, 108, 520, 521, 522, 523, 524, 525, 526, 527, 528, 529, 530, 531, 532, 533, 553, 554, 555, 575, 578, 582.</summary>
-Module PanelRecordHandler100
-    Public Sub c63a5a84aab87f4eac86beadedc606ed2(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        ' Field set F2: a sixth value list (1329) and its title (1330).
-        title = StringTable.GetResourceString(1000749)
-        itemCount = 1382
-        ReDim lines(itemCount)
-        GroupSequentialLayout.AddGroupSequentialFields(lines, context)
-        context.AddPanel(150, 270)
-        lines(1329) = context.AddRangeField(Enums._RangeType.Unbounded, "", "1", 0, 0)
-        lines(1330) = context.BuildControl(Enums._ButtonType.ComboBox2, "", "")
-    End Sub
-End Module
-
-''' <summary>Procedures 550, 618, 625, 626, 627, 628, 629, 659.</summary>
-Module PanelRecordHandler550
-    Public Sub cdcbfaf12a75b3ce3b619335db9faaf60(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        ' Field set F3: standard deviations (10) with their decimals (309, 312).
-        title = StringTable.GetResourceString(1000749)
-        itemCount = 1382
-        ReDim lines(itemCount)
-        GroupSequentialLayout.AddGroupSequentialFields(lines, context)
-        context.AddPanel(150, 270)
-        lines(10) = context.AddRangeField(Enums._RangeType.StdDevRange, StringTable.GetResourceString(877691), "1", 308, 1062)
-        lines(309) = context.AddListItem(StringTable.GetResourceString(202501), 5, 3361, 2331, 0, 0, 0)
-        lines(312) = context.AddListOption(StringTable.GetResourceString(202501), 5, 3361, 2332, 0, 0, 0)
-    End Sub
-End Module
-
-''' <summary>Procedures 660, 661, 662, 663.</summary>
-Module PanelRecordHandler660
-    Public Sub cbd12c5c7ef91a8de8d94a687f80c6d14(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        ' Field set F4: F3 and a seventh value list (1324) with its title (1325).
-        title = StringTable.GetResourceString(1000749)
-        itemCount = 1382
-        ReDim lines(itemCount)
-        GroupSequentialLayout.AddGroupSequentialFields(lines, context)
-        context.AddPanel(150, 270)
-        lines(10) = context.AddRangeField(Enums._RangeType.StdDevRange, StringTable.GetResourceString(877691), "1", 308, 1062)
-        lines(309) = context.AddListItem(StringTable.GetResourceString(202501), 5, 3361, 2331, 0, 0, 0)
-        lines(312) = context.AddListOption(StringTable.GetResourceString(202501), 5, 3361, 2332, 0, 0, 0)
-        lines(1324) = context.AddRangeField(Enums._RangeType.Unbounded, "", "1", 0, 0)
-        lines(1325) = context.BuildControl(Enums._ButtonType.ComboBox2, "", "")
-    End Sub
-End Module
-
-''' <summary>Procedures 664, 665, 726, 730.</summary>
-Module PanelRecordHandler664
-    Public Sub cd8d4ae8e7ac61d40a394434064a73c1c(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        ' Field set F5: reference and alternative values (1004, 1112), 1010, 1105 and two lists (1330, 1331).
-        title = StringTable.GetResourceString(1000749)
-        itemCount = 1382
-        ReDim lines(itemCount)
-        GroupSequentialLayout.AddGroupSequentialFields(lines, context)
-        context.AddPanel(150, 270)
-        lines(1004) = context.AddRangeField(Enums._RangeType.GT0, "", "1", 0, 0)
-        lines(1112) = context.AddRangeField(Enums._RangeType.GT0, "", "2", 0, 0)
-        lines(1010) = context.AddRangeField(Enums._RangeType.GE0, "", "1", 0, 0)
-        lines(1105) = context.AddRangeField(Enums._RangeType.GT0, "", "0.5", 0, 0)
-        lines(1330) = context.AddComboBox(Enums._ButtonType.ListBox2, "", "0", 0, 0)
-        lines(1331) = context.AddComboBox(Enums._ButtonType.ListBox2, "", "0", 0, 0)
-    End Sub
-End Module
-
-''' <summary>Procedures 670, 672, 673, 674, 675, 676, 677.</summary>
-Module PanelRecordHandler670
-    Public Sub c78d7d2742310f8722cdc5bf445f97feb(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
-        ' Field set F6: F5, an upper value (1118) and a sixth value list (1381) with its title (1382).
-        title = StringTable.GetResourceString(1000749)
-        itemCount = 1382
-        ReDim lines(itemCount)
-        GroupSequentialLayout.AddGroupSequentialFields(lines, context)
-        context.AddPanel(150, 270)
-        lines(1004) = context.AddRangeField(Enums._RangeType.GT0, "", "1", 0, 0)
-        lines(1112) = context.AddRangeField(Enums._RangeType.GT0, "", "2", 0, 0)
-        lines(1010) = context.AddRangeField(Enums._RangeType.GE0, "", "1", 0, 0)
-        lines(1105) = context.AddRangeField(Enums._RangeType.GT0, "", "0.5", 0, 0)
-        lines(1330) = context.AddComboBox(Enums._ButtonType.ListBox2, "", "0", 0, 0)
-        lines(1331) = context.AddComboBox(Enums._ButtonType.ListBox2, "", "0", 0, 0)
-        lines(1118) = context.AddRangeField(Enums._RangeType.GT0, "", "2", 0, 0)
-        lines(1381) = context.AddRangeField(Enums._RangeType.Unbounded, "", "1", 0, 0)
-        lines(1382) = context.BuildControl(Enums._ButtonType.ComboBox2, "", "")
-    End Sub
-End Module
-
-''' <summary>The fields of the two-group procedures (field sets T1 to T8) besides the shared ones.</summary>
-Module TwoGroupSequentialLayout
-    ''' <summary>
-    ''' Builds the shared fields and the two-group sizes (block B2 of screen 139): for power, 313
-    ''' chooses how the sizes are entered (index 1: N1 317 and N2 117); for the N search, 323
-    ''' chooses the size searched (index 3: N1, with N2 = R * N1 and R in 322). sd adds the standard
-    ''' deviations (10, 11) and their decimals (309, 312).
-    ''' </summary>
-    Public Sub AddTwoGroupFields(ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef O As PanelBuilder.PanelContext, ByVal sd As Boolean)
-        title = StringTable.GetResourceString(1000749)
-        itemCount = 1382
-        ReDim lines(itemCount)
-        GroupSequentialLayout.AddGroupSequentialFields(lines, O)
-        O.AddPanel(150, 270)
-        lines(313) = O.AddComboBox(Enums._ButtonType.ListBox2, StringTable.GetResourceString(841909), "1", 0, 0)
-        lines(6) = O.AddRangeField(Enums._RangeType.NGroup, StringTable.GetResourceString(841969), "100", 1794, 3282)
-        lines(117) = O.AddRangeField(Enums._RangeType.NGroup, StringTable.GetResourceString(842021), "100", 1794, 3284)
-        lines(118) = O.AddRangeField(Enums._RangeType.Ratio_Alloc, StringTable.GetResourceString(842028), "1", 1795, 3283)
-        lines(329) = O.AddRangeField(Enums._RangeType.N_GE3, StringTable.GetResourceString(842033), "200", 1794, 3288)
-        lines(330) = O.AddRangeField(Enums._RangeType.Percent, StringTable.GetResourceString(842078), "50", 1877, 3289)
-        lines(323) = O.AddComboBox(Enums._ButtonType.ListBox2, StringTable.GetResourceString(920177), "3", 0, 0)
-        lines(320) = O.AddRangeField(Enums._RangeType.NGroup, StringTable.GetResourceString(842014), "100", 1794, 1064)
-        lines(321) = O.AddRangeField(Enums._RangeType.NGroup, StringTable.GetResourceString(842021), "100", 1794, 3284)
-        lines(322) = O.AddRangeField(Enums._RangeType.Ratio_Alloc, StringTable.GetResourceString(842028), "1", 1795, 3285)
-        lines(328) = O.AddRangeField(Enums._RangeType.Percent, StringTable.GetResourceString(842078), "50", 1877, 3287)
-        lines(337) = O.BuildControl(Enums._ButtonType.ComboBox2, StringTable.GetResourceString(846644), StringTable.GetResourceString(842028))
-        lines(338) = O.BuildControl(Enums._ButtonType.ComboBox2, StringTable.GetResourceString(846667), StringTable.GetResourceString(846694))
-        If sd Then
-            lines(10) = O.AddRangeField(Enums._RangeType.StdDevRange, StringTable.GetResourceString(877691), "1", 308, 1062)
-            lines(11) = O.AddRangeField(Enums._RangeType.SD_S1, StringTable.GetResourceString(877819), "1", 575, 15)
-            lines(309) = O.AddListItem(StringTable.GetResourceString(202501), 5, 3361, 2331, 0, 0, 0)
-            lines(312) = O.AddListOption(StringTable.GetResourceString(202501), 5, 3361, 2332, 0, 0, 0)
-        End If
+    ''' <summary>The standard deviation of group 1 (10), of group 2 (11) where there is one, and their decimals (309, 312).</summary>
+    Public Sub AddStandardDeviations(ByRef lines() As String, ByRef O As PanelBuilder.PanelContext, ByVal secondGroup As Boolean)
+        lines(10) = O.AddRangeField(Enums._RangeType.StdDevRange, StringTable.GetResourceString(877691), "1", 308, 1062)
+        If secondGroup Then lines(11) = O.AddRangeField(Enums._RangeType.SD_S1, StringTable.GetResourceString(877819), "1", 575, 15)
+        lines(309) = O.AddListItem(StringTable.GetResourceString(202501), 5, 3361, 2331, 0, 0, 0)
+        lines(312) = O.AddListOption(StringTable.GetResourceString(202501), 5, 3361, 2332, 0, 0, 0)
     End Sub
 
     ''' <summary>A value list (the margin or another design value) and its column title.</summary>
@@ -293,6 +172,94 @@ Module TwoGroupSequentialLayout
     End Sub
 End Module
 
+''' <summary>Procedures 92, 93, 94, 95, 96, 97, 98, 99, 119, 120, 121, 123, 441, 442, 151, 152.</summary>
+Module PanelRecordHandler92
+    Public Sub c3906261323e9dd4f5c04bd392f9a852a(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+        ' Field set F1: the shared fields alone.
+        GroupSequentialLayout.AddGroupSequentialFields(title, itemCount, lines, context)
+    End Sub
+End Module
+
+''' <summary>Procedures 100, 101, 102, 103, 104, 105, 106, 107, 108, 520, 521, 522, 523, 524, 525, 526, 527, 528, 529, 530, 531, 532, 533, 553, 554, 555, 575, 578, 582.</summary>
+Module PanelRecordHandler100
+    Public Sub c63a5a84aab87f4eac86beadedc606ed2(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+        ' Field set F2: a sixth value list (1329) and its title (1330).
+        GroupSequentialLayout.AddGroupSequentialFields(title, itemCount, lines, context)
+        context.AddPanel(150, 270)
+        GroupSequentialLayout.AddValueList(lines, context, 1329, 1330, "1")
+    End Sub
+End Module
+
+''' <summary>Procedures 550, 618, 625, 626, 627, 628, 629, 659.</summary>
+Module PanelRecordHandler550
+    Public Sub cdcbfaf12a75b3ce3b619335db9faaf60(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+        ' Field set F3: standard deviations (10) with their decimals (309, 312).
+        GroupSequentialLayout.AddGroupSequentialFields(title, itemCount, lines, context)
+        context.AddPanel(150, 270)
+        GroupSequentialLayout.AddStandardDeviations(lines, context, False)
+    End Sub
+End Module
+
+''' <summary>Procedures 660, 661, 662, 663.</summary>
+Module PanelRecordHandler660
+    Public Sub cbd12c5c7ef91a8de8d94a687f80c6d14(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+        ' Field set F4: F3 and a seventh value list (1324) with its title (1325).
+        GroupSequentialLayout.AddGroupSequentialFields(title, itemCount, lines, context)
+        context.AddPanel(150, 270)
+        GroupSequentialLayout.AddStandardDeviations(lines, context, False)
+        GroupSequentialLayout.AddValueList(lines, context, 1324, 1325, "1")
+    End Sub
+End Module
+
+''' <summary>Procedures 664, 665, 726, 730.</summary>
+Module PanelRecordHandler664
+    Public Sub cd8d4ae8e7ac61d40a394434064a73c1c(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+        ' Field set F5: the survival fields, as the two-group survival sets read them.
+        GroupSequentialLayout.AddGroupSequentialFields(title, itemCount, lines, context)
+        context.AddPanel(150, 270)
+        GroupSequentialLayout.AddSurvivalFields(lines, context)
+    End Sub
+End Module
+
+''' <summary>Procedures 670, 672, 673, 674, 675, 676, 677.</summary>
+Module PanelRecordHandler670
+    Public Sub c78d7d2742310f8722cdc5bf445f97feb(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+        ' Field set F6: F5 and a sixth value list (1381) with its title (1382).
+        GroupSequentialLayout.AddGroupSequentialFields(title, itemCount, lines, context)
+        context.AddPanel(150, 270)
+        GroupSequentialLayout.AddSurvivalFields(lines, context)
+        GroupSequentialLayout.AddValueList(lines, context, 1381, 1382, "1")
+    End Sub
+End Module
+
+''' <summary>The fields of the two-group procedures (field sets T1 to T8) besides the shared ones.</summary>
+Module TwoGroupSequentialLayout
+    ''' <summary>
+    ''' Builds the shared fields and the two-group sizes (block B2 of screen 139): for power, 313
+    ''' chooses how the sizes are entered (index 1: N1 317 and N2 117); for the N search, 323
+    ''' chooses the size searched (index 3: N1, with N2 = R * N1 and R in 322). sd adds the standard
+    ''' deviations (10, 11) and their decimals (309, 312).
+    ''' </summary>
+    Public Sub AddTwoGroupFields(ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef O As PanelBuilder.PanelContext, ByVal sd As Boolean)
+        GroupSequentialLayout.AddGroupSequentialFields(title, itemCount, lines, O)
+        O.AddPanel(150, 270)
+        lines(313) = O.AddComboBox(Enums._ButtonType.ListBox2, StringTable.GetResourceString(841909), "1", 0, 0)
+        lines(6) = O.AddRangeField(Enums._RangeType.NGroup, StringTable.GetResourceString(841969), "100", 1794, 3282)
+        lines(117) = O.AddRangeField(Enums._RangeType.NGroup, StringTable.GetResourceString(842021), "100", 1794, 3284)
+        lines(118) = O.AddRangeField(Enums._RangeType.Ratio_Alloc, StringTable.GetResourceString(842028), "1", 1795, 3283)
+        lines(329) = O.AddRangeField(Enums._RangeType.N_GE3, StringTable.GetResourceString(842033), "200", 1794, 3288)
+        lines(330) = O.AddRangeField(Enums._RangeType.Percent, StringTable.GetResourceString(842078), "50", 1877, 3289)
+        lines(323) = O.AddComboBox(Enums._ButtonType.ListBox2, StringTable.GetResourceString(920177), "3", 0, 0)
+        lines(320) = O.AddRangeField(Enums._RangeType.NGroup, StringTable.GetResourceString(842014), "100", 1794, 1064)
+        lines(321) = O.AddRangeField(Enums._RangeType.NGroup, StringTable.GetResourceString(842021), "100", 1794, 3284)
+        lines(322) = O.AddRangeField(Enums._RangeType.Ratio_Alloc, StringTable.GetResourceString(842028), "1", 1795, 3285)
+        lines(328) = O.AddRangeField(Enums._RangeType.Percent, StringTable.GetResourceString(842078), "50", 1877, 3287)
+        lines(337) = O.BuildControl(Enums._ButtonType.ComboBox2, StringTable.GetResourceString(846644), StringTable.GetResourceString(842028))
+        lines(338) = O.BuildControl(Enums._ButtonType.ComboBox2, StringTable.GetResourceString(846667), StringTable.GetResourceString(846694))
+        If sd Then GroupSequentialLayout.AddStandardDeviations(lines, O, True)
+    End Sub
+End Module
+
 ''' <summary>Procedures 720, 721, 722, 723, 724, 725, 727, 728, 729, 732, 733, 734, 736, 737, 738, 740, 742, 743, 744, 746.</summary>
 Module PanelRecordHandler720
     Public Sub c1f2c71aa384198f743fb7b9de09397e7(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
@@ -306,7 +273,7 @@ Module PanelRecordHandler731
     Public Sub c7f1ed8f3c734b49a4d10ee95dcd23ee9(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set T2 (two proportions): T1 and a margin list (1329) with its title (1330).
         TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, False)
-        TwoGroupSequentialLayout.AddValueList(lines, context, 1329, 1330, "0")
+        GroupSequentialLayout.AddValueList(lines, context, 1329, 1330, "0")
     End Sub
 End Module
 
@@ -323,7 +290,7 @@ Module PanelRecordHandler770
     Public Sub c1a18df66678695fce4de957cf602fac2(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set T5: T4 and a margin list (1324) with its title (1325).
         TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, True)
-        TwoGroupSequentialLayout.AddValueList(lines, context, 1324, 1325, "0")
+        GroupSequentialLayout.AddValueList(lines, context, 1324, 1325, "0")
     End Sub
 End Module
 
@@ -332,7 +299,7 @@ Module PanelRecordHandler780
     Public Sub c91ab98a79c897c25634cda0a705269a5(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set T6: T4 and a margin list (1328) with its title (1329).
         TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, True)
-        TwoGroupSequentialLayout.AddValueList(lines, context, 1328, 1329, "0")
+        GroupSequentialLayout.AddValueList(lines, context, 1328, 1329, "0")
     End Sub
 End Module
 
@@ -341,8 +308,8 @@ Module PanelRecordHandler790
     Public Sub c207930307416e6b25b7b5e1a8afa3927(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set T7 (survival): T1, the survival fields and a margin list (1381) with its title (1382).
         TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, False)
-        TwoGroupSequentialLayout.AddSurvivalFields(lines, context)
-        TwoGroupSequentialLayout.AddValueList(lines, context, 1381, 1382, "0")
+        GroupSequentialLayout.AddSurvivalFields(lines, context)
+        GroupSequentialLayout.AddValueList(lines, context, 1381, 1382, "0")
     End Sub
 End Module
 
@@ -352,9 +319,9 @@ Module PanelRecordHandler800
         ' Field set T8 (survival): T1, the survival fields, the test type (1310) and the two values
         ' its type 11 reads (1379, 1380).
         TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, False)
-        TwoGroupSequentialLayout.AddSurvivalFields(lines, context)
+        GroupSequentialLayout.AddSurvivalFields(lines, context)
         lines(1310) = context.AddComboBox(Enums._ButtonType.ListBox2, "", "0", 0, 0)
-        TwoGroupSequentialLayout.AddValueList(lines, context, 1379, 1380, "0")
+        GroupSequentialLayout.AddValueList(lines, context, 1379, 1380, "0")
     End Sub
 End Module
 
@@ -363,7 +330,7 @@ Module PanelRecordHandler810
     Public Sub c31de51c2879de625feaa0b35137d30e7(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set T2 again, for the two-rate entries (the spare loader).
         TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, False)
-        TwoGroupSequentialLayout.AddValueList(lines, context, 1329, 1330, "0")
+        GroupSequentialLayout.AddValueList(lines, context, 1329, 1330, "0")
     End Sub
 End Module
 ' Run entries of procedure 511 for its two design states (PanelRouter.RoutePanelByState). The
