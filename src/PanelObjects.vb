@@ -3293,7 +3293,6 @@ Module PanelObjects
         Dim AlphaStr As String
         Dim AlphaString As String
         Dim Alt2DirectionType As Integer
-        Dim AlternativeType As Integer
         Dim AltFlag As Integer
         Dim AltHypo_In As String
         Dim AltHypothesisType2 As Integer
@@ -3438,7 +3437,6 @@ Module PanelObjects
         Dim DesignType As Integer
         Dim DetailReportCount As Integer
         Dim DetailRowLimit As Integer
-        Dim DifferenceInputType As Integer
         Dim DigBetas As Integer
         Dim Digits4Beta As Integer
         Dim Digits4Sig As Integer
@@ -3468,7 +3466,6 @@ Module PanelObjects
         Dim GraphType As Integer
         Dim GroupAllocation As Integer
         Dim GroupArray As PassChartType
-        Dim GroupSizeMode As Integer
         Dim HypothesisType As Integer
         Dim HypoType As Integer
         Dim iCov As Integer
@@ -3478,7 +3475,6 @@ Module PanelObjects
         Dim iDsValue2 As Integer
         Dim iLegendParm As Integer
         Dim IndexDecimals As Integer
-        Dim InfoSpendingMode As Integer
         Dim IniTestType As Integer
         Dim iNp As Integer
         Dim Input1Text As String
@@ -3565,7 +3561,6 @@ Module PanelObjects
         Dim NumTTests As Integer
         Dim OrigN1Val As Integer
         Dim OrigNVal As Integer
-        Dim OutcomeType As Integer
         Dim OutputDecimals As Integer
         Dim Param1Spec As String
         Dim Param1Str As String
@@ -3682,7 +3677,6 @@ Module PanelObjects
         Dim SampleRatio As Integer
         Dim SampleSizeCode As Integer
         Dim SampleSizeInputMode As Integer
-        Dim SampleSizeInputType As Integer
         Dim SampleSizeKind As Integer
         Dim SampleSizeMax As Integer
         Dim SampleSizeMode As Integer
@@ -3719,7 +3713,6 @@ Module PanelObjects
         Dim ShowSummaryStatements As Integer
         Dim ShowZFrom As Integer
         Dim Sides As Integer
-        Dim Sig1Rto As Integer
         Dim SigmaDecimals As Integer
         Dim Sim_Caption As Integer
         Dim SizeType As Integer
@@ -3755,7 +3748,6 @@ Module PanelObjects
         Dim TestType As Integer
         Dim TextFontSize As Integer
         Dim TimeDecimals As Integer
-        Dim TimeInputType As Integer
         Dim TNum As String
         Dim TobitBf As Integer
         Dim Top As Integer
@@ -3814,17 +3806,8 @@ Module PanelObjects
         Dim YAxisParm As Integer
         Dim YType As Integer
         Dim ZAxisParm As Integer
-        Dim AlternativeInputType As Integer
         Dim CalculationMode As Integer
         Dim DesignKind As Integer
-        Dim EndpointType As Integer
-        Dim EventsInputType As Integer
-        Dim GroupSizeInput As Integer
-        Dim HazardInputMode As Integer
-        Dim ResponseInputType As Integer
-        Dim SampleSizeChangeType As Integer
-        Dim SampleSizeOption As Integer
-        Dim SizeInputType As Integer
         Dim SolveForOption As Integer
         Dim TDFCorrection As Integer
     End Structure

@@ -34,6 +34,8 @@ Public Class OutputFrm
     Friend Menu_Alpha As New ToolStripMenuItem()
     Friend WithEvents Btn_Purchase As New ToolStripButton()
 
+    ''' <summary>The file types a report is opened from and saved to.</summary>
+    Private Const DocumentFilter As String = "RTF (*.rtf)|*.rtf|TXT (*.txt)|*.txt"
     Friend ReadOnly Kind As ActivityLog.OutputKind
     Friend ReadOnly FrameIndex As Integer
     Friend Document_Renamed As New OutputDocument()
@@ -176,7 +178,7 @@ Public Class OutputFrm
     ''' <summary>Loads a document (rich text, else plain text); an empty name asks for one.</summary>
     Friend Function FileOpen(ByVal fileName As String) As Boolean
         If fileName = "" Then
-            Using dlg As New OpenFileDialog() With {.Filter = "RTF (*.rtf)|*.rtf|TXT (*.txt)|*.txt", .InitialDirectory = Globals.LastFolder}
+            Using dlg As New OpenFileDialog() With {.Filter = DocumentFilter, .InitialDirectory = Globals.LastFolder}
                 If dlg.ShowDialog() <> DialogResult.OK Then Return False
                 fileName = dlg.FileName
             End Using
@@ -201,7 +203,7 @@ Public Class OutputFrm
     Friend Function FileSave() As Boolean
         Dim fileName As String = Document_Renamed.FileName
         If fileName = "" Then
-            Using dlg As New SaveFileDialog() With {.Filter = "RTF (*.rtf)|*.rtf|TXT (*.txt)|*.txt", .InitialDirectory = Globals.LastFolder}
+            Using dlg As New SaveFileDialog() With {.Filter = DocumentFilter, .InitialDirectory = Globals.LastFolder}
                 If dlg.ShowDialog() <> DialogResult.OK Then Return False
                 fileName = dlg.FileName
             End Using
