@@ -10,7 +10,7 @@ Namespace Global.Pass2023
 Public Class MainScreenFrm
     Inherits System.Windows.Forms.Form
 
-    Friend WithEvents ProcedureNumber As New NumericUpDown With {.Minimum = 0, .Maximum = 9999, .Location = New Point(12, 12), .Width = 80}
+    Friend WithEvents ProcedureNumber As New NumericUpDown With {.Minimum = 0, .Maximum = UBound(Globals.Procs), .Location = New Point(12, 12), .Width = 80}
     Friend WithEvents Btn_Open As New Button With {.Text = "Open", .Location = New Point(100, 10)}
 
     Public Sub New()

@@ -17,6 +17,7 @@ Public Class StartTests
         Assert.NotNull(Globals.MainOutputForm)
         Assert.NotNull(Globals.SecondaryOutputForm)
         Assert.Equal(Globals.ReportPrefix, Program.MainForm.Text)
+        Assert.Equal(CDec(UBound(Globals.Procs)), CType(Program.MainForm, Pass2023.MainScreenFrm).ProcedureNumber.Maximum)
     End Sub
 
     <Fact>
