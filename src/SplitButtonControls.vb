@@ -332,6 +332,19 @@ Namespace Global.SplitButtonControls
             Padding = Padding.Empty
             Items.Add(_host)
             AutoHidePopup = True
+            TakeKeys(content)
+        End Sub
+
+        ''' <summary>
+        ''' Mono offers a key typed in the content to the menus' shortcuts first, and their check casts
+        ''' the typing control's top-level control, this drop-down, to a Form, which ends the program;
+        ''' so the content's controls take every key as their own input.
+        ''' </summary>
+        Private Shared Sub TakeKeys(ByVal c As Control)
+            AddHandler c.PreviewKeyDown, Sub(s, e) e.IsInputKey = True
+            For Each child As Control In c.Controls
+                TakeKeys(child)
+            Next
         End Sub
 
         Public Property AutoHidePopup As Boolean
