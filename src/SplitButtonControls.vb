@@ -476,9 +476,9 @@ Namespace Global.SplitButtonControls
             Dim popup As New PopupHelper(gallery)
             popupHelper = popup
             AddHandler gallery.CellClicked, Sub(i As Integer)
-                                                popup.Close()
                                                 SelectedIndex = i - 1
                                                 RaiseEvent ButtonClicked(Me, EventArgs.Empty)
+                                                popup.Close()
                                             End Sub
             AddHandler gallery.CustomClicked, Sub()
                                                   popup.Close()
@@ -487,7 +487,6 @@ Namespace Global.SplitButtonControls
             AddHandler popup.Closed, Sub(s As Object, e As ToolStripDropDownClosedEventArgs)
                                          popupHelper = Nothing
                                          RaiseEvent DropDownClosed(Me, EventArgs.Empty)
-                                         popup.Dispose()
                                      End Sub
             popup.ShowPopup(Me)
         End Sub

@@ -35,6 +35,47 @@ Public Class StartLoaderTests
         Assert.Equal(1, Globals.AddPageBreakBetweenScenarios)
     End Sub
 
+    ''' <summary>
+    ''' Procedure 861, Options: in the popup, highlighting on and a click on the blue cell of its
+    ''' colour drop-down. The popup closes with the drop-down, keeping the colour, which the next start
+    ''' reads back; the next click (on File, Save's dialog) passes the program's message loop, which
+    ''' still holds the closed drop-down.
+    ''' </summary>
+    <Fact>
+    Public Sub ColourPickedInTheSettingsPopupComesBackAtTheNextStart()
+        Dim frm = Program.Open(861)
+        frm.Btn_Options.PerformClick()
+        Dim popup = CType(CType(frm.popupHelper.Items(0), ToolStripControlHost).Control, Pass2023.ToolbarPopupFrm)
+        popup.CheckBox_HighlightSolveFor.Checked = True
+        popup.Btn_HighlightSolveForColor.ShowDropDown()
+        Dim gallery = CType(popup.Btn_HighlightSolveForColor.popupHelper.Items(0), ToolStripControlHost).Control
+        ' The fifth cell of the first row, under the label: blue.
+        GetType(Control).GetMethod("OnMouseUp", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(gallery, {New MouseEventArgs(MouseButtons.Left, 1, 127, 33, 0)})
+        Assert.True(popup.IsDisposed)
+
+        ' Mono's message loop hands a mouse press (WM_LBUTTONDOWN) to the last drop-down shown; the
+        ' click is posted to the dialog as the user's next one.
+        Dim xplat = GetType(Control).Assembly.GetType("System.Windows.Forms.XplatUI"), msg = GetType(Control).Assembly.GetType("System.Windows.Forms.Msg")
+        Dim post = xplat.GetMethod("PostMessage", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic, Nothing, {GetType(IntPtr), msg, GetType(IntPtr), GetType(IntPtr)}, Nothing)
+        Dim clicked = False
+        Program.Answer = Function(f)
+                             If clicked Then Return False
+                             clicked = True
+                             post.Invoke(Nothing, {f.Handle, [Enum].ToObject(msg, &H201), IntPtr.Zero, IntPtr.Zero})
+                             post.Invoke(Nothing, {f.Handle, [Enum].ToObject(msg, &H202), IntPtr.Zero, IntPtr.Zero})
+                             Return True
+                         End Function
+        Try
+            frm.Menu_Save.PerformClick()
+        Finally
+            Program.Answer = Nothing
+        End Try
+        Assert.True(clicked)
+
+        Call New Restart().Start()
+        Assert.Equal(Color.Blue.ToArgb, Globals.SolveForTextColor)
+    End Sub
+
     Private Function LastCheck() As String
         Return ActivityLog.ReadSetting(ActivityLog.LogLevel.Main, Globals.CheckForUpdates, "LastCheck", "")
     End Function
