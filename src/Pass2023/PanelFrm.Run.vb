@@ -32,6 +32,8 @@ Partial Public Class PanelFrm
         IsRunning = True
         Try
             If Not ProcedureRuns.RunEntry(ProcIdNum, FieldLines, Me) Then MsgBox(Text, MsgBoxStyle.Information, Menu_Run.Text)
+            ' An entry that refuses a typed value after ResetDocument returns without EnableEditing.
+            If Not Globals.SecondaryOutputForm.Enabled Then ArgumentBridge.EnableEditing(True)
         Catch ex As Exception
             ArgumentBridge.EnableEditing(True)
             MsgBox(ex.Message, MsgBoxStyle.Exclamation, Text)

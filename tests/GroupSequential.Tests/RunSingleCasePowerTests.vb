@@ -35,5 +35,10 @@ Public Class RunSingleCasePowerTests
         Dim sep = StringTable.GetResourceString(102516)
         Dim row = String.Join(sep, {"0.80000", "0.80239", "32", "1", "2", "4", "0.50000", "0.20000", "0.50000", "0.05000"})
         Assert.Contains(written, Function(t) t.Contains(row))
+
+        ' Alpha 1.5 is refused with a message after the report window was cleared and disabled.
+        frm.Textbox1(8).Text = "1.5"
+        frm.RunProcedure()
+        Assert.True(Globals.SecondaryOutputForm.Enabled)
     End Sub
 End Class
