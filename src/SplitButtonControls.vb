@@ -494,8 +494,9 @@ Namespace Global.SplitButtonControls
                                                 popup.Close()
                                             End Sub
             AddHandler gallery.CustomClicked, Sub()
-                                                  popup.Close()
+                                                  popup.AutoHidePopup = False
                                                   RaiseEvent CustomButtonClicked(Me, EventArgs.Empty)
+                                                  popup.Close()
                                               End Sub
             AddHandler popup.Closed, Sub(s As Object, e As ToolStripDropDownClosedEventArgs)
                                          popupHelper = Nothing
