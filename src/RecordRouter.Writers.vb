@@ -3,41 +3,18 @@
 ''' the standard column labels, as LabelBuilder gives them (classes, so WriteReport stays
 ''' qualified).
 ''' </summary>
-Friend NotInheritable Class ReportWriterB
+Friend Class ReportWriterB
     Public Shared Sub WriteReport(ByRef procedureId As Integer, ByRef labels As String())
         LabelBuilder.BuildLabels(procedureId, labels)
     End Sub
 End Class
 
-Friend NotInheritable Class ReportWriterD
-    Public Shared Sub WriteReport(ByRef procedureId As Integer, ByRef labels As String())
-        LabelBuilder.BuildLabels(procedureId, labels)
-    End Sub
-End Class
-
-Friend NotInheritable Class ReportWriterE
-    Public Shared Sub WriteReport(ByRef procedureId As Integer, ByRef labels As String())
-        LabelBuilder.BuildLabels(procedureId, labels)
-    End Sub
-End Class
-
-Friend NotInheritable Class ReportWriterF
-    Public Shared Sub WriteReport(ByRef procedureId As Integer, ByRef labels As String())
-        LabelBuilder.BuildLabels(procedureId, labels)
-    End Sub
-End Class
-
-Friend NotInheritable Class ReportWriterG
-    Public Shared Sub WriteReport(ByRef procedureId As Integer, ByRef labels As String())
-        LabelBuilder.BuildLabels(procedureId, labels)
-    End Sub
-End Class
-
-Friend NotInheritable Class ReportWriterH
-    Public Shared Sub WriteReport(ByRef procedureId As Integer, ByRef labels As String())
-        LabelBuilder.BuildLabels(procedureId, labels)
-    End Sub
-End Class
+' The other families' writers give the same labels: they take WriteReport from ReportWriterB.
+Friend NotInheritable Class ReportWriterD : Inherits ReportWriterB : End Class
+Friend NotInheritable Class ReportWriterE : Inherits ReportWriterB : End Class
+Friend NotInheritable Class ReportWriterF : Inherits ReportWriterB : End Class
+Friend NotInheritable Class ReportWriterG : Inherits ReportWriterB : End Class
+Friend NotInheritable Class ReportWriterH : Inherits ReportWriterB : End Class
 
 ''' <summary>Gives a procedure that no branch of RecordRouter labelled the standard labels, which the reports read.</summary>
 Friend NotInheritable Class ReportFinalizer
