@@ -368,13 +368,11 @@ Module DesignModel
             Case 0
                 If fn.FuncParm = 0 Then Return alpha * t
                 Return alpha * (1 - Math.Exp(-fn.FuncParm * t)) / (1 - Math.Exp(-fn.FuncParm))
-            Case 1
-                Dim z As Double = DistributionFunctions.InverseNormalNewtonRefined(1 - alpha / 2) / Math.Sqrt(t)
-                Return 2 * (1 - DistributionFunctions.NormalCdf2(z))
-            Case 2 : Return alpha * Math.Log(1 + (Math.E - 1) * t)
-            Case 3 : Return alpha * t
-            Case 4 : Return alpha * t ^ 1.5
-            Case 5 : Return alpha * t * t
+            Case 1 To 5
+                ' The one-sided spending of BoundaryCalculator's types 1 to 5 at the single time t.
+                Dim cum(1), inc(1) As Double
+                BoundaryCalculator.ComputeDefaultRates(fn.FuncID, 1, alpha, 1.0, New Double() {0.0, t}, cum, inc, 0.0)
+                Return cum(1)
             Case 6 : Return alpha * t ^ fn.FuncParm
             Case 7
                 If fn.UserSpent Is Nothing OrElse k > fn.UserSpent.GetUpperBound(0) Then Return alpha * t

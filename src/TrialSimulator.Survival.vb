@@ -13,14 +13,14 @@ Partial Module TrialSimulator
         Dim e, switchTime, eventTime, lossTime As Double
         For i As Integer = 1 To n
             times(i).StartTime = EntryTime(dist)
-            e = -Math.Log(1 - RandomSource.NextUniform())
+            e = DesignModel.RandomExponential(1.0)
             switchTime = HazardTime(e, 0, Double.MaxValue, dist.IsNCCols, dist.NCVal, dist.NCColVals, 0)
-            e = -Math.Log(1 - RandomSource.NextUniform())
+            e = DesignModel.RandomExponential(1.0)
             eventTime = HazardTime(e, 0, switchTime, dist.IsHazardCols, dist.HazardVal, dist.HazardColVals, 0)
             If eventTime = Double.MaxValue AndAlso switchTime < Double.MaxValue Then
                 eventTime = HazardTime(e, switchTime, Double.MaxValue, dist.IsNCHazardCols, dist.NCHazardVal, dist.NCHazardColVals, If(dist.NChStart = 0, 0, switchTime))
             End If
-            e = -Math.Log(1 - RandomSource.NextUniform())
+            e = DesignModel.RandomExponential(1.0)
             lossTime = HazardTime(e, 0, Double.MaxValue, dist.IsLossCols, dist.LossVal, dist.LossColVals, 0)
             times(i).SurvTime = Math.Min(eventTime, lossTime)
             times(i).Event1Censor0 = If(eventTime < Double.MaxValue AndAlso eventTime <= lossTime, 1, 0)
