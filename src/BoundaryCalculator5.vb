@@ -303,10 +303,10 @@ Partial Module BoundaryCalculator5
                             Select Case Settings.SolveFor
                                 Case 4
                                     ' Power mode: InitStageState loads this scenario's inputs
-                                    ' from the Results columns, and BuildDesign runs once
+                                    ' from the Results columns, and ConfigureDesign runs once
                                     ' in mode 0 with the given sample size.
                                     InitStageState(StageInt1, StageInt2, ScenarioNumber, StageParm1, StageParm2, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, StageParm8, SampleSize, StageParm9, Results, TargetPower, Settings)
-                                    BuildDesign(0, TargetPower, SearchDone, ScenarioNumber, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, SampleSize, StageParm9, DesignParm1, DesignParm2, DesignParm3, DesignParm4, Power, Boundary, DesignParm5, DesignCounter, DesignParm6, Looks, DesignInt1, DesignInt2, DesignInt3, DesignInt4, DesignCount, RandomSeed, UseSeed, DesignArray1, DesignArray2, ErrorText, DesignInt5, DesignInt6, DesignInt7, DesignInt8, DesignInt9, DesignInt10, PanelObjs, RowValues, SectionCount, NumScenarios, SectionList, BoundaryKind, DesignVariant, DesignText1, DesignText4, DesignText10, DesignText3, DesignText5, DesignText9, DesignText2, DesignText6, DesignText8, DesignText7, DesignParm7, DesignParm8, SectionNames, GSSubjects, GSDesign, GSMean, DesignRulers, f1, Doc)
+                                    ConfigureDesign(0, TargetPower, SearchDone, ScenarioNumber, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, SampleSize, StageParm9, DesignParm1, DesignParm2, DesignParm3, DesignParm4, Power, Boundary, DesignParm5, DesignCounter, DesignParm6, Looks, DesignInt1, DesignInt2, DesignInt3, DesignInt4, DesignCount, RandomSeed, UseSeed, DesignArray1, DesignArray2, ErrorText, DesignInt5, DesignInt6, DesignInt7, DesignInt8, DesignInt9, DesignInt10, PanelObjs, RowValues, SectionCount, NumScenarios, SectionList, BoundaryKind, DesignVariant, DesignText1, DesignText4, DesignText10, DesignText3, DesignText5, DesignText9, DesignText2, DesignText6, DesignText8, DesignText7, DesignParm7, DesignParm8, SectionNames, GSSubjects, GSDesign, GSMean, DesignRulers, f1, Doc)
                                     If ErrorText > "" Then GoTo ShowError
                                     Beta = 1 - Power
                                     LastBeta = Beta
@@ -328,7 +328,7 @@ Partial Module BoundaryCalculator5
                                         Iteration = Iteration + 1
                                         Results(5, ScenarioNumber) = SampleSize
                                         InitStageState(StageInt1, StageInt2, ScenarioNumber, StageParm1, StageParm2, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, StageParm8, SampleSize, StageParm9, Results, TargetPower, Settings)
-                                        BuildDesign(1, TargetPower, SearchDone, ScenarioNumber, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, SampleSize, StageParm9, DesignParm1, DesignParm2, DesignParm3, DesignParm4, Power, Boundary, DesignParm5, DesignCounter, DesignParm6, Looks, DesignInt1, DesignInt2, DesignInt3, DesignInt4, DesignCount, RandomSeed, UseSeed, DesignArray1, DesignArray2, ErrorText, DesignInt5, DesignInt6, DesignInt7, DesignInt8, DesignInt9, DesignInt10, PanelObjs, RowValues, SectionCount, NumScenarios, SectionList, BoundaryKind, DesignVariant, DesignText1, DesignText4, DesignText10, DesignText3, DesignText5, DesignText9, DesignText2, DesignText6, DesignText8, DesignText7, DesignParm7, DesignParm8, SectionNames, GSSubjects, GSDesign, GSMean, DesignRulers, f1, Doc)
+                                        ConfigureDesign(1, TargetPower, SearchDone, ScenarioNumber, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, SampleSize, StageParm9, DesignParm1, DesignParm2, DesignParm3, DesignParm4, Power, Boundary, DesignParm5, DesignCounter, DesignParm6, Looks, DesignInt1, DesignInt2, DesignInt3, DesignInt4, DesignCount, RandomSeed, UseSeed, DesignArray1, DesignArray2, ErrorText, DesignInt5, DesignInt6, DesignInt7, DesignInt8, DesignInt9, DesignInt10, PanelObjs, RowValues, SectionCount, NumScenarios, SectionList, BoundaryKind, DesignVariant, DesignText1, DesignText4, DesignText10, DesignText3, DesignText5, DesignText9, DesignText2, DesignText6, DesignText8, DesignText7, DesignParm7, DesignParm8, SectionNames, GSSubjects, GSDesign, GSMean, DesignRulers, f1, Doc)
                                         If ErrorText > "" Then GoTo ShowError
                                         If Power < TargetPower Then
                                             ' Passing MaxSampleSize sets SearchState to 2 and
@@ -368,14 +368,14 @@ Partial Module BoundaryCalculator5
                                         Do
                                             Iteration = Iteration + 1
                                             ' SearchDone is set before the call, so
-                                            ' BuildDesign already sees the flag on the final
+                                            ' ConfigureDesign already sees the flag on the final
                                             ' bisection evaluation.
                                             If StepSize = 1 Then
                                                 SearchDone = 1
                                             End If
                                             Results(5, ScenarioNumber) = SampleSize
                                             InitStageState(StageInt1, StageInt2, ScenarioNumber, StageParm1, StageParm2, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, StageParm8, SampleSize, StageParm9, Results, TargetPower, Settings)
-                                            BuildDesign(1, TargetPower, SearchDone, ScenarioNumber, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, SampleSize, StageParm9, DesignParm1, DesignParm2, DesignParm3, DesignParm4, Power, Boundary, DesignParm5, DesignCounter, DesignParm6, Looks, DesignInt1, DesignInt2, DesignInt3, DesignInt4, DesignCount, RandomSeed, UseSeed, DesignArray1, DesignArray2, ErrorText, DesignInt5, DesignInt6, DesignInt7, DesignInt8, DesignInt9, DesignInt10, PanelObjs, RowValues, SectionCount, NumScenarios, SectionList, BoundaryKind, DesignVariant, DesignText1, DesignText4, DesignText10, DesignText3, DesignText5, DesignText9, DesignText2, DesignText6, DesignText8, DesignText7, DesignParm7, DesignParm8, SectionNames, GSSubjects, GSDesign, GSMean, DesignRulers, f1, Doc)
+                                            ConfigureDesign(1, TargetPower, SearchDone, ScenarioNumber, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, SampleSize, StageParm9, DesignParm1, DesignParm2, DesignParm3, DesignParm4, Power, Boundary, DesignParm5, DesignCounter, DesignParm6, Looks, DesignInt1, DesignInt2, DesignInt3, DesignInt4, DesignCount, RandomSeed, UseSeed, DesignArray1, DesignArray2, ErrorText, DesignInt5, DesignInt6, DesignInt7, DesignInt8, DesignInt9, DesignInt10, PanelObjs, RowValues, SectionCount, NumScenarios, SectionList, BoundaryKind, DesignVariant, DesignText1, DesignText4, DesignText10, DesignText3, DesignText5, DesignText9, DesignText2, DesignText6, DesignText8, DesignText7, DesignParm7, DesignParm8, SectionNames, GSSubjects, GSDesign, GSMean, DesignRulers, f1, Doc)
                                             If ErrorText > "" Then GoTo ShowError
                                             StepSize = CInt(StepSize / 2)
                                             If Power > TargetPower Then
@@ -399,7 +399,7 @@ Partial Module BoundaryCalculator5
                                                 SampleSize += 1
                                                 Results(5, ScenarioNumber) = SampleSize
                                                 InitStageState(StageInt1, StageInt2, ScenarioNumber, StageParm1, StageParm2, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, StageParm8, SampleSize, StageParm9, Results, TargetPower, Settings)
-                                                BuildDesign(1, TargetPower, SearchDone, ScenarioNumber, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, SampleSize, StageParm9, DesignParm1, DesignParm2, DesignParm3, DesignParm4, Power, Boundary, DesignParm5, DesignCounter, DesignParm6, Looks, DesignInt1, DesignInt2, DesignInt3, DesignInt4, DesignCount, RandomSeed, UseSeed, DesignArray1, DesignArray2, ErrorText, DesignInt5, DesignInt6, DesignInt7, DesignInt8, DesignInt9, DesignInt10, PanelObjs, RowValues, SectionCount, NumScenarios, SectionList, BoundaryKind, DesignVariant, DesignText1, DesignText4, DesignText10, DesignText3, DesignText5, DesignText9, DesignText2, DesignText6, DesignText8, DesignText7, DesignParm7, DesignParm8, SectionNames, GSSubjects, GSDesign, GSMean, DesignRulers, f1, Doc)
+                                                ConfigureDesign(1, TargetPower, SearchDone, ScenarioNumber, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, SampleSize, StageParm9, DesignParm1, DesignParm2, DesignParm3, DesignParm4, Power, Boundary, DesignParm5, DesignCounter, DesignParm6, Looks, DesignInt1, DesignInt2, DesignInt3, DesignInt4, DesignCount, RandomSeed, UseSeed, DesignArray1, DesignArray2, ErrorText, DesignInt5, DesignInt6, DesignInt7, DesignInt8, DesignInt9, DesignInt10, PanelObjs, RowValues, SectionCount, NumScenarios, SectionList, BoundaryKind, DesignVariant, DesignText1, DesignText4, DesignText10, DesignText3, DesignText5, DesignText9, DesignText2, DesignText6, DesignText8, DesignText7, DesignParm7, DesignParm8, SectionNames, GSSubjects, GSDesign, GSMean, DesignRulers, f1, Doc)
                                                 If ErrorText > "" Then GoTo ShowError
                                             Loop Until Power > TargetPower
                                         End If
@@ -463,7 +463,7 @@ Partial Module BoundaryCalculator5
                                 SummaryLines(ScenarioNumber) = NumberFormatter.AppendText(SummaryLines(ScenarioNumber), StringTable.GetResourceString(265128), CellText, StringTable.GetResourceString(249219))
 
                                 ' Looks(0), BoundaryKind and DesignCount hold whatever the
-                                ' most recent BuildDesign call left. Each summary line
+                                ' most recent ConfigureDesign call left. Each summary line
                                 ' therefore describes its own scenario's design.
                                 If Looks(0).AlternativeHypo = 0 Then
                                     CellText = StringTable.GetResourceString(250650)

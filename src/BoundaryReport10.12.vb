@@ -8,7 +8,7 @@ Partial Module BoundaryReport10
     ''' 0, or checkPower is 1 and the power exceeds targetPower, it writes the report sections. A
     ''' message in designNote means it stopped early.
     ''' </summary>
-    Private Sub RunDesign(ByRef solveFor As Integer, ByRef targetPower As Double, ByRef checkPower As Integer, ByRef reportOption As Integer, _
+    Private Sub ComputeBoundaries(ByRef solveFor As Integer, ByRef targetPower As Double, ByRef checkPower As Integer, ByRef reportOption As Integer, _
             ByRef m1 As Double, ByRef m2 As Double, ByRef nim As Double, ByRef sigma1 As Double, ByRef sigma2 As Double, ByRef alpha As Double, ByRef n1 As Double, ByRef n2 As Double, _
             ByRef finalPowerA As Double, ByRef finalPowerB As Double, ByRef powerA As Double, ByRef powerB As Double, ByRef power As Double, ByRef finalPower As Double, _
             ByRef minBndZ As Double, ByRef nudgePVal As Double, ByRef mean1 As Double, ByRef design() As DesignModel.LookType, ByRef nSt As Integer, ByRef firstPanel As Integer, _

@@ -441,10 +441,10 @@ Partial Friend Module BoundaryReport10
 
                                         Case 4
                                             ' Power mode makes one evaluation per combination with
-                                            ' the entered sizes. The first RunDesign
+                                            ' the entered sizes. The first ComputeBoundaries
                                             ' argument is 0 here and 1 in the size searches.
                                             ExtractDesignParameters(extractCode, extractIndex, comboCount, designVal1, designVal2, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, designVal9, n1, n2, table, targetBeta, settings)
-                                            RunDesign(0, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
+                                            ComputeBoundaries(0, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                               outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
                                                               seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
                                                               sectionCount, combos, sections, boundaryMode, outputKind, text1, text4, text10, text3, text5, text9, text2, text6, text8, text7,
@@ -472,7 +472,7 @@ Partial Friend Module BoundaryReport10
                                                 iterations = iterations + 1
                                                 table(5, comboCount) = n1
                                                 ExtractDesignParameters(extractCode, extractIndex, comboCount, designVal1, designVal2, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, designVal9, n1, n2, table, targetBeta, settings)
-                                                RunDesign(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
+                                                ComputeBoundaries(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                                   outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
                                                                   seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
                                                                   sectionCount, combos, sections, boundaryMode, outputKind, text1, text4, text10, text3, text5, text9, text2, text6, text8, text7,
@@ -511,14 +511,14 @@ Partial Friend Module BoundaryReport10
                                                 Do
                                                     iterations = iterations + 1
                                                     ' Once the step has shrunk to 1, doneFlag is raised
-                                                    ' before this pass's RunDesign call, which
+                                                    ' before this pass's ComputeBoundaries call, which
                                                     ' receives it. The loop ends after this evaluation.
                                                     If stepSize = 1 Then
                                                         doneFlag = 1
                                                     End If
                                                     table(5, comboCount) = n1
                                                     ExtractDesignParameters(extractCode, extractIndex, comboCount, designVal1, designVal2, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, designVal9, n1, n2, table, targetBeta, settings)
-                                                    RunDesign(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
+                                                    ComputeBoundaries(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                                       outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
                                                                       seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
                                                                       sectionCount, combos, sections, boundaryMode, outputKind, text1, text4, text10, text3, text5, text9, text2, text6, text8, text7,
@@ -554,7 +554,7 @@ Partial Friend Module BoundaryReport10
                                                         n1 = n1 + 1
                                                         table(5, comboCount) = n1
                                                         ExtractDesignParameters(extractCode, extractIndex, comboCount, designVal1, designVal2, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, designVal9, n1, n2, table, targetBeta, settings)
-                                                        RunDesign(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
+                                                        ComputeBoundaries(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                                           outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
                                                                           seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
                                                                           sectionCount, combos, sections, boundaryMode, outputKind, text1, text4, text10, text3, text5, text9, text2, text6, text8, text7,
@@ -580,7 +580,7 @@ Partial Friend Module BoundaryReport10
                                                 iterations = iterations + 1
                                                 table(6, comboCount) = n2
                                                 ExtractDesignParameters(extractCode, extractIndex, comboCount, designVal1, designVal2, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, designVal9, n1, n2, table, targetBeta, settings)
-                                                RunDesign(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
+                                                ComputeBoundaries(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                                   outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
                                                                   seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
                                                                   sectionCount, combos, sections, boundaryMode, outputKind, text1, text4, text10, text3, text5, text9, text2, text6, text8, text7,
@@ -607,7 +607,7 @@ Partial Friend Module BoundaryReport10
                                                     End If
                                                     table(6, comboCount) = n2
                                                     ExtractDesignParameters(extractCode, extractIndex, comboCount, designVal1, designVal2, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, designVal9, n1, n2, table, targetBeta, settings)
-                                                    RunDesign(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
+                                                    ComputeBoundaries(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                                       outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
                                                                       seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
                                                                       sectionCount, combos, sections, boundaryMode, outputKind, text1, text4, text10, text3, text5, text9, text2, text6, text8, text7,
@@ -631,7 +631,7 @@ Partial Friend Module BoundaryReport10
                                                         n2 = n2 + 1
                                                         table(6, comboCount) = n2
                                                         ExtractDesignParameters(extractCode, extractIndex, comboCount, designVal1, designVal2, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, designVal9, n1, n2, table, targetBeta, settings)
-                                                        RunDesign(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
+                                                        ComputeBoundaries(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                                           outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
                                                                           seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
                                                                           sectionCount, combos, sections, boundaryMode, outputKind, text1, text4, text10, text3, text5, text9, text2, text6, text8, text7,
@@ -651,7 +651,7 @@ Partial Friend Module BoundaryReport10
                                     rowEffect = effectValue
                                     ' From here on row 4 holds the computed power in every solve
                                     ' mode. In power mode this repeats the assignment made right
-                                    ' after RunDesign.
+                                    ' after ComputeBoundaries.
                                     table(4, comboCount) = power
 
                                     ' A new array is created per combination. A column not set in
@@ -775,7 +775,7 @@ Partial Friend Module BoundaryReport10
                                         End If
                                         lines(comboCount) = NumberFormatter.AppendText(lines(comboCount), StringTable.GetResourceString(265128), cellText, StringTable.GetResourceString(249219))
                                         ' looks is not assigned in this method apart from being
-                                        ' passed to RunDesign. The detail line reads it
+                                        ' passed to ComputeBoundaries. The detail line reads it
                                         ' after this combination's last evaluation.
                                         If looks(0).AlternativeHypo = 0 Then
                                             cellText = StringTable.GetResourceString(250650)
@@ -814,7 +814,7 @@ Partial Friend Module BoundaryReport10
 
                     ' The header is written once, before the first data row, after all
                     ' combinations have been solved. looks, boundaryMode, intOut5 and outputKind
-                    ' are assigned here only as RunDesign arguments. The header therefore
+                    ' are assigned here only as ComputeBoundaries arguments. The header therefore
                     ' shows their state after the last combination.
                     If headerDone = 0 Then
 

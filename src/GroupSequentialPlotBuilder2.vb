@@ -301,7 +301,7 @@ Partial Module GroupSequentialPlotBuilder2
 									Select Case settings.DesignType
 										Case 5
 											LoadStageInputs(stageCount, stageIndex, caseNo, variance1, variance2, mean1, mean2, stdDev, deltaValue, alphaValue, ratioValue, sigmaValue, sampleN, groupRatio, points, targetPower, settings)
-											RunDesign(0, targetPower, finalSearch, caseNo, mean1, mean2, stdDev, deltaValue, alphaValue, ratioValue, sampleN, groupRatio, zValue, tValue, criticalLow, criticalHigh, achievedPower, resultValue, nActual, numRows, effectSize, looks, stageTotal, lookCount, skipCount, finalCount, alphaCount, powerGoal, powerFlag, lookOrder, stageOrder, errMsg, rowCount, rowStart, rowEnd, colStart, colEnd, colCount, panelObjs, rowValues, sectionCount, numCases, sections, multiTest, solveMode, labelA, labelD, labelJ, labelC, labelE, labelH, labelB, labelF, labelI, labelG, lowerBound, upperBound, titles, gsSubjects, gsDesign, gsMean, stageRulers, panelForm, doc)
+											ComputeDesignParameters(0, targetPower, finalSearch, caseNo, mean1, mean2, stdDev, deltaValue, alphaValue, ratioValue, sampleN, groupRatio, zValue, tValue, criticalLow, criticalHigh, achievedPower, resultValue, nActual, numRows, effectSize, looks, stageTotal, lookCount, skipCount, finalCount, alphaCount, powerGoal, powerFlag, lookOrder, stageOrder, errMsg, rowCount, rowStart, rowEnd, colStart, colEnd, colCount, panelObjs, rowValues, sectionCount, numCases, sections, multiTest, solveMode, labelA, labelD, labelJ, labelC, labelE, labelH, labelB, labelF, labelI, labelG, lowerBound, upperBound, titles, gsSubjects, gsDesign, gsMean, stageRulers, panelForm, doc)
 											If errMsg > "" Then GoTo LMessage
 											' Power is stored as beta so that row 5 means the same
 											' in both designs; the report turns it back into 1 -
@@ -321,7 +321,7 @@ Partial Module GroupSequentialPlotBuilder2
 												iteration = iteration + 1
 												points(6, caseNo) = sampleN
 												LoadStageInputs(stageCount, stageIndex, caseNo, variance1, variance2, mean1, mean2, stdDev, deltaValue, alphaValue, ratioValue, sigmaValue, sampleN, groupRatio, points, targetPower, settings)
-												RunDesign(1, targetPower, finalSearch, caseNo, mean1, mean2, stdDev, deltaValue, alphaValue, ratioValue, sampleN, groupRatio, zValue, tValue, criticalLow, criticalHigh, achievedPower, resultValue, nActual, numRows, effectSize, looks, stageTotal, lookCount, skipCount, finalCount, alphaCount, powerGoal, powerFlag, lookOrder, stageOrder, errMsg, rowCount, rowStart, rowEnd, colStart, colEnd, colCount, panelObjs, rowValues, sectionCount, numCases, sections, multiTest, solveMode, labelA, labelD, labelJ, labelC, labelE, labelH, labelB, labelF, labelI, labelG, lowerBound, upperBound, titles, gsSubjects, gsDesign, gsMean, stageRulers, panelForm, doc)
+												ComputeDesignParameters(1, targetPower, finalSearch, caseNo, mean1, mean2, stdDev, deltaValue, alphaValue, ratioValue, sampleN, groupRatio, zValue, tValue, criticalLow, criticalHigh, achievedPower, resultValue, nActual, numRows, effectSize, looks, stageTotal, lookCount, skipCount, finalCount, alphaCount, powerGoal, powerFlag, lookOrder, stageOrder, errMsg, rowCount, rowStart, rowEnd, colStart, colEnd, colCount, panelObjs, rowValues, sectionCount, numCases, sections, multiTest, solveMode, labelA, labelD, labelJ, labelC, labelE, labelH, labelB, labelF, labelI, labelG, lowerBound, upperBound, titles, gsSubjects, gsDesign, gsMean, stageRulers, panelForm, doc)
 												If errMsg > "" Then GoTo LMessage
 												' Here, power equal to the target counts as reached,
 												' while the one-step loop further down stops only
@@ -355,12 +355,12 @@ Partial Module GroupSequentialPlotBuilder2
 												Do
 													iteration = iteration + 1
 													' The pass in which stepN is 1 is flagged to
-													' RunDesign as the final one, and it
+													' ComputeDesignParameters as the final one, and it
 													' is the last pass of this loop.
 													If stepN = 1 Then finalSearch = 1
 													points(6, caseNo) = sampleN
 													LoadStageInputs(stageCount, stageIndex, caseNo, variance1, variance2, mean1, mean2, stdDev, deltaValue, alphaValue, ratioValue, sigmaValue, sampleN, groupRatio, points, targetPower, settings)
-													RunDesign(1, targetPower, finalSearch, caseNo, mean1, mean2, stdDev, deltaValue, alphaValue, ratioValue, sampleN, groupRatio, zValue, tValue, criticalLow, criticalHigh, achievedPower, resultValue, nActual, numRows, effectSize, looks, stageTotal, lookCount, skipCount, finalCount, alphaCount, powerGoal, powerFlag, lookOrder, stageOrder, errMsg, rowCount, rowStart, rowEnd, colStart, colEnd, colCount, panelObjs, rowValues, sectionCount, numCases, sections, multiTest, solveMode, labelA, labelD, labelJ, labelC, labelE, labelH, labelB, labelF, labelI, labelG, lowerBound, upperBound, titles, gsSubjects, gsDesign, gsMean, stageRulers, panelForm, doc)
+													ComputeDesignParameters(1, targetPower, finalSearch, caseNo, mean1, mean2, stdDev, deltaValue, alphaValue, ratioValue, sampleN, groupRatio, zValue, tValue, criticalLow, criticalHigh, achievedPower, resultValue, nActual, numRows, effectSize, looks, stageTotal, lookCount, skipCount, finalCount, alphaCount, powerGoal, powerFlag, lookOrder, stageOrder, errMsg, rowCount, rowStart, rowEnd, colStart, colEnd, colCount, panelObjs, rowValues, sectionCount, numCases, sections, multiTest, solveMode, labelA, labelD, labelJ, labelC, labelE, labelH, labelB, labelF, labelI, labelG, lowerBound, upperBound, titles, gsSubjects, gsDesign, gsMean, stageRulers, panelForm, doc)
 													If errMsg > "" Then GoTo LMessage
 													' CInt rounds halves to even, so 3 becomes 2 and 5
 													' becomes 2, yet any step of 2 or more still reaches
@@ -390,7 +390,7 @@ Partial Module GroupSequentialPlotBuilder2
 														sampleN = sampleN + 1
 														points(6, caseNo) = sampleN
 														LoadStageInputs(stageCount, stageIndex, caseNo, variance1, variance2, mean1, mean2, stdDev, deltaValue, alphaValue, ratioValue, sigmaValue, sampleN, groupRatio, points, targetPower, settings)
-														RunDesign(1, targetPower, finalSearch, caseNo, mean1, mean2, stdDev, deltaValue, alphaValue, ratioValue, sampleN, groupRatio, zValue, tValue, criticalLow, criticalHigh, achievedPower, resultValue, nActual, numRows, effectSize, looks, stageTotal, lookCount, skipCount, finalCount, alphaCount, powerGoal, powerFlag, lookOrder, stageOrder, errMsg, rowCount, rowStart, rowEnd, colStart, colEnd, colCount, panelObjs, rowValues, sectionCount, numCases, sections, multiTest, solveMode, labelA, labelD, labelJ, labelC, labelE, labelH, labelB, labelF, labelI, labelG, lowerBound, upperBound, titles, gsSubjects, gsDesign, gsMean, stageRulers, panelForm, doc)
+														ComputeDesignParameters(1, targetPower, finalSearch, caseNo, mean1, mean2, stdDev, deltaValue, alphaValue, ratioValue, sampleN, groupRatio, zValue, tValue, criticalLow, criticalHigh, achievedPower, resultValue, nActual, numRows, effectSize, looks, stageTotal, lookCount, skipCount, finalCount, alphaCount, powerGoal, powerFlag, lookOrder, stageOrder, errMsg, rowCount, rowStart, rowEnd, colStart, colEnd, colCount, panelObjs, rowValues, sectionCount, numCases, sections, multiTest, solveMode, labelA, labelD, labelJ, labelC, labelE, labelH, labelB, labelF, labelI, labelG, lowerBound, upperBound, titles, gsSubjects, gsDesign, gsMean, stageRulers, panelForm, doc)
 														If errMsg > "" Then GoTo LMessage
 													Loop Until achievedPower > targetPower
 												End If
@@ -455,7 +455,7 @@ Partial Module GroupSequentialPlotBuilder2
 										lookupRows(caseNo) = NumberFormatter.BuildIndexedLabel(0, lookupRows(caseNo), StringTable.GetResourceString(1437942), rowValues(8))
 										lookupRows(caseNo) = NumberFormatter.BuildIndexedLabel(0, lookupRows(caseNo), StringTable.GetResourceString(1456519), rowValues(9))
 										' looks(0) and multiTest are as left by the
-										' RunDesign call for this case.
+										' ComputeDesignParameters call for this case.
 										If looks(0).AlternativeHypo = 0 Then
 											cellText = StringTable.GetResourceString(250650)
 										Else
@@ -785,7 +785,7 @@ Err_:
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
 		SeriesSpecParser.ShowLoadError()
 		Resume LReturn
-' Messages from parsing, the target check, the case limit and RunDesign end here
+' Messages from parsing, the target check, the case limit and ComputeDesignParameters end here
 ' after the cursor is reset.
 LMessage:
 		System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default

@@ -10,7 +10,7 @@ Partial Module SpendingTableBuilder
     ''' 1 and the power exceeds targetPower, it writes the report sections. A message in designNote
     ''' means it stopped early.
     ''' </summary>
-    Private Sub BuildDesign(ByRef solveFor As Integer, ByRef targetPower As Double, ByRef checkPower As Integer, ByRef reportOption As Integer, _
+    Private Sub ConfigureDesign(ByRef solveFor As Integer, ByRef targetPower As Double, ByRef checkPower As Integer, ByRef reportOption As Integer, _
             ByRef loss1 As Double, ByRef loss2 As Double, ByRef accrualTime As Double, ByRef totalTime As Double, ByRef accrualMode As Integer, _
             ByRef accrualShape As Double, ByRef accrualRate As Double, ByRef lookTimes() As Double, _
             ByRef m1 As Double, ByRef m2 As Double, ByRef nim As Double, ByRef sigma1 As Double, ByRef sigma2 As Double, ByRef alpha As Double, ByRef n1 As Double, ByRef n2 As Double, _
