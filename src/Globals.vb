@@ -1460,33 +1460,12 @@ Module Globals
         End Get
     End Property
 
-    Property PanelFormCount As Integer
-        Get
-            Return NumProc
-        End Get
-        Set(value As Integer)
-            NumProc = value
-        End Set
-    End Property
-    ReadOnly Property PanelStates As ProcedureEntry()
-        Get
-            Return Procedures
-        End Get
-    End Property
 
     Structure ProcedureEntry
         Dim Title As String
         Dim SectionTitle As String
         Dim Desc As String
         Dim IsEnabled As Integer
-        Property State As Integer
-            Get
-                Return IsEnabled
-            End Get
-            Set(value As Integer)
-                IsEnabled = value
-            End Set
-        End Property
     End Structure
 
     Structure FormEntry

@@ -118,11 +118,6 @@ Module MixedModelTypes
         Dim Level As Integer
     End Structure
 
-    <Serializable()> Public Structure MxM_InVarType
-        Dim Class_Item As PanelObjects.ClassItemType
-        Dim COV As PanelObjects.CovItemType
-    End Structure
-
     <Serializable()> Public Structure MxM_LevelType
         Dim Level() As Integer
     End Structure
@@ -578,7 +573,6 @@ Module MixedModelTypes
     <Serializable()> Public Structure MxM_ZrType
         Dim grp() As Integer
         Dim H() As MxM_ZHType
-        Dim N As Integer
         Dim i() As Integer
         Dim Z() As Double
     End Structure

@@ -3676,7 +3676,6 @@ Module PanelObjects
         Dim SampleMode As Integer
         Dim SampleRatio As Integer
         Dim SampleSizeCode As Integer
-        Dim SampleSizeInputMode As Integer
         Dim SampleSizeKind As Integer
         Dim SampleSizeMax As Integer
         Dim SampleSizeMode As Integer
@@ -3806,9 +3805,7 @@ Module PanelObjects
         Dim YAxisParm As Integer
         Dim YType As Integer
         Dim ZAxisParm As Integer
-        Dim CalculationMode As Integer
         Dim DesignKind As Integer
-        Dim SolveForOption As Integer
         Dim TDFCorrection As Integer
     End Structure
 

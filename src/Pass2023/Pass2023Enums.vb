@@ -87,7 +87,6 @@ Public Module Enums
 
     Public Enum FormOpenedorClosed
         Closed = 0
-        Opened = 1
     End Enum
 
     Public Enum _FormType
