@@ -309,6 +309,9 @@ Partial Module ArgumentBridge
         M0 = G.MeasureString(StringTable.GetResourceString(271078), FDefault).Height
         M1 = G.MeasureString(StringTable.GetResourceString(271078), FRep).Height
         EstimateLineCount = Math.Ceiling(length * M1 / M0)
+        FRep.Dispose()
+        FDefault.Dispose()
+        G.Dispose()
     End Function
 
     ''' <summary>
