@@ -613,9 +613,9 @@ Partial Module ArgumentBridge
     ''' </summary>
     Public Sub ResetReport(ByRef he As PanelObjects.HeType)
 
-        ' WriteTable must receive the report before the field is cleared. Swapping these two lines
-        ' would hand it Nothing.
-        WriteTable(he.AutoReport, he)
+        ' ApplyReportSettings must receive the report before the field is cleared. Swapping these
+        ' two lines would hand it Nothing.
+        ApplyReportSettings(he)
         ' After clearing, the next line or row added belongs to a new report.
         he.AutoReport = Nothing
 
