@@ -418,8 +418,9 @@ L0:
             previousLast = report.AutoReport.ColumnJustification.GetUpperBound(0)
         End If
 
-        ' Preserve keeps the existing entries. If lastColumn is below the old upper bound, the
-        ' excess entries are dropped.
+        ' Preserve keeps the existing entries. If lastColumn is below the old upper bound, it is
+        ' raised to that bound so no entries are dropped.
+        If lastColumn < previousLast Then lastColumn = previousLast
         ReDim Preserve report.AutoReport.ColumnJustification(lastColumn)
 
         ' Only newly added slots are set to Inherit, so earlier settings survive.

@@ -196,7 +196,7 @@ Partial Module ArgumentBridge
 
         xmaxcol = reportInfo.AutoReport.NumColumns
         For i1 = 0 To columns.GetUpperBound(0)
-            xmaxcol = MathHelper.Max(columns(i1), reportInfo.AutoReport.NumColumns) 'finds the largest column variable called
+            xmaxcol = MathHelper.Max(columns(i1), xmaxcol) 'finds the largest column variable called
         Next ' the variable xmaxcol is the largest column called in the autodecimalformat variable
 
         ' If a column is requested to be changed that doesn't exist yet, the variable is
@@ -210,8 +210,9 @@ Partial Module ArgumentBridge
         Else
             xsd = reportInfo.AutoReport.AutoDecimalFormat.GetUpperBound(0)
         End If
-        ' If xmaxcol is below the current upper bound, ReDim Preserve drops the trailing entries
-        ' and the fill loop below runs zero times.
+        ' If xmaxcol is below the current upper bound, it is raised to that bound so ReDim Preserve
+        ' keeps the trailing entries, and the fill loop below runs zero times.
+        If xmaxcol < xsd Then xmaxcol = xsd
         ReDim Preserve reportInfo.AutoReport.AutoDecimalFormat(xmaxcol)
         xed = xmaxcol
         For i2 = CInt(xsd + 1) To xed

@@ -471,7 +471,8 @@ Partial Module ArgumentBridge
         For i = 0 To columns.GetUpperBound(0)
             num = MathHelper.DecimalPlaces(columns(i), header.AutoReport.NumColumns)
         Next i
-        ' Preserve keeps spacings already set for columns not in the list.
+        ' Preserve keeps spacings already set for columns not in the list, beyond num too.
+        If header.AutoReport.FixedColumnSpacings IsNot Nothing Then num = MathHelper.DecimalPlaces(header.AutoReport.FixedColumnSpacings.GetUpperBound(0), num)
         ReDim Preserve header.AutoReport.FixedColumnSpacings(num)
         For j = 0 To columns.GetUpperBound(0)
             header.AutoReport.FixedColumnSpacings(columns(j)) = widths(j)
