@@ -288,7 +288,7 @@ Partial Module ArgumentBridge
                         Exit Do
                     End If
                     lastCol = lastCol - 1 ' reduce column
-                Loop While lastCol > firstCol
+                Loop
                 ' The prefix is added once, after the fit loop, so the repeated measuring never
                 ' sees it.
                 If printSpec.BoldRowLabels <> 0 Then
@@ -469,7 +469,7 @@ Partial Module ArgumentBridge
         Dim i, j As Integer 'count variables
         num = header.AutoReport.NumColumns
         For i = 0 To columns.GetUpperBound(0)
-            num = MathHelper.DecimalPlaces(columns(i), header.AutoReport.NumColumns)
+            num = MathHelper.DecimalPlaces(columns(i), num)
         Next i
         ' Preserve keeps spacings already set for columns not in the list, beyond num too.
         If header.AutoReport.FixedColumnSpacings IsNot Nothing Then num = MathHelper.DecimalPlaces(header.AutoReport.FixedColumnSpacings.GetUpperBound(0), num)
