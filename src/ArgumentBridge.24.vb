@@ -132,6 +132,8 @@ Partial Module ArgumentBridge
 		Next
 		Call AdjustIndentOffset(TB(0))
 		gr.Dispose()
+		bf.Dispose()
+		c.Dispose()
 	End Sub
 
 	Sub ExtractTaggedPrefix(ByRef sh As Object, ByRef res As String, Optional ByVal chop As Boolean = True, Optional ByVal Join As Boolean = True)
@@ -152,7 +154,7 @@ Partial Module ArgumentBridge
 
 				If (r > 2) Then
 					res = Left(sh, r - q + 1)
-					sh = Replace(sh, res, "")
+					sh = Mid(sh, r + 1)
 					' Only the first and last characters are cut off, leaving the inside of the
 					' tag.
 					res = Mid(res, 2, res.Length - 2)
@@ -617,7 +619,7 @@ lur:
 			ReDim Preserve Arr(limit, maxfin)
 			ReDim XTP(0)
 			Dim xw As Single
-			MeasureMaxTextWidth = ComputeRulerExtent(0, 0, Nothing, Arr, Nothing, design, MatrixPrinter.ReportLayout.Left, space, Nothing, first, False, XTP, RulerType, xw)
+			MeasureMaxTextWidth = ComputeRulerExtent(0, 0, Nothing, Arr, Nothing, design, def, space, Nothing, first, False, XTP, RulerType, xw)
 
 		Else
 			Dim gr As Graphics
@@ -633,6 +635,8 @@ lur:
 
 				MeasureMaxTextWidth = Math.Max(MeasureMaxTextWidth, gr.MeasureString(CStr(c), bf).Width)
 			Next
+			gr.Dispose()
+			bf.Dispose()
 
 
 			MeasureMaxTextWidth = DataFileUtils.UnscaleYFromDevice(CInt(MeasureMaxTextWidth))
