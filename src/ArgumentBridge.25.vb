@@ -285,7 +285,7 @@ Partial Module ArgumentBridge
         ) As Integer
 
         ' Columns are collected in ascending order. A column holding both markers is listed twice.
-        Dim SectionHeaders(lastColumn) As Integer, NSectionHeaders As Integer = 0
+        Dim SectionHeaders(2 * lastColumn) As Integer, NSectionHeaders As Integer = 0
 
         'Fill SectionHeaders with the columns which contain a Section Title
         For col = 1 To lastColumn
@@ -331,7 +331,7 @@ Partial Module ArgumentBridge
 
                             Dim UnimportantText As Single
                             UnimportantText = CSng(ParseTypedValue(4, texts(rowIndex, SectionHeaders(ML))))
-                            LService2.TabPositions(SectionHeaders(ML) - 2) -= columnWidths(SectionHeaders(ML) - 1) - 100 - UnimportantText
+                            LService2.TabPositions(SectionHeaders(ML) - 2) -= columnWidths(SectionHeaders(ML) - 1) - 100 + UnimportantText
                             LService2.Style(SectionHeaders(ML) - 2) = 1
                         End If
                     End If
@@ -494,6 +494,8 @@ Partial Module ArgumentBridge
         Format1 = New System.Drawing.Font(Globals.FontSettings.Font.FontName, Globals.FontSettings.Font.Size, StyleAddition)
 
         TextBreadth = G1.MeasureString(InputString, Format1).Width
+        Format1.Dispose()
+        G1.Dispose()
 
         ' At least 1. Example: text 250 wide in columns 100 wide needs 3 columns.
         BreadthNeeded = MathHelper.Max(1, CInt(Math.Ceiling(TextBreadth / BiggestLine)))
