@@ -289,7 +289,7 @@ Partial Module ArgumentBridge
                 If tmax > 0 Then
                     ' The tab position is in twips, so the measured width is converted from device
                     ' units to inches and then to twips before adding.
-                    width = ruler.TabPositions(col - 2) + MatrixPrinter.InchesToTwips(DataFileUtils.UnscaleYFromDevice(CInt(tmax)))
+                    width = If(col > 1, ruler.TabPositions(col - 2), 0) + MatrixPrinter.InchesToTwips(DataFileUtils.UnscaleYFromDevice(CInt(tmax)))
                     width = MatrixPrinter.TwipsToInches(width)
                     width = Math.Min(width, GetColumnWidth() - 0.5)
                     width = Math.Max(okcec, width)
@@ -300,6 +300,10 @@ Partial Module ArgumentBridge
         Catch ex As Exception
             ' Any failure falls back to the widest allowed width.
             width = GetColumnWidth() - 0.5
+        Finally
+            If nl IsNot Nothing Then nl.Dispose()
+            If regularFont IsNot Nothing Then regularFont.Dispose()
+            If boldFont IsNot Nothing Then boldFont.Dispose()
         End Try
 
     End Sub
@@ -315,6 +319,8 @@ Partial Module ArgumentBridge
         Dim text As Object = value
         ExtractTaggedPrefix(text, prefix, True, True)
         result = DataFileUtils.UnscaleYFromDevice(CInt(g.MeasureString(CStr(text), font).Width))
+        font.Dispose()
+        g.Dispose()
         Return result
     End Function
 
@@ -395,6 +401,8 @@ Partial Module ArgumentBridge
             nch = nch & ncs
             stringSize = g.MeasureString(nch, lineFont).Width
         Loop Until stringSize >= limit
+        lineFont.Dispose()
+        g.Dispose()
 
         w = MeasureLastLineWidth(nch, lineSize)
         If w < targetWidth Then
