@@ -13,6 +13,9 @@ Partial Module ArgumentBridge
         Dim outputHeight As Double
         Dim baseHeight As Double = graphics.MeasureString(StringTable.GetResourceString(271078), baseFont).Height
         outputHeight = graphics.MeasureString(StringTable.GetResourceString(271078), outputFont).Height
+        graphics.Dispose()
+        baseFont.Dispose()
+        outputFont.Dispose()
         Return CInt(Math.Ceiling(width * outputHeight / baseHeight))
     End Function
 
@@ -24,6 +27,9 @@ Partial Module ArgumentBridge
         Dim outputHeight As Double
         Dim baseHeight As Double = graphics.MeasureString(StringTable.GetResourceString(271078), baseFont).Height
         outputHeight = graphics.MeasureString(StringTable.GetResourceString(271078), outputFont).Height
+        graphics.Dispose()
+        baseFont.Dispose()
+        outputFont.Dispose()
         Return CInt(Math.Ceiling(width * outputHeight / baseHeight))
     End Function
 
@@ -38,7 +44,7 @@ Partial Module ArgumentBridge
         Dim startColumn As Integer
         Dim numParts As Integer = SeriesSpecParser.SplitFields(spec, StringTable.GetResourceString(117101), parts)
         startColumn = column
-        If numParts >= 1 Then
+        If numParts >= 2 Then
             Dim rangeParts(0) As String
             Dim numRangeParts As Integer = SeriesSpecParser.SplitFields(parts(2), StringTable.GetResourceString(39637), rangeParts)
             If numRangeParts = 1 Then
