@@ -12,7 +12,7 @@ Partial Module ArgumentBridge
 
         ' On the first top title, the title block is forced even when NeedsPageBreak returned 0.
         If (header.FirstTopTitle = 1) And (l1 = 0) Then
-            For i = Globals.Options2.TopBlankLines To 1
+            For i = 1 To Globals.Options2.TopBlankLines
                 WriteEmptyLine(header)
             Next
             l1 = 1
