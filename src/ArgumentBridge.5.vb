@@ -153,6 +153,8 @@ Partial Module ArgumentBridge
 					lineText = lineText + StringTable.GetResourceString(281170)
 					dd = g.MeasureString(lineText, cf).Width
 				Loop Until dd >= MaxLen
+				cf.Dispose()
+				g.Dispose()
 				lineText = lineText + StringTable.GetResourceString(154864)
 			End If
 		End If
@@ -216,6 +218,8 @@ Partial Module ArgumentBridge
 				SectionTag = SectionTag + StringTable.GetResourceString(281170)
 				dd = g.MeasureString(SectionTag, cf).Width
 			Loop Until dd >= MaxLen
+			cf.Dispose()
+			g.Dispose()
 			SectionTag = SectionTag + StringTable.GetResourceString(154864)
 		End If
 
