@@ -196,6 +196,7 @@ Partial Module ArgumentBridge 'PASS OUTPUT
                ElseIf 26 <= Fnt.Size Then
                   Globals.Options2.CharScale = Globals.Options2.CharScale * ((Fnt.Size - 4) / Fnt.Size)
                End If
+               Fnt.Dispose()
                ' This is the number of text rows that fit the printable height, less one. CInt
                ' rounds half to even. For example, 10 inches at 4.5 rows per inch gives CInt(44) =
                ' 44.
@@ -433,6 +434,7 @@ Partial Module ArgumentBridge 'PASS OUTPUT
       If Len(TextValue) > 0 Then
          Dim Gr As System.Drawing.Graphics = Globals.SecondaryOutputForm.CreateGraphics()
          MeasureTextWidth = CInt(Gr.MeasureString(TextValue, Globals.SecondaryOutputForm.textControl1.Font).Width * 11)
+         Gr.Dispose()
       Else
          MeasureTextWidth = 0
       End If
