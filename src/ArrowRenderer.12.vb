@@ -10,29 +10,29 @@ Partial Module ArrowRenderer
             Case 0, 2
                 ' First pass maps each token to a placeholder, so the later token checks in this
                 ' pass run before any label text has been inserted.
-                If InStr(SP.Text, "Fx") > 0 Then SP.Text = ReplaceText(SP.Text, "Fx", "A")
-                If InStr(SP.Text, "fr") > 0 Then SP.Text = ReplaceText(SP.Text, "fr", "B")
-                If InStr(SP.Text, "dr") > 0 Then SP.Text = ReplaceText(SP.Text, "dr", "G")
-                If InStr(SP.Text, "Ex") > 0 Then SP.Text = ReplaceText(SP.Text, "Ex", "M")
-                If InStr(SP.Text, "ex") > 0 Then SP.Text = ReplaceText(SP.Text, "ex", "R")
-                If InStr(SP.Text, "Pr") > 0 Then SP.Text = ReplaceText(SP.Text, "Pr", "T")
-                If InStr(SP.Text, "pr") > 0 Then SP.Text = ReplaceText(SP.Text, "pr", "t1")
-                If InStr(SP.Text, "fc") > 0 Then SP.Text = ReplaceText(SP.Text, "fc", "t2")
-                If InStr(SP.Text, "Fc") > 0 Then SP.Text = ReplaceText(SP.Text, "Fc", "X")
-                If InStr(SP.Text, "Kx") > 0 Then SP.Text = ReplaceText(SP.Text, "Kx", "Y")
-                If InStr(SP.Text, StringTable.GetResourceString(260012)) > 0 Then SP.Text = ReplaceText(SP.Text, StringTable.GetResourceString(260012), "Z")
+                If InStr(SP.Text, "Fx") > 0 Then SP.Text = ReplaceText(SP.Text, "Fx", ChrW(&HE000))
+                If InStr(SP.Text, "fr") > 0 Then SP.Text = ReplaceText(SP.Text, "fr", ChrW(&HE001))
+                If InStr(SP.Text, "dr") > 0 Then SP.Text = ReplaceText(SP.Text, "dr", ChrW(&HE002))
+                If InStr(SP.Text, "Ex") > 0 Then SP.Text = ReplaceText(SP.Text, "Ex", ChrW(&HE003))
+                If InStr(SP.Text, "ex") > 0 Then SP.Text = ReplaceText(SP.Text, "ex", ChrW(&HE004))
+                If InStr(SP.Text, "Pr") > 0 Then SP.Text = ReplaceText(SP.Text, "Pr", ChrW(&HE005))
+                If InStr(SP.Text, "pr") > 0 Then SP.Text = ReplaceText(SP.Text, "pr", ChrW(&HE006))
+                If InStr(SP.Text, "fc") > 0 Then SP.Text = ReplaceText(SP.Text, "fc", ChrW(&HE007))
+                If InStr(SP.Text, "Fc") > 0 Then SP.Text = ReplaceText(SP.Text, "Fc", ChrW(&HE008))
+                If InStr(SP.Text, "Kx") > 0 Then SP.Text = ReplaceText(SP.Text, "Kx", ChrW(&HE009))
+                If InStr(SP.Text, StringTable.GetResourceString(260012)) > 0 Then SP.Text = ReplaceText(SP.Text, StringTable.GetResourceString(260012), ChrW(&HE00A))
                 ' Second pass swaps the placeholders for the user's label names.
-                If InStr(SP.Text, "A") > 0 Then SP.Text = ReplaceText(SP.Text, "A", Parms.Labels.A)
-                If InStr(SP.Text, "B") > 0 Then SP.Text = ReplaceText(SP.Text, "B", Parms.Labels.B)
-                If InStr(SP.Text, "G") > 0 Then SP.Text = ReplaceText(SP.Text, "G", Parms.Labels.G)
-                If InStr(SP.Text, "M") > 0 Then SP.Text = ReplaceText(SP.Text, "M", Parms.Labels.M)
-                If InStr(SP.Text, "R") > 0 Then SP.Text = ReplaceText(SP.Text, "R", Parms.Labels.R)
-                If InStr(SP.Text, "T") > 0 Then SP.Text = ReplaceText(SP.Text, "T", Parms.Labels.T)
-                If InStr(SP.Text, "t1") > 0 Then SP.Text = ReplaceText(SP.Text, "t1", Parms.Labels.T1)
-                If InStr(SP.Text, "t2") > 0 Then SP.Text = ReplaceText(SP.Text, "t2", Parms.Labels.T2)
-                If InStr(SP.Text, "X") > 0 Then SP.Text = ReplaceText(SP.Text, "X", Parms.Labels.X)
-                If InStr(SP.Text, "Y") > 0 Then SP.Text = ReplaceText(SP.Text, "Y", Parms.Labels.Y)
-                If InStr(SP.Text, "Z") > 0 Then SP.Text = ReplaceText(SP.Text, "Z", Parms.Labels.Z)
+                If InStr(SP.Text, ChrW(&HE000)) > 0 Then SP.Text = ReplaceText(SP.Text, ChrW(&HE000), Parms.Labels.A)
+                If InStr(SP.Text, ChrW(&HE001)) > 0 Then SP.Text = ReplaceText(SP.Text, ChrW(&HE001), Parms.Labels.B)
+                If InStr(SP.Text, ChrW(&HE002)) > 0 Then SP.Text = ReplaceText(SP.Text, ChrW(&HE002), Parms.Labels.G)
+                If InStr(SP.Text, ChrW(&HE003)) > 0 Then SP.Text = ReplaceText(SP.Text, ChrW(&HE003), Parms.Labels.M)
+                If InStr(SP.Text, ChrW(&HE004)) > 0 Then SP.Text = ReplaceText(SP.Text, ChrW(&HE004), Parms.Labels.R)
+                If InStr(SP.Text, ChrW(&HE005)) > 0 Then SP.Text = ReplaceText(SP.Text, ChrW(&HE005), Parms.Labels.T)
+                If InStr(SP.Text, ChrW(&HE006)) > 0 Then SP.Text = ReplaceText(SP.Text, ChrW(&HE006), Parms.Labels.T1)
+                If InStr(SP.Text, ChrW(&HE007)) > 0 Then SP.Text = ReplaceText(SP.Text, ChrW(&HE007), Parms.Labels.T2)
+                If InStr(SP.Text, ChrW(&HE008)) > 0 Then SP.Text = ReplaceText(SP.Text, ChrW(&HE008), Parms.Labels.X)
+                If InStr(SP.Text, ChrW(&HE009)) > 0 Then SP.Text = ReplaceText(SP.Text, ChrW(&HE009), Parms.Labels.Y)
+                If InStr(SP.Text, ChrW(&HE00A)) > 0 Then SP.Text = ReplaceText(SP.Text, ChrW(&HE00A), Parms.Labels.Z)
 
         End Select
     End Sub
@@ -208,6 +208,7 @@ Partial Module ArrowRenderer
         i = CInt(Nums.Range / Nums.Interval + 1000.0#)
         ReDim Nums.X(i)
         Nums.NumTicks = 0
+        Nums.NumActiveTicks = 0
         ' The extra half interval keeps rounding errors from dropping the last tick.
         For x = Nums.OutMin To Nums.OutMax + 0.5 * Nums.Interval Step Nums.Interval
             Nums.NumTicks = Nums.NumTicks + 1
