@@ -44,10 +44,12 @@ Partial Module ArrowRenderer
         ' no text or inactive line
         If Len(txt.Text) <= 0 Or txt.Active = 0 Then Exit Sub
 
+        Dim placeholderText As String = txt.Text
+
         ' intercept
         If InStr(txt.Text, StringTable.GetResourceString(250625)) > 0 Then
-            ' Since txt is passed ByRef, the substituted text is written back to the caller's
-            ' text line, so its placeholders are gone after the first call.
+            ' Since txt is passed ByRef, the original text is put back after drawing so the
+            ' caller's text line keeps its placeholders.
             txt.Text = FillStringWithChar(txt.Text, StringTable.GetResourceString(250625), Globals.InterceptText)
         End If
         If InStr(txt.Text, StringTable.GetResourceString(260019)) > 0 Then
@@ -69,6 +71,7 @@ Partial Module ArrowRenderer
         End If
 
         PlotRenderer.DrawTextLineInBox(txt, xleft, ytop, width, height, infra, supra, wmf)
+        txt.Text = placeholderText
 
     End Sub
 
@@ -157,11 +160,14 @@ Partial Module ArrowRenderer
         Dim idx As Integer = plot.CurrentIndex
 
         fit.RSquared = 0.0
-        ' With fewer than two points the fit is zeroed and the routine returns before the
-        ' Globals texts are written, so they keep their previous values.
+        ' With fewer than two points the fit is zeroed and the Globals texts are set to the
+        ' zeroed values before the routine returns.
         If fit.Count < 2 Then
             fit.Intercept = 0.0
             fit.Slope = 0.0
+            Globals.InterceptText = Trim(Str(CSng(fit.Intercept)))
+            Globals.SlopeText = Trim(Str(CSng(fit.Slope)))
+            Globals.RSquaredText = FormatValue(fit.RSquared * 100.0, StringTable.GetResourceString(260356))
             Exit Sub
         End If
 
