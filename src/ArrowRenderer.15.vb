@@ -210,6 +210,8 @@ Partial Module ArrowRenderer
                     If (binY - binRow) <> 0 Then binRow = binRow + 1
                     If binCol = 0 Then binCol = 1
                     If binRow = 0 Then binRow = 1
+                    If binCol > plot.Sun.NumXBins Then binCol = plot.Sun.NumXBins
+                    If binRow > plot.Sun.NumYBins Then binRow = plot.Sun.NumYBins
                     bins(binCol, binRow) = bins(binCol, binRow) + 1
                     If bins(binCol, binRow) > maxBinCount Then maxBinCount = bins(binCol, binRow)
                 End If
@@ -324,9 +326,10 @@ Partial Module ArrowRenderer
                 ' smallest X upward. Rank starts at zero from the ReDim above. The point whose
                 ' rank matches a stored index gives the start or end of that quartile line.
                 For rankIndex = 1 To state.PointCount
-                    rankPoint = sortedX(rankIndex)
+                    rankPoint = sortXIndex(sortedX(rankIndex))
 
-                    grp = plotData(rankPoint).Group
+                    grp = Abs(plotData(rankPoint).Group)
+                    If grp = 0 Then grp = 1
                     With state.GroupLines(grp)
                         .Rank = .Rank + 1
                         If .Rank = .LowerIndex.X Then
@@ -365,7 +368,7 @@ Partial Module ArrowRenderer
                 fits(grp).RegressionType = plot.RegLine.Option1
                 state.CurrentGroup = grp
                 Call ComputeRegression(fits(grp), state)
-                If plot.RegLine.Active <> 0 Then Call DrawRegressionLine(grp, gr, fits(grp), plot)
+                If plot.RegLine.Active <> 0 And mode = 16 Then Call DrawRegressionLine(grp, gr, fits(grp), plot)
             Next grp
         End If
 
@@ -389,12 +392,16 @@ Partial Module ArrowRenderer
             ' polylines. A group with a single point draws nothing.
             For connIndex = 1 To state.PointCount
                 Select Case plot.ConnLine.Option1
-                    Case 0 : current = connIndex
-                    Case 1 : current = sortedX(connIndex)
-                    Case 2 : current = sortedY(connIndex)
+                    Case 0
+                        current = current + 1
+                        Do While PlotRenderer.ScaleValue(plotData(current).X, plot.AxisTop.Scale, plot.AxisTop.LogBaseId) = -1.7E+308 Or PlotRenderer.ScaleValue(plotData(current).Y, plot.AxisLeft.Scale, plot.AxisLeft.LogBaseId) = -1.7E+308
+                            current = current + 1
+                        Loop
+                    Case 1 : current = sortXIndex(sortedX(connIndex))
+                    Case 2 : current = sortYIndex(sortedY(connIndex))
                 End Select
 
-                grp = plotData(current).Group
+                grp = Abs(plotData(current).Group)
                 If grp = 0 Then grp = 1
                 groupCounts(grp) = groupCounts(grp) + 1
                 If groupCounts(grp) > 1 Then
@@ -529,7 +536,7 @@ Partial Module ArrowRenderer
                         ' at no less than 0.01.
                         fitInput.Weight = plot.Lowess.Option2 / 100.0#
                         If fitInput.Weight < 0.01 Then fitInput.Weight = 0.01
-                        If fitInput.Weight > 99.0# Then fitInput.Weight = 0.99
+                        If fitInput.Weight > 0.99 Then fitInput.Weight = 0.99
                         fitInput.Columns = plot.Lowess.Option3
                         fitInput.Total = plot.Lowess.Option1 + 1
                         ' Deviation carries the group's largest scaled X and Variance its
