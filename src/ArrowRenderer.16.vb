@@ -182,6 +182,7 @@ Partial Module ArrowRenderer
         ' brush is released on the next line.
         oBrush = DirectCast(oBrushC.Clone(), Brush)
         oBrushC.Dispose()
+        oGPath.Dispose()
     End Sub
 
     ''' <summary>
@@ -270,6 +271,7 @@ Partial Module ArrowRenderer
 
         oBrush = DirectCast(oBrushC.Clone(), Brush)
         oBrushC.Dispose()
+        oGPath.Dispose()
     End Sub
 
     Public Sub NoOperation()
