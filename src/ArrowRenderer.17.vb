@@ -496,6 +496,7 @@ Partial Module ArrowRenderer
         a.AxisBottom.Ref.MajorCountIn = 5
         a.AxisBottom.Ref.MajorUnitIn = 10
         a.AxisBottom.Ref.MajorUnitType = 1
+        a.AxisBottom.Ref.MajorList = ""
         a.AxisBottom.Ref.MinorType = 0
         a.AxisBottom.Ref.MinorCountIn = 5
         a.AxisBottom.Ref.MinorList = ""
