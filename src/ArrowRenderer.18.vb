@@ -278,6 +278,7 @@ Partial Module ArrowRenderer
                 textFont = New Font(StringTable.GetResourceString(261), fontSize)
                 gfx.DrawString(StringTable.GetResourceString(264438), textFont, Brushes.Black, textX, line1Y)
                 gfx.DrawString(StringTable.GetResourceString(9368), textFont, Brushes.Black, textX, line2Y)
+                textFont.Dispose()
 
             Else
 
@@ -351,6 +352,7 @@ Partial Module ArrowRenderer
                 textFont = New Font(StringTable.GetResourceString(261), fontSize)
                 gfx.DrawString(StringTable.GetResourceString(264438), textFont, Brushes.Black, textX, line1Y)
                 gfx.DrawString(StringTable.GetResourceString(9368), textFont, Brushes.Black, textX, line2Y)
+                textFont.Dispose()
 
             Else
 
