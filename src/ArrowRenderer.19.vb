@@ -324,7 +324,9 @@ Partial Module ArrowRenderer
                 ' leaves in Y2.
                 g.DrawLine(PenLine, LinePoints.X1, LinePoints.Y1, LinePoints.X2, LinePoints.Y1)
             End Using
+            Dim oldImage As Image = ButtonName.Image
             ButtonName.Image = bm
+            If oldImage IsNot Nothing AndAlso oldImage IsNot bm Then oldImage.Dispose()
             PenLine.Dispose()
         Catch
         End Try
@@ -392,7 +394,9 @@ Partial Module ArrowRenderer
                 g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
                 g.DrawLine(PenLine, LinePoints.X1, LinePoints.Y1, LinePoints.X2, LinePoints.Y1)
             End Using
+            Dim oldImage As Image = ButtonName.Image
             ButtonName.Image = bm
+            If oldImage IsNot Nothing AndAlso oldImage IsNot bm Then oldImage.Dispose()
             PenLine.Dispose()
         Catch
         End Try
