@@ -105,6 +105,8 @@ Partial Module ArrowRenderer
 
 					.WidthType = PlotStructures.WidthTypes.WIDTH_NOT_INIT
 
+					.TransparencyType = PlotStructures.TransparencyTypes.TRANS_NOT_INIT
+
 					.Fill = DataFileUtils.DeepClone(lineGroups.Group(0).Fill)
 
 					.Style = DataFileUtils.DeepClone(lineGroups.Group(0).Style)
