@@ -21,14 +21,14 @@ Partial Module ArrowRenderer
         Dim image As Bitmap
         Dim boxWidth As Integer = pictureBox.Width()
         Dim boxHeight As Integer = pictureBox.Height
-        image = New Bitmap(boxWidth, boxWidth)
+        image = New Bitmap(boxWidth, boxHeight)
         ' A zero border still assigns a blank image to the box.
         If borderWidth > 0 Then
             Using canvas = Graphics.FromImage(image)
                 Using borderPen = New Pen(borderColor, borderWidth)
                     ' DrawRectangle covers width + 1 pixels, so the 1 is subtracted to keep the
                     ' right and bottom edges inside the bitmap.
-                    canvas.DrawRectangle(borderPen, 0, 0, (boxWidth - 1), (boxWidth - 1))
+                    canvas.DrawRectangle(borderPen, 0, 0, (boxWidth - 1), (boxHeight - 1))
                 End Using
             End Using
         End If
