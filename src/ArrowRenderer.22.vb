@@ -64,11 +64,13 @@ Partial Module ArrowRenderer
 				rectf = New RectangleF(chtx, chty, width, width)
 				g.FillEllipse(br, rectf)
 				If sbsx.BorderWidth > 0 Then
+					br.Dispose()
 					br = New SolidBrush(Color.FromArgb(PlotRenderer.TransparencyToAlpha(sbsx.BorderColorTransparency), sbsx.BorderColor))
 					Using pn As New Pen(br, sbsx.BorderWidth)
 						g.DrawEllipse(pn, rectf)
 					End Using
 				End If
+				br.Dispose()
 			Case -15 To -4
 				directionflag = 1
 				fs = CType(DataFileUtils.DeepClone(sbsx.Fill), PlotStructures.FillStructure)
@@ -257,6 +259,7 @@ Partial Module ArrowRenderer
 				GetPolygonVertices(vertsizefactor, ang, scl, xp, yp, vertices)
 				g.FillPolygon(br, vertices)
 				If sbsx.BorderWidth > 0 Then
+					br.Dispose()
 					br = New SolidBrush(Color.FromArgb(PlotRenderer.TransparencyToAlpha(sbsx.BorderColorTransparency), sbsx.BorderColor))
 					Using pn As New Pen(br, sbsx.BorderWidth)
 						g.DrawPolygon(pn, vertices)
@@ -321,7 +324,7 @@ Partial Module ArrowRenderer
 				fs.Bounds.X = chtx
 				fs.Bounds.Y = chty
 				Dim s1() As PointF
-				CreateFillBrush(PlotRenderer.TransparencyToAlpha(sbsx.FillTransparency), 1, fs, br)
+				CreateFillBrush(PlotRenderer.TransparencyToAlpha(sbsx.FillTransparency), directionflag, fs, br)
 				g.SmoothingMode = SmoothingMode.AntiAlias
 				GetPolygonVertices(numpoints, ang1, scl, xp, yp, s1)
 				Dim s2() As PointF
@@ -358,6 +361,7 @@ Partial Module ArrowRenderer
 				g.FillPolygon(br, vertices)
 
 				If sbsx.BorderWidth > 0 Then
+					br.Dispose()
 					br = New SolidBrush(Color.FromArgb(PlotRenderer.TransparencyToAlpha(sbsx.BorderColorTransparency), sbsx.BorderColor))
 					Using pn As New Pen(br, sbsx.BorderWidth)
 						g.DrawPolygon(pn, vertices)
