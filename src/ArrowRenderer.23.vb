@@ -121,7 +121,9 @@ Partial Module ArrowRenderer
         ' DrawTickmark receives the same width and height as the bitmap, so the drawing fills the
         ' button face.
         DrawTickmark(axis, previewButton.Width, previewButton.Height, lineGroups, tickmark, previewBitmap)
+        Dim oldImage As Image = previewButton.Image
         previewButton.Image = previewBitmap
+        If oldImage IsNot Nothing Then oldImage.Dispose()
 
     End Sub
 
