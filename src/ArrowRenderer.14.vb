@@ -275,6 +275,7 @@ Partial Module ArrowRenderer
         lp.X2 = x12
         lp.Y1 = y11
         lp.Y2 = y12
+        pn.Dispose()
         ConnectorMath.ConfigureLinePen(Ind, LineGrpSym, lp, pn)
 
         g.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias

@@ -316,6 +316,7 @@ Partial Module ArrowRenderer
             LinePoints.Y2 = LinePoints.Y1
             LinePoints.BX1 = 0.0F : LinePoints.BY1 = 0.0F
             LinePoints.BX2 = ButtonName.Width : LinePoints.BY2 = ButtonName.Height
+            PenLine.Dispose()
             ConnectorMath.SetLineFormatGroup(0, WhichGroup, LinePoints, PenLine, MyStyle1)
             bm = New Bitmap(ButtonName.Width - 2, ButtonName.Height - 2)
             Using g As Graphics = Graphics.FromImage(bm)

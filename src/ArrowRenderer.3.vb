@@ -96,7 +96,7 @@ Partial Module ArrowRenderer
                 If halfCapWidth <= 0 Then halfCapWidth = 1
 
                 fill.Bounds.X = CSng(MathHelper.Min2(points.BX1, points.BX2) - leadBegin * capScale - 0.5)
-                fill.Bounds.Width = CSng(Abs(points.BX2 - points.BX1) + leadEnd * capScale + 1)
+                fill.Bounds.Width = CSng(Abs(points.BX2 - points.BX1) + (leadBegin + leadEnd) * capScale + 1)
 
                 fill.Bounds.Y = CSng(MathHelper.Min2(points.BY1, points.BY2) - halfCapWidth * capScale - 0.5)
                 fill.Bounds.Height = CSng(Abs(points.BY2 - points.BY1) + halfCapWidth * 2.0 * capScale + 1)
@@ -253,6 +253,8 @@ Partial Module ArrowRenderer
                 capOffset = 2
         End Select
         gr.DrawLine(samplePen, capOffset + startX, centerY, endX, centerY)
+        gr.Dispose()
+        samplePen.Dispose()
         icon = bmp
     End Sub
 
@@ -286,6 +288,8 @@ Partial Module ArrowRenderer
                 capOffset = 2
         End Select
         gr.DrawLine(samplePen, capOffset + offset, 11, 17 + offset, 11)
+        gr.Dispose()
+        samplePen.Dispose()
         icon = bmp
     End Sub
 
@@ -382,6 +386,7 @@ Partial Module ArrowRenderer
 
                 ' DrawStyledLine replaces tickPen, so the line is drawn, and later disposed, with
                 ' the styled pen.
+                tickPen.Dispose()
                 DrawStyledLine(tickGroups.DisplayOrientation, tickGroups, tickPoints, tickPen)
 
                 gr.DrawLine(tickPen, tickPoints.X1, tickPoints.Y1, tickPoints.X2, tickPoints.Y2)
@@ -398,6 +403,7 @@ Partial Module ArrowRenderer
                 tickPoints.BX2 = tickPoints.X2
                 tickPoints.BY1 = tickPoints.Y1
                 tickPoints.BY2 = tickPoints.Y2
+                tickPen.Dispose()
                 DrawStyledLine(tickGroups.DisplayOrientation, tickGroups, tickPoints, tickPen)
                 gr.DrawLine(tickPen, tickPoints.X1, tickPoints.Y1, tickPoints.X2, tickPoints.Y2)
             End If

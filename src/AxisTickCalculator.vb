@@ -1622,6 +1622,7 @@ Module AxisTickCalculator
             LP.X2 = XLR
             LP.Y1 = YUL
             LP.Y2 = YLR
+            mypen.Dispose()
             ConnectorMath.SetLine(LT, LG, LP, mypen, SG)
             gr.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
             gr.DrawLine(mypen, XUL, YUL, XLR, YLR)
@@ -1675,6 +1676,7 @@ Module AxisTickCalculator
         LP.X2 = XLR
         LP.Y1 = YUL
         LP.Y2 = YLR
+        mypen.Dispose()
         ConnectorMath.SetLine(LT, LG, LP, mypen, SG)
         gr.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
         gr.DrawLine(mypen, XUL, YUL, XLR, YLR)
@@ -1737,6 +1739,7 @@ Module AxisTickCalculator
             LP.X2 = XLR
             LP.Y1 = YUL
             LP.Y2 = YLR
+            mypen.Dispose()
             ConnectorMath.SetLine(LineTypetemp, LG, LP, mypen, SG)
             gr.SmoothingMode = Drawing2D.SmoothingMode.AntiAlias
             gr.DrawLine(mypen, XUL, YUL, XLR, YLR)
