@@ -73,7 +73,7 @@ Partial Module ArrowRenderer
             .CustomButtonShow = False
         End With
         ' Icon i goes to button i + 1, because the button array is used from index 1.
-        For i = 0 To 41
+        For i = 0 To 40
             CreateSizedArrowIcon(i, False, _
                 ccd.ButtonWidth, ccd.ButtonHeight, ccd.DDWT.B(i + 1).Image)
         Next
@@ -208,7 +208,7 @@ Partial Module ArrowRenderer
                 NumberParser.ToFillStructure(Globals.FillColors.DefaultItems(Default0)), ccd.DDWT.B(Default0 + Globals.FillColors.StandardCount).Image)
         Next Default0
         ' Lowercase Colors
-        For Lowercase = 1 To Globals.FillColors.DefaultCount
+        For Lowercase = 1 To Globals.FillColors.CustomCount
             RenderSwatchImage(0, iImageWidth, iImageHeight, Color.LightGray, _
                 NumberParser.ToFillStructure(Globals.FillColors.CustomItems(Lowercase)), ccd.DDWT.B(Lowercase + Globals.FillColors.StandardCount + Globals.FillColors.DefaultCount).Image)
         Next Lowercase
@@ -252,7 +252,7 @@ Partial Module ArrowRenderer
                 NumberParser.ToFillStructure(Globals.FillColors.DefaultItems(Default0)), ccd.DDWT.B(Default0 + Globals.FillColors.StandardCount).Image)
         Next Default0
         ' Lowercase Colors
-        For Lowercase = 1 To Globals.FillColors.DefaultCount
+        For Lowercase = 1 To Globals.FillColors.CustomCount
             RenderSwatchImage(0, iImageWidth, iImageHeight, Color.LightGray, _
                 NumberParser.ToFillStructure(Globals.FillColors.CustomItems(Lowercase)), ccd.DDWT.B(Lowercase + Globals.FillColors.StandardCount + Globals.FillColors.DefaultCount).Image)
         Next Lowercase
@@ -303,13 +303,13 @@ Partial Module ArrowRenderer
         If MatchesAnyOf(BorderType, 0, 3, 2) Then
             ' Default0 Colors
             For Default0 = 1 To Globals.ArrowPresets.DefaultCount
-                RenderLineStyleBitmap(iImageWidth, iImageHeight, iLineWidth, Color.LightGray, 1, Globals.ArrowPresets.DefaultItems(Default0), ccd.DDWT.B(Globals.PaletteColors.StandardCount + Default0).Image)
+                RenderLineStyleBitmap(iImageWidth, iImageHeight, iLineWidth, Color.LightGray, 1, Globals.ArrowPresets.DefaultItems(Default0), ccd.DDWT.B(Globals.ArrowPresets.StandardCount + Default0).Image)
             Next Default0
         End If
         If MatchesAnyOf(BorderType, 0, 3, 1) Then
             ' Custom Colors
             For i = 1 To Globals.ArrowPresets.CustomCount
-                RenderLineStyleBitmap(iImageWidth, iImageHeight, iLineWidth, Color.LightGray, 1, Globals.ArrowPresets.CustomItems(i), ccd.DDWT.B(Globals.PaletteColors.StandardCount + Globals.PaletteColors.DefaultCount + i).Image)
+                RenderLineStyleBitmap(iImageWidth, iImageHeight, iLineWidth, Color.LightGray, 1, Globals.ArrowPresets.CustomItems(i), ccd.DDWT.B(Globals.ArrowPresets.StandardCount + Globals.ArrowPresets.DefaultCount + i).Image)
             Next i
         End If
     End Sub
