@@ -45,16 +45,16 @@ Partial Friend Module ArrowRenderer
         End If
         If MatchesAnyOf(index, 0, 3, 2) Then
             For i = 1 To Globals.ArrowPresets.Count2
-                ' Second-group images start after the first PaletteColors.Count1 slots, so that
+                ' Second-group images start after the first ArrowPresets.Count1 slots, so that
                 ' count decides where they land.
                 RenderLineStyleBitmap(h, w, m, Color.LightGray, 1, Globals.ArrowPresets.Values2(i),
-            DD.DDWT.B(Globals.PaletteColors.Count1 + i).Image)
+            DD.DDWT.B(Globals.ArrowPresets.Count1 + i).Image)
             Next
         End If
         If MatchesAnyOf(index, 0, 3, 1) Then
             For i = 1 To Globals.ArrowPresets.Count3
                 RenderLineStyleBitmap(h, w, m, Color.LightGray, 1, Globals.ArrowPresets.Values3(i),
-            DD.DDWT.B(Globals.PaletteColors.Count1 + Globals.PaletteColors.Count2 + i).Image)
+            DD.DDWT.B(Globals.ArrowPresets.Count1 + Globals.ArrowPresets.Count2 + i).Image)
             Next
         End If
     End Sub
@@ -164,7 +164,7 @@ Partial Friend Module ArrowRenderer
             .CustomButtonShow = False
         End With
 
-        For i = 0 To 41
+        For i = 0 To 40
             ' Line icon i goes to slot i + 1 because slots are 1-based.
             CreateLineIcon(i, False, DD.ButtonWidth, DD.ButtonHeight, DD.DDWT.B(i + 1).Image)
         Next
