@@ -91,6 +91,8 @@ Partial Module ArrowRenderer
             Case Else : i = 16
         End Select
         gfx.DrawLine(pen, 1, 11, i, 11)
+        gfx.Dispose()
+        pen.Dispose()
         image = bmp
     End Sub
     ''' <summary>
@@ -138,6 +140,8 @@ Partial Module ArrowRenderer
             Case Else : i = 4
         End Select
         gfx.DrawLine(pen, StartLineX, StartLineY, EndLineX - i, StartLineY)
+        gfx.Dispose()
+        pen.Dispose()
         image = bmp
     End Sub
     ''' <summary>
@@ -199,7 +203,10 @@ Partial Module ArrowRenderer
         gfx.SmoothingMode = SmoothingMode.AntiAlias
         ' The line stops 30 px short of the right edge, 10 px earlier than in CreateDropDownArrow.
         gfx.DrawLine(pen, 15, midY, button.Width - 30, midY)
+        gfx.Dispose()
+        Dim oldImage As Image = button.Image
         button.Image = bmp
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         pen.Dispose()
     End Sub
     Public Sub CreateDropDownArrow(ByVal lineStyle As Integer, ByRef button As DropDownButton)
@@ -215,7 +222,10 @@ Partial Module ArrowRenderer
         gfx = Graphics.FromImage(bmp)
         gfx.SmoothingMode = SmoothingMode.AntiAlias
         gfx.DrawLine(pen, 15, midY, button.Width - 20, midY)
+        gfx.Dispose()
+        Dim oldImage As Image = button.Image
         button.Image = bmp
+        If oldImage IsNot Nothing Then oldImage.Dispose()
         pen.Dispose()
     End Sub
     Public Sub CreateArrowImage(ByVal lineStyle As Integer, ByRef image As Image)
@@ -228,6 +238,7 @@ Partial Module ArrowRenderer
         gfx.SmoothingMode = SmoothingMode.AntiAlias
         ' The line leaves a 10 px margin at both ends of the fixed 150x22 bitmap.
         gfx.DrawLine(pen, 10, 10, 140, 10)
+        gfx.Dispose()
         image = bmp
         pen.Dispose()
     End Sub
