@@ -252,9 +252,12 @@ Module AxisTickCalculator
     Public Sub BuildUniqueList(ByRef NumItems As Integer, ByRef Items() As String)
         Dim CurrentItem As String
         Dim ItemCount, i, j, UniqueCount As Integer
+        ItemCount = NumItems
+        Dim OldItems() As String = Items
         Dim UniqueItems(ItemCount) As Object
         UniqueCount = 0
         For i = 0 To ItemCount - 1
+            CurrentItem = OldItems(i + 1)
             If CurrentItem <> "" Then
                 UniqueCount = UniqueCount + 1
                 UniqueItems(UniqueCount) = CurrentItem
@@ -263,6 +266,7 @@ Module AxisTickCalculator
         ReDim Items(ItemCount)
         NumItems = 0
         For i = 0 To ItemCount - 1
+            CurrentItem = OldItems(i + 1)
             If CurrentItem <> "" Then
                 For j = 1 To UniqueCount
                     If CurrentItem = UniqueItems(j) Then
@@ -313,6 +317,7 @@ Module AxisTickCalculator
         Dim g As Graphics = Graphics.FromImage(bmp)
         g.FillRectangle(br, Margin, Margin, Width - 2 * Margin, Height - 2 * Margin)
         g.Dispose()
+        br.Dispose()
         Return bmp
     End Function
 
@@ -1058,7 +1063,7 @@ Module AxisTickCalculator
             End If
             temp = Smoothing.BuildFormatString(axis.Ref.Decimals, 20, True)
             axis.Ref.NumRefs = axis.Ref.MajorCount
-            For i = 1 To count
+            For i = 1 To axis.Ref.MajorCount
                 axis.Ref.RefLab(i) = Format(axis.Ref.RefValue(i), temp)
             Next
             ' An automatic end is widened to the outermost kept tick. RefValue(1) and
@@ -1066,8 +1071,8 @@ Module AxisTickCalculator
             If axis.Ref.MinPlot = -1.7E+308 AndAlso axis.Ref.RefValue(1) < axis.Ref.DataMinNice Then
                 axis.Ref.Minimum = axis.Ref.RefValue(1)
             End If
-            If axis.Ref.MaxPlot = -1.7E+308 AndAlso axis.Ref.RefValue(count) > axis.Ref.DataMaxNice Then
-                axis.Ref.Maximum = axis.Ref.RefValue(count)
+            If axis.Ref.MaxPlot = -1.7E+308 AndAlso axis.Ref.RefValue(axis.Ref.MajorCount) > axis.Ref.DataMaxNice Then
+                axis.Ref.Maximum = axis.Ref.RefValue(axis.Ref.MajorCount)
             End If
         End If
     End Sub
@@ -1564,6 +1569,7 @@ Module AxisTickCalculator
         pen1 = New Pen(br1, MathHelper.Max2(LW, 1))
         gr.DrawLine(pen1, xin0, yin0, xin1, yin1)
         pen1.Dispose()
+        br1.Dispose()
     End Sub
 
     ''' <summary>
@@ -1784,7 +1790,7 @@ Module AxisTickCalculator
     Public Sub ApplyAxisFormats(ByRef PlotType As ScatterPlotType, ByRef Subs As SPSubsType)
         Dim AxisSubs As AXSubsType
         AxisSubs.Fmt = FormatSettings.GetBlankLabel(Subs.VVarNo)
-        AxisSubs.Fmt = StringTable.GetResourceString(27325)
+        If Len(AxisSubs.Fmt) = 0 Then AxisSubs.Fmt = StringTable.GetResourceString(27325)
         BuildAxisLabels(PlotType.AxisLeft, AxisSubs)
         BuildAxisLabels(PlotType.AxisRight, AxisSubs)
         AxisSubs.Fmt = FormatSettings.GetBlankLabel(Subs.HVarNo)
@@ -1879,6 +1885,8 @@ Module AxisTickCalculator
         Dim FormGraphics As Graphics = AppHost.AxisDialogs.GetMainForm().CreateGraphics()
         Dim hdc As IntPtr = FormGraphics.GetHdc()
         PageRect = New RectangleF(0, 0, PlotType.Meta.RightEdge * Globals.ScreenScale, PlotType.Meta.Bottom * Globals.ScreenScale)
+        FormGraphics.ReleaseHdc(hdc)
+        FormGraphics.Dispose()
     End Sub
 
     Public Sub InitPageSize(ByRef hdc As Integer, ByRef PlotType As ScatterPlotType, ByRef Symbol() As SymType, ByRef Font As FontType, ByRef MGDCharacter As Integer, ByRef MFN As String)
