@@ -19,8 +19,8 @@ Module BoundaryCalculator
         exitProbabilities = New Double(looks) {}
         cumulativeAlpha = New Double(looks) {}
         labels = New Object(2) {}
-        ' For example, power 0.9 gives beta 0.1, the target sum of exit probabilities in mode
-        ' 2.
+        ' For example, power 0.9 gives beta 0.1. The target sum of exit probabilities in mode
+        ' 2 is the power.
         beta = 1.0 - power
         Dim nullStop(), nullLower(), nullUpper() As Double
 
@@ -41,9 +41,9 @@ Module BoundaryCalculator
         Select Case mode
             Case 2
                 ' Starting drift for the search. For example, a last bound of 2.0, beta 0.1
-                ' with a quantile of -1.2816, and a time of 1 give 0.718.
-                drift = (upperBounds(looks) + DistributionFunctions.InverseNormalNewtonRefined(beta)) / Math.Sqrt(times(looks))
-                CalibrateParameter(looks, times, lowerBounds, upperBounds, beta, drift, maxIterations, tolerance, panel)
+                ' with a quantile of -1.2816, and a time of 1 give 3.28.
+                drift = (upperBounds(looks) - DistributionFunctions.InverseNormalNewtonRefined(beta)) / Math.Sqrt(times(looks))
+                CalibrateParameter(looks, times, lowerBounds, upperBounds, power, drift, maxIterations, tolerance, panel)
                 ComputeLayerLosses(looks, times, lowerBounds, upperBounds, drift, stopProbabilities, upperProbabilities, lowerProbabilities, lossSum, lossTotal, panel)
             Case 3
                 ComputeLayerLosses(looks, times, lowerBounds, upperBounds, drift, stopProbabilities, upperProbabilities, lowerProbabilities, lossSum, lossTotal, panel)
@@ -214,8 +214,8 @@ Module BoundaryCalculator
             upperValues(index) = (1.0 - DistributionFunctions.NormalCdf2((upper(look) - position) / scale)) * weights(index)
             lowerValues(index) = DistributionFunctions.NormalCdf2((lower(look) - position) / scale) * weights(index)
         Next index
-        IntegrateTrapezoidal(continueValues, gridCounts(look - 1), width, continueIntegral)
         continueIntegral = 0.0
+        IntegrateTrapezoidal(continueValues, gridCounts(look - 1), width, continueIntegral)
         IntegrateTrapezoidal(upperValues, gridCounts(look - 1), width, upperIntegral)
         IntegrateTrapezoidal(lowerValues, gridCounts(look - 1), width, lowerIntegral)
         stopProbability = continueIntegral
