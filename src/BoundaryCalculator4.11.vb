@@ -31,7 +31,7 @@ Partial Module BoundaryCalculator4
         GSP.MeanDiffType = 0
         GSP.LoaCiType = 1
         GSP.NumVars1 = 1
-        GSP.NumVars1 = 2
+        GSP.NumVars2 = 2
         GSP.CILevel = 95
         GSP.D.ZMult = 1.96
         GSP.X.ZMult = 1.96

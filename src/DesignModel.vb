@@ -226,6 +226,7 @@ Module DesignModel
         Dim MeanDiffType As Integer
         Dim LoaCiType As Integer
         Dim NumVars1 As Integer
+        Dim NumVars2 As Integer
         Dim CILevel As Double
         Dim CIAlpha As Double
         Dim CLAlphaStr As String
