@@ -25,7 +25,7 @@ Partial Module BoundaryCalculator5
         GSParms.MeanDiffType = 0
         GSParms.LoaCiType = 1
         GSParms.NumVars1 = 1
-        GSParms.NumVars1 = 2
+        GSParms.NumVars2 = 2
         GSParms.CILevel = 95
         GSParms.D.ZMult = 1.96
         GSParms.X.ZMult = 1.96
