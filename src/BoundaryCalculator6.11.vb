@@ -23,7 +23,7 @@ Partial Module BoundaryCalculator6
             .LoaCiType = 1
 
             .NumVars1 = 1
-            .NumVars1 = 2
+            .NumVars2 = 2
 
             .CILevel = 95
             ' These multipliers are fixed at 1.96 and do not follow CILevel, while ZCIAlpha below
