@@ -58,7 +58,7 @@ Partial Friend Module BoundaryProbabilityCalculator
                         ArgumentBridge.InvokeLateCall("", 0, StringTable.GetResourceString(1941614), 0, "", 0, StringTable.GetResourceString(74411), 0, report)
                         ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(74400), 0, StringTable.GetResourceString(33828), 0, StringTable.GetResourceString(33872), 0, StringTable.GetResourceString(1012407), 0, report)
                     Case 8, 9
-                        If designs(0).GSDesign = 5 Then designs(0).AlternativeHypo = 2
+                        If designs(0).GSDesign = 8 Then designs(0).AlternativeHypo = 2
                         ArgumentBridge.InvokeLateCall("", 0, StringTable.GetResourceString(1941697), 0, report)
                         If designs(0).AlternativeHypo = 2 Then
                             ArgumentBridge.InvokeLateCall("", 0, StringTable.GetResourceString(1941738), 0, "", 0, StringTable.GetResourceString(1941779), 0, "", 0, StringTable.GetResourceString(74411), 0, report)
