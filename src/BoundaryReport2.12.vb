@@ -17,7 +17,7 @@ Partial Module BoundaryReport2
         GS.MeanDiffType = 0
         GS.LoaCiType = 1
         GS.NumVars1 = 1
-        GS.NumVars1 = 2
+        GS.NumVars2 = 2
         GS.CILevel = 95
         GS.D.ZMult = 1.96
         GS.X.ZMult = 1.96
