@@ -603,8 +603,7 @@ Partial Module BoundaryReport2
                 DesignModel.SortBnd(desTwo1, panelForm)
 
                 ' The sorted copy replaces each entry whole. The three user settings are restored
-                ' from their Hold fields, and Sides is forced to 2, overriding the value chosen
-                ' from AlternativeHypo.
+                ' from their Hold fields, and Sides is set to 1, as in designs 6 and 9.
                 For idx As Integer = 0 To nSt + 1
 
                     design(idx) = CType(desTwo(idx).Clone(), DesignModel.LookType)
@@ -613,7 +612,7 @@ Partial Module BoundaryReport2
                     design(idx).TestAlpha = design(idx).TestAlphaHold
                     design(idx).TestBeta = design(idx).TestBetaHold
 
-                    design(idx).Sides = 2
+                    design(idx).Sides = 1
 
                 Next idx
 

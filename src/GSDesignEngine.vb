@@ -182,7 +182,7 @@ Module GSDesignEngine
                 h = SortCopy(design, 2, 2.0)
                 DesignModel.SortBnd(a, form)
                 DesignModel.SortBnd(h, form)
-                TakeBack(design, a, 2)
+                TakeBack(design, a, 1)
                 With design(0)
                     For jc As Integer = 1 To n
                         If up Then
