@@ -109,7 +109,7 @@ Partial Module BoundaryReport2
 
 		End If
 
-		beta = 1.0 - nuisance
+		beta = 1.0 - power
 		' Near the lowest Double, so the first computed power or sample size will exceed it.
 		maxPower = -1.7E+308
 		maxSampleSize = -1.7E+308
