@@ -64,7 +64,7 @@ Partial Module BoundaryReport3
                         ArgumentBridge.InvokeLateCall("", 0, StringTable.GetResourceString(1941614), 0, "", 0, StringTable.GetResourceString(74411), 0, H)
                         ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(74400), 0, StringTable.GetResourceString(33828), 0, StringTable.GetResourceString(33872), 0, StringTable.GetResourceString(1012407), 0, H)
                     Case 8, 9
-                        If Looks(0).GSDesign = 5 Then
+                        If Looks(0).GSDesign = 8 Then
                             Looks(0).AlternativeHypo = 2
                         End If
                         ArgumentBridge.InvokeLateCall("", 0, StringTable.GetResourceString(1941697), 0, H)
