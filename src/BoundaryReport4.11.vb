@@ -39,7 +39,7 @@ Partial Module BoundaryReport4
         gs.MeanDiffType = DesignModel.enmMeanDiffType.Difference
         gs.LoaCiType = DesignModel.enmCIType.Ratio
         gs.NumVars1 = 1
-        gs.NumVars1 = 2
+        gs.NumVars2 = 2
 
         gs.CILevel = 95.0#
 
