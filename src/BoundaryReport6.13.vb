@@ -27,7 +27,7 @@ Partial Module BoundaryReport6
         design.Layout = 1
         design.MeanDiffType = 0
         design.LoaCiType = 1
-        design.NumVars1 = 1 : design.NumVars1 = 2
+        design.NumVars1 = 1 : design.NumVars2 = 2
         design.CILevel = 95.0# : design.D.ZMult = 1.96# : design.X.ZMult = 1.96# : design.Y.ZMult = 1.96#
         design.AlphaAssumptions = 0.05# : design.Alpha = design.AlphaAssumptions
 
