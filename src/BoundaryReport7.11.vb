@@ -23,7 +23,7 @@ Partial Module BoundaryReport7
 		gs.MeanDiffType = 0
 		gs.LoaCiType = 1
 		gs.NumVars1 = 1
-		gs.NumVars1 = 2
+		gs.NumVars2 = 2
 		gs.CILevel = 95.0#
 		gs.D.ZMult = 1.96#
 		gs.X.ZMult = 1.96#
