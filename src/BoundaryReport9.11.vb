@@ -36,7 +36,7 @@ Partial Module BoundaryReport9
         '**************  Variable Members
 
         GrpSeq.NumVars1 = 1
-        GrpSeq.NumVars1 = 2
+        GrpSeq.NumVars2 = 2
 
         '**************  Measurement Members
 
