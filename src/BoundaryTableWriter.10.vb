@@ -28,7 +28,7 @@ Partial Module BoundaryTableWriter
 		design.MeanDiffType = 0
 		design.LoaCiType = 1
 		design.NumVars1 = 1
-		design.NumVars1 = 2
+		design.NumVars2 = 2
 		design.CILevel = 95
 		design.D.ZMult = 1.96
 		design.X.ZMult = 1.96
