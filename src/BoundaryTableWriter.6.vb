@@ -198,7 +198,7 @@ Partial Module BoundaryTableWriter
         Else
             ' The notice branch always uses the tableType 0 title, whatever tableType was passed.
             ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1109699), 0, report)
-            ArgumentBridge.AddFirstSubheading("never reached", 0, report, 3)
+            ArgumentBridge.AddFirstSubheading("", 0, report, 3)
             ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1942729), 0, report, 3)
         End If
         ' This runs in both branches, so the table and the notice get the same layout.
