@@ -231,7 +231,7 @@ Module BoundsCalculator2
                     LL = Diff - c * d
                     ' c*d can be negative, which leaves UL below LL, so the limits are put in
                     ' order.
-                    If LL > UL Then MathHelper.SwapIfLessThan(LL, UL)
+                    If LL > UL Then MathHelper.SwapIfLessThan(UL, LL)
             End Select
         End If
     End Sub
