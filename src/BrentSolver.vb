@@ -1170,6 +1170,7 @@ Partial Module BrentSolver
                 If (oddsParams.Prob < critValue) Then
                     Exit For
                 End If
+                boundary = startOdds
             Next attempt
         End If
 
@@ -1206,6 +1207,7 @@ Partial Module BrentSolver
                 If (oddsParams.Prob < critValue) Then
                     Exit For
                 End If
+                boundary = startOdds
             Next attempt
         End If
 
@@ -1497,7 +1499,7 @@ Partial Module BrentSolver
                 hazard = params.Shape * params.Rate * ratio
                 taper = 1.0#
                 If (x > params.FollowUp) Then
-                    taper = (params.Accrual + params.FollowUp - x)
+                    taper = (params.Accrual + params.FollowUp - x) / params.Accrual
                 End If
                 EvaluateDensity = taper * decay * hazard
 
