@@ -210,11 +210,12 @@ Friend NotInheritable Class SpreadsheetOpener
                         Next
                     End If
                 Loop While ReadStatus = 0
+                spreadsheetForm.EnableSheetEvents(True)
             End If
         Catch ex As Exception
             ' Any exception is swallowed here, so the cleanup and ResumeLayout below always
             ' run.
-            spreadsheetForm.EnableSheetEvents(False)
+            spreadsheetForm.EnableSheetEvents(True)
             ImportFailed = True
         End Try
 
@@ -358,6 +359,7 @@ Friend NotInheritable Class SheetImporter
                 If NumCols > 255 Then
                     Dim msgbret As MsgBoxResult
                     msgbret = MsgBox(StringTable.GetResourceString(329568))
+                    SaveFailed = True
                     Exit Sub
                 End If
             End If
@@ -367,6 +369,7 @@ Friend NotInheritable Class SheetImporter
             ' CellValue is reused for every cell. Only Row and VarNo change inside the loops.
             For SampleCol = 1 To NumCols
                 CellValue.VarNo = SampleCol
+                SampleCount = 0
                 ' Each column starts as Numeric and switches to Text2 as soon as one
                 ' non-missing sampled value is a String. Nothing switches it back.
                 ColTypes(SampleCol) = ConfigValues.CellKind.Numeric
