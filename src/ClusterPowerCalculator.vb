@@ -103,6 +103,7 @@ Partial Module ClusterPowerCalculator
         ReDim detail.P(detail.NumGroups), detail.Mi(detail.NumGroups), detail.NSi(detail.NumGroups), detail.Gcnt(detail.NumGroups)
         ReDim detail.SetLab(detail.NumGroups)
         setCounter = -1
+        detail.MultipleTreatmentSets = 0
         detail.NSi(0) = 0 'First Number_Subjects total is zero.   Will be accumulated
         For setIndex = 5 To detail.MaxSets
             setCounter = setCounter + 1
@@ -153,7 +154,7 @@ Partial Module ClusterPowerCalculator
             crMean.AltHypo = props.AltHypo
             crMean.Alpha = detail.AdjAlpha
             crMean.Power = detail.Power
-            If crMean.Power = -1.7E+308 Then
+            If crMean.Power <> -1.7E+308 Then
                 crMean.Beta = 1.0# - crMean.Power
             Else
                 crMean.Beta = -1.7E+308
@@ -246,7 +247,7 @@ Partial Module ClusterPowerCalculator
         crMean.AltHypo = props.AltHypo
         crMean.Alpha = detail.AdjAlpha
         crMean.Power = detail.Power
-        If crMean.Power = -1.7E+308 Then
+        If crMean.Power <> -1.7E+308 Then
             crMean.Beta = 1.0# - crMean.Power
         Else
             crMean.Beta = -1.7E+308

@@ -138,7 +138,7 @@ Partial Module SampleSizeSolver
         ' PowerCalc(1) stays 0. FindMinPower skips it for the same reason.
         For Gcnt As Integer = 2 To Detail.NumGroups
             Tct.TestType = Cntl.WhichTest : Tct.AltHypo = Cntl.AltHypo : Tct.Alpha = Detail.AdjAlpha
-            Tct.Power = Detail.Power : If Tct.Power = -1.7E+308 Then Tct.Beta = 1 - Tct.Power Else Tct.Beta = -1.7E+308
+            Tct.Power = Detail.Power : If Tct.Power <> -1.7E+308 Then Tct.Beta = 1 - Tct.Power Else Tct.Beta = -1.7E+308
             ' The effect is the treatment group's parameter minus the control's. The treatment
             ' group is side 1 and the control is side 2 in the K, M and N values.
             Tct.Delta = Detail.P(Gcnt) - Detail.P(1) : Tct.Sigma = Detail.SD : Tct.Rho = Detail.ICC
@@ -201,7 +201,7 @@ Partial Module SampleSizeSolver
 
         Dim Tct As CRMeanType
         Tct.TestType = Cntl.WhichTest : Tct.AltHypo = Cntl.AltHypo : Tct.Alpha = Detail.AdjAlpha
-        Tct.Power = Detail.Power : If Tct.Power = -1.7E+308 Then Tct.Beta = 1 - Tct.Power Else Tct.Beta = -1.7E+308
+        Tct.Power = Detail.Power : If Tct.Power <> -1.7E+308 Then Tct.Beta = 1 - Tct.Power Else Tct.Beta = -1.7E+308
         Tct.Delta = Detail.P(GroupIdx) - Detail.P(1) : Tct.Sigma = Detail.SD : Tct.Rho = Detail.ICC
         Tct.K1 = Detail.Ki(GroupIdx) : Tct.K2 = Detail.Ki(1)
         Tct.M1 = Detail.Mi(GroupIdx) : Tct.M2 = Detail.Mi(1)
