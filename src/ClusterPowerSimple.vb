@@ -67,7 +67,7 @@ Partial Module ClusterPowerSimple
         h(10, d) = g.P1H1.Ratio
         ' Null hypothesis
         k = 2
-        j = -1
+        j = 1
         Call ProportionMath.TransformProportionPair(k, j, g.P1H0.Difference, g.P2, g.P1H0.Value, invalid)
         k = 2
         j = 2

@@ -40,7 +40,7 @@ Partial Module PowerMethodsAlt
       mat(9, J) = P2.P1H1.Difference
       mat(10, J) = P2.P1H1.Ratio
 
-      ProportionMath.TransformProportionPair(2, -1, P2.P1H0.Difference, P2.P2, P2.P1H0.Value, K1z)
+      ProportionMath.TransformProportionPair(2, 1, P2.P1H0.Difference, P2.P2, P2.P1H0.Value, K1z)
       ProportionMath.TransformProportionPair(2, 2, P2.P1H0.Ratio, P2.P2, P2.P1H0.Value, K1z)
 
       mat(12, J) = P2.P1H0.Value
