@@ -40,9 +40,11 @@ Partial Module ClusterPowerUnequalBounds
 
         ' The upper and lower bounds are stored as value, difference and ratio so each report
         ' layout can show any of the three.
-        ProportionMath.TransformProportionPair(2, -1, AA.P1H0U.Difference, AA.P2, AA.P1H0U.Value, i)
-        ProportionMath.TransformProportionPair(2, -1, AA.P1H0L.Difference, AA.P2, AA.P1H0L.Value, i)
+        ProportionMath.TransformProportionPair(2, 1, AA.P1H0U.Difference, AA.P2, AA.P1H0U.Value, i)
+        ProportionMath.TransformProportionPair(2, 1, AA.P1H0L.Difference, AA.P2, AA.P1H0L.Value, i)
         ProportionMath.TransformProportionPair(2, 2, AA.P1H0.Ratio, AA.P2, AA.P1H0.Value, i)
+        ProportionMath.TransformProportionPair(2, 2, AA.P1H0U.Ratio, AA.P2, AA.P1H0U.Value, i)
+        ProportionMath.TransformProportionPair(2, 2, AA.P1H0L.Ratio, AA.P2, AA.P1H0L.Value, i)
         Parms2(RowIndex.UpperValueRow, jj) = AA.P1H0U.Value
         Parms2(RowIndex.UpperDifferenceRow, jj) = AA.P1H0U.Difference
         Parms2(RowIndex.UpperRatioRow, jj) = AA.P1H0U.Ratio
