@@ -35,7 +35,7 @@ Module CompetingRisksReport
         Dim Range As Double
         Dim DecimalCols() As Integer
         Dim IntColumns(,) As Integer
-        Dim ms0, NumLines As Integer
+        Dim ms0, NumLines, SearchIter As Integer
         Dim M0() As Integer
         Dim groups As Double
         Dim StudyColumns(,) As Object
@@ -638,6 +638,7 @@ Module CompetingRisksReport
                                                         ' recomputed, so that N1, N2, the events and the
                                                         ' power reported all belong to that size.
                                                         Study1(7, ms0) = TotalN
+                                                        SearchIter = NumIter
                                                         CalcCompetingRiskRow(StopFlag, NumIter, ms0, PrevValue, PrevPower, ZAlpha, EventInc1, EventInc2, CompInc1, CompInc2, HazardRatio, AccrualTime, FollowTime, TotalN, TotalEvents, ProbEvent, ProbEvent1, ProbEvent2, PropGrp1, PropGrp2, N1, N2, Events1, Events2, EventRate1, EventRate2, CompRate1, CompRate2, TargetPower, BetaInput, Alpha, Study1, ParamClass)
                                                         CalcRiskBound(TotalN, ProbEvent, EventRate1, EventRate2, CompRate1, CompRate2, PropGrp1, ZAlpha, BetaResult, PowerResult, SearchMode, ParamClass)
                                                         ' This must follow the CalcCompetingRiskRow call
@@ -646,7 +647,7 @@ Module CompetingRisksReport
                                                         ' inflated for loss with ceil(N / (1 - Loss)), so
                                                         ' 180 with a loss of 0.1 becomes 200.
                                                         Study1(7, ms0) = Math.Ceiling(TotalN / (1.0 - ParamClass.Loss))
-                                                        If NumIter >= MaxIter Then
+                                                        If SearchIter >= MaxIter Then
                                                             Study1(7, ms0) = -1.7E+308
                                                         End If
                                                     ' Solving for power: the entered size is reduced by
@@ -1194,7 +1195,7 @@ SD60:
         Dim ConvRRate1 As Double
         r1 = -1.7E+308
         If (TP > 0.0) Then
-            If (e11 + E01 <= 1) Then
+            If (e11 + E01 < 1) Then
                 ' Under constant cause-specific hazards, 1 - e11 - E01 is the probability of being
                 ' free of both causes at TP. Its negative log over TP is the total hazard, and
                 ' cause 1 gets the share e11 / (e11 + E01). For example, e11 = 0.2, E01 = 0.1 and
