@@ -171,8 +171,8 @@ Partial Module ConfidenceCalculator
                 Next l
                 tbl.NuLimit = n.Psi
                 If n.Psi <> 1.0# Then
-                    ' Unlike the lower branch, this reads the fitted cells left by the last loop
-                    ' pass without solving again.
+                    ' As in the lower branch, the fitted cells are solved again for the final Psi.
+                    ProportionIntervals.SolveBoundsQuadratic(n)
                     If (n.CellC > 0.0#) And (n.RowTotal1 > 0.0#) Then tbl.PhiLimit = n.CellA * n.RowTotal2 / (n.CellC * n.RowTotal1)
                 Else
                     tbl.PhiLimit = 1.0#
@@ -200,9 +200,8 @@ Partial Module ConfidenceCalculator
                 HypergeometricHelpers.ComputeExactLimit(l, tbl.Scenario.Table.CountB, tbl.Scenario.Table.CountC, tbl.Scenario.Temperature, tbl.Scenario.ExactUpper)
             Case 5
                 BrentSolver.ComputeOddsRatioInterval(tbl.Temperature, tbl.Alpha, tbl.Beta, tbl.Gamma, tbl.Delta, tbl.DeltaLimit.Lower, tbl.DeltaLimit.Upper)
-                ' Only one case runs per call, so this takes whatever GammaLimit.Value held from
-                ' an earlier call with ciType 2.
-                tbl.DeltaLimit.Value = tbl.GammaLimit.Value
+                ' The estimate is this table's odds ratio with 0.5 added to every cell, as in case 2.
+                tbl.DeltaLimit.Value = ((tbl.Alpha + 0.5) / (tbl.Beta + 0.5)) * (tbl.Delta + 0.5) / (tbl.Gamma + 0.5)
                 tbl.DeltaLimit.SE = -1.7E+308
             Case 6
                 tbl.EpsilonLimit.Lower = -1.7E+308
