@@ -90,10 +90,10 @@ Partial Module ConfidenceCalculator
                 lowerP2 = (-qb - rootTerm) / (qa + qa)
                 upperP2 = (-qb + rootTerm) / (qa + qa)
                 ' The lower side pairs group 1's lower root with group 2's upper root, and the
-                ' upper side does the reverse. With a negative zValue the margins change sign, and
-                ' the swap after the Select puts the limits back in order.
-                lowerMargin = zValue * System.Math.Sqrt(Math.Abs(lowerP1 * (1.0 - lowerP1) / n1 + upperP2 * (1.0 - upperP2) / n2))
-                upperMargin = zValue * System.Math.Sqrt(Math.Abs(upperP1 * (1.0 - upperP1) / n1 + lowerP2 * (1.0 - lowerP2) / n2))
+                ' upper side does the reverse. The margins use the size of zValue, so its sign
+                ' does not change which margin goes with which side.
+                lowerMargin = Math.Abs(zValue) * System.Math.Sqrt(Math.Abs(lowerP1 * (1.0 - lowerP1) / n1 + upperP2 * (1.0 - upperP2) / n2))
+                upperMargin = Math.Abs(zValue) * System.Math.Sqrt(Math.Abs(upperP1 * (1.0 - upperP1) / n1 + lowerP2 * (1.0 - lowerP2) / n2))
                 limits.Lower = limits.Value - lowerMargin
                 limits.Upper = limits.Value + upperMargin
             Case 3, 103, 203
@@ -607,8 +607,8 @@ Partial Module ConfidenceCalculator
                 bounds.LowerBound = (lowerCenter - lowerMargin) / denominator
                 bounds.UpperBound = (upperCenter + upperMargin) / denominator
 
-                If bounds.LowerBound < 0.0 Then bounds.LowerBound = 0.0
-                If bounds.UpperBound > 1.0 Then bounds.UpperBound = 1.0
+                If Not (bounds.LowerBound >= 0.0) Then bounds.LowerBound = 0.0
+                If Not (bounds.UpperBound <= 1.0) Then bounds.UpperBound = 1.0
 
                 ' Wald CI
             Case 3
