@@ -417,7 +417,7 @@ Module ContrastCalculator
             RtfFormatting.AppendText(NNN.RichTextBox_Notes, StringTable.GetResourceString(2512088) & (1 - Trial))
 
             Acc = Math.Abs(Z2)
-        Loop Until Acc < X.PowConverge
+        Loop Until Acc < X.PowConverge OrElse V02 = V01
         NewV0 = V02
     End Sub
 
