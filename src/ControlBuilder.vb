@@ -390,7 +390,7 @@ Module ControlBuilder
                 survival5 = "rci Rater1 Rater2 if munder_0 & munder_1 <---   exact"
                 survival6 = StringTable.GetResourceString(1044942)
                 With panel
-                    combinedText = .FormatList(survival1 & survival2 & survival3 & survival4 & survival5 & survival6, "")
+                    combinedText = .FormatList(survival1 & StringTable.GetResourceString(39637) & survival2 & StringTable.GetResourceString(39637) & survival3 & StringTable.GetResourceString(39637) & survival4 & StringTable.GetResourceString(39637) & survival5 & StringTable.GetResourceString(39637) & survival6, "")
                 End With
 
                 items(6) = panel.AddListControl(Pass2023.Enums._ButtonType.ListBox2, "prg_siml_Corr_safet_Primary_Results_ModelbasedTriang", 2, 2207, 3534, combinedText, panelHeight, 0, 0)
