@@ -718,7 +718,7 @@ Module DataFileUtils
 
             'Move the observation up
             var = ctl.Items.Item(index)
-            ctl.Items.Remove(var)
+            ctl.Items.RemoveAt(index)
             ctl.Items.Insert(newindex, var)
             ctl.SelectedIndex = newindex
         End If
@@ -782,9 +782,9 @@ Module DataFileUtils
                 If IsDate(temp) Then
                     Dim d4 As Date
                     d4 = temp
-                    ' Storing ToOADate in an Integer rounds away the time-of-day fraction, and a
-                    ' time part can push the value up to the next day number.
-                    yi = d4.ToOADate
+                    ' Int drops the time-of-day fraction before the value is stored in an
+                    ' Integer, so only the day number remains.
+                    yi = Int(d4.ToOADate)
                     day_number = yi + 2415020
                 ElseIf IsNumeric(temp) Then
                     Dim value As Object = temp
@@ -1103,8 +1103,7 @@ Module DataFileUtils
         Select Case VarType(temp_variant)
             Case VariantType.Empty, VariantType.Null, VariantType.Object  'switch to a bad value
                 save_result = bad_value
-            ' A string that IsNumeric rejects falls through with save_result still at 0, not
-            ' bad_value.
+            ' A string that IsNumeric rejects gives bad_value.
             Case VariantType.String
 
                 'See if it is even a number
@@ -1120,6 +1119,8 @@ Module DataFileUtils
                         save_result = bad_value
                     Else : save_result = CShort(temp_integer)
                     End If
+                Else
+                    save_result = bad_value
                 End If
             ' Other types are compared with the limits as they are, without Int, so a fractional
             ' value in range is rounded by CShort: 2.5 gives 2.
@@ -1305,7 +1306,7 @@ Module DataFileUtils
                 code = 0
                 For h = 1 To n_groups
                     ' The comparison is made against last_value as a String.
-                    If key_values(idx(h)) <> last_value Then
+                    If h = 1 OrElse key_values(idx(h)) <> last_value Then
                         last_value = key_values(idx(h))
                         code = code + 1
                     End If
@@ -1497,6 +1498,7 @@ Module DataFileUtils
         ' Alle installierten Schriftarten behandeln
         For Each familie In collection.Families
             ' möglichst normalen Schriftschnitt verwenden, ansonsten bold, italic, usw.
+            font = Nothing
             If familie.IsStyleAvailable(FontStyle.Regular) Then
                 font = New Font(familie, Combo.Font.Size, FontStyle.Regular)
             ElseIf familie.IsStyleAvailable(FontStyle.Bold) Then
@@ -1505,7 +1507,10 @@ Module DataFileUtils
                 font = New Font(familie, Combo.Font.Size, FontStyle.Italic)
             End If
             ' Familie der Combo hinzufügen
-            CType(Combo, System.Windows.Forms.ComboBox).Items.Add(font.FontFamily.Name)
+            If font IsNot Nothing Then
+                CType(Combo, System.Windows.Forms.ComboBox).Items.Add(font.FontFamily.Name)
+                font.Dispose()
+            End If
         Next
 
         ' DrawItem Ereignis abonnieren
@@ -1523,6 +1528,8 @@ Module DataFileUtils
             e.DrawFocusRectangle()
         End If
 
+        If e.Index < 0 Then Exit Sub
+
         Dim brush As System.Drawing.Brush = Nothing
         Try
             ' Forecolor von e verwenden
@@ -1530,9 +1537,11 @@ Module DataFileUtils
             Dim text As String = CType(sender, System.Windows.Forms.ComboBox).Items(e.Index).ToString()
             ' Each entry is drawn in its own family at the combo's font size, so the list previews
             ' every font.
-            e.Graphics.DrawString(text, _
-                New System.Drawing.Font(text, CType(sender, System.Windows.Forms.ComboBox).Font.Size), _
-            brush, e.Bounds)
+            Using itemFont As New System.Drawing.Font(text, CType(sender, System.Windows.Forms.ComboBox).Font.Size)
+                e.Graphics.DrawString(text, _
+                    itemFont, _
+                brush, e.Bounds)
+            End Using
         Finally
             If brush IsNot Nothing Then
                 brush.Dispose()
