@@ -478,6 +478,7 @@ Module DesignCalculations
     ''' SetCount is stored apart from ValueArray, so it can differ from the array's real length.
     ''' ValueArray is Nothing until ReDim'd.
     ''' </summary>
+    <Serializable()>
     Structure DeltaXInfo
         Dim SetCount As Integer
         Dim ValueArray() As Double
@@ -485,6 +486,7 @@ Module DesignCalculations
         Dim Description As String
     End Structure
 
+    <Serializable()>
     Structure GridSpec
         Dim RowTotal As Integer
         Dim ColumnTotal As Integer
