@@ -485,7 +485,7 @@ Partial Module DistributionFunctions
         If (cdf < probability) Then
             lower = x
             upper = x + 2.0
-            Do While (cdf < probability)
+            Do While (cdf < probability And iterations <= maxIterations)
                 x = upper + 2.0
                 cdf = NoncentralTCdf(x, degreesOfFreedom, delta)
                 iterations = iterations + 1
@@ -546,7 +546,7 @@ Partial Module DistributionFunctions
         If (cdf < probability) Then
             lower = x
             upper = x + 2.0
-            Do While (cdf < probability)
+            Do While (cdf < probability And iterations <= maxIterations)
                 x = upper + 2.0
                 cdf = NoncentralTCdf2(x, degreesOfFreedom, delta)
                 iterations = iterations + 1
@@ -671,7 +671,7 @@ Partial Module DistributionFunctions
         ' degreesOfFreedom = degrees of freedom, delta = noncentrality parameter, x = statistic
         Dim t As NonCentralStudentTDistribution
 
-        If (x < 0.0 Or degreesOfFreedom <= 0.0) Then
+        If (degreesOfFreedom <= 0.0) Then
             Return 0.0
         End If
         t = New NonCentralStudentTDistribution(degreesOfFreedom, delta)
@@ -908,7 +908,7 @@ Partial Module DistributionFunctions
         If cdf < probability Then
             lower = x
             upper = x + 2.0
-            Do While (cdf < probability)
+            Do While (cdf < probability And iterations <= maxIterations)
                 x = upper + 2.0
                 cdf = NoncentralBinomialProbability(sampleSize, proportion, correlation, 2, x, -x)
                 iterations = iterations + 1
