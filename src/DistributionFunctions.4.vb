@@ -1078,7 +1078,7 @@ Partial Module DistributionFunctions
         If cdf < a Then
             low = piChck
             high = piChck + step1
-            Do While cdf < a
+            Do While cdf < a And iRound <= itmaxCdf
                 piChck = high + step1
                 cdf = NoncentralChiSquareCdf(piChck, b, d)
                 iRound = iRound + 1
