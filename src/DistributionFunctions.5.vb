@@ -1091,6 +1091,7 @@ Partial Module DistributionFunctions
 
         If (b = -1.7E+308) Then
             SelectCumulative = 1.0#
+            Exit Function
         End If
 
 
