@@ -4,8 +4,8 @@ Partial Module DistributionFunctions
         Dim p As Double, y As Double, y2 As Double, y3 As Double, y4 As Double, y5 As Double, y6 As Double, y7 As Double
         Dim y8 As Double, y10 As Double, y12 As Double, p1 As Double, q1 As Double
 
-        y = x / 3.75
-        If (x <= 3.75) Then
+        y = Math.Abs(x) / 3.75
+        If (Math.Abs(x) <= 3.75) Then
             y2 = y * y
             y4 = y2 * y2
             y6 = y4 * y2
@@ -16,8 +16,8 @@ Partial Module DistributionFunctions
             p1 = p1 + 0.2659732 * y8 + 0.0360768 * y10 + 0.0045813 * y12
             q1 = 0.5 + 0.87890594 * y2 + 0.51498869 * y4 + 0.15084934 * y6
             q1 = q1 + 0.02658733 * y8 + 0.00301532 * y10 + 0.00032411 * y12
-            ' I0 is approximated by p1 and I1 by x*q1; the ratio is odd in x, so negative x also
-            ' takes this branch, and x = 0 gives 0.
+            ' I0 is approximated by p1 and I1 by x*q1; the ratio is odd in x, so negative x of
+            ' magnitude up to 3.75 also takes this branch, and x = 0 gives 0.
             p = q1 / p1 * x
         Else
             y2 = y * y
@@ -39,7 +39,7 @@ Partial Module DistributionFunctions
             q1 = q1 - 0.00420059 / y8
             ' Both asymptotic forms carry the same exp(x)/sqrt(x) factor, so it cancels and only
             ' the polynomial ratio remains.
-            p = q1 / p1
+            p = q1 / p1 * Math.Sign(x)
         End If
         BesselI1Ratio = p
     End Function
@@ -72,9 +72,11 @@ Partial Module DistributionFunctions
         Dim dTheta0 As Double
         Dim OMEGA As Double
         If (dKappa <= 0.0) Then
-            ' With no concentration the distribution is uniform and the phase is not wrapped; the
-            ' clamp below keeps the result in [0, 1].
-            dTheta0 = dLP_phase / PIx2
+            ' With no concentration the distribution is uniform; the phase is shifted by pi and
+            ' wrapped as in the branch below, and the clamp below keeps the result in [0, 1].
+            OMEGA = WrapRemainder(dLP_phase + 3.14159265358979, PIx2)
+            If (OMEGA < 0.0) Then OMEGA = OMEGA + PIx2
+            dTheta0 = OMEGA / PIx2
         Else
             Dim x As Double = dLP_phase
             Dim PIo4 As Double = 12.0
@@ -334,8 +336,10 @@ Partial Module DistributionFunctions
 
         Select Case (N)
             Case 0
-                If (x <= 0.0) Then
-                    dBi = 0.0
+                If (x < 0.0) Then
+                    dBi = ModifiedBesselI(0, -x)
+                ElseIf (x = 0.0) Then
+                    dBi = 1.0
                 Else
                     y = x / 3.75
                     If (x <= 3.75) Then
@@ -370,7 +374,9 @@ Partial Module DistributionFunctions
                     End If
                 End If
             Case 1
-                If (x <= 0.0) Then
+                If (x < 0.0) Then
+                    dBi = -ModifiedBesselI(1, -x)
+                ElseIf (x = 0.0) Then
                     dBi = 0.0
                 Else
                     y = x / 3.75
