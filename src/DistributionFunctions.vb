@@ -119,7 +119,7 @@ Partial Module DistributionFunctions
         If absX > 500 Then
             cdf = 1
             tail = 0
-            logTail = -1.7E+308
+            logTail = 1.7E+308
         ElseIf absX > 50 Then
             lnX = Log(absX)
             ln2 = lnX * lnX
