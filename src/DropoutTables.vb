@@ -1023,7 +1023,11 @@ Module DropoutTables
                         ' drop-outs are taken as twice that group's figures. For example, N1 =
                         ' 40 at 10% gives 45 per group (40 / 0.9 = 44.4, rounded up), 90 in
                         ' all, and 10 drop-outs.
-                        NValueT = N(1, q) + N(2, q)
+                        If N(1, q) <> MissingValue And N(2, q) <> MissingValue Then
+                            NValueT = N(1, q) + N(2, q)
+                        Else
+                            NValueT = MissingValue
+                        End If
                         InflateForDropout(NValue1, DValue1)
                         If NValue1 <> MissingValue Then
                             Drop1 = DValue1 - NValue1
@@ -1031,6 +1035,8 @@ Module DropoutTables
                             DropT = 2 * Drop1
                         Else
                             Drop1 = MissingValue
+                            DValueT = MissingValue
+                            DropT = MissingValue
                         End If
 
                         ReDim Cells(7)
