@@ -151,9 +151,9 @@ Module ExactProbability
         r0 = Math.Log(zp0)
         ' a0 is the smallest total whose most extreme split, 0.5^total, fits within the tail
         ' level. Smaller totals can never reject and are skipped. Example: 0.025 floors to 5, then
-        ' 0.5^6 = 0.0156 ≤ 0.025 moves it to 6.
+        ' 0.5^5 = 0.03125 > 0.025 moves it to 6.
         r1 = Int(r0 / r)
-        If 0.5 ^ (r1 + 1) <= zp0 Then r1 = r1 + 1
+        If 0.5 ^ r1 > zp0 Then r1 = r1 + 1
         a0 = CInt(r1)
         ' These logs must be taken before p0 and p1 are reused as running log terms in the loop.
         ccut = Math.Log(1 - p0 - p1)
