@@ -47,7 +47,7 @@ Module ExperimentRunner
                 ' The one-sided upper limit uses probability 1 - level, and the width is the
                 ' distance from rho up to that limit.
                 upper = 1 - (1 - rho) * DistributionFunctions.InverseBetaToF(1 - level, df1, df2)
-                width = (upper - rho) : bounds.UpperLimit = upper : bounds.LowerLimit = 1
+                width = (upper - rho) : bounds.UpperLimit = upper : bounds.LowerLimit = -1
         End Select
     End Sub
 
