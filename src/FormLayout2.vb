@@ -365,7 +365,7 @@ Module FormLayout2
                 controls(165) = panel.AddRangeField(_RangeType.Unbounded, StringTable.GetResourceString(1039251), StringTable.GetResourceString(9731), 307, 3400, "", rangeLeft2, rangePos2, itemSpan)
                 panel.BeginUpdate()
 
-                controls(171) = panel.AddListField(_ButtonType.ListBox2, StringTable.GetResourceString(1039306), 0, 1945, 3400, "", listLeft2, listPos2, itemSpan)
+                controls(171) = panel.AddListField(_ButtonType.ListBox2, StringTable.GetResourceString(1039306), 0, 1945, 3399, "", listLeft2, listPos2, itemSpan)
                 panel.EndUpdate()
                 controls(152) = panel.AddRangeField(_RangeType.Unbounded, StringTable.GetResourceString(1039353), StringTable.GetResourceString(9731), 307, 3400, "", rangeLeft2, rangePos2, itemSpan)
                 panel.BeginUpdate()
