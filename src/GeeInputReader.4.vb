@@ -315,9 +315,14 @@ Partial Module GeeInputReader
                 If (VarD1 > 0) Then
                     Detail.NExact = Den / VarD1
                     ' Rounding up means the power recomputed below at the whole N is at least the
-                    ' requested power, so 3139.6 becomes 3140. CInt throws OverflowException when
-                    ' the ceiling exceeds the Integer range, which a DiffSlope near zero can
-                    ' cause.
+                    ' requested power, so 3139.6 becomes 3140. A ceiling beyond the Integer range,
+                    ' which a DiffSlope near zero can cause, is reported through ErrFlag and
+                    ' ErrMsg.
+                    If (System.Math.Ceiling(Detail.NExact) > Integer.MaxValue) Then
+                        Detail.ErrFlag = 1
+                        Detail.ErrMsg = "The required sample size exceeds the largest supported value."
+                        Exit Sub
+                    End If
                     Detail.N = CInt(System.Math.Ceiling(Detail.NExact))
                     VarD1 = Detail.N * Detail.DiffSlope * Detail.DiffSlope
                     VarD2 = ((VarP1 / PR1) + (VarP2 / PR2))
