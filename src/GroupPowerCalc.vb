@@ -239,12 +239,12 @@ Partial Module GroupPowerCalc
         ' be 1, or the quotient divides by zero.
         wT = DistributionFunctions.InverseNormalNewtonRefined(wNd / (wS2 * (dF - 1)))
 
-        ' -1.7E+308 marks power as not computed. It stays when either group size is below 1 or the
-        ' standard error is zero.
+        ' -1.7E+308 marks power as not computed. It stays when either group size is below 1, either
+        ' proportion is not strictly between 0 and 1, or the standard error is zero.
         wPower = -1.7E+308
 
         If wN1 >= 1.0# And wN2 >= 1.0# Then
-            If (0.0# < wProp1 < 1.0#) AndAlso (0.0# < wProp2 < 1.0#) Then
+            If (0.0# < wProp1 AndAlso wProp1 < 1.0#) AndAlso (0.0# < wProp2 AndAlso wProp2 < 1.0#) Then
                 ' This is the standard error of the difference of two proportions. With p1 = 0.5,
                 ' p2 = 0.3 and 50 per group, 0.25/50 + 0.21/50 = 0.0092, whose root is about
                 ' 0.0959.

@@ -208,7 +208,7 @@ Partial Module PowerAnalysis
         Power = -1.7E+308
 
         If (Nt >= 1 And Nc >= 1) Then
-            If 0 < P1 < 1 AndAlso 0 < P2 < 1 Then
+            If 0 < P1 AndAlso P1 < 1 AndAlso 0 < P2 AndAlso P2 < 1 Then
                 Sd = P1 * (1 - P1) / Nt + P2 * (1 - P2) / Nc
                 Sd = Sqrt(Abs(Sd))
                 If (Sd > 0) Then

@@ -345,7 +345,7 @@ Partial Module PowerCalculations
 
 		'---- Compute Power if PVal1 is known
 		If (Ni1 >= 1 And Nik >= 1) Then
-			If (0 < P1 < 1) AndAlso (0 < P2 < 1) Then
+			If (0 < P1 AndAlso P1 < 1) AndAlso (0 < P2 AndAlso P2 < 1) Then
 				' Sum of binomial variances. For P1 0.5 and P2 0.3 with 100 in each group this is
 				' 0.0025 + 0.0021 = 0.0046, and its square root is about 0.068.
 				F2 = P1 * (1 - P1) / Ni1 + P2 * (1 - P2) / Nik

@@ -343,7 +343,7 @@ Partial Module PowerCalculations5
         If n1 >= 1 And n2 >= 1 Then
             ' e keeps this value unless both sizes are at least 1, the proportion check passes and
             ' the standard error is positive.
-            If 0 < a1 < 1 AndAlso 0 < a2 < 1 Then
+            If 0 < a1 AndAlso a1 < 1 AndAlso 0 < a2 AndAlso a2 < 1 Then
                 m = a1 * (1 - a1) / n1 + a2 * (1 - a2) / n2
                 ' Abs keeps Sqrt from returning NaN if the sum comes out negative.
                 m = Math.Sqrt(Math.Abs(m))

@@ -343,7 +343,7 @@ Partial Module PowerCalculator3
 		td = DistributionFunctions.InverseNormalNewtonRefined(q1)
 		i = -1.7E+308
 		If e >= 1 And f >= 1 Then
-			If 0 < a < 1.0 AndAlso 0 < b < 1.0 Then
+			If 0 < a AndAlso a < 1.0 AndAlso 0 < b AndAlso b < 1.0 Then
 				Dim z As Double, varab As Double
 				' Binomial variance of the difference, e.g. a 0.5, b 0.3, 50 each: 0.25/50 +
 				' 0.21/50 = 0.0092, so the standard error is about 0.0959.

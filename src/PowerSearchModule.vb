@@ -446,7 +446,7 @@ Partial Module PowerSearchModule
         ' Power stays at the not-computed marker when either N is below 1 or SE comes out as 0.
         Power = -1.7E+308
         If N1 >= 1 And N2 >= 1 Then
-            If 0 < P1 < 1 AndAlso 0 < P2 < 1 Then
+            If 0 < P1 AndAlso P1 < 1 AndAlso 0 < P2 AndAlso P2 < 1 Then
                 SE = P1 * (1 - P1) / N1 + P2 * (1 - P2) / N2
                 SE = Sqrt(Abs(SE))
                 If SE > 0 Then
