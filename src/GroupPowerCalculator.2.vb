@@ -178,7 +178,7 @@ Partial Module GroupPowerCalculator
         ' Power stays at the sentinel when either group has fewer than one subject or the standard
         ' error is zero.
         If n2 >= 1 And n1 >= 1 Then
-            If 0 < p1 < 1.0 AndAlso 0 < p0d < 1.0 Then
+            If 0 < p1 AndAlso p1 < 1.0 AndAlso 0 < p0d AndAlso p0d < 1.0 Then
                 VarA = p1 * (1 - p1) / n2 + p0d * (1 - p0d) / n1
                 ' Abs keeps Sqrt from receiving a negative argument.
                 VarA = Math.Sqrt(Math.Abs(VarA))
