@@ -803,8 +803,10 @@ Module ProportionIntervals
             bd = n1 * model.OddsRatio + n2 - sumx * (model.OddsRatio - 1.0#)
             cdd = -sumx
 
-            ' etahatd takes root2, which is (-bd + sqrt(disc)) / (2 * ad).
+            ' etahatd takes root2, which is (-bd + sqrt(disc)) / (2 * ad), or the single root
+            ' root1 when ad is 0.
             SolveQuadratic(ad, bd, cdd, root1d, etahatd)
+            If ad = 0.0# Then etahatd = root1d
 
             If etahatd = -1.7E+308 Then
                 wtheta = -1.7E+308
@@ -1294,7 +1296,7 @@ Module ProportionIntervals
                     info = 1.0# / (invratio * invratio * varsum)
                     sdinfo = Math.Sqrt(Math.Abs(info))
                     score = (x2 - n2 * p2c) / q2c
-                    stat = score / Math.Sqrt(sdinfo)
+                    stat = score / sdinfo
                 Else
                     stat = -1.7E+308
                 End If

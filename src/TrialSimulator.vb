@@ -1404,7 +1404,9 @@ Module TrialSimulator
             Dim QC As Double = -R1
             Call ProportionIntervals.SolveQuadratic(QA, QB, QC, Root1, Root2)
             ' Root2, not Root1, of QA*x^2 + QB*x + QC = 0 is the restricted group 2
-            ' proportion. Clamping it to [1e-10, 1 - 1e-10] keeps PQ1 and PQ2 above zero.
+            ' proportion, or the single root Root1 when QA is 0 (NIM of 1). Clamping it to
+            ' [1e-10, 1 - 1e-10] keeps PQ1 and PQ2 above zero.
+            If QA = 0.0# Then Root2 = Root1
             If Root2 = -1.7E+308 Then
                 P1Tilde = -1.7E+308
             Else
