@@ -147,9 +147,9 @@ Partial Module GroupSequentialPlotBuilder2
         JL2 = 0
         JL1 = 1
 
-        ' The first-crossing flags exist only when CountType = 0. Every non-CountType-1 counting
+        ' The first-crossing flags exist only when CountType is not 1. Every non-CountType-1 counting
         ' branch below indexes Reject and Reject2, so it relies on this allocation.
-        If CountType = 0 Then
+        If CountType <> 1 Then
             ReDim Reject(K)
             ReDim Reject2(K)
             ReDim ZPrime(K)
