@@ -20,8 +20,10 @@ Partial Module KeyValidator
 
         Globals.ScaleSettings.XDPI = 120
         Globals.ScaleSettings.YDPI = 120
-        Globals.ScaleSettings.ScreenDpi_X = My.Forms.MainScreenFrm.CreateGraphics().DpiX
-        Globals.ScaleSettings.ScreenDpi_Y = My.Forms.MainScreenFrm.CreateGraphics().DpiY
+        Using dpiGraphics As System.Drawing.Graphics = My.Forms.MainScreenFrm.CreateGraphics()
+            Globals.ScaleSettings.ScreenDpi_X = dpiGraphics.DpiX
+            Globals.ScaleSettings.ScreenDpi_Y = dpiGraphics.DpiY
+        End Using
 
         ' Screen-to-printer factor is 1.03 × screen DPI ÷ 120; a 96 DPI screen gives 1.03 × 96 /
         ' 120 = 0.824.
