@@ -154,8 +154,8 @@ Partial Module LayoutBuilder5
             ' known on entry.
             items(slotMenu) = panel.AddButton(Pass2023.Enums._ButtonType.ComboBox2, StringTable.GetResourceString(311974) & vgan & StringTable.GetResourceString(1125007) & arr(menuType), btsize, _
                                                        75, 3692, gan_s, cyc, ty, rowh)
-            panel.EndUpdate()
         End If
+        panel.EndUpdate()
 
         Dim layghim = dz
         If menuType = 2 Then
@@ -334,10 +334,9 @@ Partial Module LayoutBuilder5
             items(slotMenu) = panel.AddButton(Pass2023.Enums._ButtonType.ComboBox2, StringTable.GetResourceString(311974) & vgan & StringTable.GetResourceString(1125007) & arr(menuType), btsize, _
                                                        75, 3841, gan_s, cyc, ty, rowh)
 
-            panel.EndUpdate()
-
 
         End If
+        panel.EndUpdate()
 
         Dim layghim = dz
         '--------------------------------------------------------------
