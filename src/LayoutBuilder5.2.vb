@@ -128,7 +128,7 @@ Partial Module LayoutBuilder5
         secondList = prefixA & listPartA & StringTable.GetResourceString(1031096) & prefixB & listPartB & StringTable.GetResourceString(1031096) & prefixC & listPartC
         secondList = partC & partA & StringTable.GetResourceString(1192715) & partB & StringTable.GetResourceString(1031220) & secondList
         items(31) = context.AddButton(Pass2023.Enums._ButtonType.ListBox2, StringTable.GetResourceString(942138), 0, 4196, 5634, secondList, 410, 0, page)
-        items(5) = context.AddRangeInput(Pass2023.Enums._RangeType.NGroup, StringTable.GetResourceString(1193047), StringTable.GetResourceString(9089), 351, 3699, "", 270, 0, page)
+        items(5) = context.AddRangeInput(Pass2023.Enums._RangeType.NGroup, StringTable.GetResourceString(1193047), StringTable.GetResourceString(9089), 351, 5638, "", 270, 0, page)
         items(6) = context.AddRangeInput(Pass2023.Enums._RangeType.NGroup, StringTable.GetResourceString(1193108), StringTable.GetResourceString(9089), 351, 5639, "", 270, 0, page)
         items(7) = context.AddRangeInput(Pass2023.Enums._RangeType.N_GE3, StringTable.GetResourceString(1136162), StringTable.GetResourceString(25811), 1936, 5640, "", 270, 0, page)
         FillRangePair(items(245), items(246), leftPos, rightPos, StringTable.GetResourceString(1193169), rangeHint, context)
