@@ -60,7 +60,7 @@ Partial Module LayoutBuilder5
             Case 3
                 rows(227) = panel.AddHeader(StringTable.GetResourceString(1222406))
                 rows(228) = panel.BuildToolButton(_ToolButton.StdDev)
-                rows(29) = panel.AddRangeInput(_RangeType.StdDevRange, StringTable.GetResourceString(901839), StringTable.GetResourceString(9731), 1773, 5530, "", 270, 0, 0)
+                rows(229) = panel.AddRangeInput(_RangeType.StdDevRange, StringTable.GetResourceString(901839), StringTable.GetResourceString(9731), 1773, 5530, "", 270, 0, 0)
                 ' Modes 3 and 4 put the same correlation input in slot 16.
                 rows(16) = panel.AddRangeInput(_RangeType.Corr_GE0_LT1, StringTable.GetResourceString(1222513), StringTable.GetResourceString(906053), 510, 5646, "", 270, 0, 0)
             Case 4
