@@ -336,7 +336,7 @@ Partial Module LayoutBuilder5
                     Select Case indexMtd
                         Case 0
                         Case 1
-                            btnCfg(168) = .AddButton(Enums._ButtonType.ComboBox2, StringTable.GetResourceString(937085), StringTable.GetResourceString(1147708), 4072, 1132)
+                            btnCfg(149) = .AddButton(Enums._ButtonType.ComboBox2, StringTable.GetResourceString(937085), StringTable.GetResourceString(1147708), 4072, 1132)
                     End Select
                 End With
 
