@@ -379,10 +379,12 @@ Module LayoutLoader
                 sMenu(2) = O.AddRangeField(Enums._RangeType.Prop01, StringTable.GetResourceString(1002299), StringTable.GetResourceString(89543), 336, 1068)
                 ' The list box takes the field's caption resource as its description, so both
                 ' follow one resource string.
+                O.EndUpdate()
                 sMenu(326) = O.BuildControl(Enums._ButtonType.ListBox2, StringTable.GetResourceString(1002354), StringTable.GetResourceString(1002299), 135)
 
                 O.BeginUpdate()
                 sMenu(3) = O.AddRangeField(Enums._RangeType.Prop01, StringTable.GetResourceString(1002377), StringTable.GetResourceString(892473), 336, 1068)
+                O.EndUpdate()
                 sMenu(327) = O.BuildControl(Enums._ButtonType.ListBox2, StringTable.GetResourceString(1002432), StringTable.GetResourceString(1002377), 135)
 
 
