@@ -345,12 +345,12 @@ Friend Module MediationReport
                                                 ' path makes ComputeMediationPower return the
                                                 ' missing marker.
                                                 NewN = 0.00000000001
-                                                ' The upper bound SigmaM/SigmaX is the ThetaX at
+                                                ' The upper bound SD(M)/SD(X) is the ThetaX at
                                                 ' which the implied X-M correlation reaches 1. Above
                                                 ' it ComputeMediationPower has no residual variance
                                                 ' for M, so the bisection stays inside the valid
                                                 ' range.
-                                                OldN = MData.SigmaM / MData.SigmaX
+                                                OldN = If(MData.MType = 0, MData.SigmaM, Math.Sqrt(MData.SigmaM * (1 - MData.SigmaM))) / If(MData.XType = 0, MData.SigmaX, Math.Sqrt(MData.SigmaX * (1 - MData.SigmaX)))
                                                 SubNum = 2
                                                 Do
                                                     Iterations = Iterations + 1
@@ -382,7 +382,12 @@ Friend Module MediationReport
                                                 ' Reaching the iteration limit marks the solved
                                                 ' value missing even when the power check above
                                                 ' passed.
-                                                If Iterations >= MaxIter Then Probs(4, ScreenCount) = -1.7E+308
+                                                If Iterations >= MaxIter Then
+                                                    MData.ThetaX = -1.7E+308
+                                                    MData.AB = -1.7E+308
+                                                    MData.SigmaAB = -1.7E+308
+                                                    Probs(4, ScreenCount) = -1.7E+308
+                                                End If
                                             Case 5    'Solve for the M-Y path
                                                 CleanMediationENTRIES(CalcExceeded, Iterations, ScreenCount, SearchLow, SearchHigh, Probs, MData)
                                                 NewN = 0.00000000001
@@ -409,11 +414,18 @@ Friend Module MediationReport
                                                     Probs(5, ScreenCount) = -1.7E+308
                                                     Probs(2, ScreenCount) = -1.7E+308
                                                 End If
-                                                If Iterations >= MaxIter Then Probs(5, ScreenCount) = -1.7E+308
+                                                If Iterations >= MaxIter Then
+                                                    MData.BetaM = -1.7E+308
+                                                    MData.AB = -1.7E+308
+                                                    MData.SigmaAB = -1.7E+308
+                                                    Probs(5, ScreenCount) = -1.7E+308
+                                                End If
                                         End Select
 
                                         NonSigBoxVec = New Object(10) {}
-                                        NonSigBoxVec(1) = NumberFormatter.FormatValue(Probs(2, ScreenCount), DecPower)
+                                        If Probs(2, ScreenCount) <> -1.7E+308 Then
+                                            NonSigBoxVec(1) = NumberFormatter.FormatValue(Probs(2, ScreenCount), DecPower)
+                                        End If
                                         ' A missing marker is left as an empty cell instead of
                                         ' being formatted.
                                         If Probs(3, ScreenCount) <> -1.7E+308 Then
@@ -498,7 +510,7 @@ Friend Module MediationReport
                                                 End Select
                                                 DropCount = 1
                                             End If
-                                            ArgumentBridge.InvokeLateBound(NonSigBoxVec(1), 2, NonSigBoxVec(2), 2, NonSigBoxVec(3), 2, NonSigBoxVec(4), 2, NonSigBoxVec(9), 2, NonSigBoxVec(5), 2, NonSigBoxVec(6), 2, NonSigBoxVec(7), 2, NonSigBoxVec(10), 2, NonSigBoxVec(8), 2, Pttl, "", 0)
+                                            ArgumentBridge.InvokeLateBound(NonSigBoxVec(1), 2, NonSigBoxVec(2), 2, NonSigBoxVec(3), 2, NonSigBoxVec(4), 2, NonSigBoxVec(8), 2, NonSigBoxVec(5), 2, NonSigBoxVec(6), 2, NonSigBoxVec(7), 2, NonSigBoxVec(9), 2, NonSigBoxVec(10), 2, Pttl, "", 0)
                                         End If
 
                                         If ScreenCount <= MData.Statement Then
@@ -697,10 +709,10 @@ ShowError:
                 varx = md.SigmaX * (1 - md.SigmaX)
             End If
 
-            ' r is the X-M correlation implied by the X-M slope: ht times SigmaX over SigmaM.
+            ' r is the X-M correlation implied by the X-M slope: ht times SD(X) over SD(M).
             ' With ThetaX 0.5 and both sigmas 1, r is 0.5, so M keeps 75% of its variance once
             ' X is taken out.
-            r = ht * md.SigmaX / md.SigmaM
+            r = ht * Math.Sqrt(varx) / Math.Sqrt(varm)
             ' varym is the variance of M left after X. It is the denominator of the M-Y path
             ' variance below, so it must stay positive.
             varym = varm * (1 - r * r)
