@@ -369,7 +369,7 @@ Module MediationReport2
 
                                     ' These values come from P, which holds the solved BetaM when
                                     ' BetaM is the unknown.
-                                    ArgArray(4) = NumberFormatter.FormatValue(P.BetaM, BetaMDec)
+                                    If MN(4, NumCases) <> -1.7E+308 Then ArgArray(4) = NumberFormatter.FormatValue(P.BetaM, BetaMDec)
                                     ArgArray(5) = NumberFormatter.FormatValue(P.CorrXM, CorrXMDec)
                                     ArgArray(6) = NumberFormatter.FormatValue(P.SigmaM, SigmaMDec)
                                     ArgArray(7) = NumberFormatter.FormatValue(P.Psi, PsiDec)
