@@ -780,7 +780,6 @@ Module MixedModelEngine
                         'if the lowest eigenvalue is < 0 then try again
                         If minEval < 0 Then
                             model.Pool(poolIdx).GR(iEff).Grp(iLevel).GOkay = 0
-                            model.Pool(poolIdx).GOkay = 0
                         End If
 
                     End If
@@ -1070,7 +1069,7 @@ Module MixedModelEngine
                         If hessType = 0 Then
                             .Hessian = -(.H1rs + .H3rs)
                         ElseIf hessType = 1 Then
-                            .Hessian = (-.H1rs + .H3rs) * 0.5
+                            .Hessian = -(.H1rs + .H3rs) * 0.5
                         Else
                             .Hessian = (.H1rs + .H2rs + .H3rs) * 0.5
                         End If
