@@ -165,6 +165,7 @@ Module MixtureSimulator
                             For k = 1 To .NParms
                                 values(j) = values(j) + System.Math.Abs(.Parms(k).D) * k / sumAbs
                             Next k
+                            values(j) = .Coef * values(j)
                         Else
                             values(j) = DistributionMean(data.Comp(i).Dist(j))
                             values(j) = .Coef * values(j)
@@ -495,7 +496,7 @@ Module MixtureSimulator
         Dim rx As Double
 
         If (alpha <= 0 Or beta <= 0) Then
-            rx = (alpha + beta) / 2
+            rx = (lower + upper) / 2
         Else
             Dim total As Double = alpha + beta
             Dim lam As Double = MathHelper.Min(alpha, beta)
@@ -580,7 +581,7 @@ Module MixtureSimulator
         ' The direct branch is taken when e > 0. Otherwise the loop redraws until accept ≤
         ' 0.5.
         If (e > 0) Then
-            x = d * ((SharedCauchy.Ac / e) + SharedCauchy.B)
+            x = d * ((SharedCauchy.Ac / e) + SharedCauchy.BC)
         Else
             Do
                 u = RandomSource.NextUniform()
@@ -1067,11 +1068,11 @@ Module MixtureSimulator
         '       evaluate the components cumulative distribution until the cdf >= u
         cumulative = 0
         ' The component is the first whose running sum of Prob exceeds u, so Prob must already
-        ' be set by NormalizeWeights. If the sum never exceeds u, the loop ends without
-        ' assigning SampleMixture and 0 is returned.
+        ' be set by NormalizeWeights. If the sum never exceeds u, the last component is
+        ' sampled.
         For NDist = 1 To data.NComps
             cumulative = cumulative + data.Comp(NDist).Prob
-            If ((cumulative > u Or i = data.NComps)) Then
+            If ((cumulative > u Or NDist = data.NComps)) Then
                 NParms = data.Comp(NDist).NDist
                 ReDim values(NParms)
                 ReDim terms(NParms)
