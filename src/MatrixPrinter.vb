@@ -678,76 +678,76 @@ Partial Module MatrixPrinter
         Dim table(lastRow, lastCol) As Object
         canvas = Globals.SecondaryOutputForm.CreateGraphics()
         Try
-            boldFont = New Font(Globals.FontSettings.Font.FontName, CSng(Globals.FontSettings.Font.Size), FontStyle.Bold)
-            regularFont = New Font(Globals.FontSettings.Font.FontName, CSng(Globals.FontSettings.Font.Size), FontStyle.Regular)
-            Dim i, j As Integer
-            If rowLabelCount > 0 Then
-                ' moves row labels into column 1 and shifts the data one column right
-                lastCol += 1
-                ReDim table(lastRow, lastCol)
-                For j = lastCol - 1 To 1 Step -1
-                    For i = 0 To lastRow
-                        table(i, j + 1) = cells(i, j)
-                    Next i
-                Next j
+        boldFont = New Font(Globals.FontSettings.Font.FontName, CSng(Globals.FontSettings.Font.Size), FontStyle.Bold)
+        regularFont = New Font(Globals.FontSettings.Font.FontName, CSng(Globals.FontSettings.Font.Size), FontStyle.Regular)
+        Dim i, j As Integer
+        If rowLabelCount > 0 Then
+            ' moves row labels into column 1 and shifts the data one column right
+            lastCol += 1
+            ReDim table(lastRow, lastCol)
+            For j = lastCol - 1 To 1 Step -1
                 For i = 0 To lastRow
-                    table(i, 0) = cells(i, 0)
+                    table(i, j + 1) = cells(i, j)
                 Next i
-                For i = 1 To rowLabelCount
-                    ' rowLabels(i) goes to table row i + 1 because rows 0 and 1 are headings.
-                    table(i + 1, 1) = rowLabels(i)
-                Next i
-                table(0, 1) = cornerTitle1
-                table(1, 1) = cornerTitle2
-            Else
-                For j = 0 To lastCol
-                    For i = 0 To lastRow
-                        table(i, j) = cells(i, j)
-                    Next i
-                Next j
-            End If
-            ReDim widths(lastCol)
+            Next j
+            For i = 0 To lastRow
+                table(i, 0) = cells(i, 0)
+            Next i
+            For i = 1 To rowLabelCount
+                ' rowLabels(i) goes to table row i + 1 because rows 0 and 1 are headings.
+                table(i + 1, 1) = rowLabels(i)
+            Next i
+            table(0, 1) = cornerTitle1
+            table(1, 1) = cornerTitle2
+        Else
             For j = 0 To lastCol
                 For i = 0 To lastRow
-                    If table(i, j) IsNot Nothing Then
-                        width = 0.0F
-                        If (i = 0 Or i = 1) And j = 0 Then
-                            ' corner
-                            If Not hideHeadings Then
-                                If boldCorner Then
-                                    width = canvas.MeasureString(CStr(table(i, j)), boldFont).Width
-                                Else
-                                    width = canvas.MeasureString(CStr(table(i, j)), regularFont).Width
-                                End If
-                            End If
-                        ElseIf i = 0 Or i = 1 Then
-                            ' column heading
-                            If Not hideHeadings Then
-                                If boldColumnHeadings Then
-                                    width = canvas.MeasureString(CStr(table(i, j)), boldFont).Width
-                                Else
-                                    width = canvas.MeasureString(CStr(table(i, j)), regularFont).Width
-                                End If
-                            End If
-                        ElseIf j = 0 Then
-                            ' row label
-                            If boldRowLabels Then
+                    table(i, j) = cells(i, j)
+                Next i
+            Next j
+        End If
+        ReDim widths(lastCol)
+        For j = 0 To lastCol
+            For i = 0 To lastRow
+                If table(i, j) IsNot Nothing Then
+                    width = 0.0F
+                    If (i = 0 Or i = 1) And j = 0 Then
+                        ' corner
+                        If Not hideHeadings Then
+                            If boldCorner Then
                                 width = canvas.MeasureString(CStr(table(i, j)), boldFont).Width
                             Else
                                 width = canvas.MeasureString(CStr(table(i, j)), regularFont).Width
                             End If
+                        End If
+                    ElseIf i = 0 Or i = 1 Then
+                        ' column heading
+                        If Not hideHeadings Then
+                            If boldColumnHeadings Then
+                                width = canvas.MeasureString(CStr(table(i, j)), boldFont).Width
+                            Else
+                                width = canvas.MeasureString(CStr(table(i, j)), regularFont).Width
+                            End If
+                        End If
+                    ElseIf j = 0 Then
+                        ' row label
+                        If boldRowLabels Then
+                            width = canvas.MeasureString(CStr(table(i, j)), boldFont).Width
                         Else
-                            ' data
                             width = canvas.MeasureString(CStr(table(i, j)), regularFont).Width
                         End If
-                        If width > widths(j) Then widths(j) = width
+                    Else
+                        ' data
+                        width = canvas.MeasureString(CStr(table(i, j)), regularFont).Width
                     End If
-                Next i
-                ' MeasureString gives device units; the value is rounded to Integer, passed through
-                ' UnscaleYFromDevice, then converted to twips.
-                widths(j) = CSng(InchesToTwips(DataFileUtils.UnscaleYFromDevice(CInt(widths(j)))))
-            Next j ' next column
-            ArgumentBridge.AdjustIndentOffset(widths(0))
+                    If width > widths(j) Then widths(j) = width
+                End If
+            Next i
+            ' MeasureString gives device units; the value is rounded to Integer, passed through
+            ' UnscaleYFromDevice, then converted to twips.
+            widths(j) = CSng(InchesToTwips(DataFileUtils.UnscaleYFromDevice(CInt(widths(j)))))
+        Next j ' next column
+        ArgumentBridge.AdjustIndentOffset(widths(0))
         Finally
             If boldFont IsNot Nothing Then boldFont.Dispose()
             If regularFont IsNot Nothing Then regularFont.Dispose()
