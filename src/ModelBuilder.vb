@@ -401,9 +401,15 @@ Public Sub ReadVarianceMatrices(ByRef mxm As MixedModelTypes.MxM_Type, ByRef pan
 					y = panelObjs(292).Values2(0)
 					ErrorMessage = "the AR(1) correlation"
 					ContrastCalculator.ParseValueRange(y, ErrorMessage, -0.999999999, 0.999999999, z, t2, mxm.FormError, panel.InputVecD)
+					If Len(mxm.FormError) > 0 Then
+						Exit Sub
+					End If
 					y = panelObjs(293).Values2(0)
 					ErrorMessage = "the AR(1) correlation"
 					ContrastCalculator.ParseValueRange(y, ErrorMessage, -0.999999999, 0.999999999, z2, gb1v5, mxm.FormError, panel.InputVecD)
+					If Len(mxm.FormError) > 0 Then
+						Exit Sub
+					End If
 					For i = 1 To mxm.Mdl.NumVCGrps
 						If i <= t2 Then
 							gb1v2 = z(i)
@@ -433,9 +439,15 @@ Public Sub ReadVarianceMatrices(ByRef mxm As MixedModelTypes.MxM_Type, ByRef pan
 					y = panelObjs(292).Values2(0)
 					ErrorMessage = "the AR(1) correlation"
 					ContrastCalculator.ParseValueRange(y, ErrorMessage, -0.999999999, 0.999999999, z, t2, mxm.FormError, panel.InputVecD)
+					If Len(mxm.FormError) > 0 Then
+						Exit Sub
+					End If
 					y = panelObjs(293).Values2(0)
 					ErrorMessage = "the AR(1) correlation"
 					ContrastCalculator.ParseValueRange(y, ErrorMessage, -0.999999999, 0.999999999, z2, gb1v5, mxm.FormError, panel.InputVecD)
+					If Len(mxm.FormError) > 0 Then
+						Exit Sub
+					End If
 					For i = 1 To mxm.Mdl.NumVCGrps
 						If i <= t2 Then
 							gb1v2 = z(i)
@@ -472,6 +484,9 @@ Public Sub ReadVarianceMatrices(ByRef mxm As MixedModelTypes.MxM_Type, ByRef pan
 					y = panelObjs(296).Values2(0)
 					ErrorMessage = "the AR(1) correlation"
 					ContrastCalculator.ParseValueRange(y, ErrorMessage, -0.999999999, 0.999999999, z, t2, mxm.FormError, panel.InputVecD)
+					If Len(mxm.FormError) > 0 Then
+						Exit Sub
+					End If
 					For i = 1 To mxm.Mdl.NumVCGrps
 						For k = 1 To mxm.Mdl.NumRows
 							For n = k + 1 To mxm.Mdl.NumRows
