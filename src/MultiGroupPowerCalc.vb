@@ -123,9 +123,9 @@ Partial Module MultiGroupPowerCalc
 			Dim TempP As Double = detail.P(i)
 			' Design effect 1 + (m - 1) * ICC shrinks both groups to effective sizes. For example,
 			' m = 20 and ICC = 0.05 give 1.95, so 200 subjects count as about 102.6. The control
-			' count is divided by this group's design effect, not one built from Mi(1).
+			' count is divided by its own design effect, built from Mi(1).
 			Dim TDEF As Double = 1.0# + (detail.Mi(i) - 1.0#) * detail.ICC
-			Dim TempN1 As Double = detail.NSi(1) / TDEF
+			Dim TempN1 As Double = detail.NSi(1) / (1.0# + (detail.Mi(1) - 1.0#) * detail.ICC)
 			Dim TempN As Double = detail.NSi(i) / TDEF
 
 			Dim TempC As Double = 0.5 * (1.0# / TempN + 1.0# / TempN1)
@@ -256,7 +256,7 @@ Partial Module MultiGroupPowerCalc
 		TempP = detail.P(targetGroup)
 
 		TDEF = 1.0# + (detail.Mi(targetGroup) - 1.0#) * detail.ICC
-		TempN1 = detail.NSi(1) / TDEF
+		TempN1 = detail.NSi(1) / (1.0# + (detail.Mi(1) - 1.0#) * detail.ICC)
 		TempN = detail.NSi(targetGroup) / TDEF
 
 		TempC = 0.5 * (1.0# / TempN + 1.0# / TempN1)

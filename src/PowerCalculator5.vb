@@ -143,11 +143,11 @@ Partial Module PowerCalculator5
             P1 = details.P(1)
             p2 = details.P(J)
             Delta2 = details.Delta
-            ' The design effect 1 + (m - 1) * ICC uses group J's cluster size for both arms, so
-            ' the control's effective size changes with each comparison. For example, m = 5 and
+            ' The design effect 1 + (m - 1) * ICC uses group J's cluster size for group J, and the
+            ' control's own cluster size for the control. For example, m = 5 and
             ' ICC = 0.1 give 1.4, and 140 observations count as 100.
             ICC = (1 + (details.Mi(J) - 1) * details.ICC)
-            Ni = details.NSi(1) / ICC
+            Ni = details.NSi(1) / (1 + (details.Mi(1) - 1) * details.ICC)
             Nj = details.NSi(J) / ICC
             VT = 0.5 * (1 / Nj + 1 / Ni)
             Select Case props.WhichTest
@@ -292,10 +292,10 @@ Partial Module PowerCalculator5
         P1 = details.P(1)
         p2 = details.P(index)
         Delta2 = details.Delta
-        ' As in ComputeDetailPower, Mi(index) sets the design effect that deflates both the
-        ' control and group index.
+        ' As in ComputeDetailPower, Mi(index) sets the design effect that deflates group index,
+        ' and Mi(1) the one that deflates the control.
         ICC = (1 + (details.Mi(index) - 1) * details.ICC)
-        Ni = details.NSi(1) / ICC
+        Ni = details.NSi(1) / (1 + (details.Mi(1) - 1) * details.ICC)
         Nj = details.NSi(index) / ICC
         ' Pooled is 0.5 * (1/Nj + 1/Ni) and matters only when Alpha2 is 1; Ni = Nj = 100 gives
         ' 0.01.
