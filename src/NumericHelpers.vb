@@ -201,7 +201,7 @@ Module NumericHelpers
             rootReal = newReal
             rootImag = newImag
             stepSize = Math.Sqrt(stepReal * stepReal + stepImag * stepImag)
-            If (iteration > 6 And stepSize >= stepLimit) Then
+            If (iteration > 6 And stepSize >= lastStep) Then
                 Return
             End If
             lastStep = stepSize
