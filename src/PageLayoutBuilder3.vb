@@ -729,6 +729,7 @@ Module PageLayoutBuilder3
                 items(19) = ctx.AddListItem(StringTable.GetResourceString(903577), 5, 3361, 2331, y_chk, 0, x_chk2)
                 items(1) = ctx.AddListItem(StringTable.GetResourceString(1047951), 5, 3361, 2331, y_chk, 0, x_chk2)
                 items(3) = ctx.AddListItem(StringTable.GetResourceString(1076439), 5, 3361, 2331, y_chk, 0, x_chk2)
+                ctx.PopState(True)
                 ctx.SetSecondaryBase(0)
 
                 items(147) = ctx.AddHeader(StringTable.GetResourceString(846160))
