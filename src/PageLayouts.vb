@@ -261,7 +261,7 @@ Module PageLayouts
                 ' Ratio_GT1 with label 1115686 and 4275, in place of the Ratio_GT0 entry used by
                 ' 610. The TP(5) entry below also uses 4276 instead of 610's 4271.
                 TP(2) = p.AddRangeInput(Enums._RangeType.Ratio_GT1, StringTable.GetResourceString(1115686), StringTable.GetResourceString(871349), 960, 4275)
-                TP(5) = p.AddRangeInput(Enums._RangeType.Ratio_GT0, StringTable.GetResourceString(1115631), StringTable.GetResourceString(21503), 959, 4276)
+                TP(5) = p.AddRangeInput(Enums._RangeType.Ratio_GT0, StringTable.GetResourceString(1115631), StringTable.GetResourceString(89543), 959, 4276)
                 TP(297) = p.AddSubHeader(StringTable.GetResourceString(1118353))
                 TP(3) = p.AddRangeInput(Enums._RangeType.Ratio_GT0, StringTable.GetResourceString(1118382), StringTable.GetResourceString(89543), 961, 4272)
                 TP(298) = p.AddSubHeader(StringTable.GetResourceString(825446))
