@@ -1009,10 +1009,12 @@ Module PageLayouts4
                 ' The companion controls in 122 and 124 repeat the caption resources 1128665 and
                 ' 1128733 of the range inputs in 121 and 123.
                 layoutItems(121) = panel.AddRangeInput(Pass2023.Enums._RangeType.PDiff_Full_LEP5_NE0, StringTable.GetResourceString(1128665), StringTable.GetResourceString(89529), 493, 4460)
+                panel.EndUpdate()
                 layoutItems(122) = panel.BuildControl(Pass2023.Enums._ButtonType.ListBox2, StringTable.GetResourceString(1128712), StringTable.GetResourceString(1128665), 110)
                 panel.BeginUpdate()
 
                 layoutItems(123) = panel.AddRangeInput(Pass2023.Enums._RangeType.Ratio_NE1, StringTable.GetResourceString(1128733), StringTable.GetResourceString(9731), 492, 4459)
+                panel.EndUpdate()
                 layoutItems(124) = panel.BuildControl(Pass2023.Enums._ButtonType.ListBox2, StringTable.GetResourceString(1128796), StringTable.GetResourceString(1128733), 110)
                 panel.BeginUpdate()
 
@@ -1227,6 +1229,8 @@ Module PageLayouts4
                 ' combo in case 643.
                 layoutItems(157) = panel.AddComboInput(Pass2023.Enums._ButtonType.ComboBox2, StringTable.GetResourceString(1129507), StringTable.GetResourceString(1129606), 3486, 1132)
                 layoutItems(168) = panel.AddComboInput(Pass2023.Enums._ButtonType.ComboBox2, StringTable.GetResourceString(1129546), StringTable.GetResourceString(1129615), 3485, 1132)
+                panel.PopState(True)
+                panel.SetSecondaryBase(0)
         End Select
     End Sub
 End Module
