@@ -1021,6 +1021,10 @@ Module MixedModelReports
                             ni = ni + 1
                             If MxM.MdlR(r1).df(r2).NumVars = 0 Then
                                 XData(TempCount) = 1.0R
+                                t = t + 1
+                                ZData.H(r1).Z(t) = 1.0R
+                                ZData.H(r1).i(t) = ni
+                                ZData.H(r1).N = t
                             Else
                                 For k = 1 To MxM.MdlR(r1).df(r2).NumVars
                                     x = MxM.MdlR(r1).df(r2).VarId(k)
