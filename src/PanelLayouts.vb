@@ -345,7 +345,6 @@ Module PanelLayouts
                 oPage(5) = f.Range(_RangeType.Power, StringTable.GetResourceString(965121), StringTable.GetResourceString(841722), 1286, 2903)
                 oPage(4) = f.Range(_RangeType.Alpha, StringTable.GetResourceString(841731), StringTable.GetResourceString(841744), 311, 1029)
                 oPage(293) = f.SpaceLine(StringTable.GetResourceString(301357))
-                oPage(293) = f.SpaceLine(StringTable.GetResourceString(301357))
 
                 s01 = StringTable.GetResourceString(919854)
                 s02 = StringTable.GetResourceString(933600)
