@@ -1046,8 +1046,13 @@ Friend Module PanelLikelihood
                         Else
                             meanNull = BrentSolver.BrentRootWithContext(13, 0, meanAlt * 1.000000001, meanAlt * 100, 0.00000001, solverData, solverOption, form)
                         End If
-                        actualBeta = solverData(6)
-                        actualAlpha = solverData(5)
+                        If meanNull = -1.7E+308 Then
+                            actualBeta = -1.7E+308
+                            actualAlpha = -1.7E+308
+                        Else
+                            actualBeta = solverData(6)
+                            actualAlpha = solverData(5)
+                        End If
                         sampleSize = solverData(7)
                         lowerCount = solverData(8)
                         upperCount = solverData(9)
@@ -1168,7 +1173,7 @@ Friend Module PanelLikelihood
 
                                 upperEstimate = ProbabilityCalculator.SolvePoissonMean(1, upperCount, alpha / 2)
                                 Do
-                                    lowerProb = 1 - DistributionFunctions.PoissonCdf(1, lowerCount, expectedAlt)
+                                    lowerProb = DistributionFunctions.PoissonCdf(0, lowerCount, expectedAlt)
                                     actualBeta = upperProb - lowerProb
                                     lowerEstimate = ProbabilityCalculator.SolvePoissonMean(0, lowerCount, alpha / 2)
                                     estimate = (lowerEstimate + upperEstimate) / 2
