@@ -10,6 +10,7 @@ Partial Public NotInheritable Class OptionsFrm
         Dim Topic$ = ""
 
         Call GroupSequential.ShellHelper.LoadWebPage(Topic, 0)
+        e.Cancel = True
     End Sub
 End Class
 End Namespace
