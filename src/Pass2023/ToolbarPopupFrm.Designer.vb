@@ -195,8 +195,8 @@ Partial Class ToolbarPopupFrm
         Me.CheckBox_HighlightSolveFor.Size = New System.Drawing.Size(200, 20)
         Me.CheckBox_HighlightSolveFor.TabIndex = 20
         Me.CheckBox_HighlightSolveFor.Tag = ""
-        Me.CheckBox_HighlightSolveFor.Text = "Autosave Working Procedures"
-        Me.ToolTip1.SetToolTip(Me.CheckBox_HighlightSolveFor, "Settings in this program will be automatically saved when changed.")
+        Me.CheckBox_HighlightSolveFor.Text = "Highlight Solve For"
+        Me.ToolTip1.SetToolTip(Me.CheckBox_HighlightSolveFor, "Solve For results will be highlighted with the set color if this is checked.")
         Me.CheckBox_HighlightSolveFor.UseVisualStyleBackColor = True
         '
         'HeadingLine3
@@ -239,7 +239,7 @@ Partial Class ToolbarPopupFrm
         Me.LabelNC1.Name = "LabelNC1"
         Me.LabelNC1.Size = New System.Drawing.Size(120, 16)
         Me.LabelNC1.TabIndex = 1328
-        Me.LabelNC1.Text = "Report Font Size"
+        Me.LabelNC1.Text = "Footer Font Size"
         '
         'HeadingLine2
         '
@@ -306,7 +306,7 @@ Partial Class ToolbarPopupFrm
         Me.LabelNC3.Name = "LabelNC3"
         Me.LabelNC3.Size = New System.Drawing.Size(108, 16)
         Me.LabelNC3.TabIndex = 1
-        Me.LabelNC3.Text = "Footer Font Size"
+        Me.LabelNC3.Text = "Report Font Size"
         '
         'DropDown_PageOrientation
         '
