@@ -189,7 +189,7 @@ Public NotInheritable Class ToolbarPopupFrm
 
         Select Case PopupType
             Case PopupState.Default
-                DWidth = ActivityLog.PixelsToTwips(400)
+                DWidth = 400
                 tallCont += Me.Panel_ReportOptions.Height
         End Select
 
