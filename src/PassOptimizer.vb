@@ -146,7 +146,7 @@ Module PassOptimizer
                         MathHelper.SwapRealCon(d(f), d(iFlag(ia)))
                         MathHelper.SwapRealCon(b(f), b(iFlag(ia)))
                         MathHelper.SwapIntegerCon(e(f), e(iFlag(ia)))
-                        iFlag(j) = 0
+                        iFlag(ia) = 0
                     Next
                 End If
             End If
@@ -464,6 +464,7 @@ Module PassOptimizer
                     End If
 
                     If iscore = 1 Then
+                        n3Last = 0
                         For i16 = 1 To lk2
                             If Not (tbBest(i16) <= limit - gap16) Then Exit For
                             n3Last = i16
