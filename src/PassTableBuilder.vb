@@ -393,7 +393,7 @@ Case 565
     fields(6) = panel.AddRangeBox(Pass2023.Enums._RangeType.NGroup, StringTable.GetResourceString(1116019), StringTable.GetResourceString(2701), 1794, 4203)
     fields(317) = panel.AddRangeBox(Pass2023.Enums._RangeType.NGroup, StringTable.GetResourceString(1116070), StringTable.GetResourceString(2701), 1794, 4210)
     fields(117) = panel.AddRangeBox(Pass2023.Enums._RangeType.NGroup, StringTable.GetResourceString(1116129), StringTable.GetResourceString(2701), 1794, 4205)
-    fields(118) = panel.AddRangeBox(Pass2023.Enums._RangeType.Ratio_Alloc, StringTable.GetResourceString(1116188), StringTable.GetResourceString(89550), 1795, 4203)
+    fields(118) = panel.AddRangeBox(Pass2023.Enums._RangeType.Ratio_Alloc, StringTable.GetResourceString(1116188), StringTable.GetResourceString(89550), 1795, 4204)
     fields(329) = panel.AddRangeBox(Pass2023.Enums._RangeType.N_GE3, StringTable.GetResourceString(842033), StringTable.GetResourceString(2701), 1794, 4208)
     fields(330) = panel.AddRangeBox(Pass2023.Enums._RangeType.Percent, StringTable.GetResourceString(1116251), StringTable.GetResourceString(2696), 1877, 4209)
     text1 = StringTable.GetResourceString(920022)
