@@ -35,6 +35,7 @@ Module PercentileCalculator
                 Else
                     i = h + 1.0#
                     If i > m Then i = m
+                    If h > m Then h = m
                 End If
 
                 j = h
@@ -113,6 +114,7 @@ Module PercentileCalculator
                 Else
                     k = j + 1.0#
                     If k > x Then k = x
+                    If j > x Then j = x
                 End If
 
                 If g > 0 Then
@@ -204,6 +206,7 @@ Module PercentileCalculator
                 Else
                     h = g + 1.0#
                     If h > k Then h = k
+                    If g > k Then g = k
                 End If
 
                 i = g
