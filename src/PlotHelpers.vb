@@ -540,7 +540,7 @@ Module PlotHelpers
                                         If Abs(PL.DataValues(PL.ChartTitles.Kjt, JJ)) = Int(Abs(PL.DataValues(PL.ChartTitles.Kjt, JJ))) Then
                                             s = s & Abs(PL.DataValues(PL.ChartTitles.Kjt, JJ)) & PL.ChartTitles.KStr
                                         Else
-                                            s = s & Abs(PL.DataValues(PL.ChartTitles.Kjt, JJ)) & PL.ChartTitles.KStr
+                                            s = s & NumberFormatter.FormatValue(Abs(PL.DataValues(PL.ChartTitles.Kjt, JJ)), PL.FormatIndexes(PL.ChartTitles.KFmt)) & PL.ChartTitles.KStr
                                         End If
                                     End If
                                 Else
