@@ -28,6 +28,8 @@ Partial Module PlotRenderer
             gr.DrawEllipse(greenPen, 0, 0, 100, 100)
             gr.DrawEllipse(bluePen, 25, 25, 50, 50)
             gr.FillEllipse(System.Drawing.Brushes.Red, 27, 27, 47, 47)
+            greenPen.Dispose()
+            bluePen.Dispose()
         End Using
     End Sub
     Public Sub RemoveAt(ByRef count As Integer, ByVal index As Integer, ByRef items() As PlotStructures.ActiveLineStructure)
