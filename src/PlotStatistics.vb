@@ -136,6 +136,7 @@ Partial Module PlotStatistics
         Dim upperBounds() As Double
         Dim y1, y2 As Double
         Dim w As Double
+        Dim GroupPeak As Double
 
         DensityTrace.TraceDone = False
         ' The ReDim runs before the early exits. A caller that gets TraceDone False therefore
@@ -171,6 +172,7 @@ Partial Module PlotStatistics
         For Group2 = GroupStart To NumGroups
 
             GroupMax = 0
+            GroupPeak = 0.0#
             If Group2 = 0 Then
                 GroupMax = GroupSize
                 For Group3 = 1 To GroupSize
@@ -199,9 +201,9 @@ Partial Module PlotStatistics
                 ' The floor of 1 data unit keeps Norm above zero when both quartile values are
                 ' equal, since Norm is a divisor below.
                 Spread = MathHelper.Max2(Y(GroupData(q3)) - Y(GroupData(q1)), 1.0#)
-                ' Example: 32 points with a spread of 10 give 0.67 * 10 * 32^0.2 = 0.67 * 10 * 2 =
-                ' 13.4.
-                Norm = 0.67 * Spread * (GroupMax ^ 0.2)
+                ' Example: 32 points with a spread of 10 give 0.67 * 10 * 32^-0.2 = 0.67 * 10 * 0.5 =
+                ' 3.35.
+                Norm = 0.67 * Spread * (GroupMax ^ (-0.2))
 
             End If
 
@@ -269,9 +271,10 @@ Partial Module PlotStatistics
                     End If
                 Next
 
-                ' Wide = -1 selects peak scaling, where each group is divided by MaxDensity below.
+                ' Wide = -1 selects peak scaling, where each group is divided by its own peak below.
                 ' Any other value selects area scaling by Wide.
                 If DensityTrace.Wide = -1.0# Then
+                    If GroupPeak < DensityData(Group2, StepNum).Y Then GroupPeak = DensityData(Group2, StepNum).Y
                     If DensityTrace.MaxDensity < DensityData(Group2, StepNum).Y Then
                         DensityTrace.MaxDensity = DensityData(Group2, StepNum).Y
                         DensityTrace.MaxXDensity = DensityData(Group2, StepNum).X
@@ -319,13 +322,13 @@ Partial Module PlotStatistics
                     End If
                 Next
 
-            ElseIf DensityTrace.MaxDensity > 0.0# Then
+            ElseIf GroupPeak > 0.0# Then
 
                 ' scale so that the max of y will now be 1.00
                 For StepNum = 1 To DensityTrace.NumDensities
-                    ' MaxDensity is reset only once, before the group loop. It therefore holds the
-                    ' highest value of this group and of every earlier one.
-                    DensityData(Group2, StepNum).Y = DensityData(Group2, StepNum).Y / DensityTrace.MaxDensity
+                    ' GroupPeak is reset for each group, so it holds the highest value of this
+                    ' group only.
+                    DensityData(Group2, StepNum).Y = DensityData(Group2, StepNum).Y / GroupPeak
                 Next
             End If
 
@@ -919,10 +922,11 @@ Partial Module PlotStatistics
 
                         ' upper outliers
                         For m = BP.N To 1 Step -1
-                            ' The scan runs from the largest value down. It stops at the first
-                            ' member of group j that is not strictly between UpperAdjacent and
-                            ' UpperSevere.
-                            If Symbols(m) = j Then
+                            ' The scan runs from the largest value down. It skips severe values
+                            ' and stops at the first member of group j that is not strictly
+                            ' between UpperAdjacent and UpperSevere.
+                            If Symbols(m) = j OrElse BP.GroupType = 1 Then
+                                If Y(CaseInGroup(m)) >= BorderData(j).UpperSevere Then Continue For
                                 If Not (Y(CaseInGroup(m)) > BorderData(j).UpperAdjacent And Y(CaseInGroup(m)) < BorderData(j).UpperSevere) Then
                                     Exit For
                                 End If
@@ -933,10 +937,11 @@ Partial Module PlotStatistics
 
                         ' lower outliers
                         For m = 1 To BP.N
-                            ' This scan runs from the smallest value up. It stops at the first
-                            ' member of group j that is not strictly between LowerSevere and
-                            ' LowerAdjacent.
-                            If Symbols(m) = j Then
+                            ' This scan runs from the smallest value up. It skips severe values
+                            ' and stops at the first member of group j that is not strictly
+                            ' between LowerSevere and LowerAdjacent.
+                            If Symbols(m) = j OrElse BP.GroupType = 1 Then
+                                If Y(CaseInGroup(m)) <= BorderData(j).LowerSevere Then Continue For
                                 If Not (Y(CaseInGroup(m)) < BorderData(j).LowerAdjacent And Y(CaseInGroup(m)) > BorderData(j).LowerSevere) Then
                                     Exit For
                                 End If
@@ -944,6 +949,7 @@ Partial Module PlotStatistics
                                 AxisTickCalculator.FillMarker(PointX, PointY, MarkerSize, OutBrush, g)
                             End If
                         Next m
+                        OutBrush.Dispose()
                     End If
 
                     If BP.ShowOutliersSev <> 0 Then
@@ -961,7 +967,7 @@ Partial Module PlotStatistics
 
                         ' upper severe outliers
                         For m = BP.N To 1 Step -1
-                            If Symbols(m) = j Then
+                            If Symbols(m) = j OrElse BP.GroupType = 1 Then
                                 ' Severe points lie at or above UpperSevere, and the scan stops at
                                 ' the first group member that does not.
                                 If Not (Y(CaseInGroup(m)) >= BorderData(j).UpperSevere) Then
@@ -974,7 +980,7 @@ Partial Module PlotStatistics
 
                         ' lower severe outliers
                         For m = 1 To BP.N
-                            If Symbols(m) = j Then
+                            If Symbols(m) = j OrElse BP.GroupType = 1 Then
                                 ' Severe points lie at or below LowerSevere, and the scan stops at
                                 ' the first group member that does not.
                                 If Not (Y(CaseInGroup(m)) <= BorderData(j).LowerSevere) Then
@@ -984,6 +990,7 @@ Partial Module PlotStatistics
                                 AxisTickCalculator.FillMarker(PointX, PointY, SevMarkerSize, SevBrush, g)
                             End If
                         Next m
+                        SevBrush.Dispose()
                     End If
                 Next j
 
@@ -1118,7 +1125,8 @@ Partial Module PlotStatistics
 
                         ' upper outliers
                         For m = BP.N To 1 Step -1
-                            If Symbols(m) = j Then
+                            If Symbols(m) = j OrElse BP.GroupType = 1 Then
+                                If Y(CaseInGroup(m)) >= BorderData(j).UpperSevere Then Continue For
                                 If Not (Y(CaseInGroup(m)) > BorderData(j).UpperAdjacent And Y(CaseInGroup(m)) < BorderData(j).UpperSevere) Then
                                     Exit For
                                 End If
@@ -1129,7 +1137,8 @@ Partial Module PlotStatistics
 
                         ' lower outliers
                         For m = 1 To BP.N
-                            If Symbols(m) = j Then
+                            If Symbols(m) = j OrElse BP.GroupType = 1 Then
+                                If Y(CaseInGroup(m)) <= BorderData(j).LowerSevere Then Continue For
                                 If Not (Y(CaseInGroup(m)) < BorderData(j).LowerAdjacent And Y(CaseInGroup(m)) > BorderData(j).LowerSevere) Then
                                     Exit For
                                 End If
@@ -1137,6 +1146,7 @@ Partial Module PlotStatistics
                                 AxisTickCalculator.FillMarker(PointX, PointY, MarkerSize, OutBrush, g)
                             End If
                         Next m
+                        OutBrush.Dispose()
                     End If
 
                     If BP.ShowOutliersSev <> 0 Then
@@ -1154,7 +1164,7 @@ Partial Module PlotStatistics
 
                         ' upper severe outliers
                         For m = BP.N To 1 Step -1
-                            If Symbols(m) = j Then
+                            If Symbols(m) = j OrElse BP.GroupType = 1 Then
                                 If Not (Y(CaseInGroup(m)) >= BorderData(j).UpperSevere) Then
                                     Exit For
                                 End If
@@ -1165,7 +1175,7 @@ Partial Module PlotStatistics
 
                         ' lower severe outliers
                         For m = 1 To BP.N
-                            If Symbols(m) = j Then
+                            If Symbols(m) = j OrElse BP.GroupType = 1 Then
                                 If Not (Y(CaseInGroup(m)) <= BorderData(j).LowerSevere) Then
                                     Exit For
                                 End If
@@ -1173,6 +1183,7 @@ Partial Module PlotStatistics
                                 AxisTickCalculator.FillMarker(PointX, PointY, SevMarkerSize, SevBrush, g)
                             End If
                         Next m
+                        SevBrush.Dispose()
                     End If
                 Next j
         End Select
@@ -1410,6 +1421,8 @@ Partial Module PlotStatistics
                 End If
 
         End Select
+        DotPen.Dispose()
+        DotBrush.Dispose()
     End Sub
 
     ''' <summary>
@@ -2030,6 +2043,7 @@ Partial Module PlotStatistics
         Dim UseAlpha As Integer
         Dim DotSize As Single
         Dim DotBrush As System.Drawing.Brush
+        Dim InitBrush As System.Drawing.Brush
         Dim OldMode As Integer
         Dim DotLeft, DotTop As Single
 
@@ -2058,7 +2072,9 @@ Partial Module PlotStatistics
             UseAlpha = 0
         End If
 
+        InitBrush = DotBrush
         ArrowRenderer.CreateFillBrush(Alpha, UseAlpha, DotFill, DotBrush)
+        If InitBrush IsNot DotBrush Then InitBrush.Dispose()
 
         OldMode = g.SmoothingMode
         ' Dots of 2 pixels or less are drawn as unsmoothed squares, and larger dots as antialiased
@@ -2072,6 +2088,7 @@ Partial Module PlotStatistics
         End If
         ' Restoring the mode keeps later drawing on g unaffected.
         g.SmoothingMode = OldMode
+        DotBrush.Dispose()
     End Sub
 
     ''' <summary>
