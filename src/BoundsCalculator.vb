@@ -31,6 +31,7 @@ Module BoundsCalculator
             Exit Sub
         End If
         ' With no discordant pairs, ±100 stand for statistics beyond any critical value.
+        emptyCount = n01 + n10
         If (n10 = 0 And n01 = 0) Then
             zUpper = 100.0#
             zLower = -100.0#

@@ -264,6 +264,7 @@ Module PowerCalculator21
 		End If
 
 		'Initial conditions for algorithm that compares exact tests
+		K2 = N01 + N10
 		If N10 = 0 And N01 = 0 Then
 			B1 = 100.0
 			B2 = -100.0
