@@ -139,7 +139,7 @@ Partial Module PowerCalculator24
 
             Case 2 'Sigma
                 If (scale = -1.7E+308 Or outputValue = -1.7E+308) Then
-                    scale = -1.7E+308 'Use No Solution as 'Missing'
+                    inputValue = -1.7E+308 'Use No Solution as 'Missing'
                 Else
                     solveCase = solveFor
                     Select Case solveCase
@@ -454,7 +454,7 @@ Partial Module PowerCalculator24
                         Case 0 'Character not located, must be a constant
                             If (IsNumeric(item)) Then
                                 specValues(idx) = (Math.Abs(MathHelper.ConvertToDouble(item)))
-                                If (specValues(idx) < 0.0#) Then specValues(idx) = 1.0#
+                                If (specValues(idx) <= 0.0#) Then specValues(idx) = 1.0#
                             Else
                                 specValues(idx) = 1.0#
                             End If
@@ -506,7 +506,7 @@ Partial Module PowerCalculator24
                         Case 0 'Character not located, must be a constant
                             If (IsNumeric(item)) Then
                                 specValues(idx) = (Math.Abs(MathHelper.ConvertToDouble(item)))
-                                If (specValues(idx) < 0.0#) Then specValues(idx) = 1.0#
+                                If (specValues(idx) <= 0.0#) Then specValues(idx) = 1.0#
                             Else
                                 specValues(idx) = 1.0#
                             End If
