@@ -152,6 +152,7 @@ Partial Module PowerCalculator24
         Dim S1Temp As Double
         Dim i As Integer = 0
         Dim TempArray(n) As Double
+        Dim SourceIndex(n) As Integer
 		Dim Index As Integer
 
 		For Index = 1 To n
@@ -159,6 +160,7 @@ Partial Module PowerCalculator24
 
 				i = i + 1
 				TempArray(i) = S1(Index)
+				SourceIndex(i) = Index
 			End If
 		Next
 
@@ -176,8 +178,8 @@ Partial Module PowerCalculator24
 		S1Temp = TempArray(j)
 		nSort = 1
 		S1Sort(nSort) = TempArray(j)
-		S2Sort(nSort) = S2(j)
-		S3Sort(nSort) = S3(j)
+		S2Sort(nSort) = S2(SourceIndex(j))
+		S3Sort(nSort) = S3(SourceIndex(j))
 		Dim V As Double
 
 		For Index = 2 To i
@@ -188,11 +190,11 @@ Partial Module PowerCalculator24
 				nSort = nSort + 1
 				S1Temp = V
 				S1Sort(nSort) = V
-				S2Sort(nSort) = S2(j)
-				S3Sort(nSort) = S3(j)
+				S2Sort(nSort) = S2(SourceIndex(j))
+				S3Sort(nSort) = S3(SourceIndex(j))
 			Else
-				S2Sort(nSort) = S2Sort(nSort) + S2(j)
-				S3Sort(nSort) = S3Sort(nSort) + S3(j)
+				S2Sort(nSort) = S2Sort(nSort) + S2(SourceIndex(j))
+				S3Sort(nSort) = S3Sort(nSort) + S3(SourceIndex(j))
 			End If
 		Next
 
@@ -796,9 +798,9 @@ Partial Module PowerCalculator24
                 If CalcError = 1 Then
 					R = (N * X + M * Y) / (N + M)
                     If X < Y Then
-                        Hi = X - B / 2
+                        Hi = R - B / 2
                     Else
-                        Hi = X + B / 2
+                        Hi = R + B / 2
 
                     End If
 
