@@ -497,7 +497,7 @@ Partial Module PowerCalculator24
 			' BetaTrial.
 			For k1 = 1 To p2C.NumTests
 
-				If p2C.T(k1).Active <> 0 And p2C.T(k1).ZCalc <> -1.7e+308 Then
+				If p2C.T(k1).Active <> 0 Then
 					p2C.T(k1).BetaTrial = 1 - p2C.T(k1).PowerTrial
 
 					If p2C.T(k1).ActAlpha > 1 Then

@@ -518,9 +518,8 @@ Module PowerCalculator6
 			Next ni
 			For J = 0 To PassP2.NumTests
 				With PassP2.T(J)
-					' The ZCalc checked here is whatever the last table visited (ni=n1, nj=n2)
-					' left behind.
-					If .Active And (.ZCalc <> -1.7E+308) Then
+					' Each active test keeps the sums gathered over every table visited.
+					If .Active Then
 						.BetaTrial = 1 - .PowerTrial
 						' A sum of many exponentials can exceed 1 through rounding, so the
 						' size is capped.
@@ -982,7 +981,7 @@ Module PowerCalculator6
 			Next ni
 			For J = 0 To PassP2.NumTests
 				With PassP2.T(J)
-					If (.Active And .ZCalc <> -1.7E+308) Then
+					If .Active Then
 						.BetaTrial = 1 - .PowerTrial
 						' The reported size is the larger of the two bound sizes, capped at 1.
 						.ActAlpha = MathHelper.Max2(.ActAlphaL, .ActAlphaU)
