@@ -47,7 +47,7 @@ Partial Module PowerDesigner
                 End With
             Case 1
                 ReDim h(0)
-                bg = UCase(Trim(CStr(a(4).Values2(0))))
+                bg = UCase(Trim(CStr(a(47).Values2(0))))
                 i = SeriesSpecParser.ParseValues(0, bg, h)
                 b.NumMuSets = i
                 ReDim b.MuSets(b.NumMuSets)
