@@ -157,6 +157,11 @@ Partial Module PowerDesigner
                 ' density.
                 power += tWeights(ptIdx) * (lowerTail + upperTail)
             Next
+        ElseIf numCovars = 0 Then
+            noncentrality = contrast / Math.Sqrt(seSquared * varFactor)
+            lowerTailB = DistributionFunctions.NoncentralTCdf2(-tCrit, errorDf, noncentrality)
+            upperTailB = 1 - DistributionFunctions.NoncentralTCdf2(tCrit, errorDf, noncentrality)
+            power = lowerTailB + upperTailB
         Else
             betaA = (errorDf + 1) / 2
             betaB = numCovars / 2
