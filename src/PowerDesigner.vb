@@ -183,6 +183,11 @@ Partial Module PowerDesigner
                 parseMode = 0
                 spec = UCase(Trim(CStr(panels(41).Values2(0))))
                 krtCount = SeriesSpecParser.ParseValues(parseMode, spec, krtValues)
+                If krtCount < 1 Then
+                    state.ErrorFlag = 1
+                    state.ErrorMessage = StringTable.GetResourceString(1258883)
+                    Exit Sub
+                End If
                 state.NiCount = 1
                 ReDim state.GeeNi(1)
                 With state.GeeNi(1)
