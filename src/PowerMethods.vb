@@ -103,7 +103,7 @@ Partial Module PowerMethods
 
         p = 2
 
-        wrt = -1
+        wrt = 1
 
         ProportionMath.TransformProportionPair(p,
                                                wrt,
