@@ -355,7 +355,7 @@ Module PowerReportModule7
 
         ' The product is taken in Double so that a large list cannot overflow Integer before
         ' the 5000 cap is checked.
-        totalCases = CDbl(counts(6)) * CDbl(counts(4)) * counts(3) * counts(2) * counts(1) * counts(5)
+        totalCases = CDbl(counts(6)) * CDbl(counts(4)) * counts(3) * counts(2) * counts(1) * counts(5) * counts(7)
         If totalCases > 5000 Then
             errMsg = Globals.InfoMessages(600)
             GoTo Finished
@@ -817,11 +817,11 @@ Finished:
         End Select
         Select Case cMat.AltHypo
             Case 1
-                Alpha = cMat.Alpha
+                Alpha = 1 - cMat.Alpha
             Case 2
-                ' AltHypo 2 splits the tail. For example, Alpha = 0.95 becomes 1 - 0.05 / 2 =
+                ' AltHypo 2 splits the tail. For example, Alpha = 0.05 becomes 1 - 0.05 / 2 =
                 ' 0.975 before the quantile is taken.
-                Alpha = 1 - (1 - cMat.Alpha) / 2
+                Alpha = 1 - cMat.Alpha / 2
         End Select
         Dim Dist As Double = DistributionFunctions.InverseStudentTCdf(Alpha, df2)
         ' The limit is the t quantile times the standard error of the contrast, sqrt(|CVC /
@@ -892,7 +892,7 @@ Finished:
                                 ' Measurements beyond the listed SDs repeat the last listed
                                 ' value. For example, the list "1 2" with K = 4 gives 1, 2, 2,
                                 ' 2, before scaling by H.
-                                ANOVA1.SR.Sd.Values(TTemp) = H * Sd(sdCount)
+                                ANOVA1.SR.Sd.Values(TTemp) = H * Math.Abs(Sd(sdCount))
                             End If
                             ErrorPrimarySD = ErrorPrimarySD + ANOVA1.SR.Sd.Values(TTemp)
                         Next
