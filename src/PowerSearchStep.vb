@@ -96,11 +96,11 @@ Module PowerSearchStep
 	End Sub
 	
 	''' <summary>
-	''' Both bounds get the same value, -1.7E+308, which the Advance routines also treat as "no
-	''' result" for check1.
+	''' minP gets 1.7E+308 and maxP gets -1.7E+308, the value the Advance routines also treat as
+	''' "no result" for check1.
 	''' </summary>
 	Sub ResetBounds(ByRef minP As Double, ByRef maxP As Double)
-		minP = - 1.7E+308
+		minP = 1.7E+308
 		maxP = - 1.7E+308
 	End Sub
 	
