@@ -404,7 +404,7 @@ Module PowerSeriesHelpers
         ' The first factor is converted to Double so the product of the counts cannot overflow
         ' Integer before the 5000 check. The results and indexes arrays are then sized from this
         ' total.
-        total = CDbl(counts(4)) * counts(7) * counts(5) * counts(3) * counts(2) * counts(1) * counts(6)
+        total = CDbl(counts(4)) * counts(7) * counts(5) * counts(3) * counts(2) * counts(1) * counts(6) * counts(8)
         If (total > 5000) Then
             errorMessage = Globals.InfoMessages(600)
             GoTo ShowError
@@ -888,9 +888,9 @@ ShowError:
                             If (index <= listCount) Then
                                 design.SR.Sigmas.Values(index) = hFactor * Math.Abs(listValues(index))
                             Else
-                                design.SR.Sigmas.Values(index) = hFactor * listValues(listCount)
+                                design.SR.Sigmas.Values(index) = hFactor * Math.Abs(listValues(listCount))
                             End If
-                            listSum = listSum + listValues(index)
+                            listSum = listSum + design.SR.Sigmas.Values(index)
                         Next index
                         ' The row's sigma slot is replaced by an average of the SDs, so tables and
                         ' charts show one sigma per row.
