@@ -156,8 +156,8 @@ Partial Module PriorModule
                     alpha = PriorParmsDbl(1)
                     beta = PriorParmsDbl(2)
 
-                    Dim lowp As Double = DistributionFunctions.InverseRegularizedGammaP(0.001, alpha) / beta
-                    Dim upperp As Double = DistributionFunctions.InverseRegularizedGammaP(0.999, alpha) / beta
+                    Dim lowp As Double = beta / DistributionFunctions.InverseRegularizedGammaP(0.999, alpha)
+                    Dim upperp As Double = beta / DistributionFunctions.InverseRegularizedGammaP(0.001, alpha)
 
                     Select Case CInt(PriorParmsDbl(3))
                         Case 0 'unrestricted
