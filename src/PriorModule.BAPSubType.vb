@@ -118,6 +118,7 @@ Partial Module PriorModule
                 ' row, so VarData keeps the values of the earlier rows and VarDS is left partly
                 ' built.
                 If VInputMsg = -1.7E+308 Then
+                    ErrFlag = 3
                     ErrMsg = StringTable.GetResourceString(1432121)
                     Exit Sub
                 End If
