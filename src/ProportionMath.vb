@@ -186,14 +186,13 @@ Module ProportionMath
 
         Else
             If dP0 = -1.7E+308 Or dP1 = -1.7E+308 Then
-                dP0 = -1.7E+308
+                dParm = -1.7E+308
                 Exit Sub
             End If
 
             Select Case iParmType
                 Case -1
                     dParm = dP1
-                    dP1 = dP0 + dParm
                 Case 0
                     dParm = dP1
                 Case 1
@@ -752,7 +751,7 @@ Module ProportionMath
             Else
                 a.P0 = (1.0# + a.P1) / 2.0#
             End If
-            dMatrix(1, iCol) = a.P1
+            dMatrix(1, iCol) = a.P0
         Else
             a.P0 = dMatrix(1, iCol)
             ' dMatrix(2, iCol) is passed by reference, so a clamp in TransformProportionPair
