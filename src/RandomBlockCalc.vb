@@ -302,6 +302,7 @@ nextti:             Next i
         ElseIf fullin = "black" Then
             e = (we + vt) / 2.0#
         ElseIf (Microsoft.VisualBasic.Left(fullin, 3) = "fit") Then
+            Call NumberFormatter.RemoveText(fullin, "fit")
             Call NumberFormatter.RemoveText(fullin, "lte")
             Call NumberFormatter.RemoveText(fullin, "le")
             Call NumberFormatter.RemoveText(fullin, "lt")
@@ -340,7 +341,7 @@ nextti:             Next i
             ' at the first step whose two epsilon values enclose e, leaving that interval's ends
             ' in vj and vt.
             Do
-                Call ComputeIntraclassStats(d, vj, vc, f, ve, ds)
+                Call ComputeIntraclassStats(d, CDbl(d), vc, f, ve, ds)
                 If (ve <= se) Then
                     If ve <= e And e <= se Then
                         vj = vi
@@ -368,7 +369,7 @@ nextti:             Next i
             ' 1e-7 of e; f keeps the last midpoint tried.
             For i = 1 To 50
                 f = (vj + vt) / 2.0#
-                Call ComputeIntraclassStats(d, vj, vc, f, ve, ds)
+                Call ComputeIntraclassStats(d, CDbl(d), vc, f, ve, ds)
                 If (ve > e) Then
                     vj = f
                 Else
@@ -558,6 +559,8 @@ nextti:             Next i
                         End If
                     Next i
 
+                    rank = a.NTm - 1
+                    thet = a.Levels3 - 1.0#
                     Call ContrastCalculator.ComputeVarianceBounds(a, rank, thet, ar, vt, cov, covc, we, se, varc, mb, vc2, vc, pprime)
                 End If
         End Select
