@@ -780,7 +780,7 @@ Partial Module RatioTestPowerFunctions
                                 ' A search that used up its passes stores the -1.7E+308
                                 ' sentinel in place of N1. Later formatting and plotting treat
                                 ' that sentinel as "no value".
-                                If Detail.iter >= Detail.MaxIters Then XY(1, RowCtr) = -1.7E+308
+                                If Detail.iter > Detail.MaxIters And N1kk <> N2kk Then XY(1, RowCtr) = -1.7E+308
                         End Select
                         XY(3, RowCtr) = Detail.AssuranceTrial
                         ' PS2Temps is rebuilt per row with 31 slots, numbered the same as
@@ -1165,7 +1165,7 @@ Partial Module RatioTestPowerFunctions
                     For Lp1 = 0 To UpperIdx
                         TDt(Lp1 + 1) = FootTitles(TC.Indices(Lp1))
                     Next Lp1
-                    NLines = UpperIdx
+                    NLines = UpperIdx + 1
                     ArgumentBridge.AddDefinitionLines(NLines, TDt, H)
                 End If
                 ArgumentBridge.ApplyReportSettings(H, MatrixPrinter.ReportLayout.Center, ArgumentBridge.DecimalFormatKind.Minus1, "", "", ArgumentBridge.ReportTitleKind.Kind0, Enums._Precision.Double, 1.0F, 0.25F, 0.1F, 1, 0.5F, 0.5F, 0.5F, 0.25F, 0.25F, 0.25F, 0.25F, 0.5F, 0.5F)
