@@ -779,7 +779,12 @@ ShowError:
         ' The slope is tested against 1 and the intercept against 0, each scaled by its own SD.
         tDiff = (Model.Slope - 1) / sdm
         tx = Model.Intercept / sd
-        T1a = Math.Abs(Xbar) / Math.Sqrt(varb)
+        ' As with sd above, a zero midpoint uses the unscaled value.
+        If Xbar = 0 Then
+            T1a = 1 / Math.Sqrt(varb)
+        Else
+            T1a = Math.Abs(Xbar) / Math.Sqrt(varb)
+        End If
         T2 = Math.Sqrt(Math.Abs(1 + Xbar * Xbar / varb))
         Dim tcrit As Double = Model.Alpha / 2
         ' This is the two-sided critical value; alpha 0.05 with 18 degrees of freedom gives about
