@@ -581,7 +581,10 @@ LastPos:
                 s = Replace(s, openTag, "", 1, 1)
                 s = Replace(s, closeTag, "", 1, 1)
             End If
-            textKey = rtftb.Text & s
+            textKey = rtftb.Text
+            textKey = Replace(textKey, StringTable.GetResourceString(117104), StringTable.GetResourceString(172973), 1, -1)
+            textKey = Replace(textKey, StringTable.GetResourceString(117107), StringTable.GetResourceString(172973), 1, -1)
+            textKey &= s
             textKey = Replace(textKey, StringTable.GetResourceString(85143), StringTable.GetResourceString(71756), 1, -1)
         End While
     End Sub
