@@ -92,6 +92,7 @@ Partial Module SampleSizeSolverOne
             ' The N that reached power is rounded up, and power is recomputed at that N so the
             ' stored result matches the reported N.
             PASSPropType1.N = Math.Ceiling(Upperbounds)
+            If PassProp1.CalcApproxPower = 0 Then ProportionMath.ComputeCriticalValues(PASSPropType1, PassProp1)
 
             ProportionMath.ComputeApproximatePower(PASSPropType1, PassProp1)
 
