@@ -141,6 +141,8 @@ Partial Module SampleSizeSolverOne
                         Status = 1
                         Exit For
                     Else
+                        ' A proportion cannot exceed 1, so no larger P1 is tried.
+                        If Upperbounds >= 1 Then Exit For
                         Upperbounds *= 10
                         P0 = PASSPropType1P1.P1
                     End If

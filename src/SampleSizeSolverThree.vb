@@ -98,6 +98,9 @@ Partial Module SampleSizeSolverThree
             ' N is rounded up from the feasible end, and power is recomputed on the caller's
             ' record at that whole N.
             PassProp1.N = System.Math.Ceiling(HiN)
+            If PassProp.CalcApproxPower = 0 Then
+                ProportionMath.ComputeCriticalValues(PassProp1, PassProp)
+            End If
             ProportionMath.ComputeApproximatePower(PassProp1, PassProp)
 
         Else
@@ -148,6 +151,8 @@ Partial Module SampleSizeSolverThree
                         found = 1
                         Exit For
                     Else
+                        ' A proportion cannot exceed 1, so no larger P1 is tried.
+                        If Hi >= 1 Then Exit For
                         Hi *= 10
                         Lo = PassProp1aO.P1
                     End If
