@@ -111,6 +111,9 @@ Partial Friend Module SampleSizeSolverTwo
             ' Rounding up keeps the reported size whole and on the passing side. Power is then
             ' recomputed into pass1a for that exact N.
             pass1a.N = System.Math.Ceiling(N)
+            If (PassProp1.CalcApproxPower = 0) Then
+                ProportionMath.ComputeCriticalValues(pass1a, PassProp1)
+            End If
             ProportionMath.ComputeApproximatePower(pass1a, PassProp1)
         Else
             'no level was found
