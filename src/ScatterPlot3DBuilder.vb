@@ -893,6 +893,7 @@ Module ScatterPlot3DBuilder
         End If
 
         nchartctrl.ImageExporter.SaveToFile(SPlts.PlotParams.MetaFileName, New Nevron.GraphicsCore.NSize(pW, pH), New Nevron.GraphicsCore.NResolution(WriteWidth, WriteHeight), New Nevron.GraphicsCore.NPngImageFormat)
+        nchartctrl.Dispose()
 
     End Sub
 
@@ -912,7 +913,7 @@ RecoverGraph:
             ' cCount counts attempts, starting at 1. The catch jumps back only while it is below
             ' 5, so at most five attempts run.
             cCount += 1 'try only up to 5 times
-            nchartctrl.SuspendLayout()
+            If cCount = 1 Then nchartctrl.SuspendLayout()
 
             nchartctrl.Clear()
             'also add tools
@@ -1402,7 +1403,7 @@ RecoverGraph:
                         'define x-position
                         If PD.DataExtent.NumPointsPerCurve = 1 Then
                             'data point only
-                            .X = (dXmax - dxmin) / 2
+                            .X = dxmin + (dXmax - dxmin) / 2
                             fX = (.X - dxmin) / (dXmax - dxmin)
                         Else
                             ' Points are evenly spaced over the X range: 0 to 100 with 11 points
@@ -1419,7 +1420,7 @@ RecoverGraph:
                                 (dymin + (dYMax - dymin) * (fX ^ ist)) / PD.DataExtent.NumGroups
                         ' Z is constant within a curve and evenly spaced by subgroup: 0 to 100
                         ' with 3 subgroups gives 0, 50 and 100.
-                        .Z = dZmin + (igp - 1) * (dZmax - dZmin) / (PD.DataExtent.NumSubGroups - 1)
+                        .Z = If(PD.DataExtent.NumSubGroups = 1, dZmin, dZmin + (igp - 1) * (dZmax - dZmin) / (PD.DataExtent.NumSubGroups - 1))
                     End With
                 Next i
 
