@@ -736,10 +736,12 @@ Module ScreenBuilder
                         ' The third argument repeats label id 956052 from specs(118) just
                         ' above, which pairs the two. specs(240) further down is paired the
                         ' same way with specs(3) through 871124.
+                        panel.EndUpdate()
                         specs(241) = panel.BuildControl(Pass2023.Enums._ButtonType.ListBox2, StringTable.GetResourceString(905363), StringTable.GetResourceString(956052), 115)
                         panel.BeginUpdate()
                         specs(145) = panel.BuildRangeControl(Pass2023.Enums._RangeType.Prop01, StringTable.GetResourceString(871056), StringTable.GetResourceString(871115), 902, 3189)
                         specs(3) = panel.BuildRangeControl(Pass2023.Enums._RangeType.Prop01, StringTable.GetResourceString(871124), StringTable.GetResourceString(911985), 835, 3190)
+                        panel.EndUpdate()
                         specs(240) = panel.BuildControl(Pass2023.Enums._ButtonType.ListBox2, StringTable.GetResourceString(905667), StringTable.GetResourceString(871124), 115)
                         panel.BeginUpdate()
                         specs(40) = panel.BuildVertSpacer(10)
@@ -752,6 +754,7 @@ Module ScreenBuilder
                         ' In screens 221 and 222, slot 240 is paired with the ratio input just
                         ' above it (label 871239 here, 871356 in 222), not with specs(3) as in
                         ' screen 220.
+                        panel.EndUpdate()
                         specs(240) = panel.BuildControl(Pass2023.Enums._ButtonType.ListBox2, StringTable.GetResourceString(905918), StringTable.GetResourceString(871239), 115)
                         panel.BeginUpdate()
                         specs(40) = panel.BuildVertSpacer(10)
@@ -760,6 +763,7 @@ Module ScreenBuilder
                         specs(307) = panel.AddSubTitle(StringTable.GetResourceString(869850), 570)
                         specs(163) = panel.BuildRangeControl(Pass2023.Enums._RangeType.Ratio_GT0, StringTable.GetResourceString(871288), StringTable.GetResourceString(871232), 444, 1968)
                         specs(128) = panel.BuildRangeControl(Pass2023.Enums._RangeType.Ratio_NE1, StringTable.GetResourceString(871356), StringTable.GetResourceString(871349), 444, 1971)
+                        panel.EndUpdate()
                         specs(240) = panel.BuildControl(Pass2023.Enums._ButtonType.ListBox2, StringTable.GetResourceString(954719), StringTable.GetResourceString(871356), 115)
                         panel.BeginUpdate()
                         specs(40) = panel.BuildVertSpacer(10)
