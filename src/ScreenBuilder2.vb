@@ -623,7 +623,7 @@ Module ScreenBuilder2
                 GCallVar(307) = GCallMdi.AddRange(Enums._RangeType.Prop01, StringTable.GetResourceString(1021240), CStr(0.1), 1563, 3452)
                 Call GCallMdi.BeginUpdate()
                 GCallVar(305) = GCallMdi.AddLabel(StringTable.GetResourceString(1021295))
-                GCallVar(310) = GCallMdi.BuildToolButton(Enums._ToolButton.OddsRatio)
+                GCallVar(123) = GCallMdi.BuildToolButton(Enums._ToolButton.OddsRatio)
                 GCallVar(4) = GCallMdi.AddRange(Enums._RangeType.Prop01, StringTable.GetResourceString(1021336), StringTable.GetResourceString(89543), 1563, 3453)
                 Call GCallMdi.AddPanel(185, 60)
                 GCallVar(296) = GCallMdi.AddLabel(StringTable.GetResourceString(845779))
