@@ -369,6 +369,7 @@ Module ScreenBuilder5
                 fields(29) = panel.AddListOption(StringTable.GetResourceString(1021383), 5, 3361, 2332, 0, 0, 0)
                 fields(30) = panel.AddListOption(StringTable.GetResourceString(1042776), 5, 3361, 2332, 0, 0, 0)
                 fields(34) = panel.AddListOption(StringTable.GetResourceString(1042490), 5, 3361, 2332, 0, 0, 0)
+                fields(32) = panel.AddListOption(StringTable.GetResourceString(1042795), 5, 3361, 2332, 0, 0, 0)
                 fields(19) = _
                     panel.AddLabel(StringTable.GetResourceString(846438)) 'Y축축소
                 panel.SaveCursor() 'Line항목
