@@ -466,8 +466,8 @@ Module ScreenLayouts
                 sMsg(2) = F.AddRangeInput(Enums._RangeType.IntegerRange2To500, "Number of Values", "N_100", 309, 4162)
                 sMsg(116) = F.AddSectionHeader("Required Inputs")
 
-                sMsg(3) = F.AddRangeInput(Enums._RangeType.Alpha, "Type I Error Rate (α)", StringTable.GetResourceString(89529), 1286, 4163)
-                sMsg(4) = F.AddRangeInput(Enums._RangeType.Power, "Power (1 - β)", "PowerDec", 311, 4164)
+                sMsg(3) = F.AddRangeInput(Enums._RangeType.Alpha, "Type I Error Rate (α)", StringTable.GetResourceString(89529), 311, 4163)
+                sMsg(4) = F.AddRangeInput(Enums._RangeType.Power, "Power (1 - β)", "PowerDec", 1286, 4164)
 
                 F.AddPanel(185, 60)
                 sMsg(119) = F.AddSectionHeader("Output")
