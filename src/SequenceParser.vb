@@ -500,9 +500,9 @@ Module SequenceParser
 		ReDim design(state.ParameterCount, pointTotal + 1)
 		ReDim information(state.ParameterCount * state.ParameterCount)
 		FillMatrixValues(state, pointTotal, candidates, design)
+		ReDim pivotRows(state.ParameterCount)
+		ReDim pivotCols(state.ParameterCount)
 		If state.RunCount <> state.ForcedRunCount Then
-			ReDim pivotRows(state.ParameterCount)
-			ReDim pivotCols(state.ParameterCount)
 			For attempt = 1 To state.RandomStartCount
 				DataFileUtils.HandleExpiredTrial()
 				RtfFormatting.AppendText(panel.RichTextBox_Notes, StringTable.GetResourceString(1821103) & attempt)
@@ -601,14 +601,14 @@ Module SequenceParser
 				PartialSortIndices(variances, selected, startPos, runCount, exchangeCount, 2)
 			End If
 			If searchCount <> pointTotal Then
-				PartialSortIndices(variances, candidateOrder, startPos, pointTotal - forcedCount, searchCount, 1)
+				PartialSortIndices(variances, candidateOrder, startPos, pointTotal, searchCount, 1)
 			End If
 			bestGain = 1
 			For pos = startPos To forcedCount + exchangeCount
 				removeRun = selected(pos)
 				' Residue used to match blocks: a swap is considered only when both runs give the
 				' same value. With blockCount 1 it is always 0, so every pair qualifies.
-				removeBlock = CInt(removeRun / blockCount)
+				removeBlock = removeRun \ blockCount
 				removeBlock = removeRun - removeBlock * blockCount
 				removeVariance = variances(removeRun)
 				For col = 1 To size
@@ -625,7 +625,7 @@ Module SequenceParser
 				Loop
 				For col = startPos To forcedCount + searchCount
 					addRun = candidateOrder(col)
-					addBlock = CInt(addRun / blockCount)
+					addBlock = addRun \ blockCount
 					addBlock = addRun - addBlock * blockCount
 					If removeBlock = addBlock Then
 						crossTerm = 0
@@ -1005,7 +1005,7 @@ Module SequenceParser
 		Dim tries, index, candidateRange, randomCount, run, block, count, position As Integer
 		' CInt rounds to nearest even here: 5 parameters give at most 2 random runs, 7 give at
 		' most 4.
-		randomCount = NextRandomIndex(CInt(state.ParameterCount / 2))
+		randomCount = NextRandomIndex(Math.Max(1, CInt(state.ParameterCount / 2)))
 		count = state.ForcedRunCount
 		candidateRange = pointTotal - state.ForcedRunCount
 		For index = 1 To randomCount
@@ -1034,7 +1034,7 @@ Module SequenceParser
 				' One pass brings the largest remaining variance to position. A candidate can be
 				' chosen more than once; its variance falls after each update, so it is chosen
 				' again only while it still ranks highest.
-				PartialSortIndices(variances, candidateOrder, position, candidateRange, 1, 1)
+				PartialSortIndices(variances, candidateOrder, position, pointTotal, 1, 1)
 				If position > UBound(candidateOrder) Then
 					ReDim Preserve candidateOrder(position + 500)
 				End If
@@ -1557,7 +1557,7 @@ Module SequenceParser
 						position = -1
 						Exit Function
 					End If
-					If Len(parts(count)) = 0 Or Len(parts(count)) = 0 Then
+					If Len(parts(1)) = 0 Or Len(parts(count)) = 0 Then
 						errorText = StringTable.GetResourceString(1821394)
 						position = -1
 						Exit Function
