@@ -1444,7 +1444,7 @@ Module SequentialBoundaryCalc
                             Else
                                 Select Case Sim.AltHypo
                                     Case 1
-                                        If z((I - 1), CI) <= SP.Zb(I - 1) Then
+                                        If SP.Zb(I - 1) = -1.7E+308 OrElse z((I - 1), CI) <= SP.Zb(I - 1) Then
                                             K = K + 1
                                             ZCritValue(K - 1) = z(I, CI)
                                         Else
@@ -1459,7 +1459,7 @@ Module SequentialBoundaryCalc
                                         End If
                                     Case Else
                                         If InvType1 Then
-                                            If z((I - 1), CI) <= SP.Zb(I - 1) Then 'no cross so far 
+                                            If SP.Zb(I - 1) = -1.7E+308 OrElse z((I - 1), CI) <= SP.Zb(I - 1) Then 'no cross so far 
                                                 K = K + 1
                                                 ZCritValue(K - 1) = z(I, CI)
                                             Else
@@ -2734,7 +2734,7 @@ Module SequentialBoundaryCalc
                     Else
                         Select Case Sim.AltHypo
                             Case 1
-                                If z(J1, J2) > SP.Zb(J1) Then
+                                If SP.Zb(J1) <> -1.7E+308 AndAlso z(J1, J2) > SP.Zb(J1) Then
                                     NSigPTest1 = NSigPTest1 + 1
                                     PassTestAllLooks(J2) = False
                                 End If
@@ -2812,7 +2812,7 @@ Module SequentialBoundaryCalc
                     Else
                         Select Case Sim.AltHypo
                             Case 1
-                                If z(J1, J2) > SP.Zb(J1) Then
+                                If SP.Zb(J1) <> -1.7E+308 AndAlso z(J1, J2) > SP.Zb(J1) Then
                                     NSigPTest1 = NSigPTest1 + 1
                                     PassTestAllLooks(J2) = False
                                 End If
@@ -3292,7 +3292,7 @@ Module SequentialBoundaryCalc
                 XEach = K2
                 YEach = -GBPlot(K2).TwoSidedSigZ
                 GroupEach = 2
-                If XEach <> -1.7E+308 And YEach <> -1.7E+308 And GroupEach <> -1.7E+308 Then
+                If XEach <> -1.7E+308 And GBPlot(K2).TwoSidedSigZ <> -1.7E+308 And GroupEach <> -1.7E+308 Then
                     InSpStr.NumRows = InSpStr.NumRows + 1
                     With PlotArray(InSpStr.NumRows)
                         .X = XEach
