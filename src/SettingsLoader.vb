@@ -406,7 +406,7 @@ Module SettingsLoader
 		Mxm.MR.VarInfo.NumXVars = Mxm.MR.NumVars
 		Mxm.MR.FirstVar = 1
 		Mxm.MR.LastVar = Mxm.MR.NumVars
-		ReDim Mxm.MR.VarInfo.VLab(Mxm.MR.NumVars)
+		ReDim Preserve Mxm.MR.VarInfo.VLab(Mxm.MR.NumVars)
 		Mxm.MR.VarInfo.VLab(0) = StringTable.GetResourceString(327732)
 		Mxm.Fixed.Mdl = ""
 		Mxm.Fixed.Intercept = 1
