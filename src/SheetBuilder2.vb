@@ -373,7 +373,7 @@ Module SheetBuilder2
 
                 Names(165) = Obj.BuildControl(_ButtonType.ListBox2, StringTable.GetResourceString(933924), StringTable.GetResourceString(933947), 200)
 
-                Names(5) = Obj.BuildRangeControl(_RangeType.Corr_LT_AbsP5, StringTable.GetResourceString(934079), StringTable.GetResourceString(89543), 1192, 2600)
+                Names(5) = Obj.BuildRangeControl(_RangeType.Corr_LT_AbsP5, StringTable.GetResourceString(934079), StringTable.GetResourceString(89536), 1192, 2600)
 
                 Call Obj.AddPanel(130, 60)
 
