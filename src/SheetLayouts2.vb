@@ -111,7 +111,7 @@ Module SheetLayouts2
                 items(39) = context.AddListOption(StringTable.GetResourceString(841731), 5, 3361, 2332, 0, 0, 0)
                 items(44) = context.AddListOption(StringTable.GetResourceString(1087341), 5, 3361, 2332, 0, 0, 0)
                 items(45) = context.AddListOption(StringTable.GetResourceString(1048559), 5, 3361, 2332, 0, 0, 0)
-                items(91) = context.AddListOption(StringTable.GetResourceString(906136), 5, 3361, 2332, 0, 0, 0)
+                items(91) = context.AddListOption(StringTable.GetResourceString(975102), 5, 3361, 2332, 0, 0, 0)
                 items(48) = context.AddListOption(StringTable.GetResourceString(1047951), 5, 3361, 2332, 0, 0, 0)
                 items(19) = context.AddText(StringTable.GetResourceString(846438))
                 context.SaveCursor()
