@@ -528,6 +528,7 @@ Partial Module SimulationReport
                         For Trm = 1 To VR.Mdl.MaxActiveTerm
                             If VR.Mdl.Term(Trm).Active = 1 Then
                                 C = C + 1
+                                NumActive = NumActive + 1
                                 If C <= 9 Then
                                     S(C) = VR.Mdl.Term(Trm).LabelNoStar
                                 End If
@@ -730,9 +731,9 @@ Partial Module SimulationReport
                 End If
                 If NumActive > 12 Then
                     Hdr = 0
-                    ' The third table takes every active term after LastTerm2 and keeps MaxLev12
+                    ' The third table takes every active term after LastTerm2 and uses MaxLev
                     ' as its row count.
-                    For J = 1 To MaxLev12
+                    For J = 1 To MaxLev
                         If Hdr = 0 Then
                             S = New Object(14) {}
                             S2 = New Object(14) {}
