@@ -374,7 +374,7 @@ Module SingleCasePower
                                                     ElseIf gap > 500 Then
                                                         sc.N = Fix(nLow + (gap / 5))
                                                     ElseIf gap > 100 Then
-                                                        sc.N = Fix(nLow + (gap * 3))
+                                                        sc.N = Fix(nLow + (gap / 3))
                                                     Else
                                                         ' Bisection once the gap is 100 or less: nLow = 40
                                                         ' and nHigh = 60 try 50.
