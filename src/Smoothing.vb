@@ -158,7 +158,7 @@ ZeroWidth:
         Dim iteration As Integer
         Dim idx As Integer
         Dim pointIdx As Integer
-        Dim estimate As Double
+        Dim estimate As Double = -1.7E+308
         If fit.Rows > 0 Then
             ReDim distances(fit.Rows)
             Dim hasAbove As Integer
@@ -299,7 +299,7 @@ ZeroWidth:
                     pointIdx = order(idx)
                     w = weights(idx)
                     xv = xs(pointIdx) - meanX
-                    qv = xv * xv - meanX2
+                    qv = xs(pointIdx) * xs(pointIdx) - meanX2
                     yv = (ys(pointIdx)) - meanY
                     sxx = sxx + w * xv * xv
                     sxq = sxq + w * xv * qv
@@ -311,8 +311,8 @@ ZeroWidth:
                 ' A near-singular quadratic system falls back to a straight line, and a near-zero
                 ' spread of x falls back to a horizontal line at the weighted mean of y.
                 If determinant > tolerance Then
-                    slope = (sqq * sxy + sxq * sqy) / determinant
-                    curvature = (sxq * sxy + sxx * sqy) / determinant
+                    slope = (sqq * sxy - sxq * sqy) / determinant
+                    curvature = (sxx * sqy - sxq * sxy) / determinant
                     intercept = meanY - slope * meanX - curvature * meanX2
                 ElseIf sxx > tolerance Then
                     curvature = 0.0#
