@@ -569,6 +569,7 @@ Module StageLayouts2
                 Items(112) = Context.AddDivider()
 
                 Context.BeginUpdate()
+                PanelBuilder.ParseFieldValues(ProcedureType.OneGroupN, Items, Context)
 
                 Items(161) = Context.AddFirstCheckBox()
                 Items(94) = Context.AddThirdCheckBox()
@@ -788,6 +789,8 @@ Module StageLayouts2
                 Items(159) = Context.AddComboBox(Enums._ButtonType.ComboBox2, StringTable.GetResourceString(1095257), StringTable.GetResourceString(1095266), 2958, 1132)
                 Items(160) = Context.AddComboBox(Enums._ButtonType.ComboBox2, StringTable.GetResourceString(1095273), StringTable.GetResourceString(1095282), 2959, 1132)
                 Items(162) = Context.AddComboBox(Enums._ButtonType.ComboBox2, StringTable.GetResourceString(1095229), StringTable.GetResourceString(1095289), 2960, 1132)
+
+                Context.PopState(True)
 
         End Select
 
