@@ -936,15 +936,15 @@ Module TrialSimulation
             Mann.Z = (Mann.SumRanks(Z1) - Mann.Wnmean(Z1)) / Mann.wnsigma
             If Z1 = 1 Then
 
-                ' The sign of the ±0.5 continuity correction depends on which original group Z1
-                ' is. This keeps Lower and Upper meaning group 1 versus group 2 even when group 2
+                ' The deviation is taken from group 1's side, so its sign flips when Z1 is group
+                ' 2. This keeps Lower and Upper meaning group 1 versus group 2 even when group 2
                 ' is the smaller sample.
                 Mann.zcc.Lower = (Mann.SumRanks(Z1) - Mann.Wnmean(Z1) + 0.5) / Mann.wnsigma
                 Mann.zcc.Upper = (Mann.SumRanks(Z1) - Mann.Wnmean(Z1) - 0.5) / Mann.wnsigma
             Else
-                Mann.zcc.Lower = (Mann.SumRanks(Z1) - Mann.Wnmean(Z1) - 0.5) / Mann.wnsigma
+                Mann.zcc.Lower = (Mann.Wnmean(Z1) - Mann.SumRanks(Z1) + 0.5) / Mann.wnsigma
 
-                Mann.zcc.Upper = (Mann.SumRanks(Z1) - Mann.Wnmean(Z1) + 0.5) / Mann.wnsigma
+                Mann.zcc.Upper = (Mann.Wnmean(Z1) - Mann.SumRanks(Z1) - 0.5) / Mann.wnsigma
             End If
             ' The two-sided value shrinks |W − E(W)| by 0.5 and is then made non-negative. A
             ' deviation of 0.3 therefore gives 0.2/σ rather than zero.
@@ -1058,10 +1058,10 @@ Module TrialSimulation
                 Mann.zcc.Lower = (Mann.SumRanks(Z1) - Mann.Wnmean(Z1) + 0.5) / Mann.wnsigma
                 Mann.zcc.Upper = (Mann.SumRanks(Z1) - Mann.Wnmean(Z1) - 0.5) / Mann.wnsigma
             Else
-                Mann.zcc.Lower = (Mann.SumRanks(Z1) - Mann.Wnmean(Z1) - 0.5) / Mann.wnsigma
+                Mann.zcc.Lower = (Mann.Wnmean(Z1) - Mann.SumRanks(Z1) + 0.5) / Mann.wnsigma
 
 
-                Mann.zcc.Upper = (Mann.SumRanks(Z1) - Mann.Wnmean(Z1) + 0.5) / Mann.wnsigma
+                Mann.zcc.Upper = (Mann.Wnmean(Z1) - Mann.SumRanks(Z1) - 0.5) / Mann.wnsigma
             End If
             ' Unlike MannWhitneyZTest, the two-sided value keeps its sign here: the deviation
             ' moves 0.5 toward zero from whichever side it lies on.
