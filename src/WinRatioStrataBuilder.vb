@@ -296,7 +296,9 @@ Partial Module WinRatioStrataBuilder
                             Next y
                             If Used(r) = MinUsed AndAlso Scale(r) >= Alloc(r) + 1.0# Then
                                 Alloc(r) += 1.0#
+                                Alloc(m) -= 1.0#
                                 Used(r) += 1
+                                Exit For
                             End If
                         End If
                     Next r
