@@ -56,13 +56,14 @@ Public Class OptionsWindowTests
         Assert.Contains(written, Function(t) t.Contains(row))
     End Sub
 
-    ''' <summary>The popup closes by its Close button, and stays usable through its colour drop-down (no Windows call).</summary>
+    ''' <summary>The popup opens 400 pixels wide, closes by its Close button, and stays usable through its colour drop-down (no Windows call).</summary>
     <Fact>
     Public Sub PopupClosesByItsButtonAndAfterItsColourDropDown()
         Dim frm = Program.Open(861)
         Dim popup = Function() CType(CType(frm.popupHelper.Items(0), ToolStripControlHost).Control, Pass2023.ToolbarPopupFrm)
         frm.Btn_Options.PerformClick()
         Dim first = popup()
+        Assert.Equal(400, first.Width)
         first.Btn_Close.PerformClick()
         Assert.True(first.IsDisposed)
 
