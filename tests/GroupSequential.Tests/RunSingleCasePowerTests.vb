@@ -36,6 +36,16 @@ Public Class RunSingleCasePowerTests
         Dim row = String.Join(sep, {"0.80000", "0.80239", "32", "1", "2", "4", "0.50000", "0.20000", "0.50000", "0.05000"})
         Assert.Contains(written, Function(t) t.Contains(row))
 
+        ' δ 0.2: after N 118 fails and 294 passes, the search steps a third of the gap up from
+        ' 118 (not three gaps, to 646, past the upper bound) and ends at N = 195.
+        frm.Textbox1(3).Text = "0.2"
+        written.Clear()
+        AddHandler output.TextChanged, keep
+        frm.RunProcedure()
+        RemoveHandler output.TextChanged, keep
+        row = String.Join(sep, {"0.80000", "0.80112", "195", "1", "2", "4", "0.20000"})
+        Assert.Contains(written, Function(t) t.Contains(row))
+
         ' Alpha 1.5 is refused with a message after the report window was cleared and disabled.
         frm.Textbox1(8).Text = "1.5"
         frm.RunProcedure()
