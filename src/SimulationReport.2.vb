@@ -612,8 +612,8 @@ Partial Module SimulationReport
                 MaxLev12 = 0
                 MaxLev = 0
                 ' NumActive starts at zero from its declaration. MaxLev6 is the most levels among
-                ' the first six active terms and MaxLev12 among the first twelve; they set the row
-                ' counts of the first table and of the later tables.
+                ' the first six active terms, MaxLev12 among the first twelve and MaxLev among all;
+                ' they set the row counts of the first, second and third tables.
                 For Trm = 1 To VR.Mdl.MaxActiveTerm
                     If VR.Mdl.Term(Trm).Active = 1 Then
                         NumActive = NumActive + 1
