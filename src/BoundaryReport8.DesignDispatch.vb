@@ -4,16 +4,16 @@ Partial Module BoundaryReport8
     ''' Only the first look's GSDesign picks the layout, so looks must hold at least one element.
     ''' Codes outside 1 to 9 write nothing.
     ''' </summary>
-    Private Sub DispatchByDesign(ByRef tableId As Integer, ByRef rowIndex As Integer, ByRef looks() As DesignModel.LookType, ByRef lookCount As Integer, ByRef reportMode As Integer, ByRef alpha As Double, ByRef text1 As String, ByRef text2 As String, ByRef text3 As String, ByRef text4 As String, ByRef text5 As String, ByRef values() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef heading As PanelObjects.HeType)
+    Private Sub DispatchByDesign(ByRef tableId As Integer, ByRef rowIndex As Integer, ByRef looks() As DesignModel.LookType, ByRef lookCount As Integer, ByRef reportMode As Integer, ByRef alpha As Double, ByRef probFormat As String, ByRef otherFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef pctFormat As String, ByRef values() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef heading As PanelObjects.HeType)
         Dim part As Integer
         Select Case looks(0).GSDesign
             Case 1
                 ' Part 0 is the single-table form, used by designs 1, 2, 4, 5, 7 and 8.
                 part = 0
-                Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, text1, text2, text3, text4, text5, values, rulers, heading)
+                Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, probFormat, otherFormat, infoFormat, nominalFormat, pctFormat, values, rulers, heading)
             Case 2
                 part = 0
-                Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, text1, text2, text3, text4, text5, values, rulers, heading)
+                Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, probFormat, otherFormat, infoFormat, nominalFormat, pctFormat, values, rulers, heading)
             Case 3
                 ' Designs 3, 6 and 9 write two tables only when reportMode is 0, part 1 and then
                 ' part 2. All arguments are passed ByRef, so part 2 starts from whatever
@@ -21,47 +21,47 @@ Partial Module BoundaryReport8
                 ' this order.
                 If reportMode = 0 Then
                     part = 1
-                    Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, text1, text2, text3, text4, text5, values, rulers, heading)
+                    Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, probFormat, otherFormat, infoFormat, nominalFormat, pctFormat, values, rulers, heading)
                     part = 2
-                    Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, text1, text2, text3, text4, text5, values, rulers, heading)
+                    Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, probFormat, otherFormat, infoFormat, nominalFormat, pctFormat, values, rulers, heading)
                 Else
                     ' Any non-zero reportMode writes part 1 alone.
                     part = 1
-                    Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, text1, text2, text3, text4, text5, values, rulers, heading)
+                    Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, probFormat, otherFormat, infoFormat, nominalFormat, pctFormat, values, rulers, heading)
                 End If
             Case 4
                 part = 0
-                Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, text1, text2, text3, text4, text5, values, rulers, heading)
+                Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, probFormat, otherFormat, infoFormat, nominalFormat, pctFormat, values, rulers, heading)
             Case 5
                 part = 0
-                Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, text1, text2, text3, text4, text5, values, rulers, heading)
+                Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, probFormat, otherFormat, infoFormat, nominalFormat, pctFormat, values, rulers, heading)
             Case 6
                 ' Same two-part rule as design 3.
                 If reportMode = 0 Then
                     part = 1
-                    Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, text1, text2, text3, text4, text5, values, rulers, heading)
+                    Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, probFormat, otherFormat, infoFormat, nominalFormat, pctFormat, values, rulers, heading)
                     part = 2
-                    Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, text1, text2, text3, text4, text5, values, rulers, heading)
+                    Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, probFormat, otherFormat, infoFormat, nominalFormat, pctFormat, values, rulers, heading)
                 Else
                     part = 1
-                    Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, text1, text2, text3, text4, text5, values, rulers, heading)
+                    Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, probFormat, otherFormat, infoFormat, nominalFormat, pctFormat, values, rulers, heading)
                 End If
             Case 7
                 part = 0
-                Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, text1, text2, text3, text4, text5, values, rulers, heading)
+                Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, probFormat, otherFormat, infoFormat, nominalFormat, pctFormat, values, rulers, heading)
             Case 8
                 part = 0
-                Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, text1, text2, text3, text4, text5, values, rulers, heading)
+                Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, probFormat, otherFormat, infoFormat, nominalFormat, pctFormat, values, rulers, heading)
             Case 9
                 ' Same two-part rule as design 3.
                 If reportMode = 0 Then
                     part = 1
-                    Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, text1, text2, text3, text4, text5, values, rulers, heading)
+                    Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, probFormat, otherFormat, infoFormat, nominalFormat, pctFormat, values, rulers, heading)
                     part = 2
-                    Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, text1, text2, text3, text4, text5, values, rulers, heading)
+                    Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, probFormat, otherFormat, infoFormat, nominalFormat, pctFormat, values, rulers, heading)
                 Else
                     part = 1
-                    Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, text1, text2, text3, text4, text5, values, rulers, heading)
+                    Call WriteBoundaryTable(part, tableId, rowIndex, looks, lookCount, reportMode, alpha, probFormat, otherFormat, infoFormat, nominalFormat, pctFormat, values, rulers, heading)
                 End If
         End Select
     End Sub
