@@ -537,7 +537,6 @@ Module MixtureSimulator
 
 
     Function SampleBetaCdfInverse(ByRef shape As Double, ByRef count As Double) As Double
-        Dim result As Double
         ' u is drawn before the check, so the random stream advances by one whether or not a
         ' value is produced. Invalid input returns 0.
         Dim u As Double = RandomSource.NextUniform()
@@ -547,8 +546,7 @@ Module MixtureSimulator
             value = RecurrenceSolver.InverseCdf(0, u, count, shape)
         End If
 
-        result = value
-        Return (result)
+        Return value
     End Function
 
 
@@ -841,20 +839,16 @@ Module MixtureSimulator
         ' for the location/scale form.
         Dim scale As Double = sd * 0.77969801233676
         location = mean - 0.5772156649015329 * scale
-        Dim result As Double
         Dim u As Double = RandomSource.NextUniform()
         ' This inverts F(x) = Exp(-Exp(-(x - location)/scale)). u must lie strictly between 0
         ' and 1 for both logs to be defined.
-        result = location - scale * System.Math.Log(-System.Math.Log(u))
-        Return (result)
+        Return location - scale * System.Math.Log(-System.Math.Log(u))
     End Function
 
 
     Function SampleGumbelScaled(ByRef location As Double, ByRef scale As Double) As Double
-        Dim result As Double
         Dim u As Double = RandomSource.NextUniform()
-        result = location - scale * System.Math.Log(-System.Math.Log(u))
-        Return (result)
+        Return location - scale * System.Math.Log(-System.Math.Log(u))
     End Function
 
 
@@ -862,8 +856,7 @@ Module MixtureSimulator
         ' This form has variance 2*scale², so scale = sd/√2 gives the requested sd. Example:
         ' sd 2 gives scale ≈ 1.414.
         Dim scale As Double = sd / Globals.SqrtOfTwo
-        Dim result As Double = SampleLaplaceShift(location, scale)
-        Return (result)
+        Return SampleLaplaceShift(location, scale)
     End Function
 
 
@@ -1002,18 +995,14 @@ Module MixtureSimulator
         ' The constant turns the requested sd into the scale of the inverse CDF Log(u/(1 -
         ' u)). SampleLogisticShift takes that scale directly.
         Dim scale As Double = sd * 0.551328895421792
-        Dim result As Double
         Dim u As Double = RandomSource.NextUniform()
-        result = location + scale * System.Math.Log(u / (1 - u))
-        Return (result)
+        Return location + scale * System.Math.Log(u / (1 - u))
     End Function
 
 
     Function SampleLogisticShift(ByRef location As Double, ByRef scale As Double) As Double
-        Dim result As Double
         Dim u As Double = RandomSource.NextUniform()
-        result = location + scale * System.Math.Log(u / (1 - u))
-        Return (result)
+        Return location + scale * System.Math.Log(u / (1 - u))
     End Function
 
 
@@ -1223,14 +1212,12 @@ Module MixtureSimulator
 
 
     Function SampleChiSquared(ByRef df As Double) As Double
-        Dim result As Double
         ' u is drawn before the df check, so the stream advances either way. df ≤ 0 returns 0.
         Dim u As Double = RandomSource.NextUniform()
         Dim value As Double = 0
         If (df > 0) Then value = DistributionFunctions.PoissonQuantile(0, u, df)
 
-        result = value
-        Return (result)
+        Return value
     End Function
 
     Sub ReorderByIndex(ByRef count As Integer, ByRef size As Integer, ByRef source As Double(), ByRef target As Double())
