@@ -621,8 +621,7 @@ Partial Module MatrixPrinter
 
 
     Public Function GetTwipOffset(ByVal addHalf As Boolean) As Single
-        Dim offset As Single = CSng(InchesToTwips(GetInchOffset(addHalf)))
-        Return offset
+        Return CSng(InchesToTwips(GetInchOffset(addHalf)))
     End Function
 
 
