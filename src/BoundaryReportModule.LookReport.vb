@@ -59,67 +59,67 @@ Partial Module BoundaryReportModule
                                            E._Precision.Double, 1, 0.25!, 0.5!, 1, 0.5!, _
                                    0.5!, 0.5!, 0.5!, 0.25!, 0.25!, 0.25!, 0.5!, 0.5!)
     End Sub
-    Private Sub DispatchDesignWrite(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks() As DesignModel.LookType, ByRef pointCount As Integer, ByRef boundaryOption As Integer, ByRef number As Double, ByRef format1 As String, ByRef format2 As String, ByRef format3 As String, ByRef format4 As String, ByRef format5 As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef heading As PanelObjects.HeType)
+    Private Sub DispatchDesignWrite(ByRef lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef spentFormat As String, ByRef otherFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef heading As PanelObjects.HeType)
         Dim boundary As Integer
-        ' Design types 3, 6 and 9 write boundaries 1, 2 and 3 when boundaryOption is 0, and only
+        ' Design types 3, 6 and 9 write boundaries 1, 2 and 3 when errorCode is 0, and only
         ' boundary 1 otherwise. Types 1, 2, 4, 5, 7 and 8 write boundary 0. Any other GSDesign
         ' value writes nothing.
         Select Case looks(0).GSDesign
             Case 1
                 boundary = 0
-                WriteSpentRows(boundary, lookIndex, rowCount, looks, pointCount, boundaryOption, number, format1, format2, format3, format4, format5, rowValues, rulers, heading)
+                WriteSpentRows(boundary, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, otherFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, heading)
             Case 2
                 boundary = 0
-                WriteSpentRows(boundary, lookIndex, rowCount, looks, pointCount, boundaryOption, number, format1, format2, format3, format4, format5, rowValues, rulers, heading)
+                WriteSpentRows(boundary, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, otherFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, heading)
             Case 3
-                If boundaryOption = 0 Then
+                If errorCode = 0 Then
                     boundary = 1
-                    WriteSpentRows(boundary, lookIndex, rowCount, looks, pointCount, boundaryOption, number, format1, format2, format3, format4, format5, rowValues, rulers, heading)
+                    WriteSpentRows(boundary, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, otherFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, heading)
                     ' boundary is passed ByRef, so WriteSpentRows may change it. It is set again
                     ' before each call so the rows go out for boundaries 1, 2 and 3 in that order.
                     boundary = 2
-                    WriteSpentRows(boundary, lookIndex, rowCount, looks, pointCount, boundaryOption, number, format1, format2, format3, format4, format5, rowValues, rulers, heading)
+                    WriteSpentRows(boundary, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, otherFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, heading)
                     boundary = 3
-                    WriteSpentRows(boundary, lookIndex, rowCount, looks, pointCount, boundaryOption, number, format1, format2, format3, format4, format5, rowValues, rulers, heading)
+                    WriteSpentRows(boundary, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, otherFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, heading)
                 Else
                     boundary = 1
-                    WriteSpentRows(boundary, lookIndex, rowCount, looks, pointCount, boundaryOption, number, format1, format2, format3, format4, format5, rowValues, rulers, heading)
+                    WriteSpentRows(boundary, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, otherFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, heading)
                 End If
             Case 4
                 boundary = 0
-                WriteSpentRows(boundary, lookIndex, rowCount, looks, pointCount, boundaryOption, number, format1, format2, format3, format4, format5, rowValues, rulers, heading)
+                WriteSpentRows(boundary, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, otherFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, heading)
             Case 5
                 boundary = 0
-                WriteSpentRows(boundary, lookIndex, rowCount, looks, pointCount, boundaryOption, number, format1, format2, format3, format4, format5, rowValues, rulers, heading)
+                WriteSpentRows(boundary, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, otherFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, heading)
             Case 6
-                If boundaryOption = 0 Then
+                If errorCode = 0 Then
                     boundary = 1
-                    WriteSpentRows(boundary, lookIndex, rowCount, looks, pointCount, boundaryOption, number, format1, format2, format3, format4, format5, rowValues, rulers, heading)
+                    WriteSpentRows(boundary, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, otherFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, heading)
                     boundary = 2
-                    WriteSpentRows(boundary, lookIndex, rowCount, looks, pointCount, boundaryOption, number, format1, format2, format3, format4, format5, rowValues, rulers, heading)
+                    WriteSpentRows(boundary, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, otherFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, heading)
                     boundary = 3
-                    WriteSpentRows(boundary, lookIndex, rowCount, looks, pointCount, boundaryOption, number, format1, format2, format3, format4, format5, rowValues, rulers, heading)
+                    WriteSpentRows(boundary, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, otherFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, heading)
                 Else
                     boundary = 1
-                    WriteSpentRows(boundary, lookIndex, rowCount, looks, pointCount, boundaryOption, number, format1, format2, format3, format4, format5, rowValues, rulers, heading)
+                    WriteSpentRows(boundary, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, otherFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, heading)
                 End If
             Case 7
                 boundary = 0
-                WriteSpentRows(boundary, lookIndex, rowCount, looks, pointCount, boundaryOption, number, format1, format2, format3, format4, format5, rowValues, rulers, heading)
+                WriteSpentRows(boundary, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, otherFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, heading)
             Case 8
                 boundary = 0
-                WriteSpentRows(boundary, lookIndex, rowCount, looks, pointCount, boundaryOption, number, format1, format2, format3, format4, format5, rowValues, rulers, heading)
+                WriteSpentRows(boundary, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, otherFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, heading)
             Case 9
-                If boundaryOption = 0 Then
+                If errorCode = 0 Then
                     boundary = 1
-                    WriteSpentRows(boundary, lookIndex, rowCount, looks, pointCount, boundaryOption, number, format1, format2, format3, format4, format5, rowValues, rulers, heading)
+                    WriteSpentRows(boundary, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, otherFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, heading)
                     boundary = 2
-                    WriteSpentRows(boundary, lookIndex, rowCount, looks, pointCount, boundaryOption, number, format1, format2, format3, format4, format5, rowValues, rulers, heading)
+                    WriteSpentRows(boundary, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, otherFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, heading)
                     boundary = 3
-                    WriteSpentRows(boundary, lookIndex, rowCount, looks, pointCount, boundaryOption, number, format1, format2, format3, format4, format5, rowValues, rulers, heading)
+                    WriteSpentRows(boundary, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, otherFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, heading)
                 Else
                     boundary = 1
-                    WriteSpentRows(boundary, lookIndex, rowCount, looks, pointCount, boundaryOption, number, format1, format2, format3, format4, format5, rowValues, rulers, heading)
+                    WriteSpentRows(boundary, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, otherFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, heading)
                 End If
         End Select
     End Sub
