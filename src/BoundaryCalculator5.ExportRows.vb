@@ -71,74 +71,74 @@ Partial Module BoundaryCalculator5
     ''' <summary>
     ''' Picks the spending tables from GSDesign. Any value outside 1 to 9 writes nothing.
     ''' </summary>
-    Private Sub DispatchByDesignType(ByRef ThisID As Integer, ByRef TotalVal As Integer, _
-                                    ByRef LookArr As DesignModel.LookType(), ByRef MaxStage As Integer, _
-                                    ByRef ThisStage As Integer, ByRef MaxLen As Double, _
-                                    ByRef Head1 As String, ByRef Head2 As String, _
-                                    ByRef HeadVal As String, ByRef HeadPortion As String, _
-                                    ByRef CurrStage As String, ByRef Resultant As Object(), _
-                                    ByRef Types() As PanelObjects.RulerType, ByRef HtType As PanelObjects.HeType)
+    Private Sub DispatchByDesignType(ByRef currentLook As Integer, ByRef lookCount As Integer, _
+                                    ByRef looks As DesignModel.LookType(), ByRef rowCount As Integer, _
+                                    ByRef errorCode As Integer, ByRef headerValue As Double, _
+                                    ByRef spentFormat As String, ByRef timeFormat As String, _
+                                    ByRef infoFormat As String, ByRef levelFormat As String, _
+                                    ByRef pctFormat As String, ByRef rowValues As Object(), _
+                                    ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
 
-        ' Types 1, 2, 4, 5, 7 and 8 all write table 0. Types 3, 6 and 9 write tables 1 to 3 at
-        ' stage 0, and only table 1 at later stages.
-        Select Case LookArr(0).GSDesign
+        ' Types 1, 2, 4, 5, 7 and 8 all write table 0. Types 3, 6 and 9 write tables 1 to 3 for
+        ' errorCode 0, and only table 1 otherwise.
+        Select Case looks(0).GSDesign
             Case 1
-                Call WriteSpendTable(0, ThisID, TotalVal, LookArr, MaxStage, ThisStage, MaxLen, _
-                                         Head1, Head2, HeadVal, HeadPortion, CurrStage, Resultant, Types, HtType)
+                Call WriteSpendTable(0, currentLook, lookCount, looks, rowCount, errorCode, headerValue, _
+                                         spentFormat, timeFormat, infoFormat, levelFormat, pctFormat, rowValues, rulers, report)
             Case 2
-                Call WriteSpendTable(0, ThisID, TotalVal, LookArr, MaxStage, ThisStage, MaxLen, _
-                                         Head1, Head2, HeadVal, HeadPortion, CurrStage, Resultant, Types, HtType)
+                Call WriteSpendTable(0, currentLook, lookCount, looks, rowCount, errorCode, headerValue, _
+                                         spentFormat, timeFormat, infoFormat, levelFormat, pctFormat, rowValues, rulers, report)
             Case 3
-                ' All three tables share TotalVal and Resultant by reference, so each one sees the
+                ' All three tables share lookCount and rowValues by reference, so each one sees the
                 ' values left by the one before.
-                If ThisStage = 0 Then
-                    Call WriteSpendTable(1, ThisID, TotalVal, LookArr, MaxStage, ThisStage, MaxLen, _
-                                             Head1, Head2, HeadVal, HeadPortion, CurrStage, Resultant, Types, HtType)
-                    Call WriteSpendTable(2, ThisID, TotalVal, LookArr, MaxStage, ThisStage, MaxLen, _
-                                             Head1, Head2, HeadVal, HeadPortion, CurrStage, Resultant, Types, HtType)
-                    Call WriteSpendTable(3, ThisID, TotalVal, LookArr, MaxStage, ThisStage, MaxLen, _
-                                             Head1, Head2, HeadVal, HeadPortion, CurrStage, Resultant, Types, HtType)
+                If errorCode = 0 Then
+                    Call WriteSpendTable(1, currentLook, lookCount, looks, rowCount, errorCode, headerValue, _
+                                             spentFormat, timeFormat, infoFormat, levelFormat, pctFormat, rowValues, rulers, report)
+                    Call WriteSpendTable(2, currentLook, lookCount, looks, rowCount, errorCode, headerValue, _
+                                             spentFormat, timeFormat, infoFormat, levelFormat, pctFormat, rowValues, rulers, report)
+                    Call WriteSpendTable(3, currentLook, lookCount, looks, rowCount, errorCode, headerValue, _
+                                             spentFormat, timeFormat, infoFormat, levelFormat, pctFormat, rowValues, rulers, report)
                 Else
-                    Call WriteSpendTable(1, ThisID, TotalVal, LookArr, MaxStage, ThisStage, MaxLen, _
-                                             Head1, Head2, HeadVal, HeadPortion, CurrStage, Resultant, Types, HtType)
+                    Call WriteSpendTable(1, currentLook, lookCount, looks, rowCount, errorCode, headerValue, _
+                                             spentFormat, timeFormat, infoFormat, levelFormat, pctFormat, rowValues, rulers, report)
                 End If
 
             Case 4
-                Call WriteSpendTable(0, ThisID, TotalVal, LookArr, MaxStage, ThisStage, MaxLen, _
-                                         Head1, Head2, HeadVal, HeadPortion, CurrStage, Resultant, Types, HtType)
+                Call WriteSpendTable(0, currentLook, lookCount, looks, rowCount, errorCode, headerValue, _
+                                         spentFormat, timeFormat, infoFormat, levelFormat, pctFormat, rowValues, rulers, report)
             Case 5
-                Call WriteSpendTable(0, ThisID, TotalVal, LookArr, MaxStage, ThisStage, MaxLen, _
-                                         Head1, Head2, HeadVal, HeadPortion, CurrStage, Resultant, Types, HtType)
+                Call WriteSpendTable(0, currentLook, lookCount, looks, rowCount, errorCode, headerValue, _
+                                         spentFormat, timeFormat, infoFormat, levelFormat, pctFormat, rowValues, rulers, report)
             Case 6
-                If ThisStage = 0 Then
-                    Call WriteSpendTable(1, ThisID, TotalVal, LookArr, MaxStage, ThisStage, MaxLen, _
-                                             Head1, Head2, HeadVal, HeadPortion, CurrStage, Resultant, Types, HtType)
-                    Call WriteSpendTable(2, ThisID, TotalVal, LookArr, MaxStage, ThisStage, MaxLen, _
-                                             Head1, Head2, HeadVal, HeadPortion, CurrStage, Resultant, Types, HtType)
-                    Call WriteSpendTable(3, ThisID, TotalVal, LookArr, MaxStage, ThisStage, MaxLen, _
-                                             Head1, Head2, HeadVal, HeadPortion, CurrStage, Resultant, Types, HtType)
+                If errorCode = 0 Then
+                    Call WriteSpendTable(1, currentLook, lookCount, looks, rowCount, errorCode, headerValue, _
+                                             spentFormat, timeFormat, infoFormat, levelFormat, pctFormat, rowValues, rulers, report)
+                    Call WriteSpendTable(2, currentLook, lookCount, looks, rowCount, errorCode, headerValue, _
+                                             spentFormat, timeFormat, infoFormat, levelFormat, pctFormat, rowValues, rulers, report)
+                    Call WriteSpendTable(3, currentLook, lookCount, looks, rowCount, errorCode, headerValue, _
+                                             spentFormat, timeFormat, infoFormat, levelFormat, pctFormat, rowValues, rulers, report)
                 Else
-                    Call WriteSpendTable(1, ThisID, TotalVal, LookArr, MaxStage, ThisStage, MaxLen, _
-                                             Head1, Head2, HeadVal, HeadPortion, CurrStage, Resultant, Types, HtType)
+                    Call WriteSpendTable(1, currentLook, lookCount, looks, rowCount, errorCode, headerValue, _
+                                             spentFormat, timeFormat, infoFormat, levelFormat, pctFormat, rowValues, rulers, report)
                 End If
 
             Case 7
-                Call WriteSpendTable(0, ThisID, TotalVal, LookArr, MaxStage, ThisStage, MaxLen, _
-                                         Head1, Head2, HeadVal, HeadPortion, CurrStage, Resultant, Types, HtType)
+                Call WriteSpendTable(0, currentLook, lookCount, looks, rowCount, errorCode, headerValue, _
+                                         spentFormat, timeFormat, infoFormat, levelFormat, pctFormat, rowValues, rulers, report)
             Case 8
-                Call WriteSpendTable(0, ThisID, TotalVal, LookArr, MaxStage, ThisStage, MaxLen, _
-                                         Head1, Head2, HeadVal, HeadPortion, CurrStage, Resultant, Types, HtType)
+                Call WriteSpendTable(0, currentLook, lookCount, looks, rowCount, errorCode, headerValue, _
+                                         spentFormat, timeFormat, infoFormat, levelFormat, pctFormat, rowValues, rulers, report)
             Case 9
-                If ThisStage = 0 Then
-                    Call WriteSpendTable(1, ThisID, TotalVal, LookArr, MaxStage, ThisStage, MaxLen, _
-                                             Head1, Head2, HeadVal, HeadPortion, CurrStage, Resultant, Types, HtType)
-                    Call WriteSpendTable(2, ThisID, TotalVal, LookArr, MaxStage, ThisStage, MaxLen, _
-                                             Head1, Head2, HeadVal, HeadPortion, CurrStage, Resultant, Types, HtType)
-                    Call WriteSpendTable(3, ThisID, TotalVal, LookArr, MaxStage, ThisStage, MaxLen, _
-                                             Head1, Head2, HeadVal, HeadPortion, CurrStage, Resultant, Types, HtType)
+                If errorCode = 0 Then
+                    Call WriteSpendTable(1, currentLook, lookCount, looks, rowCount, errorCode, headerValue, _
+                                             spentFormat, timeFormat, infoFormat, levelFormat, pctFormat, rowValues, rulers, report)
+                    Call WriteSpendTable(2, currentLook, lookCount, looks, rowCount, errorCode, headerValue, _
+                                             spentFormat, timeFormat, infoFormat, levelFormat, pctFormat, rowValues, rulers, report)
+                    Call WriteSpendTable(3, currentLook, lookCount, looks, rowCount, errorCode, headerValue, _
+                                             spentFormat, timeFormat, infoFormat, levelFormat, pctFormat, rowValues, rulers, report)
                 Else
-                    Call WriteSpendTable(1, ThisID, TotalVal, LookArr, MaxStage, ThisStage, MaxLen, _
-                                             Head1, Head2, HeadVal, HeadPortion, CurrStage, Resultant, Types, HtType)
+                    Call WriteSpendTable(1, currentLook, lookCount, looks, rowCount, errorCode, headerValue, _
+                                             spentFormat, timeFormat, infoFormat, levelFormat, pctFormat, rowValues, rulers, report)
                 End If
 
         End Select
