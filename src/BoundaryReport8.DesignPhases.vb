@@ -71,76 +71,76 @@ Partial Module BoundaryReport8
     ''' Picks which phase numbers to pass to BuildSpendRows, based on the design type in looks(0).
     ''' When the design type matches no case, nothing is built and rowCount is left unchanged.
     ''' </summary>
-    Private Sub RunDesignPhases(ByRef index As Integer, ByRef rowCount As Integer,
-                                ByRef looks() As DesignModel.LookType, ByRef lookCount As Integer,
-                                ByRef mode As Integer, ByRef scale As Double,
-                                ByRef format1 As String, ByRef format2 As String, ByRef format3 As String,
-                                ByRef format4 As String, ByRef format5 As String,
-                                ByRef cells() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
+    Private Sub RunDesignPhases(ByRef lookIndex As Integer, ByRef lookCount As Integer,
+                                ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer,
+                                ByRef errorCode As Integer, ByRef levelValue As Double,
+                                ByRef spentFormat As String, ByRef otherFormat As String, ByRef infoFormat As String,
+                                ByRef nominalFormat As String, ByRef pctFormat As String,
+                                ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
 
 
-        Dim fp As Integer
+        Dim tableKind As Integer
 
         Select Case looks(0).GSDesign
             Case Is = DesignModel.ptype.Superior 'Superiority Design
-                ' fp is passed ByRef, so it is set again right before every call. That way a
+                ' tableKind is passed ByRef, so it is set again right before every call. That way a
                 ' change made by BuildSpendRows cannot carry over to the next phase.
-                fp = 0
-                BuildSpendRows(fp, index, rowCount, looks, lookCount, mode, scale, format1, format2, format3, format4, format5, cells, rulers, report)
+                tableKind = 0
+                BuildSpendRows(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, levelValue, spentFormat, otherFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
             Case Is = DesignModel.ptype.NonSup 'Non-Inferiority Design
-                fp = 0
-                BuildSpendRows(fp, index, rowCount, looks, lookCount, mode, scale, format1, format2, format3, format4, format5, cells, rulers, report)
+                tableKind = 0
+                BuildSpendRows(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, levelValue, spentFormat, otherFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
             Case Is = DesignModel.ptype.Equiv 'Equivalence Design
-                ' In mode 0, phases 1, 2 and 3 are built in that order, each adding to the same
-                ' report. Any other mode builds phase 1 only.
-                If mode = 0 Then
-                    fp = 1
-                    BuildSpendRows(fp, index, rowCount, looks, lookCount, mode, scale, format1, format2, format3, format4, format5, cells, rulers, report)
-                    fp = 2
-                    BuildSpendRows(fp, index, rowCount, looks, lookCount, mode, scale, format1, format2, format3, format4, format5, cells, rulers, report)
-                    fp = 3
-                    BuildSpendRows(fp, index, rowCount, looks, lookCount, mode, scale, format1, format2, format3, format4, format5, cells, rulers, report)
+                ' When errorCode is 0, phases 1, 2 and 3 are built in that order, each adding to the same
+                ' report. Any other errorCode builds phase 1 only.
+                If errorCode = 0 Then
+                    tableKind = 1
+                    BuildSpendRows(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, levelValue, spentFormat, otherFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
+                    tableKind = 2
+                    BuildSpendRows(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, levelValue, spentFormat, otherFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
+                    tableKind = 3
+                    BuildSpendRows(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, levelValue, spentFormat, otherFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
                 Else
-                    fp = 1
-                    BuildSpendRows(fp, index, rowCount, looks, lookCount, mode, scale, format1, format2, format3, format4, format5, cells, rulers, report)
+                    tableKind = 1
+                    BuildSpendRows(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, levelValue, spentFormat, otherFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
                 End If
             Case Is = DesignModel.ptype.Potency 'Potency Design
-                fp = 0
-                BuildSpendRows(fp, index, rowCount, looks, lookCount, mode, scale, format1, format2, format3, format4, format5, cells, rulers, report)
+                tableKind = 0
+                BuildSpendRows(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, levelValue, spentFormat, otherFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
             Case Is = DesignModel.ptype.MinEffct 'Min Effcts Non-Inferiority
-                fp = 0
-                BuildSpendRows(fp, index, rowCount, looks, lookCount, mode, scale, format1, format2, format3, format4, format5, cells, rulers, report)
+                tableKind = 0
+                BuildSpendRows(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, levelValue, spentFormat, otherFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
             Case Is = DesignModel.ptype.MultiComp 'Multiple Comparisons
                 ' This follows the same phase pattern as the equivalence design.
-                If mode = 0 Then
-                    fp = 1
-                    BuildSpendRows(fp, index, rowCount, looks, lookCount, mode, scale, format1, format2, format3, format4, format5, cells, rulers, report)
-                    fp = 2
-                    BuildSpendRows(fp, index, rowCount, looks, lookCount, mode, scale, format1, format2, format3, format4, format5, cells, rulers, report)
-                    fp = 3
-                    BuildSpendRows(fp, index, rowCount, looks, lookCount, mode, scale, format1, format2, format3, format4, format5, cells, rulers, report)
+                If errorCode = 0 Then
+                    tableKind = 1
+                    BuildSpendRows(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, levelValue, spentFormat, otherFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
+                    tableKind = 2
+                    BuildSpendRows(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, levelValue, spentFormat, otherFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
+                    tableKind = 3
+                    BuildSpendRows(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, levelValue, spentFormat, otherFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
                 Else
-                    fp = 1
-                    BuildSpendRows(fp, index, rowCount, looks, lookCount, mode, scale, format1, format2, format3, format4, format5, cells, rulers, report)
+                    tableKind = 1
+                    BuildSpendRows(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, levelValue, spentFormat, otherFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
                 End If
             Case Is = DesignModel.ptype.Similar
-                fp = 0
-                BuildSpendRows(fp, index, rowCount, looks, lookCount, mode, scale, format1, format2, format3, format4, format5, cells, rulers, report)
+                tableKind = 0
+                BuildSpendRows(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, levelValue, spentFormat, otherFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
             Case Is = DesignModel.ptype.SimNonSup
-                fp = 0
-                BuildSpendRows(fp, index, rowCount, looks, lookCount, mode, scale, format1, format2, format3, format4, format5, cells, rulers, report)
+                tableKind = 0
+                BuildSpendRows(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, levelValue, spentFormat, otherFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
             Case Is = DesignModel.ptype.SimEquiv
                 ' This follows the same phase pattern as the equivalence design.
-                If mode = 0 Then
-                    fp = 1
-                    BuildSpendRows(fp, index, rowCount, looks, lookCount, mode, scale, format1, format2, format3, format4, format5, cells, rulers, report)
-                    fp = 2
-                    BuildSpendRows(fp, index, rowCount, looks, lookCount, mode, scale, format1, format2, format3, format4, format5, cells, rulers, report)
-                    fp = 3
-                    BuildSpendRows(fp, index, rowCount, looks, lookCount, mode, scale, format1, format2, format3, format4, format5, cells, rulers, report)
+                If errorCode = 0 Then
+                    tableKind = 1
+                    BuildSpendRows(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, levelValue, spentFormat, otherFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
+                    tableKind = 2
+                    BuildSpendRows(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, levelValue, spentFormat, otherFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
+                    tableKind = 3
+                    BuildSpendRows(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, levelValue, spentFormat, otherFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
                 Else
-                    fp = 1
-                    BuildSpendRows(fp, index, rowCount, looks, lookCount, mode, scale, format1, format2, format3, format4, format5, cells, rulers, report)
+                    tableKind = 1
+                    BuildSpendRows(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, levelValue, spentFormat, otherFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
                 End If
         End Select
 
