@@ -10,7 +10,7 @@ Partial Module SpendingTableBuilder
         Dim DeltaStr As String
         Dim TheSum As Integer
         ' Stays 1 throughout, so only the Del(1) entry is ever reported.
-        Dim Temp_Renamed As Integer = 1
+        Dim deltaIndex As Integer = 1
         Dim NewTable As Integer = 0
         Dim TextStr As String
         Dim i As Integer
@@ -33,7 +33,7 @@ Partial Module SpendingTableBuilder
                 Else
                     ' This title uses Delta(J), while every other header value comes from
                     ' Delta(0).
-                    ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1944032) & CStr(Delta(J).Del(Temp_Renamed).Delta), 0, theHE)
+                    ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1944032) & CStr(Delta(J).Del(deltaIndex).Delta), 0, theHE)
                 End If
                 ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1109407), 0, NumberFormatter.FormatValue(GSLooks, 0), 0, theHE, 3)
                 ArgumentBridge.AddFirstSubheading(RandomSource.FormatLevel(AH, AddBoundary, StringTable.GetResourceString(102516)), 2, theHE, 3)
@@ -68,11 +68,11 @@ Partial Module SpendingTableBuilder
                         Case 1
                             ' Shows the bound as M2 plus NIM, for example M2 = 10 and NIM = 2
                             ' gives 12. The other branch subtracts NIM instead and gives 8.
-                            ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1051011), 0, CStr(Delta(0).Del(Temp_Renamed).M2) & StringTable.GetResourceString(1946660) & CStr(Delta(0).Del(Temp_Renamed).M2) & StringTable.GetResourceString(1946683) & CStr(Delta(0).NIM) & StringTable.GetResourceString(248742) & CStr(Delta(0).Del(Temp_Renamed).M2 + Delta(0).NIM), 0, theHE, 3)
+                            ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1051011), 0, CStr(Delta(0).Del(deltaIndex).M2) & StringTable.GetResourceString(1946660) & CStr(Delta(0).Del(deltaIndex).M2) & StringTable.GetResourceString(1946683) & CStr(Delta(0).NIM) & StringTable.GetResourceString(248742) & CStr(Delta(0).Del(deltaIndex).M2 + Delta(0).NIM), 0, theHE, 3)
                         Case Else
-                            ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1051011), 0, CStr(Delta(0).Del(Temp_Renamed).M2) & StringTable.GetResourceString(1946690) & CStr(Delta(0).Del(Temp_Renamed).M2) & StringTable.GetResourceString(1767) & CStr(Delta(0).NIM) & StringTable.GetResourceString(248742) & CStr(Delta(0).Del(Temp_Renamed).M2 - Delta(0).NIM), 0, theHE, 3)
+                            ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1051011), 0, CStr(Delta(0).Del(deltaIndex).M2) & StringTable.GetResourceString(1946690) & CStr(Delta(0).Del(deltaIndex).M2) & StringTable.GetResourceString(1767) & CStr(Delta(0).NIM) & StringTable.GetResourceString(248742) & CStr(Delta(0).Del(deltaIndex).M2 - Delta(0).NIM), 0, theHE, 3)
                     End Select
-                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1165949), 0, Delta(0).Del(Temp_Renamed).M2, 0, theHE, 3)
+                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1165949), 0, Delta(0).Del(deltaIndex).M2, 0, theHE, 3)
                     Select Case Delta(0).AlternativeHypo
                         Case 1
                             ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(920682), 0, StringTable.GetResourceString(1946713) & CStr(Delta(0).NIM), 0, theHE, 3)
@@ -84,9 +84,9 @@ Partial Module SpendingTableBuilder
                 Else
                     ' When Count1 is non-zero, the means and difference are reported as given,
                     ' with no margin arithmetic.
-                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1051011), 0, Delta(0).Del(Temp_Renamed).M1, 0, theHE, 3)
-                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1165949), 0, Delta(0).Del(Temp_Renamed).M2, 0, theHE, 3)
-                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(920682), 0, Delta(0).Del(Temp_Renamed).Delta, 0, theHE, 3)
+                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1051011), 0, Delta(0).Del(deltaIndex).M1, 0, theHE, 3)
+                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1165949), 0, Delta(0).Del(deltaIndex).M2, 0, theHE, 3)
+                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(920682), 0, Delta(0).Del(deltaIndex).Delta, 0, theHE, 3)
                 End If
 
                 ' Each design writes column headings whose count matches the values per row
