@@ -16,7 +16,7 @@ Partial Friend Module BoundaryReport10
         Dim boundaryMode As Integer
         Dim chartTitles As PanelObjects.PassChartTitlesType
         Dim outA, outC As Double
-        Dim text1, text2, text3, text4, text5, text6, text7, text8, text9, text10 As String
+        Dim nFormat, zFormat, meanFormat, alphaFormat, sdFormat, powerFormat, timeFormat, infoFormat, deltaFormat, betaFormat As String
         Dim outB, outD As Double
         Dim extractCode, doneFlag As Integer
         Dim errorText As String
@@ -447,7 +447,7 @@ Partial Friend Module BoundaryReport10
                                             ComputeBoundaries(0, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                               outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
                                                               seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
-                                                              sectionCount, combos, sections, boundaryMode, outputKind, text1, text4, text10, text3, text5, text9, text2, text6, text8, text7,
+                                                              sectionCount, combos, sections, boundaryMode, outputKind, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat,
                                                               extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, e, doc)
                                             If errorText > "" Then GoTo ShowError
                                             power = 1 - achievedBeta
@@ -475,7 +475,7 @@ Partial Friend Module BoundaryReport10
                                                 ComputeBoundaries(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                                   outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
                                                                   seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
-                                                                  sectionCount, combos, sections, boundaryMode, outputKind, text1, text4, text10, text3, text5, text9, text2, text6, text8, text7,
+                                                                  sectionCount, combos, sections, boundaryMode, outputKind, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat,
                                                                   extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, e, doc)
                                                 If errorText > "" Then GoTo ShowError
                                                 ' While achievedBeta stays below targetBeta the size
@@ -521,7 +521,7 @@ Partial Friend Module BoundaryReport10
                                                     ComputeBoundaries(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                                       outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
                                                                       seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
-                                                                      sectionCount, combos, sections, boundaryMode, outputKind, text1, text4, text10, text3, text5, text9, text2, text6, text8, text7,
+                                                                      sectionCount, combos, sections, boundaryMode, outputKind, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat,
                                                                       extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, e, doc)
                                                     If errorText > "" Then GoTo ShowError
                                                     ' CInt rounds halves to even, so CInt(1 / 2) is 0
@@ -557,7 +557,7 @@ Partial Friend Module BoundaryReport10
                                                         ComputeBoundaries(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                                           outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
                                                                           seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
-                                                                          sectionCount, combos, sections, boundaryMode, outputKind, text1, text4, text10, text3, text5, text9, text2, text6, text8, text7,
+                                                                          sectionCount, combos, sections, boundaryMode, outputKind, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat,
                                                                           extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, e, doc)
                                                         If errorText > "" Then GoTo ShowError
                                                     Loop Until achievedBeta > targetBeta
@@ -583,7 +583,7 @@ Partial Friend Module BoundaryReport10
                                                 ComputeBoundaries(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                                   outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
                                                                   seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
-                                                                  sectionCount, combos, sections, boundaryMode, outputKind, text1, text4, text10, text3, text5, text9, text2, text6, text8, text7,
+                                                                  sectionCount, combos, sections, boundaryMode, outputKind, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat,
                                                                   extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, e, doc)
                                                 If errorText > "" Then GoTo ShowError
                                                 If achievedBeta < targetBeta Then
@@ -610,7 +610,7 @@ Partial Friend Module BoundaryReport10
                                                     ComputeBoundaries(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                                       outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
                                                                       seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
-                                                                      sectionCount, combos, sections, boundaryMode, outputKind, text1, text4, text10, text3, text5, text9, text2, text6, text8, text7,
+                                                                      sectionCount, combos, sections, boundaryMode, outputKind, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat,
                                                                       extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, e, doc)
                                                     If errorText > "" Then GoTo ShowError
                                                     stepSize = CInt(stepSize / 2)
@@ -634,7 +634,7 @@ Partial Friend Module BoundaryReport10
                                                         ComputeBoundaries(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                                           outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
                                                                           seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
-                                                                          sectionCount, combos, sections, boundaryMode, outputKind, text1, text4, text10, text3, text5, text9, text2, text6, text8, text7,
+                                                                          sectionCount, combos, sections, boundaryMode, outputKind, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat,
                                                                           extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, e, doc)
                                                         If errorText > "" Then GoTo ShowError
                                                     Loop Until achievedBeta > targetBeta
