@@ -133,11 +133,11 @@ Partial Module FormLauncher
         'by the user is invalid, an errmsg string is returned that can be
         'printed by the calling subroutine.
         Dim index1, listcount, index As Integer
-        Dim ListElement, CaseStr, Right_Renamed As String
+        Dim ListElement, CaseStr, rangeEndText As String
         Dim Loc As Integer
         Dim CurrentDelta As String
         Dim delta As Double
-        Dim Left_Renamed As String  'For processing range entries
+        Dim rangeStartText As String  'For processing range entries
         Dim LeftValue, RightValue As Double 'For processing range entries
         Dim count, Error_Code, stepCount As Integer
         Dim ShortElement As String
@@ -168,17 +168,17 @@ Partial Module FormLauncher
                 ' we have both portions of the range entry and the step value
                 Dim totalLen As Integer = Len(CaseStr)  'The total number of characters
                 If hashPos > 1 Then  'the characters prior to the "#"
-                    Left_Renamed = Left(CaseStr, hashPos - 1)
+                    rangeStartText = Left(CaseStr, hashPos - 1)
                 Else
-                    Left_Renamed = ""
+                    rangeStartText = ""
                 End If
                 ' Range text has the form start # end TO step, matched on the uppercased copy so
                 ' "to" also works; the character right after # is skipped. Example "1 # 5 TO 1"
                 ' gives start "1 ", end "5 " and step " 1".
                 If index1 > hashPos + 2 Then  'Characters between the "#" and the "TO"
-                    Right_Renamed = Mid(CaseStr, hashPos + 2, index1 - hashPos - 2)
+                    rangeEndText = Mid(CaseStr, hashPos + 2, index1 - hashPos - 2)
                 Else
-                    Right_Renamed = ""
+                    rangeEndText = ""
                 End If
 
                 If totalLen > index1 + 1 Then   'Characters beyond the "TO" should be numeric
@@ -186,18 +186,18 @@ Partial Module FormLauncher
                 Else
                     CurrentDelta = ""
                 End If
-                If Left_Renamed = "" Or Right_Renamed = "" Or CurrentDelta = "" Then
+                If rangeStartText = "" Or rangeEndText = "" Or CurrentDelta = "" Then
                     errmsg = NumberLabel & "Value list range did not use \TO\ and # symbols in: " & ValueFormatter.Left_trim(ListElement, False)
                     Exit Function
                 End If
                 'it passed the sanity check on words
                 'if we are expecting integer values, there should be no alpha
                 If Not IsNumber Then
-                    If Not IsNumeric(Left_Renamed) Then
+                    If Not IsNumeric(rangeStartText) Then
                         errmsg = NumberLabel & "Was expecting integer values instead of: " & ValueFormatter.Left_trim(ListElement, False)
                         Exit Function
                     End If
-                    If Not IsNumeric(Right_Renamed) Then
+                    If Not IsNumeric(rangeEndText) Then
                         errmsg = NumberLabel & "was expecting integer values instead of: " & ValueFormatter.Left_trim(ListElement, False)
                         Exit Function
                     End If
@@ -213,8 +213,8 @@ Partial Module FormLauncher
                         Exit Function
                     End If
                 End If
-                MathHelper.PickEnt(Left_Renamed, LeftValue, Error_Code)
-                MathHelper.PickEnt(Right_Renamed, RightValue, Error_Code)
+                MathHelper.PickEnt(rangeStartText, LeftValue, Error_Code)
+                MathHelper.PickEnt(rangeEndText, RightValue, Error_Code)
                 If RightValue = LeftValue Then
                     errmsg = NumberLabel & "Value list range had identical start and end values in: " & ValueFormatter.Left_trim(ListElement, False) & ": "
                     Exit Function
@@ -256,10 +256,10 @@ Partial Module FormLauncher
                 Loc = 0
                 ' The decimal count comes from the digits after the decimal symbol in start, end
                 ' and step, so the generated text keeps the precision the user typed.
-                count = InStr(Trim(Left_Renamed), Globals.decimalSymbol, CompareMethod.Binary)
-                If count > 0 Then Loc = MathHelper.DecimalPlaces(Trim(Left_Renamed).Substring(count).Length, Loc)
-                count = InStr(Trim(Right_Renamed), Globals.decimalSymbol, CompareMethod.Binary)
-                If count > 0 Then Loc = MathHelper.DecimalPlaces(Trim(Right_Renamed).Substring(count).Length, Loc)
+                count = InStr(Trim(rangeStartText), Globals.decimalSymbol, CompareMethod.Binary)
+                If count > 0 Then Loc = MathHelper.DecimalPlaces(Trim(rangeStartText).Substring(count).Length, Loc)
+                count = InStr(Trim(rangeEndText), Globals.decimalSymbol, CompareMethod.Binary)
+                If count > 0 Then Loc = MathHelper.DecimalPlaces(Trim(rangeEndText).Substring(count).Length, Loc)
                 count = InStr(Trim(CurrentDelta), Globals.decimalSymbol, CompareMethod.Binary)
                 If count > 0 Then Loc = MathHelper.DecimalPlaces(Trim(CurrentDelta).Substring(count).Length, Loc)
                 Loc = MathHelper.MinValue(Loc, 16)
