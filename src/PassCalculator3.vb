@@ -11,7 +11,7 @@ Module PassCalculator3
     Public Function ComputeRoundedCount(
 ByRef isPercent As Integer, ByRef total As Double, ByRef amount As Double) As Integer
 
-        Dim result, count As Integer
+        Dim count As Integer
         If isPercent = 0 Then
             If amount < 10000 Then
                 count = CInt(amount)
@@ -24,8 +24,7 @@ ByRef isPercent As Integer, ByRef total As Double, ByRef amount As Double) As In
         If count < 1 Then
             count = 1
         End If
-        result = count
-        Return result
+        Return count
     End Function
 
     Public Sub GenerateReport(ByRef recordNo As Integer, ByRef items As PanelObjects.PanelObjType(), ByRef frm As Pass2023.PanelFrm)
