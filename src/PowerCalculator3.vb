@@ -1,23 +1,23 @@
 Partial Module PowerCalculator3
-	Private Sub LoadDetailFromMatrix(ByRef a As Integer, ByRef b As Integer, ByRef d As Integer, ByRef e As Double, ByRef f As Double, ByRef g As WinRatioTypes.MCcntlPropDetailType, ByRef h As Double(,))
+	Private Sub LoadDetailFromMatrix(ByRef lastColumn As Integer, ByRef firstColumn As Integer, ByRef column As Integer, ByRef e As Double, ByRef f As Double, ByRef detail As WinRatioTypes.MCcntlPropDetailType, ByRef matrix As Double(,))
 		Dim j As Integer
 		' -1.7E+308 marks a result that has not been computed.
-		a = 0 : b = 0 : e = -1.7E+308 : f = -1.7E+308
-		' Column d of h holds one detail record in fixed row order: power, alpha, N, NBase, the
+		lastColumn = 0 : firstColumn = 0 : e = -1.7E+308 : f = -1.7E+308
+		' That column of matrix holds one detail record in fixed row order: power, alpha, N, NBase, the
 		' set proportions from row 5, then SD in row 16 and NIM in row 17.
-		g.Power = h(1, d)
-		g.Alpha = h(2, d)
-		g.N = h(3, d)
-		g.NBase = h(4, d)
+		detail.Power = matrix(1, column)
+		detail.Alpha = matrix(2, column)
+		detail.N = matrix(3, column)
+		detail.NBase = matrix(4, column)
 
 		' The upper bound MaxSets gives MaxSets+1 slots. Slots 0 to 4 stay zero, so PSet(j) lines
 		' up with matrix row j.
-		g.PSet = New Double(g.MaxSets) {}
-        For j = 5 To g.MaxSets
-            g.PSet(j) = h(j, d)
+		detail.PSet = New Double(detail.MaxSets) {}
+        For j = 5 To detail.MaxSets
+            detail.PSet(j) = matrix(j, column)
         Next
-		g.SD = h(16, d)
-		g.NIM = h(17, d)
+		detail.SD = matrix(16, column)
+		detail.NIM = matrix(17, column)
 
 	End Sub
 	Private Sub CalcPairwisePower(ByRef a As WinRatioTypes.MCcntlPropType, ByRef b As WinRatioTypes.MCcntlPropDetailType)
@@ -332,28 +332,28 @@ Partial Module PowerCalculator3
 		End If
 	End Sub
 	''' <summary>
-	''' i gets the power for proportions a and b with sample sizes e and f. It keeps the sentinel
+	''' power gets the power for p1 and p2 with sample sizes n1 and n2. It keeps the sentinel
 	''' unless both sizes are at least 1 and the standard error is positive.
 	''' </summary>
-	Private Sub ComputeProportionTestPower(ByVal a As Double, ByVal b As Double, ByVal d As Double, ByVal e As Double, ByVal f As Double, ByVal g As Double, ByVal h As Integer, ByRef i As Double)
+	Private Sub ComputeProportionTestPower(ByVal p1 As Double, ByVal p2 As Double, ByVal alpha As Double, ByVal n1 As Double, ByVal n2 As Double, ByVal g As Double, ByVal h As Integer, ByRef power As Double)
 		Dim q1 As Double, td As Double
-		' For example, d 0.05, g 2, h 3 gives 0.05 / 4 = 0.0125. With h equal to 1 the divisor is
+		' For example, alpha 0.05, g 2, h 3 gives 0.05 / 4 = 0.0125. With h equal to 1 the divisor is
 		' zero.
-		q1 = d / (g * (h - 1))
+		q1 = alpha / (g * (h - 1))
 		td = DistributionFunctions.InverseNormalNewtonRefined(q1)
-		i = -1.7E+308
-		If e >= 1 And f >= 1 Then
-			If 0 < a AndAlso a < 1.0 AndAlso 0 < b AndAlso b < 1.0 Then
+		power = -1.7E+308
+		If n1 >= 1 And n2 >= 1 Then
+			If 0 < p1 AndAlso p1 < 1.0 AndAlso 0 < p2 AndAlso p2 < 1.0 Then
 				Dim z As Double, varab As Double
-				' Binomial variance of the difference, e.g. a 0.5, b 0.3, 50 each: 0.25/50 +
+				' Binomial variance of the difference, e.g. p1 0.5, p2 0.3, 50 each: 0.25/50 +
 				' 0.21/50 = 0.0092, so the standard error is about 0.0959.
-				varab = (a * (1 - a)) / e + (b * (1 - b)) / f
+				varab = (p1 * (1 - p1)) / n1 + (p2 * (1 - p2)) / n2
 				varab = System.Math.Sqrt(System.Math.Abs(varab))
 				If varab > 0 Then
 					' Continuing that example, 0.2 / 0.0959 ≈ 2.085. With td ≈ -2.24 for 0.0125, z
 					' ≈ -0.16 and the power is about 0.44.
-					z = System.Math.Abs((a - b)) / varab + td
-					i = DistributionFunctions.NormalCdf2(z)
+					z = System.Math.Abs((p1 - p2)) / varab + td
+					power = DistributionFunctions.NormalCdf2(z)
 				End If
 			End If
 		End If
