@@ -1,29 +1,29 @@
 Partial Module GroupPowerCalculator
 
     ''' <summary>
-    ''' Copies one scenario, column d of h, into g. Rows 1-4 hold power, alpha, N and NBase, and
-    ''' rows 5 to MaxSets hold one proportion per set, so h needs at least MaxSets rows.
+    ''' Copies one scenario, that column of matrix, into detail. Rows 1-4 hold power, alpha, N and NBase, and
+    ''' rows 5 to MaxSets hold one proportion per set, so matrix needs at least MaxSets rows.
     ''' </summary>
-    Private Sub LoadDetailFromMatrix(ByRef a As Integer, ByRef b As Integer, ByRef d As Integer, ByRef e As Double, ByRef f As Double, ByRef g As WinRatioTypes.MCcntlPropDetailType, ByRef h As Double(,))
+    Private Sub LoadDetailFromMatrix(ByRef lastColumn As Integer, ByRef firstColumn As Integer, ByRef column As Integer, ByRef e As Double, ByRef f As Double, ByRef detail As WinRatioTypes.MCcntlPropDetailType, ByRef matrix As Double(,))
         ' Copy data to Main Prop data type for data passed in array.
 
-        a = 0 ' array column index for last readin data
-        b = 0 ' array column for first readin data
+        lastColumn = 0 ' array column index for last readin data
+        firstColumn = 0 ' array column for first readin data
         ' -1.7E+308 sits near the bottom of the Double range, so it marks the value as not yet
         ' set.
         e = -1.7E+308 '  garbage  MinH ' initialization
         f = -1.7E+308 '  garbage  MinH ' initialization
 
-        g.Power = h(1, d)
-        g.Alpha = h(2, d)
-        g.N = h(3, d)
-        g.NBase = h(4, d)
+        detail.Power = matrix(1, column)
+        detail.Alpha = matrix(2, column)
+        detail.N = matrix(3, column)
+        detail.NBase = matrix(4, column)
 
         ' ReDim drops earlier contents, so PSet(0) to PSet(4) are left at 0 and only 5 to MaxSets
         ' are filled.
-        ReDim g.PSet(g.MaxSets)
-        For i = 5 To g.MaxSets
-            g.PSet(i) = h(i, d)
+        ReDim detail.PSet(detail.MaxSets)
+        For i = 5 To detail.MaxSets
+            detail.PSet(i) = matrix(i, column)
         Next i
     End Sub
 
@@ -46,7 +46,7 @@ Partial Module GroupPowerCalculator
         Dim zCrit As Double
         Dim nFactor As Double
         Dim clv As WinRatioTypes.PassP2CType
-        Dim temp As Integer
+        Dim groupNumber As Integer
         Dim names() As String, nm As Integer
         Dim tempd As Double
         Dim x As Integer, y As Integer
@@ -60,7 +60,7 @@ Partial Module GroupPowerCalculator
 
         '   Copy information from PSet to P array
         names = {"", v(151), v(140), v(120), v(100), v(40), vbNullString, v(43), v(128), v(92), v(49), v(94)}
-        temp = 0
+        groupNumber = 0
         ' The loop below spreads the sets over groups: with NGroups(5)=1 and NGroups(6)=2,
         ' P(1)=PSet(5) and P(2)=P(3)=PSet(6). The NGroups total must not exceed NumGroups.
         ReDim b.P(b.NumGroups), b.Gcnt(b.NumGroups), b.SetLab(b.NumGroups)
@@ -72,15 +72,15 @@ Partial Module GroupPowerCalculator
                 b.MultipleTreatmentSets = b.MultipleTreatmentSets + 1
             End If
             For y = 1 To b.NGroups(x)
-                temp = temp + 1
-                b.P(temp) = b.PSet(x)
+                groupNumber = groupNumber + 1
+                b.P(groupNumber) = b.PSet(x)
                 ' Set x takes names(x-4), so MaxSets above 15 runs past the end of names. A set
                 ' with several groups gets suffixes 1, 2 and so on.
-                b.SetLab(temp) = names(nm + 1)
+                b.SetLab(groupNumber) = names(nm + 1)
                 If b.NGroups(x) > 1 Then
-                    b.SetLab(temp) = b.SetLab(temp) & y.ToString
+                    b.SetLab(groupNumber) = b.SetLab(groupNumber) & y.ToString
                 End If
-                b.Gcnt(temp) = b.NGroups(x)
+                b.Gcnt(groupNumber) = b.NGroups(x)
             Next y
         Next x
 
@@ -259,7 +259,7 @@ Partial Module GroupPowerCalculator
         Dim zCrit As Double
         Dim nFactor As Double
         Dim clv As WinRatioTypes.PassP2CType
-        Dim temp As Integer
+        Dim groupNumber As Integer
         Dim names() As String, nm As Integer
         Dim tempd As Double
         Dim x As Integer, y As Integer
@@ -272,7 +272,7 @@ Partial Module GroupPowerCalculator
 
         '   Copy information from PSet to P array
         names = {"", v(151), v(140), v(120), v(100), v(40), vbNullString, v(43), v(128), v(92), v(49), v(94)}
-        temp = 0
+        groupNumber = 0
         ReDim b.P(b.NumGroups), b.Gcnt(b.NumGroups), b.SetLab(b.NumGroups)
         nm = -1
         For x = 5 To b.MaxSets
@@ -281,13 +281,13 @@ Partial Module GroupPowerCalculator
                 b.MultipleTreatmentSets = b.MultipleTreatmentSets + 1
             End If
             For y = 1 To b.NGroups(x)
-                temp = temp + 1
-                b.P(temp) = b.PSet(x)
-                b.SetLab(temp) = names(nm + 1)
+                groupNumber = groupNumber + 1
+                b.P(groupNumber) = b.PSet(x)
+                b.SetLab(groupNumber) = names(nm + 1)
                 If b.NGroups(x) > 1 Then
-                    b.SetLab(temp) = b.SetLab(temp) & y.ToString
+                    b.SetLab(groupNumber) = b.SetLab(groupNumber) & y.ToString
                 End If
-                b.Gcnt(temp) = b.NGroups(x)
+                b.Gcnt(groupNumber) = b.NGroups(x)
             Next y
         Next x
 
