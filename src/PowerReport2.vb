@@ -1,15 +1,15 @@
 Partial Module PowerReport2
-	Private Sub MapLabels(ByVal a As Integer(), ByVal b() As String, ByRef d() As String)
+	Private Sub MapLabels(ByVal indices As Integer(), ByVal labels() As String, ByRef mapped() As String)
 		'compress list of labels (or whatever)
 
 		Dim I, J, N As Integer
 
-		N = CInt(a.Count) - 1
-		ReDim d(N)
+		N = indices.Count - 1
+		ReDim mapped(N)
 		J = 0
-		' Since J is 0, d matches a in length, and every entry of a must be a valid index into b.
+		' Since J is 0, mapped matches indices in length, and every entry of indices must be a valid index into labels.
 		For I = J To N 'not in order, take what you get
-			d(I) = b(a(I))
+			mapped(I) = labels(indices(I))
 		Next I
 
 	End Sub
