@@ -4,7 +4,7 @@ Module ReportBuilder11
         Dim Flag As Int32
         Dim ErrorMsg As String
         Dim Report As PanelObjects.HeType
-        Dim Temp As Int32
+        Dim Iterations As Int32
         Dim TrialCutOff As Double
         Dim BoundA As Double
         Dim BoundB As Double
@@ -362,7 +362,7 @@ Module ReportBuilder11
 
                                         Select Case Reg.SolveFor
                                             Case 1
-                                                Call LoadScenario(Flag, Temp, Counter, BoundA, BoundB, X, Reg)
+                                                Call LoadScenario(Flag, Iterations, Counter, BoundA, BoundB, X, Reg)
                                                 Call ComputePower(Reg)
 
                                                 Select Case TrialSelect
@@ -383,7 +383,7 @@ Module ReportBuilder11
                                             Case 3
                                                 TrialNumHold = 2
 
-                                                Call LoadScenario(Flag, Temp, Counter, BoundA, BoundB, X, Reg)
+                                                Call LoadScenario(Flag, Iterations, Counter, BoundA, BoundB, X, Reg)
 
                                                 ' The search for N runs from 3 up to
                                                 ' Globals.MaxIterations2.
@@ -392,9 +392,9 @@ Module ReportBuilder11
                                                 BisectNew = Globals.MaxIterations2
 
                                                 Do
-                                                    ' Temp counts search iterations for the TrialCutOff
+                                                    ' Iterations counts search iterations for the TrialCutOff
                                                     ' check after the loop.
-                                                    Temp = Temp + 1
+                                                    Iterations = Iterations + 1
 
                                                     BisectCalc = BisectNew - BisectOld
 
@@ -436,7 +436,7 @@ Module ReportBuilder11
                                                     ' The loop itself only counts iterations. It ends
                                                     ' only when this call makes the bounds meet or sets
                                                     ' Flag.
-                                                    Call PowerSearchStep.UpdateBoundsAndLog(Reg.Power, Reg.PowerTrial, TrialNumHold, BisectNew, BisectOld, PowerTrial, Flag, BoundB, BoundA, Temp, TrialCutOff, Frm)
+                                                    Call PowerSearchStep.UpdateBoundsAndLog(Reg.Power, Reg.PowerTrial, TrialNumHold, BisectNew, BisectOld, PowerTrial, Flag, BoundB, BoundA, Iterations, TrialCutOff, Frm)
 
                                                 Loop Until (BisectOld = BisectNew) Or Flag
 
@@ -445,7 +445,7 @@ Module ReportBuilder11
                                                 ' Hitting the iteration cap replaces N with the
                                                 ' -1.7E+308 sentinel, the same "no value" marker
                                                 ' used for the powers and bounds.
-                                                If Temp >= TrialCutOff Then
+                                                If Iterations >= TrialCutOff Then
                                                     X(3, Counter) = -1.7E+308
                                                 End If
 
