@@ -233,8 +233,8 @@ Partial Module PowerMethodsAlt
     Private Sub LoadPanelData(ByVal Column As Integer, ByRef td As DesignCalculations.DeltaXInfo, _
                                 ByRef obj As PanelObjects.PanelObjType, ByRef panel As Pass2023.PanelFrm)
 
-        Dim tt, SumTotal As Double
-        Dim var1 As ConfigValues.ValueType
+        Dim cellValue, SumTotal As Double
+        Dim cell As ConfigValues.ValueType
         Dim i, NumCats, NumVars As Integer
         Dim VarIndex() As Integer
 
@@ -262,8 +262,8 @@ Partial Module PowerMethodsAlt
             Exit Sub
         End If
 
-        var1.VarNo = VarIndex(1)
-        NumCats = FormatSettings.FindLastNonEmptyRow(panel.Input2, var1.VarNo)
+        cell.VarNo = VarIndex(1)
+        NumCats = FormatSettings.FindLastNonEmptyRow(panel.Input2, cell.VarNo)
         If NumCats < 1 Then
             td.Description = perror(2)
             Exit Sub
@@ -275,24 +275,24 @@ Partial Module PowerMethodsAlt
         SumTotal = 0
 
         For i = 1 To NumCats
-            var1.Row = i
-            tt = CDbl(FormatSettings.ReadVariableValue(var1, panel.Input2))
+            cell.Row = i
+            cellValue = CDbl(FormatSettings.ReadVariableValue(cell, panel.Input2))
 
             Select Case Column
                 Case 0
-                    If tt = -1.7E+308 Then
+                    If cellValue = -1.7E+308 Then
                         td.Description = perror(3)
                         Exit Sub
                     End If
-                    td.ValueArray(i) = tt
+                    td.ValueArray(i) = cellValue
                 Case 1
-                    If tt = -1.7E+308 Then
+                    If cellValue = -1.7E+308 Then
 
                         td.Description = perror(3)
                         Exit Sub
                     End If
-                    td.ValueArray(i) = tt
-                    SumTotal = SumTotal + tt
+                    td.ValueArray(i) = cellValue
+                    SumTotal = SumTotal + cellValue
             End Select
         Next i
 
