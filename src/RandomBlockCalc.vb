@@ -400,7 +400,7 @@ nextti:             Next i
         Dim vcin As Object()
         Dim vcvec As Double(,)
         Dim gamar, varar As Double()
-        Dim temp1, temp2, rvcvari, cvari As String
+        Dim vcVarsText As String
         Dim ij, i, mi, im, rank, j0, k0, k1, errnot, ndum, hodgedum As Integer
         Dim j, mt As Object
         Dim GiveMB, FullnoCov, ifvc As Integer
@@ -488,8 +488,8 @@ nextti:             Next i
 
                 '     ************** Read Variance covariance matrix in******************
                 ndum = 1
-                temp1 = a.VCVarsIn
-                Call PanelRangeParser.ExpandCellIndices(ndum, temp1, a.NumVCVars, a.VCVars, b.DataSheet)
+                vcVarsText = a.VCVarsIn
+                Call PanelRangeParser.ExpandCellIndices(ndum, vcVarsText, a.NumVCVars, a.VCVars, b.DataSheet)
                 'assum 2 d array
                 If a.NumVCVars > 0 Then
                     ReDim VCounts(a.NumVCVars)
