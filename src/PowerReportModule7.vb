@@ -957,18 +957,18 @@ SdReady:
                     Next
                 Next
             Case 1
-                Dim v4(K)
-                v4(0) = 1
+                Dim rhoPowers(K)
+                rhoPowers(0) = 1
                 For T1 = 1 To K
-                    ' v4(k) = Rho^k, so the correlation decays with distance. For example, Rho
+                    ' rhoPowers(k) = Rho^k, so the correlation decays with distance. For example, Rho
                     ' = 0.5 gives 0.5 at lag 1 and 0.25 at lag 2.
-                    v4(T1) = v4(T1 - 1) * Rho
+                    rhoPowers(T1) = rhoPowers(T1 - 1) * Rho
                 Next
                 For T1 = 1 To K
                     ANOVA1.Corr(T1, T1) = 1
                     For T2 = T1 + 1 To K
                         TTemp = T2 - T1
-                        ANOVA1.Corr(T1, T2) = CDbl(v4(T2 - T1))
+                        ANOVA1.Corr(T1, T2) = CDbl(rhoPowers(T2 - T1))
                         ANOVA1.Corr(T2, T1) = ANOVA1.Corr(T1, T2)
                     Next
                 Next
