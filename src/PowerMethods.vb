@@ -522,7 +522,7 @@ Partial Module PowerMethods
 
         Dim vname As String
 
-        Dim v1 As Integer()
+        Dim varIndices As Integer()
 
         Dim vt As Integer
 
@@ -537,7 +537,7 @@ Partial Module PowerMethods
         PanelRangeParser.ExpandCellIndices(vt,
                                            vname,
                                            X,
-                                           v1,
+                                           varIndices,
                                            form.DataSheet)
 
         Dim v As Integer
@@ -566,7 +566,7 @@ Partial Module PowerMethods
 
         End Select
 
-        ' X below 1 ends the load with the first message. Otherwise only the first index, v1(1),
+        ' X below 1 ends the load with the first message. Otherwise only the first index, varIndices(1),
         ' is read.
         If X < 1 Then
 
@@ -576,7 +576,7 @@ Partial Module PowerMethods
 
         End If
 
-        GM.VarNo = v1(1)
+        GM.VarNo = varIndices(1)
 
         varNo = FormatSettings.FindLastNonEmptyRow(form.DataSheet,
                                                    GM.VarNo)
@@ -593,7 +593,7 @@ Partial Module PowerMethods
 
         ReDim info.ValueArray(info.SetCount)
 
-        info.Label = form.DataSheet.Data.VariableNames(v1(1))
+        info.Label = form.DataSheet.Data.VariableNames(varIndices(1))
 
         Sum = 0
 
