@@ -62,7 +62,7 @@ Partial Module PowerCalculator17
         Dim Varnos() As Integer
         Dim v() As ConfigValues.ValueType
         Dim x, y, z As Double
-        Dim v1(), ov1() As Object
+        Dim rawTimes(), readValue() As Object
         Dim Atype As Integer
         Dim tv1, tv2 As Double
         Dim xmin, xmax As Double, n As Integer
@@ -187,28 +187,28 @@ Partial Module PowerCalculator17
 
                     ReDim .Times(.M)
 
-                    ReDim v1(.M), ov1(1)
+                    ReDim rawTimes(.M), readValue(1)
 
                     For ii = 1 To .M
                         Atype = 0
                         v(1).Row = ii
-                        ov1(1) = FormatSettings.ReadVariableValue(v(1), frm.ValueList)
+                        readValue(1) = FormatSettings.ReadVariableValue(v(1), frm.ValueList)
 
-                        z = CDbl(ov1(1))
+                        z = CDbl(readValue(1))
                         ' A cell read as -1.7E+308 rejects the column.
                         If z = -1.7E+308 Then
                             design.ErrorMessage = StringTable.GetResourceString(1908560)
                             design.Error = 1
                             Exit Sub
                         End If
-                        v1(ii) = z
+                        rawTimes(ii) = z
                     Next
 
                     For ii = 1 To .M
                         If ii > 1 Then
                             ' Column values must strictly increase, which keeps z positive for the
                             ' scaling below.
-                            If v1(ii) <= v1(ii - 1) Then
+                            If rawTimes(ii) <= rawTimes(ii - 1) Then
                                 design.ErrorMessage = StringTable.GetResourceString(1908619)
                                 design.Error = 1
                                 Exit Sub
@@ -216,13 +216,13 @@ Partial Module PowerCalculator17
                         End If
                     Next
 
-                    x = v1(1)
-                    y = v1(.M)
+                    x = rawTimes(1)
+                    y = rawTimes(.M)
                     z = y - x
                     ReDim .Times(.M)
 
                     For ii = 1 To .M
-                        .Times(ii) = (v1(ii) - x) / z * 1.0#
+                        .Times(ii) = (rawTimes(ii) - x) / z * 1.0#
                     Next
 
                     .Times(1) = 0.0#
