@@ -212,7 +212,7 @@ Partial Module PowerCalculator5
                       StringTable.GetResourceString(276827),
                       StringTable.GetResourceString(271094),
                       StringTable.GetResourceString(276830)}
-        Dim f As Integer = 0
+        Dim groupNumber As Integer = 0
         ' ReDim without Preserve clears these three arrays only. ARatio, Ni, Nc and PowerCalc
         ' keep the search results.
         ReDim MCdetail.P(MCdetail.NumGroups)
@@ -223,16 +223,16 @@ Partial Module PowerCalculator5
             set_num = set_num + 1
             If MCdetail.NGroups(J) > 1 Then MCdetail.MultipleTreatmentSets = MCdetail.MultipleTreatmentSets + 1
             For SetNum = 1 To MCdetail.NGroups(J)
-                f = f + 1
-                MCdetail.P(f) = MCdetail.PSet(J)
+                groupNumber = groupNumber + 1
+                MCdetail.P(groupNumber) = MCdetail.PSet(J)
                 ' See if the Set/Group names are needed
-                MCdetail.SetLab(f) = FactorItem(set_num + 1)
+                MCdetail.SetLab(groupNumber) = FactorItem(set_num + 1)
                 ' Only sets with more than one group get a 1-based suffix, such as label &
                 ' "2".
-                If MCdetail.NGroups(J) > 1 Then MCdetail.SetLab(f) = MCdetail.SetLab(f) & SetNum.ToString
+                If MCdetail.NGroups(J) > 1 Then MCdetail.SetLab(groupNumber) = MCdetail.SetLab(groupNumber) & SetNum.ToString
                 ' Unlike the first pass, every group of a set records the set's group count
                 ' here.
-                MCdetail.Gcnt(f) = MCdetail.NGroups(J)
+                MCdetail.Gcnt(groupNumber) = MCdetail.NGroups(J)
             Next
         Next
         MCcntl2 = CType(MCdetail.Clone(), WinRatioTypes.MCcntlPropDetailType)
