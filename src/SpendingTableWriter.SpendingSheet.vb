@@ -77,44 +77,44 @@ Partial Module SpendingTableWriter
     ''' a sideOption of 0 writes three tables with keys 1, 2 and 3 in that order, and any other
     ''' sideOption writes only key 1. A design type not listed writes nothing.
     ''' </summary>
-    Private Sub RunByGsDesign(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks As DesignModel.LookType(), ByRef lookCount As Integer, ByRef sideOption As Integer, ByRef value As Double, ByRef format1 As String, ByRef format2 As String, ByRef format3 As String, ByRef format4 As String, ByRef format5 As String, ByRef values As Object(), ByRef rulers As PanelObjects.RulerType(), ByRef output As PanelObjects.HeType)
+    Private Sub RunByGsDesign(ByRef lookIndex As Integer, ByRef lookCount As Integer, ByRef looks As DesignModel.LookType(), ByRef rowCount As Integer, ByRef sideOption As Integer, ByRef value As Double, ByRef spentFormat As String, ByRef extraFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef percentFormat As String, ByRef values As Object(), ByRef rulers As PanelObjects.RulerType(), ByRef output As PanelObjects.HeType)
 
         Select Case looks(0).GSDesign
             Case GSDesignType.NC
-                WriteSpendingRows(0, lookIndex, rowCount, looks, lookCount, sideOption, value, format1, format2, format3, format4, format5, values, rulers, output)
+                WriteSpendingRows(0, lookIndex, lookCount, looks, rowCount, sideOption, value, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, values, rulers, output)
             Case GSDesignType.NC_2
-                WriteSpendingRows(0, lookIndex, rowCount, looks, lookCount, sideOption, value, format1, format2, format3, format4, format5, values, rulers, output)
+                WriteSpendingRows(0, lookIndex, lookCount, looks, rowCount, sideOption, value, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, values, rulers, output)
             Case GSDesignType.TS
                 If sideOption = 0 Then
-                    WriteSpendingRows(1, lookIndex, rowCount, looks, lookCount, sideOption, value, format1, format2, format3, format4, format5, values, rulers, output)
-                    WriteSpendingRows(2, lookIndex, rowCount, looks, lookCount, sideOption, value, format1, format2, format3, format4, format5, values, rulers, output)
-                    WriteSpendingRows(3, lookIndex, rowCount, looks, lookCount, sideOption, value, format1, format2, format3, format4, format5, values, rulers, output)
+                    WriteSpendingRows(1, lookIndex, lookCount, looks, rowCount, sideOption, value, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, values, rulers, output)
+                    WriteSpendingRows(2, lookIndex, lookCount, looks, rowCount, sideOption, value, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, values, rulers, output)
+                    WriteSpendingRows(3, lookIndex, lookCount, looks, rowCount, sideOption, value, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, values, rulers, output)
                 Else
-                    WriteSpendingRows(1, lookIndex, rowCount, looks, lookCount, sideOption, value, format1, format2, format3, format4, format5, values, rulers, output)
+                    WriteSpendingRows(1, lookIndex, lookCount, looks, rowCount, sideOption, value, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, values, rulers, output)
                 End If
             Case GSDesignType.BF
-                WriteSpendingRows(0, lookIndex, rowCount, looks, lookCount, sideOption, value, format1, format2, format3, format4, format5, values, rulers, output)
+                WriteSpendingRows(0, lookIndex, lookCount, looks, rowCount, sideOption, value, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, values, rulers, output)
             Case GSDesignType.CF
-                WriteSpendingRows(0, lookIndex, rowCount, looks, lookCount, sideOption, value, format1, format2, format3, format4, format5, values, rulers, output)
+                WriteSpendingRows(0, lookIndex, lookCount, looks, rowCount, sideOption, value, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, values, rulers, output)
             Case GSDesignType.CF_2
                 If sideOption = 0 Then
-                    WriteSpendingRows(1, lookIndex, rowCount, looks, lookCount, sideOption, value, format1, format2, format3, format4, format5, values, rulers, output)
-                    WriteSpendingRows(2, lookIndex, rowCount, looks, lookCount, sideOption, value, format1, format2, format3, format4, format5, values, rulers, output)
-                    WriteSpendingRows(3, lookIndex, rowCount, looks, lookCount, sideOption, value, format1, format2, format3, format4, format5, values, rulers, output)
+                    WriteSpendingRows(1, lookIndex, lookCount, looks, rowCount, sideOption, value, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, values, rulers, output)
+                    WriteSpendingRows(2, lookIndex, lookCount, looks, rowCount, sideOption, value, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, values, rulers, output)
+                    WriteSpendingRows(3, lookIndex, lookCount, looks, rowCount, sideOption, value, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, values, rulers, output)
                 Else
-                    WriteSpendingRows(1, lookIndex, rowCount, looks, lookCount, sideOption, value, format1, format2, format3, format4, format5, values, rulers, output)
+                    WriteSpendingRows(1, lookIndex, lookCount, looks, rowCount, sideOption, value, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, values, rulers, output)
                 End If
             Case GSDesignType.BF_2
-                WriteSpendingRows(0, lookIndex, rowCount, looks, lookCount, sideOption, value, format1, format2, format3, format4, format5, values, rulers, output)
+                WriteSpendingRows(0, lookIndex, lookCount, looks, rowCount, sideOption, value, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, values, rulers, output)
             Case GSDesignType.CF_3
-                WriteSpendingRows(0, lookIndex, rowCount, looks, lookCount, sideOption, value, format1, format2, format3, format4, format5, values, rulers, output)
+                WriteSpendingRows(0, lookIndex, lookCount, looks, rowCount, sideOption, value, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, values, rulers, output)
             Case GSDesignType.TS_2
                 If sideOption = 0 Then
-                    WriteSpendingRows(1, lookIndex, rowCount, looks, lookCount, sideOption, value, format1, format2, format3, format4, format5, values, rulers, output)
-                    WriteSpendingRows(2, lookIndex, rowCount, looks, lookCount, sideOption, value, format1, format2, format3, format4, format5, values, rulers, output)
-                    WriteSpendingRows(3, lookIndex, rowCount, looks, lookCount, sideOption, value, format1, format2, format3, format4, format5, values, rulers, output)
+                    WriteSpendingRows(1, lookIndex, lookCount, looks, rowCount, sideOption, value, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, values, rulers, output)
+                    WriteSpendingRows(2, lookIndex, lookCount, looks, rowCount, sideOption, value, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, values, rulers, output)
+                    WriteSpendingRows(3, lookIndex, lookCount, looks, rowCount, sideOption, value, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, values, rulers, output)
                 Else
-                    WriteSpendingRows(1, lookIndex, rowCount, looks, lookCount, sideOption, value, format1, format2, format3, format4, format5, values, rulers, output)
+                    WriteSpendingRows(1, lookIndex, lookCount, looks, rowCount, sideOption, value, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, values, rulers, output)
                 End If
         End Select
 
