@@ -137,8 +137,8 @@ Partial Module BoundaryReport5
 			ArgumentBridge.WriteFirstFooter(StringTable.GetResourceString(1970320), 0, output, 0)
 		Else
 			ArgumentBridge.WriteFirstFooter(CStr(""), 0, output, 0)
-			ArgumentBridge.WriteFirstFooter(CStr(StringTable.GetResourceString(1970492) & CStr(footerValue1)), 0, output, 0)
-			ArgumentBridge.WriteFirstFooter(CStr(StringTable.GetResourceString(1970517) & CStr(footerValue2)), 0, output, 0)
+			ArgumentBridge.WriteFirstFooter(StringTable.GetResourceString(1970492) & CStr(footerValue1), 0, output, 0)
+			ArgumentBridge.WriteFirstFooter(StringTable.GetResourceString(1970517) & CStr(footerValue2), 0, output, 0)
 		End If
 		' Page and number settings are applied only after all content has been added.
 		ArgumentBridge.ApplyReportSettings(output, MatrixPrinter.ReportLayout.Center, ArgumentBridge.DecimalFormatKind.Minus1, "", "", ArgumentBridge.ReportTitleKind.Kind0, Pass2023.Enums._Precision.[Double], 1, 0.25, 0.5, 1, 0.5, 0.5, 0.5, 0.5, 0.25, 0.25, 0.25, 0.5, 0.5)

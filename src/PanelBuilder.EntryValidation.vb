@@ -293,9 +293,9 @@ Partial Module PanelBuilder
                         If Errmsg = "" Then
                             ' The spreadsheet marker is tested before the series keywords, so a
                             ' reference that also contains a keyword is reported as Spreadsheet.
-                            If InStr(DataStr, CStr(StringTable.GetResourceString(114738))) > 0 Then
+                            If InStr(DataStr, StringTable.GetResourceString(114738)) > 0 Then
                                 PromptType = Enums._ParmEntryType.Spreadsheet
-                            ElseIf InStr(UCaseStr, CStr(StringTable.GetResourceString(172963))) > 0 Or InStr(UCaseStr, CStr(StringTable.GetResourceString(172968))) > 0 Then
+                            ElseIf InStr(UCaseStr, StringTable.GetResourceString(172963)) > 0 Or InStr(UCaseStr, StringTable.GetResourceString(172968)) > 0 Then
                                 PromptType = Enums._ParmEntryType.Series
                             Else
                                 PromptType = Enums._ParmEntryType.List
@@ -304,13 +304,13 @@ Partial Module PanelBuilder
                             Exit Do
                         End If
                         'If there is a text cell reference then allow for text and data
-                        If InStr(DataStr, CStr(StringTable.GetResourceString(114738))) > 0 Then
+                        If InStr(DataStr, StringTable.GetResourceString(114738)) > 0 Then
                             PromptType = Enums._ParmEntryType.Spreadsheet
                             success = True
                         ElseIf IsValueInComboList(DataStr, LineObj) = True Then
                             PromptType = Enums._ParmEntryType.Text
                             success = True
-                        ElseIf InStr(UCaseStr, CStr(StringTable.GetResourceString(172963))) > 0 Or InStr(UCaseStr, CStr(StringTable.GetResourceString(172968))) > 0 Then
+                        ElseIf InStr(UCaseStr, StringTable.GetResourceString(172963)) > 0 Or InStr(UCaseStr, StringTable.GetResourceString(172968)) > 0 Then
                             PromptType = Enums._ParmEntryType.Series
                         Else
                             PromptType = Enums._ParmEntryType.List
@@ -345,7 +345,7 @@ Partial Module PanelBuilder
                     Exit Do
             End Select
             If PromptType <> Enums._ParmEntryType.Text Then
-                If InStr(UCaseStr, CStr(StringTable.GetResourceString(172963))) > 0 Or InStr(UCaseStr, CStr(StringTable.GetResourceString(172968))) > 0 Then
+                If InStr(UCaseStr, StringTable.GetResourceString(172963)) > 0 Or InStr(UCaseStr, StringTable.GetResourceString(172968)) > 0 Then
                     PromptType = Enums._ParmEntryType.Series
                 Else
                     PromptType = Enums._ParmEntryType.List
