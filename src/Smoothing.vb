@@ -1385,9 +1385,7 @@ CoefficientsReady:
     End Sub
 
     Public Function RandomInRange(ByVal low As Double, ByVal high As Double) As Double
-        Dim result As Double
-        result = low + (RandomSource.NextValue() * (high - low))
-        Return result
+        Return low + (RandomSource.NextValue() * (high - low))
     End Function
 
     ''' <summary>
