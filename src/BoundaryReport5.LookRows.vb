@@ -10,8 +10,8 @@ Partial Module BoundaryReport5
 
 
         ' Starts at 0 so the heading block is written before the first row only; after that both
-        ' rowCount and pic_one are non-zero.
-        Dim pic_one As Integer = 0
+        ' rowCount and headerShown are non-zero.
+        Dim headerShown As Integer = 0
 
         rowCount = 0
 
@@ -19,8 +19,8 @@ Partial Module BoundaryReport5
         ' stageCount is below 1, no heading and no rows are written.
         For idg = 1 To stageCount
 
-            If rowCount = 0 Or pic_one = 0 Then
-                pic_one = 1
+            If rowCount = 0 Or headerShown = 0 Then
+                headerShown = 1
                 Call ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1109662), 0, report)
 
                 Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1941573), 0, NumberFormatter.FormatValue(looks(lookIndex).InfoMaxVal(lookIndex), boundaryFormat), 0, report, 3)
@@ -70,66 +70,66 @@ Partial Module BoundaryReport5
     ''' </summary>
     Private Sub DispatchDesignLooks(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks() As DesignModel.LookType, ByRef stageCount As Integer, ByRef lookMode As Integer, ByRef scaleValue As Double, ByRef boundaryFormat As String, ByRef percentFormat As String, ByRef spendFormat As String, ByRef proportionFormat As String, ByRef sampleFormat As String, ByRef cells() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
 
-        Dim pic_one As Integer
+        Dim spendKind As Integer
         Select Case looks(0).GSDesign
             Case 1
                 ' Designs 1, 2, 4, 5, 7 and 8 write a single table with selector 0.
-                pic_one = 0
-                Call WriteSpendingRows(pic_one, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
+                spendKind = 0
+                Call WriteSpendingRows(spendKind, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
             Case 2
-                pic_one = 0
-                Call WriteSpendingRows(pic_one, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
+                spendKind = 0
+                Call WriteSpendingRows(spendKind, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
             Case 3
                 ' Designs 3, 6 and 9 with lookMode 0 write three tables in the order 1, 2, 3,
                 ' sharing rowCount and report. With any other lookMode they write only table 1.
                 If lookMode = 0 Then
-                    pic_one = 1
-                    Call WriteSpendingRows(pic_one, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
-                    ' pic_one is passed ByRef, so it is set again before each call rather than
+                    spendKind = 1
+                    Call WriteSpendingRows(spendKind, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
+                    ' spendKind is passed ByRef, so it is set again before each call rather than
                     ' relying on its value after the previous call.
-                    pic_one = 2
-                    Call WriteSpendingRows(pic_one, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
-                    pic_one = 3
-                    Call WriteSpendingRows(pic_one, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
+                    spendKind = 2
+                    Call WriteSpendingRows(spendKind, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
+                    spendKind = 3
+                    Call WriteSpendingRows(spendKind, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
                 Else
-                    pic_one = 1
-                    Call WriteSpendingRows(pic_one, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
+                    spendKind = 1
+                    Call WriteSpendingRows(spendKind, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
                 End If
             Case 4
-                pic_one = 0
-                Call WriteSpendingRows(pic_one, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
+                spendKind = 0
+                Call WriteSpendingRows(spendKind, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
             Case 5
-                pic_one = 0
-                Call WriteSpendingRows(pic_one, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
+                spendKind = 0
+                Call WriteSpendingRows(spendKind, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
             Case 6
                 If lookMode = 0 Then
-                    pic_one = 1
-                    Call WriteSpendingRows(pic_one, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
-                    pic_one = 2
-                    Call WriteSpendingRows(pic_one, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
-                    pic_one = 3
-                    Call WriteSpendingRows(pic_one, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
+                    spendKind = 1
+                    Call WriteSpendingRows(spendKind, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
+                    spendKind = 2
+                    Call WriteSpendingRows(spendKind, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
+                    spendKind = 3
+                    Call WriteSpendingRows(spendKind, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
                 Else
-                    pic_one = 1
-                    Call WriteSpendingRows(pic_one, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
+                    spendKind = 1
+                    Call WriteSpendingRows(spendKind, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
                 End If
             Case 7
-                pic_one = 0
-                Call WriteSpendingRows(pic_one, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
+                spendKind = 0
+                Call WriteSpendingRows(spendKind, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
             Case 8
-                pic_one = 0
-                Call WriteSpendingRows(pic_one, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
+                spendKind = 0
+                Call WriteSpendingRows(spendKind, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
             Case 9
                 If lookMode = 0 Then
-                    pic_one = 1
-                    Call WriteSpendingRows(pic_one, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
-                    pic_one = 2
-                    Call WriteSpendingRows(pic_one, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
-                    pic_one = 3
-                    Call WriteSpendingRows(pic_one, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
+                    spendKind = 1
+                    Call WriteSpendingRows(spendKind, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
+                    spendKind = 2
+                    Call WriteSpendingRows(spendKind, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
+                    spendKind = 3
+                    Call WriteSpendingRows(spendKind, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
                 Else
-                    pic_one = 1
-                    Call WriteSpendingRows(pic_one, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
+                    spendKind = 1
+                    Call WriteSpendingRows(spendKind, lookIndex, rowCount, looks, stageCount, lookMode, scaleValue, boundaryFormat, percentFormat, spendFormat, proportionFormat, sampleFormat, cells, rulers, report)
                 End If
         End Select
 

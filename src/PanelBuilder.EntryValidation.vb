@@ -101,10 +101,10 @@ Partial Module PanelBuilder
         Dim vals() As Double
         Dim dummy() As Double
         Dim lddy As PanelObjects.PanelObjType
-        Dim tempType As Enums._ParmEntryType
+        Dim entryType As Enums._ParmEntryType
         Dim success As Boolean
 
-        tempType = Enums._ParmEntryType.Unknown
+        entryType = Enums._ParmEntryType.Unknown
 
         ReDim vals(0)
         ReDim dummy(0)
@@ -112,7 +112,7 @@ Partial Module PanelBuilder
         count = 0
         ReDim Lst(count)
 
-        success = TryClassifyParameter(DataStr, i, j, vals, dummy, tempType, ln, ErrMsg, Spsht)
+        success = TryClassifyParameter(DataStr, i, j, vals, dummy, entryType, ln, ErrMsg, Spsht)
 
         ' Type 83 is always reported as TextList. If its text list cannot be parsed, the list is
         ' left empty.
@@ -124,9 +124,9 @@ Partial Module PanelBuilder
                     count = 0
                     ReDim Lst(count)
                 End Try
-                tempType = Enums._ParmEntryType.TextList
+                entryType = Enums._ParmEntryType.TextList
             Case Is = 43, 44
-                Select Case tempType
+                Select Case entryType
                     Case Is = Enums._ParmEntryType.List, Enums._ParmEntryType.Series
                         If success = False Then
                             ' The retry works on a deep clone with the widest range, so ln's own
@@ -136,7 +136,7 @@ Partial Module PanelBuilder
                             'set the min and max range values - turn off the range check
                             lddy.RangeMin = Double.MinValue
                             lddy.RangeMax = Double.MaxValue
-                            success = TryClassifyParameter(DataStr, i, j, vals, dummy, tempType, lddy, ErrMsg, Spsht)
+                            success = TryClassifyParameter(DataStr, i, j, vals, dummy, entryType, lddy, ErrMsg, Spsht)
 
                         End If
                         'this is probably unnecessary but it won't hurt anything
@@ -156,20 +156,20 @@ Partial Module PanelBuilder
                         End If
                     ' An entry that could not be classified is still treated as a List.
                     Case Is = Enums._ParmEntryType.Unknown
-                        tempType = Enums._ParmEntryType.List
+                        entryType = Enums._ParmEntryType.List
                     Case Is = Enums._ParmEntryType.Single
                 End Select
 
 
             Case Is = 45, 80
-                Select Case tempType
+                Select Case entryType
                     Case Is = Enums._ParmEntryType.List, Enums._ParmEntryType.Series
                         If success = False Then
                             lddy = DataFileUtils.DeepClone(ln) 'copy the type to a temp object
                             'set the min and max range values - turn off the range check
                             lddy.RangeMin = Double.MinValue
                             lddy.RangeMax = Double.MaxValue
-                            success = TryClassifyParameter(DataStr, i, j, vals, dummy, tempType, lddy, ErrMsg, Spsht)
+                            success = TryClassifyParameter(DataStr, i, j, vals, dummy, entryType, lddy, ErrMsg, Spsht)
                         End If
                         'this is probably unnecessary but it won't hurt anything
                         If success = True Then
@@ -191,12 +191,12 @@ Partial Module PanelBuilder
                         Lst(count) = DataStr
 
                     Case Is = Enums._ParmEntryType.Unknown
-                        tempType = Enums._ParmEntryType.List
+                        entryType = Enums._ParmEntryType.List
                 End Select
             Case Else
         End Select
 
-        Return tempType
+        Return entryType
 
     End Function
 
