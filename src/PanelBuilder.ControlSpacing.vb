@@ -334,29 +334,29 @@ Partial Module PanelBuilder
         ''' clear the flag.
         ''' </summary>
         Public Sub UpdatePreviousType(ByVal controlType As Pass2023.Enums._PanelControlType, ByRef previousType As Pass2023.Enums._PanelControlType, ByRef radioButtonFlag As Boolean, ByVal spaceUsr As Integer, ByVal compactStyle As Boolean)
-            Dim tempType = previousType
+            Dim newPreviousType = previousType
             Select Case controlType
                 Case Pass2023.Enums._PanelControlType.NoSet
                 Case Pass2023.Enums._PanelControlType.SolveForSection, _
                     Pass2023.Enums._PanelControlType.Heading, _
                     Pass2023.Enums._PanelControlType.SubHeading
-                    tempType = controlType           'changed on tools not checkboxs,
+                    newPreviousType = controlType           'changed on tools not checkboxs,
                     radioButtonFlag = False
                 Case Pass2023.Enums._PanelControlType.PlotButton
-                    tempType = controlType
+                    newPreviousType = controlType
                 Case Pass2023.Enums._PanelControlType.Label_Title, _
                      Pass2023.Enums._PanelControlType.Label
                     ' Labels change the previous kind only in the compact style with no forced
                     ' space. In the older style a label leaves the previous kind as it was.
                     If compactStyle And spaceUsr = 0 Then
-                        tempType = controlType
+                        newPreviousType = controlType
                     End If
                 'Label should not appear after
                 Case Pass2023.Enums._PanelControlType.ComboBox, _
                     Pass2023.Enums._PanelControlType.TextBox, _
                     Pass2023.Enums._PanelControlType.MultValTextBox '--------------------------
                     If compactStyle And spaceUsr = 0 Then
-                        tempType = controlType
+                        newPreviousType = controlType
                         'Hides the label with null entries
                     ElseIf spaceUsr = 0 Then 'this hides the label If val=0
                         Select Case previousType
@@ -364,7 +364,7 @@ Partial Module PanelBuilder
                                 Pass2023.Enums._PanelControlType.RadioButton, _
                                 Pass2023.Enums._PanelControlType.Label, _
                                 Pass2023.Enums._PanelControlType.Label_Title
-                                tempType = controlType
+                                newPreviousType = controlType
                                 radioButtonFlag = True
                         End Select
                     End If
@@ -372,13 +372,13 @@ Partial Module PanelBuilder
                     Pass2023.Enums._PanelControlType.RadioButton
                     'hides the label with IsCompact
                     If compactStyle And spaceUsr = 0 Then
-                        tempType = controlType
+                        newPreviousType = controlType
                     ElseIf spaceUsr = 0 Then 'this hides the label If 0
                         ' In the older style a check box or radio button only becomes the previous
                         ' kind after a Label. A run of check boxes therefore keeps the earlier
                         ' kind.
                         If previousType = Pass2023.Enums._PanelControlType.Label Then
-                            tempType = controlType
+                            newPreviousType = controlType
                         End If
                     End If
                 Case Pass2023.Enums._PanelControlType.ToolButton
@@ -386,7 +386,7 @@ Partial Module PanelBuilder
                     ' spaced from the control before the tool button.
                     radioButtonFlag = False
             End Select
-            previousType = tempType
+            previousType = newPreviousType
         End Sub
         ''' <summary>
         ''' Button types not listed map to NoSet. NoSet adds no gap and never changes the previous
