@@ -132,11 +132,11 @@ Partial Module BoundaryReport5
 		' In output mode 1 the notes are fixed text. Any other mode appends footerValue1 and
 		' footerValue2 to their labels.
 		If outputMode = 1 Then
-			ArgumentBridge.WriteFirstFooter(CStr(""), 0, output, 0)
+			ArgumentBridge.WriteFirstFooter("", 0, output, 0)
 			ArgumentBridge.WriteFirstFooter(StringTable.GetResourceString(1970148), 0, output, 0)
 			ArgumentBridge.WriteFirstFooter(StringTable.GetResourceString(1970320), 0, output, 0)
 		Else
-			ArgumentBridge.WriteFirstFooter(CStr(""), 0, output, 0)
+			ArgumentBridge.WriteFirstFooter("", 0, output, 0)
 			ArgumentBridge.WriteFirstFooter(StringTable.GetResourceString(1970492) & CStr(footerValue1), 0, output, 0)
 			ArgumentBridge.WriteFirstFooter(StringTable.GetResourceString(1970517) & CStr(footerValue2), 0, output, 0)
 		End If

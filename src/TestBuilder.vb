@@ -254,8 +254,8 @@ Module TestBuilder
                                 With panel
                                     RtfFormatting.AppendText(.RichTextBox_Notes, note)
                                 End With
-                                label1 = CStr(NumberFormatter.FormatValue(0, mxm.MR.ModelData.Vars(varId).MxM.Class_Item.Cat(baseLevel)))
-                                label2 = CStr(NumberFormatter.FormatValue(0, mxm.MR.ModelData.Vars(varId).MxM.Class_Item.Cat(level)))
+                                label1 = NumberFormatter.FormatValue(0, mxm.MR.ModelData.Vars(varId).MxM.Class_Item.Cat(baseLevel))
+                                label2 = NumberFormatter.FormatValue(0, mxm.MR.ModelData.Vars(varId).MxM.Class_Item.Cat(level))
                                 .Test(testIndex, comboIndex).Name = termName & " vs. " & label1 & " - " & label2
                                 ReDim coefficients(.TestInfo.NumLevels(varPos))
                                 ' ReDim zeroes the array, so only the base (+1) and the compared
@@ -270,7 +270,7 @@ Module TestBuilder
                         For level = 1 To .TestInfo.NumLevels(varPos)
                             testIndex = testIndex + 1
                             label1 = "+1"
-                            label2 = CStr(NumberFormatter.FormatValue(0, mxm.MR.ModelData.Vars(varId).MxM.Class_Item.Cat(level)))
+                            label2 = NumberFormatter.FormatValue(0, mxm.MR.ModelData.Vars(varId).MxM.Class_Item.Cat(level))
                             .Test(testIndex, comboIndex).Name = termName & " vs. " & label1 & " - " & label2
                             ReDim coefficients(.TestInfo.NumLevels(varPos))
                             For customIndex = 1 To .TestInfo.NumLevels(varPos)
@@ -289,8 +289,8 @@ Module TestBuilder
                         For level = 1 To .TestInfo.NumLevels(varPos) - 1
                             For otherLevel = level + 1 To .TestInfo.NumLevels(varPos)
                                 testIndex = testIndex + 1
-                                label1 = CStr(NumberFormatter.FormatValue(0, mxm.MR.ModelData.Vars(varId).MxM.Class_Item.Cat(level)))
-                                label2 = CStr(NumberFormatter.FormatValue(0, mxm.MR.ModelData.Vars(varId).MxM.Class_Item.Cat(otherLevel)))
+                                label1 = NumberFormatter.FormatValue(0, mxm.MR.ModelData.Vars(varId).MxM.Class_Item.Cat(level))
+                                label2 = NumberFormatter.FormatValue(0, mxm.MR.ModelData.Vars(varId).MxM.Class_Item.Cat(otherLevel))
                                 .Test(testIndex, comboIndex).Name = termName & " vs. " & label1 & " - " & label2
                                 ReDim coefficients(.TestInfo.NumLevels(varPos))
                                 coefficients(level) = 1.0#
@@ -372,8 +372,8 @@ Module TestBuilder
                                     With panel
                                         RtfFormatting.AppendText(.RichTextBox_Notes, note)
                                     End With
-                                    label1 = CStr(NumberFormatter.FormatValue(0, mxm.MdlF.Vars(varId1).MxM.Class_Item.Cat(.TestInfo.BaseId(varPos1))))
-                                    label2 = CStr(NumberFormatter.FormatValue(0, mxm.MR.ModelData.Vars(varId1).MxM.Class_Item.Cat(level)))
+                                    label1 = NumberFormatter.FormatValue(0, mxm.MdlF.Vars(varId1).MxM.Class_Item.Cat(.TestInfo.BaseId(varPos1)))
+                                    label2 = NumberFormatter.FormatValue(0, mxm.MR.ModelData.Vars(varId1).MxM.Class_Item.Cat(level))
                                     .Test(testIndex, comboIndex).Name = groupLabel & ", " & varName1 & " vs. " & label1 & " - " & label2
                                     ReDim coefficients(.TestInfo.NumLevels(varPos1))
                                     coefficients(.TestInfo.BaseId(varPos1)) = 1.0#
@@ -390,7 +390,7 @@ Module TestBuilder
                                     RtfFormatting.AppendText(.RichTextBox_Notes, note)
                                 End With
                                 label1 = "+1"
-                                label2 = CStr(NumberFormatter.FormatValue(0, mxm.MR.ModelData.Vars(varId1).MxM.Class_Item.Cat(level)))
+                                label2 = NumberFormatter.FormatValue(0, mxm.MR.ModelData.Vars(varId1).MxM.Class_Item.Cat(level))
                                 .Test(testIndex, comboIndex).Name = groupLabel & ", " & varName1 & " vs. " & label1 & " - " & label2
                                 ReDim coefficients(.TestInfo.NumLevels(varPos1))
                                 For customIndex = 1 To .TestInfo.NumLevels(varPos1)
@@ -411,8 +411,8 @@ Module TestBuilder
                                     With panel
                                         RtfFormatting.AppendText(.RichTextBox_Notes, note)
                                     End With
-                                    label1 = CStr(NumberFormatter.FormatValue(0, mxm.MR.ModelData.Vars(varId1).MxM.Class_Item.Cat(firstLevel)))
-                                    label2 = CStr(NumberFormatter.FormatValue(0, mxm.MR.ModelData.Vars(varId1).MxM.Class_Item.Cat(otherLevel)))
+                                    label1 = NumberFormatter.FormatValue(0, mxm.MR.ModelData.Vars(varId1).MxM.Class_Item.Cat(firstLevel))
+                                    label2 = NumberFormatter.FormatValue(0, mxm.MR.ModelData.Vars(varId1).MxM.Class_Item.Cat(otherLevel))
                                     .Test(testIndex, comboIndex).Name = groupLabel & ", " & varName1 & " vs. " & label1 & " - " & label2
                                     ReDim coefficients(.TestInfo.NumLevels(varPos1))
                                     coefficients(firstLevel) = 1.0#
