@@ -7,14 +7,14 @@ Partial Module PowerCalculator11
 	''' NBase, row 17 gives NIM, rows 5 up to MaxSets give PSet, and row 16 gives a fallback for
 	''' PevSet.
 	''' </summary>
-	Private Sub LoadDetailFromData(ByRef MC_Row As Integer, ByRef IRow As Integer, ByRef Cc As Integer, ByRef trial As Double, ByRef Power_Renamed As Double, ByRef kMCcntlPropDetail As WinRatioTypes.MCcntlPropDetailType, ByRef DataArray(,) As Double)
+	Private Sub LoadDetailFromData(ByRef MC_Row As Integer, ByRef IRow As Integer, ByRef Cc As Integer, ByRef trial As Double, ByRef power As Double, ByRef kMCcntlPropDetail As WinRatioTypes.MCcntlPropDetailType, ByRef DataArray(,) As Double)
 		Dim i As Integer
 
 		MC_Row = 0
 		IRow = 0
 		' -1.7e+308, near the most negative Double, serves as a sentinel.
 		trial = - 1.7e+308
-		Power_Renamed = - 1.7e+308
+		power = - 1.7e+308
 		kMCcntlPropDetail.Power = DataArray(1, Cc)
 		kMCcntlPropDetail.Alpha = DataArray(2, Cc)
 		kMCcntlPropDetail.N = DataArray(3, Cc)
