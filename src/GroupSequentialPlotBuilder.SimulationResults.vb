@@ -27,7 +27,6 @@ Partial Module GroupSequentialPlotBuilder
         Dim LOpt As Integer
         Dim Stage As Integer
         Dim i, Kidx As Integer
-        Dim TempStr As String
 
         Look = 1
         LOpt = 0
@@ -84,8 +83,7 @@ Partial Module GroupSequentialPlotBuilder
 
                 AddFirstSubheading(StringTable.GetResourceString(1946601), 0, LookDist(0).NIM, 0, HeadSt, 3)
 
-                TempStr = StringTable.GetResourceString(1944362)
-                AddFirstSubheading(StringTable.GetResourceString(1944337), 0, TempStr, 0, HeadSt, 3)
+                AddFirstSubheading(StringTable.GetResourceString(1944337), 0, StringTable.GetResourceString(1944362), 0, HeadSt, 3)
 
                 If N = 0 Then
 
