@@ -2,7 +2,7 @@ Partial Module BoundaryReport5
 
     Private Sub WriteBoundaryTable(ByRef lookIdx As Integer, ByRef rowCount As Integer, ByRef numLooks As Integer, ByRef looks As DesignModel.LookType(), ByRef rulers As PanelObjects.RulerType(), ByRef infBound As Double, ByRef maxInfoFmt As String, ByRef extraFmt1 As String, ByRef extraFmt2 As String, ByRef infoFmt As String, ByRef probFmt As String, ByRef infFmt As String, ByRef cellValues() As Object, ByRef he As PanelObjects.HeType)
 
-        Dim TempRptVal As String
+        Dim prefix As String
         Dim HeaderPrinted As Integer
         Dim BndZ As Double
 
@@ -152,7 +152,7 @@ Partial Module BoundaryReport5
 
                     ' The information fraction is always the last value in the row, matching the
                     ' last heading entry of each design.
-                    cellValues(3) = TempRptVal & NumberFormatter.FormatValue(looks(lookIdx).InfoPropsAct(TempInt1), infoFmt)
+                    cellValues(3) = prefix & NumberFormatter.FormatValue(looks(lookIdx).InfoPropsAct(TempInt1), infoFmt)
 
                     Call ArgumentBridge.AppendNumberedValues(cellValues(0), 0, cellValues(2), 0, cellValues(3), 0, he, "", 0)
 
@@ -196,7 +196,7 @@ Partial Module BoundaryReport5
                         End If
                     End If
 
-                    cellValues(4) = TempRptVal & NumberFormatter.FormatValue(looks(lookIdx).InfoPropsAct(TempInt1), infoFmt)
+                    cellValues(4) = prefix & NumberFormatter.FormatValue(looks(lookIdx).InfoPropsAct(TempInt1), infoFmt)
 
                     Call ArgumentBridge.AppendNumberedValues(cellValues(0), 0, cellValues(2), 0, cellValues(3), 0, cellValues(4), 0, he, "", 0)
 
@@ -234,7 +234,7 @@ Partial Module BoundaryReport5
                         End If
                     End If
 
-                    cellValues(4) = TempRptVal & NumberFormatter.FormatValue(looks(lookIdx).InfoPropsAct(TempInt1), infoFmt)
+                    cellValues(4) = prefix & NumberFormatter.FormatValue(looks(lookIdx).InfoPropsAct(TempInt1), infoFmt)
 
                     Call ArgumentBridge.AppendNumberedValues(cellValues(0), 0, cellValues(2), 0, cellValues(3), 0, cellValues(4), 0, he, "", 0)
 
@@ -307,7 +307,7 @@ Partial Module BoundaryReport5
                         End If
                     End If
 
-                    cellValues(7) = TempRptVal & NumberFormatter.FormatValue(looks(lookIdx).InfoPropsAct(TempInt1), infoFmt)
+                    cellValues(7) = prefix & NumberFormatter.FormatValue(looks(lookIdx).InfoPropsAct(TempInt1), infoFmt)
 
                     Call ArgumentBridge.AppendNumberedValues(cellValues(0), 0, cellValues(2), 0, cellValues(3), 0, cellValues(5), 0, cellValues(6), 0, cellValues(7), 0, he, "", 0)
 
@@ -345,7 +345,7 @@ Partial Module BoundaryReport5
                         End If
                     End If
 
-                    cellValues(4) = TempRptVal & NumberFormatter.FormatValue(looks(lookIdx).InfoPropsAct(TempInt1), infoFmt)
+                    cellValues(4) = prefix & NumberFormatter.FormatValue(looks(lookIdx).InfoPropsAct(TempInt1), infoFmt)
 
                     Call ArgumentBridge.AppendNumberedValues(cellValues(0), 0, cellValues(2), 0, cellValues(3), 0, cellValues(4), 0, he, "", 0)
 
@@ -414,7 +414,7 @@ Partial Module BoundaryReport5
                         End If
                     End If
 
-                    cellValues(7) = TempRptVal & NumberFormatter.FormatValue(looks(lookIdx).InfoPropsAct(TempInt1), infoFmt)
+                    cellValues(7) = prefix & NumberFormatter.FormatValue(looks(lookIdx).InfoPropsAct(TempInt1), infoFmt)
 
                     Call ArgumentBridge.AppendNumberedValues(cellValues(0), 0, cellValues(2), 0, cellValues(3), 0, cellValues(5), 0, cellValues(6), 0, cellValues(7), 0, he, "", 0)
 
