@@ -391,29 +391,29 @@ Partial Module ArgumentBridge
         Dim data(1) As Object
         data(1) = value
 
-        Dim s1 As String
-        s1 = value
-        Dim y As String
+        Dim valueText As String
+        valueText = value
+        Dim suffixText As String
         Select Case suffix
             Case ""
-                y = ""
+                suffixText = ""
             Case Else
                 ' A non-empty suffix is wrapped between the 71072 and 39297 resource strings; an
                 ' empty suffix adds nothing.
-                y = StringTable.GetResourceString(71072) & suffix & StringTable.GetResourceString(39297)
+                suffixText = StringTable.GetResourceString(71072) & suffix & StringTable.GetResourceString(39297)
         End Select
 
-        Dim s2 As String
-        s2 = s1 & y
+        Dim labelText As String
+        labelText = valueText & suffixText
         ' When TitleMode is 0 the cell holds value plus suffix. Otherwise the cell keeps the raw
         ' value, and the combined text goes only in the second argument.
         If Globals.TitleMode = 0 Then
-            data(1) = s2
+            data(1) = labelText
         End If
 
-        Dim m2(1) As Integer
-        m2(1) = decimals
-        WriteSectionRow(data, s2, m2, report)
+        Dim decimalList(1) As Integer
+        decimalList(1) = decimals
+        WriteSectionRow(data, labelText, decimalList, report)
         report.FirstSectionTitle = 0
     End Sub
 
