@@ -251,7 +251,7 @@ Partial Module ArgumentBridge
                 ' unchanged.
                 If IsNumeric(text) Then
                     If prefix <> "" Or suffix <> "" Then
-                        value = CStr(text)
+                        value = text
                     End If
 
                 Else
