@@ -48,7 +48,6 @@ Partial Module GroupSequentialPlotBuilder2
         Dim SimData1() As Double
         Dim N2Temp(N2Count) As Double
         Dim SimData2() As Double
-        Dim Temp As Double
         Dim l As Integer
         Dim Col As String
         Dim c As Integer
@@ -134,9 +133,8 @@ Partial Module GroupSequentialPlotBuilder2
 
                 ' Example: Mean1 = 10.6, Mean2Design = 10, NIM = 0.2 with AlternativeHypo 1 gives
                 ' Dif = 0.4. With SD = 2 and NCur = 100, StdErr = 0.2 and Z = 2.0.
-                Temp = Dif / StdErr
+                Z(JJ, j, i) = Dif / StdErr
 
-                Z(JJ, j, i) = Temp
             Next
 
         Next
