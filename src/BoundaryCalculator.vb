@@ -228,7 +228,7 @@ Module BoundaryCalculator
         Dim values(count + 1) As Double
         Dim position As Double
         Dim index As Integer
-        Dim result, integral As Double
+        Dim integral As Double
         For index = 1 To count + 1
             position = start + width * (index - 1)
             ' The previous weights times the normal density of the increment with standard
@@ -236,8 +236,7 @@ Module BoundaryCalculator
             values(index) = weights(index) * (StandardNormalDensity((point - position) / scale) / scale)
         Next index
         IntegrateTrapezoidal(values, count, width, integral)
-        result = integral
-        Return result
+        Return integral
     End Function
 
     ' Normal density values on the first grid
@@ -254,8 +253,7 @@ Module BoundaryCalculator
 
     Public Function StandardNormalDensity(ByRef x As Double) As Double
         ' The constant is 2 * pi.
-        Dim density As Double = Math.Exp(-0.5 * x * x) / Math.Sqrt(6.28318530717958)
-        Return density
+        Return Math.Exp(-0.5 * x * x) / Math.Sqrt(6.28318530717958)
     End Function
 
     ' Stopping, upper exit and lower exit probabilities for every look at the given drift
@@ -489,7 +487,7 @@ Module BoundaryCalculator
         Dim position As Double
         Dim width As Double = (finish - start) / count
         Dim index As Integer
-        Dim result, integral As Double
+        Dim integral As Double
         For index = 1 To count + 1
             position = start + width * (index - 1)
             ' The weight times P(increment > point - position) is integrated to give the
@@ -497,8 +495,7 @@ Module BoundaryCalculator
             values(index) = weights(index) * (1.0 - DistributionFunctions.NormalCdf2((point - position) / scale))
         Next index
         IntegrateTrapezoidal(values, count, width, integral)
-        result = integral
-        Return result
+        Return integral
     End Function
 
     ' Square roots of the time increments and of the times
