@@ -494,8 +494,7 @@ Module AxisTickCalculator
     Public Function LogBase(ByVal value As Double, ByVal base As Double) As Double
         Dim result As Double
         If value > 0 And base > 0 Then
-            Dim logValue As Double = Math.Log(value) / Math.Log(base)
-            Return logValue
+            Return Math.Log(value) / Math.Log(base)
         End If
         Return result
     End Function
