@@ -157,11 +157,9 @@ Partial Module PlotRenderer
         displayForm = Nothing
     End Sub
     Public Function BuildFilePath(ByVal fileName As String) As String
-        Dim fullPath As String
         Dim folder As String = Globals.DataFolder
         ' The separator between folder and file name comes from the string table.
-        fullPath = folder & StringTable.GetResourceString(23199) & fileName
-        Return fullPath
+        Return folder & StringTable.GetResourceString(23199) & fileName
     End Function
     Public Function CreateMetafile(ByVal fileName As String) As System.Drawing.Imaging.Metafile
         Dim gr As System.Drawing.Graphics
