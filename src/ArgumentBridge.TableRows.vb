@@ -488,7 +488,7 @@ Partial Module ArgumentBridge
 
     Public Function MeasureColumnCount(ByVal InputString As String, ByVal StyleAddition As System.Drawing.FontStyle) As Integer
 
-        Dim Format1 As Font, G1 As Graphics, TextBreadth As Single, BiggestLine As Integer, BreadthNeeded As Integer
+        Dim Format1 As Font, G1 As Graphics, TextBreadth As Single, BiggestLine As Integer
         BiggestLine = DataFileUtils.ScaleYToDevice(GetColumnWidth() + 0.5)
         G1 = Globals.SecondaryOutputForm.CreateGraphics
         Format1 = New System.Drawing.Font(Globals.FontSettings.Font.FontName, Globals.FontSettings.Font.Size, StyleAddition)
@@ -498,8 +498,7 @@ Partial Module ArgumentBridge
         G1.Dispose()
 
         ' At least 1. Example: text 250 wide in columns 100 wide needs 3 columns.
-        BreadthNeeded = MathHelper.Max(1, CInt(Math.Ceiling(TextBreadth / BiggestLine)))
-        Return BreadthNeeded
+        Return MathHelper.Max(1, CInt(Math.Ceiling(TextBreadth / BiggestLine)))
 
     End Function
     Public Function GetClampedWidth() As Single
