@@ -57,9 +57,9 @@ Module AxisTickCalculator
                     Dim TempFormat As String = Smoothing.BuildFormatString(numsigs, 20, True)
                     Dim TestOutsideSigs As Boolean = True
                     For n1 = 1 To b
-                        Dim temp As String = Format(DataArray(n1), TempFormat)
-                        Dim NumCharacters As Integer = temp.Length
-                        If Right(temp, 1) <> StringTable.GetResourceString(2675) Then
+                        Dim formattedValue As String = Format(DataArray(n1), TempFormat)
+                        Dim NumCharacters As Integer = formattedValue.Length
+                        If Right(formattedValue, 1) <> StringTable.GetResourceString(2675) Then
                             TestOutsideSigs = False
                             GetDecimalPlaces = numsigs
                             Exit For
@@ -141,11 +141,11 @@ Module AxisTickCalculator
                 If (b > 0) Then
 
                     If (b < 1.0#) Then
-                        Dim temp As Integer
+                        Dim exponent As Integer
                         ' For b below 1 the result is 10^(1 - floor(log10 b)). For example, b =
                         ' 0.05 gives 10^3, which scales it to 50.
-                        temp = CInt(Math.Floor(MathHelper.SafeLog10(b)))
-                        GetNiceMagnitude = 10 ^ (1 - temp)
+                        exponent = CInt(Math.Floor(MathHelper.SafeLog10(b)))
+                        GetNiceMagnitude = 10 ^ (1 - exponent)
                     Else
                         If (b = 1.0#) Then
                             GetNiceMagnitude = 100.0#
@@ -166,11 +166,11 @@ Module AxisTickCalculator
                                 Case Is < 10000000.0#
                                     GetNiceMagnitude = 0.00001#
                                 Case Else
-                                    Dim temp As Integer
+                                    Dim exponent As Integer
                                     ' Above 10^7 the same formula is used. For example, b = 2.5E7
                                     ' gives 10^-6, which scales it to 25.
-                                    temp = CInt(Math.Floor(MathHelper.SafeLog10(b)))
-                                    GetNiceMagnitude = 10 ^ (1 - temp)
+                                    exponent = CInt(Math.Floor(MathHelper.SafeLog10(b)))
+                                    GetNiceMagnitude = 10 ^ (1 - exponent)
                             End Select
 
                         End If
@@ -180,9 +180,9 @@ Module AxisTickCalculator
             Case 1
                 If (b > 0) Then
                     If (b < 1.0#) Then
-                        Dim temp As Integer
-                        temp = CInt(Math.Floor(MathHelper.SafeLog10(b)))
-                        GetNiceMagnitude = 10 ^ (1 - temp)
+                        Dim exponent As Integer
+                        exponent = CInt(Math.Floor(MathHelper.SafeLog10(b)))
+                        GetNiceMagnitude = 10 ^ (1 - exponent)
                     Else
                         If (b = 1.0#) Then
                             GetNiceMagnitude = 100.0#
@@ -203,9 +203,9 @@ Module AxisTickCalculator
                                 Case Is <= 10000000.0#
                                     GetNiceMagnitude = 0.00001#
                                 Case Else
-                                    Dim temp As Integer
-                                    temp = CInt(Math.Floor(MathHelper.SafeLog10(b)))
-                                    GetNiceMagnitude = 10 ^ (1 - temp)
+                                    Dim exponent As Integer
+                                    exponent = CInt(Math.Floor(MathHelper.SafeLog10(b)))
+                                    GetNiceMagnitude = 10 ^ (1 - exponent)
                             End Select
 
                         End If
@@ -504,7 +504,7 @@ Module AxisTickCalculator
     ''' end follows the data. Both ends are widened to include any reference lines. The result goes
     ''' into Minimum, Maximum, RefValue and RefLab, all 1-based.
     ''' </summary>
-    Public Sub ScaleLinearAxis(ByRef axis As AxisParmsType, ByVal temp As String)
+    Public Sub ScaleLinearAxis(ByRef axis As AxisParmsType, ByVal labelFormat As String)
         Dim RefNumbers As MetaRefNumbersType
         Dim i As Integer = 0
         RefNumbers.DecimalsIn = axis.Ref.DecimalsIn
@@ -596,14 +596,14 @@ Module AxisTickCalculator
         ' Only Scale 1 fills labels. For other scales, RefLab and RefValue stay sized but empty.
         Select Case axis.Scale
             Case 1
-                temp = Smoothing.BuildFormatString(axis.Ref.Decimals, 20, True)
+                labelFormat = Smoothing.BuildFormatString(axis.Ref.Decimals, 20, True)
                 For i = 1 To RefNumbers.NumTicks
                     ' Ticks outside the final Minimum and Maximum are dropped, and the arrays are
                     ' trimmed to the ticks kept.
                     If axis.Ref.Minimum <= RefNumbers.X(i) And RefNumbers.X(i) <= axis.Ref.Maximum Then
                         count = count + 1
                         axis.Ref.RefValue(count) = RefNumbers.X(i)
-                        axis.Ref.RefLab(count) = Format(axis.Ref.RefValue(count), temp)
+                        axis.Ref.RefLab(count) = Format(axis.Ref.RefValue(count), labelFormat)
                     End If
                 Next
                 axis.Ref.MajorCount = count
@@ -618,7 +618,7 @@ Module AxisTickCalculator
     ''' limits when no points are given. Both ends are set exactly, so rounding never moves the
     ''' outer ticks.
     ''' </summary>
-    Public Sub SpreadEvenTicks(ByRef axis As AxisParmsType, ByVal temp As String)
+    Public Sub SpreadEvenTicks(ByRef axis As AxisParmsType, ByVal labelFormat As String)
         Dim i As Integer = 0
         Dim MaxRef, MinRef, Swap As Double
         If Not (axis.Ref.MinRefPt = -1.7E+308) And Not (axis.Ref.MaxRefPt = -1.7E+308) Then
@@ -686,10 +686,10 @@ Module AxisTickCalculator
                 Else
                     axis.Ref.Decimals = axis.Ref.DecimalsIn - 1
                 End If
-                temp = Smoothing.BuildFormatString(axis.Ref.Decimals, 20, True)
+                labelFormat = Smoothing.BuildFormatString(axis.Ref.Decimals, 20, True)
                 For i = 1 To axis.Ref.MajorCount
                     axis.Ref.RefValue(i) = RefNumbers.X(i)
-                    axis.Ref.RefLab(i) = Format(RefNumbers.X(i), temp)
+                    axis.Ref.RefLab(i) = Format(RefNumbers.X(i), labelFormat)
                 Next
         End Select
     End Sub
@@ -698,7 +698,7 @@ Module AxisTickCalculator
     ''' MajorType 2 steps from MinRef by MajorUnit up to MaxRef. The reference points are corrected
     ''' the same way as in SpreadEvenTicks.
     ''' </summary>
-    Public Sub StepMajorUnits(ByRef axis As AxisParmsType, ByVal temp As String)
+    Public Sub StepMajorUnits(ByRef axis As AxisParmsType, ByVal labelFormat As String)
         Dim i As Integer = 0
         Dim MaxRef, MinRef, tick, MaxUnits, MinUnits, NumUnits, Range, Swap As Double
         If Not (axis.Ref.MinRefPt = -1.7E+308) And Not (axis.Ref.MaxRefPt = -1.7E+308) Then
@@ -831,12 +831,12 @@ Module AxisTickCalculator
                 Else
                     axis.Ref.Decimals = axis.Ref.DecimalsIn - 1
                 End If
-                temp = Smoothing.BuildFormatString(axis.Ref.Decimals, 20, True)
+                labelFormat = Smoothing.BuildFormatString(axis.Ref.Decimals, 20, True)
                 ReDim axis.Ref.RefLab(axis.Ref.MajorCount)
                 ReDim axis.Ref.RefValue(axis.Ref.MajorCount)
                 For i = 1 To axis.Ref.MajorCount
                     axis.Ref.RefValue(i) = RefNumbers.X(i)
-                    axis.Ref.RefLab(i) = Format(RefNumbers.X(i), temp)
+                    axis.Ref.RefLab(i) = Format(RefNumbers.X(i), labelFormat)
                 Next
         End Select
     End Sub
@@ -1005,7 +1005,7 @@ Module AxisTickCalculator
     ''' MajorType 3 uses the user-supplied major ticks in XMajor. Automatic ends come from
     ''' DataMinNice and DataMaxNice. Ticks outside the fixed limits are dropped.
     ''' </summary>
-    Public Sub LabelDataRange(ByRef axis As AxisParmsType, ByVal temp As String)
+    Public Sub LabelDataRange(ByRef axis As AxisParmsType, ByVal labelFormat As String)
         Dim i As Integer = 0
         If axis.Ref.MinPlot = -1.7E+308 Then
             If axis.Ref.MaxPlot = -1.7E+308 Then
@@ -1060,10 +1060,10 @@ Module AxisTickCalculator
             Else
                 axis.Ref.Decimals = axis.Ref.DecimalsIn - 1
             End If
-            temp = Smoothing.BuildFormatString(axis.Ref.Decimals, 20, True)
+            labelFormat = Smoothing.BuildFormatString(axis.Ref.Decimals, 20, True)
             axis.Ref.NumRefs = axis.Ref.MajorCount
             For i = 1 To axis.Ref.MajorCount
-                axis.Ref.RefLab(i) = Format(axis.Ref.RefValue(i), temp)
+                axis.Ref.RefLab(i) = Format(axis.Ref.RefValue(i), labelFormat)
             Next
             ' An automatic end is widened to the outermost kept tick. RefValue(1) and
             ' RefValue(count) are the outer ticks only when XMajor is in ascending order.
@@ -1225,31 +1225,31 @@ Module AxisTickCalculator
     ''' Computes ticks, labels, minor ticks and the largest label size for one axis. Scale 1 is
     ''' linear and Scale 2 is logarithmic. Ticks are rebuilt only when Ref.Type is 0.
     ''' </summary>
-    Public Sub LayoutAxis(ByRef axis As AxisParmsType, ByVal temp As String, ByRef gr As Graphics)
+    Public Sub LayoutAxis(ByRef axis As AxisParmsType, ByVal labelFormat As String, ByRef gr As Graphics)
 
         Dim i, PointsSaved As Integer
         Dim wid, Hgth As Single
         Dim wid1, Hgth1 As Single
         Dim tickvalue As Integer
-        Dim temp1 As String
+        Dim labelText As String
         Dim bb As Double
 
         Select Case axis.Scale
             Case 1
                 If axis.Ref.Type = 0 Then
 
-                    temp = Smoothing.BuildFormatFromValue(axis.Ref.Maximum - axis.Ref.Minimum, axis.Ref.DecimalsIn, -1)
+                    labelFormat = Smoothing.BuildFormatFromValue(axis.Ref.Maximum - axis.Ref.Minimum, axis.Ref.DecimalsIn, -1)
                     ' Major tick modes: 0 is automatic, 1 is an even count, 2 is a fixed unit, and
                     ' 3 is a user list.
                     Select Case axis.Ref.MajorType
                         Case 0
-                            ScaleLinearAxis(axis, temp)
+                            ScaleLinearAxis(axis, labelFormat)
                         Case 1
-                            SpreadEvenTicks(axis, temp)
+                            SpreadEvenTicks(axis, labelFormat)
                         Case 2
-                            StepMajorUnits(axis, temp)
+                            StepMajorUnits(axis, labelFormat)
                         Case 3
-                            LabelDataRange(axis, temp)
+                            LabelDataRange(axis, labelFormat)
                     End Select
                     Select Case axis.Ref.MinorType
                         Case 0
@@ -1313,9 +1313,9 @@ Module AxisTickCalculator
                             ' gives "100". Exponents of 300 and above use a fixed resource label
                             ' instead.
                             If (tickvalue < 300) Then
-                                temp1 = Trim(Str(bb ^ tickvalue))
+                                labelText = Trim(Str(bb ^ tickvalue))
                             Else
-                                temp1 = StringTable.GetResourceString(260279)
+                                labelText = StringTable.GetResourceString(260279)
                             End If
                         Else
                             ' The exponent is measured at half the font size because it is drawn
@@ -1328,10 +1328,10 @@ Module AxisTickCalculator
                             If wid1 < wid Then
                                 wid1 = wid
                             End If
-                            temp1 = bb.ToString + StringTable.GetResourceString(260294) + tickvalue.ToString
+                            labelText = bb.ToString + StringTable.GetResourceString(260294) + tickvalue.ToString
 
                         End If
-                        axis.Ref.RefLab(i) = temp1
+                        axis.Ref.RefLab(i) = labelText
                     Next i
                 End If
                 axis.Ref.LabHeight = 0
@@ -1365,7 +1365,7 @@ Module AxisTickCalculator
     ''' </summary>
     Public Sub BuildAxisLabels(ByRef axis As AxisParmsType, ByRef Subs As AXSubsType)
 
-        Dim temp1, temp2 As String
+        Dim labelFormat, labelText As String
         Dim i, intvalue As Integer
         Dim value As Double
         If (axis.Ref.Type = 1) Then
@@ -1376,9 +1376,9 @@ Module AxisTickCalculator
             labeltic = axis.Ref.MajorCount - 1
             axis.Ref.Label.Text = ""
             If (Len(Subs.Fmt) > 0) Then
-                temp1 = Subs.Fmt
+                labelFormat = Subs.Fmt
             Else
-                temp1 = Smoothing.BuildFormatString(axis.Ref.DecimalsIn, axis.Ref.Characters, True)
+                labelFormat = Smoothing.BuildFormatString(axis.Ref.DecimalsIn, axis.Ref.Characters, True)
             End If
             axis.Ref.NumRefs = labeltic + 1
             ReDim axis.Ref.RefLab(axis.Ref.NumRefs)
@@ -1396,7 +1396,7 @@ Module AxisTickCalculator
                     If Globals.LogScaled <> 0 Then
                         value = Math.Abs(value)
                     End If
-                    temp2 = Format(value, temp1)
+                    labelText = Format(value, labelFormat)
                 Else ' log format
                     If (i = labeltic) Then
                         intvalue = CInt(axis.Ref.Maximum)
@@ -1405,23 +1405,23 @@ Module AxisTickCalculator
                     End If
                     If (axis.LogFormat = 0) Then
                         If (intvalue < 300) Then
-                            temp2 = Trim(Str(10 ^ intvalue))
+                            labelText = Trim(Str(10 ^ intvalue))
                         Else
-                            temp2 = StringTable.GetResourceString(260279)
+                            labelText = StringTable.GetResourceString(260279)
                         End If
                     Else
-                        temp2 = StringTable.GetResourceString(2681) + Trim(Str(intvalue))
+                        labelText = StringTable.GetResourceString(2681) + Trim(Str(intvalue))
                     End If
 
                 End If
-                axis.Ref.Label.Text = temp2
+                axis.Ref.Label.Text = labelText
                 ' Labels are stored 1-based, so the value for step i goes to RefLab(i + 1).
                 ' RefValue is sized here but not filled.
-                axis.Ref.RefLab(i + 1) = temp2
+                axis.Ref.RefLab(i + 1) = labelText
 
             Next i
-            temp2 = ""
-            temp1 = ""
+            labelText = ""
+            labelFormat = ""
 
         End If
 
