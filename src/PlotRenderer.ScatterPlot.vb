@@ -23,7 +23,7 @@ Partial Module PlotRenderer
         Dim NumPts As Integer
         Dim XSort() As Integer
         Dim XM, YM, Y1, XO, YO As Double
-        Dim Temp As String
+        Dim labelFormat As String
         Dim CW1, CW2, CW3, CW4 As Boolean
         Dim xsc, ysc As Integer
         Dim D1 As Double
@@ -206,12 +206,12 @@ Partial Module PlotRenderer
                 SPL.Meta.YMax = SPL.AxisLeft.Ref.Maximum
                 SPL.Meta.YMin = SPL.AxisLeft.Ref.Minimum
 
-                ' Every axis layout is handed the same empty Temp.
-                Temp = ""
-                Call AxisTickCalculator.LayoutAxis(SPL.AxisLeft, Temp, G)
-                Call AxisTickCalculator.LayoutAxis(SPL.AxisRight, Temp, G)
-                Call AxisTickCalculator.LayoutAxis(SPL.AxisBottom, Temp, G)
-                Call AxisTickCalculator.LayoutAxis(SPL.AxisTop, Temp, G)       'set up tick labels
+                ' Every axis layout is handed the same empty labelFormat.
+                labelFormat = ""
+                Call AxisTickCalculator.LayoutAxis(SPL.AxisLeft, labelFormat, G)
+                Call AxisTickCalculator.LayoutAxis(SPL.AxisRight, labelFormat, G)
+                Call AxisTickCalculator.LayoutAxis(SPL.AxisBottom, labelFormat, G)
+                Call AxisTickCalculator.LayoutAxis(SPL.AxisTop, labelFormat, G)       'set up tick labels
 
                 'Set up arrows associated with 'expand' option
                 Call BuildExtraLines(SPL.NumExtraLines, SPL.ExtraLines, SPL.ExtraLineAddEnds,
