@@ -91,7 +91,7 @@ Partial Module AltHypothesisPowerFormulas
         'use these input values, unless working iteratively
         results(1, detail.J) = detail.N1
         results(2, detail.J) = detail.N2
-        Dim size1, size2, temp As Double
+        Dim size1, size2 As Double
         Select Case detail.UseR
         Case SampleSizeInput.EnterBoth
             size1 = MathHelper.AbsValue(detail.N1)
@@ -104,14 +104,12 @@ Partial Module AltHypothesisPowerFormulas
             If size1 < 1 Then size1 = 1
 
             ' Example: N1=50 and a multiplier N2=1.5 give size2=75.
-            temp = size1 * detail.N2
-            size2 = Math.Abs(MathHelper.AbsValue(temp))
+            size2 = Math.Abs(MathHelper.AbsValue(size1 * detail.N2))
             'USE2: N1 is the total and N2 the percent of it in group 1
         Case SampleSizeInput.PercentOfTotal
             ' N1 is the total here and N2 a percent. Example: N1=100, N2=30 gives size1=30 and
             ' size2=70.
-            temp = MathHelper.AbsValue(detail.N1) * detail.N2 / 100.0R
-            size1 = Math.Abs(MathHelper.AbsValue(temp))
+            size1 = Math.Abs(MathHelper.AbsValue(MathHelper.AbsValue(detail.N1) * detail.N2 / 100.0R))
             If size1 < 1 Then size1 = 1
             size2 = Math.Abs(detail.N1 - size1)
         End Select
