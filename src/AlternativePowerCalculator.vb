@@ -16,7 +16,6 @@ Partial Module AlternativePowerCalculator
     Private Sub StartIteration(ByRef detail As BADetailType, ByRef results(,) As Double)
         Dim size1 As Double
         Dim size2 As Double
-        Dim temp As Double
 
         detail.Finish = 0
         detail.iter = 0
@@ -36,13 +35,11 @@ Partial Module AlternativePowerCalculator
             Case 1 '' Use R to determine n2
                 size1 = MathHelper.AbsValue(detail.N1)
                 If size1 < 1 Then size1 = 1
-                temp = size1 * detail.N2
-                size2 = Math.Abs(MathHelper.AbsValue(temp))
+                size2 = Math.Abs(MathHelper.AbsValue(size1 * detail.N2))
             ' Here N1 is a total and N2 a percentage of it: N1 = 200 and N2 = 40 give groups of 80
             ' and 120.
             Case 2 '' Use Attrition to determine n2
-                temp = MathHelper.AbsValue(detail.N1) * detail.N2 / 100
-                size1 = Math.Abs(MathHelper.AbsValue(temp))
+                size1 = Math.Abs(MathHelper.AbsValue(MathHelper.AbsValue(detail.N1) * detail.N2 / 100))
                 If size1 < 1 Then size1 = 1
                 size2 = Math.Abs(detail.N1 - size1)
         End Select
