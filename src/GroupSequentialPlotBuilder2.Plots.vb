@@ -121,9 +121,9 @@ Partial Module GroupSequentialPlotBuilder2
             Next i
 
 
-            Dim ss2 As Double
-            ss2 = 0
-            Dim s1, s2 As Double
+            Dim crossSum As Double
+            crossSum = 0
+            Dim deviation1, deviation2 As Double
             ' The guard keeps the divisions by N from running on an empty design.
             If .NumRows > 0 Then
                 .M1.Mean = .M1.Mean / .M1.N
@@ -132,9 +132,9 @@ Partial Module GroupSequentialPlotBuilder2
 
 
                 For i = 1 To .NumRows
-                    s1 = Xs1(i) - .M1.Mean
-                    s2 = Xs2(i) - .M2.Mean
-                    ss2 = ss2 + s1 * s2
+                    deviation1 = Xs1(i) - .M1.Mean
+                    deviation2 = Xs2(i) - .M2.Mean
+                    crossSum = crossSum + deviation1 * deviation2
                 Next i
             End If
 
@@ -175,13 +175,13 @@ Partial Module GroupSequentialPlotBuilder2
             If .M1.N <= 0 Then
                 Exit Sub
             End If
-            Dim temp1(), temp2(), temp3() As Double
+            Dim residuals1(), residuals2(), residualsDiff() As Double
             Dim Moments1(), Moments2(), MomentsDiff() As Double
 
 
-            Call DesignModel.ComputeMeanStatistics(.M1.N, XX1, .M1.Mean, M1Stats.Count, Moments1, temp1, panel)
-            Call DesignModel.ComputeMeanStatistics(.M2.N, XX2, .M2.Mean, M2Stats.Count, Moments2, temp2, panel)
-            Call DesignModel.ComputeMeanStatistics(.Diff.N, DD1, .Diff.Mean, DiffStats.Count, MomentsDiff, temp3, panel)
+            Call DesignModel.ComputeMeanStatistics(.M1.N, XX1, .M1.Mean, M1Stats.Count, Moments1, residuals1, panel)
+            Call DesignModel.ComputeMeanStatistics(.M2.N, XX2, .M2.Mean, M2Stats.Count, Moments2, residuals2, panel)
+            Call DesignModel.ComputeMeanStatistics(.Diff.N, DD1, .Diff.Mean, DiffStats.Count, MomentsDiff, residualsDiff, panel)
 
             ' Element 2 of the moments array is used as the sum of squared deviations about the
             ' mean.
@@ -193,7 +193,7 @@ Partial Module GroupSequentialPlotBuilder2
                 ' Pearson correlation from centred cross-products and sums of squares. It is only
                 ' set when both sums of squares are positive; otherwise Corr keeps the NullValue
                 ' set above.
-                .Corr = ss2 / Math.Sqrt(Moments1(2)) / Math.Sqrt(Moments2(2))
+                .Corr = crossSum / Math.Sqrt(Moments1(2)) / Math.Sqrt(Moments2(2))
             End If
             DesignModel.FinalizeMeasurement(.M1)
             DesignModel.FinalizeMeasurement(.M2)
@@ -201,7 +201,7 @@ Partial Module GroupSequentialPlotBuilder2
 
             ' Limits of agreement are derived from the difference moments, so this must follow
             ' ComputeMeanStatistics for the differences.
-            Call Global.ArrayHelpers.ComputeLimitsOfAgreement(.Diff.N, MomentsDiff, temp3, DiffStats)
+            Call Global.ArrayHelpers.ComputeLimitsOfAgreement(.Diff.N, MomentsDiff, residualsDiff, DiffStats)
 
 
             Dim ProbType As ReportTypes.PanelCell
