@@ -2,16 +2,16 @@ Imports System.Math
 Partial Module ClusterPowerUnequalBounds
 
     ''' <summary>
-    ''' OutTempl gets one label per entry of Col, so every Col value must be a valid index into
-    ''' Temp.
+    ''' mapped gets one label per entry of indices, so every entry must be a valid index into
+    ''' labels.
     ''' </summary>
-    Private Sub MapLabels(ByVal Col() As Integer, ByVal Temp() As String, ByRef OutTempl() As String)
+    Private Sub MapLabels(ByVal indices() As Integer, ByVal labels() As String, ByRef mapped() As String)
         Dim ColCount As Integer
-        ColCount = Col.Count - 1
-        ReDim OutTempl(ColCount)
+        ColCount = indices.Count - 1
+        ReDim mapped(ColCount)
         Dim i As Integer
         For i = 0 To ColCount
-            OutTempl(i) = Temp(Col(i))
+            mapped(i) = labels(indices(i))
         Next
     End Sub
     Private Sub ComputeResults(ByRef k1 As Integer, ByRef k2 As Integer, ByRef jj As Integer,
@@ -282,27 +282,27 @@ Partial Module ClusterPowerUnequalBounds
         Dim V As String = UCase(Trim(CStr(PanelObj.Values2(0))))
         ' Only the first variable found in the range is read.
         PanelRangeParser.ExpandCellIndices(jj, V, nVars, Cols, Panel.Spreadsheet)
-        Dim Temp(10) As String
+        Dim messages(10) As String
         Select Case jpower
             Case 0
-                Temp(1) = StringTable.GetResourceString(256298)
-                Temp(2) = StringTable.GetResourceString(256428)
-                Temp(3) = StringTable.GetResourceString(256558)
+                messages(1) = StringTable.GetResourceString(256298)
+                messages(2) = StringTable.GetResourceString(256428)
+                messages(3) = StringTable.GetResourceString(256558)
             Case 1
-                Temp(1) = StringTable.GetResourceString(256653)
-                Temp(2) = StringTable.GetResourceString(256791)
-                Temp(3) = StringTable.GetResourceString(256929)
+                messages(1) = StringTable.GetResourceString(256653)
+                messages(2) = StringTable.GetResourceString(256791)
+                messages(3) = StringTable.GetResourceString(256929)
         End Select
-        ' Temp(1) reports no variable, Temp(2) an empty column and Temp(3) a missing value; each
+        ' messages(1) reports no variable, (2) an empty column and (3) a missing value; each
         ' one stops loading.
         If nVars < 1 Then
-            SSS.Description = Temp(1)
+            SSS.Description = messages(1)
             Exit Sub
         End If
         Cell.VarNo = Cols(1)
         Col = FormatSettings.FindLastNonEmptyRow(Panel.Spreadsheet, Cell.VarNo)
         If Col < 1 Then
-            SSS.Description = Temp(2)
+            SSS.Description = messages(2)
             Exit Sub
         End If
         SSS.SetCount = Col
@@ -317,13 +317,13 @@ Partial Module ClusterPowerUnequalBounds
                 Case 0
                     ' A missing cell stops loading, leaving the values read so far in ValueArray.
                     If numDA = -1.7E+308 Then
-                        SSS.Description = Temp(3)
+                        SSS.Description = messages(3)
                         Exit Sub
                     End If
                     SSS.ValueArray(row) = numDA
                 Case 1
                     If numDA = -1.7E+308 Then
-                        SSS.Description = Temp(3)
+                        SSS.Description = messages(3)
                         Exit Sub
                     Else
                         SSS.ValueArray(row) = numDA
