@@ -1,16 +1,16 @@
 Partial Module AlternateTableData
 	
 	
-	Private Sub MapLabels(ByVal OldList() As Integer, ByVal Newlist() As String, ByRef OutList() As String)
+	Private Sub MapLabels(ByVal indices() As Integer, ByVal labels() As String, ByRef mapped() As String)
 		Dim I, L As Integer
 		
 		
-		L = OldList.Count() - 1
-		ReDim OutList(L)
+		L = indices.Count() - 1
+		ReDim mapped(L)
 		For I = 0 To L
-			' Every OldList entry must be a valid index into Newlist. OutList gets the same length
-			' as OldList.
-			OutList(I) = Newlist(OldList(I))
+			' Every indices entry must be a valid index into labels. mapped gets the same length
+			' as indices.
+			mapped(I) = labels(indices(I))
 		Next 
 		
 	End Sub
