@@ -17,7 +17,7 @@ Partial Module BoundaryReport8
         Dim BoundSource As Integer
         Dim PassTitle As PanelObjects.PassChartTitlesType
         Dim Res1, Res3 As Double
-        Dim Text1, Text7, Text4, Text10, Text2, Text5, Text8, Text11, Text6, Text9, Text3 As String
+        Dim nFormat, zFormat, meanFormat, timeFormat, alphaFormat, sdFormat, powerFormat, dfFormat, deltaFormat, infoFormat, betaFormat As String
         Dim Res2, Res4 As Double
         Dim LookCount, SearchDone As Integer
         Dim ErrorMsg As String
@@ -435,7 +435,7 @@ Partial Module BoundaryReport8
                                             Select Case Setup.SolveFor
                                                 Case 6
                                                     LoadStageValues(LookCount, LookIndex, Row, TimeA, TimeB, M1, M2, M3, M4, M5, M6, SigmaA, N1, N2, VariableArray, TargetPower, Setup)
-                                                    ComputeGroupSequentialDesign(0, TargetPower, SearchDone, Row, M1, M2, M3, M4, M5, M6, N1, N2, Res1, Res2, Res3, Res4, Power, Res5, Res6, CellOut, Res7, Looks, LookInt1, LookInt2, LookInt3, LookInt4, CountA, Seed, UseSeed, IntList1, IntList2, ErrorMsg, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, Obj, RowValues, SectionCount, NumRows, SectionList, BoundSource, RatioTitleId, Text1, Text2, Text3, Text4, Text5, Text6, Text7, Text8, Text9, Text10, Text11, Res8, Res9, JTitle, SubjectList, DesignRow, MeanInfo, RulerList, Frm, Doc)
+                                                    ComputeGroupSequentialDesign(0, TargetPower, SearchDone, Row, M1, M2, M3, M4, M5, M6, N1, N2, Res1, Res2, Res3, Res4, Power, Res5, Res6, CellOut, Res7, Looks, LookInt1, LookInt2, LookInt3, LookInt4, CountA, Seed, UseSeed, IntList1, IntList2, ErrorMsg, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, Obj, RowValues, SectionCount, NumRows, SectionList, BoundSource, RatioTitleId, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, dfFormat, Res8, Res9, JTitle, SubjectList, DesignRow, MeanInfo, RulerList, Frm, Doc)
                                                     If ErrorMsg > "" Then GoTo ErrorPoint
                                                     ' Only the power-solving case sets LastBeta. The
                                                     ' sample-size cases pass their final beta through
@@ -457,7 +457,7 @@ Partial Module BoundaryReport8
                                                         ' power was computed last.
                                                         VariableArray(7, Row) = N1
                                                         LoadStageValues(LookCount, LookIndex, Row, TimeA, TimeB, M1, M2, M3, M4, M5, M6, SigmaA, N1, N2, VariableArray, TargetPower, Setup)
-                                                        ComputeGroupSequentialDesign(1, TargetPower, SearchDone, Row, M1, M2, M3, M4, M5, M6, N1, N2, Res1, Res2, Res3, Res4, Power, Res5, Res6, CellOut, Res7, Looks, LookInt1, LookInt2, LookInt3, LookInt4, CountA, Seed, UseSeed, IntList1, IntList2, ErrorMsg, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, Obj, RowValues, SectionCount, NumRows, SectionList, BoundSource, RatioTitleId, Text1, Text2, Text3, Text4, Text5, Text6, Text7, Text8, Text9, Text10, Text11, Res8, Res9, JTitle, SubjectList, DesignRow, MeanInfo, RulerList, Frm, Doc)
+                                                        ComputeGroupSequentialDesign(1, TargetPower, SearchDone, Row, M1, M2, M3, M4, M5, M6, N1, N2, Res1, Res2, Res3, Res4, Power, Res5, Res6, CellOut, Res7, Looks, LookInt1, LookInt2, LookInt3, LookInt4, CountA, Seed, UseSeed, IntList1, IntList2, ErrorMsg, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, Obj, RowValues, SectionCount, NumRows, SectionList, BoundSource, RatioTitleId, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, dfFormat, Res8, Res9, JTitle, SubjectList, DesignRow, MeanInfo, RulerList, Frm, Doc)
                                                         If ErrorMsg > "" Then GoTo ErrorPoint
                                                         ' This is the doubling phase. Each trial that falls
                                                         ' short doubles N1 from 64, giving 64, 128, 256 and
@@ -510,7 +510,7 @@ Partial Module BoundaryReport8
                                                             End If
                                                             VariableArray(7, Row) = N1
                                                             LoadStageValues(LookCount, LookIndex, Row, TimeA, TimeB, M1, M2, M3, M4, M5, M6, SigmaA, N1, N2, VariableArray, TargetPower, Setup)
-                                                            ComputeGroupSequentialDesign(1, TargetPower, SearchDone, Row, M1, M2, M3, M4, M5, M6, N1, N2, Res1, Res2, Res3, Res4, Power, Res5, Res6, CellOut, Res7, Looks, LookInt1, LookInt2, LookInt3, LookInt4, CountA, Seed, UseSeed, IntList1, IntList2, ErrorMsg, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, Obj, RowValues, SectionCount, NumRows, SectionList, BoundSource, RatioTitleId, Text1, Text2, Text3, Text4, Text5, Text6, Text7, Text8, Text9, Text10, Text11, Res8, Res9, JTitle, SubjectList, DesignRow, MeanInfo, RulerList, Frm, Doc)
+                                                            ComputeGroupSequentialDesign(1, TargetPower, SearchDone, Row, M1, M2, M3, M4, M5, M6, N1, N2, Res1, Res2, Res3, Res4, Power, Res5, Res6, CellOut, Res7, Looks, LookInt1, LookInt2, LookInt3, LookInt4, CountA, Seed, UseSeed, IntList1, IntList2, ErrorMsg, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, Obj, RowValues, SectionCount, NumRows, SectionList, BoundSource, RatioTitleId, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, dfFormat, Res8, Res9, JTitle, SubjectList, DesignRow, MeanInfo, RulerList, Frm, Doc)
                                                             If ErrorMsg > "" Then GoTo ErrorPoint
                                                             StepSize = CInt(StepSize / 2)
                                                             If Power > TargetPower Then
@@ -535,7 +535,7 @@ Partial Module BoundaryReport8
                                                                 N1 = N1 + 1
                                                                 VariableArray(7, Row) = N1
                                                                 LoadStageValues(LookCount, LookIndex, Row, TimeA, TimeB, M1, M2, M3, M4, M5, M6, SigmaA, N1, N2, VariableArray, TargetPower, Setup)
-                                                                ComputeGroupSequentialDesign(1, TargetPower, SearchDone, Row, M1, M2, M3, M4, M5, M6, N1, N2, Res1, Res2, Res3, Res4, Power, Res5, Res6, CellOut, Res7, Looks, LookInt1, LookInt2, LookInt3, LookInt4, CountA, Seed, UseSeed, IntList1, IntList2, ErrorMsg, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, Obj, RowValues, SectionCount, NumRows, SectionList, BoundSource, RatioTitleId, Text1, Text2, Text3, Text4, Text5, Text6, Text7, Text8, Text9, Text10, Text11, Res8, Res9, JTitle, SubjectList, DesignRow, MeanInfo, RulerList, Frm, Doc)
+                                                                ComputeGroupSequentialDesign(1, TargetPower, SearchDone, Row, M1, M2, M3, M4, M5, M6, N1, N2, Res1, Res2, Res3, Res4, Power, Res5, Res6, CellOut, Res7, Looks, LookInt1, LookInt2, LookInt3, LookInt4, CountA, Seed, UseSeed, IntList1, IntList2, ErrorMsg, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, Obj, RowValues, SectionCount, NumRows, SectionList, BoundSource, RatioTitleId, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, dfFormat, Res8, Res9, JTitle, SubjectList, DesignRow, MeanInfo, RulerList, Frm, Doc)
                                                                 If ErrorMsg > "" Then GoTo ErrorPoint
                                                             Loop Until Power > TargetPower
                                                         End If
@@ -553,7 +553,7 @@ Partial Module BoundaryReport8
                                                         Iteration = Iteration + 1
                                                         VariableArray(8, Row) = N2
                                                         LoadStageValues(LookCount, LookIndex, Row, TimeA, TimeB, M1, M2, M3, M4, M5, M6, SigmaA, N1, N2, VariableArray, TargetPower, Setup)
-                                                        ComputeGroupSequentialDesign(1, TargetPower, SearchDone, Row, M1, M2, M3, M4, M5, M6, N1, N2, Res1, Res2, Res3, Res4, Power, Res5, Res6, CellOut, Res7, Looks, LookInt1, LookInt2, LookInt3, LookInt4, CountA, Seed, UseSeed, IntList1, IntList2, ErrorMsg, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, Obj, RowValues, SectionCount, NumRows, SectionList, BoundSource, RatioTitleId, Text1, Text2, Text3, Text4, Text5, Text6, Text7, Text8, Text9, Text10, Text11, Res8, Res9, JTitle, SubjectList, DesignRow, MeanInfo, RulerList, Frm, Doc)
+                                                        ComputeGroupSequentialDesign(1, TargetPower, SearchDone, Row, M1, M2, M3, M4, M5, M6, N1, N2, Res1, Res2, Res3, Res4, Power, Res5, Res6, CellOut, Res7, Looks, LookInt1, LookInt2, LookInt3, LookInt4, CountA, Seed, UseSeed, IntList1, IntList2, ErrorMsg, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, Obj, RowValues, SectionCount, NumRows, SectionList, BoundSource, RatioTitleId, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, dfFormat, Res8, Res9, JTitle, SubjectList, DesignRow, MeanInfo, RulerList, Frm, Doc)
                                                         If ErrorMsg > "" Then GoTo ErrorPoint
                                                         If Power < TargetPower Then
                                                             If N2 > MaxN Then FirstDBig = 2
@@ -576,7 +576,7 @@ Partial Module BoundaryReport8
                                                             End If
                                                             VariableArray(8, Row) = N2
                                                             LoadStageValues(LookCount, LookIndex, Row, TimeA, TimeB, M1, M2, M3, M4, M5, M6, SigmaA, N1, N2, VariableArray, TargetPower, Setup)
-                                                            ComputeGroupSequentialDesign(1, TargetPower, SearchDone, Row, M1, M2, M3, M4, M5, M6, N1, N2, Res1, Res2, Res3, Res4, Power, Res5, Res6, CellOut, Res7, Looks, LookInt1, LookInt2, LookInt3, LookInt4, CountA, Seed, UseSeed, IntList1, IntList2, ErrorMsg, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, Obj, RowValues, SectionCount, NumRows, SectionList, BoundSource, RatioTitleId, Text1, Text2, Text3, Text4, Text5, Text6, Text7, Text8, Text9, Text10, Text11, Res8, Res9, JTitle, SubjectList, DesignRow, MeanInfo, RulerList, Frm, Doc)
+                                                            ComputeGroupSequentialDesign(1, TargetPower, SearchDone, Row, M1, M2, M3, M4, M5, M6, N1, N2, Res1, Res2, Res3, Res4, Power, Res5, Res6, CellOut, Res7, Looks, LookInt1, LookInt2, LookInt3, LookInt4, CountA, Seed, UseSeed, IntList1, IntList2, ErrorMsg, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, Obj, RowValues, SectionCount, NumRows, SectionList, BoundSource, RatioTitleId, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, dfFormat, Res8, Res9, JTitle, SubjectList, DesignRow, MeanInfo, RulerList, Frm, Doc)
                                                             If ErrorMsg > "" Then GoTo ErrorPoint
                                                             StepSize = CInt(StepSize / 2)
                                                             If Power > TargetPower Then
@@ -595,7 +595,7 @@ Partial Module BoundaryReport8
                                                                 N2 = N2 + 1
                                                                 VariableArray(8, Row) = N2
                                                                 LoadStageValues(LookCount, LookIndex, Row, TimeA, TimeB, M1, M2, M3, M4, M5, M6, SigmaA, N1, N2, VariableArray, TargetPower, Setup)
-                                                                ComputeGroupSequentialDesign(1, TargetPower, SearchDone, Row, M1, M2, M3, M4, M5, M6, N1, N2, Res1, Res2, Res3, Res4, Power, Res5, Res6, CellOut, Res7, Looks, LookInt1, LookInt2, LookInt3, LookInt4, CountA, Seed, UseSeed, IntList1, IntList2, ErrorMsg, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, Obj, RowValues, SectionCount, NumRows, SectionList, BoundSource, RatioTitleId, Text1, Text2, Text3, Text4, Text5, Text6, Text7, Text8, Text9, Text10, Text11, Res8, Res9, JTitle, SubjectList, DesignRow, MeanInfo, RulerList, Frm, Doc)
+                                                                ComputeGroupSequentialDesign(1, TargetPower, SearchDone, Row, M1, M2, M3, M4, M5, M6, N1, N2, Res1, Res2, Res3, Res4, Power, Res5, Res6, CellOut, Res7, Looks, LookInt1, LookInt2, LookInt3, LookInt4, CountA, Seed, UseSeed, IntList1, IntList2, ErrorMsg, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, Obj, RowValues, SectionCount, NumRows, SectionList, BoundSource, RatioTitleId, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, dfFormat, Res8, Res9, JTitle, SubjectList, DesignRow, MeanInfo, RulerList, Frm, Doc)
                                                                 If ErrorMsg > "" Then GoTo ErrorPoint
                                                             Loop Until Power > TargetPower
                                                         End If
