@@ -1,12 +1,12 @@
 Partial Module ClusterPowerSimple
-    Private Sub PermuteLabels(ByVal a() As Integer, ByVal b() As String, ByRef d() As String)
+    Private Sub PermuteLabels(ByVal indices() As Integer, ByVal labels() As String, ByRef mapped() As String)
         Dim i As Integer
         Dim f As Integer
-        ' d gets the same length as a, and every entry of a must be a valid index into b.
-        f = System.Linq.Enumerable.Count(a) - 1
-        ReDim d(f)
+        ' mapped gets the same length as indices, and every index must be valid in labels.
+        f = System.Linq.Enumerable.Count(indices) - 1
+        ReDim mapped(f)
         For i = 0 To f
-            d(i) = b(a(i))
+            mapped(i) = labels(indices(i))
         Next i
     End Sub
     Private Sub ComputeResults(ByRef a As Integer, ByRef b As Integer, ByRef d As Integer, ByRef e As Double, ByRef f As Double, ByRef g As WinRatioTypes.P2Type, ByRef h(,) As Double)
@@ -307,7 +307,7 @@ Partial Module ClusterPowerSimple
         End Select
         a.PowerTrial = Z1MinusBeta
     End Sub
-    Private Sub LoadPanelValues(ByVal a As Integer, ByRef b As DesignCalculations.DeltaXInfo, ByRef d As PanelObjects.PanelObjType, ByRef e As Pass2023.PanelFrm)
+    Private Sub LoadPanelValues(ByVal valueMode As Integer, ByRef deltaInfo As DesignCalculations.DeltaXInfo, ByRef panelObj As PanelObjects.PanelObjType, ByRef panel As Pass2023.PanelFrm)
         '****************************************************************************
         'Name:  Sub LoadPanelValues
 
@@ -325,12 +325,12 @@ Partial Module ClusterPowerSimple
 
 
         ' Only the first column from the parsed spec (ColArray(1)) is read below.
-        Call PanelRangeParser.ExpandCellIndices(1, UCase(Trim(d.Values2(0))), ColCount, ColArray, e.Spd)
+        Call PanelRangeParser.ExpandCellIndices(1, UCase(Trim(panelObj.Values2(0))), ColCount, ColArray, panel.Spd)
 
         'Set up Error Messages
         ReDim MsgSel(10)
-        ' Only messages 1–3 are filled, and only for a = 0 or 1. Any other a leaves them empty.
-        Select Case a
+        ' Only messages 1–3 are filled, and only for valueMode 0 or 1. Any other leaves them empty.
+        Select Case valueMode
             Case 0
                 MsgSel(1) = StringTable.GetResourceString(256298)
                 MsgSel(2) = StringTable.GetResourceString(256428)
@@ -342,24 +342,24 @@ Partial Module ClusterPowerSimple
         End Select
 
         If ColCount < 1 Then
-            b.Description = MsgSel(1)
+            deltaInfo.Description = MsgSel(1)
             Exit Sub
         End If
         Dim v As New ConfigValues.ValueType
         v.VarNo = ColArray(1)
-        Col = FormatSettings.FindLastNonEmptyRow(e.Spd, v.VarNo)
+        Col = FormatSettings.FindLastNonEmptyRow(panel.Spd, v.VarNo)
         If Col < 1 Then
-            b.Description = MsgSel(2)
+            deltaInfo.Description = MsgSel(2)
             Exit Sub
         End If
 
         ' ValueArray is used from index 1 to Col, and element 0 stays unused.
-        b.SetCount = Col
+        deltaInfo.SetCount = Col
         'Redim array for the data
-        ReDim b.ValueArray(b.SetCount)
+        ReDim deltaInfo.ValueArray(deltaInfo.SetCount)
 
         'Get the title and the data from the spreadsheet
-        b.Label = e.Spd.VariableInfo.VarNames(ColArray(1))
+        deltaInfo.Label = panel.Spd.VariableInfo.VarNames(ColArray(1))
 
         Dim Sum As Double = 0
         Dim i As Integer
@@ -367,59 +367,59 @@ Partial Module ClusterPowerSimple
         'LOOP THROUGH CASES 
         For i = 1 To Col
             v.Row = i
-            myData = CDbl(FormatSettings.ReadVariableValue(v, e.Spd))
+            myData = CDbl(FormatSettings.ReadVariableValue(v, panel.Spd))
 
-            Select Case a
+            Select Case valueMode
                 Case 0   ' Each value must be present
                     ' A missing cell stops the load with an error. Values read before it stay in
                     ' ValueArray.
                     If myData = -1.7E+308 Then
-                        b.Description = MsgSel(3)
+                        deltaInfo.Description = MsgSel(3)
                         Exit Sub
                     End If
-                    'Put value into B's array
-                    b.ValueArray(i) = myData
+                    'Put value into deltaInfo's array
+                    deltaInfo.ValueArray(i) = myData
                 Case 1 'SUM
                     If myData = -1.7E+308 Then
-                        b.Description = MsgSel(3)
+                        deltaInfo.Description = MsgSel(3)
                         Exit Sub
                     End If
-                    'Put value into B's array
-                    b.ValueArray(i) = myData
+                    'Put value into deltaInfo's array
+                    deltaInfo.ValueArray(i) = myData
                     Sum = Sum + myData
             End Select
         Next i
 
         'Calculate the probabilities
-        If a = 1 AndAlso Sum > 0 Then
-            ' With a = 1 the values become proportions of their total. For example, 2, 3 and 5
+        If valueMode = 1 AndAlso Sum > 0 Then
+            ' With valueMode 1 the values become proportions of their total. For example, 2, 3 and 5
             ' become 0.2, 0.3 and 0.5. A total of zero or less leaves the raw values.
             For i = 1 To Col
-                b.ValueArray(i) = b.ValueArray(i) / Sum
+                deltaInfo.ValueArray(i) = deltaInfo.ValueArray(i) / Sum
             Next i
         End If
     End Sub
-    Private Sub InitializeModelSpecs(ByRef a As PriorModule.TableContainer)
+    Private Sub InitializeModelSpecs(ByRef table As PriorModule.TableContainer)
         'ALLOCATE P2VDR Object
-        ReDim a.ResultGrid(7, 1, 0, 0, 0)
+        ReDim table.ResultGrid(7, 1, 0, 0, 0)
 
         'NORMAL POWER, GROUP 1
-        With a.ResultGrid(ColumnSlot.Column0, ScanMode.Off, SearchOrder.Natural, ErrorLevel.None, IndexMap.Index0)
+        With table.ResultGrid(ColumnSlot.Column0, ScanMode.Off, SearchOrder.Natural, ErrorLevel.None, IndexMap.Index0)
             .KeyLines = New Integer(13) {0, 7, 8, 9, 22, 23, 24, 10, 11, 16, 17, 18, 15, 13}
         End With
 
         'NORMAL POWER, GROUP 2
-        With a.ResultGrid(ColumnSlot.Column1, ScanMode.Off, SearchOrder.Natural, ErrorLevel.None, IndexMap.Index0)
+        With table.ResultGrid(ColumnSlot.Column1, ScanMode.Off, SearchOrder.Natural, ErrorLevel.None, IndexMap.Index0)
             .KeyLines = New Integer(13) {0, 7, 8, 9, 22, 23, 24, 10, 11, 16, 17, 18, 15, 13}
         End With
 
         'ENFORCED FREQUENCY FOR GROUP 1
-        With a.ResultGrid(ColumnSlot.Column0, ScanMode.[Partial], SearchOrder.Natural, ErrorLevel.None, IndexMap.Index0)
+        With table.ResultGrid(ColumnSlot.Column0, ScanMode.[Partial], SearchOrder.Natural, ErrorLevel.None, IndexMap.Index0)
             .KeyLines = New Integer(14) {0, 1, 7, 8, 9, 22, 23, 24, 10, 11, 16, 17, 18, 15, 13}
         End With
 
         'ENFORCED FREQUENCY FOR GROUP 2
-        With a.ResultGrid(ColumnSlot.Column1, ScanMode.[Partial], SearchOrder.Natural, ErrorLevel.None, IndexMap.Index0)
+        With table.ResultGrid(ColumnSlot.Column1, ScanMode.[Partial], SearchOrder.Natural, ErrorLevel.None, IndexMap.Index0)
             .KeyLines = New Integer(14) {0, 1, 7, 8, 9, 22, 23, 24, 10, 11, 16, 17, 18, 15, 13}
         End With
 
