@@ -107,27 +107,27 @@ Partial Module ClusterPowerSimple
         f = -1.7E+308
 
     End Sub
-    Private Sub ResetDetailState(ByRef a As DesignCalculations.BADetailType, ByRef b(,) As Double)
-        a.Finish = 0
-        a.iter = 0
+    Private Sub ResetDetailState(ByRef detail As DesignCalculations.BADetailType, ByRef results(,) As Double)
+        detail.Finish = 0
+        detail.iter = 0
 
         ' Beta is derived from Power before being stored. Note that row 3 holds Beta and row 4
         ' holds Alpha.
-        a.Beta = 1 - a.Power
+        detail.Beta = 1 - detail.Power
 
         ' The missing value clears the previous iterates, so the first iteration has nothing to
         ' compare against.
-        a.Old1 = -1.7E+308
-        a.Old2 = -1.7E+308
+        detail.Old1 = -1.7E+308
+        detail.Old2 = -1.7E+308
 
-        b(1, a.J) = a.K1
-        b(2, a.J) = a.KK2
+        results(1, detail.J) = detail.K1
+        results(2, detail.J) = detail.KK2
 
-        b(4, a.J) = a.Alpha
-        b(3, a.J) = a.Beta
+        results(4, detail.J) = detail.Alpha
+        results(3, detail.J) = detail.Beta
 
     End Sub
-    Private Sub RunBinaryTest(ByRef a As DesignCalculations.BADetailType)
+    Private Sub RunBinaryTest(ByRef detail As DesignCalculations.BADetailType)
         '====================================================================
         '
         'Abstract:  Copies the data to a local parameter array,
@@ -136,7 +136,7 @@ Partial Module ClusterPowerSimple
         '
         '====================================================================
         '
-        Dim NP As Integer = a.WhichTest
+        Dim NP As Integer = detail.WhichTest
         '
         Dim Parms(,) As Double
         ' Only column 1 (Loc) is filled, and rows and columns 0 stay unused.
@@ -147,26 +147,26 @@ Partial Module ClusterPowerSimple
         '    IN ORDER TO GET K1, K2, M1 AND M2 INTO THE PRIMARY
         '    DATA ARRAY, PUT THEM INTO Local Parms ARRAY
 
-        Parms(1, Loc) = a.P1
-        Parms(2, Loc) = a.P2
-        Parms(3, Loc) = a.Alpha
-        Parms(4, Loc) = a.Beta
+        Parms(1, Loc) = detail.P1
+        Parms(2, Loc) = detail.P2
+        Parms(3, Loc) = detail.Alpha
+        Parms(4, Loc) = detail.Beta
         ' K1 and M1 go into two slots each. Rows 5 and 6 feed group 1, while rows 17 and 18 feed
         ' group 2 together with K2 and M2 in rows 21 and 22.
-        Parms(5, Loc) = a.K1
-        Parms(17, Loc) = a.K1
-        Parms(21, Loc) = a.K2
-        Parms(6, Loc) = a.M1
-        Parms(18, Loc) = a.M1
-        Parms(22, Loc) = a.M2
-        Parms(7, Loc) = a.Delta
-        Parms(16, Loc) = a.Ro
+        Parms(5, Loc) = detail.K1
+        Parms(17, Loc) = detail.K1
+        Parms(21, Loc) = detail.K2
+        Parms(6, Loc) = detail.M1
+        Parms(18, Loc) = detail.M1
+        Parms(22, Loc) = detail.M2
+        Parms(7, Loc) = detail.Delta
+        Parms(16, Loc) = detail.Ro
 
         Dim P2Type As New WinRatioTypes.P2Type
         P2Type.ParmType = 0
 
         ' Codes 1–3 map to the enum, and any other value is passed through unchanged.
-        Select Case a.AltHypo
+        Select Case detail.AltHypo
             Case 1
                 P2Type.AltHypo = Pass2023.Enums._AltHypo.OneSidedRight
             Case 2
@@ -174,7 +174,7 @@ Partial Module ClusterPowerSimple
             Case 3
                 P2Type.AltHypo = Pass2023.Enums._AltHypo.TwoSided
             Case Else
-                P2Type.AltHypo = a.AltHypo
+                P2Type.AltHypo = detail.AltHypo
         End Select
 
         Dim NH1 As Integer
@@ -193,13 +193,13 @@ Partial Module ClusterPowerSimple
         '======================================================================
 
         'COPY DATA BACK TO LOCAL VARIABLES
-        a.K1 = P2Type.K1
-        a.KK2 = P2Type.KK2
-        a.K2 = P2Type.K2
-        a.N1 = P2Type.N1
-        a.N2 = P2Type.N2
-        a.PowerTrial = P2Type.PowerTrial
-        a.BetaTrial = P2Type.BetaTrial
+        detail.K1 = P2Type.K1
+        detail.KK2 = P2Type.KK2
+        detail.K2 = P2Type.K2
+        detail.N1 = P2Type.N1
+        detail.N2 = P2Type.N2
+        detail.PowerTrial = P2Type.PowerTrial
+        detail.BetaTrial = P2Type.BetaTrial
 
     End Sub
     Private Sub ComputePowerAndBeta(ByRef a As WinRatioTypes.P2Type, ByRef NP As Integer)
