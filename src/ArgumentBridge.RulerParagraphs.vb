@@ -260,10 +260,10 @@ Partial Module ArgumentBridge
 	End Sub
 	
 	
-	Friend Function IsImageFile(ByVal a As String) As Boolean
+	Friend Function IsImageFile(ByVal fileName As String) As Boolean
 		' Only names whose last four characters match this resource string, in any case, are read
 		' as raster images. Everything else is opened as a metafile.
-		If UCase(Right(a, 4)) = StringTable.GetResourceString((154867)) Then
+		If UCase(Right(fileName, 4)) = StringTable.GetResourceString((154867)) Then
 			Return True
 		Else
 			Return False
