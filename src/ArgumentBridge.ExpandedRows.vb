@@ -244,7 +244,7 @@ Partial Module ArgumentBridge
         Dim boldFont, regularFont As Font
         Dim tlp2 As String
         Dim tw0 As Single
-        Dim nl As Graphics
+        Dim g As Graphics
         Dim t2 As String
         Dim nopt As Integer
 
@@ -264,7 +264,7 @@ Partial Module ArgumentBridge
             okcec = width
 
             If bk0 Then
-                nl = Globals.SecondaryOutputForm.CreateGraphics()
+                g = Globals.SecondaryOutputForm.CreateGraphics()
                 regularFont = New System.Drawing.Font(Globals.FontSettings.Font.FontName, Globals.FontSettings.Font.Size, FontStyle.Regular)
                 boldFont = New System.Drawing.Font(Globals.FontSettings.Font.FontName, Globals.FontSettings.Font.Size, FontStyle.Bold)
 
@@ -276,9 +276,9 @@ Partial Module ArgumentBridge
                     If (ContainsIgnoreCase(t2, StringTable.GetResourceString(311109))) Then
 
                         If ContainsIgnoreCase(t2, StringTable.GetResourceString(308381)) Then
-                            tw0 = nl.MeasureString(tlp2, boldFont).Width
+                            tw0 = g.MeasureString(tlp2, boldFont).Width
                         Else
-                            tw0 = nl.MeasureString(tlp2, regularFont).Width
+                            tw0 = g.MeasureString(tlp2, regularFont).Width
                         End If
                         tmax = Math.Max(tmax, tw0)
 
@@ -301,7 +301,7 @@ Partial Module ArgumentBridge
             ' Any failure falls back to the widest allowed width.
             width = GetColumnWidth() - 0.5
         Finally
-            If nl IsNot Nothing Then nl.Dispose()
+            If g IsNot Nothing Then g.Dispose()
             If regularFont IsNot Nothing Then regularFont.Dispose()
             If boldFont IsNot Nothing Then boldFont.Dispose()
         End Try
