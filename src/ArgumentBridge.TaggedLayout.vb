@@ -81,8 +81,8 @@ Partial Module ArgumentBridge
 		'SUB TO CALULATE COL WIDTHS
 		'*************************************************
 		Dim gr As Graphics
-		Dim c As Font
-		Dim bf As Font
+		Dim regularFont As Font
+		Dim boldFont As Font
 		Dim measured As Single
 		Dim k, q, l As Integer
 		If order IsNot Nothing Then
@@ -93,8 +93,8 @@ Partial Module ArgumentBridge
 
 		gr = Globals.SecondaryOutputForm.CreateGraphics
 		'SET FONTS
-		bf = New System.Drawing.Font(Globals.FontSettings.Font.FontName, Globals.FontSettings.Font.Size, FontStyle.Bold)
-		c = New System.Drawing.Font(Globals.FontSettings.Font.FontName, Globals.FontSettings.Font.Size, FontStyle.Regular)
+		boldFont = New System.Drawing.Font(Globals.FontSettings.Font.FontName, Globals.FontSettings.Font.Size, FontStyle.Bold)
+		regularFont = New System.Drawing.Font(Globals.FontSettings.Font.FontName, Globals.FontSettings.Font.Size, FontStyle.Regular)
 
 		'REDIM TB
 		ReDim TB(finish - 1)
@@ -104,7 +104,7 @@ Partial Module ArgumentBridge
 			For l = 1 To k
 				' Title rows 1 to k are measured in bold unless boldtitles is False; TB runs from
 				' 0, while columns run from 1.
-				If boldtitles Then measured = gr.MeasureString(CStr(order(l, q)), bf).Width Else measured = gr.MeasureString(CStr(order(l, q)), c).Width
+				If boldtitles Then measured = gr.MeasureString(CStr(order(l, q)), boldFont).Width Else measured = gr.MeasureString(CStr(order(l, q)), regularFont).Width
 
 				TB(q - 1) = MathHelper.Max(measured, TB(q - 1))
 			Next
@@ -115,15 +115,15 @@ Partial Module ArgumentBridge
 				Try
 					If style IsNot Nothing Then
 						If ContainsIgnoreCase(style(l, q), StringTable.GetResourceString(308381)) Then
-							measured = gr.MeasureString(CStr(Bold(l, q)), bf).Width
+							measured = gr.MeasureString(CStr(Bold(l, q)), boldFont).Width
 						Else
-							measured = gr.MeasureString(CStr(Bold(l, q)), c).Width
+							measured = gr.MeasureString(CStr(Bold(l, q)), regularFont).Width
 						End If
 					Else
-						measured = gr.MeasureString(CStr(Bold(l, q)), c).Width
+						measured = gr.MeasureString(CStr(Bold(l, q)), regularFont).Width
 					End If
 				Catch ex As Exception
-					measured = gr.MeasureString(CStr(Bold(l, q)), c).Width
+					measured = gr.MeasureString(CStr(Bold(l, q)), regularFont).Width
 				End Try
 				TB(q - 1) = MathHelper.Max(measured, TB(q - 1))
 			Next
@@ -132,8 +132,8 @@ Partial Module ArgumentBridge
 		Next
 		Call AdjustIndentOffset(TB(0))
 		gr.Dispose()
-		bf.Dispose()
-		c.Dispose()
+		boldFont.Dispose()
+		regularFont.Dispose()
 	End Sub
 
 	Sub ExtractTaggedPrefix(ByRef sh As Object, ByRef res As String, Optional ByVal chop As Boolean = True, Optional ByVal Join As Boolean = True)
