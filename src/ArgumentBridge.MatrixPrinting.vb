@@ -72,12 +72,12 @@ Partial Module ArgumentBridge
         Dim linesUsed1, linesUsed2, footerLinesUsed As Integer
         Dim wrapped1(), lines1() As Object
         Dim ruler1 As RulerType
-        Dim text1(,) As String
+        Dim textGrid1(,) As String
         Dim width1 As Double
         Dim maxLines1 As Integer
         Dim wrapped2(), lines2() As Object
         Dim ruler2 As RulerType
-        Dim text2(,) As String
+        Dim textGrid2(,) As String
         Dim width2 As Double
         Dim maxLines2 As Integer
         Dim dataCol As Integer
@@ -102,17 +102,17 @@ Partial Module ArgumentBridge
         width1 = 0
         lines1 = New Object(0) {}
         wrapped1 = New Object(0) {}
-        text1 = New String(0, 0) {}
+        textGrid1 = New String(0, 0) {}
         maxLines1 = 0
         ' Sets 0 and 1 are bottom notes and set 2 is footers (capped at 3 lines). Their line
         ' counts feed the page line budget below.
-        CollectBottomLines(True, 0, printSpec, count1, lines1, lineWidth1, linesUsed1, wrapped1, text1, ruler1, width1, header, 0.5F, maxLines1)
+        CollectBottomLines(True, 0, printSpec, count1, lines1, lineWidth1, linesUsed1, wrapped1, textGrid1, ruler1, width1, header, 0.5F, maxLines1)
         width2 = 0
         lines2 = New Object(0) {}
         wrapped2 = New Object(0) {}
-        text2 = New String(0, 0) {}
+        textGrid2 = New String(0, 0) {}
         maxLines2 = 0
-        CollectBottomLines(True, 1, printSpec, count2, lines2, lineWidth2, linesUsed2, wrapped2, text2, ruler2, width2, header, 0.5F, maxLines2)
+        CollectBottomLines(True, 1, printSpec, count2, lines2, lineWidth2, linesUsed2, wrapped2, textGrid2, ruler2, width2, header, 0.5F, maxLines2)
         footerWidth = 0
         footerLines = New Object(0) {}
         footerWrapped = New Object(0) {}
