@@ -348,45 +348,45 @@ Partial Module ArrowRenderer
 
         ' Evaluates the line at both x-axis ends, then pulls each end inside the y range by
         ' solving for x. The four checks cover both rising and falling slopes. For example,
-        ' intercept 0, slope 2 and both axes 0 to 10 give temp2 = 20, so temp2 becomes 10 and yy2x
+        ' intercept 0, slope 2 and both axes 0 to 10 give yEnd = 20, so yEnd becomes 10 and yy2x
         ' becomes 5; the line runs from (0,0) to (5,10).
         yy1 = ptype.AxisTop.Ref.Minimum
         yy2 = ptype.AxisTop.Ref.Maximum
         y1 = ptype.AxisLeft.Ref.Minimum
         y2 = ptype.AxisLeft.Ref.Maximum
-        Dim temp1 As Double = o.Intercept + o.Slope * yy1
-        Dim temp2 As Double = o.Intercept + o.Slope * yy2
+        Dim yStart As Double = o.Intercept + o.Slope * yy1
+        Dim yEnd As Double = o.Intercept + o.Slope * yy2
         Dim yy1x = yy1
         Dim yy2x = yy2
-        If temp2 > y2 Then
-            temp2 = y2
+        If yEnd > y2 Then
+            yEnd = y2
             If o.Slope <> 0 Then
-                yy2x = (temp2 - o.Intercept) / o.Slope
+                yy2x = (yEnd - o.Intercept) / o.Slope
             End If
         End If
-        If temp1 < y1 Then
-            temp1 = y1
+        If yStart < y1 Then
+            yStart = y1
             If o.Slope <> 0 Then
-                yy1x = (temp1 - o.Intercept) / o.Slope
+                yy1x = (yStart - o.Intercept) / o.Slope
             End If
         End If
-        If temp1 > y2 Then
-            temp1 = y2
+        If yStart > y2 Then
+            yStart = y2
             If o.Slope <> 0 Then
-                yy1x = (temp1 - o.Intercept) / o.Slope
+                yy1x = (yStart - o.Intercept) / o.Slope
             End If
         End If
-        If temp2 < y1 Then
-            temp2 = y1
+        If yEnd < y1 Then
+            yEnd = y1
             If o.Slope <> 0 Then
-                yy2x = (temp2 - o.Intercept) / o.Slope
+                yy2x = (yEnd - o.Intercept) / o.Slope
             End If
         End If
         y1x = yy1x * ptype.Meta.SlopeX + ptype.Meta.InterceptX
         y2x = yy2x * ptype.Meta.SlopeX + ptype.Meta.InterceptX
         ' x and Y hold the pixel rows of the two ends.
-        x = temp1 * ptype.Meta.SlopeY + ptype.Meta.InterceptY
-        Y = temp2 * ptype.Meta.SlopeY + ptype.Meta.InterceptY
+        x = yStart * ptype.Meta.SlopeY + ptype.Meta.InterceptY
+        Y = yEnd * ptype.Meta.SlopeY + ptype.Meta.InterceptY
         ptype.RegLine.Line.Grp = grp
         AxisTickCalculator.DrawLine(2, y1x, x, y2x, Y, ptype.RegLine.Line, ptype.Symbols, g)
 
