@@ -23,11 +23,11 @@ Partial Module BoundaryCalculator4
                    ByRef tRow As Integer, ByRef alpha As Double, ByRef cc0 As String, ByRef cc1 As String, ByRef cc2 As String, _
                    ByRef ccAlpha As String, ByRef ccPower As String, ByRef cc As Object(), ByRef tRulerType As RulerType(), ByRef tHe As HeType)
         'report output
-        Dim tmp0 As Integer
+        Dim headerWritten As Integer
 
         If tRow = 0 Then 'first row of table
 
-            tmp0 = 0
+            headerWritten = 0
             OldRow = 0
             ' The look-0 slot of the BE lower cumulative spending is set to zero before any row is
             ' written. This writes into the caller's array, because a0 is passed ByRef.
@@ -39,10 +39,10 @@ Partial Module BoundaryCalculator4
             ' title or heading is written.
             For i = 1 To CohortCount
 
-                ' This block runs only on the first look. After that, tmp0 is 1 and OldRow has
+                ' This block runs only on the first look. After that, headerWritten is 1 and OldRow has
                 ' been incremented, so both tests are false.
-                If OldRow = 0 Or tmp0 = 0 Then
-                    tmp0 = 1
+                If OldRow = 0 Or headerWritten = 0 Then
+                    headerWritten = 1
                     Select Case cCohortType
                         Case 0 'Info Props
                             SetReportTitle(GetResourceString(1943007), 0, tHe)
