@@ -1141,7 +1141,6 @@ Module DataFileUtils
 
         Dim theDay As Double
         Dim theMonth As Double
-        Dim result As Double
         Dim theYear As Double
 
         Dim temp As String = Mid(date_text, 1, 2)
@@ -1157,8 +1156,7 @@ Module DataFileUtils
         Else
             theYear = theYear + 2000
         End If
-        result = DateToJulianDay(theMonth, theDay, theYear)
-        Return result
+        Return DateToJulianDay(theMonth, theDay, theYear)
 
     End Function
 
