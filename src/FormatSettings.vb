@@ -707,8 +707,7 @@ CheckName:
 
       Try
          Dim g As Drawing.Graphics = sp.CreateGraphics()
-         Dim i As Integer = CInt(g.MeasureString(s, sp.Spread.Font).Width + 4.0F)
-         Return i
+         Return CInt(g.MeasureString(s, sp.Spread.Font).Width + 4.0F)
 
       Catch ex As Exception
          Return ActivityLog.FpPoints(25 + 7 * Len(s))
