@@ -36,13 +36,9 @@ Partial Module BoundaryReport9
                             ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1942216), 0, si)
                     End Select
 
-                    Dim s1 As String
-                    Dim t1 As Integer
-                    s1 = StringTable.GetResourceString(1942303)
-                    t1 = 0
                     ' The first subheading shows ag in format c, the same format used for the
                     ' spent columns.
-                    ArgumentBridge.AddFirstSubheading(s1, t1, ValueFormatter.FormatValue(ag, c), 0, si, 3)
+                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1942303), 0, ValueFormatter.FormatValue(ag, c), 0, si, 3)
                     Select Case ff
                         Case 0
                             ' Boundary names come from sh(0), while the row values below come from
