@@ -160,11 +160,11 @@ Partial Module ArrowRenderer
         For i1 = 0 To fill.Nodes - 1
 
             TextAngle = TextAngle + DeltaAngle
-            Dim t1 As Single = CSng(TextAngle * 0.017453293)
+            Dim angleRadians As Single = CSng(TextAngle * 0.017453293)
             ' Points lie on the ellipse inscribed in the scaled bounds. Y uses 1 - Sin because
             ' screen Y grows downward.
-            fill.X(i1) = CSng(rx * (1 + Cos(t1)) - dx)
-            fill.Y(i1) = CSng(ry * (1 - Sin(t1)) - dy)
+            fill.X(i1) = CSng(rx * (1 + Cos(angleRadians)) - dx)
+            fill.Y(i1) = CSng(ry * (1 - Sin(angleRadians)) - dy)
 
             ' CX1 and CY1 track the largest coordinates, and CX2 and CY2 track the smallest.
             If i1 = 0 Then
