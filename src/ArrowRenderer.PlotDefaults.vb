@@ -33,7 +33,7 @@ Partial Module ArrowRenderer
         ' ReDim bounds are inclusive, so Order holds NumOrder + 1 entries in identity order. In
         ' Disabled mode that is 31 entries, 0 to 30.
         ReDim a.Order(a.NumOrder)
-        Dim temp As FillStructure
+        Dim barFill As FillStructure
         For i = 0 To a.NumOrder
             a.Order(i) = i
         Next i
@@ -319,14 +319,14 @@ Partial Module ArrowRenderer
         ' One FillStructure is refilled before each ApplyBarStyle, so each data bar gets the
         ' colour set just before its call. Each brush call must stay ahead of the bar call it
         ' belongs to.
-        Call SetSolidBrushArgb(temp, Color.Blue.ToArgb)
-        Call ApplyBarStyle(0, cFrom, 0, 2, 1, temp, 0, 2, 10, a.DataBarLeft)
-        Call SetSolidBrushArgb(temp, Color.Red.ToArgb)
-        Call ApplyBarStyle(0, cFrom, 0, 2, 1, temp, 0, 2, 10, a.DataBarRight)
-        Call SetSolidBrushArgb(temp, Color.Green.ToArgb)
-        Call ApplyBarStyle(0, cFrom, 0, 2, 1, temp, 0, 2, 10, a.DataBarTop)
-        Call SetSolidBrushArgb(temp, Color.Yellow.ToArgb)
-        Call ApplyBarStyle(0, cFrom, 0, 2, 1, temp, 0, 2, 10, a.DataBarBottom)
+        Call SetSolidBrushArgb(barFill, Color.Blue.ToArgb)
+        Call ApplyBarStyle(0, cFrom, 0, 2, 1, barFill, 0, 2, 10, a.DataBarLeft)
+        Call SetSolidBrushArgb(barFill, Color.Red.ToArgb)
+        Call ApplyBarStyle(0, cFrom, 0, 2, 1, barFill, 0, 2, 10, a.DataBarRight)
+        Call SetSolidBrushArgb(barFill, Color.Green.ToArgb)
+        Call ApplyBarStyle(0, cFrom, 0, 2, 1, barFill, 0, 2, 10, a.DataBarTop)
+        Call SetSolidBrushArgb(barFill, Color.Yellow.ToArgb)
+        Call ApplyBarStyle(0, cFrom, 0, 2, 1, barFill, 0, 2, 10, a.DataBarBottom)
         a.Line1Vert.Active = 0
         a.Line1Vert.Txt = ""
         Call InitLineGroups(1, 0, 0, 0, 1, 1, Color.DarkBlue, a.Line1Vert.Line)
