@@ -209,13 +209,13 @@ Module DataFileUtils
             Exit Sub
         End If
 
-        Dim temp(N) As Double
+        Dim validValues(N) As Double
 
         valid_count = 0
         For I = 1 To N
             If X(I) <> -1.7E+308 Then
                 valid_count = valid_count + 1
-                temp(valid_count) = X(I)
+                validValues(valid_count) = X(I)
             End If
         Next I
         If valid_count = 0 Then
@@ -223,7 +223,7 @@ Module DataFileUtils
             Exit Sub
         End If
 
-        Call ArrayHelpers.SubSortIt(valid_count, temp, Index)
+        Call ArrayHelpers.SubSortIt(valid_count, validValues, Index)
 
         'Copy Unique Values
         ReDim x_unique(valid_count)
@@ -231,12 +231,12 @@ Module DataFileUtils
         ' only when Index puts equal values side by side. For example, X = {3, 1, 3} sorted
         ' ascending gives x_unique = {1, 3} and count 2.
         j = Index(1)
-        value = temp(j)
+        value = validValues(j)
         count = 1
-        x_unique(count) = temp(j)
+        x_unique(count) = validValues(j)
         For I = 2 To valid_count
             j = Index(I)
-            xj = temp(j)
+            xj = validValues(j)
             If xj <> value Then
                 count = count + 1
                 value = xj
@@ -245,7 +245,7 @@ Module DataFileUtils
         Next I
         If count > 0 Then ReDim Preserve x_unique(count)
 
-        Erase temp
+        Erase validValues
 
     End Sub
 
@@ -267,7 +267,7 @@ Module DataFileUtils
             Exit Sub
         End If
 
-        Dim temp As Object
+        Dim columnValue As Object
         Dim i As Integer
         Dim idx(num) As Integer
         Dim capacity As Integer
@@ -386,15 +386,15 @@ Module DataFileUtils
             'Get the data value
             Select Case column_number
                 Case 1
-                    temp = rec.X
+                    columnValue = rec.X
                 Case 2
-                    temp = rec.Y
+                    columnValue = rec.Y
                 Case Else
-                    temp = rec.Z
+                    columnValue = rec.Z
             End Select
 
             ' value is a String, so the comparison is made on text.
-            If temp <> value Then
+            If columnValue <> value Then
                 count = count + 1
 
                 'See if the array is large enough
@@ -406,7 +406,7 @@ Module DataFileUtils
                 End If
 
                 'Save it
-                value = temp
+                value = columnValue
                 height(count) = value
             End If
 
@@ -458,7 +458,7 @@ Module DataFileUtils
             Exit Sub
         End If
 
-        Dim temp As Object
+        Dim columnValue As Object
         Dim i As Integer
         Dim idx(num) As Integer
         Dim capacity As Integer
@@ -554,14 +554,14 @@ Module DataFileUtils
             'Get the data value
             Select Case column_number
                 Case 1
-                    temp = PlotXData(idx(i)).X
+                    columnValue = PlotXData(idx(i)).X
                 Case 2
-                    temp = PlotXData(idx(i)).Y
+                    columnValue = PlotXData(idx(i)).Y
                 Case Else
-                    temp = PlotXData(idx(i)).Z
+                    columnValue = PlotXData(idx(i)).Z
             End Select
 
-            If Not RankSearch.ValuesEqual(ConfigValues.CompareMode.Exact, temp, value) Then
+            If Not RankSearch.ValuesEqual(ConfigValues.CompareMode.Exact, columnValue, value) Then
                 count = count + 1
 
                 'See if the array is large enough
@@ -571,7 +571,7 @@ Module DataFileUtils
                 End If
 
                 'Save it
-                value = temp
+                value = columnValue
                 height(count) = value
             End If
 
@@ -614,7 +614,7 @@ Module DataFileUtils
         Dim value As Double
         Dim valid_count As Integer
         Dim Index() As Integer
-        Dim temp(N) As Double
+        Dim validValues(N) As Double
         Dim xj As Double
 
         ReDim weight_temp(N)
@@ -625,7 +625,7 @@ Module DataFileUtils
         For I = 1 To N
             If X(I) <> -1.7E+308 Then
                 valid_count = valid_count + 1
-                temp(valid_count) = X(I)
+                validValues(valid_count) = X(I)
                 weight_temp(valid_count) = W(I)
                 total_weight = total_weight + W(I)
             End If
@@ -635,19 +635,19 @@ Module DataFileUtils
             Exit Sub
         End If
 
-        Call ArrayHelpers.SubSortIt(valid_count, temp, Index)
+        Call ArrayHelpers.SubSortIt(valid_count, validValues, Index)
 
         'Copy Unique Values
         ReDim x_unique(valid_count)
         ReDim w_unique(valid_count)
         j = Index(1)
-        value = temp(j)
+        value = validValues(j)
         count = 1
-        x_unique(count) = temp(j)
+        x_unique(count) = validValues(j)
         w_unique(count) = weight_temp(j)
         For I = 2 To valid_count
             j = Index(I)
-            xj = temp(j)
+            xj = validValues(j)
             If xj <> value Then
                 count = count + 1
                 value = xj
@@ -665,7 +665,7 @@ Module DataFileUtils
             ReDim Preserve w_unique(count)
         End If
 
-        Erase temp, weight_temp
+        Erase validValues, weight_temp
 
     End Sub
 
@@ -700,7 +700,7 @@ Module DataFileUtils
     Public Function MoveListItem(ByVal ctl As ListBox, ByVal index As Integer, ByVal down As Boolean) As Object
 
         Dim newindex As Integer
-        Dim var As String
+        Dim movedItem As String
 
         'ascending changes the direction of the move.
 
@@ -717,9 +717,9 @@ Module DataFileUtils
             End If
 
             'Move the observation up
-            var = ctl.Items.Item(index)
+            movedItem = ctl.Items.Item(index)
             ctl.Items.RemoveAt(index)
-            ctl.Items.Insert(newindex, var)
+            ctl.Items.Insert(newindex, movedItem)
             ctl.SelectedIndex = newindex
         End If
 
@@ -788,14 +788,14 @@ Module DataFileUtils
                     day_number = yi + 2415020
                 ElseIf IsNumeric(temp) Then
                     Dim value As Object = temp
-                    Dim dummy As Double
+                    Dim numericValue As Double
                     Dim errnum As Integer
 
-                    Call MathHelper.make_number(value, dummy, errnum)
+                    Call MathHelper.make_number(value, numericValue, errnum)
                     temp = value
 
                     'See if the result is a valid date
-                    If dummy < 1234325 And dummy > 0 Then
+                    If numericValue < 1234325 And numericValue > 0 Then
                         Dim d4 As Date
                         d4 = temp
                         yi = d4.ToOADate
@@ -1143,8 +1143,7 @@ Module DataFileUtils
         Dim theMonth As Double
         Dim theYear As Double
 
-        Dim temp As String = Mid(date_text, 1, 2)
-        theMonth = MathHelper.StringToNumber(temp)
+        theMonth = MathHelper.StringToNumber(Mid(date_text, 1, 2))
         ' CDbl raises an error when the day or year digits are not numeric, while the month goes
         ' through StringToNumber.
         theDay = CDbl(Mid(date_text, 3, 2))
