@@ -21,7 +21,6 @@ Partial Module PriorModule
             ReDim PriorDistVals(NumPriorVals)
             ReDim PriorDistProbs(NumPriorVals)
 
-            Dim str As String = ""
             Dim i As Integer
 
             Select Case PriorDistType
