@@ -1,30 +1,30 @@
 Partial Module BoundaryReport3
 
-        Private Sub ApplyDesignSteps(ByRef a As Integer, ByRef b As Integer, ByRef d() As DesignModel.LookType, ByRef e As Integer, ByRef f As Integer _
-                                                         , ByRef g As Double, ByRef h As String, ByRef i As String, ByRef j As String, ByRef k As String, ByRef m As String _
-                                                         , ByRef n() As Object, ByRef o() As PanelObjects.RulerType, ByRef r As PanelObjects.HeType)
+        Private Sub ApplyDesignSteps(ByRef lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef sideOption As Integer _
+                                                         , ByRef alpha As Double, ByRef spentFormat As String, ByRef extraFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef percentFormat As String _
+                                                         , ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
             ' relation with design
-            Dim ss As Integer
+            Dim boundSide As Integer
             ' Only the first look's GSDesign picks the passes, and a GSDesign value not listed
             ' below builds no spending rows at all.
-            Select Case d(0).GSDesign
+            Select Case looks(0).GSDesign
                 Case 1
-                    ss = 0
-                    Call BuildSpentRows(ss, a, b, d, e, f, g, h, i, j, k, m, n, o, r)
+                    boundSide = 0
+                    Call BuildSpentRows(boundSide, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, extraFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 Case 2, 4, 5, 7, 8
-                    ss = 0
-                    Call BuildSpentRows(ss, a, b, d, e, f, g, h, i, j, k, m, n, o, r)
+                    boundSide = 0
+                    Call BuildSpentRows(boundSide, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, extraFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 Case 3, 6, 9
-                    ' With f at zero, rows are built twice, pass 1 before pass 2; any other f
+                    ' With sideOption at zero, rows are built twice, pass 1 before pass 2; any other sideOption
                     ' builds pass 1 only.
-                    If f = 0 Then
-                        ss = 1
-                        Call BuildSpentRows(ss, a, b, d, e, f, g, h, i, j, k, m, n, o, r)
-                        ss = 2
-                        Call BuildSpentRows(ss, a, b, d, e, f, g, h, i, j, k, m, n, o, r)
+                    If sideOption = 0 Then
+                        boundSide = 1
+                        Call BuildSpentRows(boundSide, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, extraFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
+                        boundSide = 2
+                        Call BuildSpentRows(boundSide, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, extraFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     Else
-                        ss = 1
-                        Call BuildSpentRows(ss, a, b, d, e, f, g, h, i, j, k, m, n, o, r)
+                        boundSide = 1
+                        Call BuildSpentRows(boundSide, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, extraFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     End If
             End Select
         End Sub
