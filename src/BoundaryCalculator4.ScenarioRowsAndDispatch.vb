@@ -76,56 +76,56 @@ Partial Module BoundaryCalculator4
     ''' call makes to rowCount, items or report carry into the next call.
     ''' </summary>
     Private Sub DispatchDesignCase(ByRef lookIndex As Integer,
-                                   ByRef rowCount As Integer,
-                                   ByRef looks As DesignModel.LookType(),
                                    ByRef lookCount As Integer,
+                                   ByRef looks As DesignModel.LookType(),
+                                   ByRef rowCount As Integer,
                                    ByRef sideOption As Integer,
                                    ByRef alpha As Double,
-                                   ByRef valueFormat As String,
-                                   ByRef effectLabel As String,
-                                   ByRef actionLabel As String,
-                                   ByRef proportionFormat As String,
-                                   ByRef extraFormat As String,
+                                   ByRef spentFormat As String,
+                                   ByRef boundFormat As String,
+                                   ByRef infoFormat As String,
+                                   ByRef nominalFormat As String,
+                                   ByRef percentFormat As String,
                                    ByRef items As Object(),
                                    ByRef rulers As PanelObjects.RulerType(),
                                    ByRef report As PanelObjects.HeType)
 
         Select Case looks(0).GSDesign
             Case 1
-                WriteItemRows(0, lookIndex, rowCount, looks, lookCount, sideOption, alpha, valueFormat, effectLabel, actionLabel, proportionFormat, extraFormat, items, rulers, report)
+                WriteItemRows(0, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, boundFormat, infoFormat, nominalFormat, percentFormat, items, rulers, report)
             Case 2
-                WriteItemRows(0, lookIndex, rowCount, looks, lookCount, sideOption, alpha, valueFormat, effectLabel, actionLabel, proportionFormat, extraFormat, items, rulers, report)
+                WriteItemRows(0, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, boundFormat, infoFormat, nominalFormat, percentFormat, items, rulers, report)
             Case 3
                 If sideOption = 0 Then
-                    WriteItemRows(1, lookIndex, rowCount, looks, lookCount, sideOption, alpha, valueFormat, effectLabel, actionLabel, proportionFormat, extraFormat, items, rulers, report)
-                    WriteItemRows(2, lookIndex, rowCount, looks, lookCount, sideOption, alpha, valueFormat, effectLabel, actionLabel, proportionFormat, extraFormat, items, rulers, report)
-                    WriteItemRows(3, lookIndex, rowCount, looks, lookCount, sideOption, alpha, valueFormat, effectLabel, actionLabel, proportionFormat, extraFormat, items, rulers, report)
+                    WriteItemRows(1, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, boundFormat, infoFormat, nominalFormat, percentFormat, items, rulers, report)
+                    WriteItemRows(2, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, boundFormat, infoFormat, nominalFormat, percentFormat, items, rulers, report)
+                    WriteItemRows(3, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, boundFormat, infoFormat, nominalFormat, percentFormat, items, rulers, report)
                 Else
-                    WriteItemRows(1, lookIndex, rowCount, looks, lookCount, sideOption, alpha, valueFormat, effectLabel, actionLabel, proportionFormat, extraFormat, items, rulers, report)
+                    WriteItemRows(1, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, boundFormat, infoFormat, nominalFormat, percentFormat, items, rulers, report)
                 End If
             Case 4
-                WriteItemRows(0, lookIndex, rowCount, looks, lookCount, sideOption, alpha, valueFormat, effectLabel, actionLabel, proportionFormat, extraFormat, items, rulers, report)
+                WriteItemRows(0, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, boundFormat, infoFormat, nominalFormat, percentFormat, items, rulers, report)
             Case 5
-                WriteItemRows(0, lookIndex, rowCount, looks, lookCount, sideOption, alpha, valueFormat, effectLabel, actionLabel, proportionFormat, extraFormat, items, rulers, report)
+                WriteItemRows(0, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, boundFormat, infoFormat, nominalFormat, percentFormat, items, rulers, report)
             Case 6
                 If sideOption = 0 Then
-                    WriteItemRows(1, lookIndex, rowCount, looks, lookCount, sideOption, alpha, valueFormat, effectLabel, actionLabel, proportionFormat, extraFormat, items, rulers, report)
-                    WriteItemRows(2, lookIndex, rowCount, looks, lookCount, sideOption, alpha, valueFormat, effectLabel, actionLabel, proportionFormat, extraFormat, items, rulers, report)
-                    WriteItemRows(3, lookIndex, rowCount, looks, lookCount, sideOption, alpha, valueFormat, effectLabel, actionLabel, proportionFormat, extraFormat, items, rulers, report)
+                    WriteItemRows(1, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, boundFormat, infoFormat, nominalFormat, percentFormat, items, rulers, report)
+                    WriteItemRows(2, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, boundFormat, infoFormat, nominalFormat, percentFormat, items, rulers, report)
+                    WriteItemRows(3, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, boundFormat, infoFormat, nominalFormat, percentFormat, items, rulers, report)
                 Else
-                    WriteItemRows(1, lookIndex, rowCount, looks, lookCount, sideOption, alpha, valueFormat, effectLabel, actionLabel, proportionFormat, extraFormat, items, rulers, report)
+                    WriteItemRows(1, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, boundFormat, infoFormat, nominalFormat, percentFormat, items, rulers, report)
                 End If
             Case 7
-                WriteItemRows(0, lookIndex, rowCount, looks, lookCount, sideOption, alpha, valueFormat, effectLabel, actionLabel, proportionFormat, extraFormat, items, rulers, report)
+                WriteItemRows(0, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, boundFormat, infoFormat, nominalFormat, percentFormat, items, rulers, report)
             Case 8
-                WriteItemRows(0, lookIndex, rowCount, looks, lookCount, sideOption, alpha, valueFormat, effectLabel, actionLabel, proportionFormat, extraFormat, items, rulers, report)
+                WriteItemRows(0, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, boundFormat, infoFormat, nominalFormat, percentFormat, items, rulers, report)
             Case 9
                 If sideOption = 0 Then
-                    WriteItemRows(1, lookIndex, rowCount, looks, lookCount, sideOption, alpha, valueFormat, effectLabel, actionLabel, proportionFormat, extraFormat, items, rulers, report)
-                    WriteItemRows(2, lookIndex, rowCount, looks, lookCount, sideOption, alpha, valueFormat, effectLabel, actionLabel, proportionFormat, extraFormat, items, rulers, report)
-                    WriteItemRows(3, lookIndex, rowCount, looks, lookCount, sideOption, alpha, valueFormat, effectLabel, actionLabel, proportionFormat, extraFormat, items, rulers, report)
+                    WriteItemRows(1, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, boundFormat, infoFormat, nominalFormat, percentFormat, items, rulers, report)
+                    WriteItemRows(2, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, boundFormat, infoFormat, nominalFormat, percentFormat, items, rulers, report)
+                    WriteItemRows(3, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, boundFormat, infoFormat, nominalFormat, percentFormat, items, rulers, report)
                 Else
-                    WriteItemRows(1, lookIndex, rowCount, looks, lookCount, sideOption, alpha, valueFormat, effectLabel, actionLabel, proportionFormat, extraFormat, items, rulers, report)
+                    WriteItemRows(1, lookIndex, lookCount, looks, rowCount, sideOption, alpha, spentFormat, boundFormat, infoFormat, nominalFormat, percentFormat, items, rulers, report)
                 End If
         End Select
     End Sub

@@ -57,7 +57,7 @@ Partial Module BoundaryReport3
         ArgumentBridge.ApplyReportSettings(report, MatrixPrinter.ReportLayout.Center, ArgumentBridge.DecimalFormatKind.Minus1, "", "", ArgumentBridge.ReportTitleKind.Kind0, Pass2023.Enums._Precision.[Double], 1.0F, 0.25F, 0.5F, 1, 0.5F, 0.5F, 0.5F, 0.5F, 0.25F, 0.25F, 0.25F, 0.5F, 0.5F)
     End Sub
 
-    Private Sub DispatchByDesign(ByRef index As Integer, ByRef rowCount As Integer, ByRef looks() As DesignModel.LookType, ByRef lookCount As Integer, ByRef sideOption As Integer,
+    Private Sub DispatchByDesign(ByRef index As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef sideOption As Integer,
                                  ByRef level As Double, ByRef format1 As String, ByRef format2 As String, ByRef format3 As String, ByRef format4 As String, ByRef format5 As String,
                                  ByRef cells() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
         Dim section As Integer
@@ -67,57 +67,57 @@ Partial Module BoundaryReport3
         Select Case looks(0).GSDesign
             Case 1
                 section = 0
-                WriteSpendingRows(section, index, rowCount, looks, lookCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
+                WriteSpendingRows(section, index, lookCount, looks, rowCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
             Case 2
                 section = 0
-                WriteSpendingRows(section, index, rowCount, looks, lookCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
+                WriteSpendingRows(section, index, lookCount, looks, rowCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
             Case 3
                 If sideOption = 0 Then
                     section = 1
-                    WriteSpendingRows(section, index, rowCount, looks, lookCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteSpendingRows(section, index, lookCount, looks, rowCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
                     section = 2
-                    WriteSpendingRows(section, index, rowCount, looks, lookCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteSpendingRows(section, index, lookCount, looks, rowCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
                     section = 3
-                    WriteSpendingRows(section, index, rowCount, looks, lookCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteSpendingRows(section, index, lookCount, looks, rowCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
                 Else
                     section = 1
-                    WriteSpendingRows(section, index, rowCount, looks, lookCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteSpendingRows(section, index, lookCount, looks, rowCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
                 End If
             Case 4
                 section = 0
-                WriteSpendingRows(section, index, rowCount, looks, lookCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
+                WriteSpendingRows(section, index, lookCount, looks, rowCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
             Case 5
                 section = 0
-                WriteSpendingRows(section, index, rowCount, looks, lookCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
+                WriteSpendingRows(section, index, lookCount, looks, rowCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
             Case 6
                 If sideOption = 0 Then
                     section = 1
-                    WriteSpendingRows(section, index, rowCount, looks, lookCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteSpendingRows(section, index, lookCount, looks, rowCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
                     section = 2
-                    WriteSpendingRows(section, index, rowCount, looks, lookCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteSpendingRows(section, index, lookCount, looks, rowCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
                     section = 3
-                    WriteSpendingRows(section, index, rowCount, looks, lookCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteSpendingRows(section, index, lookCount, looks, rowCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
                 Else
                     section = 1
-                    WriteSpendingRows(section, index, rowCount, looks, lookCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteSpendingRows(section, index, lookCount, looks, rowCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
                 End If
             Case 7
                 section = 0
-                WriteSpendingRows(section, index, rowCount, looks, lookCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
+                WriteSpendingRows(section, index, lookCount, looks, rowCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
             Case 8
                 section = 0
-                WriteSpendingRows(section, index, rowCount, looks, lookCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
+                WriteSpendingRows(section, index, lookCount, looks, rowCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
             Case 9
                 If sideOption = 0 Then
                     section = 1
-                    WriteSpendingRows(section, index, rowCount, looks, lookCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteSpendingRows(section, index, lookCount, looks, rowCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
                     section = 2
-                    WriteSpendingRows(section, index, rowCount, looks, lookCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteSpendingRows(section, index, lookCount, looks, rowCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
                     section = 3
-                    WriteSpendingRows(section, index, rowCount, looks, lookCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteSpendingRows(section, index, lookCount, looks, rowCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
                 Else
                     section = 1
-                    WriteSpendingRows(section, index, rowCount, looks, lookCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteSpendingRows(section, index, lookCount, looks, rowCount, sideOption, level, format1, format2, format3, format4, format5, cells, rulers, report)
                 End If
         End Select
 

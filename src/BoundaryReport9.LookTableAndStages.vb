@@ -57,67 +57,67 @@ Partial Module BoundaryReport9
     ''' 2, 4, 5, 7 and 8 run stage 0 only. Any GSDesign value outside 1 through 9 builds
     ''' nothing.
     ''' </summary>
-    Private Sub RunStages(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks As DesignModel.LookType(),
-        ByRef lookCount As Integer, ByRef stageOption As Integer, ByRef amount As Double, ByRef format1 As String, ByRef format2 As String, ByRef format3 As String,
+    Private Sub RunStages(ByRef lookIndex As Integer, ByRef lookCount As Integer, ByRef looks As DesignModel.LookType(),
+        ByRef rowCount As Integer, ByRef stageOption As Integer, ByRef amount As Double, ByRef format1 As String, ByRef format2 As String, ByRef format3 As String,
         ByRef format4 As String, ByRef format5 As String, ByRef cells() As Object, ByRef rulers() As PanelObjects.RulerType,
         ByRef report As PanelObjects.HeType)
         Dim stage As Integer
         Select Case looks(0).GSDesign
             Case 1
                 stage = 0
-                Call BuildSpendingRows(stage, lookIndex, rowCount, looks, lookCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
+                Call BuildSpendingRows(stage, lookIndex, lookCount, looks, rowCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
             Case 2
                 stage = 0
-                Call BuildSpendingRows(stage, lookIndex, rowCount, looks, lookCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
+                Call BuildSpendingRows(stage, lookIndex, lookCount, looks, rowCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
             Case 3
                 ' For designs 3, 6 and 9, a stageOption of 0 builds stages 1, 2 and 3 in that
                 ' order. Any other stageOption builds stage 1 alone.
                 If stageOption = 0 Then
                     stage = 1
-                    Call BuildSpendingRows(stage, lookIndex, rowCount, looks, lookCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendingRows(stage, lookIndex, lookCount, looks, rowCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
                     stage = 2
-                    Call BuildSpendingRows(stage, lookIndex, rowCount, looks, lookCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendingRows(stage, lookIndex, lookCount, looks, rowCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
                     stage = 3
-                    Call BuildSpendingRows(stage, lookIndex, rowCount, looks, lookCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendingRows(stage, lookIndex, lookCount, looks, rowCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
                 Else
                     stage = 1
-                    Call BuildSpendingRows(stage, lookIndex, rowCount, looks, lookCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendingRows(stage, lookIndex, lookCount, looks, rowCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
                 End If
             Case 4
                 stage = 0
-                Call BuildSpendingRows(stage, lookIndex, rowCount, looks, lookCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
+                Call BuildSpendingRows(stage, lookIndex, lookCount, looks, rowCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
             Case 5
                 stage = 0
-                Call BuildSpendingRows(stage, lookIndex, rowCount, looks, lookCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
+                Call BuildSpendingRows(stage, lookIndex, lookCount, looks, rowCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
             Case 6
                 If stageOption = 0 Then
                     stage = 1
-                    Call BuildSpendingRows(stage, lookIndex, rowCount, looks, lookCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendingRows(stage, lookIndex, lookCount, looks, rowCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
                     stage = 2
-                    Call BuildSpendingRows(stage, lookIndex, rowCount, looks, lookCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendingRows(stage, lookIndex, lookCount, looks, rowCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
                     stage = 3
-                    Call BuildSpendingRows(stage, lookIndex, rowCount, looks, lookCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendingRows(stage, lookIndex, lookCount, looks, rowCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
                 Else
                     stage = 1
-                    Call BuildSpendingRows(stage, lookIndex, rowCount, looks, lookCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendingRows(stage, lookIndex, lookCount, looks, rowCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
                 End If
             Case 7
                 stage = 0
-                Call BuildSpendingRows(stage, lookIndex, rowCount, looks, lookCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
+                Call BuildSpendingRows(stage, lookIndex, lookCount, looks, rowCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
             Case 8
                 stage = 0
-                Call BuildSpendingRows(stage, lookIndex, rowCount, looks, lookCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
+                Call BuildSpendingRows(stage, lookIndex, lookCount, looks, rowCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
             Case 9
                 If stageOption = 0 Then
                     stage = 1
-                    Call BuildSpendingRows(stage, lookIndex, rowCount, looks, lookCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendingRows(stage, lookIndex, lookCount, looks, rowCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
                     stage = 2
-                    Call BuildSpendingRows(stage, lookIndex, rowCount, looks, lookCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendingRows(stage, lookIndex, lookCount, looks, rowCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
                     stage = 3
-                    Call BuildSpendingRows(stage, lookIndex, rowCount, looks, lookCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendingRows(stage, lookIndex, lookCount, looks, rowCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
                 Else
                     stage = 1
-                    Call BuildSpendingRows(stage, lookIndex, rowCount, looks, lookCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendingRows(stage, lookIndex, lookCount, looks, rowCount, stageOption, amount, format1, format2, format3, format4, format5, cells, rulers, report)
                 End If
         End Select
     End Sub
