@@ -50,7 +50,7 @@ Partial Module PriorModule
             '       d      - array of data from entire form
 
             'actual program variables 
-            Dim DTemp As Integer
+            Dim parseError As Integer
             Dim I As Integer
 
             ' NumPoints comes from the last parameter row, not from the prior row, and is read
@@ -72,12 +72,12 @@ Partial Module PriorModule
                     ' PointCount + 1 so index PointCount is valid.
                     ReDim PriorParmsDbl(XNone.PointCount)
                     For I = 1 To XNone.PointCount
-                        MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XNone.Points(I)).Values2(0), PriorParmsDbl(I), DTemp)
+                        MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XNone.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                         ' An unreadable value sets ErrFlag to 16 but the loop keeps going, so
                         ' every slot is still attempted. A later failure overwrites the message. A
                         ' successful read never clears ErrFlag or ErrMsg, so an earlier error
                         ' stays set.
-                        If DTemp <> 0 Then
+                        If parseError <> 0 Then
                             ErrFlag = 16
                             ErrMsg = StringTable.GetResourceString(1432819)
                         End If
@@ -92,8 +92,8 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XBeta.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XBeta.Points(I)).Values2(0), PriorParmsDbl(I), DTemp)
-                            If DTemp <> 0 Then
+                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XBeta.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1432896)
                             End If
@@ -101,8 +101,8 @@ Partial Module PriorModule
                             ' Slots after the shape parameters take XMinMax.Points(1) and (2). If
                             ' XBeta.PointCount is 2, then I = 3 and 4 read the minimum and maximum
                             ' rows and NPriorParms is 4.
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XMinMax.Points(I - XBeta.PointCount)).Values2(0), PriorParmsDbl(I), DTemp)
-                            If DTemp <> 0 Then
+                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XMinMax.Points(I - XBeta.PointCount)).Values2(0), PriorParmsDbl(I), parseError)
+                            If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1432896)
                             End If
@@ -118,8 +118,8 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XGamma.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XGamma.Points(I)).Values2(0), PriorParmsDbl(I), DTemp)
-                            If DTemp <> 0 Then
+                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XGamma.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1432979)
                             End If
@@ -137,8 +137,8 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XInvGamma.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XInvGamma.Points(I)).Values2(0), PriorParmsDbl(I), DTemp)
-                            If DTemp <> 0 Then
+                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XInvGamma.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433064)
                             End If
@@ -154,8 +154,8 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XLogistic.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XLogistic.Points(I)).Values2(0), PriorParmsDbl(I), DTemp)
-                            If DTemp <> 0 Then
+                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XLogistic.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433167)
                             End If
@@ -172,8 +172,8 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XLogNorm.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XLogNorm.Points(I)).Values2(0), PriorParmsDbl(I), DTemp)
-                            If DTemp <> 0 Then
+                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XLogNorm.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433258)
                             End If
@@ -189,8 +189,8 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XLogT.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XLogT.Points(I)).Values2(0), PriorParmsDbl(I), DTemp)
-                            If DTemp <> 0 Then
+                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XLogT.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433351)
                             End If
@@ -206,8 +206,8 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XNormal.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XNormal.Points(I)).Values2(0), PriorParmsDbl(I), DTemp)
-                            If DTemp <> 0 Then
+                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XNormal.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433436)
                             End If
@@ -223,8 +223,8 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XStudentT.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XStudentT.Points(I)).Values2(0), PriorParmsDbl(I), DTemp)
-                            If DTemp <> 0 Then
+                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XStudentT.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433523)
                             End If
@@ -239,8 +239,8 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XTriangle.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XTriangle.Points(I)).Values2(0), PriorParmsDbl(I), DTemp)
-                            If DTemp <> 0 Then
+                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XTriangle.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433626)
                             End If
@@ -248,8 +248,8 @@ Partial Module PriorModule
                             ' A failure in the minimum or maximum row reports the same message as
                             ' a failure in the shape rows, so the message does not say which row
                             ' failed.
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XMinMax.Points(I - XTriangle.PointCount)).Values2(0), PriorParmsDbl(I), DTemp)
-                            If DTemp <> 0 Then
+                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XMinMax.Points(I - XTriangle.PointCount)).Values2(0), PriorParmsDbl(I), parseError)
+                            If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433626)
                             End If
@@ -263,14 +263,14 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XUniform.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XUniform.Points(I)).Values2(0), PriorParmsDbl(I), DTemp)
-                            If DTemp <> 0 Then
+                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XUniform.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433717)
                             End If
                         Else
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XMinMax.Points(I - XUniform.PointCount)).Values2(0), PriorParmsDbl(I), DTemp)
-                            If DTemp <> 0 Then
+                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XMinMax.Points(I - XUniform.PointCount)).Values2(0), PriorParmsDbl(I), parseError)
+                            If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433717)
                             End If
@@ -285,8 +285,8 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XWeibull.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XWeibull.Points(I)).Values2(0), PriorParmsDbl(I), DTemp)
-                            If DTemp <> 0 Then
+                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XWeibull.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433806)
                             End If
