@@ -95,15 +95,15 @@ Partial Module BoundaryReport3
     ''' callers must test for it. Example: esti=4, v=100 gives 25.
     ''' </summary>
     Private Function SafeReciprocalRatio(ByVal esti As Double, ByVal v As Double) As Double
-        Dim Tmp As Double
+        Dim ratio As Double
 
         If v > 0.0 Then
-            Tmp = esti / v
+            ratio = esti / v
         Else
-            Tmp = 0.0
+            ratio = 0.0
         End If
-        If Tmp > 0 Then
-            SafeReciprocalRatio = 1 / Tmp
+        If ratio > 0 Then
+            SafeReciprocalRatio = 1 / ratio
         Else
             SafeReciprocalRatio = -1.7E+308
         End If
