@@ -240,7 +240,7 @@ Partial Module PowerCalculations2
 
             ' Labels for the relabel pass. Entry 0 is never used, because iSet + 1 is always at
             ' least 1.
-            Dim TmpName() As String = {"", _
+            Dim setLabels() As String = {"", _
                             "GROUP SPECIFIC PARAMETERS", _
                             "DISPERSION", _
                             "INITIAL PROPORTION", _
@@ -252,7 +252,7 @@ Partial Module PowerCalculations2
                             "TWO SAMPLE PROBABILITIES WITH H0: PI2-PI1=0", _
                             "SINGLE SAMPLE PROBABILITY (ANGULAR TRANSFORMATION)", _
                             "TWO SAMPLE PROBABILITIES (ANGULAR TRANSFORMATION)"}
-            Dim TmpNum As Integer = 0
+            Dim groupNumber As Integer = 0
             ' P, Gcnt and SetLab are rebuilt from the set tables. ARatio, Ni, Nc and PowerCalc
             ' keep the values the search left.
             ReDim work.P(work.NumGroups)
@@ -265,17 +265,17 @@ Partial Module PowerCalculations2
                     work.MultipleTreatmentSets = work.MultipleTreatmentSets + 1
                 End If
                 For j = 1 To work.NGroups(i)
-                    TmpNum = TmpNum + 1
-                    work.P(TmpNum) = work.PSet(i)
-                    ' TmpName has entries 0 to 11 and iSet starts at 0, so each set index i maps
-                    ' to TmpName(i - 4). A MaxSets above 15 raises an index error here.
-                    work.SetLab(TmpNum) = TmpName(iSet + 1)
+                    groupNumber = groupNumber + 1
+                    work.P(groupNumber) = work.PSet(i)
+                    ' setLabels has entries 0 to 11 and iSet starts at 0, so each set index i maps
+                    ' to setLabels(i - 4). A MaxSets above 15 raises an index error here.
+                    work.SetLab(groupNumber) = setLabels(iSet + 1)
                     ' A set with several groups gets a numbered label for each group, such as
                     ' "DISPERSION1" and "DISPERSION2". A single-group set keeps the plain name.
                     If work.NGroups(i) > 1 Then
-                        work.SetLab(TmpNum) = work.SetLab(TmpNum) & j.ToString
+                        work.SetLab(groupNumber) = work.SetLab(groupNumber) & j.ToString
                     End If
-                    work.Gcnt(TmpNum) = work.NGroups(i)
+                    work.Gcnt(groupNumber) = work.NGroups(i)
                 Next
             Next
             ' A copy of the search result replaces the caller's details, including the relabelled
@@ -486,7 +486,7 @@ Partial Module PowerCalculations2
 
             End Select
 
-            Dim TmpName() As String = {"", _
+            Dim setLabels() As String = {"", _
                             "GROUP SPECIFIC PARAMETERS", _
                             "DISPERSION", _
                             "INITIAL PROPORTION", _
@@ -498,7 +498,7 @@ Partial Module PowerCalculations2
                             "TWO SAMPLE PROBABILITIES WITH H0: PI2-PI1=0", _
                             "SINGLE SAMPLE PROBABILITY (ANGULAR TRANSFORMATION)", _
                             "TWO SAMPLE PROBABILITIES (ANGULAR TRANSFORMATION)"}
-            Dim TmpNum As Integer = 0
+            Dim groupNumber As Integer = 0
             ReDim work.P(work.NumGroups)
             ReDim work.Gcnt(work.NumGroups)
             ReDim work.SetLab(work.NumGroups)
@@ -509,14 +509,14 @@ Partial Module PowerCalculations2
                     work.MultipleTreatmentSets = work.MultipleTreatmentSets + 1
                 End If
                 For j = 1 To work.NGroups(i)
-                    TmpNum = TmpNum + 1
-                    work.P(TmpNum) = work.PSet(i)
-                    ' Set index i maps to TmpName(i - 4), so MaxSets must not exceed 15.
-                    work.SetLab(TmpNum) = TmpName(iSet + 1)
+                    groupNumber = groupNumber + 1
+                    work.P(groupNumber) = work.PSet(i)
+                    ' Set index i maps to setLabels(i - 4), so MaxSets must not exceed 15.
+                    work.SetLab(groupNumber) = setLabels(iSet + 1)
                     If work.NGroups(i) > 1 Then
-                        work.SetLab(TmpNum) = work.SetLab(TmpNum) & j.ToString
+                        work.SetLab(groupNumber) = work.SetLab(groupNumber) & j.ToString
                     End If
-                    work.Gcnt(TmpNum) = work.NGroups(i)
+                    work.Gcnt(groupNumber) = work.NGroups(i)
                 Next
             Next
             details = work.Clone
