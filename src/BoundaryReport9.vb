@@ -63,8 +63,8 @@ Partial Module BoundaryReport9
         Dim ResultStrings(,) As Object
         Dim BetaCopy As Double
         Dim InputValue As Double
-        Dim Temp As String
-        Dim TempNotes1() As String, NoteLines() As String
+        Dim valueText As String
+        Dim shownNotes() As String, NoteLines() As String
         Dim DataLine As String
         Dim RulerTable() As PanelObjects.RulerType
         Dim TableCovered(1) As PanelObjects.SectionListType
@@ -422,11 +422,11 @@ Partial Module BoundaryReport9
                                     ' decimals. For example, with 4 power decimals, 0.8123
                                     ' prints as 81.23.
                                     If Temp_Array(6, Counter2) <> -1.7E+308 Then
-                                        Temp = NumberFormatter.FormatValue((1 - Temp_Array(4, Counter2)) * 100, X.PowerDecimals - 2)
+                                        valueText = NumberFormatter.FormatValue((1 - Temp_Array(4, Counter2)) * 100, X.PowerDecimals - 2)
                                     Else
-                                        Temp = ""
+                                        valueText = ""
                                     End If
-                                    ReturnLines(Counter2) = NumberFormatter.AppendText(ReturnLines(Counter2), StringTable.GetResourceString(250618), Temp, StringTable.GetResourceString(249219))
+                                    ReturnLines(Counter2) = NumberFormatter.AppendText(ReturnLines(Counter2), StringTable.GetResourceString(250618), valueText, StringTable.GetResourceString(249219))
                                     ReturnLines(Counter2) = NumberFormatter.AppendText(ReturnLines(Counter2), StringTable.GetResourceString(250625), RowStrings(15), StringTable.GetResourceString(249219))
                                     ReturnLines(Counter2) = NumberFormatter.AppendText(ReturnLines(Counter2), StringTable.GetResourceString(250600), RowStrings(6), StringTable.GetResourceString(249219))
                                     ReturnLines(Counter2) = NumberFormatter.AppendText(ReturnLines(Counter2), StringTable.GetResourceString(250609), RowStrings(7), StringTable.GetResourceString(249219))
@@ -435,30 +435,30 @@ Partial Module BoundaryReport9
                                     ' The difference is printed only when neither value holds
                                     ' the no-value mark.
                                     If Temp_Array(1, Counter2) <> -1.7E+308 And Temp_Array(2, Counter2) <> -1.7E+308 Then
-                                        Temp = NumberFormatter.FormatValue(Temp_Array(1, Counter2) - Temp_Array(2, Counter2), (X.MeanDecimals))
+                                        valueText = NumberFormatter.FormatValue(Temp_Array(1, Counter2) - Temp_Array(2, Counter2), (X.MeanDecimals))
                                     Else
-                                        Temp = ""
+                                        valueText = ""
                                     End If
-                                    ReturnLines(Counter2) = NumberFormatter.AppendText(ReturnLines(Counter2), StringTable.GetResourceString(265128), Temp, StringTable.GetResourceString(249219))
+                                    ReturnLines(Counter2) = NumberFormatter.AppendText(ReturnLines(Counter2), StringTable.GetResourceString(265128), valueText, StringTable.GetResourceString(249219))
 
                                     ' Looks(0) is whatever the latest ComputeSequentialDesign
                                     ' call left, so it describes this row's design.
                                     If Looks(0).AlternativeHypo = 0 Then
-                                        Temp = StringTable.GetResourceString(250650)
+                                        valueText = StringTable.GetResourceString(250650)
                                     Else
-                                        Temp = StringTable.GetResourceString(250657)
+                                        valueText = StringTable.GetResourceString(250657)
                                     End If
-                                    ReturnLines(Counter2) = NumberFormatter.BuildIndexedLabel(0, ReturnLines(Counter2), StringTable.GetResourceString(265336), Temp)
+                                    ReturnLines(Counter2) = NumberFormatter.BuildIndexedLabel(0, ReturnLines(Counter2), StringTable.GetResourceString(265336), valueText)
 
-                                    Temp = Looks(0).NumStages.ToString()
-                                    ReturnLines(Counter2) = NumberFormatter.AppendText(ReturnLines(Counter2), StringTable.GetResourceString(260119), Temp, StringTable.GetResourceString(249219))
+                                    valueText = Looks(0).NumStages.ToString()
+                                    ReturnLines(Counter2) = NumberFormatter.AppendText(ReturnLines(Counter2), StringTable.GetResourceString(260119), valueText, StringTable.GetResourceString(249219))
 
                                     If ShowWhen = 0 Then
-                                        Temp = StringTable.GetResourceString(1935141)
+                                        valueText = StringTable.GetResourceString(1935141)
                                     Else
-                                        Temp = StringTable.GetResourceString(1935210)
+                                        valueText = StringTable.GetResourceString(1935210)
                                     End If
-                                    ReturnLines(Counter2) = NumberFormatter.AppendText(ReturnLines(Counter2), StringTable.GetResourceString(1935263), Temp, StringTable.GetResourceString(249219))
+                                    ReturnLines(Counter2) = NumberFormatter.AppendText(ReturnLines(Counter2), StringTable.GetResourceString(1935263), valueText, StringTable.GetResourceString(249219))
                                 End If
                             Next FF
                         Next EE
@@ -612,7 +612,7 @@ Partial Module BoundaryReport9
                 Next j
 
                 ' NoteLines is a pool with gaps (slots 5, 8 and 11 to 14 stay empty).
-                ' TempNotes1 picks from it in display order. A LeastFavOr other than 0 or 1
+                ' shownNotes picks from it in display order. A LeastFavOr other than 0 or 1
                 ' leaves slots 1 and 10 as Nothing.
                 If X.ShowDefinitions <> 0 Then
                     ReDim NoteLines(15)
@@ -634,33 +634,33 @@ Partial Module BoundaryReport9
                         NoteLines(10) = StringTable.GetResourceString(1938576)
                     End If
                     NoteLines(15) = StringTable.GetResourceString(1947861)
-                    ' NC is the last index, so TempNotes1 holds NC + 1 lines. Note 9 is
+                    ' NC is the last index, so shownNotes holds NC + 1 lines. Note 9 is
                     ' included only when solving for N, and it goes second.
                     If X.WhichVarToSolve > 4 Then
                         NC = 8
-                        ReDim TempNotes1(NC)
-                        TempNotes1(0) = NoteLines(0)
-                        TempNotes1(1) = NoteLines(9)
-                        TempNotes1(2) = NoteLines(1)
-                        TempNotes1(3) = NoteLines(2)
-                        TempNotes1(4) = NoteLines(3)
-                        TempNotes1(5) = NoteLines(4)
-                        TempNotes1(6) = NoteLines(15)
-                        TempNotes1(7) = NoteLines(6)
-                        TempNotes1(8) = NoteLines(10)
+                        ReDim shownNotes(NC)
+                        shownNotes(0) = NoteLines(0)
+                        shownNotes(1) = NoteLines(9)
+                        shownNotes(2) = NoteLines(1)
+                        shownNotes(3) = NoteLines(2)
+                        shownNotes(4) = NoteLines(3)
+                        shownNotes(5) = NoteLines(4)
+                        shownNotes(6) = NoteLines(15)
+                        shownNotes(7) = NoteLines(6)
+                        shownNotes(8) = NoteLines(10)
                     Else
                         NC = 7
-                        ReDim TempNotes1(NC)
-                        TempNotes1(0) = NoteLines(0)
-                        TempNotes1(1) = NoteLines(1)
-                        TempNotes1(2) = NoteLines(2)
-                        TempNotes1(3) = NoteLines(3)
-                        TempNotes1(4) = NoteLines(4)
-                        TempNotes1(5) = NoteLines(15)
-                        TempNotes1(6) = NoteLines(6)
-                        TempNotes1(7) = NoteLines(10)
+                        ReDim shownNotes(NC)
+                        shownNotes(0) = NoteLines(0)
+                        shownNotes(1) = NoteLines(1)
+                        shownNotes(2) = NoteLines(2)
+                        shownNotes(3) = NoteLines(3)
+                        shownNotes(4) = NoteLines(4)
+                        shownNotes(5) = NoteLines(15)
+                        shownNotes(6) = NoteLines(6)
+                        shownNotes(7) = NoteLines(10)
                     End If
-                    Call ArgumentBridge.AddDefinitionLines(NC, TempNotes1, Head)
+                    Call ArgumentBridge.AddDefinitionLines(NC, shownNotes, Head)
                 End If
                 Call ArgumentBridge.ApplyReportSettings(Head, MatrixPrinter.ReportLayout.Center, ArgumentBridge.DecimalFormatKind.Minus1, "", "", ArgumentBridge.ReportTitleKind.Kind0, Pass2023.Enums._Precision.Double,
                                                         1.0F, 0.25F, 0.5F, 1, 0.5F, 0.5F, 0.5F, 0.5F, 0.25F, 0.25F, 0.25F, 0.5F, 0.5F)
@@ -671,12 +671,12 @@ Partial Module BoundaryReport9
             Call DropoutTables.WriteRulerSection(1, StringTable.GetResourceString(252569), 1, 6, ReturnLines, X.PlotPtsAmt, FirstSectionTitle, RulerTable(1), DataLine, Head)
             If X.ShowNotes <> 0 Then
                 NC = 3
-                ReDim TempNotes1(NC)
-                TempNotes1(0) = StringTable.GetResourceString(87650)
-                TempNotes1(1) = StringTable.GetResourceString(1939108)
-                TempNotes1(2) = StringTable.GetResourceString(1939378)
-                TempNotes1(3) = StringTable.GetResourceString(1939618)
-                Call DropoutTables.WriteGroupHeader(NC, TempNotes1, Head, False)
+                ReDim shownNotes(NC)
+                shownNotes(0) = StringTable.GetResourceString(87650)
+                shownNotes(1) = StringTable.GetResourceString(1939108)
+                shownNotes(2) = StringTable.GetResourceString(1939378)
+                shownNotes(3) = StringTable.GetResourceString(1939618)
+                Call DropoutTables.WriteGroupHeader(NC, shownNotes, Head, False)
             End If
 
             If X.Plot.ShowPlots = 1 Or X.Plot.Show3VarPlots = 1 Or X.Plot.Show4VarPlots = 1 Then
