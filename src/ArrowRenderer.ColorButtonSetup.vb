@@ -27,12 +27,12 @@ Partial Module ArrowRenderer
         ' Images are 25 pixels square, one pixel smaller than the 26-pixel buttons set above.
         Dim iImageWidth As Integer = 25
         Dim iImageHeight As Integer = iImageWidth
-        Const Lowercase As Integer = 1
+        Const FirstIndex As Integer = 1
         ' Buttons are numbered from 1, and the three groups sit back to back: standard at
         ' 1..StandardCount, then default, then custom. With 40 standard and 20 default, default
         ' item 1 lands on B(41) and custom item 1 on B(61).
-        For X = Lowercase To Globals.ColorPalette.StandardCount
-            ' SolidBrush Lowercase Colors
+        For X = FirstIndex To Globals.ColorPalette.StandardCount
+            ' SolidBrush Standard Colors
             e = DataFileUtils.DeepClone(Globals.PaletteColors.StandardItems(1))
             ' Palette entries are packed ARGB integers and are turned into a Color here.
             e.SolidColor = Color.FromArgb(Globals.ColorPalette.StandardItems(X))
@@ -40,7 +40,7 @@ Partial Module ArrowRenderer
             RenderSwatchImage(0, iImageWidth, iImageHeight, Color.LightGray, _
                 e, ccd.DDWT.B(X).Image)
         Next X
-        For X = Lowercase To Globals.ColorPalette.DefaultCount
+        For X = FirstIndex To Globals.ColorPalette.DefaultCount
             ' SolidBrush Default0 Colors
             e = DataFileUtils.DeepClone(Globals.PaletteColors.StandardItems(1))
             e.SolidColor = Color.FromArgb(Globals.ColorPalette.DefaultItems(X))
@@ -48,7 +48,7 @@ Partial Module ArrowRenderer
             RenderSwatchImage(0, iImageWidth, iImageHeight, Color.LightGray, _
                 e, ccd.DDWT.B(X + Globals.ColorPalette.StandardCount).Image)
         Next X
-        For X = Lowercase To Globals.ColorPalette.CustomCount
+        For X = FirstIndex To Globals.ColorPalette.CustomCount
             ' SolidBrush Custom Colors
             e = DataFileUtils.DeepClone(Globals.PaletteColors.StandardItems(1))
             e.SolidColor = Color.FromArgb(Globals.ColorPalette.CustomItems(X))
@@ -85,7 +85,7 @@ Partial Module ArrowRenderer
     Public Sub ConfigureButtonsWith100Colors(ByRef ccd As SplitButtonControls.SplitButton)
         Dim iImageWidth As Integer = 25
         Dim iImageHeight As Integer = iImageWidth
-        Dim Lowercase, Default0, Custom As Integer
+        Dim Standard, Default0, Custom As Integer
 
         ApplyButtonTheme(ccd)
 
@@ -105,13 +105,13 @@ Partial Module ArrowRenderer
             .DDWT.CustomButtonImageAlign = ContentAlignment.MiddleLeft
             .DDWT.CustomButtonPadding.All = 0
         End With
-        ' Lowercase Colors
-        For Lowercase = 1 To Globals.PaletteColors.StandardCount
+        ' Standard Colors
+        For Standard = 1 To Globals.PaletteColors.StandardCount
             ' Unlike ConfigureColorButtons, the palette entries are passed as they are, and the
             ' first argument is 1 rather than 0.
             RenderSwatchImage(1, iImageWidth, iImageHeight, Color.LightGray, _
-                Globals.PaletteColors.StandardItems(Lowercase), ccd.DDWT.B(Lowercase).Image)
-        Next Lowercase
+                Globals.PaletteColors.StandardItems(Standard), ccd.DDWT.B(Standard).Image)
+        Next Standard
         ' Default0 Colors
         For Default0 = 1 To Globals.PaletteColors.DefaultCount
             RenderSwatchImage(1, iImageWidth, iImageHeight, Color.LightGray, _
@@ -132,7 +132,7 @@ Partial Module ArrowRenderer
     Public Sub ConfigureButtonsWith100Colors(ByRef ccd As SplitButtonControls.DropDownButton)
         Dim iImageWidth As Integer = 25
         Dim iImageHeight As Integer = iImageWidth
-        Dim Lowercase, Default0, Custom As Integer
+        Dim Standard, Default0, Custom As Integer
 
         ApplyButtonTheme(ccd)
 
@@ -151,11 +151,11 @@ Partial Module ArrowRenderer
             .DDWT.CustomButtonImageAlign = ContentAlignment.MiddleLeft
             .DDWT.CustomButtonPadding.All = 0
         End With
-        ' Lowercase Colors
-        For Lowercase = 1 To Globals.PaletteColors.StandardCount
+        ' Standard Colors
+        For Standard = 1 To Globals.PaletteColors.StandardCount
             RenderSwatchImage(1, iImageWidth, iImageHeight, Color.LightGray, _
-                Globals.PaletteColors.StandardItems(Lowercase), ccd.DDWT.B(Lowercase).Image)
-        Next Lowercase
+                Globals.PaletteColors.StandardItems(Standard), ccd.DDWT.B(Standard).Image)
+        Next Standard
         ' Default0 Colors
         For Default0 = 1 To Globals.PaletteColors.DefaultCount
             RenderSwatchImage(1, iImageWidth, iImageHeight, Color.LightGray, _
@@ -174,14 +174,14 @@ Partial Module ArrowRenderer
     ''' here, unlike the other colour pickers.
     ''' </summary>
     Public Sub ConfigureButtonsWith70Colors(ByRef ccd As SplitButtonControls.SplitButton)
-        Dim Lowercase, Default0, Custom As Integer
+        Dim Standard, Default0, Custom As Integer
 
         ApplyButtonTheme(ccd)
 
         ' The same as Border Color Categories:
-        ' Default, Lowercase, Custom
+        ' Default, Standard, Custom
         ' but ordering the categories as:
-        ' Custom, Default, Lowercase
+        ' Custom, Default, Standard
         With ccd
             .DDWT.ButtonHeightInc = 7
             .DDWT.ButtonWidthInc = 7
@@ -207,25 +207,25 @@ Partial Module ArrowRenderer
             RenderSwatchImage(0, iImageWidth, iImageHeight, Color.LightGray, _
                 NumberParser.ToFillStructure(Globals.FillColors.DefaultItems(Default0)), ccd.DDWT.B(Default0 + Globals.FillColors.StandardCount).Image)
         Next Default0
-        ' Lowercase Colors
-        For Lowercase = 1 To Globals.FillColors.CustomCount
+        ' Standard Colors
+        For Standard = 1 To Globals.FillColors.CustomCount
             RenderSwatchImage(0, iImageWidth, iImageHeight, Color.LightGray, _
-                NumberParser.ToFillStructure(Globals.FillColors.CustomItems(Lowercase)), ccd.DDWT.B(Lowercase + Globals.FillColors.StandardCount + Globals.FillColors.DefaultCount).Image)
-        Next Lowercase
+                NumberParser.ToFillStructure(Globals.FillColors.CustomItems(Standard)), ccd.DDWT.B(Standard + Globals.FillColors.StandardCount + Globals.FillColors.DefaultCount).Image)
+        Next Standard
     End Sub
 
     ''' <summary>
     ''' This is the same setup as the SplitButton overload above.
     ''' </summary>
     Public Sub ConfigureButtonsWith70Colors(ByRef ccd As SplitButtonControls.DropDownButton)
-        Dim Lowercase, Default0, Custom As Integer
+        Dim Standard, Default0, Custom As Integer
 
         ApplyButtonTheme(ccd)
 
         ' The same as Border Color Categories:
-        ' Default, Lowercase, Custom
+        ' Default, Standard, Custom
         ' but ordering the categories as:
-        ' Custom, Default, Lowercase
+        ' Custom, Default, Standard
         With ccd
             .DDWT.ButtonHeightInc = 7
             .DDWT.ButtonWidthInc = 7
@@ -251,11 +251,11 @@ Partial Module ArrowRenderer
             RenderSwatchImage(0, iImageWidth, iImageHeight, Color.LightGray, _
                 NumberParser.ToFillStructure(Globals.FillColors.DefaultItems(Default0)), ccd.DDWT.B(Default0 + Globals.FillColors.StandardCount).Image)
         Next Default0
-        ' Lowercase Colors
-        For Lowercase = 1 To Globals.FillColors.CustomCount
+        ' Standard Colors
+        For Standard = 1 To Globals.FillColors.CustomCount
             RenderSwatchImage(0, iImageWidth, iImageHeight, Color.LightGray, _
-                NumberParser.ToFillStructure(Globals.FillColors.CustomItems(Lowercase)), ccd.DDWT.B(Lowercase + Globals.FillColors.StandardCount + Globals.FillColors.DefaultCount).Image)
-        Next Lowercase
+                NumberParser.ToFillStructure(Globals.FillColors.CustomItems(Standard)), ccd.DDWT.B(Standard + Globals.FillColors.StandardCount + Globals.FillColors.DefaultCount).Image)
+        Next Standard
     End Sub
 
     ''' <summary>
@@ -266,7 +266,7 @@ Partial Module ArrowRenderer
         Dim iImageWidth As Integer = 20
         Dim iImageHeight As Integer = 60
         Dim iLineWidth As Integer = 2
-        Dim Lowercase, Default0, i As Integer
+        Dim Standard, Default0, i As Integer
 
         ' Only types 0 and 3 apply the theme, set up the 100-button grid and draw the first group.
         ' Type 0 shows the custom button and type 3 hides it.
@@ -293,10 +293,10 @@ Partial Module ArrowRenderer
                 .DDWT.LabelLayoutString = "ABCDEFGHI"
                 .DDWT.LabelTextString = "InsideBorderTypeText"
             End With
-            ' Lowercase Colors
-            For Lowercase = 1 To Globals.ArrowPresets.StandardCount
-                RenderLineStyleBitmap(iImageWidth, iImageHeight, iLineWidth, Color.LightGray, 1, Globals.ArrowPresets.StandardItems(Lowercase), ccd.DDWT.B(Lowercase).Image)
-            Next Lowercase
+            ' Standard Colors
+            For Standard = 1 To Globals.ArrowPresets.StandardCount
+                RenderLineStyleBitmap(iImageWidth, iImageHeight, iLineWidth, Color.LightGray, 1, Globals.ArrowPresets.StandardItems(Standard), ccd.DDWT.B(Standard).Image)
+            Next Standard
         End If
         ' Types 2 and 1 skip the theme and layout block above and redraw only one group of slots.
         ' They rely on the grid having been sized by an earlier call with 0 or 3.
