@@ -1,6 +1,6 @@
 Partial Friend Module BoundaryReport6
 
-    Private Sub WriteDesignReport(ByRef above As Integer, ByRef interimNumber As Integer, ByRef design As Integer, ByRef targetDifference_Renamed As Double, ByRef conditionalPower_Renamed As Integer, ByRef nx As Integer, ByRef parameterUnderNull As Double, ByRef actualDifference As Double, ByRef stage As Integer, ByRef stageTotal As Integer, ByRef mc As Integer, ByRef LookArray() As DesignModel.LookType, ByRef SavePower_Renamed As Double, ByRef Significance As Integer, ByRef FutilityMaxHR As String, ByRef EfficacyMaxHR As String, ByRef RulerArray() As PanelObjects.RulerType, ByRef PanelArray() As PanelObjects.PanelObjType, ByRef output As PanelObjects.HeType)
+    Private Sub WriteDesignReport(ByRef above As Integer, ByRef interimNumber As Integer, ByRef design As Integer, ByRef targetDifference As Double, ByRef conditionalPower As Integer, ByRef nx As Integer, ByRef parameterUnderNull As Double, ByRef actualDifference As Double, ByRef stage As Integer, ByRef stageTotal As Integer, ByRef mc As Integer, ByRef LookArray() As DesignModel.LookType, ByRef savePower As Double, ByRef Significance As Integer, ByRef FutilityMaxHR As String, ByRef EfficacyMaxHR As String, ByRef RulerArray() As PanelObjects.RulerType, ByRef PanelArray() As PanelObjects.PanelObjType, ByRef output As PanelObjects.HeType)
         ' mc is passed ByRef, so the caller's counter is reset to zero as well.
         mc = 0
         ' stage indexes LookArray directly, so it must lie within the array's bounds. The
@@ -16,8 +16,7 @@ Partial Friend Module BoundaryReport6
             ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1940682) & interimNumber.ToString, 0, output)
         End If
 
-        Dim Temp1Str() As String = {StringTable.GetResourceString(124842), StringTable.GetResourceString(281129)}
-        ArgumentBridge.InvokeLateCall(Temp1Str(0), 0, Temp1Str(1), 0, output)
+        ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(124842), 0, StringTable.GetResourceString(281129), 0, output)
         ArgumentBridge.WriteComboEntry(PanelArray, output, "")
         ' LookArray(0) holds the settings for the whole design: stage count, design type,
         ' hypothesis and boundaries. LookArray(stage) supplies only the per-stage values read
@@ -163,17 +162,17 @@ Partial Friend Module BoundaryReport6
                 End If
         End Select
 
-        ' SavePower_Renamed is formatted with FutilityMaxHR, while the information levels below
+        ' savePower is formatted with FutilityMaxHR, while the information levels below
         ' use EfficacyMaxHR.
-        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1940962), 0, NumberFormatter.FormatValue(SavePower_Renamed, FutilityMaxHR), 0, output, "", 0)
+        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1940962), 0, NumberFormatter.FormatValue(savePower, FutilityMaxHR), 0, output, "", 0)
         ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1940987), 0, actualDifference, 0, output, "", 0)
         ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1140104), 0, LookArray(0).Mean1Design, 0, output, "", 0)
         ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1278997), 0, LookArray(0).Mean2Design, 0, output, "", 0)
         ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(921204), 0, LookArray(0).Sig1K(0), 0, output, "", 0)
-        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941252), 0, conditionalPower_Renamed, 0, output, "", 0)
+        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941252), 0, conditionalPower, 0, output, "", 0)
         ' The target difference line appears only when design is 1.
         If (design = 1) Then
-            ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941305), 0, targetDifference_Renamed, 0, output, "", 0)
+            ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941305), 0, targetDifference, 0, output, "", 0)
         End If
         ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941330), 0, parameterUnderNull, 0, output, "", 0)
         ' At the last stage two maximum-information lines are written: one from look 0 and one
