@@ -49,66 +49,62 @@ Partial Module DesignReport
                     End Select
                     ' Each heading line has 13 slots, but only slots 0 to 6 are passed on. The
                     ' blank slots 7 to 12 are never read.
-                    Dim text1(12) As String
-                    text1(0) = StringTable.GetResourceString(281104)
-                    text1(1) = StringTable.GetResourceString(1478227)
-                    text1(2) = StringTable.GetResourceString(1478074)
-                    text1(3) = StringTable.GetResourceString(1478074)
-                    text1(4) = StringTable.GetResourceString(1942525)
-                    text1(5) = StringTable.GetResourceString(1478074)
-                    text1(6) = StringTable.GetResourceString(1478074)
-                    text1(7) = ""
-                    text1(8) = ""
-                    text1(9) = ""
-                    text1(10) = ""
-                    text1(11) = ""
-                    text1(12) = ""
-                    Dim headerLine1 As String() = text1
-                    Dim text2(12) As String
-                    text2(0) = StringTable.GetResourceString(281104)
-                    text2(1) = StringTable.GetResourceString(1478227)
-                    text2(2) = StringTable.GetResourceString(1478074)
-                    text2(3) = StringTable.GetResourceString(1478074)
-                    text2(4) = StringTable.GetResourceString(1942546)
-                    text2(5) = StringTable.GetResourceString(124994)
-                    text2(6) = StringTable.GetResourceString(1894965)
-                    text2(7) = ""
-                    text2(8) = ""
-                    text2(9) = ""
-                    text2(10) = ""
-                    text2(11) = ""
-                    text2(12) = ""
-                    Dim headerLine2 As String() = text2
-                    Dim text3(12) As String
-                    text3(0) = StringTable.GetResourceString(281104)
-                    text3(1) = StringTable.GetResourceString(74411)
-                    text3(2) = StringTable.GetResourceString(1943587)
-                    text3(3) = StringTable.GetResourceString(1894965)
-                    text3(4) = StringTable.GetResourceString(1942613)
-                    text3(5) = StringTable.GetResourceString(1943587)
-                    text3(6) = StringTable.GetResourceString(124994)
-                    text3(7) = ""
-                    text3(8) = ""
-                    text3(9) = ""
-                    text3(10) = ""
-                    text3(11) = ""
-                    text3(12) = ""
-                    Dim headerLine3 As String() = text3
-                    Dim text4(12) As String
-                    text4(0) = StringTable.GetResourceString(74400)
-                    text4(1) = StringTable.GetResourceString(1942634)
-                    text4(2) = StringTable.GetResourceString(1943608)
-                    text4(3) = StringTable.GetResourceString(1943587)
-                    text4(4) = StringTable.GetResourceString(1943629)
-                    text4(5) = StringTable.GetResourceString(1943608)
-                    text4(6) = StringTable.GetResourceString(1943587)
-                    text4(7) = ""
-                    text4(8) = ""
-                    text4(9) = ""
-                    text4(10) = ""
-                    text4(11) = ""
-                    text4(12) = ""
-                    Dim headerLine4 As String() = text4
+                    Dim headerLine1(12) As String
+                    headerLine1(0) = StringTable.GetResourceString(281104)
+                    headerLine1(1) = StringTable.GetResourceString(1478227)
+                    headerLine1(2) = StringTable.GetResourceString(1478074)
+                    headerLine1(3) = StringTable.GetResourceString(1478074)
+                    headerLine1(4) = StringTable.GetResourceString(1942525)
+                    headerLine1(5) = StringTable.GetResourceString(1478074)
+                    headerLine1(6) = StringTable.GetResourceString(1478074)
+                    headerLine1(7) = ""
+                    headerLine1(8) = ""
+                    headerLine1(9) = ""
+                    headerLine1(10) = ""
+                    headerLine1(11) = ""
+                    headerLine1(12) = ""
+                    Dim headerLine2(12) As String
+                    headerLine2(0) = StringTable.GetResourceString(281104)
+                    headerLine2(1) = StringTable.GetResourceString(1478227)
+                    headerLine2(2) = StringTable.GetResourceString(1478074)
+                    headerLine2(3) = StringTable.GetResourceString(1478074)
+                    headerLine2(4) = StringTable.GetResourceString(1942546)
+                    headerLine2(5) = StringTable.GetResourceString(124994)
+                    headerLine2(6) = StringTable.GetResourceString(1894965)
+                    headerLine2(7) = ""
+                    headerLine2(8) = ""
+                    headerLine2(9) = ""
+                    headerLine2(10) = ""
+                    headerLine2(11) = ""
+                    headerLine2(12) = ""
+                    Dim headerLine3(12) As String
+                    headerLine3(0) = StringTable.GetResourceString(281104)
+                    headerLine3(1) = StringTable.GetResourceString(74411)
+                    headerLine3(2) = StringTable.GetResourceString(1943587)
+                    headerLine3(3) = StringTable.GetResourceString(1894965)
+                    headerLine3(4) = StringTable.GetResourceString(1942613)
+                    headerLine3(5) = StringTable.GetResourceString(1943587)
+                    headerLine3(6) = StringTable.GetResourceString(124994)
+                    headerLine3(7) = ""
+                    headerLine3(8) = ""
+                    headerLine3(9) = ""
+                    headerLine3(10) = ""
+                    headerLine3(11) = ""
+                    headerLine3(12) = ""
+                    Dim headerLine4(12) As String
+                    headerLine4(0) = StringTable.GetResourceString(74400)
+                    headerLine4(1) = StringTable.GetResourceString(1942634)
+                    headerLine4(2) = StringTable.GetResourceString(1943608)
+                    headerLine4(3) = StringTable.GetResourceString(1943587)
+                    headerLine4(4) = StringTable.GetResourceString(1943629)
+                    headerLine4(5) = StringTable.GetResourceString(1943608)
+                    headerLine4(6) = StringTable.GetResourceString(1943587)
+                    headerLine4(7) = ""
+                    headerLine4(8) = ""
+                    headerLine4(9) = ""
+                    headerLine4(10) = ""
+                    headerLine4(11) = ""
+                    headerLine4(12) = ""
                     ' The first heading line appears only for these designs. The other three
                     ' heading lines are written for every design.
                     Select Case looks(0).GSDesign
