@@ -211,8 +211,8 @@ Partial Module ReportWriter
                     ' the final look all remaining probability is placed on the final N. Example:
                     ' currentLook 1, N1 of 20, 40, 60, probE(2) 0.3 and probE(3) 0.2 give 40×0.3 +
                     ' 60×0.2 = 24, plus 60×(1 - 0.5) = 30, for 54.
-                    expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probE(look)
-                    expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probE(look)
+                    expectedN1 = expectedN1 + looks(currentLook).N1(look) * probE(look)
+                    expectedN2 = expectedN2 + looks(currentLook).N2(look) * probE(look)
                     totalProb = totalProb + probE(look)
                     ' finalProb keeps only the last look's probability, while totalProb sums over
                     ' all looks.
@@ -305,8 +305,8 @@ Partial Module ReportWriter
                     End If
                     ' In designs 2 and 3 both efficacy and harm stops add to the expected size and
                     ' to totalProb.
-                    expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * (probE(look) + probH(look))
-                    expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * (probE(look) + probH(look))
+                    expectedN1 = expectedN1 + looks(currentLook).N1(look) * (probE(look) + probH(look))
+                    expectedN2 = expectedN2 + looks(currentLook).N2(look) * (probE(look) + probH(look))
                     totalProb = totalProb + (probE(look) + probH(look))
                     If look = numLooks Then
                         finalProb = probE(look) + probH(look)
@@ -408,11 +408,11 @@ Partial Module ReportWriter
                     ' always sums efficacy alone. The final-look remainder is added only when
                     ' BFE.Binding is not 0.
                     If (looks(0).BFE.Binding = 0) Then
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * (probE(look) + probFE(look))
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * (probE(look) + probFE(look))
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * (probE(look) + probFE(look))
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * (probE(look) + probFE(look))
                     Else
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probE(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probE(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probE(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probE(look)
                     End If
                     totalProb = totalProb + probE(look)
                     If look = numLooks Then
@@ -611,31 +611,31 @@ Partial Module ReportWriter
                     ' both probFE and probFH, but only probFE is added, so the stop is counted
                     ' once.
                     If (looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0) Then
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probE(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probE(look)
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probFE(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probFE(look)
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probH(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probH(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probE(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probE(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probFE(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probFE(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probH(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probH(look)
                     ElseIf (looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1) Then
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probE(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probE(look)
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probFE(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probFE(look)
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probH(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probH(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probE(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probE(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probFE(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probFE(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probH(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probH(look)
                     ElseIf (looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0) Then
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probE(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probE(look)
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probFH(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probFH(look)
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probH(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probH(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probE(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probE(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probFH(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probFH(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probH(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probH(look)
                     Else
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probE(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probE(look)
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probH(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probH(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probE(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probE(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probH(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probH(look)
                     End If
                     ' totalProb and finalProb cover efficacy and harm only. The BFE and BFH
                     ' probabilities appear in the table but are not summed.
@@ -739,11 +739,11 @@ Partial Module ReportWriter
                         row(7) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probFE(look), probFormat)
                     End If
                     If (looks(0).BFE.Binding = 0) Then
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * (probE(look) + probFE(look))
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * (probE(look) + probFE(look))
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * (probE(look) + probFE(look))
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * (probE(look) + probFE(look))
                     Else
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probE(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probE(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probE(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probE(look)
                     End If
                     totalProb = totalProb + probE(look)
                     If look = numLooks Then
@@ -919,31 +919,31 @@ Partial Module ReportWriter
                         row(11) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probFH(look), probFormat)
                     End If
                     If (looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0) Then
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probE(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probE(look)
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probFE(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probFE(look)
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probH(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probH(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probE(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probE(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probFE(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probFE(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probH(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probH(look)
                     ElseIf (looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1) Then
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probE(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probE(look)
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probFE(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probFE(look)
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probH(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probH(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probE(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probE(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probFE(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probFE(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probH(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probH(look)
                     ElseIf (looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0) Then
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probE(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probE(look)
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probFH(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probFH(look)
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probH(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probH(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probE(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probE(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probFH(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probFH(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probH(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probH(look)
                     Else
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probE(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probE(look)
-                        expectedN1 = expectedN1 + CDbl(looks(currentLook).N1(look)) * probH(look)
-                        expectedN2 = expectedN2 + CDbl(looks(currentLook).N2(look)) * probH(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probE(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probE(look)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(look) * probH(look)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(look) * probH(look)
                     End If
                     totalProb = totalProb + (probE(look) + probH(look))
                     If look = numLooks Then
