@@ -68,7 +68,7 @@ Partial Module BoundaryReport4
             ' same draw rather than from independent samples.
             For lookOffset = 1 To lookCount - currentLook
                 n1AtLook = MathHelper.ToSampleSize(looks(currentLook).N1(currentLook + lookOffset))
-                stat = CDbl(DesignModel.ComputeStatistic(n1AtLook, sample1, looks(0).Mean2Design))
+                stat = DesignModel.ComputeStatistic(n1AtLook, sample1, looks(0).Mean2Design)
                 ' Slot lookOffset holds look currentLook + lookOffset. For example, with
                 ' currentLook 2, look 4 lands in slot 2. The readers below therefore index by look
                 ' - currentLook.
