@@ -11,26 +11,26 @@ Partial Module GroupSequentialReport3
         row1Value = inputTable(1, stageIndex) : row2Value = inputTable(2, stageIndex) : row3Value = inputTable(3, stageIndex) : row4Value = inputTable(4, stageIndex)
         Select Case settings.VW1
             Case 0 'exact number of events
-                events1 = CDbl(MathHelper.AbsValue(inputTable(5, stageIndex)))
+                events1 = MathHelper.AbsValue(inputTable(5, stageIndex))
                 If events1 < 1.0# Then events1 = 1.0#
-                events2 = CDbl(MathHelper.AbsValue(inputTable(6, stageIndex)))
+                events2 = MathHelper.AbsValue(inputTable(6, stageIndex))
             Case 1 'proportion
-                events1 = CDbl(MathHelper.AbsValue(inputTable(5, stageIndex)))
+                events1 = MathHelper.AbsValue(inputTable(5, stageIndex))
                 If events1 < 1.0# Then events1 = 1.0#
-                events2 = Math.Abs(CDbl(MathHelper.AbsValue(events1 * inputTable(6, stageIndex))))
+                events2 = Math.Abs(MathHelper.AbsValue(events1 * inputTable(6, stageIndex)))
             Case 2 'hazard ratio
                 If settings.SolveFor = 4 Then
                     ' inputTable(5) is the total event count and inputTable(6) a percentage of it.
                     ' For example, 200 events at 40 gives events1 = 80 and events2 = 120.
-                    events1 = Math.Abs(CDbl(MathHelper.AbsValue(MathHelper.AbsValue(inputTable(5, stageIndex)) * inputTable(6, stageIndex) / 100)))
+                    events1 = Math.Abs(MathHelper.AbsValue(MathHelper.AbsValue(inputTable(5, stageIndex)) * inputTable(6, stageIndex) / 100))
                     If events1 < 1.0# Then events1 = 1.0#
                     events2 = Math.Abs(inputTable(5, stageIndex) - events1)
                 Else
-                    events1 = CDbl(MathHelper.AbsValue(inputTable(5, stageIndex)))
+                    events1 = MathHelper.AbsValue(inputTable(5, stageIndex))
                     If events1 < 1.0# Then events1 = 1.0#
                     ' Here inputTable(6) is events1 as a percentage of the total, so the total is
                     ' recovered and events1 taken off. For example, 80 at 40 gives 200 - 80 = 120.
-                    events2 = Math.Abs(CDbl(MathHelper.AbsValue(events1 / (inputTable(6, stageIndex) / 100))) - events1)
+                    events2 = Math.Abs(MathHelper.AbsValue(events1 / (inputTable(6, stageIndex) / 100)) - events1)
                 End If
         End Select
         ' Both event counts leave this routine at least 1, whatever the outcome type.
