@@ -1,71 +1,71 @@
 Partial Module GroupSequentialReport3
 		''' <summary>
-		''' Only dal(0) decides the design type, and values outside 1 to 9 write nothing. An empty
-		''' dal raises IndexOutOfRangeException before any output, and a Nothing dal raises
+		''' Only looks(0) decides the design type, and values outside 1 to 9 write nothing. An empty
+		''' looks raises IndexOutOfRangeException before any output, and a Nothing looks raises
 		''' NullReferenceException.
 		''' </summary>
-		Private Sub DispatchDesign(ByRef mii As Integer, ByRef i As Integer, ByRef dal() As DesignModel.LookType, ByRef j As Integer, ByRef tk As Integer, ByRef P1 As Double, ByRef TW As String, ByRef yul As String, ByRef ona As String, ByRef ts As String, ByRef yl As String, ByRef dizi() As Object, ByRef ynda() As PanelObjects.RulerType, ByRef tip As PanelObjects.HeType)
-			Dim mu As Integer
+		Private Sub DispatchDesign(ByRef stage As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef spentFormat As String, ByRef zFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef output As PanelObjects.HeType)
+			Dim boundaryKind As Integer
 
-			Select Case dal(0).GSDesign
+			Select Case looks(0).GSDesign
 				Case 1
-					' Designs 1, 2, 4, 5, 7 and 8 each write a single table with mu 0.
-					mu = 0
-					WriteSpendingTable(mu, mii, i, dal, j, tk, P1, TW, yul, ona, ts, yl, dizi, ynda, tip)
+					' Designs 1, 2, 4, 5, 7 and 8 each write a single table with boundaryKind 0.
+					boundaryKind = 0
+					WriteSpendingTable(boundaryKind, stage, lookCount, looks, rowCount, errorCode, alpha, spentFormat, zFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, output)
 
 				Case 2
-					mu = 0
-					WriteSpendingTable(mu, mii, i, dal, j, tk, P1, TW, yul, ona, ts, yl, dizi, ynda, tip)
+					boundaryKind = 0
+					WriteSpendingTable(boundaryKind, stage, lookCount, looks, rowCount, errorCode, alpha, spentFormat, zFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, output)
 
 				Case 3
-					' Designs 3, 6 and 9 write two tables, mu 1 then mu 2, only when tk is 0. Any
-					' other tk value writes just the mu 1 table.
-					If tk = 0 Then
-						mu = 1
-						WriteSpendingTable(mu, mii, i, dal, j, tk, P1, TW, yul, ona, ts, yl, dizi, ynda, tip)
-						mu = 2
-						WriteSpendingTable(mu, mii, i, dal, j, tk, P1, TW, yul, ona, ts, yl, dizi, ynda, tip)
+					' Designs 3, 6 and 9 write two tables, boundaryKind 1 then boundaryKind 2, only when errorCode is 0. Any
+					' other errorCode value writes just the boundaryKind 1 table.
+					If errorCode = 0 Then
+						boundaryKind = 1
+						WriteSpendingTable(boundaryKind, stage, lookCount, looks, rowCount, errorCode, alpha, spentFormat, zFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, output)
+						boundaryKind = 2
+						WriteSpendingTable(boundaryKind, stage, lookCount, looks, rowCount, errorCode, alpha, spentFormat, zFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, output)
 					Else
-						mu = 1
-						WriteSpendingTable(mu, mii, i, dal, j, tk, P1, TW, yul, ona, ts, yl, dizi, ynda, tip)
+						boundaryKind = 1
+						WriteSpendingTable(boundaryKind, stage, lookCount, looks, rowCount, errorCode, alpha, spentFormat, zFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, output)
 					End If
 
 				Case 4
-					mu = 0
-					WriteSpendingTable(mu, mii, i, dal, j, tk, P1, TW, yul, ona, ts, yl, dizi, ynda, tip)
+					boundaryKind = 0
+					WriteSpendingTable(boundaryKind, stage, lookCount, looks, rowCount, errorCode, alpha, spentFormat, zFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, output)
 
 				Case 5
-					mu = 0
-					WriteSpendingTable(mu, mii, i, dal, j, tk, P1, TW, yul, ona, ts, yl, dizi, ynda, tip)
+					boundaryKind = 0
+					WriteSpendingTable(boundaryKind, stage, lookCount, looks, rowCount, errorCode, alpha, spentFormat, zFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, output)
 
 				Case 6
-					If tk = 0 Then
-						mu = 1
-						WriteSpendingTable(mu, mii, i, dal, j, tk, P1, TW, yul, ona, ts, yl, dizi, ynda, tip)
-						mu = 2
-						WriteSpendingTable(mu, mii, i, dal, j, tk, P1, TW, yul, ona, ts, yl, dizi, ynda, tip)
+					If errorCode = 0 Then
+						boundaryKind = 1
+						WriteSpendingTable(boundaryKind, stage, lookCount, looks, rowCount, errorCode, alpha, spentFormat, zFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, output)
+						boundaryKind = 2
+						WriteSpendingTable(boundaryKind, stage, lookCount, looks, rowCount, errorCode, alpha, spentFormat, zFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, output)
 					Else
-						mu = 1
-						WriteSpendingTable(mu, mii, i, dal, j, tk, P1, TW, yul, ona, ts, yl, dizi, ynda, tip)
+						boundaryKind = 1
+						WriteSpendingTable(boundaryKind, stage, lookCount, looks, rowCount, errorCode, alpha, spentFormat, zFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, output)
 					End If
 
 				Case 7
-					mu = 0
-					WriteSpendingTable(mu, mii, i, dal, j, tk, P1, TW, yul, ona, ts, yl, dizi, ynda, tip)
+					boundaryKind = 0
+					WriteSpendingTable(boundaryKind, stage, lookCount, looks, rowCount, errorCode, alpha, spentFormat, zFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, output)
 
 				Case 8
-					mu = 0
-					WriteSpendingTable(mu, mii, i, dal, j, tk, P1, TW, yul, ona, ts, yl, dizi, ynda, tip)
+					boundaryKind = 0
+					WriteSpendingTable(boundaryKind, stage, lookCount, looks, rowCount, errorCode, alpha, spentFormat, zFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, output)
 
 				Case 9
-					If tk = 0 Then
-						mu = 1
-						WriteSpendingTable(mu, mii, i, dal, j, tk, P1, TW, yul, ona, ts, yl, dizi, ynda, tip)
-						mu = 2
-						WriteSpendingTable(mu, mii, i, dal, j, tk, P1, TW, yul, ona, ts, yl, dizi, ynda, tip)
+					If errorCode = 0 Then
+						boundaryKind = 1
+						WriteSpendingTable(boundaryKind, stage, lookCount, looks, rowCount, errorCode, alpha, spentFormat, zFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, output)
+						boundaryKind = 2
+						WriteSpendingTable(boundaryKind, stage, lookCount, looks, rowCount, errorCode, alpha, spentFormat, zFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, output)
 					Else
-						mu = 1
-						WriteSpendingTable(mu, mii, i, dal, j, tk, P1, TW, yul, ona, ts, yl, dizi, ynda, tip)
+						boundaryKind = 1
+						WriteSpendingTable(boundaryKind, stage, lookCount, looks, rowCount, errorCode, alpha, spentFormat, zFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, output)
 					End If
 
 			End Select
