@@ -59,18 +59,18 @@ Partial Module ReportWriter
     ''' Chooses which boundary levels to write for the design type in looks(0).GSDesign. A
     ''' GSDesign outside 1 to 9 writes nothing and leaves rowCount untouched.
     ''' </summary>
-    Private Sub RunGsStages(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks() As DesignModel.LookType, ByRef stageCount As Integer, ByRef levelOption As Integer, ByRef value As Double, ByRef format1 As String, ByRef format2 As String, ByRef format3 As String, ByRef format4 As String, ByRef format5 As String, ByRef cells() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
+    Private Sub RunGsStages(ByRef lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef levelOption As Integer, ByRef headingValue As Double, ByRef valueFormat As String, ByRef spareFormat As String, ByRef lookupFormat As String, ByRef nominalFormat As String, ByRef percentFormat As String, ByRef cells() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
         Dim level As Integer
         ' Designs 1, 2, 4, 5, 7 and 8 write level 0 only. Designs 3, 6 and 9 depend on
         ' levelOption.
         Select Case looks(0).GSDesign
             Case 1
                 level = 0
-                WriteLevelRows(level, lookIndex, rowCount, looks, stageCount, levelOption, value, format1, format2, format3, format4, format5, cells, rulers, report)
+                WriteLevelRows(level, lookIndex, lookCount, looks, rowCount, levelOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
 
             Case 2
                 level = 0
-                WriteLevelRows(level, lookIndex, rowCount, looks, stageCount, levelOption, value, format1, format2, format3, format4, format5, cells, rulers, report)
+                WriteLevelRows(level, lookIndex, lookCount, looks, rowCount, levelOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
 
             Case 3
                 ' With levelOption 0, levels 1, 2 and 3 are written in that order into the
@@ -78,56 +78,56 @@ Partial Module ReportWriter
                 ' 1 only.
                 If levelOption = 0 Then
                     level = 1
-                    WriteLevelRows(level, lookIndex, rowCount, looks, stageCount, levelOption, value, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteLevelRows(level, lookIndex, lookCount, looks, rowCount, levelOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                     level = 2
-                    WriteLevelRows(level, lookIndex, rowCount, looks, stageCount, levelOption, value, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteLevelRows(level, lookIndex, lookCount, looks, rowCount, levelOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                     level = 3
-                    WriteLevelRows(level, lookIndex, rowCount, looks, stageCount, levelOption, value, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteLevelRows(level, lookIndex, lookCount, looks, rowCount, levelOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                 Else
                     level = 1
-                    WriteLevelRows(level, lookIndex, rowCount, looks, stageCount, levelOption, value, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteLevelRows(level, lookIndex, lookCount, looks, rowCount, levelOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                 End If
 
             Case 4
                 level = 0
-                WriteLevelRows(level, lookIndex, rowCount, looks, stageCount, levelOption, value, format1, format2, format3, format4, format5, cells, rulers, report)
+                WriteLevelRows(level, lookIndex, lookCount, looks, rowCount, levelOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
 
             Case 5
                 level = 0
-                WriteLevelRows(level, lookIndex, rowCount, looks, stageCount, levelOption, value, format1, format2, format3, format4, format5, cells, rulers, report)
+                WriteLevelRows(level, lookIndex, lookCount, looks, rowCount, levelOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
 
             Case 6
                 If levelOption = 0 Then
                     level = 1
-                    WriteLevelRows(level, lookIndex, rowCount, looks, stageCount, levelOption, value, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteLevelRows(level, lookIndex, lookCount, looks, rowCount, levelOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                     level = 2
-                    WriteLevelRows(level, lookIndex, rowCount, looks, stageCount, levelOption, value, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteLevelRows(level, lookIndex, lookCount, looks, rowCount, levelOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                     level = 3
-                    WriteLevelRows(level, lookIndex, rowCount, looks, stageCount, levelOption, value, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteLevelRows(level, lookIndex, lookCount, looks, rowCount, levelOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                 Else
                     level = 1
-                    WriteLevelRows(level, lookIndex, rowCount, looks, stageCount, levelOption, value, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteLevelRows(level, lookIndex, lookCount, looks, rowCount, levelOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                 End If
 
             Case 7
                 level = 0
-                WriteLevelRows(level, lookIndex, rowCount, looks, stageCount, levelOption, value, format1, format2, format3, format4, format5, cells, rulers, report)
+                WriteLevelRows(level, lookIndex, lookCount, looks, rowCount, levelOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
 
             Case 8
                 level = 0
-                WriteLevelRows(level, lookIndex, rowCount, looks, stageCount, levelOption, value, format1, format2, format3, format4, format5, cells, rulers, report)
+                WriteLevelRows(level, lookIndex, lookCount, looks, rowCount, levelOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
 
             Case 9
                 If levelOption = 0 Then
                     level = 1
-                    WriteLevelRows(level, lookIndex, rowCount, looks, stageCount, levelOption, value, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteLevelRows(level, lookIndex, lookCount, looks, rowCount, levelOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                     level = 2
-                    WriteLevelRows(level, lookIndex, rowCount, looks, stageCount, levelOption, value, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteLevelRows(level, lookIndex, lookCount, looks, rowCount, levelOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                     level = 3
-                    WriteLevelRows(level, lookIndex, rowCount, looks, stageCount, levelOption, value, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteLevelRows(level, lookIndex, lookCount, looks, rowCount, levelOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                 Else
                     level = 1
-                    WriteLevelRows(level, lookIndex, rowCount, looks, stageCount, levelOption, value, format1, format2, format3, format4, format5, cells, rulers, report)
+                    WriteLevelRows(level, lookIndex, lookCount, looks, rowCount, levelOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                 End If
         End Select
     End Sub
