@@ -66,66 +66,66 @@ Partial Module DesignReport
     ''' parts 1, 2 and 3 in that order. With any other boundOption those types run part 1 only.
     ''' Types 1, 2, 4, 5, 7 and 8 use part 0. Any other GSDesign value writes nothing.
     ''' </summary>
-    Private Sub DispatchGroupSequentialStages(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks() As DesignModel.LookType, ByRef designOption As Integer, ByRef boundOption As Integer, ByRef scale As Double, ByRef valueFormat As String, ByRef timeFormat As String, ByRef thirdFormat As String, ByRef fourthFormat As String, ByRef proportionFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
+    Private Sub DispatchGroupSequentialStages(ByRef lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef boundOption As Integer, ByRef headingValue As Double, ByRef valueFormat As String, ByRef spareFormat As String, ByRef lookupFormat As String, ByRef nominalFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
         Dim part As Integer
         Select Case looks(0).GSDesign
             Case 1
                 part = 0
-                FillSpendingRows(part, lookIndex, rowCount, looks, designOption, boundOption, scale, valueFormat, timeFormat, thirdFormat, fourthFormat, proportionFormat, rowValues, rulers, report)
+                FillSpendingRows(part, lookIndex, lookCount, looks, rowCount, boundOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 2
                 part = 0
-                FillSpendingRows(part, lookIndex, rowCount, looks, designOption, boundOption, scale, valueFormat, timeFormat, thirdFormat, fourthFormat, proportionFormat, rowValues, rulers, report)
+                FillSpendingRows(part, lookIndex, lookCount, looks, rowCount, boundOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 3
                 If boundOption = 0 Then
                     ' part is passed ByRef but is reassigned before each call, so a change made by
                     ' the callee does not carry into the next part.
                     part = 1
-                    FillSpendingRows(part, lookIndex, rowCount, looks, designOption, boundOption, scale, valueFormat, timeFormat, thirdFormat, fourthFormat, proportionFormat, rowValues, rulers, report)
+                    FillSpendingRows(part, lookIndex, lookCount, looks, rowCount, boundOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     part = 2
-                    FillSpendingRows(part, lookIndex, rowCount, looks, designOption, boundOption, scale, valueFormat, timeFormat, thirdFormat, fourthFormat, proportionFormat, rowValues, rulers, report)
+                    FillSpendingRows(part, lookIndex, lookCount, looks, rowCount, boundOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     part = 3
-                    FillSpendingRows(part, lookIndex, rowCount, looks, designOption, boundOption, scale, valueFormat, timeFormat, thirdFormat, fourthFormat, proportionFormat, rowValues, rulers, report)
+                    FillSpendingRows(part, lookIndex, lookCount, looks, rowCount, boundOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 Else
                     part = 1
-                    FillSpendingRows(part, lookIndex, rowCount, looks, designOption, boundOption, scale, valueFormat, timeFormat, thirdFormat, fourthFormat, proportionFormat, rowValues, rulers, report)
+                    FillSpendingRows(part, lookIndex, lookCount, looks, rowCount, boundOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 End If
             Case 4
                 part = 0
-                FillSpendingRows(part, lookIndex, rowCount, looks, designOption, boundOption, scale, valueFormat, timeFormat, thirdFormat, fourthFormat, proportionFormat, rowValues, rulers, report)
+                FillSpendingRows(part, lookIndex, lookCount, looks, rowCount, boundOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 5
                 part = 0
-                FillSpendingRows(part, lookIndex, rowCount, looks, designOption, boundOption, scale, valueFormat, timeFormat, thirdFormat, fourthFormat, proportionFormat, rowValues, rulers, report)
+                FillSpendingRows(part, lookIndex, lookCount, looks, rowCount, boundOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 6
                 If boundOption = 0 Then
                     part = 1
-                    FillSpendingRows(part, lookIndex, rowCount, looks, designOption, boundOption, scale, valueFormat, timeFormat, thirdFormat, fourthFormat, proportionFormat, rowValues, rulers, report)
+                    FillSpendingRows(part, lookIndex, lookCount, looks, rowCount, boundOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     part = 2
-                    FillSpendingRows(part, lookIndex, rowCount, looks, designOption, boundOption, scale, valueFormat, timeFormat, thirdFormat, fourthFormat, proportionFormat, rowValues, rulers, report)
+                    FillSpendingRows(part, lookIndex, lookCount, looks, rowCount, boundOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     part = 3
-                    FillSpendingRows(part, lookIndex, rowCount, looks, designOption, boundOption, scale, valueFormat, timeFormat, thirdFormat, fourthFormat, proportionFormat, rowValues, rulers, report)
+                    FillSpendingRows(part, lookIndex, lookCount, looks, rowCount, boundOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 Else
                     part = 1
-                    FillSpendingRows(part, lookIndex, rowCount, looks, designOption, boundOption, scale, valueFormat, timeFormat, thirdFormat, fourthFormat, proportionFormat, rowValues, rulers, report)
+                    FillSpendingRows(part, lookIndex, lookCount, looks, rowCount, boundOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, rowValues, rulers, report)
 
                 End If
             Case 7
                 part = 0
-                FillSpendingRows(part, lookIndex, rowCount, looks, designOption, boundOption, scale, valueFormat, timeFormat, thirdFormat, fourthFormat, proportionFormat, rowValues, rulers, report)
+                FillSpendingRows(part, lookIndex, lookCount, looks, rowCount, boundOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 8
                 part = 0
-                FillSpendingRows(part, lookIndex, rowCount, looks, designOption, boundOption, scale, valueFormat, timeFormat, thirdFormat, fourthFormat, proportionFormat, rowValues, rulers, report)
+                FillSpendingRows(part, lookIndex, lookCount, looks, rowCount, boundOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, rowValues, rulers, report)
 
             Case 9
                 If boundOption = 0 Then
                     part = 1
-                    FillSpendingRows(part, lookIndex, rowCount, looks, designOption, boundOption, scale, valueFormat, timeFormat, thirdFormat, fourthFormat, proportionFormat, rowValues, rulers, report)
+                    FillSpendingRows(part, lookIndex, lookCount, looks, rowCount, boundOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     part = 2
-                    FillSpendingRows(part, lookIndex, rowCount, looks, designOption, boundOption, scale, valueFormat, timeFormat, thirdFormat, fourthFormat, proportionFormat, rowValues, rulers, report)
+                    FillSpendingRows(part, lookIndex, lookCount, looks, rowCount, boundOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     part = 3
-                    FillSpendingRows(part, lookIndex, rowCount, looks, designOption, boundOption, scale, valueFormat, timeFormat, thirdFormat, fourthFormat, proportionFormat, rowValues, rulers, report)
+                    FillSpendingRows(part, lookIndex, lookCount, looks, rowCount, boundOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 Else
                     part = 1
-                    FillSpendingRows(part, lookIndex, rowCount, looks, designOption, boundOption, scale, valueFormat, timeFormat, thirdFormat, fourthFormat, proportionFormat, rowValues, rulers, report)
+                    FillSpendingRows(part, lookIndex, lookCount, looks, rowCount, boundOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 End If
 
         End Select
