@@ -77,16 +77,16 @@ Partial Module BoundaryReport4
     ''' </summary>
     Private Sub DispatchDesignCase( _
         ByRef lookIndex As Integer, _
-        ByRef rowCount As Integer, _
-        ByRef looks() As DesignModel.LookType, _
         ByRef lookCount As Integer, _
+        ByRef looks() As DesignModel.LookType, _
+        ByRef rowCount As Integer, _
         ByRef sideOption As Integer, _
-        ByRef value As Double, _
+        ByRef headingValue As Double, _
         ByRef valueFormat As String, _
-        ByRef secondFormat As String, _
-        ByRef thirdFormat As String, _
-        ByRef propFormat As String, _
-        ByRef fifthFormat As String, _
+        ByRef spareFormat As String, _
+        ByRef lookupFormat As String, _
+        ByRef nominalFormat As String, _
+        ByRef percentFormat As String, _
         ByRef cells() As Object, _
         ByRef rulers() As PanelObjects.RulerType, _
         ByRef report As PanelObjects.HeType)
@@ -96,61 +96,61 @@ Partial Module BoundaryReport4
         Select Case looks(0).GSDesign
             Case 1
                 boundarySide = 0
-                WriteSpendingRows(boundarySide, lookIndex, rowCount, looks, lookCount, sideOption, value, valueFormat, secondFormat, thirdFormat, propFormat, fifthFormat, cells, rulers, report)
+                WriteSpendingRows(boundarySide, lookIndex, lookCount, looks, rowCount, sideOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
             Case 2
                 boundarySide = 0
-                WriteSpendingRows(boundarySide, lookIndex, rowCount, looks, lookCount, sideOption, value, valueFormat, secondFormat, thirdFormat, propFormat, fifthFormat, cells, rulers, report)
+                WriteSpendingRows(boundarySide, lookIndex, lookCount, looks, rowCount, sideOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
             Case 3
                 ' When sideOption is 0, three tables are printed in the order side 1, side 2,
                 ' side 3, which sets their order in the report. For any other sideOption, only
                 ' side 1 is printed.
                 If (sideOption = 0) Then
                     boundarySide = 1
-                    WriteSpendingRows(boundarySide, lookIndex, rowCount, looks, lookCount, sideOption, value, valueFormat, secondFormat, thirdFormat, propFormat, fifthFormat, cells, rulers, report)
+                    WriteSpendingRows(boundarySide, lookIndex, lookCount, looks, rowCount, sideOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                     boundarySide = 2
-                    WriteSpendingRows(boundarySide, lookIndex, rowCount, looks, lookCount, sideOption, value, valueFormat, secondFormat, thirdFormat, propFormat, fifthFormat, cells, rulers, report)
+                    WriteSpendingRows(boundarySide, lookIndex, lookCount, looks, rowCount, sideOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                     boundarySide = 3
-                    WriteSpendingRows(boundarySide, lookIndex, rowCount, looks, lookCount, sideOption, value, valueFormat, secondFormat, thirdFormat, propFormat, fifthFormat, cells, rulers, report)
+                    WriteSpendingRows(boundarySide, lookIndex, lookCount, looks, rowCount, sideOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                 Else
                     boundarySide = 1
-                    WriteSpendingRows(boundarySide, lookIndex, rowCount, looks, lookCount, sideOption, value, valueFormat, secondFormat, thirdFormat, propFormat, fifthFormat, cells, rulers, report)
+                    WriteSpendingRows(boundarySide, lookIndex, lookCount, looks, rowCount, sideOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                 End If
             Case 4
                 boundarySide = 0
-                WriteSpendingRows(boundarySide, lookIndex, rowCount, looks, lookCount, sideOption, value, valueFormat, secondFormat, thirdFormat, propFormat, fifthFormat, cells, rulers, report)
+                WriteSpendingRows(boundarySide, lookIndex, lookCount, looks, rowCount, sideOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
             Case 5
                 boundarySide = 0
-                WriteSpendingRows(boundarySide, lookIndex, rowCount, looks, lookCount, sideOption, value, valueFormat, secondFormat, thirdFormat, propFormat, fifthFormat, cells, rulers, report)
+                WriteSpendingRows(boundarySide, lookIndex, lookCount, looks, rowCount, sideOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
             Case 6
                 If (sideOption = 0) Then
                     boundarySide = 1
-                    WriteSpendingRows(boundarySide, lookIndex, rowCount, looks, lookCount, sideOption, value, valueFormat, secondFormat, thirdFormat, propFormat, fifthFormat, cells, rulers, report)
+                    WriteSpendingRows(boundarySide, lookIndex, lookCount, looks, rowCount, sideOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                     boundarySide = 2
-                    WriteSpendingRows(boundarySide, lookIndex, rowCount, looks, lookCount, sideOption, value, valueFormat, secondFormat, thirdFormat, propFormat, fifthFormat, cells, rulers, report)
+                    WriteSpendingRows(boundarySide, lookIndex, lookCount, looks, rowCount, sideOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                     boundarySide = 3
-                    WriteSpendingRows(boundarySide, lookIndex, rowCount, looks, lookCount, sideOption, value, valueFormat, secondFormat, thirdFormat, propFormat, fifthFormat, cells, rulers, report)
+                    WriteSpendingRows(boundarySide, lookIndex, lookCount, looks, rowCount, sideOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                 Else
                     boundarySide = 1
-                    WriteSpendingRows(boundarySide, lookIndex, rowCount, looks, lookCount, sideOption, value, valueFormat, secondFormat, thirdFormat, propFormat, fifthFormat, cells, rulers, report)
+                    WriteSpendingRows(boundarySide, lookIndex, lookCount, looks, rowCount, sideOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                 End If
             Case 7
                 boundarySide = 0
-                WriteSpendingRows(boundarySide, lookIndex, rowCount, looks, lookCount, sideOption, value, valueFormat, secondFormat, thirdFormat, propFormat, fifthFormat, cells, rulers, report)
+                WriteSpendingRows(boundarySide, lookIndex, lookCount, looks, rowCount, sideOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
             Case 8
                 boundarySide = 0
-                WriteSpendingRows(boundarySide, lookIndex, rowCount, looks, lookCount, sideOption, value, valueFormat, secondFormat, thirdFormat, propFormat, fifthFormat, cells, rulers, report)
+                WriteSpendingRows(boundarySide, lookIndex, lookCount, looks, rowCount, sideOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
 
             Case 9
                 If (sideOption = 0) Then
                     boundarySide = 1
-                    WriteSpendingRows(boundarySide, lookIndex, rowCount, looks, lookCount, sideOption, value, valueFormat, secondFormat, thirdFormat, propFormat, fifthFormat, cells, rulers, report)
+                    WriteSpendingRows(boundarySide, lookIndex, lookCount, looks, rowCount, sideOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                     boundarySide = 2
-                    WriteSpendingRows(boundarySide, lookIndex, rowCount, looks, lookCount, sideOption, value, valueFormat, secondFormat, thirdFormat, propFormat, fifthFormat, cells, rulers, report)
+                    WriteSpendingRows(boundarySide, lookIndex, lookCount, looks, rowCount, sideOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                     boundarySide = 3
-                    WriteSpendingRows(boundarySide, lookIndex, rowCount, looks, lookCount, sideOption, value, valueFormat, secondFormat, thirdFormat, propFormat, fifthFormat, cells, rulers, report)
+                    WriteSpendingRows(boundarySide, lookIndex, lookCount, looks, rowCount, sideOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                 Else
                     boundarySide = 1
-                    WriteSpendingRows(boundarySide, lookIndex, rowCount, looks, lookCount, sideOption, value, valueFormat, secondFormat, thirdFormat, propFormat, fifthFormat, cells, rulers, report)
+                    WriteSpendingRows(boundarySide, lookIndex, lookCount, looks, rowCount, sideOption, headingValue, valueFormat, spareFormat, lookupFormat, nominalFormat, percentFormat, cells, rulers, report)
                 End If
         End Select
     End Sub
