@@ -4,64 +4,64 @@ Partial Module ReportWriter
     ''' arguments pass ByRef straight through, so any change FillSpendingRows makes to rows or other
     ''' arguments reaches the caller.
     ''' </summary>
-    Private Sub ProcessDesign(ByRef startRow As Integer, ByRef currentRow As Integer, ByRef looks As DesignModel.LookType(), ByRef lookCount As Integer, ByRef sideIndex As Integer, ByRef boundValue As Double, ByRef title As String, ByRef subtitle As String, ByRef caption As String, ByRef note As String, ByRef footnote As String, ByRef values As Object(), ByRef rulers As PanelObjects.RulerType(), ByRef header As PanelObjects.HeType)
-            Dim panel As Integer
+    Private Sub ProcessDesign(ByRef lookIndex As Integer, ByRef lookCount As Integer, ByRef looks As DesignModel.LookType(), ByRef rowCount As Integer, ByRef tableMode As Integer, ByRef alpha As Double, ByRef probFormat As String, ByRef spareFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef percentFormat As String, ByRef rowValues As Object(), ByRef rulers As PanelObjects.RulerType(), ByRef report As PanelObjects.HeType)
+            Dim boundKind As Integer
 
             ' Only the first look decides the design type, so an empty looks array throws here. A
             ' GSDesign value outside 1 to 9 matches no case and writes no rows.
             Select Case looks(0).GSDesign
                 Case 1
-                    panel = 0
-                    FillSpendingRows(panel, startRow, currentRow, looks, lookCount, sideIndex, boundValue, title, subtitle, caption, note, footnote, values, rulers, header)
+                    boundKind = 0
+                    FillSpendingRows(boundKind, lookIndex, lookCount, looks, rowCount, tableMode, alpha, probFormat, spareFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
                 Case 2
-                    panel = 0
-                    FillSpendingRows(panel, startRow, currentRow, looks, lookCount, sideIndex, boundValue, title, subtitle, caption, note, footnote, values, rulers, header)
+                    boundKind = 0
+                    FillSpendingRows(boundKind, lookIndex, lookCount, looks, rowCount, tableMode, alpha, probFormat, spareFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
                 Case 3
-                    ' Both panels are written only when sideIndex is exactly zero. Any other value
-                    ' writes panel 1 alone.
-                    If sideIndex = 0 Then
-                        panel = 1
-                        FillSpendingRows(panel, startRow, currentRow, looks, lookCount, sideIndex, boundValue, title, subtitle, caption, note, footnote, values, rulers, header)
-                        ' Panel 2 is written after panel 1 and gets the same ByRef row counters,
-                        ' so it starts from whatever row values the panel 1 call left.
-                        panel = 2
-                        FillSpendingRows(panel, startRow, currentRow, looks, lookCount, sideIndex, boundValue, title, subtitle, caption, note, footnote, values, rulers, header)
+                    ' Both kinds are written only when tableMode is exactly zero. Any other value
+                    ' writes boundKind 1 alone.
+                    If tableMode = 0 Then
+                        boundKind = 1
+                        FillSpendingRows(boundKind, lookIndex, lookCount, looks, rowCount, tableMode, alpha, probFormat, spareFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
+                        ' boundKind 2 is written after boundKind 1 and gets the same ByRef row counters,
+                        ' so it starts from whatever row values the boundKind 1 call left.
+                        boundKind = 2
+                        FillSpendingRows(boundKind, lookIndex, lookCount, looks, rowCount, tableMode, alpha, probFormat, spareFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
                     Else
-                        panel = 1
-                        FillSpendingRows(panel, startRow, currentRow, looks, lookCount, sideIndex, boundValue, title, subtitle, caption, note, footnote, values, rulers, header)
+                        boundKind = 1
+                        FillSpendingRows(boundKind, lookIndex, lookCount, looks, rowCount, tableMode, alpha, probFormat, spareFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
                     End If
                 Case 4
-                    ' Designs other than 3, 6 and 9 always use panel 0, whatever sideIndex is.
-                    panel = 0
-                    FillSpendingRows(panel, startRow, currentRow, looks, lookCount, sideIndex, boundValue, title, subtitle, caption, note, footnote, values, rulers, header)
+                    ' Designs other than 3, 6 and 9 always use boundKind 0, whatever tableMode is.
+                    boundKind = 0
+                    FillSpendingRows(boundKind, lookIndex, lookCount, looks, rowCount, tableMode, alpha, probFormat, spareFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
                 Case 5
-                    panel = 0
-                    FillSpendingRows(panel, startRow, currentRow, looks, lookCount, sideIndex, boundValue, title, subtitle, caption, note, footnote, values, rulers, header)
+                    boundKind = 0
+                    FillSpendingRows(boundKind, lookIndex, lookCount, looks, rowCount, tableMode, alpha, probFormat, spareFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
                 Case 6
-                    If sideIndex = 0 Then
-                        panel = 1
-                        FillSpendingRows(panel, startRow, currentRow, looks, lookCount, sideIndex, boundValue, title, subtitle, caption, note, footnote, values, rulers, header)
-                        panel = 2
-                        FillSpendingRows(panel, startRow, currentRow, looks, lookCount, sideIndex, boundValue, title, subtitle, caption, note, footnote, values, rulers, header)
+                    If tableMode = 0 Then
+                        boundKind = 1
+                        FillSpendingRows(boundKind, lookIndex, lookCount, looks, rowCount, tableMode, alpha, probFormat, spareFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
+                        boundKind = 2
+                        FillSpendingRows(boundKind, lookIndex, lookCount, looks, rowCount, tableMode, alpha, probFormat, spareFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
                     Else
-                        panel = 1
-                        FillSpendingRows(panel, startRow, currentRow, looks, lookCount, sideIndex, boundValue, title, subtitle, caption, note, footnote, values, rulers, header)
+                        boundKind = 1
+                        FillSpendingRows(boundKind, lookIndex, lookCount, looks, rowCount, tableMode, alpha, probFormat, spareFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
                     End If
                 Case 7
-                    panel = 0
-                    FillSpendingRows(panel, startRow, currentRow, looks, lookCount, sideIndex, boundValue, title, subtitle, caption, note, footnote, values, rulers, header)
+                    boundKind = 0
+                    FillSpendingRows(boundKind, lookIndex, lookCount, looks, rowCount, tableMode, alpha, probFormat, spareFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
                 Case 8
-                    panel = 0
-                    FillSpendingRows(panel, startRow, currentRow, looks, lookCount, sideIndex, boundValue, title, subtitle, caption, note, footnote, values, rulers, header)
+                    boundKind = 0
+                    FillSpendingRows(boundKind, lookIndex, lookCount, looks, rowCount, tableMode, alpha, probFormat, spareFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
                 Case 9
-                    If sideIndex = 0 Then
-                        panel = 1
-                        FillSpendingRows(panel, startRow, currentRow, looks, lookCount, sideIndex, boundValue, title, subtitle, caption, note, footnote, values, rulers, header)
-                        panel = 2
-                        FillSpendingRows(panel, startRow, currentRow, looks, lookCount, sideIndex, boundValue, title, subtitle, caption, note, footnote, values, rulers, header)
+                    If tableMode = 0 Then
+                        boundKind = 1
+                        FillSpendingRows(boundKind, lookIndex, lookCount, looks, rowCount, tableMode, alpha, probFormat, spareFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
+                        boundKind = 2
+                        FillSpendingRows(boundKind, lookIndex, lookCount, looks, rowCount, tableMode, alpha, probFormat, spareFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
                     Else
-                        panel = 1
-                        FillSpendingRows(panel, startRow, currentRow, looks, lookCount, sideIndex, boundValue, title, subtitle, caption, note, footnote, values, rulers, header)
+                        boundKind = 1
+                        FillSpendingRows(boundKind, lookIndex, lookCount, looks, rowCount, tableMode, alpha, probFormat, spareFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
                     End If
             End Select
     End Sub
