@@ -7,7 +7,7 @@ Partial Module DesignReport
     ''' looks(lookIndex). On return rowCount equals lookCount, or 0 when lookCount is below 1. In
     ''' that case no title or rows are written, but the layout is still applied.
     ''' </summary>
-    Private Sub FillDesignReport(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef spendValues() As Double, ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType, ByRef boundScale As Double, ByRef maxInfoFormat As String, ByRef extraFormat As String, ByRef boundFormat As String, ByRef infoFormat As String, ByRef spendFormat As String, ByRef rowValues() As Object, ByRef report As PanelObjects.HeType)
+    Private Sub FillDesignReport(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef lookTimes() As Double, ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType, ByRef boundScale As Double, ByRef maxInfoFormat As String, ByRef extraFormat As String, ByRef boundFormat As String, ByRef infoFormat As String, ByRef timeFormat As String, ByRef rowValues() As Object, ByRef report As PanelObjects.HeType)
         Dim prefix As String
         Dim headerDone As Integer
         Dim look As Integer
@@ -92,7 +92,7 @@ Partial Module DesignReport
                         rowValues(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundScale), boundFormat)
                     End If
                     rowValues(3) = prefix & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsActTime(look), infoFormat)
-                    rowValues(4) = prefix & NumberFormatter.FormatValue(spendValues(look), spendFormat)
+                    rowValues(4) = prefix & NumberFormatter.FormatValue(lookTimes(look), timeFormat)
                     rowValues(5) = prefix & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), infoFormat)
                     ' Five values, matching the five column titles written for case 1. Adding or
                     ' removing a column means changing both places.
@@ -114,7 +114,7 @@ Partial Module DesignReport
                         rowValues(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.HiBndZ(look), boundScale), boundFormat)
                     End If
                     rowValues(4) = prefix & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsActTime(look), infoFormat)
-                    rowValues(5) = prefix & NumberFormatter.FormatValue(spendValues(look), spendFormat)
+                    rowValues(5) = prefix & NumberFormatter.FormatValue(lookTimes(look), timeFormat)
                     rowValues(6) = prefix & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), infoFormat)
                     ' Six values, matching the six column titles of designs 2 and 3.
                     ArgumentBridge.AppendNumberedValues(rowValues(0), 0, rowValues(2), 0, rowValues(3), 0, rowValues(4), 0, rowValues(5), 0, rowValues(6), 0, report, "", 0)
@@ -130,7 +130,7 @@ Partial Module DesignReport
                         rowValues(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(look), boundScale), boundFormat)
                     End If
                     rowValues(4) = prefix & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsActTime(look), infoFormat)
-                    rowValues(5) = prefix & NumberFormatter.FormatValue(spendValues(look), spendFormat)
+                    rowValues(5) = prefix & NumberFormatter.FormatValue(lookTimes(look), timeFormat)
                     rowValues(6) = prefix & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), infoFormat)
                     ArgumentBridge.AppendNumberedValues(rowValues(0), 0, rowValues(2), 0, rowValues(3), 0, rowValues(4), 0, rowValues(5), 0, rowValues(6), 0, report, "", 0)
                 Case 5, 6
@@ -152,7 +152,7 @@ Partial Module DesignReport
                         rowValues(5) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFH.LoBndZ(look), boundScale), boundFormat)
                     End If
                     rowValues(6) = prefix & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsActTime(look), infoFormat)
-                    rowValues(7) = prefix & NumberFormatter.FormatValue(spendValues(look), spendFormat)
+                    rowValues(7) = prefix & NumberFormatter.FormatValue(lookTimes(look), timeFormat)
                     rowValues(8) = prefix & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), infoFormat)
                     ' Eight values, matching the eight column titles of designs 5 and 6.
                     ArgumentBridge.AppendNumberedValues(rowValues(0), 0, rowValues(2), 0, rowValues(3), 0, rowValues(4), 0, rowValues(5), 0, rowValues(6), 0, rowValues(7), 0, rowValues(8), 0, report, "", 0)
@@ -166,7 +166,7 @@ Partial Module DesignReport
                         rowValues(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(look), boundScale), boundFormat)
                     End If
                     rowValues(4) = prefix & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsActTime(look), infoFormat)
-                    rowValues(5) = prefix & NumberFormatter.FormatValue(spendValues(look), spendFormat)
+                    rowValues(5) = prefix & NumberFormatter.FormatValue(lookTimes(look), timeFormat)
                     rowValues(6) = prefix & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), infoFormat)
                     ArgumentBridge.AppendNumberedValues(rowValues(0), 0, rowValues(2), 0, rowValues(3), 0, rowValues(4), 0, rowValues(5), 0, rowValues(6), 0, report, "", 0)
                 Case 8, 9
@@ -186,7 +186,7 @@ Partial Module DesignReport
                         rowValues(5) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFH.LoBndZ(look), boundScale), boundFormat)
                     End If
                     rowValues(6) = prefix & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsActTime(look), infoFormat)
-                    rowValues(7) = prefix & NumberFormatter.FormatValue(spendValues(look), spendFormat)
+                    rowValues(7) = prefix & NumberFormatter.FormatValue(lookTimes(look), timeFormat)
                     rowValues(8) = prefix & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), infoFormat)
                     ' Eight values, matching the eight column titles of designs 8 and 9.
                     ArgumentBridge.AppendNumberedValues(rowValues(0), 0, rowValues(2), 0, rowValues(3), 0, rowValues(4), 0, rowValues(5), 0, rowValues(6), 0, rowValues(7), 0, rowValues(8), 0, report, "", 0)
