@@ -1,7 +1,7 @@
 Partial Module GroupSequentialReport3
-    Private Sub BuildCrossingPlot(ByRef LL As Integer, ByRef GSParms As DesignModel.LookType(), ByRef Panel As PanelObjects.PanelObjType(), ByRef GSValues As DesignModel.GroupSequentialType, ByRef info As DesignModel.GSSubjectType(), ByRef FutilityInf As Double, ByRef LookZ As Integer(), ByRef PanelF As Pass2023.PanelFrm)
+    Private Sub BuildCrossingPlot(ByRef currentLook As Integer, ByRef looks As DesignModel.LookType(), ByRef panelItems As PanelObjects.PanelObjType(), ByRef design As DesignModel.GroupSequentialType, ByRef subjects As DesignModel.GSSubjectType(), ByRef boundLimit As Double, ByRef zTypes As Integer(), ByRef panel As Pass2023.PanelFrm)
         Dim J, NumRows As Integer
-        Dim NumLooks As Integer = GSParms(0).NumStages
+        Dim NumLooks As Integer = looks(0).NumStages
 
         If NumLooks < 0 Then Exit Sub
         Dim SP As PlotDrawing.SpInParmsType2
@@ -10,7 +10,7 @@ Partial Module GroupSequentialReport3
 
         ' Any design value outside 1 to 9 leaves NumRows and J at zero, so panel entry 0 is read
         ' below.
-        Select Case GSParms(0).GSDesign
+        Select Case looks(0).GSDesign
             Case 1
                 NumRows = 1167 : J = 1168
             Case 2
@@ -33,7 +33,7 @@ Partial Module GroupSequentialReport3
         SP.NumGroups = 1
         ReDim SP.GroupName(SP.NumGroups)
         SP.GroupName(1) = StringTable.GetResourceString(268918)
-        SP.EditInteractive = Panel(J).Values2(0)
+        SP.EditInteractive = panelItems(J).Values2(0)
         SP.Overlay = 0
         SP.Labels.XVar = StringTable.GetResourceString(74411)
         SP.Labels.YVar = StringTable.GetResourceString(268933)
@@ -47,19 +47,19 @@ Partial Module GroupSequentialReport3
         SP.Labels.YVarDataType = PlotDrawing.VariableDataType.Numeric
 
 
-        SP.PlotSubType = Panel(NumRows).PlotSubType
-        SP.ShowRadiusPct = Panel(NumRows).ShowRadiusPct
-        SP.ShowNoInt = Panel(NumRows).ShowNoInt
+        SP.PlotSubType = panelItems(NumRows).PlotSubType
+        SP.ShowRadiusPct = panelItems(NumRows).ShowRadiusPct
+        SP.ShowNoInt = panelItems(NumRows).ShowNoInt
         SP.NumRows = NumLooks
         ' Looks are indexed from 1, so P(0) is never filled. With NumLooks = 0 the loop is skipped
         ' and no output is built.
         Dim P(NumLooks) As PlotDrawing.PlotArrayType2
-        SP.GSParms = GSValues.GSParms.Clone()
+        SP.GSParms = design.GSParms.Clone()
         SP.GSParms.GSPlotType = 3
         SP.GSParms.CrossedEfficacy = 3
         SP.GSParms.CrossedFutility = 2
-        SP.GSParms.GSDesign = GSParms(0).GSDesign
-        SP.GSParms.GSDirection = GSParms(0).AlternativeHypo
+        SP.GSParms.GSDesign = looks(0).GSDesign
+        SP.GSParms.GSDirection = looks(0).AlternativeHypo
         ReDim SP.GSParms.OrigLabel(9), SP.GSParms.ActiveLabel(9)
         SP.GSParms.OrigLabel(1) = StringTable.GetResourceString(55286)
         SP.GSParms.OrigLabel(2) = StringTable.GetResourceString(55301)
@@ -70,54 +70,54 @@ Partial Module GroupSequentialReport3
         SP.GSParms.OrigLabel(7) = StringTable.GetResourceString(269045)
         ' These two overrides must come before BuildActiveLabels so the design-specific text is
         ' there when it runs. Design 4 replaces both labels 2 and 4.
-        If (GSParms(0).GSDesign = 1 Or GSParms(0).GSDesign = 4) Then SP.GSParms.OrigLabel(2) = StringTable.GetResourceString(74792)
-        If (GSParms(0).GSDesign = 7 Or GSParms(0).GSDesign = 4) Then SP.GSParms.OrigLabel(4) = StringTable.GetResourceString(74827)
+        If (looks(0).GSDesign = 1 Or looks(0).GSDesign = 4) Then SP.GSParms.OrigLabel(2) = StringTable.GetResourceString(74792)
+        If (looks(0).GSDesign = 7 Or looks(0).GSDesign = 4) Then SP.GSParms.OrigLabel(4) = StringTable.GetResourceString(74827)
         SP.GSParms.BuildActiveLabels()
         ReDim SP.GSParms.LineUpDown(9)
-        PlotForm(SP, GSParms)
+        PlotForm(SP, looks)
 
         For J1 = 1 To NumLooks
             With P(J1)
-                .Text = info(J1).Row.ToString
+                .Text = subjects(J1).Row.ToString
                 .W = 1
                 .F = 1
-                ' An observed Z exists only for looks already reached (up to LL). Later looks get
+                ' An observed Z exists only for looks already reached (up to currentLook). Later looks get
                 ' the -1.7E+308 sentinel instead of a value.
-                If J1 <= LL Then
-                    .Y = GSParms(J1).Z
+                If J1 <= currentLook Then
+                    .Y = looks(J1).Z
                 Else
                     .Y = -1.7E+308
                 End If
                 .Group = 1 : ReDim .GS(0) : With .GS(0)
-                    ' Boundaries for every look come from row LL, the latest design, while each
+                    ' Boundaries for every look come from row currentLook, the latest design, while each
                     ' observed Z comes from its own look's row. Direction 1 pairs the upper
                     ' efficacy bound with the lower futility bound, and direction 0 mirrors this.
                     ' Any other value leaves all four bounds at their defaults.
-                    Select Case GSParms(LL).BE.TestDirection
+                    Select Case looks(currentLook).BE.TestDirection
                         Case 1
-                            .Eff1 = GSParms(LL).BE.HiBndZ(J1) : .Eff2 = GSParms(LL).BH.LoBndZ(J1)
-                            .Fut1 = GSParms(LL).BFE.LoBndZ(J1) : .Fut2 = GSParms(LL).BFH.HiBndZ(J1)
+                            .Eff1 = looks(currentLook).BE.HiBndZ(J1) : .Eff2 = looks(currentLook).BH.LoBndZ(J1)
+                            .Fut1 = looks(currentLook).BFE.LoBndZ(J1) : .Fut2 = looks(currentLook).BFH.HiBndZ(J1)
                         Case 0
-                            .Eff1 = GSParms(LL).BE.LoBndZ(J1) : .Eff2 = GSParms(LL).BH.HiBndZ(J1)
-                            .Fut1 = GSParms(LL).BFE.HiBndZ(J1) : .Fut2 = GSParms(LL).BFH.LoBndZ(J1)
+                            .Eff1 = looks(currentLook).BE.LoBndZ(J1) : .Eff2 = looks(currentLook).BH.HiBndZ(J1)
+                            .Fut1 = looks(currentLook).BFE.HiBndZ(J1) : .Fut2 = looks(currentLook).BFH.LoBndZ(J1)
                     End Select
-                    ' A bound equal to plus or minus FutilityInf gets the same sentinel as an
+                    ' A bound equal to plus or minus boundLimit gets the same sentinel as an
                     ' unreached look.
-                    If (.Fut1 = FutilityInf Or .Fut1 = -FutilityInf) Then .Fut1 = -1.7E+308
-                    If (.Fut2 = FutilityInf Or .Fut2 = -FutilityInf) Then .Fut2 = -1.7E+308
-                    If (.Eff1 = FutilityInf Or .Eff1 = -FutilityInf) Then .Eff1 = -1.7E+308
-                    If (.Eff2 = FutilityInf Or .Eff2 = -FutilityInf) Then .Eff2 = -1.7E+308
-                    .Info = GSParms(LL).InfoVal(J1)
-                    .N = GSParms(LL).N1(J1) + GSParms(LL).N2(J1)
-                    .N1 = GSParms(LL).N1(J1) : .N2 = GSParms(LL).N2(J1)
+                    If (.Fut1 = boundLimit Or .Fut1 = -boundLimit) Then .Fut1 = -1.7E+308
+                    If (.Fut2 = boundLimit Or .Fut2 = -boundLimit) Then .Fut2 = -1.7E+308
+                    If (.Eff1 = boundLimit Or .Eff1 = -boundLimit) Then .Eff1 = -1.7E+308
+                    If (.Eff2 = boundLimit Or .Eff2 = -boundLimit) Then .Eff2 = -1.7E+308
+                    .Info = looks(currentLook).InfoVal(J1)
+                    .N = looks(currentLook).N1(J1) + looks(currentLook).N2(J1)
+                    .N1 = looks(currentLook).N1(J1) : .N2 = looks(currentLook).N2(J1)
                     .Look = J1
-                    .ZType = LookZ(J1)
+                    .ZType = zTypes(J1)
 
                 End With
-                ' This chart's X axis is information. For looks past LL it is taken straight from
-                ' row LL's planned information.
-                If J1 > LL Then
-                    .X = GSParms(LL).InfoVal(J1)
+                ' This chart's X axis is information. For looks past currentLook it is taken straight from
+                ' row currentLook's planned information.
+                If J1 > currentLook Then
+                    .X = looks(currentLook).InfoVal(J1)
                 Else
                     .X = .GS(0).Info
                 End If
@@ -125,18 +125,18 @@ Partial Module GroupSequentialReport3
         Next
         If NumLooks > 0 Then
             SP.NumRows = NumLooks
-            DesignModel.BuildPanelOutput(0, SP, P, GSValues.NumPlots1, GSValues.WmfName1, Panel(NumRows).Values2(0), PanelF)
+            DesignModel.BuildPanelOutput(0, SP, P, design.NumPlots1, design.WmfName1, panelItems(NumRows).Values2(0), panel)
         End If
     End Sub
-    Private Sub BuildBoundaryPlot(ByRef LL As Integer, ByRef GSParms As DesignModel.LookType(), ByRef Panel As PanelObjects.PanelObjType(), ByRef GSValues As DesignModel.GroupSequentialType, ByRef info As DesignModel.GSSubjectType(), ByRef FutilityInf As Double, ByRef LookZ As Integer(), ByRef PanelF As Pass2023.PanelFrm)
+    Private Sub BuildBoundaryPlot(ByRef currentLook As Integer, ByRef looks As DesignModel.LookType(), ByRef panelItems As PanelObjects.PanelObjType(), ByRef design As DesignModel.GroupSequentialType, ByRef subjects As DesignModel.GSSubjectType(), ByRef boundLimit As Double, ByRef zTypes As Integer(), ByRef panel As Pass2023.PanelFrm)
         Dim J, NumRows As Integer
-        Dim NumLooks As Integer = GSParms(0).NumStages
+        Dim NumLooks As Integer = looks(0).NumStages
         If NumLooks < 0 Then Exit Sub
         Dim SP As PlotDrawing.SpInParmsType2
 
         SP.CurveFitFlag = 3 : SP.Formtype = PlotDrawing.FormType.Standard
         SP.VariableLabels = 0
-        Select Case GSParms(0).GSDesign
+        Select Case looks(0).GSDesign
             Case 1
                 NumRows = 1110 : J = 1111
             Case 2
@@ -159,7 +159,7 @@ Partial Module GroupSequentialReport3
         SP.NumGroups = 1
         ReDim SP.GroupName(SP.NumGroups)
         SP.GroupName(1) = StringTable.GetResourceString(268918)
-        SP.EditInteractive = Panel(J).Values2(0) : SP.Overlay = 0
+        SP.EditInteractive = panelItems(J).Values2(0) : SP.Overlay = 0
         SP.Labels.XVar = StringTable.GetResourceString(74400) : SP.Labels.YVar = StringTable.GetResourceString(268933) : SP.Labels.T = StringTable.GetResourceString(268963)
         SP.DataLabelVar = 0
         SP.Labels.X = SP.Labels.XVar : SP.Labels.Y = SP.Labels.YVar : SP.Labels.T1 = ""
@@ -167,18 +167,18 @@ Partial Module GroupSequentialReport3
         SP.Labels.XVarDataType = PlotDrawing.VariableDataType.Numeric
         SP.Labels.YVarDataType = PlotDrawing.VariableDataType.Numeric
 
-        SP.PlotSubType = Panel(NumRows).PlotSubType
-        SP.ShowRadiusPct = Panel(NumRows).ShowRadiusPct
-        SP.ShowNoInt = Panel(NumRows).ShowNoInt
+        SP.PlotSubType = panelItems(NumRows).PlotSubType
+        SP.ShowRadiusPct = panelItems(NumRows).ShowRadiusPct
+        SP.ShowNoInt = panelItems(NumRows).ShowNoInt
         SP.NumRows = NumLooks
         Dim P(NumLooks) As PlotDrawing.PlotArrayType2
 
-        SP.GSParms = GSValues.GSParms.Clone()
+        SP.GSParms = design.GSParms.Clone()
         SP.GSParms.GSPlotType = 1
         SP.GSParms.CrossedEfficacy = 3
         SP.GSParms.CrossedFutility = 2
-        SP.GSParms.GSDesign = GSParms(0).GSDesign
-        SP.GSParms.GSDirection = GSParms(0).AlternativeHypo
+        SP.GSParms.GSDesign = looks(0).GSDesign
+        SP.GSParms.GSDirection = looks(0).AlternativeHypo
         ReDim SP.GSParms.OrigLabel(9), SP.GSParms.ActiveLabel(9)
         SP.GSParms.OrigLabel(1) = StringTable.GetResourceString(55286)
         SP.GSParms.OrigLabel(2) = StringTable.GetResourceString(55301)
@@ -187,51 +187,51 @@ Partial Module GroupSequentialReport3
         SP.GSParms.OrigLabel(5) = StringTable.GetResourceString(55388)
         SP.GSParms.OrigLabel(6) = StringTable.GetResourceString(269006)
         SP.GSParms.OrigLabel(7) = StringTable.GetResourceString(269045)
-        If (GSParms(0).GSDesign = 1 Or GSParms(0).GSDesign = 4) Then SP.GSParms.OrigLabel(2) = StringTable.GetResourceString(74792)
-        If (GSParms(0).GSDesign = 7 Or GSParms(0).GSDesign = 4) Then SP.GSParms.OrigLabel(4) = StringTable.GetResourceString(74827)
+        If (looks(0).GSDesign = 1 Or looks(0).GSDesign = 4) Then SP.GSParms.OrigLabel(2) = StringTable.GetResourceString(74792)
+        If (looks(0).GSDesign = 7 Or looks(0).GSDesign = 4) Then SP.GSParms.OrigLabel(4) = StringTable.GetResourceString(74827)
 
         SP.GSParms.BuildActiveLabels()
         ReDim SP.GSParms.LineUpDown(9)
-        PlotForm(SP, GSParms)
+        PlotForm(SP, looks)
 
         For J1 = 1 To NumLooks
             With P(J1)
-                .Text = info(J1).Row.ToString
+                .Text = subjects(J1).Row.ToString
                 .W = 1
                 .F = 1
                 ' This chart's X axis is the look number (1, 2, 3 and so on), not information as
                 ' in the crossing plot.
                 .X = J1
-                If J1 <= LL Then
-                    .Y = GSParms(J1).Z
+                If J1 <= currentLook Then
+                    .Y = looks(J1).Z
                 Else
                     .Y = -1.7E+308
                 End If
                 .Group = 1 : ReDim .GS(0) : With .GS(0)
-                    Select Case GSParms(LL).BE.TestDirection
+                    Select Case looks(currentLook).BE.TestDirection
                         Case 1
-                            .Eff1 = GSParms(LL).BE.HiBndZ(J1) : .Eff2 = GSParms(LL).BH.LoBndZ(J1)
-                            .Fut1 = GSParms(LL).BFE.LoBndZ(J1) : .Fut2 = GSParms(LL).BFH.HiBndZ(J1)
+                            .Eff1 = looks(currentLook).BE.HiBndZ(J1) : .Eff2 = looks(currentLook).BH.LoBndZ(J1)
+                            .Fut1 = looks(currentLook).BFE.LoBndZ(J1) : .Fut2 = looks(currentLook).BFH.HiBndZ(J1)
                         Case 0
-                            .Eff1 = GSParms(LL).BE.LoBndZ(J1) : .Eff2 = GSParms(LL).BH.HiBndZ(J1)
-                            .Fut1 = GSParms(LL).BFE.HiBndZ(J1) : .Fut2 = GSParms(LL).BFH.LoBndZ(J1)
+                            .Eff1 = looks(currentLook).BE.LoBndZ(J1) : .Eff2 = looks(currentLook).BH.HiBndZ(J1)
+                            .Fut1 = looks(currentLook).BFE.HiBndZ(J1) : .Fut2 = looks(currentLook).BFH.LoBndZ(J1)
                     End Select
-                    If (.Fut1 = FutilityInf Or .Fut1 = -FutilityInf) Then .Fut1 = -1.7E+308
-                    If (.Fut2 = FutilityInf Or .Fut2 = -FutilityInf) Then .Fut2 = -1.7E+308
-                    If (.Eff1 = FutilityInf Or .Eff1 = -FutilityInf) Then .Eff1 = -1.7E+308
-                    If (.Eff2 = FutilityInf Or .Eff2 = -FutilityInf) Then .Eff2 = -1.7E+308
-                    .Info = GSParms(LL).InfoVal(J1)
-                    .N = GSParms(LL).N1(J1) + GSParms(LL).N2(J1)
-                    .N1 = GSParms(LL).N1(J1) : .N2 = GSParms(LL).N2(J1)
+                    If (.Fut1 = boundLimit Or .Fut1 = -boundLimit) Then .Fut1 = -1.7E+308
+                    If (.Fut2 = boundLimit Or .Fut2 = -boundLimit) Then .Fut2 = -1.7E+308
+                    If (.Eff1 = boundLimit Or .Eff1 = -boundLimit) Then .Eff1 = -1.7E+308
+                    If (.Eff2 = boundLimit Or .Eff2 = -boundLimit) Then .Eff2 = -1.7E+308
+                    .Info = looks(currentLook).InfoVal(J1)
+                    .N = looks(currentLook).N1(J1) + looks(currentLook).N2(J1)
+                    .N1 = looks(currentLook).N1(J1) : .N2 = looks(currentLook).N2(J1)
                     .Look = J1
-                    .ZType = LookZ(J1)
+                    .ZType = zTypes(J1)
 
                 End With
             End With
         Next
 
         If NumLooks > 0 Then
-            SP.NumRows = NumLooks : DesignModel.BuildPanelOutput(1, SP, P, GSValues.NumPlots1, GSValues.WmfName1, Panel(NumRows).Values2(0), PanelF)
+            SP.NumRows = NumLooks : DesignModel.BuildPanelOutput(1, SP, P, design.NumPlots1, design.WmfName1, panelItems(NumRows).Values2(0), panel)
         End If
     End Sub
 
@@ -239,36 +239,36 @@ Partial Module GroupSequentialReport3
     ''' Builds a fixed 60-row paired demonstration set, computes its summary statistics and
     ''' correlation, then draws whichever boundary charts are switched on.
     ''' </summary>
-    Private Sub BuildCorrelationDesign(ByRef LL As Integer, ByRef GSValues As DesignModel.GroupSequentialType, ByRef info As DesignModel.GSSubjectType(), ByRef GSParms As DesignModel.LookType(),
-                        ByRef FutilityInf As Double, ByRef PanelF As Pass2023.PanelFrm, ByRef Panel As PanelObjects.PanelObjType(), ByRef LookZ As Integer())
+    Private Sub BuildCorrelationDesign(ByRef currentLook As Integer, ByRef design As DesignModel.GroupSequentialType, ByRef subjects As DesignModel.GSSubjectType(), ByRef looks As DesignModel.LookType(),
+                        ByRef boundLimit As Double, ByRef panel As Pass2023.PanelFrm, ByRef panelItems As PanelObjects.PanelObjType(), ByRef zTypes As Integer())
         Dim j As Integer
-        GSValues.Layout = 1
-        GSValues.MeanDiffType = 0
-        GSValues.LoaCiType = 1
-        GSValues.NumVars1 = 1
-        GSValues.NumVars1 = 2
-        GSValues.CILevel = 95.0#
-        GSValues.D.ZMult = 1.96#
-        GSValues.X.ZMult = 1.96#
-        GSValues.Y.ZMult = 1.96#
-        GSValues.AlphaAssumptions = 0.05#
-        GSValues.Alpha = GSValues.AlphaAssumptions
+        design.Layout = 1
+        design.MeanDiffType = 0
+        design.LoaCiType = 1
+        design.NumVars1 = 1
+        design.NumVars1 = 2
+        design.CILevel = 95.0#
+        design.D.ZMult = 1.96#
+        design.X.ZMult = 1.96#
+        design.Y.ZMult = 1.96#
+        design.AlphaAssumptions = 0.05#
+        design.Alpha = design.AlphaAssumptions
         ' With CILevel 95 this gives CIAlpha = 1 - 95/100 = 0.05. The quantile at 0.025 is about
         ' -1.96, so ZCIAlpha is about 1.96.
-        GSValues.CIAlpha = 1.0# - GSValues.CILevel / 100.0#
-        GSValues.D.ZCIAlpha = Math.Abs(DistributionFunctions.InverseNormalNewtonRefined(GSValues.CIAlpha / 2.0#))
-        GSValues.X.ZCIAlpha = GSValues.D.ZCIAlpha
-        GSValues.Y.ZCIAlpha = GSValues.D.ZCIAlpha
-        GSValues.CLAlphaStr = Format(GSValues.CILevel, StringTable.GetResourceString(27325))
-        GSValues.Corr = Globals.NullValue
-        GSValues.NumSubjects = 0 : GSValues.NumMeasurements = 0
+        design.CIAlpha = 1.0# - design.CILevel / 100.0#
+        design.D.ZCIAlpha = Math.Abs(DistributionFunctions.InverseNormalNewtonRefined(design.CIAlpha / 2.0#))
+        design.X.ZCIAlpha = design.D.ZCIAlpha
+        design.Y.ZCIAlpha = design.D.ZCIAlpha
+        design.CLAlphaStr = Format(design.CILevel, StringTable.GetResourceString(27325))
+        design.Corr = Globals.NullValue
+        design.NumSubjects = 0 : design.NumMeasurements = 0
 
-        GSValues.NumRows = 60 'Observations
-        ReDim info(GSValues.NumRows)
+        design.NumRows = 60 'Observations
+        ReDim subjects(design.NumRows)
         Dim x1, x2, Sum As Double
         Dim C1(), C2(), C3(), C4(), C5(), C6() As Double
-        For j = 1 To GSValues.NumRows
-            With info(j)
+        For j = 1 To design.NumRows
+            With subjects(j)
                 .Row = j : .SubjectNo = j : .X.mi = 1 : .Y.mi = 1 '1 observation per row
                 ReDim .X1(1), .X2(1), .Diff(1)
                 ' j starts at 1, so both logarithms have positive arguments. For example, j = 1
@@ -279,25 +279,25 @@ Partial Module GroupSequentialReport3
                 .D.Mean = MathHelper.SafeDifference(.X.Mean, -.Y.Mean)
             End With
         Next j
-        GSValues.NumSubjects = GSValues.NumRows
+        design.NumSubjects = design.NumRows
         ' Each subject contributes two measurements, so 60 rows give 120.
-        GSValues.NumMeasurements = 2 * GSValues.NumRows
-        Dim X1Values(GSValues.NumRows), X2Values(GSValues.NumRows), Y1Values(GSValues.NumRows), Y2Values(GSValues.NumRows), DiffValues(GSValues.NumRows) As Double
-        Dim X1Missing(GSValues.NumRows) As Integer
-        Dim X1Label(GSValues.NumRows) As String
+        design.NumMeasurements = 2 * design.NumRows
+        Dim X1Values(design.NumRows), X2Values(design.NumRows), Y1Values(design.NumRows), Y2Values(design.NumRows), DiffValues(design.NumRows) As Double
+        Dim X1Missing(design.NumRows) As Integer
+        Dim X1Label(design.NumRows) As String
 
-        DesignModel.InitMeasurement(GSValues.M1) : DesignModel.InitMeasurement(GSValues.M2) : DesignModel.InitMeasurement(GSValues.Diff)
-        GSValues.M1.N = GSValues.NumRows : GSValues.M2.N = GSValues.NumRows : GSValues.Diff.N = GSValues.NumRows
-        For j = 1 To GSValues.NumSubjects
-            With info(j)
+        DesignModel.InitMeasurement(design.M1) : DesignModel.InitMeasurement(design.M2) : DesignModel.InitMeasurement(design.Diff)
+        design.M1.N = design.NumRows : design.M2.N = design.NumRows : design.Diff.N = design.NumRows
+        For j = 1 To design.NumSubjects
+            With subjects(j)
                 X1Values(j) = .X1(1) : X2Values(j) = .X2(1)
                 ' Y1Values and Y2Values keep the unsorted pairing. X1Values and X2Values are
                 ' sorted separately later, which breaks the pairing by subject.
                 Y1Values(j) = .X1(1) : Y2Values(j) = .X2(1)
                 DiffValues(j) = .Diff(1)
-                GSValues.M1.Mean = GSValues.M1.Mean + .X1(1)
-                GSValues.M2.Mean = GSValues.M2.Mean + .X2(1)
-                GSValues.Diff.Mean = GSValues.Diff.Mean + .Diff(1)
+                design.M1.Mean = design.M1.Mean + .X1(1)
+                design.M2.Mean = design.M2.Mean + .X2(1)
+                design.Diff.Mean = design.Diff.Mean + .Diff(1)
                 X1Label(j) = .Row.ToString
                 X1Missing(j) = 1
             End With
@@ -305,67 +305,67 @@ Partial Module GroupSequentialReport3
         Sum = 0.0#
         ' The loop above only accumulated totals. Each is divided by its N (60 here) to give the
         ' mean.
-        If (GSValues.NumRows > 0) Then
-            GSValues.M1.Mean = GSValues.M1.Mean / GSValues.M1.N
-            GSValues.M2.Mean = GSValues.M2.Mean / GSValues.M2.N
-            GSValues.Diff.Mean = GSValues.Diff.Mean / GSValues.Diff.N
+        If (design.NumRows > 0) Then
+            design.M1.Mean = design.M1.Mean / design.M1.N
+            design.M2.Mean = design.M2.Mean / design.M2.N
+            design.Diff.Mean = design.Diff.Mean / design.Diff.N
             ' The cross-product sum has to be taken here, from the paired copies and before any
             ' sort. It is the numerator of the correlation below.
-            For j = 1 To GSValues.NumRows
-                x1 = Y1Values(j) - GSValues.M1.Mean
-                x2 = Y2Values(j) - GSValues.M2.Mean
+            For j = 1 To design.NumRows
+                x1 = Y1Values(j) - design.M1.Mean
+                x2 = Y2Values(j) - design.M2.Mean
                 Sum = Sum + x1 * x2
             Next j
         End If
 
         Dim XTitle As String = ""
-        If GSValues.M1.N > 0# Then
+        If design.M1.N > 0# Then
             ' Each array is resized to its N before sorting, so the sort length matches the
             ' element count.
-            ReDim Preserve X1Values(CInt(GSValues.M1.N))
-            ReDim Preserve Y1Values(CInt(GSValues.M1.N))
-            ReDim Preserve Y2Values(CInt(GSValues.M1.N))
-            ArrayOps.SortValues(CInt(GSValues.M1.N), X1Values)
-            ReDim Preserve X2Values(CInt(GSValues.M2.N))
+            ReDim Preserve X1Values(CInt(design.M1.N))
+            ReDim Preserve Y1Values(CInt(design.M1.N))
+            ReDim Preserve Y2Values(CInt(design.M1.N))
+            ArrayOps.SortValues(CInt(design.M1.N), X1Values)
+            ReDim Preserve X2Values(CInt(design.M2.N))
             DataFileUtils.ReleaseCalcBuffers()
-            ArrayOps.SortValues(CInt(GSValues.M2.N), X2Values)
+            ArrayOps.SortValues(CInt(design.M2.N), X2Values)
             DataFileUtils.ReleaseCalcBuffers()
-            ReDim Preserve DiffValues(CInt(GSValues.Diff.N))
-            ArrayOps.SortValues(CInt(GSValues.Diff.N), DiffValues)
+            ReDim Preserve DiffValues(CInt(design.Diff.N))
+            ArrayOps.SortValues(CInt(design.Diff.N), DiffValues)
         End If
 
-        GSValues.M1.Alpha = GSValues.CIAlpha : GSValues.M2.Alpha = GSValues.CIAlpha : GSValues.Diff.Alpha = GSValues.CIAlpha
+        design.M1.Alpha = design.CIAlpha : design.M2.Alpha = design.CIAlpha : design.Diff.Alpha = design.CIAlpha
         Dim C1A As FisherTypes.Record = Nothing : ArrayHelpers.ResetOutput(C1A)
         Dim C2A As FisherTypes.Record = Nothing : ArrayHelpers.ResetOutput(C2A)
         Dim C3A As FisherTypes.Record = Nothing : ArrayHelpers.ResetOutput(C3A)
         ' With no rows, the method stops before any statistics or charts are produced.
-        If GSValues.M1.N <= 0# Then Exit Sub
+        If design.M1.N <= 0# Then Exit Sub
         ' C1, C2 and C3 receive the results. Element 2 of each is used below as the sum of squares
         ' about the mean.
-        DesignModel.ComputeMeanStatistics(GSValues.M1.N, X1Values, GSValues.M1.Mean, C1A.Count, C1, C4, PanelF)
-        DesignModel.ComputeMeanStatistics(GSValues.M2.N, X2Values, GSValues.M2.Mean, C2A.Count, C2, C5, PanelF)
-        DesignModel.ComputeMeanStatistics(GSValues.Diff.N, DiffValues, GSValues.Diff.Mean, C3A.Count, C3, C6, PanelF)
-        GSValues.M1.SumSquares = C1(2) : GSValues.M2.SumSquares = C2(2) : GSValues.Diff.SumSquares = C3(2)
+        DesignModel.ComputeMeanStatistics(design.M1.N, X1Values, design.M1.Mean, C1A.Count, C1, C4, panel)
+        DesignModel.ComputeMeanStatistics(design.M2.N, X2Values, design.M2.Mean, C2A.Count, C2, C5, panel)
+        DesignModel.ComputeMeanStatistics(design.Diff.N, DiffValues, design.Diff.Mean, C3A.Count, C3, C6, panel)
+        design.M1.SumSquares = C1(2) : design.M2.SumSquares = C2(2) : design.Diff.SumSquares = C3(2)
         ' Corr = sum of cross-products / (sqrt(SSx) * sqrt(SSy)). It is computed only when both
         ' sums of squares are positive and otherwise stays at Globals.NullValue.
-        If C1(2) > 0# And C2(2) > 0# Then GSValues.Corr = Sum / Math.Sqrt(C1(2)) / Math.Sqrt(C2(2))
+        If C1(2) > 0# And C2(2) > 0# Then design.Corr = Sum / Math.Sqrt(C1(2)) / Math.Sqrt(C2(2))
 
-        DesignModel.FinalizeMeasurement(GSValues.M1) : DesignModel.FinalizeMeasurement(GSValues.M2) : DesignModel.FinalizeMeasurement(GSValues.Diff)
+        DesignModel.FinalizeMeasurement(design.M1) : DesignModel.FinalizeMeasurement(design.M2) : DesignModel.FinalizeMeasurement(design.Diff)
 
         ' Limits of agreement are built from the difference series only.
-        ArrayHelpers.ComputeLimitsOfAgreement(GSValues.Diff.N, C3, C6, C3A)
+        ArrayHelpers.ComputeLimitsOfAgreement(design.Diff.N, C3, C6, C3A)
 
         Dim ParmsT As PanelObjects.SettingsSetY = Nothing
         With ParmsT
-            .N1 = CInt(GSValues.M1.N)
+            .N1 = CInt(design.M1.N)
             .LookNumber = 1 : .N = 0 : .Type = 0 : .NumStages = -1
             .Test = 1 : .Alternative = 2
         End With
         ' Both plot counters are zeroed before any chart is built. Each chart is gated by its own
         ' panel switch, and buffers are released after each one.
-        GSValues.NumPlots = 0 : GSValues.NumPlots1 = 0
-        If Panel(1166).Values2(0) <> 0 Then BuildCrossingPlot(LL, GSParms, Panel, GSValues, info, FutilityInf, LookZ, PanelF) : DataFileUtils.ReleaseCalcBuffers()
-        If Panel(1109).Values2(0) <> 0 Then BuildBoundaryPlot(LL, GSParms, Panel, GSValues, info, FutilityInf, LookZ, PanelF) : DataFileUtils.ReleaseCalcBuffers()
-        If Panel(1163).Values2(0) <> 0 Then BuildGroupSequentialPlot(LL, GSParms, Panel, GSValues, info, FutilityInf, LookZ, PanelF) : DataFileUtils.ReleaseCalcBuffers()
+        design.NumPlots = 0 : design.NumPlots1 = 0
+        If panelItems(1166).Values2(0) <> 0 Then BuildCrossingPlot(currentLook, looks, panelItems, design, subjects, boundLimit, zTypes, panel) : DataFileUtils.ReleaseCalcBuffers()
+        If panelItems(1109).Values2(0) <> 0 Then BuildBoundaryPlot(currentLook, looks, panelItems, design, subjects, boundLimit, zTypes, panel) : DataFileUtils.ReleaseCalcBuffers()
+        If panelItems(1163).Values2(0) <> 0 Then BuildGroupSequentialPlot(currentLook, looks, panelItems, design, subjects, boundLimit, zTypes, panel) : DataFileUtils.ReleaseCalcBuffers()
     End Sub
 End Module
