@@ -74,16 +74,16 @@ Partial Module MultiGroupPowerCalculator
         ReDim detail.Gcnt(detail.NumGroups)
         ReDim detail.SetLab(detail.NumGroups)
 
-        ' dummy1 is j - 5, so set 5 takes caption 1, set 6 caption 2, and so on. A set with more
+        ' setOffset is j - 5, so set 5 takes caption 1, set 6 caption 2, and so on. A set with more
         ' than one group gets the group number appended, e.g. caption + "1", caption + "2".
-        Dim dummy1 As Integer = -1
+        Dim setOffset As Integer = -1
         For j = 5 To detail.MaxSets
-            dummy1 += 1
+            setOffset += 1
             If (detail.NGroups(j) > 1) Then detail.MultipleTreatmentSets += 1
             For k = 1 To detail.NGroups(j)
                 MVL += 1
                 detail.P(MVL) = detail.PSet(j)
-                detail.SetLab(MVL) = PMCaptionArray(dummy1 + 1)
+                detail.SetLab(MVL) = PMCaptionArray(setOffset + 1)
                 If detail.NGroups(j) > 1 Then
                     detail.SetLab(MVL) &= k.ToString
                 End If
@@ -244,14 +244,14 @@ Partial Module MultiGroupPowerCalculator
         ReDim detail.Gcnt(detail.NumGroups)
         ReDim detail.SetLab(detail.NumGroups)
 
-        Dim dummy1 As Integer = -1
+        Dim setOffset As Integer = -1
         For j = 5 To detail.MaxSets
-            dummy1 += 1
+            setOffset += 1
             If (detail.NGroups(j) > 1) Then detail.MultipleTreatmentSets += 1
             For k = 1 To detail.NGroups(j)
                 MVL += 1
                 detail.P(MVL) = detail.PSet(j)
-                detail.SetLab(MVL) = PMCaptionArray(dummy1 + 1)
+                detail.SetLab(MVL) = PMCaptionArray(setOffset + 1)
                 If detail.NGroups(j) > 1 Then
                     detail.SetLab(MVL) &= k.ToString
                 End If
@@ -384,14 +384,14 @@ Partial Module MultiGroupPowerCalculator
         ReDim detail.Gcnt(detail.NumGroups)
         ReDim detail.SetLab(detail.NumGroups)
 
-        Dim dummy1 As Integer = -1
+        Dim setOffset As Integer = -1
         For j = 5 To detail.MaxSets
-            dummy1 += 1
+            setOffset += 1
             If (detail.NGroups(j) > 1) Then detail.MultipleTreatmentSets += 1
             For s = 1 To detail.NGroups(j)
                 MVL += 1
                 detail.P(MVL) = detail.PSet(j)
-                detail.SetLab(MVL) = PMCaptionArray(dummy1 + 1)
+                detail.SetLab(MVL) = PMCaptionArray(setOffset + 1)
                 If detail.NGroups(j) > 1 Then
                     detail.SetLab(MVL) &= s.ToString
                 End If
