@@ -497,7 +497,7 @@ Module MixedModelReports
     Public Sub ParseCovItems(ByRef LineStr As String, ByRef CovItem As PanelObjects.CovItemType)
 
         Dim LineStr1 As String
-        Dim Temp1() As String
+        Dim items() As String
         Dim p As Integer
         Dim LineStr2 As String
 
@@ -507,14 +507,14 @@ Module MixedModelReports
         If Len(LineStr2) = 0 Then LineStr2 = "NULL"
 
         'Parse line contents into variable names or missing data
-        CovItem.NumCovItems = SeriesSpecParser.SplitItems(LineStr2, Temp1)
+        CovItem.NumCovItems = SeriesSpecParser.SplitItems(LineStr2, items)
         ' Items are 1-based; slot 0 is not filled.
         ReDim CovItem.CovItem(CovItem.NumCovItems)
 
         Dim Temp As Double
 
         For p = 1 To CovItem.NumCovItems
-            LineStr1 = Trim(Temp1(p))
+            LineStr1 = Trim(items(p))
             If Len(LineStr1) = 0 Then
                 CovItem.CovItem(p).Type = 0 'By default, the item is a missing code
             Else
@@ -959,7 +959,7 @@ Module MixedModelReports
     ''' </summary>
     Public Sub BuildDesignVector(ByRef [type] As Integer, ByRef i As Integer, ByRef MxM As MixedModelTypes.MxM_Type, ByRef XData() As Double, ByRef ZData As MixedModelTypes.MxM_ZrType)
         Dim r1, TempCount, k, r2, NumZData2, x, ni, t As Integer
-        Dim Temp, Temp1 As Double
+        Dim termValue, contrastValue As Double
         Dim Zi_Temp() As Object
 
         Select Case [type]
@@ -981,20 +981,20 @@ Module MixedModelReports
                                 k = MxM.MdlF.df(r1).VarId(r2)
                                 If MxM.MdlF.Vars(k).NumLevels <= 1 Then
                                     If r2 = 1 Then
-                                        Temp = MxM.Raw(i).X(k)
+                                        termValue = MxM.Raw(i).X(k)
                                     Else
-                                        Temp *= MxM.Raw(i).X(k)
+                                        termValue *= MxM.Raw(i).X(k)
                                     End If
                                 Else
-                                    Temp1 = MxM.MdlF.Vars(k).Contrast(MxM.MdlF.df(r1).Lvl(r2), MxM.Raw(i).i(k - MxM.MR.Ytot))
+                                    contrastValue = MxM.MdlF.Vars(k).Contrast(MxM.MdlF.df(r1).Lvl(r2), MxM.Raw(i).i(k - MxM.MR.Ytot))
                                     If r2 = 1 Then
-                                        Temp = Temp1
+                                        termValue = contrastValue
                                     Else
-                                        Temp *= Temp1
+                                        termValue *= contrastValue
                                     End If
                                 End If
                             Next
-                            XData(TempCount) = Temp
+                            XData(TempCount) = termValue
                         End If
                     End If
                 Next
@@ -1030,28 +1030,28 @@ Module MixedModelReports
                                     x = MxM.MdlR(r1).df(r2).VarId(k)
                                     If MxM.MdlR(r1).Vars(x).NumLevels <= 1 Then
                                         If k = 1 Then
-                                            Temp = MxM.Raw(i).X(x)
+                                            termValue = MxM.Raw(i).X(x)
                                         Else
-                                            Temp *= MxM.Raw(i).X(x)
+                                            termValue *= MxM.Raw(i).X(x)
                                         End If
                                     Else
-                                        Temp1 = MxM.MdlR(r1).Vars(x).Contrast(MxM.MdlR(r1).df(r2).Lvl(k), MxM.Raw(i).i(x - MxM.MR.Ytot))
+                                        contrastValue = MxM.MdlR(r1).Vars(x).Contrast(MxM.MdlR(r1).df(r2).Lvl(k), MxM.Raw(i).i(x - MxM.MR.Ytot))
                                         If k = 1 Then
-                                            Temp = Temp1
+                                            termValue = contrastValue
                                         Else
-                                            Temp *= Temp1
+                                            termValue *= contrastValue
                                         End If
                                     End If
                                 Next
                                 ' Only non-zero products enter the sparse list; N stays 0 for a
                                 ' group with none.
-                                If Temp <> 0.0R Then
+                                If termValue <> 0.0R Then
                                     t = t + 1
-                                    ZData.H(r1).Z(t) = Temp
+                                    ZData.H(r1).Z(t) = termValue
                                     ZData.H(r1).i(t) = ni
                                     ZData.H(r1).N = t
                                 End If
-                                XData(TempCount) = Temp
+                                XData(TempCount) = termValue
                             End If
                         End If
                     Next r2
