@@ -561,7 +561,7 @@ Module MixedModelReports
 
         Dim Col, L, r, i, k, Col2, NonZeroVar As Integer
         Dim X(,) As Double
-        Dim temp1 As Double
+        Dim rowMax As Double
 
         If (Lin < 1) Or (Lin > MdlModel.NumTerms) Then
             MdlModel.Terms(Lin).Test0.L.Nrows = 0
@@ -639,8 +639,7 @@ Module MixedModelReports
                         'Make sure free continuous variables match that of the total term
                         r = 0
                         If NonZeroVar = TermVariableChecker.CountCommonVarIds(r, MdlModel.df(Col).V.ContinuousVarId, MdlModel.Terms(Lin).V.ContinuousVarId) Then
-                            temp1 = 1.0R / MdlModel.df(Col).V.NumLevels
-                            .Test0.L.X(1, Col) = temp1
+                            .Test0.L.X(1, Col) = 1.0R / MdlModel.df(Col).V.NumLevels
                         End If
                     End If
                 Next
@@ -655,13 +654,13 @@ Module MixedModelReports
             ' Rows are divided by their largest absolute entry, so (0.5, -0.25) becomes (1, -0.5).
             ' All-zero rows and rows already peaking at 1 stay as they are.
             For r = 1 To .Nrows
-                temp1 = 0.0R
+                rowMax = 0.0R
                 For Col = 1 To .NCols
-                    If temp1 < Math.Abs(.X(r, Col)) Then temp1 = Math.Abs(.X(r, Col))
+                    If rowMax < Math.Abs(.X(r, Col)) Then rowMax = Math.Abs(.X(r, Col))
                 Next
-                If (temp1 <> 0.0R) And (temp1 <> 1.0R) Then
+                If (rowMax <> 0.0R) And (rowMax <> 1.0R) Then
                     For Col = 1 To .NCols
-                        .X(r, Col) = .X(r, Col) / temp1
+                        .X(r, Col) = .X(r, Col) / rowMax
                     Next
                 End If
             Next
