@@ -1,29 +1,29 @@
 Option Strict Off
 Partial Module PowerCalculations4
 
-	Private Sub AdvanceLevel(ByRef a As Integer, ByRef b As Double, ByRef d As Double, ByRef e As Double)
-		a = a + 1
-		Dim c As Double
-		Select Case a
+	Private Sub AdvanceLevel(ByRef iteration As Integer, ByRef lower As Double, ByRef upper As Double, ByRef trialValue As Double)
+		iteration = iteration + 1
+		Dim gap As Double
+		Select Case iteration
 			Case 1
-				e = 1000
+				trialValue = 1000
 			Case Else
-				c = d - b
-				' A gap of 1 or less collapses b onto d, so the trial becomes d, truncated.
-				If c <= 1 Then
-					b = d
-					c = 0
+				gap = upper - lower
+				' A gap of 1 or less collapses lower onto upper, so the trial becomes upper, truncated.
+				If gap <= 1 Then
+					lower = upper
+					gap = 0
 				End If
-				' Each step is a fraction of the gap above b: b=200, d=1200 steps 10% to 300.
-				Select Case c
+				' Each step is a fraction of the gap above lower: lower=200, upper=1200 steps 10% to 300.
+				Select Case gap
 					Case Is > 9000
-						e = Fix(b + c * 0.0005)
+						trialValue = Fix(lower + gap * 0.0005)
 					Case Is > 1010
-						e = Fix(b + c * 0.01)
+						trialValue = Fix(lower + gap * 0.01)
 					Case Is > 110
-						e = Fix(b + c * 0.1)
+						trialValue = Fix(lower + gap * 0.1)
 					Case Else
-						e = Fix((b + d) / 2)
+						trialValue = Fix((lower + upper) / 2)
 				End Select
 		End Select
 	End Sub
