@@ -2,35 +2,35 @@ Option Explicit On
 
 Partial Module PowerCalculations4
 
-    Private Sub LoadDetails(ByRef a As Integer, ByRef b As Integer, ByRef d As Integer, ByRef e As Double, ByRef f As Double, ByRef g As WinRatioTypes.MCcntlPropDetailType, ByRef h(,) As Double)
-        a = 0
-        b = 0
-        e = -1.7E+308
-        f = -1.7E+308
-        ' Column d of h holds one design. Rows 1 to 4 are power, alpha, N and NBase, rows 5 to
-        ' MaxSets are the set proportions, and rows 16 and 17 are SD and R0. h must therefore
+    Private Sub LoadDetails(ByRef count1 As Integer, ByRef count2 As Integer, ByRef column As Integer, ByRef result1 As Double, ByRef result2 As Double, ByRef detail As WinRatioTypes.MCcntlPropDetailType, ByRef data(,) As Double)
+        count1 = 0
+        count2 = 0
+        result1 = -1.7E+308
+        result2 = -1.7E+308
+        ' Column column of data holds one design. Rows 1 to 4 are power, alpha, N and NBase, rows 5 to
+        ' MaxSets are the set proportions, and rows 16 and 17 are SD and R0. data must therefore
         ' reach row 17.
-        g.Power = h(1, d)
-        g.Alpha = h(2, d)
-        g.N = h(3, d)
-        g.NBase = h(4, d)
-        ' PSet keeps h's row numbering, so PSet(0) to PSet(4) stay zero and the set values start
+        detail.Power = data(1, column)
+        detail.Alpha = data(2, column)
+        detail.N = data(3, column)
+        detail.NBase = data(4, column)
+        ' PSet keeps data's row numbering, so PSet(0) to PSet(4) stay zero and the set values start
         ' at index 5.
-        ReDim g.PSet(g.MaxSets)
+        ReDim detail.PSet(detail.MaxSets)
         Dim i As Integer
-        For i = 5 To g.MaxSets
-            g.PSet(i) = h(i, d)
+        For i = 5 To detail.MaxSets
+            detail.PSet(i) = data(i, column)
         Next
-        g.SD = h(16, d)
-        g.R0 = h(17, d)
+        detail.SD = data(16, column)
+        detail.R0 = data(17, column)
     End Sub
 
-    Private Sub ComputePowerForPair(ByRef a As WinRatioTypes.MCcntlPropType, ByRef b As WinRatioTypes.MCcntlPropDetailType)
-        LayoutBuilder5.ComputeGroupSizes(5, b)
-        b.N = 0
+    Private Sub ComputePowerForPair(ByRef ctrl As WinRatioTypes.MCcntlPropType, ByRef detail As WinRatioTypes.MCcntlPropDetailType)
+        LayoutBuilder5.ComputeGroupSizes(5, detail)
+        detail.N = 0
         Dim group As Integer
-        For group = 1 To b.NumGroups
-            b.N = b.N + b.Ni(group)
+        For group = 1 To detail.NumGroups
+            detail.N = detail.N + detail.Ni(group)
         Next
         Dim I As Integer
         Dim SetText() As String = {"", StringTable.GetResourceString(1453580), StringTable.GetResourceString(3505),
@@ -38,89 +38,89 @@ Partial Module PowerCalculations4
              StringTable.GetResourceString(264510), StringTable.GetResourceString(124839), StringTable.GetResourceString(124833),
              StringTable.GetResourceString(276827), StringTable.GetResourceString(271094), StringTable.GetResourceString(276830)}
         I = 0
-        ReDim b.P(b.NumGroups), b.Gcnt(b.NumGroups), b.SetLab(b.NumGroups)
+        ReDim detail.P(detail.NumGroups), detail.Gcnt(detail.NumGroups), detail.SetLab(detail.NumGroups)
         Dim y2 As Integer = -1
         Dim y As Integer
         ' Set y takes label SetText(y - 4), so MaxSets above 15 would index past the 12-entry
         ' SetText array. The total of NGroups(5..MaxSets) must not exceed NumGroups, or P and
         ' SetLab overflow. Group 1 is the first group of the first non-empty set and serves as the
         ' control.
-        For y = 5 To b.MaxSets
+        For y = 5 To detail.MaxSets
             y2 = y2 + 1
-            ' MultipleTreatmentSets is not reset here, so each call adds to the value b already
+            ' MultipleTreatmentSets is not reset here, so each call adds to the value detail already
             ' holds.
-            If b.NGroups(y) > 1 Then b.MultipleTreatmentSets = b.MultipleTreatmentSets + 1
-            For group = 1 To b.NGroups(y)
+            If detail.NGroups(y) > 1 Then detail.MultipleTreatmentSets = detail.MultipleTreatmentSets + 1
+            For group = 1 To detail.NGroups(y)
                 I = I + 1
-                b.P(I) = b.PSet(y)
-                b.SetLab(I) = SetText(y2 + 1)
+                detail.P(I) = detail.PSet(y)
+                detail.SetLab(I) = SetText(y2 + 1)
                 ' A numeric suffix is added only when a set holds more than one group.
-                If b.NGroups(y) > 1 Then b.SetLab(I) = b.SetLab(I) & group.ToString
-                b.Gcnt(I) = b.NGroups(y)
+                If detail.NGroups(y) > 1 Then detail.SetLab(I) = detail.SetLab(I) & group.ToString
+                detail.Gcnt(I) = detail.NGroups(y)
             Next group
         Next y
-        ReDim b.PowerCalc(b.NumGroups)
+        ReDim detail.PowerCalc(detail.NumGroups)
 
-        Select Case a.BonferroniOption
+        Select Case ctrl.BonferroniOption
             Case 0
-                a.AdjAlpha = b.Alpha
+                ctrl.AdjAlpha = detail.Alpha
             Case 1
                 ' Option 1 divides alpha by the number of treatment-versus-control comparisons.
                 ' Example: alpha 0.05 with 5 groups gives 0.0125. With a single group the divisor
                 ' is zero, and Double division yields Infinity. Any option other than 0, 1 or 2
-                ' leaves AdjAlpha at whatever value a already carried.
-                a.AdjAlpha = b.Alpha / (b.NumGroups - 1)
+                ' leaves AdjAlpha at whatever value ctrl already carried.
+                ctrl.AdjAlpha = detail.Alpha / (detail.NumGroups - 1)
             Case 2
-                a.AdjAlpha = b.Alpha / a.BonferroniValue
+                ctrl.AdjAlpha = detail.Alpha / ctrl.BonferroniValue
         End Select
-        b.AdjAlpha = a.AdjAlpha
+        detail.AdjAlpha = ctrl.AdjAlpha
 
         Dim alpha_prime, t As Double
-        Select Case a.AltHypo
+        Select Case ctrl.AltHypo
             Case 1
-                alpha_prime = b.AdjAlpha
+                alpha_prime = detail.AdjAlpha
             Case 2
-                alpha_prime = 1.0# - b.AdjAlpha
+                alpha_prime = 1.0# - detail.AdjAlpha
             Case 3
-                alpha_prime = b.AdjAlpha / b.Sides
+                alpha_prime = detail.AdjAlpha / detail.Sides
         End Select
         Dim group2 As Integer
         Dim y1, y3 As Double
         Dim n1, n2, var1, var2, df, theta1, theta2, phi, SSq As Double
         Dim se, oneminusAlphanoverK As Double
-        For group2 = 2 To b.NumGroups
-            y1 = b.P(1)
-            y3 = b.P(group2)
-            n1 = b.Ni(1)
-            n2 = b.Ni(group2)
+        For group2 = 2 To detail.NumGroups
+            y1 = detail.P(1)
+            y3 = detail.P(group2)
+            n1 = detail.Ni(1)
+            n2 = detail.Ni(group2)
             df = n1 + n2 - 2
-            theta2 = b.R0
+            theta2 = detail.R0
             theta1 = y3 / y1
             t = DistributionFunctions.InverseStudentTCdf(alpha_prime, df)
             oneminusAlphanoverK = 1.0#
-            se = b.SD / y1
+            se = detail.SD / y1
             SSq = n2 / n1
             ' phi is the noncentrality. Example: control mean 50, treatment mean 60, R0 1, SD 10,
             ' n1 = n2 = 20 gives theta1 1.2, se 0.2, phi 1.0, then var1 = 20/20 + 1 = 2, so phi
             ' becomes 1.0 * Sqrt(20 / 2) = 3.16 with df 38.
             phi = (theta1 - theta2) / se
-            Select Case a.AltHypo
+            Select Case ctrl.AltHypo
                 Case 2
                     Dim tt As Double = DistributionFunctions.InverseStudentTCdf(alpha_prime, df)
                     var1 = 1.0# / SSq + theta2 * theta2
                     var2 = System.Math.Sqrt(System.Math.Abs(n1 / var1))
                     phi = phi * var2
                     ' AltHypo 2 uses the upper quantile, so power is the upper-tail area past tt.
-                    a.T(0).PowerTrial = 1.0# - DistributionFunctions.NoncentralTCdf2(tt, df, phi)
-                    a.T(0).BetaTrial = 1.0# - a.T(0).PowerTrial
+                    ctrl.T(0).PowerTrial = 1.0# - DistributionFunctions.NoncentralTCdf2(tt, df, phi)
+                    ctrl.T(0).BetaTrial = 1.0# - ctrl.T(0).PowerTrial
                 Case 1
                     Dim tt As Double = DistributionFunctions.InverseStudentTCdf(alpha_prime, df)
                     var1 = 1.0# / SSq + theta2 * theta2
                     var2 = System.Math.Sqrt(System.Math.Abs(n1 / var1))
                     phi = phi * var2
                     ' AltHypo 1 uses the lower quantile, so power is the lower-tail area below tt.
-                    a.T(0).PowerTrial = DistributionFunctions.NoncentralTCdf2(tt, df, phi)
-                    a.T(0).BetaTrial = 1.0# - a.T(0).PowerTrial
+                    ctrl.T(0).PowerTrial = DistributionFunctions.NoncentralTCdf2(tt, df, phi)
+                    ctrl.T(0).BetaTrial = 1.0# - ctrl.T(0).PowerTrial
                 Case Else
                     Dim tt As Double = DistributionFunctions.InverseStudentTCdf(alpha_prime, df)
                     Dim ttl As Double = -tt
@@ -135,14 +135,14 @@ Partial Module PowerCalculations4
                     Dim x2 As Double = DistributionFunctions.NoncentralTCdf2(ttl, df, phi)
                     ' x2 - x1 is the probability of landing between the two critical values, so
                     ' one minus it is the two-sided rejection chance.
-                    a.T(0).PowerTrial = 1.0# - (x2 - x1)
-                    a.T(0).BetaTrial = 1.0# - a.T(0).PowerTrial
+                    ctrl.T(0).PowerTrial = 1.0# - (x2 - x1)
+                    ctrl.T(0).BetaTrial = 1.0# - ctrl.T(0).PowerTrial
             End Select
-            a.T(0).ActAlpha = -1.7E+308
-            ' a.T(0) is overwritten for every treatment group. After the loop it holds only the
+            ctrl.T(0).ActAlpha = -1.7E+308
+            ' ctrl.T(0) is overwritten for every treatment group. After the loop it holds only the
             ' last group's result, and PowerCalc keeps all of them. PowerCalc(1) is never set,
             ' because group 1 is the control.
-            b.PowerCalc(group2) = a.T(0).PowerTrial
+            detail.PowerCalc(group2) = ctrl.T(0).PowerTrial
         Next group2
     End Sub
 
@@ -150,12 +150,12 @@ Partial Module PowerCalculations4
     ''' Repeats ComputePowerForPair step for step, so any change to one must be mirrored in the
     ''' other.
     ''' </summary>
-    Private Sub ComputePowerForPairAlt(ByRef a As WinRatioTypes.MCcntlPropType, ByRef b As WinRatioTypes.MCcntlPropDetailType)
-        LayoutBuilder5.ComputeGroupSizes(5, b)
-        b.N = 0
+    Private Sub ComputePowerForPairAlt(ByRef ctrl As WinRatioTypes.MCcntlPropType, ByRef detail As WinRatioTypes.MCcntlPropDetailType)
+        LayoutBuilder5.ComputeGroupSizes(5, detail)
+        detail.N = 0
         Dim group As Integer
-        For group = 1 To b.NumGroups
-            b.N = b.N + b.Ni(group)
+        For group = 1 To detail.NumGroups
+            detail.N = detail.N + detail.Ni(group)
         Next
         Dim I As Integer
         Dim SetText() As String = {"", StringTable.GetResourceString(1453580), StringTable.GetResourceString(3505),
@@ -163,73 +163,73 @@ Partial Module PowerCalculations4
              StringTable.GetResourceString(264510), StringTable.GetResourceString(124839), StringTable.GetResourceString(124833),
              StringTable.GetResourceString(276827), StringTable.GetResourceString(271094), StringTable.GetResourceString(276830)}
         I = 0
-        ReDim b.P(b.NumGroups), b.Gcnt(b.NumGroups), b.SetLab(b.NumGroups)
+        ReDim detail.P(detail.NumGroups), detail.Gcnt(detail.NumGroups), detail.SetLab(detail.NumGroups)
         Dim y2 As Integer = -1
         Dim y As Integer
-        For y = 5 To b.MaxSets
+        For y = 5 To detail.MaxSets
             y2 = y2 + 1
-            If b.NGroups(y) > 1 Then b.MultipleTreatmentSets = b.MultipleTreatmentSets + 1
-            For group = 1 To b.NGroups(y)
+            If detail.NGroups(y) > 1 Then detail.MultipleTreatmentSets = detail.MultipleTreatmentSets + 1
+            For group = 1 To detail.NGroups(y)
                 I = I + 1
-                b.P(I) = b.PSet(y)
-                b.SetLab(I) = SetText(y2 + 1)
-                If b.NGroups(y) > 1 Then b.SetLab(I) = b.SetLab(I) & group.ToString
-                b.Gcnt(I) = b.NGroups(y)
+                detail.P(I) = detail.PSet(y)
+                detail.SetLab(I) = SetText(y2 + 1)
+                If detail.NGroups(y) > 1 Then detail.SetLab(I) = detail.SetLab(I) & group.ToString
+                detail.Gcnt(I) = detail.NGroups(y)
             Next group
         Next y
-        ReDim b.PowerCalc(b.NumGroups)
+        ReDim detail.PowerCalc(detail.NumGroups)
 
-        Select Case a.BonferroniOption
+        Select Case ctrl.BonferroniOption
             Case 0
-                a.AdjAlpha = b.Alpha
+                ctrl.AdjAlpha = detail.Alpha
             Case 1
-                a.AdjAlpha = b.Alpha / (b.NumGroups - 1)
+                ctrl.AdjAlpha = detail.Alpha / (detail.NumGroups - 1)
             Case 2
-                a.AdjAlpha = b.Alpha / a.BonferroniValue
+                ctrl.AdjAlpha = detail.Alpha / ctrl.BonferroniValue
         End Select
-        b.AdjAlpha = a.AdjAlpha
+        detail.AdjAlpha = ctrl.AdjAlpha
 
         Dim alpha_prime, t As Double
-        Select Case a.AltHypo
+        Select Case ctrl.AltHypo
             Case 1
-                alpha_prime = b.AdjAlpha
+                alpha_prime = detail.AdjAlpha
             Case 2
-                alpha_prime = 1.0# - b.AdjAlpha
+                alpha_prime = 1.0# - detail.AdjAlpha
             Case 3
-                alpha_prime = b.AdjAlpha / b.Sides
+                alpha_prime = detail.AdjAlpha / detail.Sides
         End Select
         Dim group2 As Integer
         Dim y1, y3 As Double
         Dim n1, n2, var1, var2, df, theta1, theta2, phi, SSq As Double
         Dim se, oneminusAlphanoverK As Double
-        For group2 = 2 To b.NumGroups
-            y1 = b.P(1)
-            y3 = b.P(group2)
-            n1 = b.Ni(1)
-            n2 = b.Ni(group2)
+        For group2 = 2 To detail.NumGroups
+            y1 = detail.P(1)
+            y3 = detail.P(group2)
+            n1 = detail.Ni(1)
+            n2 = detail.Ni(group2)
             df = n1 + n2 - 2
-            theta2 = b.R0
+            theta2 = detail.R0
             theta1 = y3 / y1
             t = DistributionFunctions.InverseStudentTCdf(alpha_prime, df)
             oneminusAlphanoverK = 1.0#
-            se = b.SD / y1
+            se = detail.SD / y1
             SSq = n2 / n1
             phi = (theta1 - theta2) / se
-            Select Case a.AltHypo
+            Select Case ctrl.AltHypo
                 Case 2
                     Dim tt As Double = DistributionFunctions.InverseStudentTCdf(alpha_prime, df)
                     var1 = 1.0# / SSq + theta2 * theta2
                     var2 = System.Math.Sqrt(System.Math.Abs(n1 / var1))
                     phi = phi * var2
-                    a.T(0).PowerTrial = 1.0# - DistributionFunctions.NoncentralTCdf2(tt, df, phi)
-                    a.T(0).BetaTrial = 1.0# - a.T(0).PowerTrial
+                    ctrl.T(0).PowerTrial = 1.0# - DistributionFunctions.NoncentralTCdf2(tt, df, phi)
+                    ctrl.T(0).BetaTrial = 1.0# - ctrl.T(0).PowerTrial
                 Case 1
                     Dim tt As Double = DistributionFunctions.InverseStudentTCdf(alpha_prime, df)
                     var1 = 1.0# / SSq + theta2 * theta2
                     var2 = System.Math.Sqrt(System.Math.Abs(n1 / var1))
                     phi = phi * var2
-                    a.T(0).PowerTrial = DistributionFunctions.NoncentralTCdf2(tt, df, phi)
-                    a.T(0).BetaTrial = 1.0# - a.T(0).PowerTrial
+                    ctrl.T(0).PowerTrial = DistributionFunctions.NoncentralTCdf2(tt, df, phi)
+                    ctrl.T(0).BetaTrial = 1.0# - ctrl.T(0).PowerTrial
                 Case Else
                     Dim tt As Double = DistributionFunctions.InverseStudentTCdf(alpha_prime, df)
                     Dim ttl As Double = -tt
@@ -239,87 +239,87 @@ Partial Module PowerCalculations4
                     phi = phi * var2
                     Dim x1 As Double = DistributionFunctions.NoncentralTCdf2(tt, df, phi)
                     Dim x2 As Double = DistributionFunctions.NoncentralTCdf2(ttl, df, phi)
-                    a.T(0).PowerTrial = 1.0# - (x2 - x1)
-                    a.T(0).BetaTrial = 1.0# - a.T(0).PowerTrial
+                    ctrl.T(0).PowerTrial = 1.0# - (x2 - x1)
+                    ctrl.T(0).BetaTrial = 1.0# - ctrl.T(0).PowerTrial
             End Select
-            a.T(0).ActAlpha = -1.7E+308
-            b.PowerCalc(group2) = a.T(0).PowerTrial
+            ctrl.T(0).ActAlpha = -1.7E+308
+            detail.PowerCalc(group2) = ctrl.T(0).PowerTrial
         Next group2
     End Sub
 
-    Private Sub ComputePowerForGroup(ByRef y As Integer, ByRef a As WinRatioTypes.MCcntlPropType, ByRef b As WinRatioTypes.MCcntlPropDetailType)
-        ' N counts only the control and group y, not all groups.
-        b.N = b.Ni(1) + b.Ni(y)
+    Private Sub ComputePowerForGroup(ByRef groupIndex As Integer, ByRef ctrl As WinRatioTypes.MCcntlPropType, ByRef detail As WinRatioTypes.MCcntlPropDetailType)
+        ' N counts only the control and group groupIndex, not all groups.
+        detail.N = detail.Ni(1) + detail.Ni(groupIndex)
         Dim I As Integer
         Dim SetText() As String = {"", StringTable.GetResourceString(1453580), StringTable.GetResourceString(3505),
              StringTable.GetResourceString(3485), StringTable.GetResourceString(3465), StringTable.GetResourceString(3428),
              StringTable.GetResourceString(264510), StringTable.GetResourceString(124839), StringTable.GetResourceString(124833),
              StringTable.GetResourceString(276827), StringTable.GetResourceString(271094), StringTable.GetResourceString(276830)}
         I = 0
-        ReDim b.P(b.NumGroups), b.Gcnt(b.NumGroups), b.SetLab(b.NumGroups)
+        ReDim detail.P(detail.NumGroups), detail.Gcnt(detail.NumGroups), detail.SetLab(detail.NumGroups)
         Dim y1 As Integer = -1
         Dim y2 As Integer
         Dim group As Integer
-        For y2 = 5 To b.MaxSets
+        For y2 = 5 To detail.MaxSets
             y1 = y1 + 1
-            If b.NGroups(y2) > 1 Then b.MultipleTreatmentSets = b.MultipleTreatmentSets + 1
-            For group = 1 To b.NGroups(y2)
+            If detail.NGroups(y2) > 1 Then detail.MultipleTreatmentSets = detail.MultipleTreatmentSets + 1
+            For group = 1 To detail.NGroups(y2)
                 I = I + 1
-                b.P(I) = b.PSet(y2)
-                b.SetLab(I) = SetText(y1 + 1)
-                If b.NGroups(y2) > 1 Then b.SetLab(I) = b.SetLab(I) & y.ToString
-                b.Gcnt(I) = b.NGroups(y2)
+                detail.P(I) = detail.PSet(y2)
+                detail.SetLab(I) = SetText(y1 + 1)
+                If detail.NGroups(y2) > 1 Then detail.SetLab(I) = detail.SetLab(I) & groupIndex.ToString
+                detail.Gcnt(I) = detail.NGroups(y2)
             Next group
         Next y2
 
-        Select Case a.BonferroniOption
+        Select Case ctrl.BonferroniOption
             Case 0
-                a.AdjAlpha = b.Alpha
+                ctrl.AdjAlpha = detail.Alpha
             Case 1
-                a.AdjAlpha = b.Alpha / (b.NumGroups - 1)
+                ctrl.AdjAlpha = detail.Alpha / (detail.NumGroups - 1)
             Case 2
-                a.AdjAlpha = b.Alpha / a.BonferroniValue
+                ctrl.AdjAlpha = detail.Alpha / ctrl.BonferroniValue
         End Select
-        b.AdjAlpha = a.AdjAlpha
+        detail.AdjAlpha = ctrl.AdjAlpha
 
-        Dim zstar As Double = a.AdjAlpha / b.Sides
+        Dim zstar As Double = ctrl.AdjAlpha / detail.Sides
         Dim z As Double = DistributionFunctions.InverseNormalNewtonRefined(zstar)
         Dim alpha_prime As Double
-        Select Case a.AltHypo
+        Select Case ctrl.AltHypo
             Case 1
-                alpha_prime = b.AdjAlpha
+                alpha_prime = detail.AdjAlpha
             Case 2
-                alpha_prime = 1.0# - b.AdjAlpha
+                alpha_prime = 1.0# - detail.AdjAlpha
             Case 3
-                alpha_prime = b.AdjAlpha / b.Sides
+                alpha_prime = detail.AdjAlpha / detail.Sides
         End Select
-        Dim theta1 As Double = b.P(1)
-        Dim theta2 As Double = b.P(y)
-        Dim n1 As Double = b.Ni(1)
-        Dim n As Double = b.Ni(y)
+        Dim theta1 As Double = detail.P(1)
+        Dim theta2 As Double = detail.P(groupIndex)
+        Dim n1 As Double = detail.Ni(1)
+        Dim n As Double = detail.Ni(groupIndex)
         Dim df As Double = n1 + n - 2.0#
-        Dim theta0 As Double = b.R0
+        Dim theta0 As Double = detail.R0
         Dim zz As Double = theta2 / theta1
         Dim t0 As Double = DistributionFunctions.InverseStudentTCdf(alpha_prime, df)
         Dim oneminusAlphanoverK As Double = 1.0#
-        Dim se As Double = b.SD / theta1
+        Dim se As Double = detail.SD / theta1
         Dim SSq As Double = n / n1
         Dim phi0 As Double = (zz - theta0) / se
-        Select Case a.AltHypo
+        Select Case ctrl.AltHypo
             Case 2
                 Dim t As Double = DistributionFunctions.InverseStudentTCdf(alpha_prime, df)
                 Dim var1 As Double = 1.0# / SSq + theta0 * theta0
                 Dim var2 As Double = System.Math.Sqrt(System.Math.Abs(n1 / var1))
                 phi0 = phi0 * var2
-                a.T(0).PowerTrial = 1.0# - DistributionFunctions.NoncentralTCdf2(t, df, phi0)
-                a.T(0).BetaTrial = 1.0# - a.T(0).PowerTrial
+                ctrl.T(0).PowerTrial = 1.0# - DistributionFunctions.NoncentralTCdf2(t, df, phi0)
+                ctrl.T(0).BetaTrial = 1.0# - ctrl.T(0).PowerTrial
             Case 1
                 Dim t As Double = DistributionFunctions.InverseStudentTCdf(alpha_prime, df)
                 Dim var1 As Double = 1.0# / SSq + theta0 * theta0
                 Dim var2 As Double = System.Math.Sqrt(System.Math.Abs(n1 / var1))
                 phi0 = phi0 * var2
-                a.T(0).PowerTrial = DistributionFunctions.NoncentralTCdf2(t, df, phi0)
-                a.T(0).BetaTrial = 1.0# - a.T(0).PowerTrial
+                ctrl.T(0).PowerTrial = DistributionFunctions.NoncentralTCdf2(t, df, phi0)
+                ctrl.T(0).BetaTrial = 1.0# - ctrl.T(0).PowerTrial
             Case Else
                 Dim t As Double = DistributionFunctions.InverseStudentTCdf(alpha_prime, df)
                 Dim tl As Double = -t
@@ -329,12 +329,12 @@ Partial Module PowerCalculations4
                 phi0 = phi0 * var2
                 Dim x1 As Double = DistributionFunctions.NoncentralTCdf2(t, df, phi0)
                 Dim x2 As Double = DistributionFunctions.NoncentralTCdf2(tl, df, phi0)
-                a.T(0).PowerTrial = 1.0# - (x2 - x1)
-                a.T(0).BetaTrial = 1.0# - a.T(0).PowerTrial
+                ctrl.T(0).PowerTrial = 1.0# - (x2 - x1)
+                ctrl.T(0).BetaTrial = 1.0# - ctrl.T(0).PowerTrial
         End Select
-        a.T(0).ActAlpha = -1.7E+308
+        ctrl.T(0).ActAlpha = -1.7E+308
         ' PowerCalc is not resized here, so it must already have an index y from an earlier call.
-        b.PowerCalc(y) = a.T(0).PowerTrial
+        detail.PowerCalc(groupIndex) = ctrl.T(0).PowerTrial
     End Sub
 
 
