@@ -1,12 +1,12 @@
 Partial Module PowerFunctions
-    Private Sub ComputeNextPrice(ByRef stepCount As Integer, ByRef lower As Double, ByRef upper As Double, ByRef price As Double)
+    Private Sub ComputeNextPrice(ByRef stepCount As Integer, ByRef lower As Double, ByRef upper As Double, ByRef trialValue As Double)
         ' The count advances before the Select, so the first call always yields 1000, whatever the
         ' bounds.
         stepCount += 1
         Dim difference As Double
         Select Case stepCount
             Case 1
-                price = 1000
+                trialValue = 1000
             Case Else
                 difference = upper - lower
                 ' Gaps of one or less collapse the range: lower is overwritten in the caller, and
@@ -15,13 +15,13 @@ Partial Module PowerFunctions
                 If difference > 9000 Then
                     ' Wide gaps step only a small fraction toward upper, e.g. lower 0 and upper
                     ' 20000 give 10.
-                    price = Fix(lower + difference * 0.0005)
+                    trialValue = Fix(lower + difference * 0.0005)
                 ElseIf difference > 1010 Then
-                    price = Fix(lower + difference * 0.01)
+                    trialValue = Fix(lower + difference * 0.01)
                 ElseIf difference > 110 Then
-                    price = Fix(lower + difference * 0.1)
+                    trialValue = Fix(lower + difference * 0.1)
                 Else
-                    price = Fix((lower + upper) / 2)
+                    trialValue = Fix((lower + upper) / 2)
                 End If
         End Select
     End Sub
