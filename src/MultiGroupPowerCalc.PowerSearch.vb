@@ -330,32 +330,32 @@ Partial Module MultiGroupPowerCalc
     End Sub
 
     ''' <summary>
-    ''' Produces the next trial sample size in S2. It advances iter and may change lower. Fix
+    ''' Produces the next trial sample size in trialValue. It advances iter and may change lower. Fix
     ''' truncates, so every trial is a whole number.
     ''' </summary>
-    Private Sub NextTrialValue(ByRef iter As Integer, ByRef lower As Double, ByRef upper As Double, ByRef S2 As Double)
+    Private Sub NextTrialValue(ByRef iter As Integer, ByRef lower As Double, ByRef upper As Double, ByRef trialValue As Double)
         iter = iter + 1
-        Dim d As Double
+        Dim gap As Double
         If iter = 1 Then
             ' The first trial is always 1000, whatever the bounds are.
-            S2 = 1000
+            trialValue = 1000
         Else
-            d = upper - lower
+            gap = upper - lower
             ' When the bounds are within 1 of each other, lower is pulled up to upper, which is
-            ' what ends the callers' loops, and d = 0 falls through to the midpoint branch, so the
+            ' what ends the callers' loops, and gap = 0 falls through to the midpoint branch, so the
             ' last trial is Fix(upper).
-            If d <= 1 Then lower = upper : d = 0
+            If gap <= 1 Then lower = upper : gap = 0
             ' Wide intervals step only a small fraction past lower. With lower = 0 and upper =
             ' 10000, the trial is 5. With 100 and 2000, it is 119. With 100 and 600, it is 150. At
             ' 110 or less it bisects.
-            If d > 9000 Then
-                S2 = Fix(lower + d * 0.0005)
-            ElseIf d > 1010 Then
-                S2 = Fix(lower + d * 0.01)
-            ElseIf d > 110 Then
-                S2 = Fix(lower + d * 0.1)
+            If gap > 9000 Then
+                trialValue = Fix(lower + gap * 0.0005)
+            ElseIf gap > 1010 Then
+                trialValue = Fix(lower + gap * 0.01)
+            ElseIf gap > 110 Then
+                trialValue = Fix(lower + gap * 0.1)
             Else
-                S2 = Fix((lower + upper) / 2) ' middle 
+                trialValue = Fix((lower + upper) / 2) ' middle 
             End If
         End If
     End Sub
