@@ -55,71 +55,71 @@ Partial Module BoundaryReport4
                     End Select
                     ' Each heading row holds 13 strings, but only the first seven are passed on.
                     ' These seven match the seven row columns: look number plus six values.
-                    Dim TmpArr(12) As String
-                    TmpArr(0) = (StringTable.GetResourceString(281104))
-                    TmpArr(1) = (StringTable.GetResourceString(1478227))
-                    TmpArr(2) = (StringTable.GetResourceString(1478074))
-                    TmpArr(3) = (StringTable.GetResourceString(1478074))
-                    TmpArr(4) = (StringTable.GetResourceString(1942525))
-                    TmpArr(5) = (StringTable.GetResourceString(1478074))
-                    TmpArr(6) = (StringTable.GetResourceString(1478074))
-                    TmpArr(7) = ""
-                    TmpArr(8) = ""
-                    TmpArr(9) = ""
-                    TmpArr(10) = ""
-                    TmpArr(11) = ""
-                    TmpArr(12) = ""
-                    Dim TmpArr0(12) As String
-                    TmpArr0(0) = (StringTable.GetResourceString(281104))
-                    TmpArr0(1) = (StringTable.GetResourceString(1478227))
-                    TmpArr0(2) = (StringTable.GetResourceString(1478074))
-                    TmpArr0(3) = (StringTable.GetResourceString(1478074))
-                    TmpArr0(4) = (StringTable.GetResourceString(1942546))
-                    TmpArr0(5) = (StringTable.GetResourceString(124994))
-                    TmpArr0(6) = (StringTable.GetResourceString(1894965))
-                    TmpArr0(7) = ""
-                    TmpArr0(8) = ""
-                    TmpArr0(9) = ""
-                    TmpArr0(10) = ""
-                    TmpArr0(11) = ""
-                    TmpArr0(12) = ""
-                    Dim TmpArr1(12) As String
-                    TmpArr1(0) = (StringTable.GetResourceString(281104))
-                    TmpArr1(1) = (StringTable.GetResourceString(74411))
-                    TmpArr1(2) = (StringTable.GetResourceString(1943587))
-                    TmpArr1(3) = (StringTable.GetResourceString(1894965))
-                    TmpArr1(4) = (StringTable.GetResourceString(1942613))
-                    TmpArr1(5) = (StringTable.GetResourceString(1943587))
-                    TmpArr1(6) = (StringTable.GetResourceString(124994))
-                    TmpArr1(7) = ""
-                    TmpArr1(8) = ""
-                    TmpArr1(9) = ""
-                    TmpArr1(10) = ""
-                    TmpArr1(11) = ""
-                    TmpArr1(12) = ""
-                    Dim TmpArr2(12) As String
-                    TmpArr2(0) = (StringTable.GetResourceString(74400))
-                    TmpArr2(1) = (StringTable.GetResourceString(1942634))
-                    TmpArr2(2) = (StringTable.GetResourceString(1943608))
-                    TmpArr2(3) = (StringTable.GetResourceString(1943587))
-                    TmpArr2(4) = (StringTable.GetResourceString(1943629))
-                    TmpArr2(5) = (StringTable.GetResourceString(1943608))
-                    TmpArr2(6) = (StringTable.GetResourceString(1943587))
-                    TmpArr2(7) = ""
-                    TmpArr2(8) = ""
-                    TmpArr2(9) = ""
-                    TmpArr2(10) = ""
-                    TmpArr2(11) = ""
-                    TmpArr2(12) = ""
+                    Dim headerLine1(12) As String
+                    headerLine1(0) = (StringTable.GetResourceString(281104))
+                    headerLine1(1) = (StringTable.GetResourceString(1478227))
+                    headerLine1(2) = (StringTable.GetResourceString(1478074))
+                    headerLine1(3) = (StringTable.GetResourceString(1478074))
+                    headerLine1(4) = (StringTable.GetResourceString(1942525))
+                    headerLine1(5) = (StringTable.GetResourceString(1478074))
+                    headerLine1(6) = (StringTable.GetResourceString(1478074))
+                    headerLine1(7) = ""
+                    headerLine1(8) = ""
+                    headerLine1(9) = ""
+                    headerLine1(10) = ""
+                    headerLine1(11) = ""
+                    headerLine1(12) = ""
+                    Dim headerLine2(12) As String
+                    headerLine2(0) = (StringTable.GetResourceString(281104))
+                    headerLine2(1) = (StringTable.GetResourceString(1478227))
+                    headerLine2(2) = (StringTable.GetResourceString(1478074))
+                    headerLine2(3) = (StringTable.GetResourceString(1478074))
+                    headerLine2(4) = (StringTable.GetResourceString(1942546))
+                    headerLine2(5) = (StringTable.GetResourceString(124994))
+                    headerLine2(6) = (StringTable.GetResourceString(1894965))
+                    headerLine2(7) = ""
+                    headerLine2(8) = ""
+                    headerLine2(9) = ""
+                    headerLine2(10) = ""
+                    headerLine2(11) = ""
+                    headerLine2(12) = ""
+                    Dim headerLine3(12) As String
+                    headerLine3(0) = (StringTable.GetResourceString(281104))
+                    headerLine3(1) = (StringTable.GetResourceString(74411))
+                    headerLine3(2) = (StringTable.GetResourceString(1943587))
+                    headerLine3(3) = (StringTable.GetResourceString(1894965))
+                    headerLine3(4) = (StringTable.GetResourceString(1942613))
+                    headerLine3(5) = (StringTable.GetResourceString(1943587))
+                    headerLine3(6) = (StringTable.GetResourceString(124994))
+                    headerLine3(7) = ""
+                    headerLine3(8) = ""
+                    headerLine3(9) = ""
+                    headerLine3(10) = ""
+                    headerLine3(11) = ""
+                    headerLine3(12) = ""
+                    Dim headerLine4(12) As String
+                    headerLine4(0) = (StringTable.GetResourceString(74400))
+                    headerLine4(1) = (StringTable.GetResourceString(1942634))
+                    headerLine4(2) = (StringTable.GetResourceString(1943608))
+                    headerLine4(3) = (StringTable.GetResourceString(1943587))
+                    headerLine4(4) = (StringTable.GetResourceString(1943629))
+                    headerLine4(5) = (StringTable.GetResourceString(1943608))
+                    headerLine4(6) = (StringTable.GetResourceString(1943587))
+                    headerLine4(7) = ""
+                    headerLine4(8) = ""
+                    headerLine4(9) = ""
+                    headerLine4(10) = ""
+                    headerLine4(11) = ""
+                    headerLine4(12) = ""
                     ' The first heading row is added only for designs 2, 3, 5, 6, 8 and 9. The
                     ' other three heading rows are always written.
                     Select Case looks(0).GSDesign
                         Case 2,3,5,6,8,9
-                            ArgumentBridge.InvokeLateCall(TmpArr(0), 0, TmpArr(1), 0, TmpArr(2), 0, TmpArr(3), 0, TmpArr(4), 0, TmpArr(5), 0, TmpArr(6), 0, report)
+                            ArgumentBridge.InvokeLateCall(headerLine1(0), 0, headerLine1(1), 0, headerLine1(2), 0, headerLine1(3), 0, headerLine1(4), 0, headerLine1(5), 0, headerLine1(6), 0, report)
                     End Select
-                    ArgumentBridge.InvokeLateCall(TmpArr0(0), 0, TmpArr0(1), 0, TmpArr0(2), 0, TmpArr0(3), 0, TmpArr0(4), 0, TmpArr0(5), 0, TmpArr0(6), 0, report)
-                    ArgumentBridge.InvokeLateCall(TmpArr1(0), 0, TmpArr1(1), 0, TmpArr1(2), 0, TmpArr1(3), 0, TmpArr1(4), 0, TmpArr1(5), 0, TmpArr1(6), 0, report)
-                    ArgumentBridge.InvokeLateCall(TmpArr2(0), 0, TmpArr2(1), 0, TmpArr2(2), 0, TmpArr2(3), 0, TmpArr2(4), 0, TmpArr2(5), 0, TmpArr2(6), 0, report)
+                    ArgumentBridge.InvokeLateCall(headerLine2(0), 0, headerLine2(1), 0, headerLine2(2), 0, headerLine2(3), 0, headerLine2(4), 0, headerLine2(5), 0, headerLine2(6), 0, report)
+                    ArgumentBridge.InvokeLateCall(headerLine3(0), 0, headerLine3(1), 0, headerLine3(2), 0, headerLine3(3), 0, headerLine3(4), 0, headerLine3(5), 0, headerLine3(6), 0, report)
+                    ArgumentBridge.InvokeLateCall(headerLine4(0), 0, headerLine4(1), 0, headerLine4(2), 0, headerLine4(3), 0, headerLine4(4), 0, headerLine4(5), 0, headerLine4(6), 0, report)
                 End If
                 ' The row buffer is reallocated for every look, so a column that the branch below
                 ' does not fill is Nothing rather than the previous look's value. Only slots 0 to
