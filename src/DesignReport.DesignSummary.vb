@@ -16,9 +16,6 @@ Partial Module DesignReport
         ' Writes one stage's design summary as label/value rows in report order, then sets the
         ' column layout. Design-wide settings are read from Look(0) and per-stage results from
         ' Look(iStageIndex). Look must therefore have an element at iStageIndex.
-        Dim TmpArray2() As String
-
-        ReDim TmpArray2(1)
 
         ' ii and Look are ByRef, so resetting ii and the cumulative lower spending at index 0 is
         ' seen by the caller after this returns.
@@ -34,10 +31,7 @@ Partial Module DesignReport
             Call ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1940682) & Iter.ToString, 0, ZImage)
         End If
 
-        TmpArray2(0) = StringTable.GetResourceString(124842)
-        TmpArray2(1) = StringTable.GetResourceString(281129)
-
-        Call ArgumentBridge.InvokeLateCall(TmpArray2(0), 0, TmpArray2(1), 0, ZImage)
+        Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(124842), 0, StringTable.GetResourceString(281129), 0, ZImage)
 
         Call ArgumentBridge.WriteComboEntry(ZMarkerData, ZImage, "")
 
