@@ -20,8 +20,8 @@ Partial Module GeeInputReader
         Dim U20 As Double
         Dim U11 As Double
         Dim U21 As Double
-        Dim TempTm1 As Double
-        Dim TempTm2 As Double
+        Dim firstTime As Double
+        Dim lastTime As Double
         Dim VarP1 As Double
         Dim VarP2 As Double
         Dim VarD1 As Double
@@ -49,19 +49,19 @@ Partial Module GeeInputReader
         U20 = LogSafe(Detail.U20)
         U11 = LogSafe(Detail.U11)
         U21 = LogSafe(Detail.U21)
-        TempTm1 = Detail.Tm.Times(1)
-        TempTm2 = Detail.Tm.Times(Detail.Tm.M)
+        firstTime = Detail.Tm.Times(1)
+        lastTime = Detail.Tm.Times(Detail.Tm.M)
         ' A single time point or non-increasing times would make the span zero or negative, so the
         ' span is taken from i10 instead.
-        If (TempTm1 >= TempTm2) Then
-            TempTm2 = TempTm1 + Detail.i10
+        If (firstTime >= lastTime) Then
+            lastTime = firstTime + Detail.i10
         End If
         ' The log-linear trend runs through the first and last means. Example: U10 = 2 at time 0
         ' and U11 = 4 at time 2 give slope (ln 4 - ln 2) / 2 = 0.347 and intercept ln 2 = 0.693.
-        Detail.Slope1 = (U11 - U10) / (TempTm2 - TempTm1)
-        Detail.Slope2 = (U21 - U20) / (TempTm2 - TempTm1)
-        Detail.Intercept1 = U10 - (Detail.Slope1 * TempTm1)
-        Detail.Intercept2 = U20 - (Detail.Slope2 * TempTm1)
+        Detail.Slope1 = (U11 - U10) / (lastTime - firstTime)
+        Detail.Slope2 = (U21 - U20) / (lastTime - firstTime)
+        Detail.Intercept1 = U10 - (Detail.Slope1 * firstTime)
+        Detail.Intercept2 = U20 - (Detail.Slope2 * firstTime)
         Detail.DiffSlope = Detail.Slope1 - Detail.Slope2
         ReDim Detail.U1(Detail.Tm.M)
         ReDim Detail.U2(Detail.Tm.M)
@@ -193,8 +193,8 @@ Partial Module GeeInputReader
         Dim U20 As Double
         Dim U11 As Double
         Dim U21 As Double
-        Dim TempTm1 As Double
-        Dim TempTm2 As Double
+        Dim firstTime As Double
+        Dim lastTime As Double
         Dim VarP1 As Double
         Dim VarP2 As Double
         Dim VarD1 As Double
@@ -227,15 +227,15 @@ Partial Module GeeInputReader
         U20 = LogSafe(Detail.U20)
         U11 = LogSafe(Detail.U11)
         U21 = LogSafe(Detail.U21)
-        TempTm1 = Detail.Tm.Times(1)
-        TempTm2 = Detail.Tm.Times(Detail.Tm.M)
-        If (TempTm1 >= TempTm2) Then
-            TempTm2 = TempTm1 + Detail.i10
+        firstTime = Detail.Tm.Times(1)
+        lastTime = Detail.Tm.Times(Detail.Tm.M)
+        If (firstTime >= lastTime) Then
+            lastTime = firstTime + Detail.i10
         End If
-        Detail.Slope1 = (U11 - U10) / (TempTm2 - TempTm1)
-        Detail.Slope2 = (U21 - U20) / (TempTm2 - TempTm1)
-        Detail.Intercept1 = U10 - (Detail.Slope1 * TempTm1)
-        Detail.Intercept2 = U20 - (Detail.Slope2 * TempTm1)
+        Detail.Slope1 = (U11 - U10) / (lastTime - firstTime)
+        Detail.Slope2 = (U21 - U20) / (lastTime - firstTime)
+        Detail.Intercept1 = U10 - (Detail.Slope1 * firstTime)
+        Detail.Intercept2 = U20 - (Detail.Slope2 * firstTime)
         Detail.DiffSlope = Detail.Slope1 - Detail.Slope2
         ReDim Detail.U1(Detail.Tm.M)
         ReDim Detail.U2(Detail.Tm.M)
