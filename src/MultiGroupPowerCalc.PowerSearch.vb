@@ -43,7 +43,7 @@ Partial Module MultiGroupPowerCalc
     Private Sub RunPowerSearch(ByRef Err As Double, ByRef MCcntlProp As WinRatioTypes.MCcntlPropType, ByRef MCcntlPropDetail As WinRatioTypes.MCcntlPropDetailType, ByRef frmPanel As Pass2023.PanelFrm)
         'This routine calculates the minimum power when sample size is input
 
-        Dim TmpData As WinRatioTypes.MALoopParmsType
+        Dim searchLoop As WinRatioTypes.MALoopParmsType
         Dim itmp As Integer
         Dim MCcntlPropDetailTmp As WinRatioTypes.MCcntlPropDetailType
 
@@ -97,27 +97,27 @@ Partial Module MultiGroupPowerCalc
                 Next
                 ReDim MCcntlPropDetailTmp.PowerCalc(MCcntlPropDetailTmp.NumGroups)
                 MCcntlPropDetailTmp.InputPower = 0
-                TmpData.InitDefaults()
+                searchLoop.InitDefaults()
                 Do
-                    'Modify KBase and compute power: Loop until TmpData.Lower = TmpData.Upper (lower and upper search bounds)
-                    NextTrialValue(TmpData.iter, TmpData.Lower, TmpData.Upper, MCcntlPropDetailTmp.KBase)
+                    'Modify KBase and compute power: Loop until searchLoop.Lower = searchLoop.Upper (lower and upper search bounds)
+                    NextTrialValue(searchLoop.iter, searchLoop.Lower, searchLoop.Upper, MCcntlPropDetailTmp.KBase)
                     ComputeGroupPower(MCcntlProp, MCcntlPropDetailTmp)
                     LowestValueOfPower:
-                    FindMinimumPower(MCcntlPropDetailTmp.PowerCalc, MCcntlPropDetailTmp.NumGroups, TmpData.MinPower)
-                    TmpData.ParmDbl = MCcntlPropDetailTmp.KBase
-                    PowerSearchStep.UpdateBoundsFromParms(MCcntlPropDetailTmp.Power, TmpData, Err, frmPanel)
-                Loop Until TmpData.Lower = TmpData.Upper Or TmpData.Finish
+                    FindMinimumPower(MCcntlPropDetailTmp.PowerCalc, MCcntlPropDetailTmp.NumGroups, searchLoop.MinPower)
+                    searchLoop.ParmDbl = MCcntlPropDetailTmp.KBase
+                    PowerSearchStep.UpdateBoundsFromParms(MCcntlPropDetailTmp.Power, searchLoop, Err, frmPanel)
+                Loop Until searchLoop.Lower = searchLoop.Upper Or searchLoop.Finish
 
             Case 1 ' solve for Sample Size and Power
                 FormLauncher.ClampSampleSize(Err)
                 ReDim MCcntlPropDetailTmp.PowerCalc(MCcntlPropDetailTmp.NumGroups)
                 MCcntlPropDetailTmp.InputPower = -1
-                TmpData.InitDefaults()
+                searchLoop.InitDefaults()
                 jPower = 0
                 Do
                     ' The trial value goes to jPower, which is the treatment-group size. The
                     ' control stays at KBase.
-                    NextTrialValue(TmpData.iter, TmpData.Lower, TmpData.Upper, jPower)
+                    NextTrialValue(searchLoop.iter, searchLoop.Lower, searchLoop.Upper, jPower)
                     ' In this case, loop over PowerGroups to distribute KBase across all groups
                     For PowerGroups = 1 To MCcntlPropDetailTmp.NumGroups
                         If PowerGroups = 1 Then  'assign calculated sample size
@@ -135,10 +135,10 @@ Partial Module MultiGroupPowerCalc
 
                     ComputeGroupPower(MCcntlProp, MCcntlPropDetailTmp)
 
-                    FindMinimumPower(MCcntlPropDetailTmp.PowerCalc, MCcntlPropDetailTmp.NumGroups, TmpData.MinPower)
-                    TmpData.ParmDbl = jPower  ' a placeholder for Sample Size
-                    PowerSearchStep.UpdateBoundsFromParms(MCcntlPropDetailTmp.Power, TmpData, Err, frmPanel)
-                Loop Until TmpData.Lower = TmpData.Upper Or TmpData.Finish
+                    FindMinimumPower(MCcntlPropDetailTmp.PowerCalc, MCcntlPropDetailTmp.NumGroups, searchLoop.MinPower)
+                    searchLoop.ParmDbl = jPower  ' a placeholder for Sample Size
+                    PowerSearchStep.UpdateBoundsFromParms(MCcntlPropDetailTmp.Power, searchLoop, Err, frmPanel)
+                Loop Until searchLoop.Lower = searchLoop.Upper Or searchLoop.Finish
 
 
             Case 3 ' Solve for Sample Size with two or more treatment groups (within set).
@@ -146,15 +146,15 @@ Partial Module MultiGroupPowerCalc
                 ReDim MCcntlPropDetailTmp.PowerCalc(MCcntlPropDetailTmp.NumGroups)
                 MCcntlPropDetailTmp.InputPower = -1
                 ' Do Power Calculations by group
-                Dim TmpData17(MCcntlPropDetailTmp.NumGroups) As WinRatioTypes.MALoopParmsType
+                Dim groupLoops(MCcntlPropDetailTmp.NumGroups) As WinRatioTypes.MALoopParmsType
                 For jjj = 1 To MCcntlPropDetailTmp.NumGroups
-                    TmpData17(jjj).InitDefaults()
+                    groupLoops(jjj).InitDefaults()
                 Next
 
 
                 ReDim MCcntlPropDetailTmp.PowerCalc(MCcntlPropDetailTmp.NumGroups)
                 ' Each treatment group is searched on its own, with separate bounds in
-                ' TmpData17(jjj), against its own power only. Group 1 is the control.
+                ' groupLoops(jjj), against its own power only. Group 1 is the control.
                 For jjj = 2 To MCcntlPropDetailTmp.NumGroups
                     Do
                         ' The control size is set once, when the first treatment group starts.
@@ -163,17 +163,17 @@ Partial Module MultiGroupPowerCalc
                             MCcntlPropDetailTmp.Ni(1) = MCcntlPropDetailTmp.KBase
                             MCcntlPropDetailTmp.KTot = MCcntlPropDetailTmp.KBase
                         End If
-                        NextTrialValue(TmpData17(jjj).iter, TmpData17(jjj).Lower, TmpData17(jjj).Upper, TmpData17(jjj).TrialNt)
+                        NextTrialValue(groupLoops(jjj).iter, groupLoops(jjj).Lower, groupLoops(jjj).Upper, groupLoops(jjj).TrialNt)
                         MCcntlPropDetailTmp.Nc(jjj) = MCcntlPropDetailTmp.KBase
-                        MCcntlPropDetailTmp.Ni(jjj) = TmpData17(jjj).TrialNt
+                        MCcntlPropDetailTmp.Ni(jjj) = groupLoops(jjj).TrialNt
                         MCcntlPropDetailTmp.KTot = MCcntlPropDetailTmp.KTot + MCcntlPropDetailTmp.Ni(jjj)
 
                         ComputeGroupPowerAt(jjj, MCcntlProp, MCcntlPropDetailTmp)
-                        TmpData17(jjj).MinPower = MCcntlPropDetailTmp.PowerCalc(jjj)
+                        groupLoops(jjj).MinPower = MCcntlPropDetailTmp.PowerCalc(jjj)
 
-                        TmpData17(jjj).ParmDbl = TmpData17(jjj).TrialNt
-                        PowerSearchStep.UpdateBoundsFromParms(MCcntlPropDetailTmp.Power, TmpData17(jjj), Err, frmPanel)
-                    Loop Until TmpData17(jjj).Lower = TmpData17(jjj).Upper Or TmpData17(jjj).Finish
+                        groupLoops(jjj).ParmDbl = groupLoops(jjj).TrialNt
+                        PowerSearchStep.UpdateBoundsFromParms(MCcntlPropDetailTmp.Power, groupLoops(jjj), Err, frmPanel)
+                    Loop Until groupLoops(jjj).Lower = groupLoops(jjj).Upper Or groupLoops(jjj).Finish
                 Next jjj
 
                 ' Find Lowest Power for multi-arm power printout
@@ -188,9 +188,9 @@ Partial Module MultiGroupPowerCalc
                 FormLauncher.ClampSampleSize(Err)
                 ReDim MCcntlPropDetailTmp.PowerCalc(MCcntlPropDetailTmp.NumGroups)
                 MCcntlPropDetailTmp.InputPower = 1
-                TmpData.InitDefaults()
+                searchLoop.InitDefaults()
                 Do
-                    NextTrialValue(TmpData.iter, TmpData.Lower, TmpData.Upper, MCcntlPropDetailTmp.KBase)
+                    NextTrialValue(searchLoop.iter, searchLoop.Lower, searchLoop.Upper, MCcntlPropDetailTmp.KBase)
                     ' Reset each trial so the totals of earlier trials are not added in.
                     MCcntlPropDetailTmp.KTot = 0.0#
                     For i = 1 To MCcntlPropDetailTmp.NumGroups ' This loop is over the other arms of the study (size, proportions)
@@ -205,18 +205,18 @@ Partial Module MultiGroupPowerCalc
                     Next
                     ComputeGroupPower(MCcntlProp, MCcntlPropDetailTmp)
 
-                    FindMinimumPower(MCcntlPropDetailTmp.PowerCalc, MCcntlPropDetailTmp.NumGroups, TmpData.MinPower)
-                    TmpData.ParmDbl = MCcntlPropDetailTmp.KBase
-                    PowerSearchStep.UpdateBoundsFromParms(MCcntlPropDetailTmp.Power, TmpData, Err, frmPanel)
-                Loop Until TmpData.Lower = TmpData.Upper Or TmpData.Finish
+                    FindMinimumPower(MCcntlPropDetailTmp.PowerCalc, MCcntlPropDetailTmp.NumGroups, searchLoop.MinPower)
+                    searchLoop.ParmDbl = MCcntlPropDetailTmp.KBase
+                    PowerSearchStep.UpdateBoundsFromParms(MCcntlPropDetailTmp.Power, searchLoop, Err, frmPanel)
+                Loop Until searchLoop.Lower = searchLoop.Upper Or searchLoop.Finish
 
             Case 4 ' Calculate Sample Size, Power AND Ratio
                 FormLauncher.ClampSampleSize(Err)
                 ReDim MCcntlPropDetailTmp.PowerCalc(MCcntlPropDetailTmp.NumGroups)
                 MCcntlPropDetailTmp.InputPower = 1
-                TmpData.InitDefaults()
+                searchLoop.InitDefaults()
                 Do
-                    NextTrialValue(TmpData.iter, TmpData.Lower, TmpData.Upper, MCcntlPropDetailTmp.KBase)
+                    NextTrialValue(searchLoop.iter, searchLoop.Lower, searchLoop.Upper, MCcntlPropDetailTmp.KBase)
                     MCcntlPropDetailTmp.KTot = 0.0#
                     For i = 1 To MCcntlPropDetailTmp.NumGroups
                         MCcntlPropDetailTmp.Nc(i) = MCcntlPropDetailTmp.Nc(1)
@@ -226,10 +226,10 @@ Partial Module MultiGroupPowerCalc
 
                     ComputeGroupPower(MCcntlProp, MCcntlPropDetailTmp)
 
-                    FindMinimumPower(MCcntlPropDetailTmp.PowerCalc, MCcntlPropDetailTmp.NumGroups, TmpData.MinPower)
-                    TmpData.ParmDbl = MCcntlPropDetailTmp.KBase
-                    PowerSearchStep.UpdateBoundsFromParms(MCcntlPropDetailTmp.Power, TmpData, Err, frmPanel)
-                Loop Until TmpData.Lower = TmpData.Upper Or TmpData.Finish
+                    FindMinimumPower(MCcntlPropDetailTmp.PowerCalc, MCcntlPropDetailTmp.NumGroups, searchLoop.MinPower)
+                    searchLoop.ParmDbl = MCcntlPropDetailTmp.KBase
+                    PowerSearchStep.UpdateBoundsFromParms(MCcntlPropDetailTmp.Power, searchLoop, Err, frmPanel)
+                Loop Until searchLoop.Lower = searchLoop.Upper Or searchLoop.Finish
 
                 ' This code section will calculate the sample size for each of the groups
                 Dim KBsav As Double
@@ -237,9 +237,9 @@ Partial Module MultiGroupPowerCalc
                 FormLauncher.ClampSampleSize(Err)
                 ReDim MCcntlPropDetailTmp.PowerCalc(MCcntlPropDetailTmp.NumGroups)
                 MCcntlPropDetailTmp.InputPower = -1
-                Dim TmpData17(MCcntlPropDetailTmp.NumGroups) As WinRatioTypes.MALoopParmsType
+                Dim groupLoops(MCcntlPropDetailTmp.NumGroups) As WinRatioTypes.MALoopParmsType
                 For jjj = 1 To MCcntlPropDetailTmp.NumGroups
-                    TmpData17(jjj).InitDefaults()
+                    groupLoops(jjj).InitDefaults()
                 Next
 
                 ReDim MCcntlPropDetailTmp.PowerCalc(MCcntlPropDetailTmp.NumGroups)
@@ -251,17 +251,17 @@ Partial Module MultiGroupPowerCalc
                         MCcntlPropDetailTmp.Nc(1) = MCcntlPropDetailTmp.KBase * MCcntlPropDetailTmp.ARatio(1)
                         MCcntlPropDetailTmp.Ni(1) = MCcntlPropDetailTmp.Nc(1)
                         MCcntlPropDetailTmp.KTot = MCcntlPropDetailTmp.Nc(1)
-                        NextTrialValue(TmpData17(jjj).iter, TmpData17(jjj).Lower, TmpData17(jjj).Upper, TmpData17(jjj).TrialNt)
+                        NextTrialValue(groupLoops(jjj).iter, groupLoops(jjj).Lower, groupLoops(jjj).Upper, groupLoops(jjj).TrialNt)
                         MCcntlPropDetailTmp.Nc(jjj) = MCcntlPropDetailTmp.Nc(1)
-                        MCcntlPropDetailTmp.Ni(jjj) = TmpData17(jjj).TrialNt
+                        MCcntlPropDetailTmp.Ni(jjj) = groupLoops(jjj).TrialNt
                         MCcntlPropDetailTmp.KTot = MCcntlPropDetailTmp.KTot + MCcntlPropDetailTmp.Ni(jjj)
 
                         ComputeGroupPowerAt(jjj, MCcntlProp, MCcntlPropDetailTmp)
 
-                        TmpData17(jjj).MinPower = MCcntlPropDetailTmp.PowerCalc(jjj)
-                        TmpData17(jjj).ParmDbl = TmpData17(jjj).TrialNt
-                        PowerSearchStep.UpdateBoundsFromParms(MCcntlPropDetailTmp.Power, TmpData17(jjj), Err, frmPanel)
-                    Loop Until TmpData17(jjj).Lower = TmpData17(jjj).Upper Or TmpData17(jjj).Finish
+                        groupLoops(jjj).MinPower = MCcntlPropDetailTmp.PowerCalc(jjj)
+                        groupLoops(jjj).ParmDbl = groupLoops(jjj).TrialNt
+                        PowerSearchStep.UpdateBoundsFromParms(MCcntlPropDetailTmp.Power, groupLoops(jjj), Err, frmPanel)
+                    Loop Until groupLoops(jjj).Lower = groupLoops(jjj).Upper Or groupLoops(jjj).Finish
                 Next jjj
                 ' Find Lowest Power for multi-arm power printout
                 Dim xtmp99 As Double
