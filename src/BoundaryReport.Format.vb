@@ -40,8 +40,5 @@ Partial Module BoundaryReport
     Public Function DiscrepancyRuleString(ByVal look As Integer, ByVal currentLook As Integer, ByVal prob As Double, ByVal fmt As String) As String
         Return FormatProbability(look, currentLook, prob, fmt)
     End Function
-    Public Function c2718014f7c2a2a9bcdca6412b7a07024(ByVal look As Integer, ByVal currentLook As Integer, ByVal prob As Double, ByVal fmt As String) As String
-        Return FormatProbability(look, currentLook, prob, fmt)
-    End Function
 
 End Module

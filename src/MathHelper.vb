@@ -221,9 +221,6 @@ Friend NotInheritable Class MathHelper
     Public Shared Function RoundUp(ByVal n As Double) As Integer
         Return RoundSampleSize(n)
     End Function
-    Public Shared Function c874640a567b1549764a65f62e16d25d5(ByVal n As Double) As Integer
-        Return RoundSampleSize(n)
-    End Function
     ''' <summary>An interim sample size as a whole count of at least 1.</summary>
     Public Shared Function KeepNInRange(ByVal n As Double) As Integer
         Return Math.Max(1, RoundSampleSize(n))
@@ -475,9 +472,6 @@ Friend NotInheritable Class MathHelper
         Return LookRange(first, last)
     End Function
     Public Shared Function ProductX(ByVal first As Integer, ByVal last As Integer) As Integer()
-        Return LookRange(first, last)
-    End Function
-    Public Shared Function ca05f415ec86a086cca069671daaf3f34(ByVal first As Integer, ByVal last As Integer) As Integer()
         Return LookRange(first, last)
     End Function
 

@@ -76,13 +76,13 @@ Partial Module PanelBuilder
             Case 63, 64, 67, 68, 69
                 SheetFiller.FillSheet(procCode, scriptText, itemCount, lines, context)
             Case 92, 93, 94, 95, 96, 97, 98, 99
-                PanelRecordHandler92.c3906261323e9dd4f5c04bd392f9a852a(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler92.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 100, 101, 102, 103, 104, 105, 106, 107, 108, 520, 521, 522, 523, 524, 525, 526, 527, 528, 529, 530, 531, 532, 533, 553, 554, 555, 575, 578, 582
-                PanelRecordHandler100.c63a5a84aab87f4eac86beadedc606ed2(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler100.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 114, 115
                 ScreenLayout.FillScreen(procCode, scriptText, itemCount, lines, context)
             Case 119, 120, 121, 123, 441, 442
-                PanelRecordHandler92.c3906261323e9dd4f5c04bd392f9a852a(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler92.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 124, 125, 235, 236, 237, 238
                 PageDefinitions.FillPageDefinition(procCode, scriptText, itemCount, lines, context)
             Case 128, 139, 140, 141, 324
@@ -96,7 +96,7 @@ Partial Module PanelBuilder
             Case 150, 597, 603, 604
                 SheetBuilder5.BuildSheetForCode(procCode, scriptText, itemCount, lines, context)
             Case 151, 152
-                PanelRecordHandler92.c3906261323e9dd4f5c04bd392f9a852a(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler92.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 153, 154
                 RangeTableBuilder.BuildRangeTable(procCode, scriptText, itemCount, lines, context)
             Case 157, 169, 254, 255, 297, 366, 415, 416, 417
@@ -188,7 +188,7 @@ Partial Module PanelBuilder
             Case 540, 541, 542, 543, 544, 545, 546, 547, 548, 549
                 ScreenLayouts.BuildScreenLayout(procCode, scriptText, itemCount, lines, context)
             Case 550
-                PanelRecordHandler550.cdcbfaf12a75b3ce3b619335db9faaf60(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler550.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 551, 552, 556, 557, 558, 559
                 ReportLayouts.BuildReportLayout(procCode, scriptText, itemCount, lines, context)
             Case 562, 563, 564, 565, 566
@@ -204,11 +204,11 @@ Partial Module PanelBuilder
             Case 610, 611, 612, 613, 614, 615, 616, 619
                 PageLayouts.BuildPageLayout(procCode, scriptText, itemCount, lines, context)
             Case 618
-                PanelRecordHandler550.cdcbfaf12a75b3ce3b619335db9faaf60(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler550.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 620, 621, 622, 623, 624
                 FormLayoutBuilder2.BuildFormLayout(procCode, scriptText, itemCount, lines, context)
             Case 625, 626, 627, 628, 629
-                PanelRecordHandler550.cdcbfaf12a75b3ce3b619335db9faaf60(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler550.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 630, 631, 632, 633, 634, 635, 639
                 PageLayoutBuilder3.BuildPage(procCode, scriptText, itemCount, lines, context)
             Case 640, 641, 642, 643, 644, 648
@@ -216,15 +216,15 @@ Partial Module PanelBuilder
             Case 650, 651, 652, 653, 655, 656, 657, 658
                 PageLayouts2.PopulatePage(procCode, scriptText, itemCount, lines, context)
             Case 659
-                PanelRecordHandler550.cdcbfaf12a75b3ce3b619335db9faaf60(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler550.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 660, 661, 662, 663
-                PanelRecordHandler660.cbd12c5c7ef91a8de8d94a687f80c6d14(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler660.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 664, 665, 726, 730
-                PanelRecordHandler664.cd8d4ae8e7ac61d40a394434064a73c1c(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler664.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 669
                 ButtonLayout.BuildButtonLayout(procCode, scriptText, itemCount, lines, context)
             Case 670, 672, 673, 674, 675, 676, 677
-                PanelRecordHandler670.c78d7d2742310f8722cdc5bf445f97feb(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler670.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 678, 679
                 LayoutBuilder12.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 680, 681, 682, 683, 684, 685, 686, 687, 688, 689
@@ -236,25 +236,25 @@ Partial Module PanelBuilder
             Case 710, 711, 712, 713, 714, 715, 716, 717, 718, 719
                 ScreenTables.LoadScreenTable(procCode, scriptText, itemCount, lines, context)
             Case 720, 721, 722, 723, 724, 725, 727, 728, 729, 732, 733, 734, 736, 737, 738, 740, 742, 743, 744, 746
-                PanelRecordHandler720.c1f2c71aa384198f743fb7b9de09397e7(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler720.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 731, 735, 739, 741, 745, 751, 753, 759
-                PanelRecordHandler731.c7f1ed8f3c734b49a4d10ee95dcd23ee9(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler731.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 747, 748, 749
                 ScreenLoader.BuildScreen(procCode, scriptText, itemCount, lines, context)
             Case 750, 752, 754, 755, 756, 757, 758
                 ReportBuilder.FillEntries(procCode, scriptText, itemCount, lines, context)
             Case 760, 761, 762, 763, 764, 765
-                PanelRecordHandler760.c3f7d35bbffb2bb00ed1e3f49a31999c8(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler760.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 770, 771, 772, 773, 774, 775, 776, 777, 778, 779
-                PanelRecordHandler770.c1a18df66678695fce4de957cf602fac2(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler770.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 780, 781, 782, 783, 784, 785, 786, 787, 788, 789
-                PanelRecordHandler780.c91ab98a79c897c25634cda0a705269a5(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler780.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 790, 791, 792, 793, 794, 795, 796, 797, 798, 799
-                PanelRecordHandler790.c207930307416e6b25b7b5e1a8afa3927(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler790.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 800, 801, 802, 803, 804, 805, 806, 807, 808, 809
-                PanelRecordHandler800.c663aba381e69f292b97d343dfe6c4b9e(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler800.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 810, 811, 812, 813, 814, 815, 816, 817, 818, 819
-                PanelRecordHandler810.c31de51c2879de625feaa0b35137d30e7(procCode, scriptText, itemCount, lines, context)
+                PanelRecordHandler810.BuildLayout(procCode, scriptText, itemCount, lines, context)
             Case 820, 821, 822, 823, 825, 826, 827, 828, 829
                 PageBuilder2.BuildPage(procCode, scriptText, itemCount, lines, context)
             Case 830, 831, 832, 833, 834, 835, 836, 837, 838, 839

@@ -174,7 +174,7 @@ End Module
 
 ''' <summary>Procedures 92, 93, 94, 95, 96, 97, 98, 99, 119, 120, 121, 123, 441, 442, 151, 152.</summary>
 Module PanelRecordHandler92
-    Public Sub c3906261323e9dd4f5c04bd392f9a852a(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+    Public Sub BuildLayout(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set F1: the shared fields alone.
         GroupSequentialLayout.AddGroupSequentialFields(title, itemCount, lines, context)
     End Sub
@@ -182,7 +182,7 @@ End Module
 
 ''' <summary>Procedures 100, 101, 102, 103, 104, 105, 106, 107, 108, 520, 521, 522, 523, 524, 525, 526, 527, 528, 529, 530, 531, 532, 533, 553, 554, 555, 575, 578, 582.</summary>
 Module PanelRecordHandler100
-    Public Sub c63a5a84aab87f4eac86beadedc606ed2(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+    Public Sub BuildLayout(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set F2: a sixth value list (1329) and its title (1330).
         GroupSequentialLayout.AddGroupSequentialFields(title, itemCount, lines, context)
         context.AddPanel(150, 270)
@@ -192,7 +192,7 @@ End Module
 
 ''' <summary>Procedures 550, 618, 625, 626, 627, 628, 629, 659.</summary>
 Module PanelRecordHandler550
-    Public Sub cdcbfaf12a75b3ce3b619335db9faaf60(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+    Public Sub BuildLayout(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set F3: standard deviations (10) with their decimals (309, 312).
         GroupSequentialLayout.AddGroupSequentialFields(title, itemCount, lines, context)
         context.AddPanel(150, 270)
@@ -202,7 +202,7 @@ End Module
 
 ''' <summary>Procedures 660, 661, 662, 663.</summary>
 Module PanelRecordHandler660
-    Public Sub cbd12c5c7ef91a8de8d94a687f80c6d14(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+    Public Sub BuildLayout(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set F4: F3 and a seventh value list (1324) with its title (1325).
         GroupSequentialLayout.AddGroupSequentialFields(title, itemCount, lines, context)
         context.AddPanel(150, 270)
@@ -213,7 +213,7 @@ End Module
 
 ''' <summary>Procedures 664, 665, 726, 730.</summary>
 Module PanelRecordHandler664
-    Public Sub cd8d4ae8e7ac61d40a394434064a73c1c(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+    Public Sub BuildLayout(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set F5: the survival fields, as the two-group survival sets read them.
         GroupSequentialLayout.AddGroupSequentialFields(title, itemCount, lines, context)
         context.AddPanel(150, 270)
@@ -223,7 +223,7 @@ End Module
 
 ''' <summary>Procedures 670, 672, 673, 674, 675, 676, 677.</summary>
 Module PanelRecordHandler670
-    Public Sub c78d7d2742310f8722cdc5bf445f97feb(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+    Public Sub BuildLayout(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set F6: F5 and a sixth value list (1381) with its title (1382).
         GroupSequentialLayout.AddGroupSequentialFields(title, itemCount, lines, context)
         context.AddPanel(150, 270)
@@ -262,7 +262,7 @@ End Module
 
 ''' <summary>Procedures 720, 721, 722, 723, 724, 725, 727, 728, 729, 732, 733, 734, 736, 737, 738, 740, 742, 743, 744, 746.</summary>
 Module PanelRecordHandler720
-    Public Sub c1f2c71aa384198f743fb7b9de09397e7(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+    Public Sub BuildLayout(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set T1: the shared fields and the two-group sizes.
         TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, False)
     End Sub
@@ -270,7 +270,7 @@ End Module
 
 ''' <summary>Procedures 731, 735, 739, 741, 745, 751, 753, 759.</summary>
 Module PanelRecordHandler731
-    Public Sub c7f1ed8f3c734b49a4d10ee95dcd23ee9(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+    Public Sub BuildLayout(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set T2 (two proportions): T1 and a margin list (1329) with its title (1330).
         TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, False)
         GroupSequentialLayout.AddValueList(lines, context, 1329, 1330, "0")
@@ -279,7 +279,7 @@ End Module
 
 ''' <summary>Procedures 760, 761, 762, 763, 764, 765.</summary>
 Module PanelRecordHandler760
-    Public Sub c3f7d35bbffb2bb00ed1e3f49a31999c8(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+    Public Sub BuildLayout(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set T4: T1 and the standard deviations.
         TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, True)
     End Sub
@@ -287,7 +287,7 @@ End Module
 
 ''' <summary>Procedures 770, 771, 772, 773, 774, 775, 776, 777, 778, 779.</summary>
 Module PanelRecordHandler770
-    Public Sub c1a18df66678695fce4de957cf602fac2(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+    Public Sub BuildLayout(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set T5: T4 and a margin list (1324) with its title (1325).
         TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, True)
         GroupSequentialLayout.AddValueList(lines, context, 1324, 1325, "0")
@@ -296,7 +296,7 @@ End Module
 
 ''' <summary>Procedures 780, 781, 782, 783, 784, 785, 786, 787, 788, 789.</summary>
 Module PanelRecordHandler780
-    Public Sub c91ab98a79c897c25634cda0a705269a5(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+    Public Sub BuildLayout(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set T6: T4 and a margin list (1328) with its title (1329).
         TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, True)
         GroupSequentialLayout.AddValueList(lines, context, 1328, 1329, "0")
@@ -305,7 +305,7 @@ End Module
 
 ''' <summary>Procedures 790, 791, 792, 793, 794, 795, 796, 797, 798, 799.</summary>
 Module PanelRecordHandler790
-    Public Sub c207930307416e6b25b7b5e1a8afa3927(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+    Public Sub BuildLayout(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set T7 (survival): T1, the survival fields and a margin list (1381) with its title (1382).
         TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, False)
         GroupSequentialLayout.AddSurvivalFields(lines, context)
@@ -315,7 +315,7 @@ End Module
 
 ''' <summary>Procedures 800, 801, 802, 803, 804, 805, 806, 807, 808, 809.</summary>
 Module PanelRecordHandler800
-    Public Sub c663aba381e69f292b97d343dfe6c4b9e(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+    Public Sub BuildLayout(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set T8 (survival): T1, the survival fields, the test type (1310) and the two values
         ' its type 11 reads (1379, 1380).
         TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, False)
@@ -327,7 +327,7 @@ End Module
 
 ''' <summary>Procedures 810, 811, 812, 813, 814, 815, 816, 817, 818, 819.</summary>
 Module PanelRecordHandler810
-    Public Sub c31de51c2879de625feaa0b35137d30e7(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
+    Public Sub BuildLayout(ByRef procCode As Integer, ByRef title As String, ByRef itemCount As Integer, ByRef lines() As String, ByRef context As PanelBuilder.PanelContext)
         ' Field set T2 again, for the two-rate entries (the spare loader).
         TwoGroupSequentialLayout.AddTwoGroupFields(title, itemCount, lines, context, False)
         GroupSequentialLayout.AddValueList(lines, context, 1329, 1330, "0")

@@ -18,9 +18,9 @@ Partial Module ReportWriter
         ' n1Max is the arm 1 size at the final look. Each simulated trial draws that many
         ' observations once, and every look reads a prefix of them. N1 at any later look must not
         ' exceed N1 at the final look, or the mean loop reads past the end of sample1.
-        Dim n1Max As Integer = MathHelper.c874640a567b1549764a65f62e16d25d5(looks(currentLook).N1(numLooks))
+        Dim n1Max As Integer = MathHelper.RoundSampleSize(looks(currentLook).N1(numLooks))
         Dim n1Look, n2Size As Integer
-        Dim n2Max As Integer = MathHelper.c874640a567b1549764a65f62e16d25d5(looks(currentLook).N2(numLooks))
+        Dim n2Max As Integer = MathHelper.RoundSampleSize(looks(currentLook).N2(numLooks))
         n1Size = CInt(looks(currentLook).M1.N)
         n2Size = CInt(looks(currentLook).M2.N)
         Dim row() As Object, sigma As Double, probE(), probH() As Double, probFE(), probFH(), zStats(,,) As Double, variance, mean As Double
@@ -67,7 +67,7 @@ Partial Module ReportWriter
             ' values of one trial are correlated across looks, as with accumulating data. Offset 1
             ' is the look right after currentLook.
             For lookOffset = 1 To numLooks - currentLook
-                n1Look = MathHelper.c874640a567b1549764a65f62e16d25d5(looks(currentLook).N1(currentLook + lookOffset))
+                n1Look = MathHelper.RoundSampleSize(looks(currentLook).N1(currentLook + lookOffset))
                 mean = 0
                 For obs = 1 To n1Look
                     mean = mean + sample1(obs)
@@ -102,7 +102,7 @@ Partial Module ReportWriter
             Next lookOffset
         Next simNo
         looks(currentLook).BE.LoSpentCum(0) = 0
-        lookInfo = MathHelper.ca05f415ec86a086cca069671daaf3f34(currentLook, numLooks - 1)
+        lookInfo = MathHelper.LookRange(currentLook, numLooks - 1)
         stopCount = 0
         delIndex = 1
         ' crossed and crossedH exist only when urnOption is 0. The Urn branches below run for any
@@ -206,7 +206,7 @@ Partial Module ReportWriter
                             probE(look) = CDbl(countE) / CDbl(numSims)
                         End If
                     End If
-                    row(5) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probE(look), probFormat)
+                    row(5) = FormatProbability(look, currentLook, probE(look), probFormat)
                     ' Expected size adds the N at each look times the chance of stopping there. At
                     ' the final look all remaining probability is placed on the final N. Example:
                     ' currentLook 1, N1 of 20, 40, 60, probE(2) 0.3 and probE(3) 0.2 give 40×0.3 +
@@ -265,8 +265,8 @@ Partial Module ReportWriter
                             probE(look) = CDbl(countE) / CDbl(numSims)
                             probH(look) = CDbl(countH) / CDbl(numSims)
                         End If
-                        row(5) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probE(look), probFormat)
-                        row(7) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probH(look), probFormat)
+                        row(5) = FormatProbability(look, currentLook, probE(look), probFormat)
+                        row(7) = FormatProbability(look, currentLook, probH(look), probFormat)
                     Else
                         row(4) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BE.LoBndZ(look), boundDigits), boundFormat)
                         row(6) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BH.HiBndZ(look), boundDigits), boundFormat)
@@ -300,8 +300,8 @@ Partial Module ReportWriter
                             probE(look) = CDbl(countE) / CDbl(numSims)
                             probH(look) = CDbl(countH) / CDbl(numSims)
                         End If
-                        row(5) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probE(look), probFormat)
-                        row(7) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probH(look), probFormat)
+                        row(5) = FormatProbability(look, currentLook, probE(look), probFormat)
+                        row(7) = FormatProbability(look, currentLook, probH(look), probFormat)
                     End If
                     ' In designs 2 and 3 both efficacy and harm stops add to the expected size and
                     ' to totalProb.
@@ -358,8 +358,8 @@ Partial Module ReportWriter
                             probE(look) = CDbl(countE) / CDbl(numSims)
                             probFE(look) = CDbl(countFE) / CDbl(numSims)
                         End If
-                        row(5) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probE(look), probFormat)
-                        row(7) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probFE(look), probFormat)
+                        row(5) = FormatProbability(look, currentLook, probE(look), probFormat)
+                        row(7) = FormatProbability(look, currentLook, probFE(look), probFormat)
                     Else
                         ' Downward case: BE.LoBndZ for efficacy and BFE.HiBndZ on the other side,
                         ' with every comparison reversed.
@@ -401,8 +401,8 @@ Partial Module ReportWriter
                             probE(look) = CDbl(countE) / CDbl(numSims)
                             probFE(look) = CDbl(countFE) / CDbl(numSims)
                         End If
-                        row(5) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probE(look), probFormat)
-                        row(7) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probFE(look), probFormat)
+                        row(5) = FormatProbability(look, currentLook, probE(look), probFormat)
+                        row(7) = FormatProbability(look, currentLook, probFE(look), probFormat)
                     End If
                     ' BFE stops add to expected size only when BFE.Binding is 0, while totalProb
                     ' always sums efficacy alone. The final-look remainder is added only when
@@ -520,10 +520,10 @@ Partial Module ReportWriter
                             probH(look) = CDbl(countH) / CDbl(numSims)
                             probFH(look) = CDbl(countFH) / CDbl(numSims)
                         End If
-                        row(5) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probE(look), probFormat)
-                        row(7) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probFE(look), probFormat)
-                        row(9) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probH(look), probFormat)
-                        row(11) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probFH(look), probFormat)
+                        row(5) = FormatProbability(look, currentLook, probE(look), probFormat)
+                        row(7) = FormatProbability(look, currentLook, probFE(look), probFormat)
+                        row(9) = FormatProbability(look, currentLook, probH(look), probFormat)
+                        row(11) = FormatProbability(look, currentLook, probFH(look), probFormat)
                     Else
                         row(4) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BE.LoBndZ(look), boundDigits), boundFormat)
                         row(6) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BFE.HiBndZ(look), boundDigits), boundFormat)
@@ -600,10 +600,10 @@ Partial Module ReportWriter
                             probH(look) = CDbl(countH) / CDbl(numSims)
                             probFH(look) = CDbl(countFH) / CDbl(numSims)
                         End If
-                        row(5) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probE(look), probFormat)
-                        row(7) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probFE(look), probFormat)
-                        row(9) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probH(look), probFormat)
-                        row(11) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probFH(look), probFormat)
+                        row(5) = FormatProbability(look, currentLook, probE(look), probFormat)
+                        row(7) = FormatProbability(look, currentLook, probFE(look), probFormat)
+                        row(9) = FormatProbability(look, currentLook, probH(look), probFormat)
+                        row(11) = FormatProbability(look, currentLook, probFH(look), probFormat)
                     End If
                     ' Expected size always adds efficacy and harm stops. It adds probFE when
                     ' BFE.Binding is 0 and probFH only for BFE 1 with BFH 0, which in each case is
@@ -694,8 +694,8 @@ Partial Module ReportWriter
                             probE(look) = CDbl(countE) / CDbl(numSims)
                             probFE(look) = CDbl(countFE) / CDbl(numSims)
                         End If
-                        row(5) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probE(look), probFormat)
-                        row(7) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probFE(look), probFormat)
+                        row(5) = FormatProbability(look, currentLook, probE(look), probFormat)
+                        row(7) = FormatProbability(look, currentLook, probFE(look), probFormat)
                     Else
                         row(4) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BE.LoBndZ(look), boundDigits), boundFormat)
                         row(6) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BFE.HiBndZ(look), boundDigits), boundFormat)
@@ -735,8 +735,8 @@ Partial Module ReportWriter
                             probE(look) = CDbl(countE) / CDbl(numSims)
                             probFE(look) = CDbl(countFE) / CDbl(numSims)
                         End If
-                        row(5) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probE(look), probFormat)
-                        row(7) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probFE(look), probFormat)
+                        row(5) = FormatProbability(look, currentLook, probE(look), probFormat)
+                        row(7) = FormatProbability(look, currentLook, probFE(look), probFormat)
                     End If
                     If (looks(0).BFE.Binding = 0) Then
                         expectedN1 = expectedN1 + looks(currentLook).N1(look) * (probE(look) + probFE(look))
@@ -833,10 +833,10 @@ Partial Module ReportWriter
                             probH(look) = CDbl(countH) / CDbl(numSims)
                             probFH(look) = CDbl(countFH) / CDbl(numSims)
                         End If
-                        row(5) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probE(look), probFormat)
-                        row(7) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probFE(look), probFormat)
-                        row(9) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probH(look), probFormat)
-                        row(11) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probFH(look), probFormat)
+                        row(5) = FormatProbability(look, currentLook, probE(look), probFormat)
+                        row(7) = FormatProbability(look, currentLook, probFE(look), probFormat)
+                        row(9) = FormatProbability(look, currentLook, probH(look), probFormat)
+                        row(11) = FormatProbability(look, currentLook, probFH(look), probFormat)
                     Else
                         row(4) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BE.LoBndZ(look), boundDigits), boundFormat)
                         row(6) = ValueFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BFE.HiBndZ(look), boundDigits), boundFormat)
@@ -913,10 +913,10 @@ Partial Module ReportWriter
                             probH(look) = CDbl(countH) / CDbl(numSims)
                             probFH(look) = CDbl(countFH) / CDbl(numSims)
                         End If
-                        row(5) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probE(look), probFormat)
-                        row(7) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probFE(look), probFormat)
-                        row(9) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probH(look), probFormat)
-                        row(11) = c2718014f7c2a2a9bcdca6412b7a07024(look, currentLook, probFH(look), probFormat)
+                        row(5) = FormatProbability(look, currentLook, probE(look), probFormat)
+                        row(7) = FormatProbability(look, currentLook, probFE(look), probFormat)
+                        row(9) = FormatProbability(look, currentLook, probH(look), probFormat)
+                        row(11) = FormatProbability(look, currentLook, probFH(look), probFormat)
                     End If
                     If (looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0) Then
                         expectedN1 = expectedN1 + looks(currentLook).N1(look) * probE(look)
