@@ -344,9 +344,9 @@ Partial Module ArgumentBridge
         Dim lineSize As Integer
         Select Case lineStyle
             Case ParagraphStyles.Level1, ParagraphStyles.Level3
-                lineSize = MathHelper.DecimalPlaces(ntf, 5)
+                lineSize = MathHelper.Max2(ntf, 5)
             Case ParagraphStyles.Level2, ParagraphStyles.Level4
-                lineSize = MathHelper.DecimalPlaces(CInt(fs / 2), 5)
+                lineSize = MathHelper.Max2(CInt(fs / 2), 5)
         End Select
         ' From here sizes are in twips, 20 per point, as the editor's FontSize expects. Level2 and
         ' Level4 use half the requested size.

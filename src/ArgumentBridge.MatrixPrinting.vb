@@ -19,7 +19,7 @@ Partial Module ArgumentBridge
         ' Column 0 holds row labels, so formats start at column 1 and colFormats(0) keeps its
         ' default.
         For col = 1 To colUpper
-            formatIndex = MathHelper.DecimalPlaces(col Mod (formatUpper + 1), 1) : If formatIndex <= formatUpper Then
+            formatIndex = MathHelper.Max2(col Mod (formatUpper + 1), 1) : If formatIndex <= formatUpper Then
                 ' An entry counts only if it is an integer written exactly as CStr writes it back.
                 ' For example "3" passes, while "3.0" gives CInt 3, then "3", no match, so it
                 ' falls back to Minus2.
@@ -469,10 +469,10 @@ Partial Module ArgumentBridge
         Dim i, j As Integer 'count variables
         num = header.AutoReport.NumColumns
         For i = 0 To columns.GetUpperBound(0)
-            num = MathHelper.DecimalPlaces(columns(i), num)
+            num = MathHelper.Max2(columns(i), num)
         Next i
         ' Preserve keeps spacings already set for columns not in the list, beyond num too.
-        If header.AutoReport.FixedColumnSpacings IsNot Nothing Then num = MathHelper.DecimalPlaces(header.AutoReport.FixedColumnSpacings.GetUpperBound(0), num)
+        If header.AutoReport.FixedColumnSpacings IsNot Nothing Then num = MathHelper.Max2(header.AutoReport.FixedColumnSpacings.GetUpperBound(0), num)
         ReDim Preserve header.AutoReport.FixedColumnSpacings(num)
         For j = 0 To columns.GetUpperBound(0)
             header.AutoReport.FixedColumnSpacings(columns(j)) = widths(j)

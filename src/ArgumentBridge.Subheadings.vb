@@ -21,7 +21,7 @@ Partial Module ArgumentBridge
     End Sub
     ''' <summary>
     ''' A null array is treated as having upper bound 0. ReDim Preserve keeps the existing entries
-    ''' while the bound becomes MathHelper.DecimalPlaces(index, upper).
+    ''' while the bound becomes MathHelper.Max2(index, upper).
     ''' </summary>
     Private Sub SetJustificationAt(ByVal index As Int32, ByVal value As Int32, ByRef justifications() As MatrixPrinter.ReportLayout)
         Dim upper As Int32
@@ -30,7 +30,7 @@ Partial Module ArgumentBridge
         Else
             upper = justifications.GetUpperBound(0)
         End If
-        ReDim Preserve justifications(MathHelper.DecimalPlaces(index, upper))
+        ReDim Preserve justifications(MathHelper.Max2(index, upper))
         justifications(index) = value
     End Sub
     Public Sub SetColumnJustifications(ByRef ruler As PanelObjects.RulerType, ByRef header As PanelObjects.HeType)
@@ -340,8 +340,8 @@ Partial Module ArgumentBridge
         End If
         If count = 0 Then Exit Sub
         header.AutoReport.NumColumnTitleRows += 1
-        ' NumColumns is set through MathHelper.DecimalPlaces from its current value and count.
-        header.AutoReport.NumColumns = MathHelper.DecimalPlaces(header.AutoReport.NumColumns, count)
+        ' NumColumns is set through MathHelper.Max2 from its current value and count.
+        header.AutoReport.NumColumns = MathHelper.Max2(header.AutoReport.NumColumns, count)
         DropoutTables.EnsureStringArraySize(header.AutoReport.NumColumnTitleRows, header.AutoReport.NumColumns, header.AutoReport.ColumnTitles, 5, header.AutoReport.NumColumns)
         For J = first To upper
             header.AutoReport.ColumnTitles(header.AutoReport.NumColumnTitleRows, J + 1 - first) = Trim(titles(J))
@@ -366,7 +366,7 @@ Partial Module ArgumentBridge
             count = upper
         End If
         If count = 0 Then Exit Sub
-        header.AutoReport.NumColumnTitleRows = MathHelper.DecimalPlaces(header.AutoReport.NumColumnTitleRows, count)
+        header.AutoReport.NumColumnTitleRows = MathHelper.Max2(header.AutoReport.NumColumnTitleRows, count)
         header.AutoReport.NumColumns += 1
         DropoutTables.EnsureStringArraySize(header.AutoReport.NumColumnTitleRows, header.AutoReport.NumColumns, header.AutoReport.ColumnTitles, header.AutoReport.NumColumnTitleRows, 5)
         For J = first To upper

@@ -407,7 +407,7 @@ L0:
         Dim previousLast, index, fillIndex, setIndex As Integer
 
         For index = 0 To columns.GetUpperBound(0)
-            lastColumn = MathHelper.DecimalPlaces(columns(index), lastColumn)
+            lastColumn = MathHelper.Max2(columns(index), lastColumn)
         Next
 
         ' With no existing array, the fill below starts at index 1, so slot 0 of a new array keeps

@@ -68,7 +68,7 @@ stats(writeDelta, lookOffset, trial) = stat
 Next lookOffset
 Next trial
 looks(currentLook).BE.LoSpentCum(0) = 0
-nullValue = MathHelper.GetNullValue(currentLook, numLooks - 1)
+nullValue = MathHelper.LookRange(currentLook, numLooks - 1)
 unusedCounter = 0
 readDelta = 1
 ' Only the stop-once branches below read these arrays, and any countAll other than 1 takes those

@@ -128,7 +128,7 @@ Partial Module BoundaryCalculator6
 
 
         'Starting BE Zn point
-        startPoint = MathHelper.GetStartingPoint(currentLook, lastLook - 1)
+        startPoint = MathHelper.LookRange(currentLook, lastLook - 1)
 
         stageStart = 0
         altIndex = 1 'Beginning alternative

@@ -77,7 +77,7 @@ Partial Module BoundaryReport10
 
         'INITIALIZE A FEW VARIABLES
         Dim X0 As Object
-        X0 = MathHelper.XCel2(B, C - 1)
+        X0 = MathHelper.LookRange(B, C - 1)
         Dim D As Integer = 0
         Dim N1 As Integer = 1
         Dim CK(), CM(), CN(), CO() As Integer

@@ -249,7 +249,7 @@ Partial Module BoundaryReport2
 
             Case 4
 
-                lc = MathHelper.CDb(panel(1071).Values2(0))
+                lc = MathHelper.ReadDouble(panel(1071).Values2(0))
 
                 DesignModel.BoundariesTab(multPower, 1, 0, panel(1085), panel(1086), panel(1087), panel(1201), _
                                           alpha, panel(1058), panel(0), panel(0), _
@@ -262,7 +262,7 @@ Partial Module BoundaryReport2
                                           testDirs, designNote)
 
             Case 5
-                lc = MathHelper.CDb(panel(1071).Values2(0))
+                lc = MathHelper.ReadDouble(panel(1071).Values2(0))
 
                 DesignModel.BoundariesTab(multPower, 1, 0, panel(1085), panel(1086), panel(1087), panel(1201), _
                                           alpha, panel(1058), panel(0), panel(0), _
@@ -274,7 +274,7 @@ Partial Module BoundaryReport2
                                           panel(1318), design(0).AlternativeHypo, design(0).NumStages, design(0).BFE, _
                                           testDirs, designNote)
             Case 6
-                lc = MathHelper.CDb(panel(1071).Values2(0))
+                lc = MathHelper.ReadDouble(panel(1071).Values2(0))
 
                 DesignModel.BoundariesTab(multPower, 1, 0, panel(1085), panel(1086), panel(1087), panel(1201), _
                                           alpha, panel(1058), panel(0), panel(0), _
@@ -297,7 +297,7 @@ Partial Module BoundaryReport2
                                           testDirs, designNote)
 
             Case 7
-                lc = MathHelper.CDb(panel(1071).Values2(0))
+                lc = MathHelper.ReadDouble(panel(1071).Values2(0))
 
                 DesignModel.BoundariesTab(multPower, 1, 0, panel(1085), panel(1086), panel(1087), panel(1201), _
                                           alpha, panel(1058), panel(0), panel(0), _
@@ -310,7 +310,7 @@ Partial Module BoundaryReport2
                                           testDirs, designNote)
 
             Case 8
-                lc = MathHelper.CDb(panel(1071).Values2(0))
+                lc = MathHelper.ReadDouble(panel(1071).Values2(0))
 
                 DesignModel.BoundariesTab(multPower, 1, 0, panel(1085), panel(1086), panel(1087), panel(1201), _
                                           alpha, panel(1058), panel(0), panel(0), _
@@ -322,7 +322,7 @@ Partial Module BoundaryReport2
                                           panel(1318), design(0).AlternativeHypo, design(0).NumStages, design(0).BFE, _
                                           testDirs, designNote)
             Case 9
-                lc = MathHelper.CDb(panel(1071).Values2(0))
+                lc = MathHelper.ReadDouble(panel(1071).Values2(0))
 
                 DesignModel.BoundariesTab(multPower, 1, 0, panel(1085), panel(1086), panel(1087), panel(1201), _
                                           alpha, panel(1058), panel(0), panel(0), _
@@ -363,11 +363,11 @@ Partial Module BoundaryReport2
 
             Case 0
 
-                design(0).BE.FuncParm = MathHelper.CDb(panel(1086).Values2(0))
+                design(0).BE.FuncParm = MathHelper.ReadDouble(panel(1086).Values2(0))
 
             Case 6
 
-                design(0).BE.FuncParm = MathHelper.CDb(panel(1087).Values2(0))
+                design(0).BE.FuncParm = MathHelper.ReadDouble(panel(1087).Values2(0))
 
         End Select
 
@@ -408,12 +408,12 @@ Partial Module BoundaryReport2
         End Select
 
         ' CInt rounds half to even, so 2.5 becomes 2 and 3.5 becomes 4.
-        design(0).k0 = CInt(MathHelper.CDb(panel(1119).Values2(0)))
+        design(0).k0 = CInt(MathHelper.ReadDouble(panel(1119).Values2(0)))
 
         testAlpha = alpha
 
         ' This is the same panel value used as lc for the futility tables.
-        testBeta = MathHelper.CDb(panel(1071).Values2(0))
+        testBeta = MathHelper.ReadDouble(panel(1071).Values2(0))
 
         design(0).TestAlpha = testAlpha
         design(0).TestAlphaHold = testAlpha

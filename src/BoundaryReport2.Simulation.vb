@@ -147,7 +147,7 @@ Partial Module BoundaryReport2
 
         looks(currentLook).BE.LoSpentCum(0) = 0.0
 
-        spentAlpha = MathHelper.CumulativeSpending(currentLook, numLooks - 1)
+        spentAlpha = MathHelper.LookRange(currentLook, numLooks - 1)
 
         crossed = 0
         ' Must match the delta slot filled by the simulation loop above.

@@ -11,9 +11,9 @@ Partial Module BoundaryReport9
         Dim productValue As Object
         Dim simNumber, m1Count As Integer
         ' n1Final sizes the per-run sample, taken from the N1 entry of the last look.
-        Dim n1Final As Integer = MathHelper.ProductY(looks(currentLook).N1(numLooks))
+        Dim n1Final As Integer = MathHelper.RoundSampleSize(looks(currentLook).N1(numLooks))
         Dim n1Stage, m2Count As Integer
-        Dim n2Final As Integer = MathHelper.ProductY(looks(currentLook).N2(numLooks))
+        Dim n2Final As Integer = MathHelper.RoundSampleSize(looks(currentLook).N2(numLooks))
         m1Count = CInt(looks(currentLook).M1.N)
         m2Count = CInt(looks(currentLook).M2.N)
         Dim row() As Object
@@ -77,7 +77,7 @@ Partial Module BoundaryReport9
             For stageOffset = 1 To numLooks - currentLook
                 ' n1Stage is the N1 count of the look being simulated, passed with the full
                 ' sample to SimGen.
-                n1Stage = MathHelper.ProductY(looks(currentLook).N1(currentLook + stageOffset))
+                n1Stage = MathHelper.RoundSampleSize(looks(currentLook).N1(currentLook + stageOffset))
                 zValue = DesignModel.SimGen(n1Stage, group1Values, looks(0).Mean2Design, looks(0).AlternativeHypo, looks(0).NIM)
                 ' The z is stored at offset stageOffset, which the counting loops read back as
                 ' look - currentLook.
@@ -87,7 +87,7 @@ Partial Module BoundaryReport9
 
         ' The cumulative LoSpentCum of the current look's BE starts from 0 at index 0.
         looks(currentLook).BE.LoSpentCum(0) = 0
-        productValue = MathHelper.ProductX(currentLook, numLooks - 1)
+        productValue = MathHelper.LookRange(currentLook, numLooks - 1)
         tableIndex = 0
         deltaRow = 1
         ' Only marginalMode 0 allocates the flag arrays. Every branch taken when marginalMode

@@ -21,10 +21,10 @@ Partial Module BoundaryReportModule
         Dim HiPast(), LoPast() As Integer
         Dim Z(,,) As Double
 
-        ' Draw counts come from the final look's N1 and N2 through MathHelper.NFt. Each later
+        ' Draw counts come from the final look's N1 and N2 through MathHelper.RoundSampleSize. Each later
         ' aq and bq is taken the same way from look Stage + s.
-        Dim NumXi As Integer = MathHelper.NFt(CaseIn(Stage).N1(FinalAnal))
-        Dim NumXj As Integer = MathHelper.NFt(CaseIn(Stage).N2(FinalAnal))
+        Dim NumXi As Integer = MathHelper.RoundSampleSize(CaseIn(Stage).N1(FinalAnal))
+        Dim NumXj As Integer = MathHelper.RoundSampleSize(CaseIn(Stage).N2(FinalAnal))
         ' CInt rounds to the nearest integer with ties to even, so an N of 2.5 gives 2 and 3.5
         ' gives 4.
         Dim NumX1 As Integer = CInt(CaseIn(Stage).M1.N)
@@ -90,8 +90,8 @@ Partial Module BoundaryReportModule
 
             Dim s As Integer
             For s = 1 To FinalAnal - Stage
-                Dim aq As Integer = MathHelper.NFt(CaseIn(Stage).N1(Stage + s))
-                Dim bq As Integer = MathHelper.NFt(CaseIn(Stage).N2(Stage + s))
+                Dim aq As Integer = MathHelper.RoundSampleSize(CaseIn(Stage).N1(Stage + s))
+                Dim bq As Integer = MathHelper.RoundSampleSize(CaseIn(Stage).N2(Stage + s))
 
                 Dim xn As Double = CDbl(DesignModel.Obj_GSProb(aq, bq, Xis, Xjs, CaseIn(0).AlternativeHypo, CaseIn(0).NIM))
 
@@ -104,7 +104,7 @@ Partial Module BoundaryReportModule
         ' Only the look-0 entry of BE.LoSpentCum is written in this method.
         CaseIn(Stage).BE.LoSpentCum(0) = 0.0#
 
-        Dim LastLevel As Object = MathHelper.LevelLabel(Stage, FinalAnal - 1)
+        Dim LastLevel As Object = MathHelper.LookRange(Stage, FinalAnal - 1)
         SumZTypeI = 0
 
         'cell for first looped response set

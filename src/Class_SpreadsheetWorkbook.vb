@@ -419,7 +419,7 @@ Friend NotInheritable Class SheetImporter
                 ColType = ColTypes(VarCol)
                 ' The width comes from the longest sampled length and Precision 9, so it
                 ' depends on the sampling above.
-                ColWidth = MathHelper.DecimalPlaces(MaxLens(VarCol), Precision)
+                ColWidth = MathHelper.Max2(MaxLens(VarCol), Precision)
                 Status = FormatSettings.AddUserVar(EnvHandle, VarCol - 1, spreadsheetForm.WorkbookData.ColumnNames(VarCol), ColType, ColWidth, 2)
             Next
 

@@ -286,7 +286,7 @@ Loop001:
                                 weights(outputRow, column) = offDiagonalWeight
                             End If
                             column = column + 1
-                            blockEnd = MathHelper.DecimalPlaces(column, blockEnd)
+                            blockEnd = MathHelper.Max2(column, blockEnd)
                         End If
                     Next
                     outputRow = outputRow + 1

@@ -1110,7 +1110,7 @@ Module DataFileUtils
                 If IsNumeric(temp_variant) Then
 
                     'Next make sure it is an integer.
-                    temp_integer = Int(MathHelper.get_number(temp_variant))
+                    temp_integer = Int(MathHelper.ReadDouble(temp_variant))
 
                     'Now make sure it is in range
                     If temp_integer < LowerLimit Then

@@ -303,17 +303,17 @@ Module DesignModel
                              ByRef overlapItem As PanelObjects.PanelObjType, ByRef directionItem As PanelObjects.PanelObjType, ByVal altHypo As Integer, _
                              ByVal numStages As Integer, ByRef fn As SpendingFnType, ByVal testDirs As Integer, ByRef note As String)
         Dim count As Integer, values() As Double = {0.0, 0.0}, msg As String = ""
-        fn.FuncID = CInt(MathHelper.CDb(funcItem.Values2(0)))
+        fn.FuncID = CInt(MathHelper.ReadDouble(funcItem.Values2(0)))
         fn.FuncParm = 0.0
         Select Case fn.FuncID
-            Case 0 : fn.FuncParm = MathHelper.CDb(parm0Item.Values2(0))
-            Case 6 : fn.FuncParm = MathHelper.CDb(parm6Item.Values2(0))
+            Case 0 : fn.FuncParm = MathHelper.ReadDouble(parm0Item.Values2(0))
+            Case 6 : fn.FuncParm = MathHelper.ReadDouble(parm6Item.Values2(0))
         End Select
         fn.Name = SpendingName(fn.FuncID, fn.FuncParm)
         fn.TestDirection = If(altHypo = 1, 0, 1)
         ' The efficacy bound passes item 0, which holds no value: no binding, no overlap kept.
-        fn.Binding = If(bindingItem.Values2 Is Nothing, 0, CInt(MathHelper.CDb(bindingItem.Values2(0))))
-        fn.KeepOverlapped = If(overlapItem.Values2 Is Nothing, 0, CInt(MathHelper.CDb(overlapItem.Values2(0))))
+        fn.Binding = If(bindingItem.Values2 Is Nothing, 0, CInt(MathHelper.ReadDouble(bindingItem.Values2(0))))
+        fn.KeepOverlapped = If(overlapItem.Values2 Is Nothing, 0, CInt(MathHelper.ReadDouble(overlapItem.Values2(0))))
         fn.LoSpentInc = Nothing : fn.NominalLevel = Nothing : fn.LoBndZ = Nothing : fn.HiBndZ = Nothing
         SizeSpending(fn, numStages)
         ' Looks listed in the skip item get no boundary; their error is carried to the next look.

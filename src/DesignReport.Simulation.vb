@@ -120,7 +120,7 @@ Partial Module DesignReport
             meanTimes(interval) /= numSims
         Next interval
         looks(currentLook).BE.LoSpentCum(0) = 0
-        lookRange = MathHelper.Inter(currentLook, numLooks - 1)
+        lookRange = MathHelper.LookRange(currentLook, numLooks - 1)
         spareCount = 0
         deltaIndex = 1
         ' The flag arrays are needed only in first-crossing mode (0). The countAllCrossings = 1

@@ -213,13 +213,13 @@ Partial Module FormLauncher
                         Exit Function
                     End If
                 End If
-                MathHelper.PickEnt(rangeStartText, LeftValue, Error_Code)
-                MathHelper.PickEnt(rangeEndText, RightValue, Error_Code)
+                MathHelper.TryParseNumber(rangeStartText, LeftValue, Error_Code)
+                MathHelper.TryParseNumber(rangeEndText, RightValue, Error_Code)
                 If RightValue = LeftValue Then
                     errmsg = NumberLabel & "Value list range had identical start and end values in: " & ValueFormatter.Left_trim(ListElement, False) & ": "
                     Exit Function
                 End If
-                MathHelper.PickEnt(CurrentDelta, delta, Error_Code)
+                MathHelper.TryParseNumber(CurrentDelta, delta, Error_Code)
 
                 ' Reversed ranges are accepted by swapping the ends, and the sign of the step is
                 ' ignored, so the values always rise from the smaller end.
@@ -257,11 +257,11 @@ Partial Module FormLauncher
                 ' The decimal count comes from the digits after the decimal symbol in start, end
                 ' and step, so the generated text keeps the precision the user typed.
                 count = InStr(Trim(rangeStartText), Globals.decimalSymbol, CompareMethod.Binary)
-                If count > 0 Then Loc = MathHelper.DecimalPlaces(Trim(rangeStartText).Substring(count).Length, Loc)
+                If count > 0 Then Loc = MathHelper.Max2(Trim(rangeStartText).Substring(count).Length, Loc)
                 count = InStr(Trim(rangeEndText), Globals.decimalSymbol, CompareMethod.Binary)
-                If count > 0 Then Loc = MathHelper.DecimalPlaces(Trim(rangeEndText).Substring(count).Length, Loc)
+                If count > 0 Then Loc = MathHelper.Max2(Trim(rangeEndText).Substring(count).Length, Loc)
                 count = InStr(Trim(CurrentDelta), Globals.decimalSymbol, CompareMethod.Binary)
-                If count > 0 Then Loc = MathHelper.DecimalPlaces(Trim(CurrentDelta).Substring(count).Length, Loc)
+                If count > 0 Then Loc = MathHelper.Max2(Trim(CurrentDelta).Substring(count).Length, Loc)
                 Loc = MathHelper.MinValue(Loc, 16)
                 ' The generated values are written back as CrLf separated text, so a range goes
                 ' through the same element parsing, bounds check and sort as a typed list.
@@ -286,7 +286,7 @@ Partial Module FormLauncher
                             Exit Function
                         End If
                     End If
-                    MathHelper.PickEnt(elements(index), YList_val(index), Error_Code)
+                    MathHelper.TryParseNumber(elements(index), YList_val(index), Error_Code)
                     If Error_Code = 1 Then
                         errmsg = NumberLabel & "found this non numeric value in list: " & elements(index) & " for: " & ValueFormatter.Left_trim(ListElement, False) & ": "
                         Exit Function

@@ -25,7 +25,7 @@ Module GSDesignEngine
                             ByRef drugRateFlag As Integer, ByRef testDirs As Integer, ByRef testThreeZn As Integer, ByRef extraBoundaries As Integer, ByRef erParms As Integer, _
                             ByRef showDenominators As Integer, ByRef extraDesign As Integer, ByRef testAlpha As Double, ByRef testBeta As Double, ByRef note As String)
         Dim n As Integer = CInt(panel(1054).Values2(0))
-        Dim lc As Double = MathHelper.CDb(panel(1071).Values2(0))
+        Dim lc As Double = MathHelper.ReadDouble(panel(1071).Values2(0))
         Dim err As Integer
         ReDim design(n + 1)
         infoFormat = NumberFormatter.GetFormat(panel(1152).Values2(0), nudge)
@@ -98,7 +98,7 @@ Module GSDesignEngine
                                           panel(1319), .AlternativeHypo, n, .BFH, testDirs, note)
             End If
             If note > "" Then Exit Sub
-            .k0 = CInt(MathHelper.CDb(panel(1119).Values2(0)))
+            .k0 = CInt(MathHelper.ReadDouble(panel(1119).Values2(0)))
             testAlpha = alpha
             testBeta = lc
             .TestAlpha = alpha

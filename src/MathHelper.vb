@@ -54,9 +54,6 @@ Friend NotInheritable Class MathHelper
     Public Shared Function EvaluateExpression(ByVal value As Object) As Double
         Return ReadDouble(value)
     End Function
-    Public Shared Function CDb(ByVal value As Object) As Double
-        Return ReadDouble(value)
-    End Function
     Public Shared Function ParseValue(ByVal value As Object) As Double
         Return ReadDouble(value)
     End Function
@@ -99,9 +96,6 @@ Friend NotInheritable Class MathHelper
     Public Shared Function ConvertValue(ByVal value As Object) As Double
         Return ReadDouble(value)
     End Function
-    Public Shared Function CCtoD(ByVal value As Object) As Double
-        Return ReadDouble(value)
-    End Function
     Public Shared Function GetNumericValue(ByVal value As Object) As Double
         Return ReadDouble(value)
     End Function
@@ -132,9 +126,6 @@ Friend NotInheritable Class MathHelper
     Public Shared Function DblVal(ByVal value As Object) As Double
         Return ReadDouble(value)
     End Function
-    Public Shared Function get_number(ByVal value As Object) As Double
-        Return ReadDouble(value)
-    End Function
     Public Shared Function GetAbsDouble(ByVal value As Object) As Double
         Return Math.Abs(ReadDouble(value))
     End Function
@@ -142,15 +133,6 @@ Friend NotInheritable Class MathHelper
         Return Math.Abs(ReadDouble(value))
     End Function
 
-    Public Shared Sub PickEnt(ByVal value As Object, ByRef number As Double, ByRef errorCode As Integer)
-        TryParseNumber(value, number, errorCode)
-    End Sub
-    Public Shared Sub XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(ByVal value As Object, ByRef number As Double, ByRef errorCode As Integer)
-        TryParseNumber(value, number, errorCode)
-    End Sub
-    Public Shared Sub DATAUsePk0(ByVal value As Object, ByRef number As Double, ByRef errorCode As Integer)
-        TryParseNumber(value, number, errorCode)
-    End Sub
     Public Shared Sub FastValue(ByVal value As Object, ByRef number As Double, ByRef errorCode As Integer)
         TryParseNumber(value, number, errorCode)
     End Sub
@@ -203,16 +185,10 @@ Friend NotInheritable Class MathHelper
     Public Shared Function RoundCount(ByVal n As Double) As Integer
         Return RoundSampleSize(n)
     End Function
-    Public Shared Function NFt(ByVal n As Double) As Integer
-        Return RoundSampleSize(n)
-    End Function
     Public Shared Function SampleSize(ByVal n As Double) As Integer
         Return RoundSampleSize(n)
     End Function
     Public Shared Function ToSampleSize(ByVal n As Double) As Integer
-        Return RoundSampleSize(n)
-    End Function
-    Public Shared Function ProductY(ByVal n As Double) As Integer
         Return RoundSampleSize(n)
     End Function
     Public Shared Function CeilInt(ByVal n As Double) As Integer
@@ -444,34 +420,7 @@ Friend NotInheritable Class MathHelper
     Public Shared Function GetInterval(ByVal first As Integer, ByVal last As Integer) As Integer()
         Return LookRange(first, last)
     End Function
-    Public Shared Function GetItem(ByVal first As Integer, ByVal last As Integer) As Integer()
-        Return LookRange(first, last)
-    End Function
-    Public Shared Function Inter(ByVal first As Integer, ByVal last As Integer) As Integer()
-        Return LookRange(first, last)
-    End Function
     Public Shared Function Evaluate(ByVal first As Integer, ByVal last As Integer) As Integer()
-        Return LookRange(first, last)
-    End Function
-    Public Shared Function CumulativeSpending(ByVal first As Integer, ByVal last As Integer) As Integer()
-        Return LookRange(first, last)
-    End Function
-    Public Shared Function ConvertDoubleToString(ByVal first As Integer, ByVal last As Integer) As Integer()
-        Return LookRange(first, last)
-    End Function
-    Public Shared Function GetNullValue(ByVal first As Integer, ByVal last As Integer) As Integer()
-        Return LookRange(first, last)
-    End Function
-    Public Shared Function GetStartingPoint(ByVal first As Integer, ByVal last As Integer) As Integer()
-        Return LookRange(first, last)
-    End Function
-    Public Shared Function LevelLabel(ByVal first As Integer, ByVal last As Integer) As Integer()
-        Return LookRange(first, last)
-    End Function
-    Public Shared Function XCel2(ByVal first As Integer, ByVal last As Integer) As Integer()
-        Return LookRange(first, last)
-    End Function
-    Public Shared Function ProductX(ByVal first As Integer, ByVal last As Integer) As Integer()
         Return LookRange(first, last)
     End Function
 

@@ -419,7 +419,7 @@ ByRef isPercent As Integer, ByRef total As Double, ByRef amount As Double) As In
                             statementText(1) = NumberFormatter.AppendText(statementText(1), StringTable.GetResourceString(1245542), NumberFormatter.FormatValue(beta, (props.DecimalRptProbs)), StringTable.GetResourceString(249219))
                             ' Power is printed as a percentage with DecimalRptProbs − 2 decimals.
                             ' β 0.2 gives 80.
-                            statementText(1) = NumberFormatter.AppendText(statementText(1), StringTable.GetResourceString(1596626), NumberFormatter.FormatValue((1 - beta) * 100.0R, MathHelper.DecimalPlaces(props.DecimalRptProbs - 2, 0)), StringTable.GetResourceString(249219))
+                            statementText(1) = NumberFormatter.AppendText(statementText(1), StringTable.GetResourceString(1596626), NumberFormatter.FormatValue((1 - beta) * 100.0R, MathHelper.Max2(props.DecimalRptProbs - 2, 0)), StringTable.GetResourceString(249219))
                         End If
 
                     ElseIf resultIdx = defaultIdx Then

@@ -531,7 +531,7 @@ Module PlotReportBuilder4
                                     ' appears as 90, with its decimals derived from MaxWidth less
                                     ' 2. A run stopped at the iteration cap prints a blank.
                                     If SimValues(2, Counter) <> -1.7E+308 Then
-                                        ZStr = NumberFormatter.FormatValue(SimValues(2, Counter) * 100, MathHelper.DecimalPlaces(.MaxWidth - 2, 0))
+                                        ZStr = NumberFormatter.FormatValue(SimValues(2, Counter) * 100, MathHelper.Max2(.MaxWidth - 2, 0))
                                     Else
                                         ZStr = ""
                                     End If

@@ -628,7 +628,7 @@ Module PowerCalculator21
 				Select Case K
 					Case 0
 						If IsNumeric(STemp2) Then
-							Conum = MathHelper.CCtoD(STemp2)
+							Conum = MathHelper.ReadDouble(STemp2)
 							R2 = Math.Abs(Conum)
 							If R2 <= 0 Then R2 = 1
 						Else
@@ -639,7 +639,7 @@ Module PowerCalculator21
 					Case Else
 						STemp2 = Left(STemp2, K - 1)
 						If IsNumeric(STemp2) Then
-							Conum = MathHelper.CCtoD(STemp2)
+							Conum = MathHelper.ReadDouble(STemp2)
 							Denom = Math.Abs(Conum)
 							If Denom = 0 Then Denom = 1
 							R2 = Denom

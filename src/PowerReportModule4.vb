@@ -526,7 +526,7 @@ Module PowerReportModule4
                                     ' Alpha is shown as a percent, so two fewer decimals are
                                     ' asked for than the MaxWidth used in the table. For
                                     ' example, 0.025 becomes 2.5.
-                                    AlphaText = NumberFormatter.FormatValue(Results(2, Row) * 100, MathHelper.DecimalPlaces(Opt.MaxWidth - 2, 0))
+                                    AlphaText = NumberFormatter.FormatValue(Results(2, Row) * 100, MathHelper.Max2(Opt.MaxWidth - 2, 0))
                                 Else
                                     AlphaText = ""
                                 End If

@@ -646,7 +646,7 @@ Module PowerSeriesHelpers
                                                 If (contrast.PowerTrial <> -1.7E+308) Then
                                                     ' The target power is shown as a percentage, so it
                                                     ' uses two fewer decimals than the power column.
-                                                    betaText = NumberFormatter.FormatValue(powers(powerIndex) * 100, MathHelper.DecimalPlaces(powerDecimals - 2, 0)) & StringTable.GetResourceString(53004)
+                                                    betaText = NumberFormatter.FormatValue(powers(powerIndex) * 100, MathHelper.Max2(powerDecimals - 2, 0)) & StringTable.GetResourceString(53004)
                                                 Else
                                                     betaText = ""
                                                 End If

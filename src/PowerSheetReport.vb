@@ -599,7 +599,7 @@ Module PowerSheetReport
                                                     ' scaled to a percent with two fewer decimals, so
                                                     ' 0.8 becomes 80. It is blank when the marker is
                                                     ' set.
-                                                    If powerValues(iPower) <> -1.7E+308 Then powerText = ValueFormatter.FormatValue(powerValues(iPower) * 100.0R, MathHelper.DecimalPlaces(mix.DecimalPower - 2, 0)) & StringTable.GetResourceString(53004) Else powerText = ""
+                                                    If powerValues(iPower) <> -1.7E+308 Then powerText = ValueFormatter.FormatValue(powerValues(iPower) * 100.0R, MathHelper.Max2(mix.DecimalPower - 2, 0)) & StringTable.GetResourceString(53004) Else powerText = ""
                                                     statements(runIndex) = NumberFormatter.AppendText(statements(runIndex), StringTable.GetResourceString(250618), powerText, StringTable.GetResourceString(249219))
                                                 End If
                                             End If

@@ -231,7 +231,7 @@ Partial Module PriorModule
                     Boundary((3)) = -1.7E+308
 
                 Case 1
-                    MathHelper.DATAUsePk0(xP(XBoundaries.Points(2)).Values2(0), Boundary((2)), II)
+                    MathHelper.TryParseNumber(xP(XBoundaries.Points(2)).Values2(0), Boundary((2)), II)
                     Boundary((3)) = -1.7E+308
                     If II <> 0 Then
                         ErrFlag = 16
@@ -239,7 +239,7 @@ Partial Module PriorModule
                     End If
 
                 Case 2
-                    MathHelper.DATAUsePk0(xP(XBoundaries.Points(3)).Values2(0), Boundary((3)), II)
+                    MathHelper.TryParseNumber(xP(XBoundaries.Points(3)).Values2(0), Boundary((3)), II)
                     Boundary((2)) = -1.7E+308
                     If II <> 0 Then
                         ErrFlag = 16
@@ -248,12 +248,12 @@ Partial Module PriorModule
 
                 ' If both reads fail, ErrFlag is 16 and the second message overwrites the first.
                 Case 3
-                    MathHelper.DATAUsePk0(xP(XBoundaries.Points(2)).Values2(0), Boundary((2)), II)
+                    MathHelper.TryParseNumber(xP(XBoundaries.Points(2)).Values2(0), Boundary((2)), II)
                     If II <> 0 Then
                         ErrFlag = 16
                         ErrMsg = StringTable.GetResourceString(1432663)
                     End If
-                    MathHelper.DATAUsePk0(xP(XBoundaries.Points(3)).Values2(0), Boundary((3)), II)
+                    MathHelper.TryParseNumber(xP(XBoundaries.Points(3)).Values2(0), Boundary((3)), II)
                     If II <> 0 Then
                         ErrFlag = 16
                         ErrMsg = StringTable.GetResourceString(1432740)

@@ -72,7 +72,7 @@ Partial Module PriorModule
                     ' PointCount + 1 so index PointCount is valid.
                     ReDim PriorParmsDbl(XNone.PointCount)
                     For I = 1 To XNone.PointCount
-                        MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XNone.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                        MathHelper.TryParseNumber(d(XNone.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                         ' An unreadable value sets ErrFlag to 16 but the loop keeps going, so
                         ' every slot is still attempted. A later failure overwrites the message. A
                         ' successful read never clears ErrFlag or ErrMsg, so an earlier error
@@ -92,7 +92,7 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XBeta.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XBeta.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(d(XBeta.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1432896)
@@ -101,7 +101,7 @@ Partial Module PriorModule
                             ' Slots after the shape parameters take XMinMax.Points(1) and (2). If
                             ' XBeta.PointCount is 2, then I = 3 and 4 read the minimum and maximum
                             ' rows and NPriorParms is 4.
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XMinMax.Points(I - XBeta.PointCount)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(d(XMinMax.Points(I - XBeta.PointCount)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1432896)
@@ -118,7 +118,7 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XGamma.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XGamma.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(d(XGamma.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1432979)
@@ -137,7 +137,7 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XInvGamma.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XInvGamma.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(d(XInvGamma.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433064)
@@ -154,7 +154,7 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XLogistic.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XLogistic.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(d(XLogistic.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433167)
@@ -172,7 +172,7 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XLogNorm.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XLogNorm.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(d(XLogNorm.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433258)
@@ -189,7 +189,7 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XLogT.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XLogT.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(d(XLogT.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433351)
@@ -206,7 +206,7 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XNormal.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XNormal.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(d(XNormal.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433436)
@@ -223,7 +223,7 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XStudentT.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XStudentT.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(d(XStudentT.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433523)
@@ -239,7 +239,7 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XTriangle.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XTriangle.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(d(XTriangle.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433626)
@@ -248,7 +248,7 @@ Partial Module PriorModule
                             ' A failure in the minimum or maximum row reports the same message as
                             ' a failure in the shape rows, so the message does not say which row
                             ' failed.
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XMinMax.Points(I - XTriangle.PointCount)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(d(XMinMax.Points(I - XTriangle.PointCount)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433626)
@@ -263,13 +263,13 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XUniform.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XUniform.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(d(XUniform.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433717)
                             End If
                         Else
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XMinMax.Points(I - XUniform.PointCount)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(d(XMinMax.Points(I - XUniform.PointCount)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433717)
@@ -285,7 +285,7 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XWeibull.PointCount Then
-                            MathHelper.XCopyStringAsciiToDoubleButPutInEcodeArrayThenRestoreIt(d(XWeibull.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(d(XWeibull.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433806)

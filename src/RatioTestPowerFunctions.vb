@@ -1068,7 +1068,7 @@ Partial Module RatioTestPowerFunctions
                                 ' moves the decimal point two places: 0.8123 at four places
                                 ' corresponds to 81.23.
                                 If Assurance(iAssure) <> -1.7E+308 Then
-                                    AssureText = NumberFormatter.FormatValue(Assurance(iAssure) * 100, MathHelper.DecimalPlaces(TC.Setting35 - 2, 0)) & StringTable.GetResourceString(53004)
+                                    AssureText = NumberFormatter.FormatValue(Assurance(iAssure) * 100, MathHelper.Max2(TC.Setting35 - 2, 0)) & StringTable.GetResourceString(53004)
                                 Else
                                     AssureText = ""
                                 End If

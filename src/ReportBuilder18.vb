@@ -1142,8 +1142,8 @@ Module ReportBuilder18
                                             If results(5, rowCount) <> -1.7E+308 Then
                                                 ' Column 5 is shown times 100 with resource 53004
                                                 ' appended. The format argument is SigFmt reduced by
-                                                ' 2 through MathHelper.DecimalPlaces.
-                                                percentText = ValueFormatter.FormatValue(results(5, rowCount) * 100, MathHelper.DecimalPlaces(opts.SigFmt - 2, 0)) & StringTable.GetResourceString(53004)
+                                                ' 2 through MathHelper.Max2.
+                                                percentText = ValueFormatter.FormatValue(results(5, rowCount) * 100, MathHelper.Max2(opts.SigFmt - 2, 0)) & StringTable.GetResourceString(53004)
                                             Else
                                                 percentText = ""
                                             End If

@@ -538,7 +538,7 @@ Module SingleCasePower
                                                     ' Power is shown as a percent, so the decimal count
                                                     ' is reportDecimals(1) - 2: 4 report decimals give 2
                                                     ' for the percent.
-                                                    percentText = ValueFormatter.FormatValue(powerList(iPower) * 100, MathHelper.DecimalPlaces(reportDecimals(1) - 2, 0)) & StringTable.GetResourceString(53004)
+                                                    percentText = ValueFormatter.FormatValue(powerList(iPower) * 100, MathHelper.Max2(reportDecimals(1) - 2, 0)) & StringTable.GetResourceString(53004)
                                                 Else
                                                     percentText = ""
                                                 End If

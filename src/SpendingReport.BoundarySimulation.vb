@@ -128,7 +128,7 @@ Partial Module SpendingReport
         looks(currentLook).BE.LoSpentCum(0) = 0.0#
 
         'GS estimates using strata groups
-        lookRange = MathHelper.GetItem(currentLook, numLooks - 1)
+        lookRange = MathHelper.LookRange(currentLook, numLooks - 1)
         startIndex = 0
         ' Must match delIndex used when simZ was filled, or the counts would read empty slots.
         groupIndex = 1

@@ -109,7 +109,7 @@ Partial Module SpendingTableWriter
         Dim UBnd As Object
 
         eet(flagetype).BE.LoSpentCum(0) = 0.0
-        UBnd = MathHelper.ConvertDoubleToString(flagetype, meszz - 1)
+        UBnd = MathHelper.LookRange(flagetype, meszz - 1)
 
         Dim fe() As Integer
         Dim ff() As Integer
