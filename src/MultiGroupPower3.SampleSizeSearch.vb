@@ -78,7 +78,7 @@ Partial Module MultiGroupPower3
                 ParmB.InputPower = 0
                 NSearchValuePair.InitDefaults()
                 Do
-                    Call ComputeNextBid(NSearchValuePair.iter, _
+                    Call NextTrialValue(NSearchValuePair.iter, _
                        NSearchValuePair.Lower, NSearchValuePair.Upper, ParmB.NBase)
                     Call ComputeGroupPower(MCparm, ParmB)
 
@@ -105,7 +105,7 @@ Partial Module MultiGroupPower3
                 NSearchValuePair.InitDefaults()
                 Dim nsiz As Double = 0
                 Do
-                    Call ComputeNextBid(NSearchValuePair.iter, _
+                    Call NextTrialValue(NSearchValuePair.iter, _
                                NSearchValuePair.Lower, NSearchValuePair.Upper, nsiz) 'interpolate n1
                     ' The control row 1 stays at NBase, and only treatment rows 2..NumGroups
                     ' take the trial size nsiz. N totals all rows. For example, NBase=50,
@@ -144,7 +144,7 @@ Partial Module MultiGroupPower3
                 ParmB.InputPower = 1    'search for sample size value flag
                 NSearchValuePair.InitDefaults()
                 Do
-                    Call ComputeNextBid(NSearchValuePair.iter, _
+                    Call NextTrialValue(NSearchValuePair.iter, _
                       NSearchValuePair.Lower, NSearchValuePair.Upper, ParmB.NBase) 'interpolate n1
                     ' N is accumulated inside the group loop, so it must restart at 0 on every
                     ' trial. Otherwise totals from earlier trials would pile up.
@@ -192,7 +192,7 @@ Partial Module MultiGroupPower3
                             ParmB.Ni(1) = ParmB.NBase
                             ParmB.N = ParmB.NBase
                         End If
-                        Call ComputeNextBid(LnParmsL(Igrp).iter, _
+                        Call NextTrialValue(LnParmsL(Igrp).iter, _
                             LnParmsL(Igrp).Lower, LnParmsL(Igrp).Upper, _
                                LnParmsL(Igrp).TrialNt) 'interpolate n1
 
@@ -228,7 +228,7 @@ Partial Module MultiGroupPower3
                 Dim CompNBase As Double
                 NSearchValuePair.InitDefaults()
                 Do
-                    Call ComputeNextBid(NSearchValuePair.iter, _
+                    Call NextTrialValue(NSearchValuePair.iter, _
                        NSearchValuePair.Lower, NSearchValuePair.Upper, ParmB.NBase) 'interpolate n1
                     ParmB.N = 0 'initialize sum
                     For Igrp = 1 To ParmB.NumGroups 'initialize compute pairwise power
@@ -270,7 +270,7 @@ Partial Module MultiGroupPower3
                         ParmB.Ni(1) = ParmB.Nc(1)
                         ParmB.N = ParmB.Nc(1)
 
-                        Call ComputeNextBid(TLnParmsL(Igrp).iter, _
+                        Call NextTrialValue(TLnParmsL(Igrp).iter, _
                             TLnParmsL(Igrp).Lower, TLnParmsL(Igrp).Upper, _
                                TLnParmsL(Igrp).TrialNt) 'interpolate n1
 
@@ -396,7 +396,7 @@ Partial Module MultiGroupPower3
                 ParmB.InputPower = 0
                 NSearchValuePair.InitDefaults()
                 Do
-                    Call ComputeNextBid(NSearchValuePair.iter, _
+                    Call NextTrialValue(NSearchValuePair.iter, _
                        NSearchValuePair.Lower, NSearchValuePair.Upper, ParmB.NBase)
                     Call ComputeGroupPower(MCparm, ParmB)
 
@@ -420,7 +420,7 @@ Partial Module MultiGroupPower3
                 NSearchValuePair.InitDefaults()
                 Dim nsiz As Double = 0
                 Do
-                    Call ComputeNextBid(NSearchValuePair.iter, _
+                    Call NextTrialValue(NSearchValuePair.iter, _
                                NSearchValuePair.Lower, NSearchValuePair.Upper, nsiz) 'interpolate n1
                     For Igrp = 1 To ParmB.NumGroups 'initialize compute pairwise power
                         If Igrp = 1 Then
@@ -450,7 +450,7 @@ Partial Module MultiGroupPower3
                 ParmB.InputPower = 1    'search for sample size value flag
                 NSearchValuePair.InitDefaults()
                 Do
-                    Call ComputeNextBid(NSearchValuePair.iter, _
+                    Call NextTrialValue(NSearchValuePair.iter, _
                       NSearchValuePair.Lower, NSearchValuePair.Upper, ParmB.NBase) 'interpolate n1
                     ' The total is cleared on each trial because the group loop adds every row
                     ' into it.
@@ -489,7 +489,7 @@ Partial Module MultiGroupPower3
                             ParmB.Ni(1) = ParmB.NBase
                             ParmB.N = ParmB.NBase
                         End If
-                        Call ComputeNextBid(LnParmsL(Igrp).iter, _
+                        Call NextTrialValue(LnParmsL(Igrp).iter, _
                             LnParmsL(Igrp).Lower, LnParmsL(Igrp).Upper, _
                                LnParmsL(Igrp).TrialNt) 'interpolate n1
 
@@ -521,7 +521,7 @@ Partial Module MultiGroupPower3
                 Dim CompNBase As Double
                 NSearchValuePair.InitDefaults()
                 Do
-                    Call ComputeNextBid(NSearchValuePair.iter, _
+                    Call NextTrialValue(NSearchValuePair.iter, _
                        NSearchValuePair.Lower, NSearchValuePair.Upper, ParmB.NBase) 'interpolate n1
                     ParmB.N = 0 'initialize sum
                     For Igrp = 1 To ParmB.NumGroups 'initialize compute pairwise power
@@ -560,7 +560,7 @@ Partial Module MultiGroupPower3
                         ParmB.Ni(1) = ParmB.Nc(1)
                         ParmB.N = ParmB.Nc(1)
 
-                        Call ComputeNextBid(TLnParmsL(Igrp).iter, _
+                        Call NextTrialValue(TLnParmsL(Igrp).iter, _
                             TLnParmsL(Igrp).Lower, TLnParmsL(Igrp).Upper, _
                                TLnParmsL(Igrp).TrialNt) 'interpolate n1
 

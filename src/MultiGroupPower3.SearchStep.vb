@@ -34,7 +34,7 @@ Partial Module MultiGroupPower3
         Step30 = 30
     End Enum
 
-    Private Sub ComputeNextBid(ByRef attempt As Integer, ByRef lowValue As Double, ByRef highValue As Double, ByRef nextValue As Double)
+    Private Sub NextTrialValue(ByRef attempt As Integer, ByRef lowValue As Double, ByRef highValue As Double, ByRef nextValue As Double)
         Dim gap As Double
 
         ' Counted before the Select, so a first call with attempt 0 yields 1000.

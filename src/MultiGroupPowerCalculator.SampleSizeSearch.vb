@@ -84,7 +84,7 @@ anotspc9:
                 ' treatment-group power to the bound update. It stops when the bounds meet or
                 ' Finish is set.
                 Do
-                    ComputeNextBid(LoopAll.iter, LoopAll.Lower, LoopAll.Upper, StdEffect.NBase)
+                    NextTrialValue(LoopAll.iter, LoopAll.Lower, LoopAll.Upper, StdEffect.NBase)
 
                     ComputeGroupPower(CntlProp, StdEffect)
 
@@ -106,7 +106,7 @@ anotspc9:
                 ' stays at NBase as the control, so the searched value is TrialNi, not NBase.
                 TrialNi = 0.0
                 Do
-                    ComputeNextBid(LoopCtl.iter, LoopCtl.Lower, LoopCtl.Upper, TrialNi)
+                    NextTrialValue(LoopCtl.iter, LoopCtl.Lower, LoopCtl.Upper, TrialNi)
                     For j = 1 To StdEffect.NumGroups
                         ' Group 1 restarts N on each pass, so N = NBase + (NumGroups - 1) *
                         ' TrialNi. For example, NBase 50 and three treatment groups at 30 give
@@ -140,7 +140,7 @@ anotspc9:
                 LoopEq.InitDefaults()
 
                 Do
-                    ComputeNextBid(LoopEq.iter, LoopEq.Lower, LoopEq.Upper, StdEffect.NBase)
+                    NextTrialValue(LoopEq.iter, LoopEq.Lower, LoopEq.Upper, StdEffect.NBase)
                     ' N is cleared on each pass so that it sums only this trial's sizes.
                     StdEffect.N = 0.0
                     For j = 1 To StdEffect.NumGroups
@@ -184,7 +184,7 @@ anotspc9:
                             StdEffect.Ni(1) = StdEffect.NBase
                             StdEffect.N = StdEffect.NBase
                         End If
-                        ComputeNextBid(LoopGrp(i).iter, LoopGrp(i).Lower, LoopGrp(i).Upper, LoopGrp(i).TrialNt)           'new trial N
+                        NextTrialValue(LoopGrp(i).iter, LoopGrp(i).Lower, LoopGrp(i).Upper, LoopGrp(i).TrialNt)           'new trial N
                         StdEffect.Nc(i) = StdEffect.NBase                   'control group
                         StdEffect.Ni(i) = LoopGrp(i).TrialNt           'treatment group
                         StdEffect.N = StdEffect.N + StdEffect.Ni(i)
@@ -222,7 +222,7 @@ anotspc9:
                 LoopProp.InitDefaults()
 
                 Do
-                    ComputeNextBid(LoopProp.iter, LoopProp.Lower, LoopProp.Upper, StdEffect.NBase)
+                    NextTrialValue(LoopProp.iter, LoopProp.Lower, LoopProp.Upper, StdEffect.NBase)
 
                     StdEffect.N = 0.0
                     For j = 1 To StdEffect.NumGroups
@@ -267,7 +267,7 @@ anotspc9:
                         StdEffect.Ni(1) = StdEffect.Nc(1)
                         StdEffect.N = StdEffect.Nc(1)
 
-                        ComputeNextBid(LoopGrp(i).iter, LoopGrp(i).Lower, LoopGrp(i).Upper, LoopGrp(i).TrialNt)           'new trial N
+                        NextTrialValue(LoopGrp(i).iter, LoopGrp(i).Lower, LoopGrp(i).Upper, LoopGrp(i).TrialNt)           'new trial N
                         StdEffect.Nc(i) = StdEffect.Nc(1)
                         StdEffect.Ni(i) = LoopGrp(i).TrialNt
                         StdEffect.N = StdEffect.N + StdEffect.Ni(i)
@@ -407,7 +407,7 @@ anotspc9:
                 LoopAll.InitDefaults()
 
                 Do
-                    ComputeNextBid(LoopAll.iter, LoopAll.Lower, LoopAll.Upper, StdEffect.NBase)
+                    NextTrialValue(LoopAll.iter, LoopAll.Lower, LoopAll.Upper, StdEffect.NBase)
 
                     ComputeGroupPower(CntlProp, StdEffect)
 
@@ -427,7 +427,7 @@ anotspc9:
 
                 TrialNi = 0.0
                 Do
-                    ComputeNextBid(LoopCtl.iter, LoopCtl.Lower, LoopCtl.Upper, TrialNi)
+                    NextTrialValue(LoopCtl.iter, LoopCtl.Lower, LoopCtl.Upper, TrialNi)
                     For j = 1 To StdEffect.NumGroups
                         If j = 1 Then
                             StdEffect.Nc(1) = StdEffect.NBase
@@ -458,7 +458,7 @@ anotspc9:
                 LoopEq.InitDefaults()
 
                 Do
-                    ComputeNextBid(LoopEq.iter, LoopEq.Lower, LoopEq.Upper, StdEffect.NBase)
+                    NextTrialValue(LoopEq.iter, LoopEq.Lower, LoopEq.Upper, StdEffect.NBase)
                     StdEffect.N = 0.0
                     For j = 1 To StdEffect.NumGroups
                         StdEffect.Nc(j) = StdEffect.Nc(1) 'set control subject numbers to group 1
@@ -496,7 +496,7 @@ anotspc9:
                             StdEffect.Ni(1) = StdEffect.NBase
                             StdEffect.N = StdEffect.NBase
                         End If
-                        ComputeNextBid(LoopGrp(i).iter, LoopGrp(i).Lower, LoopGrp(i).Upper, LoopGrp(i).TrialNt)           'new trial N
+                        NextTrialValue(LoopGrp(i).iter, LoopGrp(i).Lower, LoopGrp(i).Upper, LoopGrp(i).TrialNt)           'new trial N
                         StdEffect.Nc(i) = StdEffect.NBase                   'control group
                         StdEffect.Ni(i) = LoopGrp(i).TrialNt           'treatment group
                         StdEffect.N = StdEffect.N + StdEffect.Ni(i)
@@ -527,7 +527,7 @@ anotspc9:
                 LoopProp.InitDefaults()
 
                 Do
-                    ComputeNextBid(LoopProp.iter, LoopProp.Lower, LoopProp.Upper, StdEffect.NBase)
+                    NextTrialValue(LoopProp.iter, LoopProp.Lower, LoopProp.Upper, StdEffect.NBase)
 
                     StdEffect.N = 0.0
                     For j = 1 To StdEffect.NumGroups
@@ -564,7 +564,7 @@ anotspc9:
                         StdEffect.Ni(1) = StdEffect.Nc(1)
                         StdEffect.N = StdEffect.Nc(1)
 
-                        ComputeNextBid(LoopGrp(i).iter, LoopGrp(i).Lower, LoopGrp(i).Upper, LoopGrp(i).TrialNt)           'new trial N
+                        NextTrialValue(LoopGrp(i).iter, LoopGrp(i).Lower, LoopGrp(i).Upper, LoopGrp(i).TrialNt)           'new trial N
                         StdEffect.Nc(i) = StdEffect.Nc(1)
                         StdEffect.Ni(i) = LoopGrp(i).TrialNt
                         StdEffect.N = StdEffect.N + StdEffect.Ni(i)

@@ -1,6 +1,6 @@
 Partial Module MultiGroupPowerCalculator
 
-    Private Sub ComputeNextBid(ByRef iteration As Integer, ByRef lowValue As Double, ByRef highValue As Double, ByRef nextValue As Double)
+    Private Sub NextTrialValue(ByRef iteration As Integer, ByRef lowValue As Double, ByRef highValue As Double, ByRef nextValue As Double)
 
         ' The first call ignores the bounds and always proposes 1000.
         iteration = iteration + 1

@@ -70,7 +70,7 @@ Partial Module PowerCalculations2
                     ' weakest treatment group, and lets UpdateBoundsFromParms narrow the bounds.
                     ' It stops once the bounds meet or Finish is set.
                     Do
-                        ComputeNextBid(equalLoop.iter, equalLoop.Lower, equalLoop.Upper, work.NBase)
+                        NextTrialValue(equalLoop.iter, equalLoop.Lower, equalLoop.Upper, work.NBase)
                         ComputeGroupPower(props, work)
                         FindMinimumPower(work.PowerCalc, work.NumGroups, equalLoop.MinPower)
                         equalLoop.ParmDbl = work.NBase
@@ -87,7 +87,7 @@ Partial Module PowerCalculations2
                     Do
                         ' Here the searched value is the common treatment size No, while the
                         ' control keeps NBase.
-                        ComputeNextBid(controlLoop.iter, controlLoop.Lower, controlLoop.Upper, No)
+                        NextTrialValue(controlLoop.iter, controlLoop.Lower, controlLoop.Upper, No)
                         For p = 1 To work.NumGroups
                             ' p=1 runs first and resets N, so the treatment sizes add to a fresh
                             ' total on each pass. For example, NBase 50 with two treatment groups
@@ -115,7 +115,7 @@ Partial Module PowerCalculations2
                     work.InputPower = 1
                     ratioLoop.InitDefaults()
                     Do
-                        ComputeNextBid(ratioLoop.iter, ratioLoop.Lower, ratioLoop.Upper, work.NBase)
+                        NextTrialValue(ratioLoop.iter, ratioLoop.Lower, ratioLoop.Upper, work.NBase)
                         work.N = 0.0#
                         For p = 1 To work.NumGroups
                             work.Nc(p) = work.Nc(1)
@@ -153,7 +153,7 @@ Partial Module PowerCalculations2
                                 work.Ni(1) = work.NBase
                                 work.N = work.NBase
                             End If
-                            ComputeNextBid(pairLoops(p).iter, pairLoops(p).Lower, pairLoops(p).Upper, pairLoops(p).TrialNt)
+                            NextTrialValue(pairLoops(p).iter, pairLoops(p).Lower, pairLoops(p).Upper, pairLoops(p).TrialNt)
                             work.Nc(p) = work.NBase
                             work.Ni(p) = pairLoops(p).TrialNt
                             work.N = work.N + work.Ni(p)
@@ -181,7 +181,7 @@ Partial Module PowerCalculations2
                     Do
                         ' First phase: the same ratio-scaled search as mode 2. It leaves the
                         ' converged NBase in work.NBase for the second phase.
-                        ComputeNextBid(allocLoop.iter, allocLoop.Lower, allocLoop.Upper, work.NBase)
+                        NextTrialValue(allocLoop.iter, allocLoop.Lower, allocLoop.Upper, work.NBase)
                         work.N = 0.0#
                         For p = 1 To work.NumGroups
                             work.Nc(p) = work.Nc(1)
@@ -217,7 +217,7 @@ Partial Module PowerCalculations2
                             work.Nc(1) = work.NBase * work.ARatio(1)
                             work.Ni(1) = work.Nc(1)
                             work.N = work.Nc(1)
-                            ComputeNextBid(allocPairLoops(p).iter, allocPairLoops(p).Lower, allocPairLoops(p).Upper, allocPairLoops(p).TrialNt)
+                            NextTrialValue(allocPairLoops(p).iter, allocPairLoops(p).Lower, allocPairLoops(p).Upper, allocPairLoops(p).TrialNt)
                             ' Each treatment group is compared against the same control size found
                             ' above.
                             work.Nc(p) = work.Nc(1)
@@ -341,7 +341,7 @@ Partial Module PowerCalculations2
                     work.InputPower = 0
                     equalLoop.InitDefaults()
                     Do
-                        ComputeNextBid(equalLoop.iter, equalLoop.Lower, equalLoop.Upper, work.NBase)
+                        NextTrialValue(equalLoop.iter, equalLoop.Lower, equalLoop.Upper, work.NBase)
                         ComputeGroupPower(props, work)
                         FindMinimumPower(work.PowerCalc, work.NumGroups, equalLoop.MinPower)
                         equalLoop.ParmDbl = work.NBase
@@ -356,7 +356,7 @@ Partial Module PowerCalculations2
                     controlLoop.InitDefaults()
                     Dim No As Double = 0.0#
                     Do
-                        ComputeNextBid(controlLoop.iter, controlLoop.Lower, controlLoop.Upper, No)
+                        NextTrialValue(controlLoop.iter, controlLoop.Lower, controlLoop.Upper, No)
                         ' The p=1 branch resets N before the treatment sizes are added.
                         For p = 1 To work.NumGroups
                             If Not p = 1 Then
@@ -382,7 +382,7 @@ Partial Module PowerCalculations2
                     work.InputPower = 1
                     ratioLoop.InitDefaults()
                     Do
-                        ComputeNextBid(ratioLoop.iter, ratioLoop.Lower, ratioLoop.Upper, work.NBase)
+                        NextTrialValue(ratioLoop.iter, ratioLoop.Lower, ratioLoop.Upper, work.NBase)
                         work.N = 0.0#
                         For p = 1 To work.NumGroups
                             work.Nc(p) = work.Nc(1)
@@ -413,7 +413,7 @@ Partial Module PowerCalculations2
                                 work.Ni(1) = work.NBase
                                 work.N = work.NBase
                             End If
-                            ComputeNextBid(pairLoops(p).iter, pairLoops(p).Lower, pairLoops(p).Upper, pairLoops(p).TrialNt)
+                            NextTrialValue(pairLoops(p).iter, pairLoops(p).Lower, pairLoops(p).Upper, pairLoops(p).TrialNt)
                             work.Nc(p) = work.NBase
                             work.Ni(p) = pairLoops(p).TrialNt
                             work.N = work.N + work.Ni(p)
@@ -437,7 +437,7 @@ Partial Module PowerCalculations2
                     allocLoop.InitDefaults()
                     Dim SumAlloc As Double
                     Do
-                        ComputeNextBid(allocLoop.iter, allocLoop.Lower, allocLoop.Upper, work.NBase)
+                        NextTrialValue(allocLoop.iter, allocLoop.Lower, allocLoop.Upper, work.NBase)
                         work.N = 0.0#
                         For p = 1 To work.NumGroups
                             work.Nc(p) = work.Nc(1)
@@ -467,7 +467,7 @@ Partial Module PowerCalculations2
                             work.Nc(1) = work.NBase * work.ARatio(1)
                             work.Ni(1) = work.Nc(1)
                             work.N = work.Nc(1)
-                            ComputeNextBid(allocPairLoops(p).iter, allocPairLoops(p).Lower, allocPairLoops(p).Upper, allocPairLoops(p).TrialNt)
+                            NextTrialValue(allocPairLoops(p).iter, allocPairLoops(p).Lower, allocPairLoops(p).Upper, allocPairLoops(p).TrialNt)
                             work.Nc(p) = work.Nc(1)
                             work.Ni(p) = allocPairLoops(p).TrialNt
                             work.N = work.N + work.Ni(p)

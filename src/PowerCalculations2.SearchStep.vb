@@ -1,6 +1,6 @@
 Partial Module PowerCalculations2
 
-    Private Sub ComputeNextBid(ByRef round As Int32, ByRef lowBid As Double, ByRef highBid As Double, ByRef nextBid As Double)
+    Private Sub NextTrialValue(ByRef round As Int32, ByRef lowValue As Double, ByRef highValue As Double, ByRef nextValue As Double)
         Dim gap As Double
 
         ' round is ByRef and advanced first, so the caller's counter moves on every call; round 1
@@ -8,27 +8,27 @@ Partial Module PowerCalculations2
         round = round + 1
         Select Case round
             Case 1
-                nextBid = 1000
+                nextValue = 1000
 
             Case Else
-                gap = highBid - lowBid
-                ' At a gap of 1 or less, lowBid takes highBid and the midpoint branch returns
-                ' Fix(highBid).
+                gap = highValue - lowValue
+                ' At a gap of 1 or less, lowValue takes highValue and the midpoint branch returns
+                ' Fix(highValue).
                 If gap <= 1 Then
-                    lowBid = highBid
+                    lowValue = highValue
                     gap = 0
                 End If
                 ' Step shrinks with the gap: low 0, high 20000 gives 10; high 5000 gives 50.
                 If gap > 9000 Then
-                    nextBid = Fix(lowBid + gap * 0.0005)
+                    nextValue = Fix(lowValue + gap * 0.0005)
                 Else
                     If gap > 1010 Then
-                        nextBid = Fix(lowBid + gap * 0.01)
+                        nextValue = Fix(lowValue + gap * 0.01)
                     Else
                         If gap > 110 Then
-                            nextBid = Fix(lowBid + gap * 0.1)
+                            nextValue = Fix(lowValue + gap * 0.1)
                         Else
-                            nextBid = Fix((lowBid + highBid) / 2.0)
+                            nextValue = Fix((lowValue + highValue) / 2.0)
                         End If
                     End If
                 End If

@@ -66,7 +66,7 @@ Partial Module PowerCalculations3
                 CPwork.InputPower = 0
                 Lp3.InitDefaults()
                 Do
-                    ComputeNextLevel(Lp3.Iter, Lp3.Lower, Lp3.Upper, CPwork.NBase)
+                    NextTrialValue(Lp3.Iter, Lp3.Lower, Lp3.Upper, CPwork.NBase)
                     'Calculate power
                     ComputeGroupPowers(Cntl, CPwork)
                     ' FindMinPower ignores group 1, so the stopping test uses only the powers of
@@ -86,7 +86,7 @@ Partial Module PowerCalculations3
                     ' TotalN is the searched treatment size. Group 1 uses NBase for both arms, and
                     ' every other group has control NBase and treatment TotalN. With NBase 50,
                     ' three groups and TotalN 40, N = 50 + 40 + 40 = 130.
-                    ComputeNextLevel(Lp.Iter, Lp.Lower, Lp.Upper, TotalN)
+                    NextTrialValue(Lp.Iter, Lp.Lower, Lp.Upper, TotalN)
                     For I = 1 To CPwork.NumGroups
                         If I = 1 Then
                             CPwork.Nc(1) = CPwork.NBase
@@ -111,7 +111,7 @@ Partial Module PowerCalculations3
                 'Calculate minimum sample size for N for fixed ratio design
                 Lp2.InitDefaults()
                 Do
-                    ComputeNextLevel(Lp2.Iter, Lp2.Lower, Lp2.Upper, CPwork.NBase)
+                    NextTrialValue(Lp2.Iter, Lp2.Lower, Lp2.Upper, CPwork.NBase)
                     ' N is rebuilt from zero on each trial because the loop below adds every
                     ' group's size into it.
                     CPwork.N = 0.0#
@@ -149,7 +149,7 @@ Partial Module PowerCalculations3
                             CPwork.Ni(1) = CPwork.NBase
                             CPwork.N = CPwork.NBase
                         End If
-                        ComputeNextLevel(Lp4(I).Iter, Lp4(I).Lower, Lp4(I).Upper, Lp4(I).TrialNt)
+                        NextTrialValue(Lp4(I).Iter, Lp4(I).Lower, Lp4(I).Upper, Lp4(I).TrialNt)
                         CPwork.Nc(I) = CPwork.NBase 'Set sample size for control group
                         CPwork.Ni(I) = Lp4(I).TrialNt
                         CPwork.N = CPwork.N + CPwork.Ni(I) 'Total sample size
@@ -172,7 +172,7 @@ Partial Module PowerCalculations3
                 ' This first stage repeats the fixed-ratio search of case 2. It sets NBase from
                 ' the lowest power over groups 2 onward before the per-group stage below.
                 Do
-                    ComputeNextLevel(Lp2.Iter, Lp2.Lower, Lp2.Upper, CPwork.NBase)
+                    NextTrialValue(Lp2.Iter, Lp2.Lower, Lp2.Upper, CPwork.NBase)
                     CPwork.N = 0.0#
                     For I = 1 To CPwork.NumGroups
                         CPwork.Nc(I) = CPwork.Nc(1)
@@ -208,7 +208,7 @@ Partial Module PowerCalculations3
                         CPwork.Nc(1) = CPwork.NBase * CPwork.ARatio(1)
                         CPwork.Ni(1) = CPwork.Nc(1)
                         CPwork.N = CPwork.Nc(1)
-                        ComputeNextLevel(Lp4(I).Iter, Lp4(I).Lower, Lp4(I).Upper, Lp4(I).TrialNt)
+                        NextTrialValue(Lp4(I).Iter, Lp4(I).Lower, Lp4(I).Upper, Lp4(I).TrialNt)
                         CPwork.Nc(I) = CPwork.Nc(1) 'Set sample size for control group
                         CPwork.Ni(I) = Lp4(I).TrialNt
                         CPwork.N = CPwork.N + CPwork.Ni(I) 'Total sample size
@@ -330,7 +330,7 @@ Partial Module PowerCalculations3
                 CPwork.InputPower = 0
                 Lp3.InitDefaults()
                 Do
-                    ComputeNextLevel(Lp3.Iter, Lp3.Lower, Lp3.Upper, CPwork.NBase)
+                    NextTrialValue(Lp3.Iter, Lp3.Lower, Lp3.Upper, CPwork.NBase)
                     'Calculate power
                     ComputeGroupPowers(Cntl, CPwork)
                     ' Group 1 is left out of the minimum, so only groups 2 onward decide when the
@@ -347,7 +347,7 @@ Partial Module PowerCalculations3
                 Lp.InitDefaults()
                 TotalN = 0.0# 'Just to get rid of compiler warning
                 Do
-                    ComputeNextLevel(Lp.Iter, Lp.Lower, Lp.Upper, TotalN)
+                    NextTrialValue(Lp.Iter, Lp.Lower, Lp.Upper, TotalN)
                     For I = 1 To CPwork.NumGroups
                         If I = 1 Then
                             CPwork.Nc(1) = CPwork.NBase
@@ -372,7 +372,7 @@ Partial Module PowerCalculations3
                 'Calculate minimum sample size for N for fixed ratio design
                 Lp2.InitDefaults()
                 Do
-                    ComputeNextLevel(Lp2.Iter, Lp2.Lower, Lp2.Upper, CPwork.NBase)
+                    NextTrialValue(Lp2.Iter, Lp2.Lower, Lp2.Upper, CPwork.NBase)
                     CPwork.N = 0.0#
                     For I = 1 To CPwork.NumGroups
                         CPwork.Nc(I) = CPwork.Nc(1)
@@ -405,7 +405,7 @@ Partial Module PowerCalculations3
                             CPwork.Ni(1) = CPwork.NBase
                             CPwork.N = CPwork.NBase
                         End If
-                        ComputeNextLevel(Lp4(I).Iter, Lp4(I).Lower, Lp4(I).Upper, Lp4(I).TrialNt)
+                        NextTrialValue(Lp4(I).Iter, Lp4(I).Lower, Lp4(I).Upper, Lp4(I).TrialNt)
                         CPwork.Nc(I) = CPwork.NBase 'Set sample size for control group
                         CPwork.Ni(I) = Lp4(I).TrialNt
                         CPwork.N = CPwork.N + CPwork.Ni(I) 'Total sample size
@@ -428,7 +428,7 @@ Partial Module PowerCalculations3
                 'Calculate minimum sample size for N for fixed ratio design
                 Lp2.InitDefaults()
                 Do
-                    ComputeNextLevel(Lp2.Iter, Lp2.Lower, Lp2.Upper, CPwork.NBase)
+                    NextTrialValue(Lp2.Iter, Lp2.Lower, Lp2.Upper, CPwork.NBase)
                     CPwork.N = 0.0#
                     For I = 1 To CPwork.NumGroups
                         CPwork.Nc(I) = CPwork.Nc(1)
@@ -464,7 +464,7 @@ Partial Module PowerCalculations3
                         CPwork.Nc(1) = CPwork.NBase * CPwork.ARatio(1)
                         CPwork.Ni(1) = CPwork.Nc(1)
                         CPwork.N = CPwork.Nc(1)
-                        ComputeNextLevel(Lp4(I).Iter, Lp4(I).Lower, Lp4(I).Upper, Lp4(I).TrialNt)
+                        NextTrialValue(Lp4(I).Iter, Lp4(I).Lower, Lp4(I).Upper, Lp4(I).TrialNt)
                         CPwork.Nc(I) = CPwork.Nc(1) 'Set sample size for control group
                         CPwork.Ni(I) = Lp4(I).TrialNt
                         CPwork.N = CPwork.N + CPwork.Ni(I) 'Total sample size

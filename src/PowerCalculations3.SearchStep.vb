@@ -9,7 +9,7 @@ Partial Module PowerCalculations3
     ''' <summary>
     ''' Each call advances counter; the first call always returns 1000 whatever the bounds.
     ''' </summary>
-    Private Sub ComputeNextLevel(ByRef counter As Integer, ByRef low As Double, ByRef high As Double, ByRef nextValue As Double)
+    Private Sub NextTrialValue(ByRef counter As Integer, ByRef low As Double, ByRef high As Double, ByRef nextValue As Double)
         ' counter: iteration counter 
         ' low: low
         ' high: high

@@ -88,7 +88,7 @@ Partial Module PowerCalculations4
 
                 ' Runs at least once and stops when the bounds meet or Finish is set.
                 Do
-                    Call AdvanceLevel(MAParms.iter, MAParms.Lower, MAParms.Upper, PartProp.NBase)
+                    Call NextTrialValue(MAParms.iter, MAParms.Lower, MAParms.Upper, PartProp.NBase)
                     Call ComputePowerForPair(PropVar, PartProp)
                     Call FindMinPower(PartProp.PowerCalc, PartProp.NumGroups, MAParms.MinPower)
                     MAParms.ParmDbl = PartProp.NBase
@@ -108,7 +108,7 @@ Partial Module PowerCalculations4
                 'a2 is set to zero; used only for 3 or more group comparisons
 
                 Do
-                    Call AdvanceLevel(MAParms.iter, MAParms.Lower, MAParms.Upper, TV)
+                    Call NextTrialValue(MAParms.iter, MAParms.Lower, MAParms.Upper, TV)
                     ' N = NBase + (NumGroups - 1) * TV. NBase 40, TV 25 and three groups give 90.
                     For j = 1 To PartProp.NumGroups
                         If (j = 1) Then ' control gets as many as experimental groups
@@ -140,7 +140,7 @@ Partial Module PowerCalculations4
                 MaParms2.InitDefaults()
 
                 Do
-                    Call AdvanceLevel(MaParms2.iter, MaParms2.Lower, MaParms2.Upper, PartProp.NBase)
+                    Call NextTrialValue(MaParms2.iter, MaParms2.Lower, MaParms2.Upper, PartProp.NBase)
                     PartProp.N = 0.0#
                     ' Control sizes copy Nc(1), and treatment sizes scale NBase by ARatio. NBase
                     ' 50 with ratios 1 and 0.5 gives 50 and 25.
@@ -179,7 +179,7 @@ Partial Module PowerCalculations4
                             PartProp.Ni(1) = PartProp.NBase
                             PartProp.N = PartProp.NBase
                         End If
-                        Call AdvanceLevel(MAParmArray(m).iter, MAParmArray(m).Lower, MAParmArray(m).Upper, MAParmArray(m).TrialNt)   'Finds best treatment-to-control ratio
+                        Call NextTrialValue(MAParmArray(m).iter, MAParmArray(m).Lower, MAParmArray(m).Upper, MAParmArray(m).TrialNt)   'Finds best treatment-to-control ratio
                         PartProp.Nc(m) = PartProp.NBase
 
                         PartProp.Ni(m) = MAParmArray(m).TrialNt
@@ -210,7 +210,7 @@ Partial Module PowerCalculations4
 
                 ' This phase settles NBase, which sets the control size for the per-group phase.
                 Do
-                    Call AdvanceLevel(MaParms2.iter, MaParms2.Lower, MaParms2.Upper, PartProp.NBase)
+                    Call NextTrialValue(MaParms2.iter, MaParms2.Lower, MaParms2.Upper, PartProp.NBase)
                     PartProp.N = 0.0#
                     For m = 1 To PartProp.NumGroups
                         PartProp.Nc(m) = PartProp.Nc(1)
@@ -250,7 +250,7 @@ Partial Module PowerCalculations4
                         PartProp.Nc(1) = PartProp.NBase * PartProp.ARatio(1)
                         PartProp.Ni(1) = PartProp.Nc(1)
                         PartProp.N = PartProp.Nc(1)
-                        Call AdvanceLevel(MAParmArray(m).iter, MAParmArray(m).Lower, MAParmArray(m).Upper, MAParmArray(m).TrialNt)
+                        Call NextTrialValue(MAParmArray(m).iter, MAParmArray(m).Lower, MAParmArray(m).Upper, MAParmArray(m).TrialNt)
                         PartProp.Nc(m) = PartProp.Nc(1)
                         PartProp.Ni(m) = MAParmArray(m).TrialNt
                         PartProp.N = PartProp.N + PartProp.Ni(m)
@@ -406,7 +406,7 @@ Partial Module PowerCalculations4
                 ' UpdateBoundsFromParms sets Finish. ParmDbl must hold the value just tried,
                 ' paired with the MinPower from that same trial.
                 Do
-                    Call AdvanceLevel(MAParms.iter, MAParms.Lower, MAParms.Upper, PartProp.NBase)
+                    Call NextTrialValue(MAParms.iter, MAParms.Lower, MAParms.Upper, PartProp.NBase)
                     Call ComputePowerForPair(PropVar, PartProp) 'Calculate Power 
                     Call FindMinPower(PartProp.PowerCalc, PartProp.NumGroups, MAParms.MinPower)
                     MAParms.ParmDbl = PartProp.NBase
@@ -427,7 +427,7 @@ Partial Module PowerCalculations4
                 TV = 0.0#
 
                 Do
-                    Call AdvanceLevel(MAParms.iter, MAParms.Lower, MAParms.Upper, TV)
+                    Call NextTrialValue(MAParms.iter, MAParms.Lower, MAParms.Upper, TV)
                     ' Group 1 is the control with Nc = Ni = NBase. Every other group gets control
                     ' size NBase and treatment size TV, so N = NBase + (NumGroups - 1) * TV. With
                     ' NBase 40, TV 25 and three groups, N is 90.
@@ -465,7 +465,7 @@ Partial Module PowerCalculations4
 
                 Do
 
-                    Call AdvanceLevel(MAParms.iter, MAParms.Lower, MAParms.Upper, PartProp.NBase)
+                    Call NextTrialValue(MAParms.iter, MAParms.Lower, MAParms.Upper, PartProp.NBase)
                     'loops with a single shared number as iteration changes
                     PartProp.N = 0.0#
                     ' N is cleared before this loop, so it holds only the current trial. Every
@@ -523,7 +523,7 @@ Partial Module PowerCalculations4
                             PartProp.N = PartProp.NBase ' total N
                         End If
 
-                        Call AdvanceLevel(MAParmArray(m).iter, MAParmArray(m).Lower, MAParmArray(m).Upper, MAParmArray(m).TrialNt)
+                        Call NextTrialValue(MAParmArray(m).iter, MAParmArray(m).Lower, MAParmArray(m).Upper, MAParmArray(m).TrialNt)
                         PartProp.Nc(m) = PartProp.NBase
                         PartProp.Ni(m) = MAParmArray(m).TrialNt
                         PartProp.N = PartProp.N + PartProp.Ni(m)
@@ -566,7 +566,7 @@ Partial Module PowerCalculations4
                     'varies meaningful Ni(2:num groups) among themselves
                     'assigns Nc and Ni()
                     'Nc()=PartProp.NBase and Ni() is varied to keep control to experimental group relationship constant
-                    Call AdvanceLevel(MAParms2.iter, MAParms2.Lower, MAParms2.Upper, PartProp.NBase)
+                    Call NextTrialValue(MAParms2.iter, MAParms2.Lower, MAParms2.Upper, PartProp.NBase)
                     PartProp.N = 0.0#
                     For m = 1 To PartProp.NumGroups
                         PartProp.Nc(m) = PartProp.Nc(1)
@@ -612,7 +612,7 @@ Partial Module PowerCalculations4
                         PartProp.Ni(1) = PartProp.Nc(1)
                         PartProp.N = PartProp.Nc(1)
                         'assures every Min power of every group to maximum 
-                        Call AdvanceLevel(MAParmArray(m).iter, MAParmArray(m).Lower, MAParmArray(m).Upper, MAParmArray(m).TrialNt)
+                        Call NextTrialValue(MAParmArray(m).iter, MAParmArray(m).Lower, MAParmArray(m).Upper, MAParmArray(m).TrialNt)
                         PartProp.Nc(m) = PartProp.Nc(1)
                         PartProp.Ni(m) = MAParmArray(m).TrialNt
                         PartProp.N = PartProp.N + PartProp.Ni(m)

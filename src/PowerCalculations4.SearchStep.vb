@@ -1,7 +1,7 @@
 Option Strict Off
 Partial Module PowerCalculations4
 
-	Private Sub AdvanceLevel(ByRef iteration As Integer, ByRef lower As Double, ByRef upper As Double, ByRef trialValue As Double)
+	Private Sub NextTrialValue(ByRef iteration As Integer, ByRef lower As Double, ByRef upper As Double, ByRef trialValue As Double)
 		iteration = iteration + 1
 		Dim gap As Double
 		Select Case iteration

@@ -64,7 +64,7 @@ nextg4:
 
                 ' The loop ends only when the bounds meet or Finish is set.
                 Do
-                    ComputeNextDelay(IterLocal.iter, IterLocal.Lower, IterLocal.Upper, DetailType.NBase)
+                    NextTrialValue(IterLocal.iter, IterLocal.Lower, IterLocal.Upper, DetailType.NBase)
                     ComputePairwisePower(gobjMc, DetailType)
                     FindMinPower(DetailType.PowerCalc, DetailType.NumGroups, IterLocal.MinPower)
                     IterLocal.ParmDbl = DetailType.NBase
@@ -83,7 +83,7 @@ nextg4:
                 Dim NIni1 As Double = 0
 
                 Do
-                    ComputeNextDelay(Iter1.iter, Iter1.Lower, Iter1.Upper, NIni1)
+                    NextTrialValue(Iter1.iter, Iter1.Lower, Iter1.Upper, NIni1)
 
                     ' NBase is fixed and only NIni1 is searched. For example, 3 groups, NBase = 20
                     ' and NIni1 = 15 give N = 50.
@@ -118,7 +118,7 @@ nextg4:
                 IterLocal.InitDefaults()
 
                 Do
-                    ComputeNextDelay(IterLocal.iter, IterLocal.Lower, IterLocal.Upper, DetailType.NBase)
+                    NextTrialValue(IterLocal.iter, IterLocal.Lower, IterLocal.Upper, DetailType.NBase)
                     DetailType.N = 0#
 
                     For GCnt = 1 To DetailType.NumGroups
@@ -159,7 +159,7 @@ nextg4:
                             DetailType.N = DetailType.NBase
                         End If
 
-                        ComputeNextDelay(Iter(GST).iter, Iter(GST).Lower, Iter(GST).Upper, Iter(GST).TrialNt)
+                        NextTrialValue(Iter(GST).iter, Iter(GST).Lower, Iter(GST).Upper, Iter(GST).TrialNt)
                         DetailType.Nc(GST) = DetailType.NBase
                         DetailType.Ni(GST) = Iter(GST).TrialNt
                         DetailType.N = DetailType.N + DetailType.Ni(GST)
@@ -188,7 +188,7 @@ nextg4:
                 IterLocal.InitDefaults()
 
                 Do
-                    ComputeNextDelay(IterLocal.iter, IterLocal.Lower, IterLocal.Upper, DetailType.NBase)
+                    NextTrialValue(IterLocal.iter, IterLocal.Lower, IterLocal.Upper, DetailType.NBase)
                     DetailType.N = 0#
 
                     For GCnt = 1 To DetailType.NumGroups
@@ -226,7 +226,7 @@ nextg4:
                         DetailType.Nc(1) = DetailType.NBase * DetailType.ARatio(1)
                         DetailType.Ni(1) = DetailType.Nc(1)
                         DetailType.N = DetailType.Nc(1)
-                        ComputeNextDelay(Iter(GST).iter, Iter(GST).Lower, Iter(GST).Upper, Iter(GST).TrialNt)
+                        NextTrialValue(Iter(GST).iter, Iter(GST).Lower, Iter(GST).Upper, Iter(GST).TrialNt)
                         DetailType.Nc(GST) = DetailType.Nc(1)
                         DetailType.Ni(GST) = Iter(GST).TrialNt
                         DetailType.N = DetailType.N + DetailType.Ni(GST)
@@ -354,7 +354,7 @@ nextg4:
 
                 ' The loop ends only when the bounds meet or UpdateBoundsFromParms sets Finish.
                 Do
-                    ComputeNextDelay(IterLocal.iter, IterLocal.Lower, IterLocal.Upper, WorkType.NBase)
+                    NextTrialValue(IterLocal.iter, IterLocal.Lower, IterLocal.Upper, WorkType.NBase)
                     ComputePairwisePower(McProps, WorkType)
                     FindMinPower(WorkType.PowerCalc, WorkType.NumGroups, IterLocal.MinPower)
                     IterLocal.ParmDbl = WorkType.NBase
@@ -373,7 +373,7 @@ nextg4:
                 Dim NIni1 As Double = 0
 
                 Do
-                    ComputeNextDelay(Iter1.iter, Iter1.Lower, Iter1.Upper, NIni1)
+                    NextTrialValue(Iter1.iter, Iter1.Lower, Iter1.Upper, NIni1)
 
                     ' NBase stays fixed for the controls and group 1. Only NIni1 moves. For
                     ' example, 3 groups with NBase = 20 and NIni1 = 15 give N = 20 + 15 + 15 = 50.
@@ -408,7 +408,7 @@ nextg4:
                 IterLocal.InitDefaults()
 
                 Do
-                    ComputeNextDelay(IterLocal.iter, IterLocal.Lower, IterLocal.Upper, WorkType.NBase)
+                    NextTrialValue(IterLocal.iter, IterLocal.Lower, IterLocal.Upper, WorkType.NBase)
                     ' N is cleared on each step, so the total sums only this step's sizes.
                     WorkType.N = 0#
 
@@ -452,7 +452,7 @@ nextg4:
                             WorkType.N = WorkType.NBase
                         End If
 
-                        ComputeNextDelay(Iter(GST).iter, Iter(GST).Lower, Iter(GST).Upper, Iter(GST).TrialNt)
+                        NextTrialValue(Iter(GST).iter, Iter(GST).Lower, Iter(GST).Upper, Iter(GST).TrialNt)
                         WorkType.Nc(GST) = WorkType.NBase
                         WorkType.Ni(GST) = Iter(GST).TrialNt
                         WorkType.N = WorkType.N + WorkType.Ni(GST)
@@ -483,7 +483,7 @@ nextg4:
                 IterLocal.InitDefaults()
 
                 Do
-                    ComputeNextDelay(IterLocal.iter, IterLocal.Lower, IterLocal.Upper, WorkType.NBase)
+                    NextTrialValue(IterLocal.iter, IterLocal.Lower, IterLocal.Upper, WorkType.NBase)
                     WorkType.N = 0#
 
                     For GCnt = 1 To WorkType.NumGroups
@@ -524,7 +524,7 @@ nextg4:
                         WorkType.Nc(1) = WorkType.NBase * WorkType.ARatio(1)
                         WorkType.Ni(1) = WorkType.Nc(1)
                         WorkType.N = WorkType.Nc(1)
-                        ComputeNextDelay(Iter(GST).iter, Iter(GST).Lower, Iter(GST).Upper, Iter(GST).TrialNt)
+                        NextTrialValue(Iter(GST).iter, Iter(GST).Lower, Iter(GST).Upper, Iter(GST).TrialNt)
                         WorkType.Nc(GST) = WorkType.Nc(1)
                         WorkType.Ni(GST) = Iter(GST).TrialNt
                         WorkType.N = WorkType.N + WorkType.Ni(GST)

@@ -59,7 +59,7 @@ Partial Module PowerCalculator8
                     Dim tempAL As New WinRatioTypes.MALoopParmsType
                     tempAL.InitDefaults()
                     Do
-                        ComputeNextBid(tempAL.iter, tempAL.Lower, tempAL.Upper, .NBase)
+                        NextTrialValue(tempAL.iter, tempAL.Lower, tempAL.Upper, .NBase)
                         ComputeTrialPower(props, temp)
                         ' Power is judged on the weakest treatment group, so the weakest
                         ' comparison with the control drives the search.
@@ -79,7 +79,7 @@ Partial Module PowerCalculator8
                         ' Here the bid goes to SampleSize, not NBase. The control size stays at
                         ' NBase and one common size is searched for all treatment groups. With
                         ' NBase 100, three groups and a bid of 80, N is 100 + 80 + 80 = 260.
-                        ComputeNextBid(tempN.iter, tempN.Lower, tempN.Upper, SampleSize)
+                        NextTrialValue(tempN.iter, tempN.Lower, tempN.Upper, SampleSize)
                         For kk = 1 To .NumGroups
                             If kk = 1 Then
                                 .Nc(1) = .NBase
@@ -104,7 +104,7 @@ Partial Module PowerCalculator8
                     Dim tempNP As New WinRatioTypes.MALoopParmsType
                     tempNP.InitDefaults()
                     Do
-                        ComputeNextBid(tempNP.iter, tempNP.Lower, tempNP.Upper, .NBase)
+                        NextTrialValue(tempNP.iter, tempNP.Lower, tempNP.Upper, .NBase)
                         .N = 0.0
                         For kk = 1 To .NumGroups
                             .Nc(kk) = .Nc(1)
@@ -139,7 +139,7 @@ Partial Module PowerCalculator8
                                 .Ni(1) = .NBase
                                 .N = .NBase
                             End If
-                            ComputeNextBid(tempNi(kk).iter, tempNi(kk).Lower, tempNi(kk).Upper, tempNi(kk).TrialNt)
+                            NextTrialValue(tempNi(kk).iter, tempNi(kk).Lower, tempNi(kk).Upper, tempNi(kk).TrialNt)
                             .Nc(kk) = .NBase
                             .Ni(kk) = tempNi(kk).TrialNt
                             .N = .N + .Ni(kk)
@@ -165,7 +165,7 @@ Partial Module PowerCalculator8
                     Dim tempNR As New WinRatioTypes.MALoopParmsType
                     tempNR.InitDefaults()
                     Do
-                        ComputeNextBid(tempNR.iter, tempNR.Lower, tempNR.Upper, .NBase)
+                        NextTrialValue(tempNR.iter, tempNR.Lower, tempNR.Upper, .NBase)
                         .N = 0.0
                         For kk = 1 To .NumGroups
                             .Nc(kk) = .Nc(1)
@@ -196,7 +196,7 @@ Partial Module PowerCalculator8
                             .Nc(1) = .NBase * .ARatio(1)
                             .Ni(1) = .Nc(1)
                             .N = .Nc(1)
-                            ComputeNextBid(tempNi(kk).iter, tempNi(kk).Lower, tempNi(kk).Upper, tempNi(kk).TrialNt)
+                            NextTrialValue(tempNi(kk).iter, tempNi(kk).Lower, tempNi(kk).Upper, tempNi(kk).TrialNt)
                             .Nc(kk) = .Nc(1)
                             .Ni(kk) = tempNi(kk).TrialNt
                             .N = .N + .Ni(kk)
@@ -301,7 +301,7 @@ Partial Module PowerCalculator8
                     Dim tempAL As New WinRatioTypes.MALoopParmsType
                     tempAL.InitDefaults()
                     Do
-                        ComputeNextBid(tempAL.iter, tempAL.Lower, tempAL.Upper, .NBase)
+                        NextTrialValue(tempAL.iter, tempAL.Lower, tempAL.Upper, .NBase)
                         ComputeTrialPower(props, temp)
                         FindMinimumPower(.PowerCalc, .NumGroups, tempAL.MinPower)
                         tempAL.ParmDbl = .NBase
@@ -316,7 +316,7 @@ Partial Module PowerCalculator8
                     tempN.InitDefaults()
                     Dim SampleSize As Double = 0
                     Do
-                        ComputeNextBid(tempN.iter, tempN.Lower, tempN.Upper, SampleSize)
+                        NextTrialValue(tempN.iter, tempN.Lower, tempN.Upper, SampleSize)
                         For kk = 1 To .NumGroups
                             If kk = 1 Then
                                 .Nc(1) = .NBase
@@ -341,7 +341,7 @@ Partial Module PowerCalculator8
                     Dim tempNP As New WinRatioTypes.MALoopParmsType
                     tempNP.InitDefaults()
                     Do
-                        ComputeNextBid(tempNP.iter, tempNP.Lower, tempNP.Upper, .NBase)
+                        NextTrialValue(tempNP.iter, tempNP.Lower, tempNP.Upper, .NBase)
                         .N = 0.0
                         For kk = 1 To .NumGroups
                             .Nc(kk) = .Nc(1)
@@ -370,7 +370,7 @@ Partial Module PowerCalculator8
                                 .Ni(1) = .NBase
                                 .N = .NBase
                             End If
-                            ComputeNextBid(tempNi(kk).iter, tempNi(kk).Lower, tempNi(kk).Upper, tempNi(kk).TrialNt)
+                            NextTrialValue(tempNi(kk).iter, tempNi(kk).Lower, tempNi(kk).Upper, tempNi(kk).TrialNt)
                             .Nc(kk) = .NBase
                             .Ni(kk) = tempNi(kk).TrialNt
                             .N = .N + .Ni(kk)
@@ -394,7 +394,7 @@ Partial Module PowerCalculator8
                     Dim tempNR As New WinRatioTypes.MALoopParmsType
                     tempNR.InitDefaults()
                     Do
-                        ComputeNextBid(tempNR.iter, tempNR.Lower, tempNR.Upper, .NBase)
+                        NextTrialValue(tempNR.iter, tempNR.Lower, tempNR.Upper, .NBase)
                         .N = 0.0
                         For kk = 1 To .NumGroups
                             .Nc(kk) = .Nc(1)
@@ -421,7 +421,7 @@ Partial Module PowerCalculator8
                             .Nc(1) = .NBase * .ARatio(1)
                             .Ni(1) = .Nc(1)
                             .N = .Nc(1)
-                            ComputeNextBid(tempNi(kk).iter, tempNi(kk).Lower, tempNi(kk).Upper, tempNi(kk).TrialNt)
+                            NextTrialValue(tempNi(kk).iter, tempNi(kk).Lower, tempNi(kk).Upper, tempNi(kk).TrialNt)
                             .Nc(kk) = .Nc(1)
                             .Ni(kk) = tempNi(kk).TrialNt
                             .N = .N + .Ni(kk)

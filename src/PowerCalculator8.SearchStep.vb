@@ -1,6 +1,6 @@
 Partial Module PowerCalculator8
 
-    Private Sub ComputeNextBid(ByRef k As Integer, ByRef Minimum As Double, ByRef Maximum As Double, ByRef Major As Double)
+    Private Sub NextTrialValue(ByRef k As Integer, ByRef Minimum As Double, ByRef Maximum As Double, ByRef Major As Double)
         ' Incremented before the test, so a caller starting k at 0 gets 1000 first.
         k = k + 1
         Select Case k

@@ -100,7 +100,7 @@ Partial Module PowerFunctions
                     ' Each pass sets a trial NBase and then tightens the bounds from the weakest
                     ' group's power. The loop ends when the bounds meet or Finish is set.
                     Do
-                        ComputeNextPrice(.iter, .Lower, .Upper, PPD.NBase)
+                        NextTrialValue(.iter, .Lower, .Upper, PPD.NBase)
 
                         ComputeGroupPowers(PropP, PPD)
 
@@ -130,7 +130,7 @@ Partial Module PowerFunctions
 
                     ' TrialNt is the value under search; group 1 stays at NBase.
                     Do
-                        ComputeNextPrice(.iter, .Lower, .Upper, TrialNt)
+                        NextTrialValue(.iter, .Lower, .Upper, TrialNt)
 
                         For G = 1 To PPD.NumGroups
 
@@ -173,7 +173,7 @@ Partial Module PowerFunctions
                     .InitDefaults()
 
                     Do
-                        ComputeNextPrice(.iter, .Lower, .Upper, PPD.NBase)
+                        NextTrialValue(.iter, .Lower, .Upper, PPD.NBase)
 
                         PPD.N = 0
 
@@ -231,7 +231,7 @@ Partial Module PowerFunctions
                             PPD.N = PPD.NBase
                         End If
 
-                        ComputeNextPrice(VarRi(G).iter, VarRi(G).Lower, VarRi(G).Upper, VarRi(G).TrialNt)
+                        NextTrialValue(VarRi(G).iter, VarRi(G).Lower, VarRi(G).Upper, VarRi(G).TrialNt)
                         PPD.Nc(G) = PPD.NBase
                         PPD.Ni(G) = VarRi(G).TrialNt
                         PPD.N = PPD.N + PPD.Ni(G)
@@ -271,7 +271,7 @@ Partial Module PowerFunctions
                     .InitDefaults()
 
                     Do
-                        ComputeNextPrice(.iter, .Lower, .Upper, PPD.NBase)
+                        NextTrialValue(.iter, .Lower, .Upper, PPD.NBase)
 
                         PPD.N = 0
 
@@ -326,7 +326,7 @@ Partial Module PowerFunctions
                         PPD.Ni(1) = PPD.Nc(1)
                         PPD.N = PPD.Nc(1)
 
-                        ComputeNextPrice(RatioRi(G).iter, RatioRi(G).Lower, RatioRi(G).Upper, RatioRi(G).TrialNt)
+                        NextTrialValue(RatioRi(G).iter, RatioRi(G).Lower, RatioRi(G).Upper, RatioRi(G).TrialNt)
                         PPD.Nc(G) = PPD.Nc(1)
                         PPD.Ni(G) = RatioRi(G).TrialNt
                         PPD.N = PPD.N + PPD.Ni(G)
@@ -491,7 +491,7 @@ Partial Module PowerFunctions
                     .InitDefaults()
 
                     Do
-                        ComputeNextPrice(.iter, .Lower, .Upper, PPD.NBase)
+                        NextTrialValue(.iter, .Lower, .Upper, PPD.NBase)
 
                         ComputeGroupPowers(PropP, PPD)
 
@@ -519,7 +519,7 @@ Partial Module PowerFunctions
                     Dim TrialNt As Double = 0
 
                     Do
-                        ComputeNextPrice(.iter, .Lower, .Upper, TrialNt)
+                        NextTrialValue(.iter, .Lower, .Upper, TrialNt)
 
                         For G = 1 To PPD.NumGroups
 
@@ -559,7 +559,7 @@ Partial Module PowerFunctions
                     .InitDefaults()
 
                     Do
-                        ComputeNextPrice(.iter, .Lower, .Upper, PPD.NBase)
+                        NextTrialValue(.iter, .Lower, .Upper, PPD.NBase)
 
                         PPD.N = 0
 
@@ -607,7 +607,7 @@ Partial Module PowerFunctions
                             PPD.N = PPD.NBase
                         End If
 
-                        ComputeNextPrice(VarRi(G).iter, VarRi(G).Lower, VarRi(G).Upper, VarRi(G).TrialNt)
+                        NextTrialValue(VarRi(G).iter, VarRi(G).Lower, VarRi(G).Upper, VarRi(G).TrialNt)
                         PPD.Nc(G) = PPD.NBase
                         PPD.Ni(G) = VarRi(G).TrialNt
                         PPD.N = PPD.N + PPD.Ni(G)
@@ -643,7 +643,7 @@ Partial Module PowerFunctions
                     .InitDefaults()
 
                     Do
-                        ComputeNextPrice(.iter, .Lower, .Upper, PPD.NBase)
+                        NextTrialValue(.iter, .Lower, .Upper, PPD.NBase)
 
                         PPD.N = 0
 
@@ -693,7 +693,7 @@ Partial Module PowerFunctions
                         PPD.Ni(1) = PPD.Nc(1)
                         PPD.N = PPD.Nc(1)
 
-                        ComputeNextPrice(RatioRi(G).iter, RatioRi(G).Lower, RatioRi(G).Upper, RatioRi(G).TrialNt)
+                        NextTrialValue(RatioRi(G).iter, RatioRi(G).Lower, RatioRi(G).Upper, RatioRi(G).TrialNt)
                         PPD.Nc(G) = PPD.Nc(1)
                         PPD.Ni(G) = RatioRi(G).TrialNt
                         PPD.N = PPD.N + PPD.Ni(G)

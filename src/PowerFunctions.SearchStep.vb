@@ -1,5 +1,5 @@
 Partial Module PowerFunctions
-    Private Sub ComputeNextPrice(ByRef stepCount As Integer, ByRef lower As Double, ByRef upper As Double, ByRef trialValue As Double)
+    Private Sub NextTrialValue(ByRef stepCount As Integer, ByRef lower As Double, ByRef upper As Double, ByRef trialValue As Double)
         ' The count advances before the Select, so the first call always yields 1000, whatever the
         ' bounds.
         stepCount += 1

@@ -35,7 +35,7 @@ Partial Module PowerSearchModule
     ''' <summary>
     ''' Increments trialCount on every call; the first call returns 1000 whatever the bounds.
     ''' </summary>
-    Private Sub ComputeNextPrice(ByRef trialCount As Integer, ByRef lowerValue As Double, ByRef upperValue As Double, ByRef nextValue As Double)
+    Private Sub NextTrialValue(ByRef trialCount As Integer, ByRef lowerValue As Double, ByRef upperValue As Double, ByRef nextValue As Double)
         trialCount = trialCount + 1
         Dim gap As Double
         Select Case trialCount

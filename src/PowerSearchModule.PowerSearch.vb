@@ -91,7 +91,7 @@ Partial Module PowerSearchModule
                 parms0.InitDefaults()
                 ' The search ends when the bounds meet or Finish is set.
                 Do
-                    ComputeNextPrice(parms0.iter, parms0.Lower, parms0.Upper, workDetail.NBase)
+                    NextTrialValue(parms0.iter, parms0.Lower, parms0.Upper, workDetail.NBase)
                     ComputeGroupPower(mcProps, workDetail)
 
                     ' The smallest power among the treatment groups feeds the bound update, so the
@@ -111,7 +111,7 @@ Partial Module PowerSearchModule
                 parms1.InitDefaults()
                 Dim trialN As Double = 0
                 Do
-                    ComputeNextPrice(parms1.iter, parms1.Lower, parms1.Upper, trialN)
+                    NextTrialValue(parms1.iter, parms1.Lower, parms1.Upper, trialN)
 
                     ' Control group 1 is pinned at NBase and every other group shares the same
                     ' trial size, so one value drives all treatment groups. Example: NBase 50,
@@ -142,7 +142,7 @@ Partial Module PowerSearchModule
                 Dim parms2 As New MALoopParmsType
                 parms2.InitDefaults()
                 Do
-                    ComputeNextPrice(parms2.iter, parms2.Lower, parms2.Upper, workDetail.NBase)
+                    NextTrialValue(parms2.iter, parms2.Lower, parms2.Upper, workDetail.NBase)
                     workDetail.N = 0
                     For grp2 = 1 To workDetail.NumGroups
                         workDetail.Nc(grp2) = workDetail.Nc(1)
@@ -178,7 +178,7 @@ Partial Module PowerSearchModule
                             workDetail.Ni(1) = workDetail.NBase
                             workDetail.N = workDetail.NBase
                         End If
-                        ComputeNextPrice(grpParms3(grp3).iter, grpParms3(grp3).Lower, grpParms3(grp3).Upper, grpParms3(grp3).TrialNt)
+                        NextTrialValue(grpParms3(grp3).iter, grpParms3(grp3).Lower, grpParms3(grp3).Upper, grpParms3(grp3).TrialNt)
 
                         workDetail.Nc(grp3) = workDetail.NBase
                         workDetail.Ni(grp3) = grpParms3(grp3).TrialNt
@@ -211,7 +211,7 @@ Partial Module PowerSearchModule
                 Do
                     ' The first phase works like mode 2: it searches NBase with every group scaled
                     ' by its ratio.
-                    ComputeNextPrice(parms4.iter, parms4.Lower, parms4.Upper, workDetail.NBase)
+                    NextTrialValue(parms4.iter, parms4.Lower, parms4.Upper, workDetail.NBase)
                     workDetail.N = 0
                     For grp4 = 1 To workDetail.NumGroups
                         workDetail.Nc(grp4) = workDetail.Nc(1)
@@ -248,7 +248,7 @@ Partial Module PowerSearchModule
                         workDetail.Ni(1) = workDetail.Nc(1)
                         workDetail.N = workDetail.Nc(1)
 
-                        ComputeNextPrice(grpParms4(grp4Search).iter, grpParms4(grp4Search).Lower, grpParms4(grp4Search).Upper, grpParms4(grp4Search).TrialNt)
+                        NextTrialValue(grpParms4(grp4Search).iter, grpParms4(grp4Search).Lower, grpParms4(grp4Search).Upper, grpParms4(grp4Search).TrialNt)
 
                         workDetail.Nc(grp4Search) = workDetail.Nc(1)
                         workDetail.Ni(grp4Search) = grpParms4(grp4Search).TrialNt
@@ -392,7 +392,7 @@ Partial Module PowerSearchModule
                 Dim parms0 As New MALoopParmsType
                 parms0.InitDefaults()
                 Do
-                    ComputeNextPrice(parms0.iter, parms0.Lower, parms0.Upper, workDetail.NBase)
+                    NextTrialValue(parms0.iter, parms0.Lower, parms0.Upper, workDetail.NBase)
                     ComputeGroupPower(mcProps, workDetail)
 
                     FindMinPower(workDetail.PowerCalc, workDetail.NumGroups, parms0.MinPower)
@@ -410,7 +410,7 @@ Partial Module PowerSearchModule
                 parms1.InitDefaults()
                 Dim trialN As Double = 0
                 Do
-                    ComputeNextPrice(parms1.iter, parms1.Lower, parms1.Upper, trialN)
+                    NextTrialValue(parms1.iter, parms1.Lower, parms1.Upper, trialN)
 
                     For grp1 = 1 To workDetail.NumGroups
                         If grp1 = 1 Then
@@ -439,7 +439,7 @@ Partial Module PowerSearchModule
                 Dim parms2 As New MALoopParmsType
                 parms2.InitDefaults()
                 Do
-                    ComputeNextPrice(parms2.iter, parms2.Lower, parms2.Upper, workDetail.NBase)
+                    NextTrialValue(parms2.iter, parms2.Lower, parms2.Upper, workDetail.NBase)
                     workDetail.N = 0
                     For grp2 = 1 To workDetail.NumGroups
                         workDetail.Nc(grp2) = workDetail.Nc(1)
@@ -471,7 +471,7 @@ Partial Module PowerSearchModule
                             workDetail.Ni(1) = workDetail.NBase
                             workDetail.N = workDetail.NBase
                         End If
-                        ComputeNextPrice(grpParms3(grp3).iter, grpParms3(grp3).Lower, grpParms3(grp3).Upper, grpParms3(grp3).TrialNt)
+                        NextTrialValue(grpParms3(grp3).iter, grpParms3(grp3).Lower, grpParms3(grp3).Upper, grpParms3(grp3).TrialNt)
 
                         workDetail.Nc(grp3) = workDetail.NBase
                         workDetail.Ni(grp3) = grpParms3(grp3).TrialNt
@@ -499,7 +499,7 @@ Partial Module PowerSearchModule
                 Dim parms4 As New MALoopParmsType
                 parms4.InitDefaults()
                 Do
-                    ComputeNextPrice(parms4.iter, parms4.Lower, parms4.Upper, workDetail.NBase)
+                    NextTrialValue(parms4.iter, parms4.Lower, parms4.Upper, workDetail.NBase)
                     workDetail.N = 0
                     For grp4 = 1 To workDetail.NumGroups
                         workDetail.Nc(grp4) = workDetail.Nc(1)
@@ -531,7 +531,7 @@ Partial Module PowerSearchModule
                         workDetail.Ni(1) = workDetail.Nc(1)
                         workDetail.N = workDetail.Nc(1)
 
-                        ComputeNextPrice(grpParms4(grp4Search).iter, grpParms4(grp4Search).Lower, grpParms4(grp4Search).Upper, grpParms4(grp4Search).TrialNt)
+                        NextTrialValue(grpParms4(grp4Search).iter, grpParms4(grp4Search).Lower, grpParms4(grp4Search).Upper, grpParms4(grp4Search).TrialNt)
 
                         workDetail.Nc(grp4Search) = workDetail.Nc(1)
                         workDetail.Ni(grp4Search) = grpParms4(grp4Search).TrialNt

@@ -34,7 +34,7 @@ Partial Module PowerCalculations5
         Step30 = 30
     End Enum
 
-    Private Sub ComputeNextDelay(ByRef stepCount As Integer, ByRef lowerValue As Double, ByRef upperValue As Double, ByRef nextValue As Double)
+    Private Sub NextTrialValue(ByRef stepCount As Integer, ByRef lowerValue As Double, ByRef upperValue As Double, ByRef nextValue As Double)
 
         ' Called with stepCount 0, the first call returns 1000 and ignores both bounds.
         stepCount = stepCount + 1
