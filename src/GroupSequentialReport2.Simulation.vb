@@ -242,7 +242,7 @@ Partial Module GroupSequentialReport2
                 Case 1
                     With looks(baseLook)
                         If looks(0).AlternativeHypo = 2 Then
-                            RowData(4) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(4) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
                             If bx > baseLook Then
                                 tpc1 = 0
                                 'find total number of observation > zu among the simulated trials
@@ -252,7 +252,7 @@ Partial Module GroupSequentialReport2
                                         ' displayed value also passes through FormatBound with
                                         ' boundScale. Both use the same df(bx), boundScale and
                                         ' boundOption, so a change to either must be made in both.
-                                        If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then tpc1 = tpc1 + 1
+                                        If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then tpc1 = tpc1 + 1
                                     Next
                                 Else
                                     ' When countMode is 0, nPtr marks a simulated trial as
@@ -263,7 +263,7 @@ Partial Module GroupSequentialReport2
                                     ' looks.
                                     For sim = 1 To numSims
                                         If nPtr(sim) = 0 Then
-                                            If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                            If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                 tpc1 = tpc1 + 1
                                                 nPtr(sim) = 1
                                             End If
@@ -275,18 +275,18 @@ Partial Module GroupSequentialReport2
                                 FailP2(bx) = tpc1 / numSims
                             End If
                         Else
-                            RowData(4) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(4) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
                             If bx > baseLook Then
                                 tpc1 = 0
                                 'find total number of observation < zl among the simulated trials
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
-                                        If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then tpc1 = tpc1 + 1
+                                        If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then tpc1 = tpc1 + 1
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         If nPtr(sim) = 0 Then
-                                            If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                            If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                 tpc1 = tpc1 + 1
                                                 nPtr(sim) = 1
                                             End If
@@ -320,8 +320,8 @@ Partial Module GroupSequentialReport2
                         ' later look in this loop.
                         If looks(0).GSDesign = 2 Then looks(0).AlternativeHypo = 2
                         If looks(0).AlternativeHypo = 2 Then
-                            RowData(4) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
-                            RowData(6) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BH.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(4) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(6) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BH.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
 
                             'Terminated for overwhelming efficacy
                             If bx > baseLook Then
@@ -332,16 +332,16 @@ Partial Module GroupSequentialReport2
                                     For sim = 1 To numSims
                                         ' ElseIf means a statistic above the upper bound is never
                                         ' also counted against the lower bound at the same look.
-                                        If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc1 = tpc1 + 1
-                                        ElseIf zstatistic(dts, bx - baseLook, sim) < ClampStep(.BH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        ElseIf zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc2 = tpc2 + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         If nPtr(sim) = 0 Then
-                                            If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                            If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                 tpc1 = tpc1 + 1
                                                 nPtr(sim) = 1
                                             End If
@@ -350,7 +350,7 @@ Partial Module GroupSequentialReport2
                                         ' counted against the upper bound can still be counted
                                         ' later against the lower bound, and the reverse.
                                         If PValue(sim) = 0 Then
-                                            If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                            If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                 tpc2 = tpc2 + 1
                                                 PValue(sim) = 1
                                             End If
@@ -363,8 +363,8 @@ Partial Module GroupSequentialReport2
                             RowData(5) = FormatProbability(bx, baseLook, FailP2(bx), probFormat)
                             RowData(7) = FormatProbability(bx, baseLook, FailP4(bx), probFormat)
                         Else
-                            RowData(4) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
-                            RowData(6) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BH.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(4) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(6) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BH.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
 
                             'Terminated for overwhelming efficacy
                             If bx > baseLook Then
@@ -375,22 +375,22 @@ Partial Module GroupSequentialReport2
                                 ' comparisons reversed.
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
-                                        If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc1 = tpc1 + 1
-                                        ElseIf zstatistic(dts, bx - baseLook, sim) > ClampStep(.BH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        ElseIf zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc2 = tpc2 + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         If nPtr(sim) = 0 Then
-                                            If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                            If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                 tpc1 = tpc1 + 1
                                                 nPtr(sim) = 1
                                             End If
                                         End If
                                         If PValue(sim) = 0 Then
-                                            If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                            If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                 tpc2 = tpc2 + 1
                                                 PValue(sim) = 1
                                             End If
@@ -415,24 +415,24 @@ Partial Module GroupSequentialReport2
                 Case 4
                     With looks(baseLook)
                         If looks(0).AlternativeHypo = 2 Then
-                            RowData(4) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
-                            RowData(6) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BFE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(4) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(6) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BFE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
                             'Terminated for overwhelming efficacy
                             If bx > baseLook Then
                                 tpc1 = 0
                                 tpc3 = 0
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
-                                        If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc1 = tpc1 + 1
-                                        ElseIf zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        ElseIf zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc3 = tpc3 + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         If nPtr(sim) = 0 Then
-                                            If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                            If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                 tpc1 = tpc1 + 1
                                                 nPtr(sim) = 1
                                             End If
@@ -444,13 +444,13 @@ Partial Module GroupSequentialReport2
                                         ' efficacy.
                                         If looks(0).BFE.Binding = 0 Then
                                             If nPtr(sim) = 0 Then
-                                                If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                     nPtr(sim) = 1
                                                 End If
                                             End If
                                         Else
-                                            If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then tpc3 = tpc3 + 1
+                                            If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then tpc3 = tpc3 + 1
                                         End If
                                     Next
                                 End If
@@ -460,8 +460,8 @@ Partial Module GroupSequentialReport2
                             RowData(5) = FormatProbability(bx, baseLook, FailP2(bx), probFormat)
                             RowData(7) = FormatProbability(bx, baseLook, FailP5(bx), probFormat)
                         Else
-                            RowData(4) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
-                            RowData(6) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BFE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(4) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(6) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BFE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
 
                             'Terminated for overwhelming efficacy
                             If bx > baseLook Then
@@ -471,29 +471,29 @@ Partial Module GroupSequentialReport2
                                     For sim = 1 To numSims
                                         ' This mirrors the upper-tail design: efficacy is tested
                                         ' below BE.LoBndZ and futility above BFE.HiBndZ.
-                                        If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc1 = tpc1 + 1
-                                        ElseIf zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        ElseIf zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc3 = tpc3 + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         If nPtr(sim) = 0 Then
-                                            If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                            If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                 tpc1 = tpc1 + 1
                                                 nPtr(sim) = 1
                                             End If
                                         End If
                                         If looks(0).BFE.Binding = 0 Then
                                             If nPtr(sim) = 0 Then
-                                                If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                     nPtr(sim) = 1
                                                 End If
                                             End If
                                         Else
-                                            If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then tpc3 = tpc3 + 1
+                                            If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then tpc3 = tpc3 + 1
                                         End If
                                     Next
                                 End If
@@ -530,10 +530,10 @@ Partial Module GroupSequentialReport2
                         ' with 2, and the caller sees the change.
                         If looks(0).GSDesign = 5 Then looks(0).AlternativeHypo = 2
                         If looks(0).AlternativeHypo = 2 Then
-                            RowData(4) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
-                            RowData(6) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BFE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
-                            RowData(8) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BH.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
-                            RowData(10) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BFH.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(4) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(6) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BFE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(8) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BH.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(10) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BFH.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
                             'Terminated for overwhelming efficacy
                             If bx > baseLook Then
                                 tpc1 = 0
@@ -542,30 +542,30 @@ Partial Module GroupSequentialReport2
                                 tpc4 = 0
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
-                                        If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc1 = tpc1 + 1
-                                        ElseIf zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        ElseIf zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc3 = tpc3 + 1
                                         End If
                                         ' In countMode 1 the efficacy/futility pair and the
                                         ' harm/futility pair are tested separately. One statistic
                                         ' can therefore add to one count from each pair.
-                                        If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc2 = tpc2 + 1
-                                        ElseIf zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        ElseIf zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc4 = tpc4 + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         If nPtr(sim) = 0 Then
-                                            If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                            If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                 tpc1 = tpc1 + 1
                                                 nPtr(sim) = 1
                                             End If
                                         End If
                                         If nPtr(sim) = 0 Then
-                                            If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                            If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                 tpc2 = tpc2 + 1
                                                 nPtr(sim) = 1
                                             End If
@@ -577,32 +577,32 @@ Partial Module GroupSequentialReport2
                                             ' only when it is inside both futility bounds at once.
                                             ' Such a trial is counted in both tpc3 and tpc4.
                                             If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
-                                                If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                     tpc4 = tpc4 + 1
                                                     nPtr(sim) = 1
                                                 End If
                                             ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
-                                                If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                     nPtr(sim) = 1
                                                 End If
-                                                If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc4 = tpc4 + 1
                                                 End If
                                             ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
-                                                If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                 End If
-                                                If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc4 = tpc4 + 1
                                                     nPtr(sim) = 1
                                                 End If
                                             Else
-                                                If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                 End If
-                                                If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc4 = tpc4 + 1
                                                 End If
                                             End If
@@ -619,10 +619,10 @@ Partial Module GroupSequentialReport2
                             RowData(9) = FormatProbability(bx, baseLook, FailP4(bx), probFormat)
                             RowData(11) = FormatProbability(bx, baseLook, FailP6(bx), probFormat)
                         Else
-                            RowData(4) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
-                            RowData(6) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BFE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
-                            RowData(8) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BH.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
-                            RowData(10) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BFH.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(4) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(6) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BFE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(8) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BH.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(10) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BFH.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
                             'Terminated for overwhelming efficacy
                             If bx > baseLook Then
                                 tpc1 = 0
@@ -631,27 +631,27 @@ Partial Module GroupSequentialReport2
                                 tpc4 = 0
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
-                                        If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc1 = tpc1 + 1
-                                        ElseIf zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        ElseIf zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc3 = tpc3 + 1
                                         End If
-                                        If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc2 = tpc2 + 1
-                                        ElseIf zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        ElseIf zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc4 = tpc4 + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         If nPtr(sim) = 0 Then
-                                            If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                            If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                 tpc1 = tpc1 + 1
                                                 nPtr(sim) = 1
                                             End If
                                         End If
                                         If nPtr(sim) = 0 Then
-                                            If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                            If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                 tpc2 = tpc2 + 1
                                                 nPtr(sim) = 1
                                             End If
@@ -661,32 +661,32 @@ Partial Module GroupSequentialReport2
                                                 ' This mirrors the AlternativeHypo 2 case. A trial
                                                 ' inside both futility bounds now means above
                                                 ' BFE.HiBndZ and below BFH.LoBndZ.
-                                                If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                     tpc4 = tpc4 + 1
                                                     nPtr(sim) = 1
                                                 End If
                                             ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
-                                                If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                     nPtr(sim) = 1
                                                 End If
-                                                If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc4 = tpc4 + 1
                                                 End If
                                             ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
-                                                If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                 End If
-                                                If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc4 = tpc4 + 1
                                                     nPtr(sim) = 1
                                                 End If
                                             Else
-                                                If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                 End If
-                                                If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc4 = tpc4 + 1
                                                 End If
                                             End If
@@ -754,37 +754,37 @@ Partial Module GroupSequentialReport2
                 Case 7
                     With looks(baseLook)
                         If looks(0).AlternativeHypo = 2 Then
-                            RowData(4) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
-                            RowData(6) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BFE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(4) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(6) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BFE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
                             'Terminated for overwhelming efficacy
                             If bx > baseLook Then
                                 tpc1 = 0
                                 tpc3 = 0
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
-                                        If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc1 = tpc1 + 1
-                                        ElseIf zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        ElseIf zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc3 = tpc3 + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         If nPtr(sim) = 0 Then
-                                            If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                            If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                 tpc1 = tpc1 + 1
                                                 nPtr(sim) = 1
                                             End If
                                         End If
                                         If looks(0).BFE.Binding = 0 Then
                                             If nPtr(sim) = 0 Then
-                                                If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                     nPtr(sim) = 1
                                                 End If
                                             End If
                                         Else
-                                            If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then tpc3 = tpc3 + 1
+                                            If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then tpc3 = tpc3 + 1
                                         End If
                                     Next
                                 End If
@@ -794,24 +794,24 @@ Partial Module GroupSequentialReport2
                             RowData(5) = FormatProbability(bx, baseLook, FailP2(bx), probFormat)
                             RowData(7) = FormatProbability(bx, baseLook, FailP5(bx), probFormat)
                         Else
-                            RowData(4) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
-                            RowData(6) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BFE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(4) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(6) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BFE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
                             'Terminated for overwhelming efficacy
                             If bx > baseLook Then
                                 tpc1 = 0
                                 tpc3 = 0
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
-                                        If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc1 = tpc1 + 1
-                                        ElseIf zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        ElseIf zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc3 = tpc3 + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         If nPtr(sim) = 0 Then
-                                            If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                            If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                 tpc1 = tpc1 + 1  'updating whether the trial pass the boundary
                                                 nPtr(sim) = 1
                                             End If
@@ -821,13 +821,13 @@ Partial Module GroupSequentialReport2
                                         ' otherwise it is only counted.
                                         If looks(0).BFE.Binding = 0 Then
                                             If nPtr(sim) = 0 Then
-                                                If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1  ' updating whether the trial pass the futility boundary
                                                     nPtr(sim) = 1
                                                 End If
                                             End If
                                         Else
-                                            If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then tpc3 = tpc3 + 1  ' updating whether the trial pass the futility boundary
+                                            If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then tpc3 = tpc3 + 1  ' updating whether the trial pass the futility boundary
                                         End If
                                     Next
                                 End If
@@ -863,10 +863,10 @@ Partial Module GroupSequentialReport2
                         If looks(0).GSDesign = 8 Then looks(0).AlternativeHypo = 2
 
                         If looks(0).AlternativeHypo = 2 Then
-                            RowData(4) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
-                            RowData(6) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BFE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
-                            RowData(8) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BH.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
-                            RowData(10) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BFH.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(4) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(6) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BFE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(8) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BH.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(10) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BFH.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
                             'Terminated for overwhelming efficacy
                             If bx > baseLook Then
                                 tpc1 = 0
@@ -875,59 +875,59 @@ Partial Module GroupSequentialReport2
                                 tpc4 = 0
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
-                                        If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc1 = tpc1 + 1
-                                        ElseIf zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        ElseIf zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc3 = tpc3 + 1
                                         End If
-                                        If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc2 = tpc2 + 1
-                                        ElseIf zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        ElseIf zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc4 = tpc4 + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         If nPtr(sim) = 0 Then
-                                            If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                            If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                 tpc1 = tpc1 + 1
                                                 nPtr(sim) = 1
                                             End If
                                         End If
                                         If nPtr(sim) = 0 Then
-                                            If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                            If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                 tpc2 = tpc2 + 1
                                                 nPtr(sim) = 1
                                             End If
                                         End If
                                         If nPtr(sim) = 0 Then
                                             If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
-                                                If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                     tpc4 = tpc4 + 1
                                                     nPtr(sim) = 1
                                                 End If
                                             ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
-                                                If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                     nPtr(sim) = 1
                                                 End If
-                                                If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc4 = tpc4 + 1
                                                 End If
                                             ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
-                                                If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                 End If
-                                                If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc4 = tpc4 + 1
                                                     nPtr(sim) = 1
                                                 End If
                                             Else
-                                                If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                 End If
-                                                If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc4 = tpc4 + 1
                                                 End If
                                             End If
@@ -944,10 +944,10 @@ Partial Module GroupSequentialReport2
                             RowData(9) = FormatProbability(bx, baseLook, FailP4(bx), probFormat)
                             RowData(11) = FormatProbability(bx, baseLook, FailP6(bx), probFormat)
                         Else
-                            RowData(4) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
-                            RowData(6) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BFE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
-                            RowData(8) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BH.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
-                            RowData(10) = ValueFormatter.FormatValue(ClampStep(DesignModel.FormatBound(.BFH.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(4) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BE.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(6) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BFE.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(8) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BH.HiBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
+                            RowData(10) = ValueFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(.BFH.LoBndZ(bx), boundScale), .df(bx), boundScale, boundOption), boundFormat)
                             'Terminated for overwhelming efficacy
                             If bx > baseLook Then
                                 tpc1 = 0
@@ -956,27 +956,27 @@ Partial Module GroupSequentialReport2
                                 tpc4 = 0
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
-                                        If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc1 = tpc1 + 1
-                                        ElseIf zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        ElseIf zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc3 = tpc3 + 1
                                         End If
-                                        If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc2 = tpc2 + 1
-                                        ElseIf zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                        ElseIf zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                             tpc4 = tpc4 + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         If nPtr(sim) = 0 Then
-                                            If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                            If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BE.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                 tpc1 = tpc1 + 1
                                                 nPtr(sim) = 1
                                             End If
                                         End If
                                         If nPtr(sim) = 0 Then
-                                            If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                            If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BH.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                 tpc2 = tpc2 + 1
                                                 nPtr(sim) = 1
                                             End If
@@ -986,32 +986,32 @@ Partial Module GroupSequentialReport2
                                                 ' This is the same joint futility rule as designs 5
                                                 ' and 6, in the opposite direction: above BFE.HiBndZ
                                                 ' and below BFH.LoBndZ.
-                                                If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                     tpc4 = tpc4 + 1
                                                     nPtr(sim) = 1
                                                 End If
                                             ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
-                                                If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                     nPtr(sim) = 1
                                                 End If
-                                                If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc4 = tpc4 + 1
                                                 End If
                                             ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
-                                                If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                 End If
-                                                If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) And zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc4 = tpc4 + 1
                                                     nPtr(sim) = 1
                                                 End If
                                             Else
-                                                If zstatistic(dts, bx - baseLook, sim) > ClampStep(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) > ZToTBound(.BFE.HiBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc3 = tpc3 + 1
                                                 End If
-                                                If zstatistic(dts, bx - baseLook, sim) < ClampStep(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
+                                                If zstatistic(dts, bx - baseLook, sim) < ZToTBound(.BFH.LoBndZ(bx), .df(bx), boundScale, boundOption) Then
                                                     tpc4 = tpc4 + 1
                                                 End If
                                             End If

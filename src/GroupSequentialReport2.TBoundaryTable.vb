@@ -69,13 +69,13 @@ Partial Module GroupSequentialReport2
                 Case 1 : cells(0) = look.ToString
                     If looks(0).AlternativeHypo = 2 Then
                         ' Each bound goes through three steps in a fixed order. FormatBound
-                        ' applies boundFactor first, then ClampStep uses this look's df,
+                        ' applies boundFactor first, then ZToTBound uses this look's df,
                         ' boundFactor and stepMode, and only then is the number turned into
                         ' text with boundFormat. With AlternativeHypo = 2 the upper bound is
                         ' shown; otherwise the lower bound is shown.
-                        cells(2) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
+                        cells(2) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
                     Else
-                        cells(2) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
+                        cells(2) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
                     End If
                     cells(3) = prefix & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), proportionFormat) ' Adjusted Information Proportion
                     ArgumentBridge.AppendNumberedValues(cells(0), 0, cells(2), 0, cells(3), 0, report, "", 0)
@@ -86,11 +86,11 @@ Partial Module GroupSequentialReport2
                         ' In the two-sided case the first column takes BE's upper bound and
                         ' the second takes BH's lower bound. Otherwise both sides flip. The
                         ' two columns always come from opposite sides.
-                        cells(2) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
-                        cells(3) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BH.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
+                        cells(2) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
+                        cells(3) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BH.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
                     Else
-                        cells(2) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
-                        cells(3) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BH.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
+                        cells(2) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
+                        cells(3) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BH.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
                     End If
                     cells(4) = prefix & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), proportionFormat) ' Adjusted Information Proportion
                     ArgumentBridge.AppendNumberedValues(cells(0), 0, cells(2), 0, cells(3), 0, cells(4), 0, report, "", 0)
@@ -100,11 +100,11 @@ Partial Module GroupSequentialReport2
                     If looks(0).AlternativeHypo = 2 Then
                         ' Same pattern as designs 2 and 3, but the second column comes from
                         ' BFE instead of BH.
-                        cells(2) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
-                        cells(3) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
+                        cells(2) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
+                        cells(3) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
                     Else
-                        cells(2) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
-                        cells(3) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
+                        cells(2) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
+                        cells(3) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
                     End If
                     cells(4) = prefix & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), proportionFormat) ' Adjusted Information Proportion
                     ArgumentBridge.AppendNumberedValues(cells(0), 0, cells(2), 0, cells(3), 0, cells(4), 0, report, "", 0)
@@ -117,15 +117,15 @@ Partial Module GroupSequentialReport2
                         ' lower, BH lower and BFH upper. The other branch flips every side.
                         ' Column order must stay in step with the six-column header written
                         ' for designs 5 and 6.
-                        cells(2) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
-                        cells(3) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
-                        cells(4) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BH.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
-                        cells(5) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BFH.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
+                        cells(2) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
+                        cells(3) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
+                        cells(4) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BH.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
+                        cells(5) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BFH.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
                     Else
-                        cells(2) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
-                        cells(3) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
-                        cells(4) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BH.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
-                        cells(5) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BFH.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
+                        cells(2) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
+                        cells(3) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
+                        cells(4) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BH.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
+                        cells(5) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BFH.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
                     End If
                     cells(6) = prefix & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), proportionFormat) ' Adjusted Information Proportion
                     ArgumentBridge.AppendNumberedValues(cells(0), 0, cells(2), 0, cells(3), 0, cells(4), 0, cells(5), 0, cells(6), 0, report, "", 0)
@@ -133,11 +133,11 @@ Partial Module GroupSequentialReport2
                     cells(0) = look.ToString
                     ' Critical Limit
                     If looks(0).AlternativeHypo = 2 Then
-                        cells(2) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
-                        cells(3) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
+                        cells(2) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
+                        cells(3) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
                     Else
-                        cells(2) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
-                        cells(3) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
+                        cells(2) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
+                        cells(3) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
                     End If
                     cells(4) = prefix & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), proportionFormat) ' Adjusted Information Proportion
                     ArgumentBridge.AppendNumberedValues(cells(0), 0, cells(2), 0, cells(3), 0, cells(4), 0, report, "", 0)
@@ -148,15 +148,15 @@ Partial Module GroupSequentialReport2
                     If looks(0).AlternativeHypo = 2 Then
                         ' Same column layout as designs 5 and 6: BE, BFE, BH, BFH with the
                         ' same side pattern.
-                        cells(2) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
-                        cells(3) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
-                        cells(4) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BH.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
-                        cells(5) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BFH.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
+                        cells(2) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
+                        cells(3) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
+                        cells(4) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BH.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
+                        cells(5) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BFH.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
                     Else
-                        cells(2) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
-                        cells(3) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
-                        cells(4) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BH.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
-                        cells(5) = NumberFormatter.FormatValue(ClampStep(DesignModel.FormatBound(looks(lookIndex).BFH.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
+                        cells(2) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
+                        cells(3) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
+                        cells(4) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BH.HiBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for UR
+                        cells(5) = NumberFormatter.FormatValue(ZToTBound(DesignModel.FormatBound(looks(lookIndex).BFH.LoBndZ(look), boundFactor), looks(lookIndex).df(look), boundFactor, stepMode), boundFormat) ' Critical Value for LR
                     End If
                     cells(6) = prefix & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), proportionFormat) ' Adjusted Information Proportion
                     ArgumentBridge.AppendNumberedValues(cells(0), 0, cells(2), 0, cells(3), 0, cells(4), 0, cells(5), 0, cells(6), 0, report, "", 0)

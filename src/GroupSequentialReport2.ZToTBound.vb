@@ -10,38 +10,38 @@ Imports RENLEVO.Statistics
 
 Partial Module GroupSequentialReport2
 
-    Public Function ClampStep(ByVal a As Double, ByVal b As Double, ByVal d As Double, ByVal e As Integer) As Double
+    Public Function ZToTBound(ByVal z As Double, ByVal df As Double, ByVal limit As Double, ByVal mode As Integer) As Double
 
-        Dim c As Double
+        Dim bound As Double
 
-        ' The sentinel and the ±d limits are returned unchanged.
-        If (a = -1.7E+308) Then
+        ' The sentinel and the ±limit values are returned unchanged.
+        If (z = -1.7E+308) Then
 
-            c = -1.7E+308
+            bound = -1.7E+308
 
-        ElseIf (a = -d) Then
+        ElseIf (z = -limit) Then
 
-            c = -d
+            bound = -limit
 
-        ElseIf (a = d) Then
+        ElseIf (z = limit) Then
 
-            c = d
+            bound = limit
 
-        ElseIf (e = 1) Then
+        ElseIf (mode = 1) Then
 
-            c = a
+            bound = z
 
         Else
 
-            ' Converts a to the t quantile with b degrees of freedom at the same normal cumulative
+            ' Converts z to the t quantile with df degrees of freedom at the same normal cumulative
             ' probability.
-            Dim u As Double = DistributionFunctions.NormalCdf2(a)
+            Dim u As Double = DistributionFunctions.NormalCdf2(z)
 
-            c = DistributionFunctions.InverseStudentTCdfLargeDf(u, b)
+            bound = DistributionFunctions.InverseStudentTCdfLargeDf(u, df)
 
         End If
 
-        Return c
+        Return bound
 
     End Function
 
