@@ -81,8 +81,8 @@ Partial Friend Module TableInitializer
 		Z.Prop1 = Z.N1 / Z.N
 		Z.Prop2 = 1 - Z.Prop1
 		Z.Gamma = Calculator.AveCorrelation(Z.ATime, Z.PR)
-		Z.Ed1 = VarianceCalculator.StdEffSS(Z.h1, Z.w1, Z.Gamma, Z.ATime, Z.TTime)
-		Z.Ed2 = VarianceCalculator.StdEffSS(Z.h2, Z.w2, Z.Gamma, Z.ATime, Z.TTime)
+		Z.Ed1 = VarianceCalculator.ExpectedEventProbability(Z.h1, Z.w1, Z.Gamma, Z.ATime, Z.TTime)
+		Z.Ed2 = VarianceCalculator.ExpectedEventProbability(Z.h2, Z.w2, Z.Gamma, Z.ATime, Z.TTime)
 		Z.E1 = Z.Ed1 * Z.N1
 		Z.E2 = Z.Ed2 * Z.N2
 		Z.E = Z.E1 + Z.E2

@@ -25,10 +25,6 @@ Module VarianceCalculator
         Return ExpectedEventProbability(h, w, gamma, accrualTime, totalTime)
     End Function
 
-    Public Function StdEffSS(ByVal h As Double, ByVal w As Double, ByVal gamma As Double, ByVal accrualTime As Double, ByVal totalTime As Double) As Double
-        Return ExpectedEventProbability(h, w, gamma, accrualTime, totalTime)
-    End Function
-
     Public Function fEd(ByVal h As Double, ByVal w As Double, ByVal gamma As Double, ByVal accrualTime As Double, ByVal totalTime As Double) As Double
         Return ExpectedEventProbability(h, w, gamma, accrualTime, totalTime)
     End Function
