@@ -1,122 +1,122 @@
 Partial Module BoundaryReport7
 	
-	Private Sub LoadStageParameters(ByRef Ii As Integer, ByRef Ij As Integer, ByRef Stg As Integer, ByRef C0 As Double, ByRef CK As Double, ByRef a As Double, ByRef InfoR As Double, ByRef InfoK As Double, ByRef AS_Renamed As Double, ByRef CV As Double, ByRef InfoP As Double, ByRef EN As Double, ByRef T As Double, ByRef Info(,) As Double, ByRef St As Double, ByRef SetQ As PanelObjects.SettingsSetQ)
-		Ii = 0
-		Ij = 0
-		a = Info(1, Stg)
-		InfoR = Info(2, Stg)
-		InfoK = Info(3, Stg)
-		AS_Renamed = InfoK
-		CV = Info(4, Stg)
-		InfoP = Info(5, Stg)
-		EN = MathHelper.AbsValue(Info(6, Stg))
+	Private Sub LoadStageParameters(ByRef counter1 As Integer, ByRef counter2 As Integer, ByRef column As Integer, ByRef lowerLimit As Double, ByRef upperLimit As Double, ByRef m1 As Double, ByRef m2 As Double, ByRef sigma1 As Double, ByRef sigma2 As Double, ByRef alpha As Double, ByRef beta As Double, ByRef n1 As Double, ByRef n2 As Double, ByRef values(,) As Double, ByRef targetPower As Double, ByRef settings As PanelObjects.SettingsSetQ)
+		counter1 = 0
+		counter2 = 0
+		m1 = values(1, column)
+		m2 = values(2, column)
+		sigma1 = values(3, column)
+		sigma2 = sigma1
+		alpha = values(4, column)
+		beta = values(5, column)
+		n1 = MathHelper.AbsValue(values(6, column))
 		' The absolute value is taken first, so -0.4 becomes 0.4 and is then raised to 1.
-		If EN < 1 Then
-			EN = 1
+		If n1 < 1 Then
+			n1 = 1
 		End If
-		T = EN
-		St = 1 - InfoP
+		n2 = n1
+		targetPower = 1 - beta
 		' Both bounds start near the most negative Double.
-		C0 = -1.7E+308
-		CK = -1.7E+308
+		lowerLimit = -1.7E+308
+		upperLimit = -1.7E+308
 		
 	End Sub
 	
-	Private Sub CopyStageSignificance(ByRef LookQ As DesignModel.LookType)
+	Private Sub CopyStageSignificance(ByRef look As DesignModel.LookType)
 		Dim nS As Integer
 		Dim Stg As Integer
 		Dim k As Integer
 		
-		nS = LookQ.NumStages
+		nS = look.NumStages
 		For Stg = 1 To nS
-			LookQ.Sig1K(Stg) = LookQ.Sig1K(0)
-			LookQ.Sig2K(Stg) = LookQ.Sig2K(0)
+			look.Sig1K(Stg) = look.Sig1K(0)
+			look.Sig2K(Stg) = look.Sig2K(0)
 		Next Stg
 		For k = 1 To nS
-			LookQ.Sig1Stg(k) = LookQ.Sig1K(0)
-			LookQ.Sig2Stg(k) = LookQ.Sig2K(0)
+			look.Sig1Stg(k) = look.Sig1K(0)
+			look.Sig2Stg(k) = look.Sig2K(0)
 		Next k
 		
 	End Sub
 	
-	Private Sub ComputeStageInformation(ByRef LookQ As DesignModel.LookType)
+	Private Sub ComputeStageInformation(ByRef look As DesignModel.LookType)
 		Dim k As Integer
 		
 		' ReDim without Preserve clears both arrays, so every stage is recomputed below.
-		ReDim LookQ.InfoVal(LookQ.NumStages)
-		ReDim LookQ.InfoMaxVal(LookQ.NumStages)
-		For k = 1 To LookQ.NumStages
-			LookQ.N1(k) = LookQ.N1(0) * LookQ.InfoPropsAct(k)
-			LookQ.N2(k) = LookQ.N2(0) * LookQ.InfoPropsAct(k)
+		ReDim look.InfoVal(look.NumStages)
+		ReDim look.InfoMaxVal(look.NumStages)
+		For k = 1 To look.NumStages
+			look.N1(k) = look.N1(0) * look.InfoPropsAct(k)
+			look.N2(k) = look.N2(0) * look.InfoPropsAct(k)
 			' Maximum information always uses the full-sample count N1(0), not the stage's scaled
 			' N1(k).
-			LookQ.InfoMaxVal(k) = ComputeInverseRatio(LookQ.Sig1K(k), LookQ.N1(0))
-			LookQ.InfoVal(k) = LookQ.InfoPropsAct(k) * LookQ.InfoMaxVal(k)
+			look.InfoMaxVal(k) = ComputeInverseRatio(look.Sig1K(k), look.N1(0))
+			look.InfoVal(k) = look.InfoPropsAct(k) * look.InfoMaxVal(k)
 		Next k
 		' Element 0 takes the last stage's maximum, so it can only be set after the loop.
-		LookQ.InfoMaxVal(0) = LookQ.InfoMaxVal(LookQ.NumStages)
+		look.InfoMaxVal(0) = look.InfoMaxVal(look.NumStages)
 		
 	End Sub
 	
-	Private Sub CloneLookTypes(ByVal n As Integer, ByVal Mult As Double, ByRef TwoLooks() As DesignModel.LookType, ByRef TwoLooks1() As DesignModel.LookType)
+	Private Sub CloneLookTypes(ByVal lastIndex As Integer, ByVal divisor As Double, ByRef source() As DesignModel.LookType, ByRef target() As DesignModel.LookType)
 		Dim i As Integer
 		
-		For i = 0 To n
-			TwoLooks1(i) = CType(TwoLooks(i).Clone, DesignModel.LookType)
+		For i = 0 To lastIndex
+			target(i) = CType(source(i).Clone, DesignModel.LookType)
 		Next i
 		
 	End Sub
 	
-	Private Sub CloneOneSidedLooks(ByVal n As Integer, ByVal Mult As Double, ByRef TwoLooks() As DesignModel.LookType, ByRef TwoLooks1() As DesignModel.LookType)
+	Private Sub CloneOneSidedLooks(ByVal lastIndex As Integer, ByVal divisor As Double, ByRef source() As DesignModel.LookType, ByRef target() As DesignModel.LookType)
 		Dim i As Integer
 		
-		' The loop runs from 0 through n, so both arrays need at least n + 1 elements.
-		For i = 0 To n
-			TwoLooks1(i) = CType(TwoLooks(i).Clone, DesignModel.LookType)
-			TwoLooks1(i).Sides = 1
-			TwoLooks1(i).TestAlpha = TwoLooks1(i).TestAlpha / Mult
-			TwoLooks1(i).AlternativeHypo = 2
+		' The loop runs from 0 through lastIndex, so both arrays need at least lastIndex + 1 elements.
+		For i = 0 To lastIndex
+			target(i) = CType(source(i).Clone, DesignModel.LookType)
+			target(i).Sides = 1
+			target(i).TestAlpha = target(i).TestAlpha / divisor
+			target(i).AlternativeHypo = 2
 		Next i
 		
 	End Sub
 	
-	Private Sub CloneLooksWithAlphaSpending(ByVal n As Integer, ByVal Mult As Double, ByRef TwoLooks() As DesignModel.LookType, ByRef TwoLooks1() As DesignModel.LookType)
+	Private Sub CloneLooksWithAlphaSpending(ByVal lastIndex As Integer, ByVal divisor As Double, ByRef source() As DesignModel.LookType, ByRef target() As DesignModel.LookType)
 		Dim i As Integer
 		
-		For i = 0 To n
-			TwoLooks1(i) = CType(TwoLooks(i).Clone, DesignModel.LookType)
-			TwoLooks1(i).Sides = 1
-			TwoLooks1(i).TestAlpha = TwoLooks1(i).TestAlpha / Mult
-			TwoLooks1(i).AlternativeHypo = 2
-			TwoLooks1(i).BE = CType(TwoLooks1(i).BH.Clone, DesignModel.SpendingFnType)
+		For i = 0 To lastIndex
+			target(i) = CType(source(i).Clone, DesignModel.LookType)
+			target(i).Sides = 1
+			target(i).TestAlpha = target(i).TestAlpha / divisor
+			target(i).AlternativeHypo = 2
+			target(i).BE = CType(target(i).BH.Clone, DesignModel.SpendingFnType)
 		Next i
 		
 	End Sub
 	
-	Private Sub CloneLooksWithBetaSpending(ByVal n As Integer, ByVal Mult As Double, ByRef TwoLooks() As DesignModel.LookType, ByRef TwoLooks1() As DesignModel.LookType)
+	Private Sub CloneLooksWithBetaSpending(ByVal lastIndex As Integer, ByVal divisor As Double, ByRef source() As DesignModel.LookType, ByRef target() As DesignModel.LookType)
 		Dim i As Integer
 		
-		For i = 0 To n
-			TwoLooks1(i) = CType(TwoLooks(i).Clone, DesignModel.LookType)
-			TwoLooks1(i).Sides = 1
-			' In the beta variants TestBeta is written into TestAlpha; for example Mult = 2 turns
+		For i = 0 To lastIndex
+			target(i) = CType(source(i).Clone, DesignModel.LookType)
+			target(i).Sides = 1
+			' In the beta variants TestBeta is written into TestAlpha; for example divisor = 2 turns
 			' 0.10 into 0.05.
-			TwoLooks1(i).TestAlpha = TwoLooks1(i).TestBeta / Mult
-			TwoLooks1(i).AlternativeHypo = 2
-			TwoLooks1(i).BE = CType(TwoLooks1(i).BFE.Clone, DesignModel.SpendingFnType)
+			target(i).TestAlpha = target(i).TestBeta / divisor
+			target(i).AlternativeHypo = 2
+			target(i).BE = CType(target(i).BFE.Clone, DesignModel.SpendingFnType)
 		Next i
 		
 	End Sub
 	
-	Private Sub CloneLooksWithFutilitySpending(ByVal n As Integer, ByVal Mult As Double, ByRef TwoLooks() As DesignModel.LookType, ByRef TwoLooks1() As DesignModel.LookType)
+	Private Sub CloneLooksWithFutilitySpending(ByVal lastIndex As Integer, ByVal divisor As Double, ByRef source() As DesignModel.LookType, ByRef target() As DesignModel.LookType)
 		Dim i As Integer
 		
-		For i = 0 To n
-			TwoLooks1(i) = CType(TwoLooks(i).Clone, DesignModel.LookType)
-			TwoLooks1(i).Sides = 1
-			TwoLooks1(i).TestAlpha = TwoLooks1(i).TestBeta / Mult
-			TwoLooks1(i).AlternativeHypo = 2
-			TwoLooks1(i).BE = CType(TwoLooks1(i).BFH.Clone, DesignModel.SpendingFnType)
+		For i = 0 To lastIndex
+			target(i) = CType(source(i).Clone, DesignModel.LookType)
+			target(i).Sides = 1
+			target(i).TestAlpha = target(i).TestBeta / divisor
+			target(i).AlternativeHypo = 2
+			target(i).BE = CType(target(i).BFH.Clone, DesignModel.SpendingFnType)
 		Next i
 		
 	End Sub
