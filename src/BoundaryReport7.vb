@@ -6,11 +6,11 @@ Partial Module BoundaryReport7
     ''' Input problems end in a message box; runtime errors end in the load error.
     ''' </summary>
     Public Sub BuildSampleSizeReport(ByRef ProcNum As Integer, ByRef D As PanelObjects.PanelObjType(), ByRef Frm As Pass2023.PanelFrm)
-        Dim MarginValue As Double
+        Dim Alpha As Double
         Dim DF1 As Double
         Dim AchievedAlpha As Double
         Dim AlphaVals() As Double
-        Dim NullValue As Double
+        Dim Beta As Double
         Dim DF2 As Double
         Dim BetaVal As Double
         Dim ProbVals() As Double
@@ -31,7 +31,7 @@ Partial Module BoundaryReport7
         Dim iCmtStr1 As String
         Dim ExpN1 As Double
         Dim ProbStop1 As Double
-        Dim StageCount As Integer
+        Dim Counter1 As Integer
         Dim FineSearch As Integer
         Dim CmtStr2 As String
         Dim StageTimes() As Integer
@@ -46,7 +46,7 @@ Partial Module BoundaryReport7
         Dim K2 As Object
         Dim K3 As Object
         Dim I4 As Object
-        Dim GroupCount As Integer
+        Dim Counter2 As Integer
         Dim EffSpending As Integer
         Dim FutSpending As Integer
         Dim FutBoundType As Integer
@@ -55,24 +55,24 @@ Partial Module BoundaryReport7
         Dim TestSide As Integer
         Dim Mean1Vals() As Double
         Dim Mean2Vals() As Double
-        Dim SD1 As Double
-        Dim SD2 As Double
+        Dim M1 As Double
+        Dim M2 As Double
         Dim TotalN As Double
         Dim N As Double
         Dim NVals() As Double
-        Dim TimeValue As Double
+        Dim N2 As Double
         Dim RulerPos As Integer
         Dim Iterations As Integer
         Dim RowValues As Object
-        Dim Mean1 As Double
-        Dim Mean2 As Double
+        Dim LowerLimit As Double
+        Dim UpperLimit As Double
         Dim BindingType As Integer
         Dim TargetPower As Double
         Dim Power As Double
         Dim DesignRulers() As PanelObjects.RulerType
-        Dim RatioR As Double
+        Dim Sigma1 As Double
         Dim SDVals() As Double
-        Dim Allocation As Double
+        Dim Sigma2 As Double
         Dim SectionCount As Integer
         Dim OK As Boolean
         Dim TableOpt4 As Integer
@@ -354,8 +354,8 @@ Partial Module BoundaryReport7
                                     Case 5
                                         ' In this mode column 6 still holds the entered N for
                                         ' this case.
-                                        LoadStageParameters(StageCount, GroupCount, SampleCnt, Mean1, Mean2, SD1, SD2, RatioR, Allocation, MarginValue, NullValue, N, TimeValue, CellD, TargetPower, Setup)
-                                        BuildDesign(0, TargetPower, FineSearch, SampleCnt, SD1, SD2, RatioR, Allocation, MarginValue, N, TimeValue, ExpN0, ExpN1, ProbStop0, ProbStop1, Power, AchievedAlpha, TotalN, HeadingCol, DropRate, Look, EffBoundType, FutBoundType, EffSpending, FutSpending, Iterations, AlphaValue, OK, StageTimes, SkippedLooks, CmtStr2, BindingType, TableOpt1, TableOpt2, TableOpt3, TableOpt4, TableOpt5, D, RowValues, SectionCount, MaxJudged, RulerCmt, BoundaryMode, TestSide, HypoStr, CmtStr4, iCmtStr1, CmtStr3, CmtStr5, sTemp, CmtStr1, CmtStr0, sTemp2, lCmtStr, DF1, DF2, Section, GSSubjects, GSData, GSMean, DesignRulers, Frm, PH)
+                                        LoadStageParameters(Counter1, Counter2, SampleCnt, LowerLimit, UpperLimit, M1, M2, Sigma1, Sigma2, Alpha, Beta, N, N2, CellD, TargetPower, Setup)
+                                        BuildDesign(0, TargetPower, FineSearch, SampleCnt, M1, M2, Sigma1, Sigma2, Alpha, N, N2, ExpN0, ExpN1, ProbStop0, ProbStop1, Power, AchievedAlpha, TotalN, HeadingCol, DropRate, Look, EffBoundType, FutBoundType, EffSpending, FutSpending, Iterations, AlphaValue, OK, StageTimes, SkippedLooks, CmtStr2, BindingType, TableOpt1, TableOpt2, TableOpt3, TableOpt4, TableOpt5, D, RowValues, SectionCount, MaxJudged, RulerCmt, BoundaryMode, TestSide, HypoStr, CmtStr4, iCmtStr1, CmtStr3, CmtStr5, sTemp, CmtStr1, CmtStr0, sTemp2, lCmtStr, DF1, DF2, Section, GSSubjects, GSData, GSMean, DesignRulers, Frm, PH)
                                         If CmtStr2 > "" Then GoTo L3
                                         BetaVal = 1.0 - Power
                                         LastBeta = BetaVal
@@ -377,8 +377,8 @@ Partial Module BoundaryReport7
                                             ' evaluation. After the search, column 6 therefore
                                             ' holds the N whose power BetaVal reports.
                                             CellD(6, SampleCnt) = N
-                                            LoadStageParameters(StageCount, GroupCount, SampleCnt, Mean1, Mean2, SD1, SD2, RatioR, Allocation, MarginValue, NullValue, N, TimeValue, CellD, TargetPower, Setup)
-                                            BuildDesign(1, TargetPower, FineSearch, SampleCnt, SD1, SD2, RatioR, Allocation, MarginValue, N, TimeValue, ExpN0, ExpN1, ProbStop0, ProbStop1, Power, AchievedAlpha, TotalN, HeadingCol, DropRate, Look, EffBoundType, FutBoundType, EffSpending, FutSpending, Iterations, AlphaValue, OK, StageTimes, SkippedLooks, CmtStr2, BindingType, TableOpt1, TableOpt2, TableOpt3, TableOpt4, TableOpt5, D, RowValues, SectionCount, MaxJudged, RulerCmt, BoundaryMode, TestSide, HypoStr, CmtStr4, iCmtStr1, CmtStr3, CmtStr5, sTemp, CmtStr1, CmtStr0, sTemp2, lCmtStr, DF1, DF2, Section, GSSubjects, GSData, GSMean, DesignRulers, Frm, PH)
+                                            LoadStageParameters(Counter1, Counter2, SampleCnt, LowerLimit, UpperLimit, M1, M2, Sigma1, Sigma2, Alpha, Beta, N, N2, CellD, TargetPower, Setup)
+                                            BuildDesign(1, TargetPower, FineSearch, SampleCnt, M1, M2, Sigma1, Sigma2, Alpha, N, N2, ExpN0, ExpN1, ProbStop0, ProbStop1, Power, AchievedAlpha, TotalN, HeadingCol, DropRate, Look, EffBoundType, FutBoundType, EffSpending, FutSpending, Iterations, AlphaValue, OK, StageTimes, SkippedLooks, CmtStr2, BindingType, TableOpt1, TableOpt2, TableOpt3, TableOpt4, TableOpt5, D, RowValues, SectionCount, MaxJudged, RulerCmt, BoundaryMode, TestSide, HypoStr, CmtStr4, iCmtStr1, CmtStr3, CmtStr5, sTemp, CmtStr1, CmtStr0, sTemp2, lCmtStr, DF1, DF2, Section, GSSubjects, GSData, GSMean, DesignRulers, Frm, PH)
                                             If CmtStr2 > "" Then GoTo L3
 
                                             If Power < TargetPower Then
@@ -425,8 +425,8 @@ Partial Module BoundaryReport7
                                                     FineSearch = 1
                                                 End If
                                                 CellD(6, SampleCnt) = N
-                                                LoadStageParameters(StageCount, GroupCount, SampleCnt, Mean1, Mean2, SD1, SD2, RatioR, Allocation, MarginValue, NullValue, N, TimeValue, CellD, TargetPower, Setup)
-                                                BuildDesign(1, TargetPower, FineSearch, SampleCnt, SD1, SD2, RatioR, Allocation, MarginValue, N, TimeValue, ExpN0, ExpN1, ProbStop0, ProbStop1, Power, AchievedAlpha, TotalN, HeadingCol, DropRate, Look, EffBoundType, FutBoundType, EffSpending, FutSpending, Iterations, AlphaValue, OK, StageTimes, SkippedLooks, CmtStr2, BindingType, TableOpt1, TableOpt2, TableOpt3, TableOpt4, TableOpt5, D, RowValues, SectionCount, MaxJudged, RulerCmt, BoundaryMode, TestSide, HypoStr, CmtStr4, iCmtStr1, CmtStr3, CmtStr5, sTemp, CmtStr1, CmtStr0, sTemp2, lCmtStr, DF1, DF2, Section, GSSubjects, GSData, GSMean, DesignRulers, Frm, PH)
+                                                LoadStageParameters(Counter1, Counter2, SampleCnt, LowerLimit, UpperLimit, M1, M2, Sigma1, Sigma2, Alpha, Beta, N, N2, CellD, TargetPower, Setup)
+                                                BuildDesign(1, TargetPower, FineSearch, SampleCnt, M1, M2, Sigma1, Sigma2, Alpha, N, N2, ExpN0, ExpN1, ProbStop0, ProbStop1, Power, AchievedAlpha, TotalN, HeadingCol, DropRate, Look, EffBoundType, FutBoundType, EffSpending, FutSpending, Iterations, AlphaValue, OK, StageTimes, SkippedLooks, CmtStr2, BindingType, TableOpt1, TableOpt2, TableOpt3, TableOpt4, TableOpt5, D, RowValues, SectionCount, MaxJudged, RulerCmt, BoundaryMode, TestSide, HypoStr, CmtStr4, iCmtStr1, CmtStr3, CmtStr5, sTemp, CmtStr1, CmtStr0, sTemp2, lCmtStr, DF1, DF2, Section, GSSubjects, GSData, GSMean, DesignRulers, Frm, PH)
                                                 If CmtStr2 > "" Then GoTo L3
 
                                                 Delta = Delta / 2.0
@@ -453,8 +453,8 @@ Partial Module BoundaryReport7
                                                     Iteration = Iteration + 1
                                                     N = N + 1
                                                     CellD(6, SampleCnt) = N
-                                                    LoadStageParameters(StageCount, GroupCount, SampleCnt, Mean1, Mean2, SD1, SD2, RatioR, Allocation, MarginValue, NullValue, N, TimeValue, CellD, TargetPower, Setup)
-                                                    BuildDesign(1, TargetPower, FineSearch, SampleCnt, SD1, SD2, RatioR, Allocation, MarginValue, N, TimeValue, ExpN0, ExpN1, ProbStop0, ProbStop1, Power, AchievedAlpha, TotalN, HeadingCol, DropRate, Look, EffBoundType, FutBoundType, EffSpending, FutSpending, Iterations, AlphaValue, OK, StageTimes, SkippedLooks, CmtStr2, BindingType, TableOpt1, TableOpt2, TableOpt3, TableOpt4, TableOpt5, D, RowValues, SectionCount, MaxJudged, RulerCmt, BoundaryMode, TestSide, HypoStr, CmtStr4, iCmtStr1, CmtStr3, CmtStr5, sTemp, CmtStr1, CmtStr0, sTemp2, lCmtStr, DF1, DF2, Section, GSSubjects, GSData, GSMean, DesignRulers, Frm, PH)
+                                                    LoadStageParameters(Counter1, Counter2, SampleCnt, LowerLimit, UpperLimit, M1, M2, Sigma1, Sigma2, Alpha, Beta, N, N2, CellD, TargetPower, Setup)
+                                                    BuildDesign(1, TargetPower, FineSearch, SampleCnt, M1, M2, Sigma1, Sigma2, Alpha, N, N2, ExpN0, ExpN1, ProbStop0, ProbStop1, Power, AchievedAlpha, TotalN, HeadingCol, DropRate, Look, EffBoundType, FutBoundType, EffSpending, FutSpending, Iterations, AlphaValue, OK, StageTimes, SkippedLooks, CmtStr2, BindingType, TableOpt1, TableOpt2, TableOpt3, TableOpt4, TableOpt5, D, RowValues, SectionCount, MaxJudged, RulerCmt, BoundaryMode, TestSide, HypoStr, CmtStr4, iCmtStr1, CmtStr3, CmtStr5, sTemp, CmtStr1, CmtStr0, sTemp2, lCmtStr, DF1, DF2, Section, GSSubjects, GSData, GSMean, DesignRulers, Frm, PH)
                                                     If CmtStr2 > "" Then GoTo L3
                                                 Loop Until Power > TargetPower
                                             End If
