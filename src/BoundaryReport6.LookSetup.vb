@@ -6,25 +6,25 @@ Imports System.Math
 
 Partial Module BoundaryReport6
 
-    Private Sub LoadStageRow(ByRef MinIter As Integer, ByRef MaxIter As Integer, ByRef ns As Integer, ByRef sd1 As Double, ByRef sd2 As Double, ByRef n1 As Double, ByRef n1a As Double, ByRef n2 As Double, ByRef s As Double, ByRef b1k As Double, ByRef tim As Double, ByRef di2 As Double, ByRef r As Double, ByRef re As Double(,), ByRef sig1k As Double, ByRef bst As PanelObjects.SettingsSetQ)
+    Private Sub LoadStageRow(ByRef counter1 As Integer, ByRef counter2 As Integer, ByRef column As Integer, ByRef lowerLimit As Double, ByRef upperLimit As Double, ByRef m1 As Double, ByRef m2 As Double, ByRef sigma1 As Double, ByRef sigma2 As Double, ByRef alpha As Double, ByRef beta As Double, ByRef n1 As Double, ByRef n2 As Double, ByRef values As Double(,), ByRef targetPower As Double, ByRef settings As PanelObjects.SettingsSetQ)
 
-        MinIter = 0
-        MaxIter = 0
-        n1 = re(1, ns)
-        n1a = re(2, ns)
-        n2 = re(3, ns)
-        s = n2
-        b1k = re(4, ns)
-        tim = re(5, ns)
+        counter1 = 0
+        counter2 = 0
+        m1 = values(1, column)
+        m2 = values(2, column)
+        sigma1 = values(3, column)
+        sigma2 = sigma1
+        alpha = values(4, column)
+        beta = values(5, column)
         ' A negative ratio counts by magnitude and anything below 1 is raised to 1; for example
         ' -0.4 becomes 0.4, then 1.
-        di2 = MathHelper.AbsValue(re(6, ns))
-        If di2 < 1.0# Then di2 = 1.0#
-        sig1k = 1.0# - tim
-        r = di2
+        n1 = MathHelper.AbsValue(values(6, column))
+        If n1 < 1.0# Then n1 = 1.0#
+        targetPower = 1.0# - beta
+        n2 = n1
         ' Near the most negative Double, well below any real deviation.
-        sd1 = -1.7E+308
-        sd2 = -1.7E+308
+        lowerLimit = -1.7E+308
+        upperLimit = -1.7E+308
     End Sub
 
     Private Sub CopySigmaDefaults(ByRef Look As DesignModel.LookType)
@@ -68,63 +68,63 @@ Partial Module BoundaryReport6
 
     End Sub
 
-    Private Sub CloneLookTypes(ByVal numLook As Integer, ByVal alpha As Double, ByRef L As DesignModel.LookType(), ByRef Lk As DesignModel.LookType())
+    Private Sub CloneLookTypes(ByVal lastIndex As Integer, ByVal divisor As Double, ByRef source As DesignModel.LookType(), ByRef target As DesignModel.LookType())
         Dim j As Integer
 
-        ' Runs from 0 to numLook inclusive, so Lk needs numLook + 1 slots. Cloning lets Lk change
-        ' without touching L.
-        For j = 0 To numLook
-            Lk(j) = DirectCast(L(j).Clone(), DesignModel.LookType)
+        ' Runs from 0 to lastIndex inclusive, so target needs lastIndex + 1 slots. Cloning lets target change
+        ' without touching source.
+        For j = 0 To lastIndex
+            target(j) = DirectCast(source(j).Clone(), DesignModel.LookType)
         Next
     End Sub
 
-    Private Sub CloneWithAlphaSplit(ByVal numLook As Integer, ByVal alpha As Double, ByRef L As DesignModel.LookType(), ByRef Lk As DesignModel.LookType())
+    Private Sub CloneWithAlphaSplit(ByVal lastIndex As Integer, ByVal divisor As Double, ByRef source As DesignModel.LookType(), ByRef target As DesignModel.LookType())
         Dim j As Integer
 
-        For j = 0 To numLook
-            Lk(j) = DirectCast(L(j).Clone(), DesignModel.LookType)
-            Lk(j).Sides = 1.0#
-            Lk(j).TestAlpha = Lk(j).TestAlpha / alpha
-            Lk(j).AlternativeHypo = 2
+        For j = 0 To lastIndex
+            target(j) = DirectCast(source(j).Clone(), DesignModel.LookType)
+            target(j).Sides = 1.0#
+            target(j).TestAlpha = target(j).TestAlpha / divisor
+            target(j).AlternativeHypo = 2
         Next
     End Sub
 
-    Private Sub CloneWithBoundaryH(ByVal numLook As Integer, ByVal alpha As Double, ByRef L As DesignModel.LookType(), ByRef Lk As DesignModel.LookType())
+    Private Sub CloneWithBoundaryH(ByVal lastIndex As Integer, ByVal divisor As Double, ByRef source As DesignModel.LookType(), ByRef target As DesignModel.LookType())
         Dim j As Integer
 
-        For j = 0 To numLook
-            Lk(j) = DirectCast(L(j).Clone(), DesignModel.LookType)
-            Lk(j).Sides = 1.0#
-            Lk(j).TestAlpha = Lk(j).TestAlpha / alpha
-            Lk(j).AlternativeHypo = 2
-            Lk(j).BE = DirectCast(Lk(j).BH.Clone(), DesignModel.SpendingFnType)
-
-        Next
-    End Sub
-
-    Private Sub CloneWithBetaFutilityE(ByVal numLook As Integer, ByVal alpha As Double, ByRef L As DesignModel.LookType(), ByRef Lk As DesignModel.LookType())
-        Dim j As Integer
-
-        For j = 0 To numLook
-            Lk(j) = DirectCast(L(j).Clone(), DesignModel.LookType)
-            Lk(j).Sides = 1.0#
-            ' Futility copies scale the beta error, not alpha, by alpha.
-            Lk(j).TestAlpha = Lk(j).TestBeta / alpha
-            Lk(j).AlternativeHypo = 2
-            Lk(j).BE = DirectCast(Lk(j).BFE.Clone(), DesignModel.SpendingFnType)
+        For j = 0 To lastIndex
+            target(j) = DirectCast(source(j).Clone(), DesignModel.LookType)
+            target(j).Sides = 1.0#
+            target(j).TestAlpha = target(j).TestAlpha / divisor
+            target(j).AlternativeHypo = 2
+            target(j).BE = DirectCast(target(j).BH.Clone(), DesignModel.SpendingFnType)
 
         Next
     End Sub
 
-    Private Sub CloneWithBetaFutilityH(ByVal numLook As Integer, ByVal alpha As Double, ByRef L As DesignModel.LookType(), ByRef Lk As DesignModel.LookType())
+    Private Sub CloneWithBetaFutilityE(ByVal lastIndex As Integer, ByVal divisor As Double, ByRef source As DesignModel.LookType(), ByRef target As DesignModel.LookType())
         Dim j As Integer
 
-        For j = 0 To numLook
-            Lk(j) = DirectCast(L(j).Clone(), DesignModel.LookType)
-            Lk(j).Sides = 1.0#
-            Lk(j).TestAlpha = Lk(j).TestBeta / alpha
-            Lk(j).AlternativeHypo = 2
-            Lk(j).BE = DirectCast(Lk(j).BFH.Clone(), DesignModel.SpendingFnType)
+        For j = 0 To lastIndex
+            target(j) = DirectCast(source(j).Clone(), DesignModel.LookType)
+            target(j).Sides = 1.0#
+            ' Futility copies scale the beta error, not alpha, by divisor.
+            target(j).TestAlpha = target(j).TestBeta / divisor
+            target(j).AlternativeHypo = 2
+            target(j).BE = DirectCast(target(j).BFE.Clone(), DesignModel.SpendingFnType)
+
+        Next
+    End Sub
+
+    Private Sub CloneWithBetaFutilityH(ByVal lastIndex As Integer, ByVal divisor As Double, ByRef source As DesignModel.LookType(), ByRef target As DesignModel.LookType())
+        Dim j As Integer
+
+        For j = 0 To lastIndex
+            target(j) = DirectCast(source(j).Clone(), DesignModel.LookType)
+            target(j).Sides = 1.0#
+            target(j).TestAlpha = target(j).TestBeta / divisor
+            target(j).AlternativeHypo = 2
+            target(j).BE = DirectCast(target(j).BFH.Clone(), DesignModel.SpendingFnType)
         Next
     End Sub
 
