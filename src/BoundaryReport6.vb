@@ -4,14 +4,14 @@ Imports Pass2023
 Partial Module BoundaryReport6
 	Public Sub BuildReport(ByRef Proc_Id As Integer, ByRef PanelObj() As PanelObjects.PanelObjType, ByRef PanelFrm_DefInstance As PanelFrm)
 
-		Dim Delta As Double, DesignValue1 As Double, ExpectedN As Double, AlphaVals() As Double
-		Dim RatioValue As Double, DesignValue2 As Double, Beta As Double, BetaVals() As Double
+		Dim Alpha As Double, DesignValue1 As Double, ExpectedN As Double, AlphaVals() As Double
+		Dim EnteredBeta As Double, DesignValue2 As Double, Beta As Double, BetaVals() As Double
 		Dim SpendIndexes() As Integer, TestType As Integer
 		Dim ChartTitles As PanelObjects.PassChartTitlesType
 		Dim Bound1 As Double, Bound2 As Double, Bound3 As Double, Bound4 As Double
 		Dim DesignText1 As String, DesignText2 As String, DesignText3 As String, DesignText4 As String, DesignText5 As String, DesignText6 As String
 		Dim DesignText7 As String, DesignText8 As String, DesignText9 As String, DesignText10 As String, DesignText11 As String
-		Dim StageIndex As Integer, SearchDone As Integer, ErrorMessage As String, LookIndexes() As Integer
+		Dim Counter1 As Integer, SearchDone As Integer, ErrorMessage As String, LookIndexes() As Integer
 		Dim GSDesign As DesignModel.GroupSequentialType
 		Dim GSMean As DesignModel.GSMeanType
 		Dim GSSubjects() As DesignModel.GSSubjectType
@@ -19,18 +19,18 @@ Partial Module BoundaryReport6
 		Dim FormParms As PanelObjects.HeType
 		Dim SpendParm As Double
 		Dim Index2 As Object, Index3 As Object, Index4 As Object, Index5 As Object, Index6 As Object
-		Dim StageCount As Integer, DesignOpt1 As Integer, DesignOpt2 As Integer, DesignOpt3 As Integer, DesignOpt4 As Integer
+		Dim Counter2 As Integer, DesignOpt1 As Integer, DesignOpt2 As Integer, DesignOpt3 As Integer, DesignOpt4 As Integer
 		Dim GSDesign_Options() As DesignModel.LookType
 		Dim NoteType As Integer
 		Dim Mean1Vals() As Double, Mean2Vals() As Double
 		Dim Mean1 As Double, Mean2 As Double, Info As Double, NPerGroup As Double
-		Dim NVals() As Double, Allocation As Double
+		Dim NVals() As Double, N2 As Double
 		Dim RulerCount As Integer, DesignCount As Integer
 		Dim RowValues As Object
-		Dim StageStat1 As Double, StageStat2 As Double, DesignIndex As Integer
+		Dim LowerLimit As Double, UpperLimit As Double, DesignIndex As Integer
 		Dim TargetPower As Double, AchievedPower As Double
 		Dim Rulers() As PanelObjects.RulerType
-		Dim Sigma As Double, SigmaVals() As Double, Alpha As Double
+		Dim Sigma As Double, SigmaVals() As Double, Sigma2 As Double
 		Dim SectionCount As Integer, SeedIsRandom As Boolean
 		Dim DisplayOpt1 As Integer, DisplayOpt2 As Integer, DisplayOpt3 As Integer, DisplayOpt4 As Integer, DisplayOpt5 As Integer, DisplayOpt6 As Integer
 		Dim SummaryText() As String
@@ -274,8 +274,8 @@ Partial Module BoundaryReport6
 									Case 5
 										' Power mode: a single evaluation at the entered N, with
 										' SetupDesign in mode 0.
-										LoadStageRow(StageIndex, StageCount, RowNum, StageStat1, StageStat2, Mean1, Mean2, Sigma, Alpha, Delta, RatioValue, NPerGroup, Allocation, Results, TargetPower, PlotSet)
-										SetupDesign(0, TargetPower, SearchDone, RowNum, Mean1, Mean2, Sigma, Alpha, Delta, NPerGroup, Allocation, Bound1, Bound3, Bound2, Bound4, AchievedPower, ExpectedN, Info, LineCount, SpendParm, GSDesign_Options, DesignOpt4, DesignOpt3, DesignOpt1, DesignOpt2, DesignCount, RandomSeed, SeedIsRandom, LookIndexes, SpendIndexes, ErrorMessage, DesignIndex, DisplayOpt5, DisplayOpt6, DisplayOpt4, DisplayOpt3, DisplayOpt1, DisplayOpt2, PanelObj, RowValues, SectionCount, NumRows, SectionList, TestType, NoteType, DesignText1, DesignText5, DesignText11, DesignText3, DesignText6, DesignText9, DesignText2, DesignText7, DesignText10, DesignText4, DesignText8, DesignValue1, DesignValue2, ProgressText, GSSubjects, GSDesign, GSMean, Rulers, PanelFrm_DefInstance, FormParms)
+										LoadStageRow(Counter1, Counter2, RowNum, LowerLimit, UpperLimit, Mean1, Mean2, Sigma, Sigma2, Alpha, EnteredBeta, NPerGroup, N2, Results, TargetPower, PlotSet)
+										SetupDesign(0, TargetPower, SearchDone, RowNum, Mean1, Mean2, Sigma, Sigma2, Alpha, NPerGroup, N2, Bound1, Bound3, Bound2, Bound4, AchievedPower, ExpectedN, Info, LineCount, SpendParm, GSDesign_Options, DesignOpt4, DesignOpt3, DesignOpt1, DesignOpt2, DesignCount, RandomSeed, SeedIsRandom, LookIndexes, SpendIndexes, ErrorMessage, DesignIndex, DisplayOpt5, DisplayOpt6, DisplayOpt4, DisplayOpt3, DisplayOpt1, DisplayOpt2, PanelObj, RowValues, SectionCount, NumRows, SectionList, TestType, NoteType, DesignText1, DesignText5, DesignText11, DesignText3, DesignText6, DesignText9, DesignText2, DesignText7, DesignText10, DesignText4, DesignText8, DesignValue1, DesignValue2, ProgressText, GSSubjects, GSDesign, GSMean, Rulers, PanelFrm_DefInstance, FormParms)
 										If ErrorMessage > "" Then GoTo L3
 										' In power mode, achieved power is stored as beta in row
 										' 5, and the table shows power as 1 - Results(5).
@@ -300,8 +300,8 @@ Partial Module BoundaryReport6
 											' N list therefore only sets how many rows are
 											' produced.
 											Results(6, RowNum) = NPerGroup
-											LoadStageRow(StageIndex, StageCount, RowNum, StageStat1, StageStat2, Mean1, Mean2, Sigma, Alpha, Delta, RatioValue, NPerGroup, Allocation, Results, TargetPower, PlotSet)
-											SetupDesign(1, TargetPower, SearchDone, RowNum, Mean1, Mean2, Sigma, Alpha, Delta, NPerGroup, Allocation, Bound1, Bound3, Bound2, Bound4, AchievedPower, ExpectedN, Info, LineCount, SpendParm, GSDesign_Options, DesignOpt4, DesignOpt3, DesignOpt1, DesignOpt2, DesignCount, RandomSeed, SeedIsRandom, LookIndexes, SpendIndexes, ErrorMessage, DesignIndex, DisplayOpt5, DisplayOpt6, DisplayOpt4, DisplayOpt3, DisplayOpt1, DisplayOpt2, PanelObj, RowValues, SectionCount, NumRows, SectionList, TestType, NoteType, DesignText1, DesignText5, DesignText11, DesignText3, DesignText6, DesignText9, DesignText2, DesignText7, DesignText10, DesignText4, DesignText8, DesignValue1, DesignValue2, ProgressText, GSSubjects, GSDesign, GSMean, Rulers, PanelFrm_DefInstance, FormParms)
+											LoadStageRow(Counter1, Counter2, RowNum, LowerLimit, UpperLimit, Mean1, Mean2, Sigma, Sigma2, Alpha, EnteredBeta, NPerGroup, N2, Results, TargetPower, PlotSet)
+											SetupDesign(1, TargetPower, SearchDone, RowNum, Mean1, Mean2, Sigma, Sigma2, Alpha, NPerGroup, N2, Bound1, Bound3, Bound2, Bound4, AchievedPower, ExpectedN, Info, LineCount, SpendParm, GSDesign_Options, DesignOpt4, DesignOpt3, DesignOpt1, DesignOpt2, DesignCount, RandomSeed, SeedIsRandom, LookIndexes, SpendIndexes, ErrorMessage, DesignIndex, DisplayOpt5, DisplayOpt6, DisplayOpt4, DisplayOpt3, DisplayOpt1, DisplayOpt2, PanelObj, RowValues, SectionCount, NumRows, SectionList, TestType, NoteType, DesignText1, DesignText5, DesignText11, DesignText3, DesignText6, DesignText9, DesignText2, DesignText7, DesignText10, DesignText4, DesignText8, DesignValue1, DesignValue2, ProgressText, GSSubjects, GSDesign, GSMean, Rulers, PanelFrm_DefInstance, FormParms)
 											If ErrorMessage > "" Then GoTo L3
 											' Power exactly equal to the target counts as reached
 											' here. The bisection below treats it as too low, and
@@ -346,8 +346,8 @@ Partial Module BoundaryReport6
 													SearchDone = 1
 												End If
 												Results(6, RowNum) = NPerGroup
-												LoadStageRow(StageIndex, StageCount, RowNum, StageStat1, StageStat2, Mean1, Mean2, Sigma, Alpha, Delta, RatioValue, NPerGroup, Allocation, Results, TargetPower, PlotSet)
-												SetupDesign(1, TargetPower, SearchDone, RowNum, Mean1, Mean2, Sigma, Alpha, Delta, NPerGroup, Allocation, Bound1, Bound3, Bound2, Bound4, AchievedPower, ExpectedN, Info, LineCount, SpendParm, GSDesign_Options, DesignOpt4, DesignOpt3, DesignOpt1, DesignOpt2, DesignCount, RandomSeed, SeedIsRandom, LookIndexes, SpendIndexes, ErrorMessage, DesignIndex, DisplayOpt5, DisplayOpt6, DisplayOpt4, DisplayOpt3, DisplayOpt1, DisplayOpt2, PanelObj, RowValues, SectionCount, NumRows, SectionList, TestType, NoteType, DesignText1, DesignText5, DesignText11, DesignText3, DesignText6, DesignText9, DesignText2, DesignText7, DesignText10, DesignText4, DesignText8, DesignValue1, DesignValue2, ProgressText, GSSubjects, GSDesign, GSMean, Rulers, PanelFrm_DefInstance, FormParms)
+												LoadStageRow(Counter1, Counter2, RowNum, LowerLimit, UpperLimit, Mean1, Mean2, Sigma, Sigma2, Alpha, EnteredBeta, NPerGroup, N2, Results, TargetPower, PlotSet)
+												SetupDesign(1, TargetPower, SearchDone, RowNum, Mean1, Mean2, Sigma, Sigma2, Alpha, NPerGroup, N2, Bound1, Bound3, Bound2, Bound4, AchievedPower, ExpectedN, Info, LineCount, SpendParm, GSDesign_Options, DesignOpt4, DesignOpt3, DesignOpt1, DesignOpt2, DesignCount, RandomSeed, SeedIsRandom, LookIndexes, SpendIndexes, ErrorMessage, DesignIndex, DisplayOpt5, DisplayOpt6, DisplayOpt4, DisplayOpt3, DisplayOpt1, DisplayOpt2, PanelObj, RowValues, SectionCount, NumRows, SectionList, TestType, NoteType, DesignText1, DesignText5, DesignText11, DesignText3, DesignText6, DesignText9, DesignText2, DesignText7, DesignText10, DesignText4, DesignText8, DesignValue1, DesignValue2, ProgressText, GSSubjects, GSDesign, GSMean, Rulers, PanelFrm_DefInstance, FormParms)
 												If ErrorMessage > "" Then GoTo L3
 												' Halve before moving, so the move uses the smaller
 												' step: 64 moves by 32.
@@ -370,8 +370,8 @@ Partial Module BoundaryReport6
 													Iteration = Iteration + 1
 													NPerGroup += 1
 													Results(6, RowNum) = NPerGroup
-													LoadStageRow(StageIndex, StageCount, RowNum, StageStat1, StageStat2, Mean1, Mean2, Sigma, Alpha, Delta, RatioValue, NPerGroup, Allocation, Results, TargetPower, PlotSet)
-													SetupDesign(1, TargetPower, SearchDone, RowNum, Mean1, Mean2, Sigma, Alpha, Delta, NPerGroup, Allocation, Bound1, Bound3, Bound2, Bound4, AchievedPower, ExpectedN, Info, LineCount, SpendParm, GSDesign_Options, DesignOpt4, DesignOpt3, DesignOpt1, DesignOpt2, DesignCount, RandomSeed, SeedIsRandom, LookIndexes, SpendIndexes, ErrorMessage, DesignIndex, DisplayOpt5, DisplayOpt6, DisplayOpt4, DisplayOpt3, DisplayOpt1, DisplayOpt2, PanelObj, RowValues, SectionCount, NumRows, SectionList, TestType, NoteType, DesignText1, DesignText5, DesignText11, DesignText3, DesignText6, DesignText9, DesignText2, DesignText7, DesignText10, DesignText4, DesignText8, DesignValue1, DesignValue2, ProgressText, GSSubjects, GSDesign, GSMean, Rulers, PanelFrm_DefInstance, FormParms)
+													LoadStageRow(Counter1, Counter2, RowNum, LowerLimit, UpperLimit, Mean1, Mean2, Sigma, Sigma2, Alpha, EnteredBeta, NPerGroup, N2, Results, TargetPower, PlotSet)
+													SetupDesign(1, TargetPower, SearchDone, RowNum, Mean1, Mean2, Sigma, Sigma2, Alpha, NPerGroup, N2, Bound1, Bound3, Bound2, Bound4, AchievedPower, ExpectedN, Info, LineCount, SpendParm, GSDesign_Options, DesignOpt4, DesignOpt3, DesignOpt1, DesignOpt2, DesignCount, RandomSeed, SeedIsRandom, LookIndexes, SpendIndexes, ErrorMessage, DesignIndex, DisplayOpt5, DisplayOpt6, DisplayOpt4, DisplayOpt3, DisplayOpt1, DisplayOpt2, PanelObj, RowValues, SectionCount, NumRows, SectionList, TestType, NoteType, DesignText1, DesignText5, DesignText11, DesignText3, DesignText6, DesignText9, DesignText2, DesignText7, DesignText10, DesignText4, DesignText8, DesignValue1, DesignValue2, ProgressText, GSSubjects, GSDesign, GSMean, Rulers, PanelFrm_DefInstance, FormParms)
 													If ErrorMessage > "" Then GoTo L3
 												Loop Until AchievedPower > TargetPower
 											End If
