@@ -29,7 +29,7 @@ Partial Module BoundaryReport7
     ''' then final or interim information. Design-wide settings are read from looks(0) and stage
     ''' values from looks(currentStage).
     ''' </summary>
-    Private Sub WriteDesignReport(ByRef numEndpoints As Integer, ByRef endpointIndex As Integer, ByRef showTypeIError As Integer, ByRef meanTypeIError As Double, ByRef simulationCount As Integer, ByRef reservedOption As Integer, ByRef meanPower As Double, ByRef rejectionRate As Double, ByRef currentStage As Integer, ByRef status As Integer, ByRef looks() As DesignModel.LookType, ByRef alpha As Double, ByRef phaseMode As Integer, ByRef alphaFormat As String, ByRef infoFormat As String, ByRef rulers() As PanelObjects.RulerType, ByRef panels() As PanelObjects.PanelObjType, ByRef report As PanelObjects.HeType)
+    Private Sub WriteDesignReport(ByRef numEndpoints As Integer, ByRef endpointIndex As Integer, ByRef solveFor As Integer, ByRef targetPower As Double, ByRef n1 As Integer, ByRef n2 As Integer, ByRef power As Double, ByRef finalPower As Double, ByRef currentStage As Integer, ByRef status As Integer, ByRef looks() As DesignModel.LookType, ByRef alpha As Double, ByRef phaseMode As Integer, ByRef alphaFormat As String, ByRef infoFormat As String, ByRef rulers() As PanelObjects.RulerType, ByRef panels() As PanelObjects.PanelObjType, ByRef report As PanelObjects.HeType)
         ' status is only ever set here, so it is always 0 on return.
         status = 0
         ' This writes into the caller's data, not only the report: the first cumulative
@@ -192,18 +192,18 @@ Partial Module BoundaryReport7
         End Select
 
         ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1940962), 0, NumberFormatter.FormatValue(alpha, alphaFormat), 0, report, "", 0) 'Significance Level
-        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1940987), 0, rejectionRate, 0, report, "", 0)
+        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1940987), 0, finalPower, 0, report, "", 0)
         ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1140104), 0, looks(0).Mean1Design, 0, report, "", 0) 'Mean of Delta1 Design
         ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1278997), 0, looks(0).Mean2Design, 0, report, "", 0) 'Mean of Delta2 Design
 
         ' Only the first element of Sig1K is reported.
         ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(921204), 0, looks(0).Sig1K(0), 0, report, "", 0) 'Standard Deviation of Delta1 and Delta2 Designs
 
-        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941252), 0, simulationCount, 0, report, "", 0)
-        If showTypeIError = 1 Then
-            ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941305), 0, meanTypeIError, 0, report, "", 0) 'Mean Type I Error
+        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941252), 0, n1, 0, report, "", 0)
+        If solveFor = 1 Then
+            ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941305), 0, targetPower, 0, report, "", 0) 'Mean Type I Error
         End If
-        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941330), 0, meanPower, 0, report, "", 0) 'Mean Power
+        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941330), 0, power, 0, report, "", 0) 'Mean Power
 
         ' The final analysis is detected only when currentStage equals looks(0).NumStages
         ' exactly. The first row reads the design-wide entry looks(0) and the second reads the
