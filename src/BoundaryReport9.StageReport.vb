@@ -7,7 +7,7 @@ Partial Module BoundaryReport9
     ''' looks needs an entry for every index from 0 to looks(0).NumStages, because stage can equal
     ''' NumStages and looks(stage) is read with it.
     ''' </summary>
-    Private Sub WriteStageReport(ByRef reportCount As Integer, ByRef reportNumber As Integer, ByRef printOption As Integer, ByRef optionValue As Double, ByRef countValue As Integer, ByRef stageOption As Integer, ByRef resultValue As Double, ByRef targetValue As Double, ByRef stage As Integer, ByRef rowIndex As Integer, ByRef looks() As DesignModel.LookType, ByRef scaledValue As Double, ByRef boundaryMode As Integer, ByRef valueFormat As String, ByRef infoFormat As String, ByRef rulers() As PanelObjects.RulerType, ByRef panelObjects() As PanelObjects.PanelObjType, ByRef report As PanelObjects.HeType)
+    Private Sub WriteStageReport(ByRef reportCount As Integer, ByRef reportNumber As Integer, ByRef solveFor As Integer, ByRef targetPower As Double, ByRef n1 As Integer, ByRef n2 As Integer, ByRef power As Double, ByRef finalPower As Double, ByRef stage As Integer, ByRef rowIndex As Integer, ByRef looks() As DesignModel.LookType, ByRef testAlpha As Double, ByRef boundaryMode As Integer, ByRef valueFormat As String, ByRef infoFormat As String, ByRef rulers() As PanelObjects.RulerType, ByRef panelObjects() As PanelObjects.PanelObjType, ByRef report As PanelObjects.HeType)
 
             ' The caller always gets rowIndex back as zero, whatever it passed in.
             rowIndex = 0
@@ -134,16 +134,16 @@ Partial Module BoundaryReport9
                             ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1940837), 0, StringTable.GetResourceString(270408), 0, report, "", 0)
                         End If
                 End Select
-                ' Only scaledValue goes through valueFormat here. The values on the following
+                ' Only testAlpha goes through valueFormat here. The values on the following
                 ' lines are passed unformatted.
-                ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1940962), 0, ValueFormatter.FormatValue(scaledValue, valueFormat), 0, report, "", 0)
-                ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1940987), 0, targetValue, 0, report, "", 0)
+                ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1940962), 0, ValueFormatter.FormatValue(testAlpha, valueFormat), 0, report, "", 0)
+                ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1940987), 0, finalPower, 0, report, "", 0)
                 ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1043073), 0, looks(0).Mean1Design, 0, report, "", 0)
                 ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1045803), 0, looks(0).Mean2Design, 0, report, "", 0)
-                ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941252), 0, countValue, 0, report, "", 0)
-                ' The line for optionValue appears only when printOption is 1.
-                If printOption = 1 Then ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941305), 0, optionValue, 0, report, "", 0)
-                ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941330), 0, resultValue, 0, report, "", 0)
+                ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941252), 0, n1, 0, report, "", 0)
+                ' The line for targetPower appears only when solveFor is 1.
+                If solveFor = 1 Then ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941305), 0, targetPower, 0, report, "", 0)
+                ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941330), 0, power, 0, report, "", 0)
                 ' At the final stage two maximum-information lines are written, one from looks(0)
                 ' and one from looks(stage). Earlier stages write only the looks(stage) value,
                 ' under a different label.
