@@ -5,7 +5,7 @@ Partial Friend Module BoundaryReport8
     ''' are always read from looks(0), and per-stage values from looks(stage), so looks must hold
     ''' both indexes. Of the ByRef arguments, only resultCount and looks(stage) are changed here.
     ''' </summary>
-    Private Sub WriteStageSection(ByRef titleMode As Integer, ByRef titleCount As Integer, ByRef showArm1 As Integer, ByRef arm1Value As Double, ByRef firstValue As Integer, ByRef secondValue As Integer, ByRef thirdValue As Double, ByRef increaseValue As Double, ByRef stage As Integer, ByRef scaled As Integer, ByRef resultCount As Integer, ByRef looks() As DesignModel.LookType, ByRef stopTime As Double, ByRef baselineMode As Integer, ByRef timeFormat As String, ByRef boundaryFormat As String, ByRef rulers() As PanelObjects.RulerType, ByRef panelObjects() As PanelObjects.PanelObjType, ByRef report As PanelObjects.HeType)
+    Private Sub WriteStageSection(ByRef titleMode As Integer, ByRef titleCount As Integer, ByRef solveFor As Integer, ByRef targetPower As Double, ByRef n1 As Integer, ByRef n2 As Integer, ByRef power As Double, ByRef finalPower As Double, ByRef stage As Integer, ByRef scaled As Integer, ByRef resultCount As Integer, ByRef looks() As DesignModel.LookType, ByRef testAlpha As Double, ByRef baselineMode As Integer, ByRef alphaFormat As String, ByRef infoFormat As String, ByRef rulers() As PanelObjects.RulerType, ByRef panelObjects() As PanelObjects.PanelObjType, ByRef report As PanelObjects.HeType)
         Dim headers() As String
 
         ' The caller always gets resultCount back as 0, because nothing later in this method
@@ -168,11 +168,11 @@ Partial Friend Module BoundaryReport8
                 End If
         End Select
 
-        ' Only stopTime is run through timeFormat here. The value on the next line is passed as it
+        ' Only testAlpha is run through alphaFormat here. The value on the next line is passed as it
         ' is.
-        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1940962), 0, NumberFormatter.FormatValue(stopTime, timeFormat), 0, report, "", 0)
+        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1940962), 0, NumberFormatter.FormatValue(testAlpha, alphaFormat), 0, report, "", 0)
 
-        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1940987), 0, increaseValue, 0, report, "", 0)
+        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1940987), 0, finalPower, 0, report, "", 0)
 
         ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(921232), 0, looks(0).Mean1Design, 0, report, "", 0)
         ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1075122), 0, looks(0).Mean2Design, 0, report, "", 0)
@@ -181,22 +181,22 @@ Partial Friend Module BoundaryReport8
         ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(317409), 0, looks(0).Sig1K(0), 0, report, "", 0)
         ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(921212), 0, looks(0).Sig2K(0), 0, report, "", 0)
 
-        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1964998), 0, firstValue, 0, report, "", 0)
-        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1965053), 0, secondValue, 0, report, "", 0)
+        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1964998), 0, n1, 0, report, "", 0)
+        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1965053), 0, n2, 0, report, "", 0)
 
-        ' The arm1Value line appears only when showArm1 is exactly 1.
-        If showArm1 = 1 Then ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941305), 0, arm1Value, 0, report, "", 0)
+        ' The targetPower line appears only when solveFor is exactly 1.
+        If solveFor = 1 Then ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941305), 0, targetPower, 0, report, "", 0)
 
-        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941330), 0, thirdValue, 0, report, "", 0)
+        ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941330), 0, power, 0, report, "", 0)
 
         ' The final stage prints two lines: looks(0)'s InfoMaxVal and then looks(stage)'s. Earlier
         ' stages print only looks(stage)'s. With NumStages 3, stage 3 gives two lines and stage 2
         ' gives one. Both InfoMaxVal arrays are indexed by stage, so they must reach that index.
         If stage = looks(0).NumStages Then
-            ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941379), 0, NumberFormatter.FormatValue(looks(0).InfoMaxVal(stage), boundaryFormat), 0, report, "", 0)
-            ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941436), 0, NumberFormatter.FormatValue(looks(stage).InfoMaxVal(stage), boundaryFormat), 0, report, "", 0)
+            ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941379), 0, NumberFormatter.FormatValue(looks(0).InfoMaxVal(stage), infoFormat), 0, report, "", 0)
+            ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941436), 0, NumberFormatter.FormatValue(looks(stage).InfoMaxVal(stage), infoFormat), 0, report, "", 0)
         Else
-            ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941497), 0, NumberFormatter.FormatValue(looks(stage).InfoMaxVal(stage), boundaryFormat), 0, report, "", 0)
+            ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941497), 0, NumberFormatter.FormatValue(looks(stage).InfoMaxVal(stage), infoFormat), 0, report, "", 0)
         End If
 
         ' This is set on report before the layout call below, which receives the same report
