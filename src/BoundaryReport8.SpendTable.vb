@@ -5,15 +5,15 @@ Imports Pass2023.Enums
 
 Partial Module BoundaryReport8
 	''' <summary>
-	''' Writes one table row per look, 1 to totalLooks, from the per-look arrays stored on
-	''' looks(plannedLooks). Design settings and boundary names come from looks(0). Every per-look
-	''' array read here needs an upper bound of at least totalLooks. boundaryKind 0 to 3 picks the
+	''' Writes one table row per look, 1 to lookCount, from the per-look arrays stored on
+	''' looks(lookIndex). Design settings and boundary names come from looks(0). Every per-look
+	''' array read here needs an upper bound of at least lookCount. boundaryKind 0 to 3 picks the
 	''' title and which boundary's columns are filled.
 	''' </summary>
-	Private Sub WriteBoundaryTable(ByRef boundaryKind As Integer, ByVal plannedLooks As Integer, ByRef totalLooks As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef errorFlag As Integer, ByRef alpha As Double, ByRef probFormat As String, ByRef otherFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef pctFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
+	Private Sub WriteBoundaryTable(ByRef boundaryKind As Integer, ByVal lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef spentFormat As String, ByRef boundaryFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
 		
-		' A nonzero errorFlag replaces the whole table with a title and a notice.
-		If errorFlag = 0 Then
+		' A nonzero errorCode replaces the whole table with a title and a notice.
+		If errorCode = 0 Then
 			Dim headerShown As Integer = 0
 			Dim headerRowD() As String
 			Dim headerRowC() As String
@@ -24,11 +24,11 @@ Partial Module BoundaryReport8
 			rowCount = 0
 			' This write goes into the caller's array, so the zeroth entry of the cumulative lower
 			' spending reads as 0 after the call returns.
-			looks(plannedLooks).BE.LoSpentCum(0) = 0
-			For look = 1 To totalLooks
+			looks(lookIndex).BE.LoSpentCum(0) = 0
+			For look = 1 To lookCount
 				' rowCount is 0 only before the first row is appended, and headerShown is set at
 				' once. So the title, subheadings and column headings are written a single time.
-				' If totalLooks is below 1, neither headings nor rows are written.
+				' If lookCount is below 1, neither headings nor rows are written.
 				If rowCount = 0 Or headerShown = 0 Then
 					headerShown = 1
 					Select Case boundaryKind
@@ -44,7 +44,7 @@ Partial Module BoundaryReport8
 					' Designs above 3 also show the alpha value as a subheading, formatted like
 					' the probability columns.
 					If looks(0).GSDesign > 3 Then
-						ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1943313), 0, NumberFormatter.FormatValue(alpha, probFormat), 0, report, 3)
+						ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1943313), 0, NumberFormatter.FormatValue(alpha, spentFormat), 0, report, 3)
 					End If
 					' boundaryKind 3 lists both the BFE and the BFH boundary names.
 					Select Case boundaryKind
@@ -77,9 +77,9 @@ Partial Module BoundaryReport8
 				' are passed on.
 				ReDim rowValues(10)
 				rowValues(0) = look.ToString()
-				' Looks past plannedLooks get a marker appended to their number. The footer
+				' Looks past lookIndex get a marker appended to their number. The footer
 				' written after the loop goes with this marker.
-				If look > plannedLooks Then
+				If look > lookIndex Then
 					rowValues(0) = rowValues(0) & StringTable.GetResourceString(1942701)
 				End If
 				' Designs 1, 2 and 3 fill only the look column. In the other designs,
@@ -89,84 +89,84 @@ Partial Module BoundaryReport8
 					Case 1
 					Case 2
 					Case 3
-						Select Case looks(plannedLooks).BE.TestDirection
+						Select Case looks(lookIndex).BE.TestDirection
 							Case 1
 							Case 0
 						End Select
 					Case 4, 7
-						Select Case looks(plannedLooks).BE.TestDirection
+						Select Case looks(lookIndex).BE.TestDirection
 							Case 1
 								Select Case boundaryKind
 									Case 0
-										rowValues(1) = NumberFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(look), infoFormat)
-										rowValues(2) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.LoSpentInc(look), probFormat)
-										rowValues(3) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.LoSpentCum(look), probFormat)
-										rowValues(4) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.NominalLevel(look), nominalFormat)
-										rowValues(5) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.LoSpentPctInc(look), pctFormat)
-										rowValues(6) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.LoSpentPctCum(look), pctFormat)
+										rowValues(1) = NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), infoFormat)
+										rowValues(2) = NumberFormatter.FormatValue(looks(lookIndex).BFE.LoSpentInc(look), spentFormat)
+										rowValues(3) = NumberFormatter.FormatValue(looks(lookIndex).BFE.LoSpentCum(look), spentFormat)
+										rowValues(4) = NumberFormatter.FormatValue(looks(lookIndex).BFE.NominalLevel(look), nominalFormat)
+										rowValues(5) = NumberFormatter.FormatValue(looks(lookIndex).BFE.LoSpentPctInc(look), percentFormat)
+										rowValues(6) = NumberFormatter.FormatValue(looks(lookIndex).BFE.LoSpentPctCum(look), percentFormat)
 								End Select
 							Case 0
 								Select Case boundaryKind
 									Case 0
-										rowValues(1) = NumberFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(look), infoFormat)
-										rowValues(2) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.HiSpentInc(look), probFormat)
-										rowValues(3) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.HiSpentCum(look), probFormat)
-										rowValues(4) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.NominalLevel(look), nominalFormat)
-										rowValues(5) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.HiSpentPctInc(look), pctFormat)
-										rowValues(6) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.HiSpentPctCum(look), pctFormat)
+										rowValues(1) = NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), infoFormat)
+										rowValues(2) = NumberFormatter.FormatValue(looks(lookIndex).BFE.HiSpentInc(look), spentFormat)
+										rowValues(3) = NumberFormatter.FormatValue(looks(lookIndex).BFE.HiSpentCum(look), spentFormat)
+										rowValues(4) = NumberFormatter.FormatValue(looks(lookIndex).BFE.NominalLevel(look), nominalFormat)
+										rowValues(5) = NumberFormatter.FormatValue(looks(lookIndex).BFE.HiSpentPctInc(look), percentFormat)
+										rowValues(6) = NumberFormatter.FormatValue(looks(lookIndex).BFE.HiSpentPctCum(look), percentFormat)
 								End Select
 						End Select
 					Case 5, 8
-						rowValues(1) = NumberFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(look), infoFormat)
+						rowValues(1) = NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), infoFormat)
 						' This is the reverse of the doubling used for designs 6 and 9. With
 						' FuncID 7 the total spending is halved, so 0.05 is shown as 0.025.
 						' Otherwise it is shown as stored.
-						If looks(plannedLooks).BFE.FuncID = 7 Then
-							rowValues(2) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.TotSpentInc(look) / 2, probFormat)
-							rowValues(3) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.TotSpentCum(look) / 2, probFormat)
+						If looks(lookIndex).BFE.FuncID = 7 Then
+							rowValues(2) = NumberFormatter.FormatValue(looks(lookIndex).BFE.TotSpentInc(look) / 2, spentFormat)
+							rowValues(3) = NumberFormatter.FormatValue(looks(lookIndex).BFE.TotSpentCum(look) / 2, spentFormat)
 						Else
-							rowValues(2) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.TotSpentInc(look), probFormat)
-							rowValues(3) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.TotSpentCum(look), probFormat)
+							rowValues(2) = NumberFormatter.FormatValue(looks(lookIndex).BFE.TotSpentInc(look), spentFormat)
+							rowValues(3) = NumberFormatter.FormatValue(looks(lookIndex).BFE.TotSpentCum(look), spentFormat)
 						End If
-						rowValues(4) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.NominalLevel(look), nominalFormat)
-						rowValues(5) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.TotSpentPctInc(look), pctFormat)
-						rowValues(6) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.TotSpentPctCum(look), pctFormat)
+						rowValues(4) = NumberFormatter.FormatValue(looks(lookIndex).BFE.NominalLevel(look), nominalFormat)
+						rowValues(5) = NumberFormatter.FormatValue(looks(lookIndex).BFE.TotSpentPctInc(look), percentFormat)
+						rowValues(6) = NumberFormatter.FormatValue(looks(lookIndex).BFE.TotSpentPctCum(look), percentFormat)
 					Case 6, 9
-						Select Case looks(plannedLooks).BE.TestDirection
+						Select Case looks(lookIndex).BE.TestDirection
 							Case 1
 								Select Case boundaryKind
 									Case 1
-										rowValues(1) = NumberFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(look), infoFormat)
+										rowValues(1) = NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), infoFormat)
 										' With FuncID 7 the lower spending is shown as stored.
 										' Otherwise it is doubled, so a stored 0.0125 appears as
 										' 0.025. The same rule applies to the upper and BFH
 										' branches below.
-										If looks(plannedLooks).BFE.FuncID = 7 Then
-											rowValues(2) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.LoSpentInc(look), probFormat)
-											rowValues(3) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.LoSpentCum(look), probFormat)
+										If looks(lookIndex).BFE.FuncID = 7 Then
+											rowValues(2) = NumberFormatter.FormatValue(looks(lookIndex).BFE.LoSpentInc(look), spentFormat)
+											rowValues(3) = NumberFormatter.FormatValue(looks(lookIndex).BFE.LoSpentCum(look), spentFormat)
 										Else
-											rowValues(2) = NumberFormatter.FormatValue(2 * looks(plannedLooks).BFE.LoSpentInc(look), probFormat)
-											rowValues(3) = NumberFormatter.FormatValue(2 * looks(plannedLooks).BFE.LoSpentCum(look), probFormat)
+											rowValues(2) = NumberFormatter.FormatValue(2 * looks(lookIndex).BFE.LoSpentInc(look), spentFormat)
+											rowValues(3) = NumberFormatter.FormatValue(2 * looks(lookIndex).BFE.LoSpentCum(look), spentFormat)
 										End If
-										rowValues(4) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.NominalLevel(look), nominalFormat)
-										rowValues(5) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.LoSpentPctInc(look), pctFormat)
-										rowValues(6) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.LoSpentPctCum(look), pctFormat)
+										rowValues(4) = NumberFormatter.FormatValue(looks(lookIndex).BFE.NominalLevel(look), nominalFormat)
+										rowValues(5) = NumberFormatter.FormatValue(looks(lookIndex).BFE.LoSpentPctInc(look), percentFormat)
+										rowValues(6) = NumberFormatter.FormatValue(looks(lookIndex).BFE.LoSpentPctCum(look), percentFormat)
 									Case 2
-										rowValues(1) = NumberFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(look), infoFormat)
-										If looks(plannedLooks).BFH.FuncID = 7 Then
-											rowValues(2) = NumberFormatter.FormatValue(looks(plannedLooks).BFH.HiSpentInc(look), probFormat)
-											rowValues(3) = NumberFormatter.FormatValue(looks(plannedLooks).BFH.HiSpentCum(look), probFormat)
+										rowValues(1) = NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), infoFormat)
+										If looks(lookIndex).BFH.FuncID = 7 Then
+											rowValues(2) = NumberFormatter.FormatValue(looks(lookIndex).BFH.HiSpentInc(look), spentFormat)
+											rowValues(3) = NumberFormatter.FormatValue(looks(lookIndex).BFH.HiSpentCum(look), spentFormat)
 										Else
-											rowValues(2) = NumberFormatter.FormatValue(2 * looks(plannedLooks).BFH.HiSpentInc(look), probFormat)
-											rowValues(3) = NumberFormatter.FormatValue(2 * looks(plannedLooks).BFH.HiSpentCum(look), probFormat)
+											rowValues(2) = NumberFormatter.FormatValue(2 * looks(lookIndex).BFH.HiSpentInc(look), spentFormat)
+											rowValues(3) = NumberFormatter.FormatValue(2 * looks(lookIndex).BFH.HiSpentCum(look), spentFormat)
 										End If
-										rowValues(4) = NumberFormatter.FormatValue(looks(plannedLooks).BFH.NominalLevel(look), nominalFormat)
-										rowValues(5) = NumberFormatter.FormatValue(looks(plannedLooks).BFH.HiSpentPctInc(look), pctFormat)
-										rowValues(6) = NumberFormatter.FormatValue(looks(plannedLooks).BFH.HiSpentPctCum(look), pctFormat)
+										rowValues(4) = NumberFormatter.FormatValue(looks(lookIndex).BFH.NominalLevel(look), nominalFormat)
+										rowValues(5) = NumberFormatter.FormatValue(looks(lookIndex).BFH.HiSpentPctInc(look), percentFormat)
+										rowValues(6) = NumberFormatter.FormatValue(looks(lookIndex).BFH.HiSpentPctCum(look), percentFormat)
 									Case 3
-										rowValues(1) = NumberFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(look), infoFormat)
-										rowValues(2) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.TotSpentInc(look), probFormat)
-										rowValues(3) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.TotSpentCum(look), probFormat)
+										rowValues(1) = NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), infoFormat)
+										rowValues(2) = NumberFormatter.FormatValue(looks(lookIndex).BFE.TotSpentInc(look), spentFormat)
+										rowValues(3) = NumberFormatter.FormatValue(looks(lookIndex).BFE.TotSpentCum(look), spentFormat)
 										' For boundaryKind 3 the nominal-level column holds a
 										' fixed text on look 1 and stays blank on every later
 										' look.
@@ -178,39 +178,39 @@ Partial Module BoundaryReport8
 											Case Else
 												rowValues(4) = ""
 										End Select
-										rowValues(5) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.TotSpentPctInc(look), pctFormat)
-										rowValues(6) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.TotSpentPctCum(look), pctFormat)
+										rowValues(5) = NumberFormatter.FormatValue(looks(lookIndex).BFE.TotSpentPctInc(look), percentFormat)
+										rowValues(6) = NumberFormatter.FormatValue(looks(lookIndex).BFE.TotSpentPctCum(look), percentFormat)
 								End Select
 							Case 0
 								Select Case boundaryKind
 									Case 1
-										rowValues(1) = NumberFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(look), infoFormat)
-										If looks(plannedLooks).BFE.FuncID = 7 Then
-											rowValues(2) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.HiSpentInc(look), probFormat)
-											rowValues(3) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.HiSpentCum(look), probFormat)
+										rowValues(1) = NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), infoFormat)
+										If looks(lookIndex).BFE.FuncID = 7 Then
+											rowValues(2) = NumberFormatter.FormatValue(looks(lookIndex).BFE.HiSpentInc(look), spentFormat)
+											rowValues(3) = NumberFormatter.FormatValue(looks(lookIndex).BFE.HiSpentCum(look), spentFormat)
 										Else
-											rowValues(2) = NumberFormatter.FormatValue(2 * looks(plannedLooks).BFE.HiSpentInc(look), probFormat)
-											rowValues(3) = NumberFormatter.FormatValue(2 * looks(plannedLooks).BFE.HiSpentCum(look), probFormat)
+											rowValues(2) = NumberFormatter.FormatValue(2 * looks(lookIndex).BFE.HiSpentInc(look), spentFormat)
+											rowValues(3) = NumberFormatter.FormatValue(2 * looks(lookIndex).BFE.HiSpentCum(look), spentFormat)
 										End If
-										rowValues(4) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.NominalLevel(look), nominalFormat)
-										rowValues(5) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.HiSpentPctInc(look), pctFormat)
-										rowValues(6) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.HiSpentPctCum(look), pctFormat)
+										rowValues(4) = NumberFormatter.FormatValue(looks(lookIndex).BFE.NominalLevel(look), nominalFormat)
+										rowValues(5) = NumberFormatter.FormatValue(looks(lookIndex).BFE.HiSpentPctInc(look), percentFormat)
+										rowValues(6) = NumberFormatter.FormatValue(looks(lookIndex).BFE.HiSpentPctCum(look), percentFormat)
 									Case 2
-										rowValues(1) = NumberFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(look), infoFormat)
-										If looks(plannedLooks).BFH.FuncID = 7 Then
-											rowValues(2) = NumberFormatter.FormatValue(looks(plannedLooks).BFH.LoSpentInc(look), probFormat)
-											rowValues(3) = NumberFormatter.FormatValue(looks(plannedLooks).BFH.LoSpentCum(look), probFormat)
+										rowValues(1) = NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), infoFormat)
+										If looks(lookIndex).BFH.FuncID = 7 Then
+											rowValues(2) = NumberFormatter.FormatValue(looks(lookIndex).BFH.LoSpentInc(look), spentFormat)
+											rowValues(3) = NumberFormatter.FormatValue(looks(lookIndex).BFH.LoSpentCum(look), spentFormat)
 										Else
-											rowValues(2) = NumberFormatter.FormatValue(2 * looks(plannedLooks).BFH.LoSpentInc(look), probFormat)
-											rowValues(3) = NumberFormatter.FormatValue(2 * looks(plannedLooks).BFH.LoSpentCum(look), probFormat)
+											rowValues(2) = NumberFormatter.FormatValue(2 * looks(lookIndex).BFH.LoSpentInc(look), spentFormat)
+											rowValues(3) = NumberFormatter.FormatValue(2 * looks(lookIndex).BFH.LoSpentCum(look), spentFormat)
 										End If
-										rowValues(4) = NumberFormatter.FormatValue(looks(plannedLooks).BFH.NominalLevel(look), nominalFormat)
-										rowValues(5) = NumberFormatter.FormatValue(looks(plannedLooks).BFH.LoSpentPctInc(look), pctFormat)
-										rowValues(6) = NumberFormatter.FormatValue(looks(plannedLooks).BFH.LoSpentPctCum(look), pctFormat)
+										rowValues(4) = NumberFormatter.FormatValue(looks(lookIndex).BFH.NominalLevel(look), nominalFormat)
+										rowValues(5) = NumberFormatter.FormatValue(looks(lookIndex).BFH.LoSpentPctInc(look), percentFormat)
+										rowValues(6) = NumberFormatter.FormatValue(looks(lookIndex).BFH.LoSpentPctCum(look), percentFormat)
 									Case 3
-										rowValues(1) = NumberFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(look), infoFormat)
-										rowValues(2) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.TotSpentInc(look), probFormat)
-										rowValues(3) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.TotSpentCum(look), probFormat)
+										rowValues(1) = NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(look), infoFormat)
+										rowValues(2) = NumberFormatter.FormatValue(looks(lookIndex).BFE.TotSpentInc(look), spentFormat)
+										rowValues(3) = NumberFormatter.FormatValue(looks(lookIndex).BFE.TotSpentCum(look), spentFormat)
 										Select Case look
 											Case 1
 												rowValues(4) = StringTable.GetResourceString(834185)
@@ -219,8 +219,8 @@ Partial Module BoundaryReport8
 											Case Else
 												rowValues(4) = ""
 										End Select
-										rowValues(5) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.TotSpentPctInc(look), pctFormat)
-										rowValues(6) = NumberFormatter.FormatValue(looks(plannedLooks).BFE.TotSpentPctCum(look), pctFormat)
+										rowValues(5) = NumberFormatter.FormatValue(looks(lookIndex).BFE.TotSpentPctInc(look), percentFormat)
+										rowValues(6) = NumberFormatter.FormatValue(looks(lookIndex).BFE.TotSpentPctCum(look), percentFormat)
 								End Select
 						End Select
 				End Select
@@ -230,7 +230,7 @@ Partial Module BoundaryReport8
 				ArgumentBridge.AppendNumberedValues(rowValues(0), 0, rowValues(1), 0, rowValues(2), 0, rowValues(3), 0, rowValues(4), 0, rowValues(5), 0, rowValues(6), 0, report, "", 0)
 			Next look
 			' The footer appears only when extra looks were added beyond the plan.
-			If plannedLooks < totalLooks Then
+			If lookIndex < lookCount Then
 				ArgumentBridge.WriteFirstFooter(StringTable.GetResourceString(1942706), 0, report, 0)
 			End If
 		Else
