@@ -5,7 +5,7 @@ Partial Module BoundaryReport9
     ''' squares, the X/Y correlation and limits of agreement, and draws up to three boundary plots.
     ''' Arrays use 1-based rows, so index 0 is never filled.
     ''' </summary>
-    Private Sub ComputeGroupSequentialResults(ByRef CurrentLook As Integer, ByRef GrpSeq As GroupSequentialType, ByRef Subjects() As GSSubjectType, ByRef Looks() As LookType, ByRef BoundLimit As Double, ByRef PanelfrmHdl As Pass2023.PanelFrm, ByRef Var() As PanelObjects.PanelObjType, ByRef ZTypes() As Integer)
+    Private Sub ComputeGroupSequentialResults(ByRef CurrentLook As Integer, ByRef GrpSeq As GroupSequentialType, ByRef Subjects() As GSSubjectType, ByRef Looks() As LookType, ByRef BoundLimit As Double, ByRef PanelForm As Pass2023.PanelFrm, ByRef PanelItems() As PanelObjects.PanelObjType, ByRef ZTypes() As Integer)
         Dim Row As Integer
         Dim X() As Double
         Dim Y() As Double
@@ -165,9 +165,9 @@ Partial Module BoundaryReport9
         ResetOutput(tDiff)
         ' With N = 0 no statistics, correlation or plots are produced.
         If GrpSeq.M1.N > 0 Then
-            Call ComputeMeanStatistics(GrpSeq.M1.N, X, GrpSeq.M1.Mean, tM1.Count, SumSq1, Bounds1, PanelfrmHdl)
-            Call ComputeMeanStatistics(GrpSeq.M2.N, Y, GrpSeq.M2.Mean, tM2.Count, SumSq2, Bounds2, PanelfrmHdl)
-            Call ComputeMeanStatistics(GrpSeq.Diff.N, Diff, GrpSeq.Diff.Mean, tDiff.Count, SumSqDiff, BoundsDiff, PanelfrmHdl)
+            Call ComputeMeanStatistics(GrpSeq.M1.N, X, GrpSeq.M1.Mean, tM1.Count, SumSq1, Bounds1, PanelForm)
+            Call ComputeMeanStatistics(GrpSeq.M2.N, Y, GrpSeq.M2.Mean, tM2.Count, SumSq2, Bounds2, PanelForm)
+            Call ComputeMeanStatistics(GrpSeq.Diff.N, Diff, GrpSeq.Diff.Mean, tDiff.Count, SumSqDiff, BoundsDiff, PanelForm)
             GrpSeq.M1.SumSquares = SumSq1(2)
             GrpSeq.M2.SumSquares = SumSq2(2)
             GrpSeq.Diff.SumSquares = SumSqDiff(2)
@@ -194,16 +194,16 @@ Partial Module BoundaryReport9
             GrpSeq.NumPlots1 = 0
             ' Each plot is built only when its panel value is nonzero, so any subset of the three
             ' can be drawn.
-            If Var(1166).Values2(0) <> 0 Then
-                Call BuildInformationPlot(CurrentLook, Looks, Var, GrpSeq, Subjects, BoundLimit, ZTypes, PanelfrmHdl)
+            If PanelItems(1166).Values2(0) <> 0 Then
+                Call BuildInformationPlot(CurrentLook, Looks, PanelItems, GrpSeq, Subjects, BoundLimit, ZTypes, PanelForm)
                 DataFileUtils.HandleExpiredTrial()
             End If
-            If Var(1109).Values2(0) <> 0 Then
-                Call BuildLookPlot(CurrentLook, Looks, Var, GrpSeq, Subjects, BoundLimit, ZTypes, PanelfrmHdl)
+            If PanelItems(1109).Values2(0) <> 0 Then
+                Call BuildLookPlot(CurrentLook, Looks, PanelItems, GrpSeq, Subjects, BoundLimit, ZTypes, PanelForm)
                 DataFileUtils.HandleExpiredTrial()
             End If
-            If Var(1163).Values2(0) <> 0 Then
-                Call BuildGroupSeqPlot(CurrentLook, Looks, Var, GrpSeq, Subjects, BoundLimit, ZTypes, PanelfrmHdl)
+            If PanelItems(1163).Values2(0) <> 0 Then
+                Call BuildGroupSeqPlot(CurrentLook, Looks, PanelItems, GrpSeq, Subjects, BoundLimit, ZTypes, PanelForm)
                 DataFileUtils.HandleExpiredTrial()
             End If
         End If
@@ -214,7 +214,7 @@ Partial Module BoundaryReport9
     ''' <summary>
     ''' Plots the observed Z and the efficacy/futility bounds for each look against information.
     ''' </summary>
-    Private Sub BuildInformationPlot(ByRef CurrentLook As Integer, ByRef Looks() As LookType, ByRef Var() As PanelObjects.PanelObjType, ByRef GrpSeq As GroupSequentialType, ByRef Subjects() As GSSubjectType, ByRef BoundLimit As Double, ByRef ZTypes() As Integer, ByRef PanelfrmHdl As Pass2023.PanelFrm)
+    Private Sub BuildInformationPlot(ByRef CurrentLook As Integer, ByRef Looks() As LookType, ByRef PanelItems() As PanelObjects.PanelObjType, ByRef GrpSeq As GroupSequentialType, ByRef Subjects() As GSSubjectType, ByRef BoundLimit As Double, ByRef ZTypes() As Integer, ByRef PanelForm As Pass2023.PanelFrm)
         Dim PlotVar As Integer
         Dim EditVar As Integer
         Dim N As Integer
@@ -235,7 +235,7 @@ Partial Module BoundaryReport9
             .Formtype = PlotDrawing.FormType.Standard
             .VariableLabels = 0
 
-            ' Only designs 1 to 9 pick panel indices. Any other value leaves both at 0, so Var(0)
+            ' Only designs 1 to 9 pick panel indices. Any other value leaves both at 0, so PanelItems(0)
             ' is read.
             Select Case Looks(0).GSDesign
                 Case 1
@@ -270,7 +270,7 @@ Partial Module BoundaryReport9
             ' New String(1) {} has indices 0..1, and only index 1 is used.
             .GroupName = New String(.NumGroups) {}
             .GroupName(1) = StringTable.GetResourceString(268918)
-            .EditInteractive = Var(EditVar).Values2(0)
+            .EditInteractive = PanelItems(EditVar).Values2(0)
             .Overlay = 0
 
             .Labels.XVar = StringTable.GetResourceString(74411)
@@ -283,7 +283,7 @@ Partial Module BoundaryReport9
             .OutMsg = .Labels.T
             .Labels.XVarDataType = PlotDrawing.VariableDataType.Numeric
             .Labels.YVarDataType = PlotDrawing.VariableDataType.Numeric
-            With Var(PlotVar)
+            With PanelItems(PlotVar)
                 GrpSeqY.PlotSubType = .PlotSubType
                 GrpSeqY.ShowRadiusPct = .ShowRadiusPct
                 GrpSeqY.ShowNoInt = .ShowNoInt
@@ -393,7 +393,7 @@ Partial Module BoundaryReport9
         If N > 0 Then
             GrpSeqY.NumRows = N
             ' This plot and the look plot both write through NumPlots1 and WmfName1.
-            Call BuildPanelOutput(0, GrpSeq.NumPlots1, GrpSeqY, PlotData, GrpSeq.WmfName1, Var(PlotVar).Values2(0), PanelfrmHdl)
+            Call BuildPanelOutput(0, GrpSeq.NumPlots1, GrpSeqY, PlotData, GrpSeq.WmfName1, PanelItems(PlotVar).Values2(0), PanelForm)
         End If
     End Sub
 
@@ -401,7 +401,7 @@ Partial Module BoundaryReport9
     ''' Same data as the information plot, but the x-axis is the look number and the panel indices
     ''' and x label differ.
     ''' </summary>
-    Private Sub BuildLookPlot(ByRef CurrentLook As Integer, ByRef Looks() As LookType, ByRef Var() As PanelObjects.PanelObjType, ByRef GrpSeq As GroupSequentialType, ByRef Subjects() As GSSubjectType, ByRef BoundLimit As Double, ByRef ZTypes() As Integer, ByRef PanelfrmHdl As Pass2023.PanelFrm)
+    Private Sub BuildLookPlot(ByRef CurrentLook As Integer, ByRef Looks() As LookType, ByRef PanelItems() As PanelObjects.PanelObjType, ByRef GrpSeq As GroupSequentialType, ByRef Subjects() As GSSubjectType, ByRef BoundLimit As Double, ByRef ZTypes() As Integer, ByRef PanelForm As Pass2023.PanelFrm)
         Dim PlotVar As Integer
         Dim EditVar As Integer
         Dim N As Integer
@@ -421,7 +421,7 @@ Partial Module BoundaryReport9
             .Formtype = PlotDrawing.FormType.Standard
             .VariableLabels = 0
 
-            ' Only designs 1 to 9 pick panel indices. Any other value leaves both at 0, so Var(0)
+            ' Only designs 1 to 9 pick panel indices. Any other value leaves both at 0, so PanelItems(0)
             ' is read.
             Select Case Looks(0).GSDesign
                 Case 1
@@ -455,7 +455,7 @@ Partial Module BoundaryReport9
             .NumGroups = 1
             .GroupName = New String(.NumGroups) {}
             .GroupName(1) = StringTable.GetResourceString(268918)
-            .EditInteractive = Var(EditVar).Values2(0)
+            .EditInteractive = PanelItems(EditVar).Values2(0)
             .Overlay = 0
 
             .Labels.XVar = StringTable.GetResourceString(74400)
@@ -468,7 +468,7 @@ Partial Module BoundaryReport9
             .OutMsg = .Labels.T
             .Labels.XVarDataType = PlotDrawing.VariableDataType.Numeric
             .Labels.YVarDataType = PlotDrawing.VariableDataType.Numeric
-            With Var(PlotVar)
+            With PanelItems(PlotVar)
                 GrpSeqY.PlotSubType = .PlotSubType
                 GrpSeqY.ShowRadiusPct = .ShowRadiusPct
                 GrpSeqY.ShowNoInt = .ShowNoInt
@@ -565,7 +565,7 @@ Partial Module BoundaryReport9
         Next Row
         If N > 0 Then
             GrpSeqY.NumRows = N
-            Call BuildPanelOutput(1, GrpSeq.NumPlots1, GrpSeqY, PlotData, GrpSeq.WmfName1, Var(PlotVar).Values2(0), PanelfrmHdl)
+            Call BuildPanelOutput(1, GrpSeq.NumPlots1, GrpSeqY, PlotData, GrpSeq.WmfName1, PanelItems(PlotVar).Values2(0), PanelForm)
         End If
     End Sub
 
