@@ -2,7 +2,7 @@ Imports Microsoft.VisualBasic.CompilerServices
 Imports Pass2023
 
 Partial Module BoundaryReport6
-	Public Sub BuildReport(ByRef Proc_Id As Integer, ByRef PanelObj() As PanelObjects.PanelObjType, ByRef PanelFrm_DefInstance As PanelFrm)
+	Public Sub BuildReport(ByRef Proc_Id As Integer, ByRef PanelObj() As PanelObjects.PanelObjType, ByRef PanelForm As PanelFrm)
 
 		Dim Alpha As Double, DesignValue1 As Double, ExpectedN As Double, AlphaVals() As Double
 		Dim EnteredBeta As Double, DesignValue2 As Double, Beta As Double, BetaVals() As Double
@@ -68,7 +68,7 @@ Partial Module BoundaryReport6
 		Globals.ProgressCount = 0
 		Cursor.Current = Cursors.WaitCursor
 		Globals.ProgressCount = 0
-		RtfFormatting.AppendText(PanelFrm_DefInstance.RichTextBox_Notes, Globals.InfoMessages(53))
+		RtfFormatting.AppendText(PanelForm.RichTextBox_Notes, Globals.InfoMessages(53))
 
 		' From here on, any runtime error goes to L2, which shows a load error and resumes at L1.
 		On Error GoTo L2
@@ -250,7 +250,7 @@ Partial Module BoundaryReport6
 						For Index5 = 1 To NumValues(5)
 							For Index6 = 1 To NumValues(6)
 								RowNum = RowNum + 1
-								RtfFormatting.AppendText(PanelFrm_DefInstance.RichTextBox_Notes, StringTable.GetResourceString(1881014) & CStr(RowNum))
+								RtfFormatting.AppendText(PanelForm.RichTextBox_Notes, StringTable.GetResourceString(1881014) & CStr(RowNum))
 								ParmIndexes(1, RowNum) = Index1
 								' Index2 to Index6 are declared as Object, hence the CInt
 								' conversions when they are used as array indexes.
@@ -275,7 +275,7 @@ Partial Module BoundaryReport6
 										' Power mode: a single evaluation at the entered N, with
 										' SetupDesign in mode 0.
 										LoadStageRow(Counter1, Counter2, RowNum, LowerLimit, UpperLimit, Mean1, Mean2, Sigma, Sigma2, Alpha, EnteredBeta, NPerGroup, N2, Results, TargetPower, PlotSet)
-										SetupDesign(0, TargetPower, SearchDone, RowNum, Mean1, Mean2, Sigma, Sigma2, Alpha, NPerGroup, N2, Bound1, Bound3, Bound2, Bound4, AchievedPower, ExpectedN, Info, LineCount, SpendParm, GSDesign_Options, DesignOpt4, DesignOpt3, DesignOpt1, DesignOpt2, DesignCount, RandomSeed, SeedIsRandom, LookIndexes, SpendIndexes, ErrorMessage, DesignIndex, DisplayOpt5, DisplayOpt6, DisplayOpt4, DisplayOpt3, DisplayOpt1, DisplayOpt2, PanelObj, RowValues, SectionCount, NumRows, SectionList, TestType, NoteType, DesignText1, DesignText5, DesignText11, DesignText3, DesignText6, DesignText9, DesignText2, DesignText7, DesignText10, DesignText4, DesignText8, DesignValue1, DesignValue2, ProgressText, GSSubjects, GSDesign, GSMean, Rulers, PanelFrm_DefInstance, FormParms)
+										SetupDesign(0, TargetPower, SearchDone, RowNum, Mean1, Mean2, Sigma, Sigma2, Alpha, NPerGroup, N2, Bound1, Bound3, Bound2, Bound4, AchievedPower, ExpectedN, Info, LineCount, SpendParm, GSDesign_Options, DesignOpt4, DesignOpt3, DesignOpt1, DesignOpt2, DesignCount, RandomSeed, SeedIsRandom, LookIndexes, SpendIndexes, ErrorMessage, DesignIndex, DisplayOpt5, DisplayOpt6, DisplayOpt4, DisplayOpt3, DisplayOpt1, DisplayOpt2, PanelObj, RowValues, SectionCount, NumRows, SectionList, TestType, NoteType, DesignText1, DesignText5, DesignText11, DesignText3, DesignText6, DesignText9, DesignText2, DesignText7, DesignText10, DesignText4, DesignText8, DesignValue1, DesignValue2, ProgressText, GSSubjects, GSDesign, GSMean, Rulers, PanelForm, FormParms)
 										If ErrorMessage > "" Then GoTo L3
 										' In power mode, achieved power is stored as beta in row
 										' 5, and the table shows power as 1 - Results(5).
@@ -301,7 +301,7 @@ Partial Module BoundaryReport6
 											' produced.
 											Results(6, RowNum) = NPerGroup
 											LoadStageRow(Counter1, Counter2, RowNum, LowerLimit, UpperLimit, Mean1, Mean2, Sigma, Sigma2, Alpha, EnteredBeta, NPerGroup, N2, Results, TargetPower, PlotSet)
-											SetupDesign(1, TargetPower, SearchDone, RowNum, Mean1, Mean2, Sigma, Sigma2, Alpha, NPerGroup, N2, Bound1, Bound3, Bound2, Bound4, AchievedPower, ExpectedN, Info, LineCount, SpendParm, GSDesign_Options, DesignOpt4, DesignOpt3, DesignOpt1, DesignOpt2, DesignCount, RandomSeed, SeedIsRandom, LookIndexes, SpendIndexes, ErrorMessage, DesignIndex, DisplayOpt5, DisplayOpt6, DisplayOpt4, DisplayOpt3, DisplayOpt1, DisplayOpt2, PanelObj, RowValues, SectionCount, NumRows, SectionList, TestType, NoteType, DesignText1, DesignText5, DesignText11, DesignText3, DesignText6, DesignText9, DesignText2, DesignText7, DesignText10, DesignText4, DesignText8, DesignValue1, DesignValue2, ProgressText, GSSubjects, GSDesign, GSMean, Rulers, PanelFrm_DefInstance, FormParms)
+											SetupDesign(1, TargetPower, SearchDone, RowNum, Mean1, Mean2, Sigma, Sigma2, Alpha, NPerGroup, N2, Bound1, Bound3, Bound2, Bound4, AchievedPower, ExpectedN, Info, LineCount, SpendParm, GSDesign_Options, DesignOpt4, DesignOpt3, DesignOpt1, DesignOpt2, DesignCount, RandomSeed, SeedIsRandom, LookIndexes, SpendIndexes, ErrorMessage, DesignIndex, DisplayOpt5, DisplayOpt6, DisplayOpt4, DisplayOpt3, DisplayOpt1, DisplayOpt2, PanelObj, RowValues, SectionCount, NumRows, SectionList, TestType, NoteType, DesignText1, DesignText5, DesignText11, DesignText3, DesignText6, DesignText9, DesignText2, DesignText7, DesignText10, DesignText4, DesignText8, DesignValue1, DesignValue2, ProgressText, GSSubjects, GSDesign, GSMean, Rulers, PanelForm, FormParms)
 											If ErrorMessage > "" Then GoTo L3
 											' Power exactly equal to the target counts as reached
 											' here. The bisection below treats it as too low, and
@@ -347,7 +347,7 @@ Partial Module BoundaryReport6
 												End If
 												Results(6, RowNum) = NPerGroup
 												LoadStageRow(Counter1, Counter2, RowNum, LowerLimit, UpperLimit, Mean1, Mean2, Sigma, Sigma2, Alpha, EnteredBeta, NPerGroup, N2, Results, TargetPower, PlotSet)
-												SetupDesign(1, TargetPower, SearchDone, RowNum, Mean1, Mean2, Sigma, Sigma2, Alpha, NPerGroup, N2, Bound1, Bound3, Bound2, Bound4, AchievedPower, ExpectedN, Info, LineCount, SpendParm, GSDesign_Options, DesignOpt4, DesignOpt3, DesignOpt1, DesignOpt2, DesignCount, RandomSeed, SeedIsRandom, LookIndexes, SpendIndexes, ErrorMessage, DesignIndex, DisplayOpt5, DisplayOpt6, DisplayOpt4, DisplayOpt3, DisplayOpt1, DisplayOpt2, PanelObj, RowValues, SectionCount, NumRows, SectionList, TestType, NoteType, DesignText1, DesignText5, DesignText11, DesignText3, DesignText6, DesignText9, DesignText2, DesignText7, DesignText10, DesignText4, DesignText8, DesignValue1, DesignValue2, ProgressText, GSSubjects, GSDesign, GSMean, Rulers, PanelFrm_DefInstance, FormParms)
+												SetupDesign(1, TargetPower, SearchDone, RowNum, Mean1, Mean2, Sigma, Sigma2, Alpha, NPerGroup, N2, Bound1, Bound3, Bound2, Bound4, AchievedPower, ExpectedN, Info, LineCount, SpendParm, GSDesign_Options, DesignOpt4, DesignOpt3, DesignOpt1, DesignOpt2, DesignCount, RandomSeed, SeedIsRandom, LookIndexes, SpendIndexes, ErrorMessage, DesignIndex, DisplayOpt5, DisplayOpt6, DisplayOpt4, DisplayOpt3, DisplayOpt1, DisplayOpt2, PanelObj, RowValues, SectionCount, NumRows, SectionList, TestType, NoteType, DesignText1, DesignText5, DesignText11, DesignText3, DesignText6, DesignText9, DesignText2, DesignText7, DesignText10, DesignText4, DesignText8, DesignValue1, DesignValue2, ProgressText, GSSubjects, GSDesign, GSMean, Rulers, PanelForm, FormParms)
 												If ErrorMessage > "" Then GoTo L3
 												' Halve before moving, so the move uses the smaller
 												' step: 64 moves by 32.
@@ -371,7 +371,7 @@ Partial Module BoundaryReport6
 													NPerGroup += 1
 													Results(6, RowNum) = NPerGroup
 													LoadStageRow(Counter1, Counter2, RowNum, LowerLimit, UpperLimit, Mean1, Mean2, Sigma, Sigma2, Alpha, EnteredBeta, NPerGroup, N2, Results, TargetPower, PlotSet)
-													SetupDesign(1, TargetPower, SearchDone, RowNum, Mean1, Mean2, Sigma, Sigma2, Alpha, NPerGroup, N2, Bound1, Bound3, Bound2, Bound4, AchievedPower, ExpectedN, Info, LineCount, SpendParm, GSDesign_Options, DesignOpt4, DesignOpt3, DesignOpt1, DesignOpt2, DesignCount, RandomSeed, SeedIsRandom, LookIndexes, SpendIndexes, ErrorMessage, DesignIndex, DisplayOpt5, DisplayOpt6, DisplayOpt4, DisplayOpt3, DisplayOpt1, DisplayOpt2, PanelObj, RowValues, SectionCount, NumRows, SectionList, TestType, NoteType, DesignText1, DesignText5, DesignText11, DesignText3, DesignText6, DesignText9, DesignText2, DesignText7, DesignText10, DesignText4, DesignText8, DesignValue1, DesignValue2, ProgressText, GSSubjects, GSDesign, GSMean, Rulers, PanelFrm_DefInstance, FormParms)
+													SetupDesign(1, TargetPower, SearchDone, RowNum, Mean1, Mean2, Sigma, Sigma2, Alpha, NPerGroup, N2, Bound1, Bound3, Bound2, Bound4, AchievedPower, ExpectedN, Info, LineCount, SpendParm, GSDesign_Options, DesignOpt4, DesignOpt3, DesignOpt1, DesignOpt2, DesignCount, RandomSeed, SeedIsRandom, LookIndexes, SpendIndexes, ErrorMessage, DesignIndex, DisplayOpt5, DisplayOpt6, DisplayOpt4, DisplayOpt3, DisplayOpt1, DisplayOpt2, PanelObj, RowValues, SectionCount, NumRows, SectionList, TestType, NoteType, DesignText1, DesignText5, DesignText11, DesignText3, DesignText6, DesignText9, DesignText2, DesignText7, DesignText10, DesignText4, DesignText8, DesignValue1, DesignValue2, ProgressText, GSSubjects, GSDesign, GSMean, Rulers, PanelForm, FormParms)
 													If ErrorMessage > "" Then GoTo L3
 												Loop Until AchievedPower > TargetPower
 											End If
@@ -692,7 +692,7 @@ Partial Module BoundaryReport6
 				End If
 				PlotSet.Plot.Interactive = CInt(PanelObj(25).Values2(0))
 				PlotSet.Plot.ShowWhen = CType(CInt(PanelObj(70).Values2(0)), ChartBuilder.ShowWhenMode)
-				ChartBuilder.ApplyPlotOption(PanelObj(17).Values2(0), PlotSet.Plot, PanelFrm_DefInstance)
+				ChartBuilder.ApplyPlotOption(PanelObj(17).Values2(0), PlotSet.Plot, PanelForm)
 
 				PlotSet.Plot.PlotSubType = ChartBuilder.PlotSubTypeKind.LineSubType
 				PlotSet.Plot.iYAxisParm = PlotSet.SolveFor
@@ -713,7 +713,7 @@ Partial Module BoundaryReport6
 				End If
 				PlotSet.Plot.Interactive = CInt(PanelObj(53).Values2(0))
 				PlotSet.Plot.ShowWhen = CType(CInt(PanelObj(71).Values2(0)), ChartBuilder.ShowWhenMode)
-				ChartBuilder.ApplyPlotOption(PanelObj(52).Values2(0), PlotSet.Plot, PanelFrm_DefInstance)
+				ChartBuilder.ApplyPlotOption(PanelObj(52).Values2(0), PlotSet.Plot, PanelForm)
 
 				PlotSet.Plot.PlotSubType = ChartBuilder.PlotSubTypeKind.BarSubType
 				PlotSet.Plot.iYAxisParm = PlotSet.SolveFor
@@ -734,11 +734,11 @@ Partial Module BoundaryReport6
 				End If
 				PlotSet.Plot.Interactive = CInt(PanelObj(55).Values2(0))
 				PlotSet.Plot.ShowWhen = CType(CInt(PanelObj(72).Values2(0)), ChartBuilder.ShowWhenMode)
-				ChartBuilder.ApplyPlotOption(PanelObj(54).Values2(0), PlotSet.Plot, PanelFrm_DefInstance)
+				ChartBuilder.ApplyPlotOption(PanelObj(54).Values2(0), PlotSet.Plot, PanelForm)
 			End If
 
 			If PlotSet.Plot.ShowPlots = 1 Or PlotSet.Plot.Show3VarPlots = 1 Or PlotSet.Plot.Show4VarPlots = 1 Then
-				RtfFormatting.AppendText(PanelFrm_DefInstance.RichTextBox_Notes, ProgressText(6))
+				RtfFormatting.AppendText(PanelForm.RichTextBox_Notes, ProgressText(6))
 				FormParms.PictureSizeFlag = 1
 				FormParms.FirstSectionTitle = 1
 				' The blank line separates the plots from the numeric table only when the table
@@ -751,7 +751,7 @@ Partial Module BoundaryReport6
 			End If
 
 			ArgumentBridge.ReadSectionLists(0, SectionCount, SectionList, ProgressText)
-			PanelFrm_DefInstance.ShowPanelNotes(CInt(PanelObj(90).Values2(0)), FormParms)
+			PanelForm.ShowPanelNotes(CInt(PanelObj(90).Values2(0)), FormParms)
 		End If
 
 ' Common exit: editing is re-enabled and the cursor restored.
