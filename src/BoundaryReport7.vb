@@ -5,7 +5,7 @@ Partial Module BoundaryReport7
     ''' It then writes the numeric report, detail summaries, definitions, footnotes and charts.
     ''' Input problems end in a message box; runtime errors end in the load error.
     ''' </summary>
-    Public Sub BuildSampleSizeReport(ByRef ProcNum As Integer, ByRef D As PanelObjects.PanelObjType(), ByRef Frm As Pass2023.PanelFrm)
+    Public Sub BuildSampleSizeReport(ByRef ProcNum As Integer, ByRef PanelItems As PanelObjects.PanelObjType(), ByRef Frm As Pass2023.PanelFrm)
         Dim Alpha As Double
         Dim DF1 As Double
         Dim AchievedAlpha As Double
@@ -150,70 +150,70 @@ Partial Module BoundaryReport7
 
         ' The single alpha is checked before any other input is read. Any message ends the run
         ' at L3 before the report is touched.
-        AlphaValue = MathHelper.ReadDouble(D(40).Values2(0))
+        AlphaValue = MathHelper.ReadDouble(PanelItems(40).Values2(0))
         RandomSource.CheckAlpha(AlphaValue, OK, CmtStr2)
         If CmtStr2 <> "" Then GoTo L3
 
-        Setup.ShowFootnotes = Math.Round(D(196).Values2(0))
-        Setup.Mean1Str = UCase(Trim(D(2).Values2(0)))
-        Setup.Mean2Str = UCase(Trim(D(3).Values2(0)))
-        Setup.AlphaStr = UCase(Trim(D(8).Values2(0)))
-        Setup.ProbStr = UCase(Trim(D(9).Values2(0)))
-        Setup.SDStr = UCase(Trim(D(10).Values2(0)))
-        If D(23).Values2(0) > 0 Then
+        Setup.ShowFootnotes = Math.Round(PanelItems(196).Values2(0))
+        Setup.Mean1Str = UCase(Trim(PanelItems(2).Values2(0)))
+        Setup.Mean2Str = UCase(Trim(PanelItems(3).Values2(0)))
+        Setup.AlphaStr = UCase(Trim(PanelItems(8).Values2(0)))
+        Setup.ProbStr = UCase(Trim(PanelItems(9).Values2(0)))
+        Setup.SDStr = UCase(Trim(PanelItems(10).Values2(0)))
+        If PanelItems(23).Values2(0) > 0 Then
             ' Mid$ is 1-based, so selection k reads character k of the stored string. A
             ' selection of 0 leaves the setting untouched.
-            Setup.XAxisParm = Val(Mid$(StringTable.GetResourceString(1948567), D(23).Values2(0), 1))
+            Setup.XAxisParm = Val(Mid$(StringTable.GetResourceString(1948567), PanelItems(23).Values2(0), 1))
         End If
-        If D(24).Values2(0) > 0 Then
-            Setup.LegendParm = Val(Mid$(StringTable.GetResourceString(1948567), D(24).Values2(0), 1))
+        If PanelItems(24).Values2(0) > 0 Then
+            Setup.LegendParm = Val(Mid$(StringTable.GetResourceString(1948567), PanelItems(24).Values2(0), 1))
         End If
-        MaxN = MathHelper.ReadNumber(D(1045).Values2(0))
-        Setup.ShowNumericReport = Math.Round(D(180).Values2(0))
-        Setup.ShowDefinitions = Math.Round(D(20).Values2(0))
+        MaxN = MathHelper.ReadNumber(PanelItems(1045).Values2(0))
+        Setup.ShowNumericReport = Math.Round(PanelItems(180).Values2(0))
+        Setup.ShowDefinitions = Math.Round(PanelItems(20).Values2(0))
 
-        Setup.Plot.ShowPlots = Math.Round(D(12).Values2(0))
-        Setup.Plot.Show3VarPlots = Math.Round(D(56).Values2(0))
-        Setup.Plot.Show4VarPlots = Math.Round(D(57).Values2(0))
+        Setup.Plot.ShowPlots = Math.Round(PanelItems(12).Values2(0))
+        Setup.Plot.Show3VarPlots = Math.Round(PanelItems(56).Values2(0))
+        Setup.Plot.Show4VarPlots = Math.Round(PanelItems(57).Values2(0))
 
-        Setup.DecimalsN = D(46).Values2(0)
-        Setup.DecimalsPower = D(46).Values2(0)
-        Setup.DecimalsAlpha = D(308).Values2(0)
-        Setup.DecimalsMeans = D(166).Values2(0)
-        Setup.DecimalsSD = D(309).Values2(0)
-        Setup.DecimalsRatio = D(145).Values2(0)
-        Setup.DecimalsIR = D(331).Values2(0)
-        Setup.DecimalsTargetPower = D(342).Values2(0)
-        Setup.DecimalsPlotN = D(47).Values2(0)
-        Setup.DecimalsPlotAlpha = D(343).Values2(0)
-        Setup.DecimalsPlotMean = D(311).Values2(0)
-        Setup.DecimalsPlotSD = D(312).Values2(0)
-        Setup.DecimalsBook = D(339).Values2(0)
-        Setup.DecimalsRows = D(340).Values2(0)
+        Setup.DecimalsN = PanelItems(46).Values2(0)
+        Setup.DecimalsPower = PanelItems(46).Values2(0)
+        Setup.DecimalsAlpha = PanelItems(308).Values2(0)
+        Setup.DecimalsMeans = PanelItems(166).Values2(0)
+        Setup.DecimalsSD = PanelItems(309).Values2(0)
+        Setup.DecimalsRatio = PanelItems(145).Values2(0)
+        Setup.DecimalsIR = PanelItems(331).Values2(0)
+        Setup.DecimalsTargetPower = PanelItems(342).Values2(0)
+        Setup.DecimalsPlotN = PanelItems(47).Values2(0)
+        Setup.DecimalsPlotAlpha = PanelItems(343).Values2(0)
+        Setup.DecimalsPlotMean = PanelItems(311).Values2(0)
+        Setup.DecimalsPlotSD = PanelItems(312).Values2(0)
+        Setup.DecimalsBook = PanelItems(339).Values2(0)
+        Setup.DecimalsRows = PanelItems(340).Values2(0)
         ' The matching stored choice means 5000, the same value as the case limit. Any other
-        ' entry is a count with its sign dropped. D(28) = 0 turns detail summaries off
+        ' entry is a count with its sign dropped. PanelItems(28) = 0 turns detail summaries off
         ' whatever count was chosen.
-        If D(179).Values2(0) = StringTable.GetResourceString(246387) Then
+        If PanelItems(179).Values2(0) = StringTable.GetResourceString(246387) Then
             Setup.DetailReportCount = 5000
         Else
-            Setup.DetailReportCount = Math.Abs(CInt(D(179).Values2(0)))
+            Setup.DetailReportCount = Math.Abs(CInt(PanelItems(179).Values2(0)))
         End If
-        If Math.Round(D(28).Values2(0)) = 0 Then Setup.DetailReportCount = 0
+        If Math.Round(PanelItems(28).Values2(0)) = 0 Then Setup.DetailReportCount = 0
 
-        Setup.Plot.DecimalPltProbs = D(47).Values2(0)
+        Setup.Plot.DecimalPltProbs = PanelItems(47).Values2(0)
 
-        TempStr = Trim(D(22).Values2(0))
+        TempStr = Trim(PanelItems(22).Values2(0))
 
-        ProcessCol = D(1).Values2(0) + 1
+        ProcessCol = PanelItems(1).Values2(0) + 1
 
-        ' D(1) selects the mode. SolveFor 5 evaluates each entered N, and SolveFor 6 searches
+        ' PanelItems(1) selects the mode. SolveFor 5 evaluates each entered N, and SolveFor 6 searches
         ' for N for each target. The numbers match the CellD columns (5 probability, 6 sample
         ' size), which is why they also serve as the chart Y axis.
         Select Case ProcessCol
             Case 1
                 Setup.SolveFor = 5
                 Setup.UseRValue = 0
-                Setup.SampleSizeStr = UCase(Trim(D(317).Values2(0)))
+                Setup.SampleSizeStr = UCase(Trim(PanelItems(317).Values2(0)))
                 Setup.SampleSizeTypeValue = 0
             Case Else
                 Setup.SolveFor = 6
@@ -223,20 +223,20 @@ Partial Module BoundaryReport7
                 Setup.SampleSizeTypeValue = 0
         End Select
 
-        PlotHelpers.SetChartDisplayFlags(2, Setup.Chart, Setup.Plot, D)
+        PlotHelpers.SetChartDisplayFlags(2, Setup.Chart, Setup.Plot, PanelItems)
 
         HeadingCol = 2
         ReDim Rulers(4)
         For Hi = 0 To 3
-            AHeader(Hi) = D(150 + Hi).Values2(0)
+            AHeader(Hi) = PanelItems(150 + Hi).Values2(0)
         Next
-        AHeader(4) = D(155).Values2(0)
-        AHeader(5) = D(159).Values2(0)
-        AHeader(6) = D(336).Values2(0)
-        AHeader(7) = D(159).Values2(0)
+        AHeader(4) = PanelItems(155).Values2(0)
+        AHeader(5) = PanelItems(159).Values2(0)
+        AHeader(6) = PanelItems(336).Values2(0)
+        AHeader(7) = PanelItems(159).Values2(0)
 
         ' Decimals for each chart parameter. Sample size is plotted as a whole number, and the
-        ' probability column uses the same D(47) setting as plotted probabilities.
+        ' probability column uses the same PanelItems(47) setting as plotted probabilities.
         AHeaderCol(1) = Setup.DecimalsPlotMean
         AHeaderCol(2) = Setup.DecimalsPlotMean
         AHeaderCol(3) = Setup.DecimalsPlotSD
@@ -355,7 +355,7 @@ Partial Module BoundaryReport7
                                         ' In this mode column 6 still holds the entered N for
                                         ' this case.
                                         LoadStageParameters(Counter1, Counter2, SampleCnt, LowerLimit, UpperLimit, M1, M2, Sigma1, Sigma2, Alpha, Beta, N, N2, CellD, TargetPower, Setup)
-                                        BuildDesign(0, TargetPower, FineSearch, SampleCnt, M1, M2, Sigma1, Sigma2, Alpha, N, N2, ExpN0, ExpN1, ProbStop0, ProbStop1, Power, AchievedAlpha, TotalN, HeadingCol, DropRate, Look, EffBoundType, FutBoundType, EffSpending, FutSpending, Iterations, AlphaValue, OK, StageTimes, SkippedLooks, CmtStr2, BindingType, TableOpt1, TableOpt2, TableOpt3, TableOpt4, TableOpt5, D, RowValues, SectionCount, MaxJudged, RulerCmt, BoundaryMode, TestSide, HypoStr, CmtStr4, iCmtStr1, CmtStr3, CmtStr5, sTemp, CmtStr1, CmtStr0, sTemp2, lCmtStr, DF1, DF2, Section, GSSubjects, GSData, GSMean, DesignRulers, Frm, PH)
+                                        BuildDesign(0, TargetPower, FineSearch, SampleCnt, M1, M2, Sigma1, Sigma2, Alpha, N, N2, ExpN0, ExpN1, ProbStop0, ProbStop1, Power, AchievedAlpha, TotalN, HeadingCol, DropRate, Look, EffBoundType, FutBoundType, EffSpending, FutSpending, Iterations, AlphaValue, OK, StageTimes, SkippedLooks, CmtStr2, BindingType, TableOpt1, TableOpt2, TableOpt3, TableOpt4, TableOpt5, PanelItems, RowValues, SectionCount, MaxJudged, RulerCmt, BoundaryMode, TestSide, HypoStr, CmtStr4, iCmtStr1, CmtStr3, CmtStr5, sTemp, CmtStr1, CmtStr0, sTemp2, lCmtStr, DF1, DF2, Section, GSSubjects, GSData, GSMean, DesignRulers, Frm, PH)
                                         If CmtStr2 > "" Then GoTo L3
                                         BetaVal = 1.0 - Power
                                         LastBeta = BetaVal
@@ -378,7 +378,7 @@ Partial Module BoundaryReport7
                                             ' holds the N whose power BetaVal reports.
                                             CellD(6, SampleCnt) = N
                                             LoadStageParameters(Counter1, Counter2, SampleCnt, LowerLimit, UpperLimit, M1, M2, Sigma1, Sigma2, Alpha, Beta, N, N2, CellD, TargetPower, Setup)
-                                            BuildDesign(1, TargetPower, FineSearch, SampleCnt, M1, M2, Sigma1, Sigma2, Alpha, N, N2, ExpN0, ExpN1, ProbStop0, ProbStop1, Power, AchievedAlpha, TotalN, HeadingCol, DropRate, Look, EffBoundType, FutBoundType, EffSpending, FutSpending, Iterations, AlphaValue, OK, StageTimes, SkippedLooks, CmtStr2, BindingType, TableOpt1, TableOpt2, TableOpt3, TableOpt4, TableOpt5, D, RowValues, SectionCount, MaxJudged, RulerCmt, BoundaryMode, TestSide, HypoStr, CmtStr4, iCmtStr1, CmtStr3, CmtStr5, sTemp, CmtStr1, CmtStr0, sTemp2, lCmtStr, DF1, DF2, Section, GSSubjects, GSData, GSMean, DesignRulers, Frm, PH)
+                                            BuildDesign(1, TargetPower, FineSearch, SampleCnt, M1, M2, Sigma1, Sigma2, Alpha, N, N2, ExpN0, ExpN1, ProbStop0, ProbStop1, Power, AchievedAlpha, TotalN, HeadingCol, DropRate, Look, EffBoundType, FutBoundType, EffSpending, FutSpending, Iterations, AlphaValue, OK, StageTimes, SkippedLooks, CmtStr2, BindingType, TableOpt1, TableOpt2, TableOpt3, TableOpt4, TableOpt5, PanelItems, RowValues, SectionCount, MaxJudged, RulerCmt, BoundaryMode, TestSide, HypoStr, CmtStr4, iCmtStr1, CmtStr3, CmtStr5, sTemp, CmtStr1, CmtStr0, sTemp2, lCmtStr, DF1, DF2, Section, GSSubjects, GSData, GSMean, DesignRulers, Frm, PH)
                                             If CmtStr2 > "" Then GoTo L3
 
                                             If Power < TargetPower Then
@@ -426,7 +426,7 @@ Partial Module BoundaryReport7
                                                 End If
                                                 CellD(6, SampleCnt) = N
                                                 LoadStageParameters(Counter1, Counter2, SampleCnt, LowerLimit, UpperLimit, M1, M2, Sigma1, Sigma2, Alpha, Beta, N, N2, CellD, TargetPower, Setup)
-                                                BuildDesign(1, TargetPower, FineSearch, SampleCnt, M1, M2, Sigma1, Sigma2, Alpha, N, N2, ExpN0, ExpN1, ProbStop0, ProbStop1, Power, AchievedAlpha, TotalN, HeadingCol, DropRate, Look, EffBoundType, FutBoundType, EffSpending, FutSpending, Iterations, AlphaValue, OK, StageTimes, SkippedLooks, CmtStr2, BindingType, TableOpt1, TableOpt2, TableOpt3, TableOpt4, TableOpt5, D, RowValues, SectionCount, MaxJudged, RulerCmt, BoundaryMode, TestSide, HypoStr, CmtStr4, iCmtStr1, CmtStr3, CmtStr5, sTemp, CmtStr1, CmtStr0, sTemp2, lCmtStr, DF1, DF2, Section, GSSubjects, GSData, GSMean, DesignRulers, Frm, PH)
+                                                BuildDesign(1, TargetPower, FineSearch, SampleCnt, M1, M2, Sigma1, Sigma2, Alpha, N, N2, ExpN0, ExpN1, ProbStop0, ProbStop1, Power, AchievedAlpha, TotalN, HeadingCol, DropRate, Look, EffBoundType, FutBoundType, EffSpending, FutSpending, Iterations, AlphaValue, OK, StageTimes, SkippedLooks, CmtStr2, BindingType, TableOpt1, TableOpt2, TableOpt3, TableOpt4, TableOpt5, PanelItems, RowValues, SectionCount, MaxJudged, RulerCmt, BoundaryMode, TestSide, HypoStr, CmtStr4, iCmtStr1, CmtStr3, CmtStr5, sTemp, CmtStr1, CmtStr0, sTemp2, lCmtStr, DF1, DF2, Section, GSSubjects, GSData, GSMean, DesignRulers, Frm, PH)
                                                 If CmtStr2 > "" Then GoTo L3
 
                                                 Delta = Delta / 2.0
@@ -454,7 +454,7 @@ Partial Module BoundaryReport7
                                                     N = N + 1
                                                     CellD(6, SampleCnt) = N
                                                     LoadStageParameters(Counter1, Counter2, SampleCnt, LowerLimit, UpperLimit, M1, M2, Sigma1, Sigma2, Alpha, Beta, N, N2, CellD, TargetPower, Setup)
-                                                    BuildDesign(1, TargetPower, FineSearch, SampleCnt, M1, M2, Sigma1, Sigma2, Alpha, N, N2, ExpN0, ExpN1, ProbStop0, ProbStop1, Power, AchievedAlpha, TotalN, HeadingCol, DropRate, Look, EffBoundType, FutBoundType, EffSpending, FutSpending, Iterations, AlphaValue, OK, StageTimes, SkippedLooks, CmtStr2, BindingType, TableOpt1, TableOpt2, TableOpt3, TableOpt4, TableOpt5, D, RowValues, SectionCount, MaxJudged, RulerCmt, BoundaryMode, TestSide, HypoStr, CmtStr4, iCmtStr1, CmtStr3, CmtStr5, sTemp, CmtStr1, CmtStr0, sTemp2, lCmtStr, DF1, DF2, Section, GSSubjects, GSData, GSMean, DesignRulers, Frm, PH)
+                                                    BuildDesign(1, TargetPower, FineSearch, SampleCnt, M1, M2, Sigma1, Sigma2, Alpha, N, N2, ExpN0, ExpN1, ProbStop0, ProbStop1, Power, AchievedAlpha, TotalN, HeadingCol, DropRate, Look, EffBoundType, FutBoundType, EffSpending, FutSpending, Iterations, AlphaValue, OK, StageTimes, SkippedLooks, CmtStr2, BindingType, TableOpt1, TableOpt2, TableOpt3, TableOpt4, TableOpt5, PanelItems, RowValues, SectionCount, MaxJudged, RulerCmt, BoundaryMode, TestSide, HypoStr, CmtStr4, iCmtStr1, CmtStr3, CmtStr5, sTemp, CmtStr1, CmtStr0, sTemp2, lCmtStr, DF1, DF2, Section, GSSubjects, GSData, GSMean, DesignRulers, Frm, PH)
                                                     If CmtStr2 > "" Then GoTo L3
                                                 Loop Until Power > TargetPower
                                             End If
@@ -558,68 +558,68 @@ Partial Module BoundaryReport7
                     If HeaderWritten = 0 Then
                         PH.PageTitle.Line1a = TempStr
                         ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1935272), 0, PH)
-                        ArgumentBridge.WritePanelValue(D, PH, True, "")
+                        ArgumentBridge.WritePanelValue(PanelItems, PH, True, "")
                         ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935331), 0, Look(0).NumStages.ToString(), 0, PH, 3)
                         ' Each GSDesign value uses its own boundary sets (BE, BH, BFE, BFH). A
                         ' skipped-looks line is added only for a set whose NumSkipped is above
-                        ' 0, taking the matching entry from D(1058) to D(1061).
+                        ' 0, taking the matching entry from PanelItems(1058) to PanelItems(1061).
                         Select Case Look(0).GSDesign
                             Case 1
                                 If Look(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, D(1058).Values2(0), 0, PH, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, PanelItems(1058).Values2(0), 0, PH, 3)
                                 End If
                             Case 2
                                 If Look(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, D(1058).Values2(0), 0, PH, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, PanelItems(1058).Values2(0), 0, PH, 3)
                                 End If
                             Case 3
                                 If Look(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, D(1058).Values2(0), 0, PH, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, PanelItems(1058).Values2(0), 0, PH, 3)
                                 End If
                                 If Look(0).BH.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, D(1059).Values2(0), 0, PH, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, PanelItems(1059).Values2(0), 0, PH, 3)
                                 End If
                             Case 4
                                 If Look(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, D(1058).Values2(0), 0, PH, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, PanelItems(1058).Values2(0), 0, PH, 3)
                                 End If
                                 If Look(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, D(1060).Values2(0), 0, PH, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, PanelItems(1060).Values2(0), 0, PH, 3)
                                 End If
                             Case 5
                                 If Look(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, D(1058).Values2(0), 0, PH, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, PanelItems(1058).Values2(0), 0, PH, 3)
                                 End If
                                 If Look(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, D(1060).Values2(0), 0, PH, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, PanelItems(1060).Values2(0), 0, PH, 3)
                                 End If
                             Case 6
                                 If Look(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, D(1058).Values2(0), 0, PH, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, PanelItems(1058).Values2(0), 0, PH, 3)
                                 End If
                                 If Look(0).BH.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, D(1059).Values2(0), 0, PH, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, PanelItems(1059).Values2(0), 0, PH, 3)
                                 End If
                                 If Look(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, D(1060).Values2(0), 0, PH, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, PanelItems(1060).Values2(0), 0, PH, 3)
                                 End If
                                 If Look(0).BFH.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, D(1061).Values2(0), 0, PH, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, PanelItems(1061).Values2(0), 0, PH, 3)
                                 End If
                             Case 7
                                 If Look(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, D(1060).Values2(0), 0, PH, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, PanelItems(1060).Values2(0), 0, PH, 3)
                                 End If
                             Case 8
                                 If Look(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, D(1060).Values2(0), 0, PH, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, PanelItems(1060).Values2(0), 0, PH, 3)
                                 End If
                             Case 9
                                 If Look(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, D(1060).Values2(0), 0, PH, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, PanelItems(1060).Values2(0), 0, PH, 3)
                                 End If
                                 If Look(0).BFH.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, D(1061).Values2(0), 0, PH, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, PanelItems(1061).Values2(0), 0, PH, 3)
                                 End If
                         End Select
                         ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935702), 0, Look(0).AltHypoStr, 0, PH, 3)
@@ -763,8 +763,8 @@ Partial Module BoundaryReport7
                 Setup.Plot.SampleSize1Index = 6
                 Setup.Plot.iN2_R_Perc = 8
                 Setup.Plot.SampleSizeType = Setup.SampleSizeTypeValue
-                Setup.Plot.DisplayTotalN = Math.Round(D(101).Values2(0))
-                Setup.Plot.TotalNTitle = D(336).Values2(0)
+                Setup.Plot.DisplayTotalN = Math.Round(PanelItems(101).Values2(0))
+                Setup.Plot.TotalNTitle = PanelItems(336).Values2(0)
                 Setup.Plot.UseR = Setup.UseRValue
                 Setup.Plot.SetPlotData(MaxJudged, NCount, AHeaderCol, ParamIndex, CellD, AHeader, CmtVal, ProbVals, True)
 
@@ -775,74 +775,74 @@ Partial Module BoundaryReport7
                 ' A selection of 0 leaves the axis unset. Otherwise Mid$ (1-based) reads the
                 ' character at that position of the stored string, and Val turns it into a
                 ' CellD column number.
-                If D(23).Values2(0) > 0 Then
-                    Setup.Plot.iXAxisParm = Val(Mid$(StringTable.GetResourceString(1948567), D(23).Values2(0), 1))
+                If PanelItems(23).Values2(0) > 0 Then
+                    Setup.Plot.iXAxisParm = Val(Mid$(StringTable.GetResourceString(1948567), PanelItems(23).Values2(0), 1))
                 Else
                     Setup.Plot.iXAxisParm = 0
                 End If
-                If D(24).Values2(0) > 0 Then
-                    Setup.Plot.iLegendParm = Val(Mid$(StringTable.GetResourceString(1948567), D(24).Values2(0), 1))
+                If PanelItems(24).Values2(0) > 0 Then
+                    Setup.Plot.iLegendParm = Val(Mid$(StringTable.GetResourceString(1948567), PanelItems(24).Values2(0), 1))
                 Else
                     Setup.Plot.iLegendParm = 0
                 End If
 
-                Setup.Plot.Interactive = D(25).Values2(0)
+                Setup.Plot.Interactive = PanelItems(25).Values2(0)
 
-                Setup.Plot.ShowWhen = D(70).Values2(0)
+                Setup.Plot.ShowWhen = PanelItems(70).Values2(0)
 
-                ChartBuilder.ApplyPlotOption(D(17).Values2(0), Setup.Plot, Frm)
+                ChartBuilder.ApplyPlotOption(PanelItems(17).Values2(0), Setup.Plot, Frm)
 
                 Setup.Plot.PlotSubType = ChartBuilder.PlotSubTypeKind.LineSubType
                 Setup.Plot.iYAxisParm = Setup.SolveFor
 
-                ' The line and bar passes share the selectors D(62) to D(64). They differ only
+                ' The line and bar passes share the selectors PanelItems(62) to PanelItems(64). They differ only
                 ' in their interaction, timing and option entries.
-                If D(62).Values2(0) > 0 Then
-                    Setup.Plot.iXAxisParm = Val(Mid$(StringTable.GetResourceString(1948567), D(62).Values2(0), 1))
+                If PanelItems(62).Values2(0) > 0 Then
+                    Setup.Plot.iXAxisParm = Val(Mid$(StringTable.GetResourceString(1948567), PanelItems(62).Values2(0), 1))
                 Else
                     Setup.Plot.iXAxisParm = 0
                 End If
-                If D(63).Values2(0) > 0 Then
-                    Setup.Plot.iZAxisParm = Val(Mid$(StringTable.GetResourceString(1948567), D(63).Values2(0), 1))
+                If PanelItems(63).Values2(0) > 0 Then
+                    Setup.Plot.iZAxisParm = Val(Mid$(StringTable.GetResourceString(1948567), PanelItems(63).Values2(0), 1))
                 Else
                     Setup.Plot.iZAxisParm = 0
                 End If
-                If D(64).Values2(0) > 0 Then
-                    Setup.Plot.iLegendParm = Val(Mid$(StringTable.GetResourceString(1948567), D(64).Values2(0), 1))
+                If PanelItems(64).Values2(0) > 0 Then
+                    Setup.Plot.iLegendParm = Val(Mid$(StringTable.GetResourceString(1948567), PanelItems(64).Values2(0), 1))
                 Else
                     Setup.Plot.iLegendParm = 0
                 End If
 
-                Setup.Plot.Interactive = D(53).Values2(0)
+                Setup.Plot.Interactive = PanelItems(53).Values2(0)
 
-                Setup.Plot.ShowWhen = D(71).Values2(0)
+                Setup.Plot.ShowWhen = PanelItems(71).Values2(0)
 
-                ChartBuilder.ApplyPlotOption(D(52).Values2(0), Setup.Plot, Frm)
+                ChartBuilder.ApplyPlotOption(PanelItems(52).Values2(0), Setup.Plot, Frm)
 
                 Setup.Plot.PlotSubType = ChartBuilder.PlotSubTypeKind.BarSubType
                 Setup.Plot.iYAxisParm = Setup.SolveFor
 
-                If D(62).Values2(0) > 0 Then
-                    Setup.Plot.iXAxisParm = Val(Mid$(StringTable.GetResourceString(1948567), D(62).Values2(0), 1))
+                If PanelItems(62).Values2(0) > 0 Then
+                    Setup.Plot.iXAxisParm = Val(Mid$(StringTable.GetResourceString(1948567), PanelItems(62).Values2(0), 1))
                 Else
                     Setup.Plot.iXAxisParm = 0
                 End If
-                If D(63).Values2(0) > 0 Then
-                    Setup.Plot.iZAxisParm = Val(Mid$(StringTable.GetResourceString(1948567), D(63).Values2(0), 1))
+                If PanelItems(63).Values2(0) > 0 Then
+                    Setup.Plot.iZAxisParm = Val(Mid$(StringTable.GetResourceString(1948567), PanelItems(63).Values2(0), 1))
                 Else
                     Setup.Plot.iZAxisParm = 0
                 End If
-                If D(64).Values2(0) > 0 Then
-                    Setup.Plot.iLegendParm = Val(Mid$(StringTable.GetResourceString(1948567), D(64).Values2(0), 1))
+                If PanelItems(64).Values2(0) > 0 Then
+                    Setup.Plot.iLegendParm = Val(Mid$(StringTable.GetResourceString(1948567), PanelItems(64).Values2(0), 1))
                 Else
                     Setup.Plot.iLegendParm = 0
                 End If
 
-                Setup.Plot.Interactive = D(55).Values2(0)
+                Setup.Plot.Interactive = PanelItems(55).Values2(0)
 
-                Setup.Plot.ShowWhen = D(72).Values2(0)
+                Setup.Plot.ShowWhen = PanelItems(72).Values2(0)
 
-                ChartBuilder.ApplyPlotOption(D(54).Values2(0), Setup.Plot, Frm)
+                ChartBuilder.ApplyPlotOption(PanelItems(54).Values2(0), Setup.Plot, Frm)
             End If
 
             ' The chart section is written only after all three passes have configured their
@@ -864,7 +864,7 @@ Partial Module BoundaryReport7
             ' Runs whether or not charts were written.
             ArgumentBridge.ReadSectionLists(0, SectionCount, RulerCmt, Section)
 
-            Frm.ShowPanelNotes(D(90).Values2(0), PH)
+            Frm.ShowPanelNotes(PanelItems(90).Values2(0), PH)
         End If
 
 L1:
