@@ -3,44 +3,44 @@ Partial Module BoundaryReport7
 #Region "Methods"
 
     ''' <summary>
-    ''' Writes one section's spending table, with one row per look from 1 to totalLooks. The
-    ''' per-look values all come from looks(plannedLooks), while the design type and the boundary
+    ''' Writes one section's spending table, with one row per look from 1 to lookCount. The
+    ''' per-look values all come from looks(lookIndex), while the design type and the boundary
     ''' names come from looks(0). Every series read below must have an upper bound of at least
-    ''' totalLooks. rowCount returns the number of rows written, and rowValues returns the last row.
+    ''' lookCount. rowCount returns the number of rows written, and rowValues returns the last row.
     ''' </summary>
     Private Sub WriteSpendingTable( _
            ByRef section As Integer, _
-           plannedLooks As Integer, _
-           ByRef totalLooks As Integer, _
+           lookIndex As Integer, _
+           ByRef lookCount As Integer, _
            ByRef looks As DesignModel.LookType(), _
            ByRef rowCount As Integer, _
-           ByRef noChangeFlag As Integer, _
-           ByRef changeSize As Double, _
+           ByRef errorCode As Integer, _
+           ByRef headingValue As Double, _
            ByRef spentFormat As String, _
-           ByRef extraFormat As String, _
+           ByRef boundaryFormat As String, _
            ByRef infoFormat As String, _
-           ByRef levelFormat As String, _
-           ByRef pctFormat As String, _
+           ByRef nominalFormat As String, _
+           ByRef percentFormat As String, _
            ByRef rowValues As Object(), _
            ByRef rulers As PanelObjects.RulerType(), _
            ByRef report As PanelObjects.HeType)
 
-        ' A nonzero noChangeFlag skips the whole table. In that case only a title and a message
+        ' A nonzero errorCode skips the whole table. In that case only a title and a message
         ' are written, and the layout below is still applied.
-        If noChangeFlag = 0 Then
+        If errorCode = 0 Then
 
             Dim headerShown As Integer = 0
             ' Resetting the caller's counter here also starts the header test on its first pass.
             rowCount = 0
 
             ' Entry 0 of the lower cumulative series is zeroed before any row is written. The rows
-            ' only read indices 1 through totalLooks. Because the array is shared with the caller,
+            ' only read indices 1 through lookCount. Because the array is shared with the caller,
             ' this change outlives the call.
-            looks(plannedLooks).BE.LoSpentCum(0) = 0
+            looks(lookIndex).BE.LoSpentCum(0) = 0
 
-            ' If totalLooks is below 1, the loop body never runs. Then no header and no rows are
+            ' If lookCount is below 1, the loop body never runs. Then no header and no rows are
             ' written, but the layout is still applied.
-            For cnt As Integer = 1 To totalLooks
+            For cnt As Integer = 1 To lookCount
 
                 ' The header is written only on the first pass. Both flags start at 0, headerShown
                 ' is set here, and rowCount grows on every row. Or evaluates both sides, which has
@@ -64,7 +64,7 @@ Partial Module BoundaryReport7
 
                     ' The change size is formatted with the same format as the spending columns.
                     Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1942303), 0, _
-                                                ValueFormatter.FormatValue(changeSize, spentFormat), 0, report, 3)
+                                                ValueFormatter.FormatValue(headingValue, spentFormat), 0, report, 3)
 
                     ' Section 3 writes both boundary names, BE first and then BH. Section 2 writes
                     ' only the BH name.
@@ -176,7 +176,7 @@ Partial Module BoundaryReport7
                 '
                 ' RULER.
                 '
-                If cnt > plannedLooks Then rowValues(0) &= StringTable.GetResourceString(1942701)
+                If cnt > lookIndex Then rowValues(0) &= StringTable.GetResourceString(1942701)
 
                 ' The design type from looks(0) decides which spending series fills the columns.
                 ' Designs 1, 2, 5 and 8 ignore both TestDirection and section. Design 1 uses the
@@ -185,21 +185,21 @@ Partial Module BoundaryReport7
 
                     Case 1
 
-                        rowValues(1) = ValueFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(cnt), infoFormat)
-                        rowValues(2) = ValueFormatter.FormatValue(looks(plannedLooks).BE.LoSpentInc(cnt), spentFormat)
-                        rowValues(3) = ValueFormatter.FormatValue(looks(plannedLooks).BE.LoSpentCum(cnt), spentFormat)
-                        rowValues(4) = ValueFormatter.FormatValue(looks(plannedLooks).BE.NominalLevel(cnt), levelFormat)
-                        rowValues(5) = ValueFormatter.FormatValue(looks(plannedLooks).BE.LoSpentPctInc(cnt), pctFormat)
-                        rowValues(6) = ValueFormatter.FormatValue(looks(plannedLooks).BE.LoSpentPctCum(cnt), pctFormat)
+                        rowValues(1) = ValueFormatter.FormatValue(looks(lookIndex).InfoPropsAct(cnt), infoFormat)
+                        rowValues(2) = ValueFormatter.FormatValue(looks(lookIndex).BE.LoSpentInc(cnt), spentFormat)
+                        rowValues(3) = ValueFormatter.FormatValue(looks(lookIndex).BE.LoSpentCum(cnt), spentFormat)
+                        rowValues(4) = ValueFormatter.FormatValue(looks(lookIndex).BE.NominalLevel(cnt), nominalFormat)
+                        rowValues(5) = ValueFormatter.FormatValue(looks(lookIndex).BE.LoSpentPctInc(cnt), percentFormat)
+                        rowValues(6) = ValueFormatter.FormatValue(looks(lookIndex).BE.LoSpentPctCum(cnt), percentFormat)
 
                     Case 2
 
-                        rowValues(1) = ValueFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(cnt), infoFormat)
-                        rowValues(2) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentInc(cnt), spentFormat)
-                        rowValues(3) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentCum(cnt), spentFormat)
-                        rowValues(4) = ValueFormatter.FormatValue(looks(plannedLooks).BE.NominalLevel(cnt), levelFormat)
-                        rowValues(5) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentPctInc(cnt), pctFormat)
-                        rowValues(6) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentPctCum(cnt), pctFormat)
+                        rowValues(1) = ValueFormatter.FormatValue(looks(lookIndex).InfoPropsAct(cnt), infoFormat)
+                        rowValues(2) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentInc(cnt), spentFormat)
+                        rowValues(3) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentCum(cnt), spentFormat)
+                        rowValues(4) = ValueFormatter.FormatValue(looks(lookIndex).BE.NominalLevel(cnt), nominalFormat)
+                        rowValues(5) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentPctInc(cnt), percentFormat)
+                        rowValues(6) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentPctCum(cnt), percentFormat)
 
                     Case 3
 
@@ -207,7 +207,7 @@ Partial Module BoundaryReport7
                         ' reads the upper series of BE and section 2 reads the lower series of BH.
                         ' With direction 0 the two are reversed. Section 3 always reads the total
                         ' series of BE.
-                        Select Case looks(plannedLooks).BE.TestDirection
+                        Select Case looks(lookIndex).BE.TestDirection
 
                             Case 1
 
@@ -216,27 +216,27 @@ Partial Module BoundaryReport7
 
                                     Case 1
 
-                                        rowValues(1) = ValueFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(cnt), infoFormat)
-                                        rowValues(2) = ValueFormatter.FormatValue(looks(plannedLooks).BE.HiSpentInc(cnt), spentFormat)
-                                        rowValues(3) = ValueFormatter.FormatValue(looks(plannedLooks).BE.HiSpentCum(cnt), spentFormat)
-                                        rowValues(4) = ValueFormatter.FormatValue(looks(plannedLooks).BE.NominalLevel(cnt), levelFormat)
-                                        rowValues(5) = ValueFormatter.FormatValue(looks(plannedLooks).BE.HiSpentPctInc(cnt), pctFormat)
-                                        rowValues(6) = ValueFormatter.FormatValue(looks(plannedLooks).BE.HiSpentPctCum(cnt), pctFormat)
+                                        rowValues(1) = ValueFormatter.FormatValue(looks(lookIndex).InfoPropsAct(cnt), infoFormat)
+                                        rowValues(2) = ValueFormatter.FormatValue(looks(lookIndex).BE.HiSpentInc(cnt), spentFormat)
+                                        rowValues(3) = ValueFormatter.FormatValue(looks(lookIndex).BE.HiSpentCum(cnt), spentFormat)
+                                        rowValues(4) = ValueFormatter.FormatValue(looks(lookIndex).BE.NominalLevel(cnt), nominalFormat)
+                                        rowValues(5) = ValueFormatter.FormatValue(looks(lookIndex).BE.HiSpentPctInc(cnt), percentFormat)
+                                        rowValues(6) = ValueFormatter.FormatValue(looks(lookIndex).BE.HiSpentPctCum(cnt), percentFormat)
 
                                     Case 2
 
-                                        rowValues(1) = ValueFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(cnt), infoFormat)
-                                        rowValues(2) = ValueFormatter.FormatValue(looks(plannedLooks).BH.LoSpentInc(cnt), spentFormat)
-                                        rowValues(3) = ValueFormatter.FormatValue(looks(plannedLooks).BH.LoSpentCum(cnt), spentFormat)
-                                        rowValues(4) = ValueFormatter.FormatValue(looks(plannedLooks).BH.NominalLevel(cnt), levelFormat)
-                                        rowValues(5) = ValueFormatter.FormatValue(looks(plannedLooks).BH.LoSpentPctInc(cnt), pctFormat)
-                                        rowValues(6) = ValueFormatter.FormatValue(looks(plannedLooks).BH.LoSpentPctCum(cnt), pctFormat)
+                                        rowValues(1) = ValueFormatter.FormatValue(looks(lookIndex).InfoPropsAct(cnt), infoFormat)
+                                        rowValues(2) = ValueFormatter.FormatValue(looks(lookIndex).BH.LoSpentInc(cnt), spentFormat)
+                                        rowValues(3) = ValueFormatter.FormatValue(looks(lookIndex).BH.LoSpentCum(cnt), spentFormat)
+                                        rowValues(4) = ValueFormatter.FormatValue(looks(lookIndex).BH.NominalLevel(cnt), nominalFormat)
+                                        rowValues(5) = ValueFormatter.FormatValue(looks(lookIndex).BH.LoSpentPctInc(cnt), percentFormat)
+                                        rowValues(6) = ValueFormatter.FormatValue(looks(lookIndex).BH.LoSpentPctCum(cnt), percentFormat)
 
                                     Case 3
 
-                                        rowValues(1) = ValueFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(cnt), infoFormat)
-                                        rowValues(2) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentInc(cnt), spentFormat)
-                                        rowValues(3) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentCum(cnt), spentFormat)
+                                        rowValues(1) = ValueFormatter.FormatValue(looks(lookIndex).InfoPropsAct(cnt), infoFormat)
+                                        rowValues(2) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentInc(cnt), spentFormat)
+                                        rowValues(3) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentCum(cnt), spentFormat)
 
                                         ' In section 3 the nominal-level column holds a fixed
                                         ' label on the first look only. It is blank on every later
@@ -257,8 +257,8 @@ Partial Module BoundaryReport7
 
                                         End Select
 
-                                        rowValues(5) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentPctInc(cnt), pctFormat)
-                                        rowValues(6) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentPctCum(cnt), pctFormat)
+                                        rowValues(5) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentPctInc(cnt), percentFormat)
+                                        rowValues(6) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentPctCum(cnt), percentFormat)
 
                                 End Select
 
@@ -268,27 +268,27 @@ Partial Module BoundaryReport7
 
                                     Case 1
 
-                                        rowValues(1) = ValueFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(cnt), infoFormat)
-                                        rowValues(2) = ValueFormatter.FormatValue(looks(plannedLooks).BE.LoSpentInc(cnt), spentFormat)
-                                        rowValues(3) = ValueFormatter.FormatValue(looks(plannedLooks).BE.LoSpentCum(cnt), spentFormat)
-                                        rowValues(4) = ValueFormatter.FormatValue(looks(plannedLooks).BE.NominalLevel(cnt), levelFormat)
-                                        rowValues(5) = ValueFormatter.FormatValue(looks(plannedLooks).BE.LoSpentPctInc(cnt), pctFormat)
-                                        rowValues(6) = ValueFormatter.FormatValue(looks(plannedLooks).BE.LoSpentPctCum(cnt), pctFormat)
+                                        rowValues(1) = ValueFormatter.FormatValue(looks(lookIndex).InfoPropsAct(cnt), infoFormat)
+                                        rowValues(2) = ValueFormatter.FormatValue(looks(lookIndex).BE.LoSpentInc(cnt), spentFormat)
+                                        rowValues(3) = ValueFormatter.FormatValue(looks(lookIndex).BE.LoSpentCum(cnt), spentFormat)
+                                        rowValues(4) = ValueFormatter.FormatValue(looks(lookIndex).BE.NominalLevel(cnt), nominalFormat)
+                                        rowValues(5) = ValueFormatter.FormatValue(looks(lookIndex).BE.LoSpentPctInc(cnt), percentFormat)
+                                        rowValues(6) = ValueFormatter.FormatValue(looks(lookIndex).BE.LoSpentPctCum(cnt), percentFormat)
 
                                     Case 2
 
-                                        rowValues(1) = ValueFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(cnt), infoFormat)
-                                        rowValues(2) = ValueFormatter.FormatValue(looks(plannedLooks).BH.HiSpentInc(cnt), spentFormat)
-                                        rowValues(3) = ValueFormatter.FormatValue(looks(plannedLooks).BH.HiSpentCum(cnt), spentFormat)
-                                        rowValues(4) = ValueFormatter.FormatValue(looks(plannedLooks).BH.NominalLevel(cnt), levelFormat)
-                                        rowValues(5) = ValueFormatter.FormatValue(looks(plannedLooks).BH.HiSpentPctInc(cnt), pctFormat)
-                                        rowValues(6) = ValueFormatter.FormatValue(looks(plannedLooks).BH.HiSpentPctCum(cnt), pctFormat)
+                                        rowValues(1) = ValueFormatter.FormatValue(looks(lookIndex).InfoPropsAct(cnt), infoFormat)
+                                        rowValues(2) = ValueFormatter.FormatValue(looks(lookIndex).BH.HiSpentInc(cnt), spentFormat)
+                                        rowValues(3) = ValueFormatter.FormatValue(looks(lookIndex).BH.HiSpentCum(cnt), spentFormat)
+                                        rowValues(4) = ValueFormatter.FormatValue(looks(lookIndex).BH.NominalLevel(cnt), nominalFormat)
+                                        rowValues(5) = ValueFormatter.FormatValue(looks(lookIndex).BH.HiSpentPctInc(cnt), percentFormat)
+                                        rowValues(6) = ValueFormatter.FormatValue(looks(lookIndex).BH.HiSpentPctCum(cnt), percentFormat)
 
                                     Case 3
 
-                                        rowValues(1) = ValueFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(cnt), infoFormat)
-                                        rowValues(2) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentInc(cnt), spentFormat)
-                                        rowValues(3) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentCum(cnt), spentFormat)
+                                        rowValues(1) = ValueFormatter.FormatValue(looks(lookIndex).InfoPropsAct(cnt), infoFormat)
+                                        rowValues(2) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentInc(cnt), spentFormat)
+                                        rowValues(3) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentCum(cnt), spentFormat)
 
                                         Select Case cnt
 
@@ -306,8 +306,8 @@ Partial Module BoundaryReport7
 
                                         End Select
 
-                                        rowValues(5) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentPctInc(cnt), pctFormat)
-                                        rowValues(6) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentPctCum(cnt), pctFormat)
+                                        rowValues(5) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentPctInc(cnt), percentFormat)
+                                        rowValues(6) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentPctCum(cnt), percentFormat)
 
                                 End Select
 
@@ -317,7 +317,7 @@ Partial Module BoundaryReport7
                     ' section leaves them Nothing.
                     Case 4, 7
 
-                        Select Case looks(plannedLooks).BE.TestDirection
+                        Select Case looks(lookIndex).BE.TestDirection
 
                             Case 1
 
@@ -325,12 +325,12 @@ Partial Module BoundaryReport7
 
                                     Case 0
 
-                                        rowValues(1) = ValueFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(cnt), infoFormat)
-                                        rowValues(2) = ValueFormatter.FormatValue(looks(plannedLooks).BE.HiSpentInc(cnt), spentFormat)
-                                        rowValues(3) = ValueFormatter.FormatValue(looks(plannedLooks).BE.HiSpentCum(cnt), spentFormat)
-                                        rowValues(4) = ValueFormatter.FormatValue(looks(plannedLooks).BE.NominalLevel(cnt), levelFormat)
-                                        rowValues(5) = ValueFormatter.FormatValue(looks(plannedLooks).BE.HiSpentPctInc(cnt), pctFormat)
-                                        rowValues(6) = ValueFormatter.FormatValue(looks(plannedLooks).BE.HiSpentPctCum(cnt), pctFormat)
+                                        rowValues(1) = ValueFormatter.FormatValue(looks(lookIndex).InfoPropsAct(cnt), infoFormat)
+                                        rowValues(2) = ValueFormatter.FormatValue(looks(lookIndex).BE.HiSpentInc(cnt), spentFormat)
+                                        rowValues(3) = ValueFormatter.FormatValue(looks(lookIndex).BE.HiSpentCum(cnt), spentFormat)
+                                        rowValues(4) = ValueFormatter.FormatValue(looks(lookIndex).BE.NominalLevel(cnt), nominalFormat)
+                                        rowValues(5) = ValueFormatter.FormatValue(looks(lookIndex).BE.HiSpentPctInc(cnt), percentFormat)
+                                        rowValues(6) = ValueFormatter.FormatValue(looks(lookIndex).BE.HiSpentPctCum(cnt), percentFormat)
 
                                 End Select
 
@@ -340,12 +340,12 @@ Partial Module BoundaryReport7
 
                                     Case 0
 
-                                        rowValues(1) = ValueFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(cnt), infoFormat)
-                                        rowValues(2) = ValueFormatter.FormatValue(looks(plannedLooks).BE.LoSpentInc(cnt), spentFormat)
-                                        rowValues(3) = ValueFormatter.FormatValue(looks(plannedLooks).BE.LoSpentCum(cnt), spentFormat)
-                                        rowValues(4) = ValueFormatter.FormatValue(looks(plannedLooks).BE.NominalLevel(cnt), levelFormat)
-                                        rowValues(5) = ValueFormatter.FormatValue(looks(plannedLooks).BE.LoSpentPctInc(cnt), pctFormat)
-                                        rowValues(6) = ValueFormatter.FormatValue(looks(plannedLooks).BE.LoSpentPctCum(cnt), pctFormat)
+                                        rowValues(1) = ValueFormatter.FormatValue(looks(lookIndex).InfoPropsAct(cnt), infoFormat)
+                                        rowValues(2) = ValueFormatter.FormatValue(looks(lookIndex).BE.LoSpentInc(cnt), spentFormat)
+                                        rowValues(3) = ValueFormatter.FormatValue(looks(lookIndex).BE.LoSpentCum(cnt), spentFormat)
+                                        rowValues(4) = ValueFormatter.FormatValue(looks(lookIndex).BE.NominalLevel(cnt), nominalFormat)
+                                        rowValues(5) = ValueFormatter.FormatValue(looks(lookIndex).BE.LoSpentPctInc(cnt), percentFormat)
+                                        rowValues(6) = ValueFormatter.FormatValue(looks(lookIndex).BE.LoSpentPctCum(cnt), percentFormat)
 
                                 End Select
 
@@ -353,16 +353,16 @@ Partial Module BoundaryReport7
 
                     Case 5, 8
 
-                        rowValues(1) = ValueFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(cnt), infoFormat)
-                        rowValues(2) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentInc(cnt), spentFormat)
-                        rowValues(3) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentCum(cnt), spentFormat)
-                        rowValues(4) = ValueFormatter.FormatValue(looks(plannedLooks).BE.NominalLevel(cnt), levelFormat)
-                        rowValues(5) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentPctInc(cnt), pctFormat)
-                        rowValues(6) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentPctCum(cnt), pctFormat)
+                        rowValues(1) = ValueFormatter.FormatValue(looks(lookIndex).InfoPropsAct(cnt), infoFormat)
+                        rowValues(2) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentInc(cnt), spentFormat)
+                        rowValues(3) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentCum(cnt), spentFormat)
+                        rowValues(4) = ValueFormatter.FormatValue(looks(lookIndex).BE.NominalLevel(cnt), nominalFormat)
+                        rowValues(5) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentPctInc(cnt), percentFormat)
+                        rowValues(6) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentPctCum(cnt), percentFormat)
 
                     Case 6, 9
 
-                        Select Case looks(plannedLooks).BE.TestDirection
+                        Select Case looks(lookIndex).BE.TestDirection
 
                             Case 1
 
@@ -370,27 +370,27 @@ Partial Module BoundaryReport7
 
                                     Case 1
 
-                                        rowValues(1) = ValueFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(cnt), infoFormat)
-                                        rowValues(2) = ValueFormatter.FormatValue(looks(plannedLooks).BE.HiSpentInc(cnt), spentFormat)
-                                        rowValues(3) = ValueFormatter.FormatValue(looks(plannedLooks).BE.HiSpentCum(cnt), spentFormat)
-                                        rowValues(4) = ValueFormatter.FormatValue(looks(plannedLooks).BE.NominalLevel(cnt), levelFormat)
-                                        rowValues(5) = ValueFormatter.FormatValue(looks(plannedLooks).BE.HiSpentPctInc(cnt), pctFormat)
-                                        rowValues(6) = ValueFormatter.FormatValue(looks(plannedLooks).BE.HiSpentPctCum(cnt), pctFormat)
+                                        rowValues(1) = ValueFormatter.FormatValue(looks(lookIndex).InfoPropsAct(cnt), infoFormat)
+                                        rowValues(2) = ValueFormatter.FormatValue(looks(lookIndex).BE.HiSpentInc(cnt), spentFormat)
+                                        rowValues(3) = ValueFormatter.FormatValue(looks(lookIndex).BE.HiSpentCum(cnt), spentFormat)
+                                        rowValues(4) = ValueFormatter.FormatValue(looks(lookIndex).BE.NominalLevel(cnt), nominalFormat)
+                                        rowValues(5) = ValueFormatter.FormatValue(looks(lookIndex).BE.HiSpentPctInc(cnt), percentFormat)
+                                        rowValues(6) = ValueFormatter.FormatValue(looks(lookIndex).BE.HiSpentPctCum(cnt), percentFormat)
 
                                     Case 2
 
-                                        rowValues(1) = ValueFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(cnt), infoFormat)
-                                        rowValues(2) = ValueFormatter.FormatValue(looks(plannedLooks).BH.LoSpentInc(cnt), spentFormat)
-                                        rowValues(3) = ValueFormatter.FormatValue(looks(plannedLooks).BH.LoSpentCum(cnt), spentFormat)
-                                        rowValues(4) = ValueFormatter.FormatValue(looks(plannedLooks).BH.NominalLevel(cnt), levelFormat)
-                                        rowValues(5) = ValueFormatter.FormatValue(looks(plannedLooks).BH.LoSpentPctInc(cnt), pctFormat)
-                                        rowValues(6) = ValueFormatter.FormatValue(looks(plannedLooks).BH.LoSpentPctCum(cnt), pctFormat)
+                                        rowValues(1) = ValueFormatter.FormatValue(looks(lookIndex).InfoPropsAct(cnt), infoFormat)
+                                        rowValues(2) = ValueFormatter.FormatValue(looks(lookIndex).BH.LoSpentInc(cnt), spentFormat)
+                                        rowValues(3) = ValueFormatter.FormatValue(looks(lookIndex).BH.LoSpentCum(cnt), spentFormat)
+                                        rowValues(4) = ValueFormatter.FormatValue(looks(lookIndex).BH.NominalLevel(cnt), nominalFormat)
+                                        rowValues(5) = ValueFormatter.FormatValue(looks(lookIndex).BH.LoSpentPctInc(cnt), percentFormat)
+                                        rowValues(6) = ValueFormatter.FormatValue(looks(lookIndex).BH.LoSpentPctCum(cnt), percentFormat)
 
                                     Case 3
 
-                                        rowValues(1) = ValueFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(cnt), infoFormat)
-                                        rowValues(2) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentInc(cnt), spentFormat)
-                                        rowValues(3) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentCum(cnt), spentFormat)
+                                        rowValues(1) = ValueFormatter.FormatValue(looks(lookIndex).InfoPropsAct(cnt), infoFormat)
+                                        rowValues(2) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentInc(cnt), spentFormat)
+                                        rowValues(3) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentCum(cnt), spentFormat)
 
                                         Select Case cnt
 
@@ -408,8 +408,8 @@ Partial Module BoundaryReport7
 
                                         End Select
 
-                                        rowValues(5) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentPctInc(cnt), pctFormat)
-                                        rowValues(6) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentPctCum(cnt), pctFormat)
+                                        rowValues(5) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentPctInc(cnt), percentFormat)
+                                        rowValues(6) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentPctCum(cnt), percentFormat)
 
                                 End Select
 
@@ -419,27 +419,27 @@ Partial Module BoundaryReport7
 
                                     Case 1
 
-                                        rowValues(1) = ValueFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(cnt), infoFormat)
-                                        rowValues(2) = ValueFormatter.FormatValue(looks(plannedLooks).BE.LoSpentInc(cnt), spentFormat)
-                                        rowValues(3) = ValueFormatter.FormatValue(looks(plannedLooks).BE.LoSpentCum(cnt), spentFormat)
-                                        rowValues(4) = ValueFormatter.FormatValue(looks(plannedLooks).BE.NominalLevel(cnt), levelFormat)
-                                        rowValues(5) = ValueFormatter.FormatValue(looks(plannedLooks).BE.LoSpentPctInc(cnt), pctFormat)
-                                        rowValues(6) = ValueFormatter.FormatValue(looks(plannedLooks).BE.LoSpentPctCum(cnt), pctFormat)
+                                        rowValues(1) = ValueFormatter.FormatValue(looks(lookIndex).InfoPropsAct(cnt), infoFormat)
+                                        rowValues(2) = ValueFormatter.FormatValue(looks(lookIndex).BE.LoSpentInc(cnt), spentFormat)
+                                        rowValues(3) = ValueFormatter.FormatValue(looks(lookIndex).BE.LoSpentCum(cnt), spentFormat)
+                                        rowValues(4) = ValueFormatter.FormatValue(looks(lookIndex).BE.NominalLevel(cnt), nominalFormat)
+                                        rowValues(5) = ValueFormatter.FormatValue(looks(lookIndex).BE.LoSpentPctInc(cnt), percentFormat)
+                                        rowValues(6) = ValueFormatter.FormatValue(looks(lookIndex).BE.LoSpentPctCum(cnt), percentFormat)
 
                                     Case 2
 
-                                        rowValues(1) = ValueFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(cnt), infoFormat)
-                                        rowValues(2) = ValueFormatter.FormatValue(looks(plannedLooks).BH.HiSpentInc(cnt), spentFormat)
-                                        rowValues(3) = ValueFormatter.FormatValue(looks(plannedLooks).BH.HiSpentCum(cnt), spentFormat)
-                                        rowValues(4) = ValueFormatter.FormatValue(looks(plannedLooks).BH.NominalLevel(cnt), levelFormat)
-                                        rowValues(5) = ValueFormatter.FormatValue(looks(plannedLooks).BH.HiSpentPctInc(cnt), pctFormat)
-                                        rowValues(6) = ValueFormatter.FormatValue(looks(plannedLooks).BH.HiSpentPctCum(cnt), pctFormat)
+                                        rowValues(1) = ValueFormatter.FormatValue(looks(lookIndex).InfoPropsAct(cnt), infoFormat)
+                                        rowValues(2) = ValueFormatter.FormatValue(looks(lookIndex).BH.HiSpentInc(cnt), spentFormat)
+                                        rowValues(3) = ValueFormatter.FormatValue(looks(lookIndex).BH.HiSpentCum(cnt), spentFormat)
+                                        rowValues(4) = ValueFormatter.FormatValue(looks(lookIndex).BH.NominalLevel(cnt), nominalFormat)
+                                        rowValues(5) = ValueFormatter.FormatValue(looks(lookIndex).BH.HiSpentPctInc(cnt), percentFormat)
+                                        rowValues(6) = ValueFormatter.FormatValue(looks(lookIndex).BH.HiSpentPctCum(cnt), percentFormat)
 
                                     Case 3
 
-                                        rowValues(1) = ValueFormatter.FormatValue(looks(plannedLooks).InfoPropsAct(cnt), infoFormat)
-                                        rowValues(2) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentInc(cnt), spentFormat)
-                                        rowValues(3) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentCum(cnt), spentFormat)
+                                        rowValues(1) = ValueFormatter.FormatValue(looks(lookIndex).InfoPropsAct(cnt), infoFormat)
+                                        rowValues(2) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentInc(cnt), spentFormat)
+                                        rowValues(3) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentCum(cnt), spentFormat)
 
                                         Select Case cnt
 
@@ -457,8 +457,8 @@ Partial Module BoundaryReport7
 
                                         End Select
 
-                                        rowValues(5) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentPctInc(cnt), pctFormat)
-                                        rowValues(6) = ValueFormatter.FormatValue(looks(plannedLooks).BE.TotSpentPctCum(cnt), pctFormat)
+                                        rowValues(5) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentPctInc(cnt), percentFormat)
+                                        rowValues(6) = ValueFormatter.FormatValue(looks(lookIndex).BE.TotSpentPctCum(cnt), percentFormat)
 
                                 End Select
 
@@ -480,7 +480,7 @@ Partial Module BoundaryReport7
 
             ' The footer is written only when at least one marked row exists. This keeps the
             ' footnote in step with the marker on the look numbers.
-            If plannedLooks < totalLooks Then
+            If lookIndex < lookCount Then
 
                 Call ArgumentBridge.WriteFirstFooter(StringTable.GetResourceString(1942706), 0, report, 0)
 
