@@ -69,7 +69,7 @@ Partial Module BoundaryReport7
     ''' produce three tables; the other listed designs produce one table of kind 0. A GSDesign value
     ''' outside 1 to 9 matches no case, and nothing is written.
     ''' </summary>
-    Private Sub DispatchByDesign(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks() As DesignModel.LookType, ByRef section As Integer, ByRef tableMode As Integer, ByRef value As Double, ByRef valueFormat As String, ByRef textFormat As String, ByRef extraFormat As String, ByRef proportionFormat As String, ByRef sampleFormat As String, ByRef cells() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef he As PanelObjects.HeType)
+    Private Sub DispatchByDesign(ByRef lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef headingValue As Double, ByRef spentFormat As String, ByRef boundaryFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
 
         Dim tableKind As Integer
 
@@ -79,84 +79,84 @@ Partial Module BoundaryReport7
             Case Is = 1
 
                 tableKind = 0
-                WriteSpendingTable(tableKind, lookIndex, rowCount, looks, section, tableMode, value, valueFormat, textFormat, extraFormat, proportionFormat, sampleFormat, cells, rulers, he)
+                WriteSpendingTable(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, headingValue, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
 
             Case Is = 2
 
                 tableKind = 0
-                WriteSpendingTable(tableKind, lookIndex, rowCount, looks, section, tableMode, value, valueFormat, textFormat, extraFormat, proportionFormat, sampleFormat, cells, rulers, he)
+                WriteSpendingTable(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, headingValue, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
 
             Case Is = 3
 
-                ' When tableMode is 0, kinds 1, 2 and 3 are written in that order. tableKind is
+                ' When errorCode is 0, kinds 1, 2 and 3 are written in that order. tableKind is
                 ' set again before each call, so a value left in it by one call never reaches the
                 ' next.
-                If tableMode = 0 Then
+                If errorCode = 0 Then
                     tableKind = 1
-                    WriteSpendingTable(tableKind, lookIndex, rowCount, looks, section, tableMode, value, valueFormat, textFormat, extraFormat, proportionFormat, sampleFormat, cells, rulers, he)
+                    WriteSpendingTable(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, headingValue, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     tableKind = 2
-                    WriteSpendingTable(tableKind, lookIndex, rowCount, looks, section, tableMode, value, valueFormat, textFormat, extraFormat, proportionFormat, sampleFormat, cells, rulers, he)
+                    WriteSpendingTable(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, headingValue, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     tableKind = 3
-                    WriteSpendingTable(tableKind, lookIndex, rowCount, looks, section, tableMode, value, valueFormat, textFormat, extraFormat, proportionFormat, sampleFormat, cells, rulers, he)
+                    WriteSpendingTable(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, headingValue, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 Else
 
 
-                    ' For any nonzero tableMode, only the kind 1 table is written.
+                    ' For any nonzero errorCode, only the kind 1 table is written.
                     tableKind = 1
-                    WriteSpendingTable(tableKind, lookIndex, rowCount, looks, section, tableMode, value, valueFormat, textFormat, extraFormat, proportionFormat, sampleFormat, cells, rulers, he)
+                    WriteSpendingTable(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, headingValue, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 End If
 
             Case Is = 4
 
                 tableKind = 0
-                WriteSpendingTable(tableKind, lookIndex, rowCount, looks, section, tableMode, value, valueFormat, textFormat, extraFormat, proportionFormat, sampleFormat, cells, rulers, he)
+                WriteSpendingTable(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, headingValue, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
 
             Case Is = 5
 
                 tableKind = 0
-                WriteSpendingTable(tableKind, lookIndex, rowCount, looks, section, tableMode, value, valueFormat, textFormat, extraFormat, proportionFormat, sampleFormat, cells, rulers, he)
+                WriteSpendingTable(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, headingValue, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
 
             Case Is = 6
 
-                If tableMode = 0 Then
+                If errorCode = 0 Then
                     tableKind = 1
-                    WriteSpendingTable(tableKind, lookIndex, rowCount, looks, section, tableMode, value, valueFormat, textFormat, extraFormat, proportionFormat, sampleFormat, cells, rulers, he)
+                    WriteSpendingTable(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, headingValue, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     tableKind = 2
-                    WriteSpendingTable(tableKind, lookIndex, rowCount, looks, section, tableMode, value, valueFormat, textFormat, extraFormat, proportionFormat, sampleFormat, cells, rulers, he)
+                    WriteSpendingTable(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, headingValue, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     tableKind = 3
-                    WriteSpendingTable(tableKind, lookIndex, rowCount, looks, section, tableMode, value, valueFormat, textFormat, extraFormat, proportionFormat, sampleFormat, cells, rulers, he)
+                    WriteSpendingTable(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, headingValue, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 Else
 
 
                     tableKind = 1
-                    WriteSpendingTable(tableKind, lookIndex, rowCount, looks, section, tableMode, value, valueFormat, textFormat, extraFormat, proportionFormat, sampleFormat, cells, rulers, he)
+                    WriteSpendingTable(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, headingValue, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 End If
 
 
             Case Is = 7
 
                 tableKind = 0
-                WriteSpendingTable(tableKind, lookIndex, rowCount, looks, section, tableMode, value, valueFormat, textFormat, extraFormat, proportionFormat, sampleFormat, cells, rulers, he)
+                WriteSpendingTable(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, headingValue, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
 
             Case Is = 8
 
                 tableKind = 0
-                WriteSpendingTable(tableKind, lookIndex, rowCount, looks, section, tableMode, value, valueFormat, textFormat, extraFormat, proportionFormat, sampleFormat, cells, rulers, he)
+                WriteSpendingTable(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, headingValue, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
 
             Case Is = 9
 
-                If tableMode = 0 Then
+                If errorCode = 0 Then
                     tableKind = 1
-                    WriteSpendingTable(tableKind, lookIndex, rowCount, looks, section, tableMode, value, valueFormat, textFormat, extraFormat, proportionFormat, sampleFormat, cells, rulers, he)
+                    WriteSpendingTable(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, headingValue, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     tableKind = 2
-                    WriteSpendingTable(tableKind, lookIndex, rowCount, looks, section, tableMode, value, valueFormat, textFormat, extraFormat, proportionFormat, sampleFormat, cells, rulers, he)
+                    WriteSpendingTable(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, headingValue, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     tableKind = 3
-                    WriteSpendingTable(tableKind, lookIndex, rowCount, looks, section, tableMode, value, valueFormat, textFormat, extraFormat, proportionFormat, sampleFormat, cells, rulers, he)
+                    WriteSpendingTable(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, headingValue, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 Else
 
 
                     tableKind = 1
-                    WriteSpendingTable(tableKind, lookIndex, rowCount, looks, section, tableMode, value, valueFormat, textFormat, extraFormat, proportionFormat, sampleFormat, cells, rulers, he)
+                    WriteSpendingTable(tableKind, lookIndex, lookCount, looks, rowCount, errorCode, headingValue, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 End If
 
 
