@@ -78,26 +78,26 @@ Partial Module PriorModule
 
 
         ''' <summary>
-        ''' With A = 1, each Label and SecondLabel is also built; any other value only reassigns
+        ''' With buildText = 1, each Label and SecondLabel is also built; any other value only reassigns
         ''' slot numbers. Call order does not change the numbers, since each is a fixed offset from
         ''' Xstart.
         ''' </summary>
-        Public Sub InitializeAll(A As Int32)
-            InitBoundaries(A)
-            InitMinMax(A)
-            SetNoneParameters(A)
-            InitBeta(A)
-            InitGamma(A)
-            InitInverseGamma(A)
-            InitLogistic(A)
-            InitLogNormal(A)
-            InitLogT(A)
-            InitNormal(A)
-            InitStudentT(A)
-            InitTriangle(A)
-            InitUniform(A)
-            SetWeibullParameters(A)
-            SetCustomParameters(A)
+        Public Sub InitializeAll(buildText As Int32)
+            InitBoundaries(buildText)
+            InitMinMax(buildText)
+            SetNoneParameters(buildText)
+            InitBeta(buildText)
+            InitGamma(buildText)
+            InitInverseGamma(buildText)
+            InitLogistic(buildText)
+            InitLogNormal(buildText)
+            InitLogT(buildText)
+            InitNormal(buildText)
+            InitStudentT(buildText)
+            InitTriangle(buildText)
+            InitUniform(buildText)
+            SetWeibullParameters(buildText)
+            SetCustomParameters(buildText)
         End Sub
         ''' <summary>
         ''' Rebuilds all slot numbers from the current Xstart, so the lists below read Labels that
@@ -172,7 +172,7 @@ Partial Module PriorModule
         ''' 10-11, Logistic 12-13, LogNorm 14-15, LogT 16-18, Normal 19-20, StudentT 21-23, Triangle
         ''' 24. Offsets must not overlap, because each one indexes its own control in Hcat.
         ''' </summary>
-        Public Sub InitBoundaries(A As Int32)
+        Public Sub InitBoundaries(buildText As Int32)
             XBoundaries.PointCount = 3
             ' ReDim without Preserve discards the old slot numbers. Points is read from index 1,
             ' so element 0 is never set.
@@ -180,100 +180,100 @@ Partial Module PriorModule
             XBoundaries.Points(1) = 1 + Xstart
             XBoundaries.Points(2) = 2 + Xstart
             XBoundaries.Points(3) = 3 + Xstart
-            If A = 1 Then BuildDetailText(XBoundaries)
+            If buildText = 1 Then BuildDetailText(XBoundaries)
 
         End Sub
 
-        Public Sub InitMinMax(A As Int32)
+        Public Sub InitMinMax(buildText As Int32)
             XMinMax.PointCount = 2
             ReDim XMinMax.Points(XMinMax.PointCount)
             XMinMax.Points(1) = 4 + Xstart
             XMinMax.Points(2) = 5 + Xstart
-            If A = 1 Then BuildDetailText(XMinMax)
+            If buildText = 1 Then BuildDetailText(XMinMax)
 
         End Sub
-        Public Sub InitBeta(A As Int32)
+        Public Sub InitBeta(buildText As Int32)
             XBeta.PointCount = 2
             ReDim XBeta.Points(XBeta.PointCount)
             XBeta.Points(1) = 6 + Xstart
             XBeta.Points(2) = 7 + Xstart
-            If A = 1 Then BuildDetailText(XBeta)
+            If buildText = 1 Then BuildDetailText(XBeta)
 
         End Sub
-        Public Sub InitGamma(A As Int32)
+        Public Sub InitGamma(buildText As Int32)
             XGamma.PointCount = 2
             ReDim XGamma.Points(XGamma.PointCount)
             XGamma.Points(1) = Xstart + 8
             XGamma.Points(2) = Xstart + 9
-            If A = 1 Then BuildDetailText(XGamma)
+            If buildText = 1 Then BuildDetailText(XGamma)
 
         End Sub
-        Public Sub InitInverseGamma(A As Int32)
+        Public Sub InitInverseGamma(buildText As Int32)
             XInvGamma.PointCount = 2
             ReDim XInvGamma.Points(XInvGamma.PointCount)
             XInvGamma.Points(1) = 10 + Xstart
             XInvGamma.Points(2) = 11 + Xstart
-            If A = 1 Then BuildDetailText(XInvGamma)
+            If buildText = 1 Then BuildDetailText(XInvGamma)
 
         End Sub
 
-        Public Sub InitLogistic(A As Int32)
+        Public Sub InitLogistic(buildText As Int32)
             XLogistic.PointCount = 2
             ReDim XLogistic.Points(XLogistic.PointCount)
             XLogistic.Points(1) = 12 + Xstart
             XLogistic.Points(2) = 13 + Xstart
-            If A = 1 Then BuildDetailText(XLogistic)
+            If buildText = 1 Then BuildDetailText(XLogistic)
 
         End Sub
-        Public Sub InitLogNormal(A As Int32)
+        Public Sub InitLogNormal(buildText As Int32)
             XLogNorm.PointCount = 2
             ReDim XLogNorm.Points(XLogNorm.PointCount)
             XLogNorm.Points(1) = 14 + Xstart
             XLogNorm.Points(2) = 15 + Xstart
-            If A = 1 Then BuildDetailText(XLogNorm)
+            If buildText = 1 Then BuildDetailText(XLogNorm)
 
         End Sub
-        Public Sub InitLogT(A As Int32)
+        Public Sub InitLogT(buildText As Int32)
             XLogT.PointCount = 3
             ReDim XLogT.Points(XLogT.PointCount)
             XLogT.Points(1) = 16 + Xstart
             XLogT.Points(2) = 17 + Xstart
             XLogT.Points(3) = 18 + Xstart
-            If A = 1 Then BuildDetailText(XLogT)
+            If buildText = 1 Then BuildDetailText(XLogT)
 
         End Sub
-        Public Sub InitNormal(A As Int32)
+        Public Sub InitNormal(buildText As Int32)
             XNormal.PointCount = 2
             ReDim XNormal.Points(XNormal.PointCount)
             XNormal.Points(1) = 19 + Xstart
             XNormal.Points(2) = 20 + Xstart
-            If A = 1 Then BuildDetailText(XNormal)
+            If buildText = 1 Then BuildDetailText(XNormal)
 
         End Sub
 
-        Public Sub InitStudentT(A As Int32)
+        Public Sub InitStudentT(buildText As Int32)
             XStudentT.PointCount = 3
             ReDim XStudentT.Points(XStudentT.PointCount)
             XStudentT.Points(1) = 21 + Xstart
             XStudentT.Points(2) = 22 + Xstart
             XStudentT.Points(3) = 23 + Xstart
-            If A = 1 Then BuildDetailText(XStudentT)
+            If buildText = 1 Then BuildDetailText(XStudentT)
 
         End Sub
 
-        Public Sub InitUniform(A As Int32)
+        Public Sub InitUniform(buildText As Int32)
             ' Uniform has no slots of its own. Points holds only the unused element 0 and its
             ' Label is empty, so its place in other hide lists adds nothing.
             XUniform.PointCount = 0
             ReDim XUniform.Points(XUniform.PointCount)
-            If A = 1 Then BuildDetailText(XUniform)
+            If buildText = 1 Then BuildDetailText(XUniform)
         End Sub
-        Public Sub InitTriangle(A As Int32)
+        Public Sub InitTriangle(buildText As Int32)
             XTriangle.PointCount = 1
             ReDim XTriangle.Points(XTriangle.PointCount)
             XTriangle.Points(1) = 24 + Xstart
 
-            If A = 1 Then BuildDetailText(XTriangle)
+            If buildText = 1 Then BuildDetailText(XTriangle)
 
         End Sub
 
