@@ -68,8 +68,8 @@ Partial Module PriorModule
         ''' Prior with one constant parameter (PriorType 0). There is no probability column, so no
         ''' length or normalization checks apply here.
         ''' </summary>
-        Public Sub SetConstantPrior(ByVal UsersVarName As String,
-                    ByVal VarCol As Integer, ByVal StartRow As Integer,
+        Public Sub SetConstantPrior(ByVal PriorSym As String,
+                    ByVal CustPowerRow As Integer, ByVal StartRow As Integer,
                     ByVal EndRow As Integer, ByVal BndType As Integer,
                     ByRef PanelObj() As PanelObjects.PanelObjType,
                     ByRef PanelRefA As PanelFrm)
@@ -77,9 +77,9 @@ Partial Module PriorModule
             ' These fields are set before the read below. An early exit still leaves them changed,
             ' with ErrFlag and ErrMsg describing the failure.
             PriorType = 0
-            Symbol = UsersVarName
+            Symbol = PriorSym
             ParmBndType = BndType
-            Call ReadParmValue(VarCol, 0, PanelObj, CustomPowerParmFlag, CustomPowerParmValue, ErrFlag, ErrMsg)
+            Call ReadParmValue(CustPowerRow, 0, PanelObj, CustomPowerParmFlag, CustomPowerParmValue, ErrFlag, ErrMsg)
             ' ErrFlag and ErrMsg come from ReadParmValue. Any nonzero value stops the method
             ' before the panel rows are loaded or the distribution is built.
             If ErrFlag <> 0 Then Exit Sub
@@ -89,25 +89,25 @@ Partial Module PriorModule
         End Sub
 
         ''' <summary>
-        ''' Two-parameter prior (PriorType 1). UsersVarName1 names the probability column, and
-        ''' UsersVarName2 and UsersVarName3 name the two parameter columns, in that order.
+        ''' Two-parameter prior (PriorType 1). ProbCol names the probability column, and
+        ''' ValCol1 and ValCol2 name the two parameter columns, in that order.
         ''' </summary>
-        Public Sub ApplyPriorParms(ByVal UsersVarName1 As Integer,
-                    ByVal UsersVarName2 As Integer, ByVal UsersVarName3 As Integer,
-                    ByVal NumDepVars As String, ByVal VarTypeName As String,
-                    ByVal VarBoundType As Integer, ByVal BndType As Integer,
-                    ByVal VarCol1 As Integer, ByVal VarCol2 As Integer,
+        Public Sub ApplyPriorParms(ByVal ProbCol As Integer,
+                    ByVal ValCol1 As Integer, ByVal ValCol2 As Integer,
+                    ByVal PriorSym1 As String, ByVal PriorSym2 As String,
+                    ByVal BndType1 As Integer, ByVal BndType2 As Integer,
+                    ByVal CustPowerRow1 As Integer, ByVal CustPowerRow2 As Integer,
                     ByRef PanelObj() As PanelObjects.PanelObjType,
                     ByRef PanelRefA As PanelFrm)
 
             PriorType = 1
             NPriorParms = 2
 
-            Symbol1 = NumDepVars
-            Symbol2 = VarTypeName
+            Symbol1 = PriorSym1
+            Symbol2 = PriorSym2
 
-            ParmBndType1 = VarBoundType
-            ParmBndType2 = BndType
+            ParmBndType1 = BndType1
+            ParmBndType2 = BndType2
 
             Dim Probs() As Double
             Dim Vals1() As Double
@@ -116,13 +116,13 @@ Partial Module PriorModule
             Dim PrN1 As Integer
             Dim PrN2 As Integer
 
-            ' IJunk is reset before each call so a value left in it by one call is never passed
+            ' noBoundCheck is reset before each call so a value left in it by one call is never passed
             ' into the next.
-            Dim IJunk As Integer = 0
-            Call ReadParmValue(VarCol1, IJunk, PanelObj, CustomPowerParmFlag1, CustomPowerParmValue1, ErrFlag, ErrMsg)
+            Dim noBoundCheck As Integer = 0
+            Call ReadParmValue(CustPowerRow1, noBoundCheck, PanelObj, CustomPowerParmFlag1, CustomPowerParmValue1, ErrFlag, ErrMsg)
             If ErrFlag <> 0 Then Exit Sub
-            IJunk = 0
-            Call ReadParmValue(VarCol2, IJunk, PanelObj, CustomPowerParmFlag2, CustomPowerParmValue2, ErrFlag, ErrMsg)
+            noBoundCheck = 0
+            Call ReadParmValue(CustPowerRow2, noBoundCheck, PanelObj, CustomPowerParmFlag2, CustomPowerParmValue2, ErrFlag, ErrMsg)
             If ErrFlag <> 0 Then Exit Sub
 
             PriorDistName = StringTable.GetResourceString(1423268)
@@ -132,9 +132,9 @@ Partial Module PriorModule
             ' PriorParmListofValues.
             ReDim ColName(NPriorParms)
 
-            ColName(0) = CStr(PanelObj(UsersVarName1).Values2(0))
-            ColName(1) = CStr(PanelObj(UsersVarName2).Values2(0))
-            ColName(2) = CStr(PanelObj(UsersVarName3).Values2(0))
+            ColName(0) = CStr(PanelObj(ProbCol).Values2(0))
+            ColName(1) = CStr(PanelObj(ValCol1).Values2(0))
+            ColName(2) = CStr(PanelObj(ValCol2).Values2(0))
 
             ReDim PriorParmListofValues(NPriorParms)
 
@@ -241,28 +241,28 @@ Partial Module PriorModule
         End Sub
 
         ''' <summary>
-        ''' Three-parameter prior. UsersVarName1 is the probability column, and
-        ''' UsersVarName2..UsersVarName4 map to parameters 1..3 and ParmBndType1..ParmBndType3.
+        ''' Three-parameter prior. ProbCol is the probability column, and
+        ''' ValCol1..ValCol3 map to parameters 1..3 and ParmBndType1..ParmBndType3.
         ''' </summary>
-        Public Sub ApplyPriorParms(ByVal UsersVarName1 As Integer, ByVal UsersVarName2 As Integer,
-                    ByVal UsersVarName3 As Integer, ByVal UsersVarName4 As Integer,
-                    ByVal NumDepVars As String, ByVal VarType1Name As String,
-                    ByVal VarType2Name As String, ByVal VarBoundType1 As Integer,
-                    ByVal VarBoundType2 As Integer, ByVal BndType As Integer,
-                    ByVal VarCol1 As Integer, ByVal VarCol2 As Integer, ByVal VarCol3 As Integer,
+        Public Sub ApplyPriorParms(ByVal ProbCol As Integer, ByVal ValCol1 As Integer,
+                    ByVal ValCol2 As Integer, ByVal ValCol3 As Integer,
+                    ByVal PriorSym1 As String, ByVal PriorSym2 As String,
+                    ByVal PriorSym3 As String, ByVal BndType1 As Integer,
+                    ByVal BndType2 As Integer, ByVal BndType3 As Integer,
+                    ByVal CustPowerRow1 As Integer, ByVal CustPowerRow2 As Integer, ByVal CustPowerRow3 As Integer,
                     ByRef PanelObj() As PanelObjects.PanelObjType,
                     ByRef PanelRefA As PanelFrm)
 
             NPriorParms = 3
             PriorType = 1
 
-            Symbol1 = NumDepVars
-            Symbol2 = VarType1Name
-            Symbol3 = VarType2Name
+            Symbol1 = PriorSym1
+            Symbol2 = PriorSym2
+            Symbol3 = PriorSym3
 
-            ParmBndType1 = VarBoundType1
-            ParmBndType2 = VarBoundType2
-            ParmBndType3 = BndType
+            ParmBndType1 = BndType1
+            ParmBndType2 = BndType2
+            ParmBndType3 = BndType3
 
             Dim Probs() As Double
             Dim Vals1() As Double
@@ -273,14 +273,14 @@ Partial Module PriorModule
             Dim PrN2 As Integer
             Dim PrN3 As Integer
 
-            Dim IJunk As Integer = 0
-            Call ReadParmValue(VarCol1, IJunk, PanelObj, CustomPowerParmFlag1, CustomPowerParmValue1, ErrFlag, ErrMsg)
+            Dim noBoundCheck As Integer = 0
+            Call ReadParmValue(CustPowerRow1, noBoundCheck, PanelObj, CustomPowerParmFlag1, CustomPowerParmValue1, ErrFlag, ErrMsg)
             If ErrFlag <> 0 Then Exit Sub
-            IJunk = 0
-            Call ReadParmValue(VarCol2, IJunk, PanelObj, CustomPowerParmFlag2, CustomPowerParmValue2, ErrFlag, ErrMsg)
+            noBoundCheck = 0
+            Call ReadParmValue(CustPowerRow2, noBoundCheck, PanelObj, CustomPowerParmFlag2, CustomPowerParmValue2, ErrFlag, ErrMsg)
             If ErrFlag <> 0 Then Exit Sub
-            IJunk = 0
-            Call ReadParmValue(VarCol3, IJunk, PanelObj, CustomPowerParmFlag3, CustomPowerParmValue3, ErrFlag, ErrMsg)
+            noBoundCheck = 0
+            Call ReadParmValue(CustPowerRow3, noBoundCheck, PanelObj, CustomPowerParmFlag3, CustomPowerParmValue3, ErrFlag, ErrMsg)
             If ErrFlag <> 0 Then Exit Sub
 
             PriorDistName = StringTable.GetResourceString(1423462)
@@ -288,10 +288,10 @@ Partial Module PriorModule
             ' Slot 0 holds the probability column; slots 1..3 hold the parameter columns.
             ReDim ColName(NPriorParms)
 
-            ColName(0) = CStr(PanelObj(UsersVarName1).Values2(0))
-            ColName(1) = CStr(PanelObj(UsersVarName2).Values2(0))
-            ColName(2) = CStr(PanelObj(UsersVarName3).Values2(0))
-            ColName(3) = CStr(PanelObj(UsersVarName4).Values2(0))
+            ColName(0) = CStr(PanelObj(ProbCol).Values2(0))
+            ColName(1) = CStr(PanelObj(ValCol1).Values2(0))
+            ColName(2) = CStr(PanelObj(ValCol2).Values2(0))
+            ColName(3) = CStr(PanelObj(ValCol3).Values2(0))
 
             ReDim PriorParmListofValues(NPriorParms)
 
@@ -408,33 +408,33 @@ Partial Module PriorModule
         End Sub
 
         ''' <summary>
-        ''' Four-parameter prior. UsersVarName1 is the probability column, and
-        ''' UsersVarName2..UsersVarName5 map to parameters 1..4 and ParmBndType1..ParmBndType4.
+        ''' Four-parameter prior. ProbCol is the probability column, and
+        ''' ValCol1..ValCol4 map to parameters 1..4 and ParmBndType1..ParmBndType4.
         ''' </summary>
-        Public Sub ApplyPriorParms(ByVal UsersVarName1 As Integer, ByVal UsersVarName2 As Integer,
-                    ByVal UsersVarName3 As Integer, ByVal UsersVarName4 As Integer,
-                    ByVal UsersVarName5 As Integer,
-                    ByVal NumDepVars As String, ByVal VarType1Name As String,
-                    ByVal VarType2Name As String, ByVal VarType3Name As String,
-                    ByVal VarBoundType1 As Integer, ByVal VarBoundType2 As Integer,
-                    ByVal VarBoundType3 As Integer, ByVal BndType As Integer,
-                    ByVal VarCol1 As Integer, ByVal VarCol2 As Integer,
-                    ByVal VarCol3 As Integer, ByVal VarCol4 As Integer,
+        Public Sub ApplyPriorParms(ByVal ProbCol As Integer, ByVal ValCol1 As Integer,
+                    ByVal ValCol2 As Integer, ByVal ValCol3 As Integer,
+                    ByVal ValCol4 As Integer,
+                    ByVal PriorSym1 As String, ByVal PriorSym2 As String,
+                    ByVal PriorSym3 As String, ByVal PriorSym4 As String,
+                    ByVal BndType1 As Integer, ByVal BndType2 As Integer,
+                    ByVal BndType3 As Integer, ByVal BndType4 As Integer,
+                    ByVal CustPowerRow1 As Integer, ByVal CustPowerRow2 As Integer,
+                    ByVal CustPowerRow3 As Integer, ByVal CustPowerRow4 As Integer,
                     ByRef PanelObj() As PanelObjects.PanelObjType,
                     ByRef PanelRefA As PanelFrm)
 
             NPriorParms = 4
             PriorType = 1
 
-            Symbol1 = NumDepVars
-            Symbol2 = VarType1Name
-            Symbol3 = VarType2Name
-            Symbol4 = VarType3Name
+            Symbol1 = PriorSym1
+            Symbol2 = PriorSym2
+            Symbol3 = PriorSym3
+            Symbol4 = PriorSym4
 
-            ParmBndType1 = VarBoundType1
-            ParmBndType2 = VarBoundType2
-            ParmBndType3 = VarBoundType3
-            ParmBndType4 = BndType
+            ParmBndType1 = BndType1
+            ParmBndType2 = BndType2
+            ParmBndType3 = BndType3
+            ParmBndType4 = BndType4
 
             Dim Probs() As Double
             Dim Vals1() As Double
@@ -447,17 +447,17 @@ Partial Module PriorModule
             Dim PrN3 As Integer
             Dim PrN4 As Integer
 
-            Dim IJunk As Integer = 0
-            Call ReadParmValue(VarCol1, IJunk, PanelObj, CustomPowerParmFlag1, CustomPowerParmValue1, ErrFlag, ErrMsg)
+            Dim noBoundCheck As Integer = 0
+            Call ReadParmValue(CustPowerRow1, noBoundCheck, PanelObj, CustomPowerParmFlag1, CustomPowerParmValue1, ErrFlag, ErrMsg)
             If ErrFlag <> 0 Then Exit Sub
-            IJunk = 0
-            Call ReadParmValue(VarCol2, IJunk, PanelObj, CustomPowerParmFlag2, CustomPowerParmValue2, ErrFlag, ErrMsg)
+            noBoundCheck = 0
+            Call ReadParmValue(CustPowerRow2, noBoundCheck, PanelObj, CustomPowerParmFlag2, CustomPowerParmValue2, ErrFlag, ErrMsg)
             If ErrFlag <> 0 Then Exit Sub
-            IJunk = 0
-            Call ReadParmValue(VarCol3, IJunk, PanelObj, CustomPowerParmFlag3, CustomPowerParmValue3, ErrFlag, ErrMsg)
+            noBoundCheck = 0
+            Call ReadParmValue(CustPowerRow3, noBoundCheck, PanelObj, CustomPowerParmFlag3, CustomPowerParmValue3, ErrFlag, ErrMsg)
             If ErrFlag <> 0 Then Exit Sub
-            IJunk = 0
-            Call ReadParmValue(VarCol4, IJunk, PanelObj, CustomPowerParmFlag4, CustomPowerParmValue4, ErrFlag, ErrMsg)
+            noBoundCheck = 0
+            Call ReadParmValue(CustPowerRow4, noBoundCheck, PanelObj, CustomPowerParmFlag4, CustomPowerParmValue4, ErrFlag, ErrMsg)
             If ErrFlag <> 0 Then Exit Sub
 
             PriorDistName = StringTable.GetResourceString(1423592)
@@ -465,11 +465,11 @@ Partial Module PriorModule
             UsePoints = 0
             ' Slot 0 holds the probability column; slots 1..4 hold the parameter columns.
             ReDim ColName(NPriorParms)
-            ColName(0) = CStr(PanelObj(UsersVarName1).Values2(0))
-            ColName(1) = CStr(PanelObj(UsersVarName2).Values2(0))
-            ColName(2) = CStr(PanelObj(UsersVarName3).Values2(0))
-            ColName(3) = CStr(PanelObj(UsersVarName4).Values2(0))
-            ColName(4) = CStr(PanelObj(UsersVarName5).Values2(0))
+            ColName(0) = CStr(PanelObj(ProbCol).Values2(0))
+            ColName(1) = CStr(PanelObj(ValCol1).Values2(0))
+            ColName(2) = CStr(PanelObj(ValCol2).Values2(0))
+            ColName(3) = CStr(PanelObj(ValCol3).Values2(0))
+            ColName(4) = CStr(PanelObj(ValCol4).Values2(0))
 
             ReDim PriorParmListofValues(NPriorParms)
 
