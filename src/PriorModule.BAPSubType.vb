@@ -5,20 +5,20 @@ Partial Module PriorModule
         ''' <summary>
         ''' Writes a single level-3 subheading with no value.
         ''' </summary>
-        Public Sub WriteLabel(ByVal KeyV1 As String, ByRef XVar As PanelObjects.HeType)
-            ArgumentBridge.AddFourthSubheading2(KeyV1, XVar, 3)
+        Public Sub WriteLabel(ByVal text As String, ByRef header As PanelObjects.HeType)
+            ArgumentBridge.AddFourthSubheading2(text, header, 3)
         End Sub
         ''' <summary>
         ''' First writes the full distribution name under the symbol, then the per-parameter values.
         ''' </summary>
-        Public Sub WritePriors(ByRef ucVar As PanelObjects.HeType)
+        Public Sub WritePriors(ByRef header As PanelObjects.HeType)
             Dim I As Integer
-            ArgumentBridge.AddFourthSubheading(Me.Symbol & StringTable.GetResourceString(117101), Me.BuildFullDistName(), ucVar, 3)
+            ArgumentBridge.AddFourthSubheading(Me.Symbol & StringTable.GetResourceString(117101), Me.BuildFullDistName(), header, 3)
             ' Only distribution type 12 lists its parameters. Here the arrays are read from index
             ' 1 to NPriorParms, while WriteColumns reads them from index 0.
             If Me.PriorDistType = 12 Then
                 For I = 1 To Me.NPriorParms
-                    ArgumentBridge.AddFourthSubheading(StringTable.GetResourceString(86675) & Me.ColName(I) & StringTable.GetResourceString(117101), Me.PriorParmListofValues(I), ucVar, 3)
+                    ArgumentBridge.AddFourthSubheading(StringTable.GetResourceString(86675) & Me.ColName(I) & StringTable.GetResourceString(117101), Me.PriorParmListofValues(I), header, 3)
                 Next I
             End If
         End Sub
@@ -26,53 +26,53 @@ Partial Module PriorModule
         ''' Each overload writes a heading and then one line per column, for two to seven columns.
         ''' Index k of ColName and PriorParmListofValues pairs with VarKey(k+1).
         ''' </summary>
-        Public Sub WriteColumns(ByVal VarKey1 As String, ByVal VarKey2 As String, ByRef ucVar As PanelObjects.HeType)
-            ArgumentBridge.AddFourthSubheading2(StringTable.GetResourceString(1431810), ucVar, 3)
+        Public Sub WriteColumns(ByVal VarKey1 As String, ByVal VarKey2 As String, ByRef header As PanelObjects.HeType)
+            ArgumentBridge.AddFourthSubheading2(StringTable.GetResourceString(1431810), header, 3)
             ' The columns at indices 1 and up are written first, and index 0, paired with VarKey1,
             ' is always written last. ColName and PriorParmListofValues need entries 0 to 1 in
             ' this overload.
-            ArgumentBridge.AddFourthSubheading(VarKey2 & StringTable.GetResourceString(117101), Me.ColName((1)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((1)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey1 & StringTable.GetResourceString(117101), Me.ColName((0)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((0)), ucVar, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey2 & StringTable.GetResourceString(117101), Me.ColName((1)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((1)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey1 & StringTable.GetResourceString(117101), Me.ColName((0)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((0)), header, 3)
         End Sub
-        Public Sub WriteColumns(ByVal VarKey1 As String, ByVal VarKey2 As String, ByVal VarKey3 As String, ByRef ucVar As PanelObjects.HeType)
-            ArgumentBridge.AddFourthSubheading2(StringTable.GetResourceString(1431810), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey2 & StringTable.GetResourceString(117101), Me.ColName((1)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((1)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey3 & StringTable.GetResourceString(117101), Me.ColName((2)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((2)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey1 & StringTable.GetResourceString(117101), Me.ColName((0)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((0)), ucVar, 3)
+        Public Sub WriteColumns(ByVal VarKey1 As String, ByVal VarKey2 As String, ByVal VarKey3 As String, ByRef header As PanelObjects.HeType)
+            ArgumentBridge.AddFourthSubheading2(StringTable.GetResourceString(1431810), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey2 & StringTable.GetResourceString(117101), Me.ColName((1)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((1)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey3 & StringTable.GetResourceString(117101), Me.ColName((2)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((2)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey1 & StringTable.GetResourceString(117101), Me.ColName((0)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((0)), header, 3)
         End Sub
-        Public Sub WriteColumns(ByVal VarKey1 As String, ByVal VarKey2 As String, ByVal VarKey3 As String, ByVal VarKey4 As String, ByRef ucVar As PanelObjects.HeType)
-            ArgumentBridge.AddFourthSubheading2(StringTable.GetResourceString(1431810), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey2 & StringTable.GetResourceString(117101), Me.ColName((1)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((1)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey3 & StringTable.GetResourceString(117101), Me.ColName((2)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((2)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey4 & StringTable.GetResourceString(117101), Me.ColName((3)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((3)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey1 & StringTable.GetResourceString(117101), Me.ColName((0)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((0)), ucVar, 3)
+        Public Sub WriteColumns(ByVal VarKey1 As String, ByVal VarKey2 As String, ByVal VarKey3 As String, ByVal VarKey4 As String, ByRef header As PanelObjects.HeType)
+            ArgumentBridge.AddFourthSubheading2(StringTable.GetResourceString(1431810), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey2 & StringTable.GetResourceString(117101), Me.ColName((1)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((1)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey3 & StringTable.GetResourceString(117101), Me.ColName((2)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((2)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey4 & StringTable.GetResourceString(117101), Me.ColName((3)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((3)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey1 & StringTable.GetResourceString(117101), Me.ColName((0)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((0)), header, 3)
         End Sub
-        Public Sub WriteColumns(ByVal VarKey1 As String, ByVal VarKey2 As String, ByVal VarKey3 As String, ByVal VarKey4 As String, ByVal VarKey5 As String, ByRef ucVar As PanelObjects.HeType)
-            ArgumentBridge.AddFourthSubheading2(StringTable.GetResourceString(1431810), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey2 & StringTable.GetResourceString(117101), Me.ColName((1)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((1)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey3 & StringTable.GetResourceString(117101), Me.ColName((2)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((2)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey4 & StringTable.GetResourceString(117101), Me.ColName((3)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((3)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey5 & StringTable.GetResourceString(117101), Me.ColName((4)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((4)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey1 & StringTable.GetResourceString(117101), Me.ColName((0)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((0)), ucVar, 3)
+        Public Sub WriteColumns(ByVal VarKey1 As String, ByVal VarKey2 As String, ByVal VarKey3 As String, ByVal VarKey4 As String, ByVal VarKey5 As String, ByRef header As PanelObjects.HeType)
+            ArgumentBridge.AddFourthSubheading2(StringTable.GetResourceString(1431810), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey2 & StringTable.GetResourceString(117101), Me.ColName((1)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((1)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey3 & StringTable.GetResourceString(117101), Me.ColName((2)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((2)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey4 & StringTable.GetResourceString(117101), Me.ColName((3)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((3)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey5 & StringTable.GetResourceString(117101), Me.ColName((4)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((4)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey1 & StringTable.GetResourceString(117101), Me.ColName((0)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((0)), header, 3)
         End Sub
-        Public Sub WriteColumns(ByVal VarKey1 As String, ByVal VarKey2 As String, ByVal VarKey3 As String, ByVal VarKey4 As String, ByVal VarKey5 As String, ByVal VarKey6 As String, ByRef ucVar As PanelObjects.HeType)
-            ArgumentBridge.AddFourthSubheading2(StringTable.GetResourceString(1431810), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey2 & StringTable.GetResourceString(117101), Me.ColName((1)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((1)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey3 & StringTable.GetResourceString(117101), Me.ColName((2)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((2)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey4 & StringTable.GetResourceString(117101), Me.ColName((3)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((3)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey5 & StringTable.GetResourceString(117101), Me.ColName((4)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((4)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey6 & StringTable.GetResourceString(117101), Me.ColName((5)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((5)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey1 & StringTable.GetResourceString(117101), Me.ColName((0)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((0)), ucVar, 3)
+        Public Sub WriteColumns(ByVal VarKey1 As String, ByVal VarKey2 As String, ByVal VarKey3 As String, ByVal VarKey4 As String, ByVal VarKey5 As String, ByVal VarKey6 As String, ByRef header As PanelObjects.HeType)
+            ArgumentBridge.AddFourthSubheading2(StringTable.GetResourceString(1431810), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey2 & StringTable.GetResourceString(117101), Me.ColName((1)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((1)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey3 & StringTable.GetResourceString(117101), Me.ColName((2)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((2)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey4 & StringTable.GetResourceString(117101), Me.ColName((3)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((3)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey5 & StringTable.GetResourceString(117101), Me.ColName((4)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((4)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey6 & StringTable.GetResourceString(117101), Me.ColName((5)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((5)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey1 & StringTable.GetResourceString(117101), Me.ColName((0)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((0)), header, 3)
         End Sub
-        Public Sub WriteColumns(ByVal VarKey1 As String, ByVal VarKey2 As String, ByVal VarKey3 As String, ByVal VarKey4 As String, ByVal VarKey5 As String, ByVal VarKey6 As String, ByVal VarKey7 As String, ByRef ucVar As PanelObjects.HeType)
-            ArgumentBridge.AddFourthSubheading2(StringTable.GetResourceString(1431810), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey2 & StringTable.GetResourceString(117101), Me.ColName((1)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((1)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey3 & StringTable.GetResourceString(117101), Me.ColName((2)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((2)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey4 & StringTable.GetResourceString(117101), Me.ColName((3)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((3)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey5 & StringTable.GetResourceString(117101), Me.ColName((4)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((4)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey6 & StringTable.GetResourceString(117101), Me.ColName((5)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((5)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey7 & StringTable.GetResourceString(117101), Me.ColName((6)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((6)), ucVar, 3)
-            ArgumentBridge.AddFourthSubheading(VarKey1 & StringTable.GetResourceString(117101), Me.ColName((0)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((0)), ucVar, 3)
+        Public Sub WriteColumns(ByVal VarKey1 As String, ByVal VarKey2 As String, ByVal VarKey3 As String, ByVal VarKey4 As String, ByVal VarKey5 As String, ByVal VarKey6 As String, ByVal VarKey7 As String, ByRef header As PanelObjects.HeType)
+            ArgumentBridge.AddFourthSubheading2(StringTable.GetResourceString(1431810), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey2 & StringTable.GetResourceString(117101), Me.ColName((1)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((1)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey3 & StringTable.GetResourceString(117101), Me.ColName((2)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((2)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey4 & StringTable.GetResourceString(117101), Me.ColName((3)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((3)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey5 & StringTable.GetResourceString(117101), Me.ColName((4)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((4)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey6 & StringTable.GetResourceString(117101), Me.ColName((5)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((5)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey7 & StringTable.GetResourceString(117101), Me.ColName((6)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((6)), header, 3)
+            ArgumentBridge.AddFourthSubheading(VarKey1 & StringTable.GetResourceString(117101), Me.ColName((0)) & StringTable.GetResourceString(117101), Me.PriorParmListofValues((0)), header, 3)
         End Sub
         Public Sub ReadVariable(ByRef VName As String, ByRef VarsMax As Integer, ByRef VarData() As Double, ByRef VarDS As String, ByRef ErrFlag As Integer, ByRef ErrMsg As String, ByRef xpform As Pass2023.PanelFrm)
             Dim VRows As Integer
@@ -83,7 +83,7 @@ Partial Module PriorModule
             Dim VarArray() As Integer
             Dim VDT As ConfigValues.ValueType
             Dim I As Integer
-            Dim VInputMsg As Double
+            Dim cellValue As Double
             Dim NVar As Integer = 1
             ' The range text is trimmed and upper-cased before it is expanded into column indices.
             Dim VarString As String = UCase(Trim(VName))
@@ -113,22 +113,22 @@ Partial Module PriorModule
             VarDS = ""
             For I = 1 To VRows
                 VDT.Row = I
-                VInputMsg = CDbl(FormatSettings.ReadVariableValue(VDT, xpform.Spreadsheet))
+                cellValue = CDbl(FormatSettings.ReadVariableValue(VDT, xpform.Spreadsheet))
                 ' -1.7E+308 marks a cell that could not be read as a number. Reading stops at that
                 ' row, so VarData keeps the values of the earlier rows and VarDS is left partly
                 ' built.
-                If VInputMsg = -1.7E+308 Then
+                If cellValue = -1.7E+308 Then
                     ErrFlag = 3
                     ErrMsg = StringTable.GetResourceString(1432121)
                     Exit Sub
                 End If
-                VarData(I) = VInputMsg
+                VarData(I) = cellValue
                 ' The separator goes only between values, so there is no trailing one. For
                 ' example, 0.2, 0.3 and 0.5 give "0.2", sep, "0.3", sep, "0.5".
                 If I < VRows Then
-                    VarDS = VarDS & VInputMsg.ToString & StringTable.GetResourceString(71756)
+                    VarDS = VarDS & cellValue.ToString & StringTable.GetResourceString(71756)
                 Else
-                    VarDS = VarDS & VInputMsg.ToString
+                    VarDS = VarDS & cellValue.ToString
                 End If
             Next I
         End Sub
@@ -144,7 +144,7 @@ Partial Module PriorModule
             Dim VarArray() As Integer
             Dim VDT As ConfigValues.ValueType
             Dim I As Integer
-            Dim VInputMsg As Double
+            Dim cellValue As Double
             Dim J As Integer
             Dim NVar As Integer = 1
             Dim VarString As String = UCase(Trim(VarDS))
@@ -181,22 +181,22 @@ Partial Module PriorModule
             Sum = 0.0#
             For I = 1 To VRows
                 VDT.Row = I
-                VInputMsg = CDbl(FormatSettings.ReadVariableValue(VDT, xpform.Spreadsheet))
+                cellValue = CDbl(FormatSettings.ReadVariableValue(VDT, xpform.Spreadsheet))
                 Select Case VCode
                     Case 0
-                        If VInputMsg = -1.7E+308 Then
+                        If cellValue = -1.7E+308 Then
                             vx.Description = ErrMsg((3))
                             Exit Sub
                         Else
-                            vx.ValueArray(I) = VInputMsg
+                            vx.ValueArray(I) = cellValue
                         End If
                     Case 1
-                        If VInputMsg = -1.7E+308 Then
+                        If cellValue = -1.7E+308 Then
                             vx.Description = ErrMsg((3))
                             Exit Sub
                         Else
-                            vx.ValueArray(I) = VInputMsg
-                            Sum = Sum + VInputMsg
+                            vx.ValueArray(I) = cellValue
+                            Sum = Sum + cellValue
                         End If
                 End Select
             Next I
@@ -220,8 +220,8 @@ Partial Module PriorModule
             x = CInt(xP(XBoundaries.Points(1)).Values2(0))
             Boundary((1)) = x
 
-            Dim II As Integer
-            II = 0
+            Dim parseErr As Integer
+            parseErr = 0
             ' Selector 0 uses no boundary, 1 uses only point 2, 2 uses only point 3, and 3 uses
             ' both. -1.7E+308 marks a boundary that is not used. A selector outside 0..3 leaves
             ' Boundary(2) and Boundary(3) at zero.
@@ -231,30 +231,30 @@ Partial Module PriorModule
                     Boundary((3)) = -1.7E+308
 
                 Case 1
-                    MathHelper.TryParseNumber(xP(XBoundaries.Points(2)).Values2(0), Boundary((2)), II)
+                    MathHelper.TryParseNumber(xP(XBoundaries.Points(2)).Values2(0), Boundary((2)), parseErr)
                     Boundary((3)) = -1.7E+308
-                    If II <> 0 Then
+                    If parseErr <> 0 Then
                         ErrFlag = 16
                         ErrMsg = StringTable.GetResourceString(1432663)
                     End If
 
                 Case 2
-                    MathHelper.TryParseNumber(xP(XBoundaries.Points(3)).Values2(0), Boundary((3)), II)
+                    MathHelper.TryParseNumber(xP(XBoundaries.Points(3)).Values2(0), Boundary((3)), parseErr)
                     Boundary((2)) = -1.7E+308
-                    If II <> 0 Then
+                    If parseErr <> 0 Then
                         ErrFlag = 16
                         ErrMsg = StringTable.GetResourceString(1432740)
                     End If
 
                 ' If both reads fail, ErrFlag is 16 and the second message overwrites the first.
                 Case 3
-                    MathHelper.TryParseNumber(xP(XBoundaries.Points(2)).Values2(0), Boundary((2)), II)
-                    If II <> 0 Then
+                    MathHelper.TryParseNumber(xP(XBoundaries.Points(2)).Values2(0), Boundary((2)), parseErr)
+                    If parseErr <> 0 Then
                         ErrFlag = 16
                         ErrMsg = StringTable.GetResourceString(1432663)
                     End If
-                    MathHelper.TryParseNumber(xP(XBoundaries.Points(3)).Values2(0), Boundary((3)), II)
-                    If II <> 0 Then
+                    MathHelper.TryParseNumber(xP(XBoundaries.Points(3)).Values2(0), Boundary((3)), parseErr)
+                    If parseErr <> 0 Then
                         ErrFlag = 16
                         ErrMsg = StringTable.GetResourceString(1432740)
                     End If
