@@ -1,79 +1,79 @@
 Partial Module PowerCalculator24
-	Public Sub InitFromTableBasicAlt(ByRef Action As Integer, ByRef Subaction As Integer, ByRef i As Integer, ByRef DoubleFromNumber As Double, ByRef DoubleCheck As Double, ByRef p2 As WinRatioTypes.P2Type, ByRef n As Double(,), ByRef Answers As WinRatioTypes.PassP2Type)
-		Action = 0
-		Subaction = 0
-		p2.AltHypo = Answers.AltHypo
+	Public Sub InitFromTableBasicAlt(ByRef errorFlag As Integer, ByRef warningFlag As Integer, ByRef column As Integer, ByRef resultValue1 As Double, ByRef resultValue2 As Double, ByRef params As WinRatioTypes.P2Type, ByRef table As Double(,), ByRef passParams As WinRatioTypes.PassP2Type)
+		errorFlag = 0
+		warningFlag = 0
+		params.AltHypo = passParams.AltHypo
 
 		Dim Sz As Integer
-		Dim Grid As Integer
+		Dim adjustFlag As Integer
 		Dim OptionFlag As Integer
 
-		Select Case Answers.SolveFor
+		Select Case passParams.SolveFor
 
 			Case 2
-				' When the unset marker is in n(7, i), the null proportion for group 1 defaults to
+				' When the unset marker is in table(7, column), the null proportion for group 1 defaults to
 				' P2.
-				p2.P2 = n(2, i)
+				params.P2 = table(2, column)
 
-				If n(7, i) = -1.7e+308 Then
-					n(7, i) = p2.P2
+				If table(7, column) = -1.7e+308 Then
+					table(7, column) = params.P2
 				End If
 
 				' The search for P1 starts at the midpoint either below or above P2. For P2=0.4,
 				' that is 0.2 or 0.7.
-				If Answers.Search = 0 Then
-					p2.P1H1.Value = p2.P2 / 2
+				If passParams.Search = 0 Then
+					params.P1H1.Value = params.P2 / 2
 				Else
-					p2.P1H1.Value = (1 + p2.P2) / 2
+					params.P1H1.Value = (1 + params.P2) / 2
 				End If
 
-				n(1, i) = p2.P1H1.Value
+				table(1, column) = params.P1H1.Value
 				OptionFlag = 0
-				ProportionMath.TransformProportionPair(OptionFlag, Answers.ParmType, n(7, i), p2.P2, p2.P1H0.Value, Grid)
+				ProportionMath.TransformProportionPair(OptionFlag, passParams.ParmType, table(7, column), params.P2, params.P1H0.Value, adjustFlag)
 			Case Else
-				p2.P2 = n(2, i)
+				params.P2 = table(2, column)
 
-				If n(7, i) = -1.7e+308 Then
-					n(7, i) = p2.P2
+				If table(7, column) = -1.7e+308 Then
+					table(7, column) = params.P2
 				End If
 
 				OptionFlag = 0
-				ProportionMath.TransformProportionPair(OptionFlag, Answers.ParmType, n(1, i), p2.P2, p2.P1H1.Value, Grid)
+				ProportionMath.TransformProportionPair(OptionFlag, passParams.ParmType, table(1, column), params.P2, params.P1H1.Value, adjustFlag)
 				OptionFlag = 0
-				ProportionMath.TransformProportionPair(OptionFlag, Answers.ParmType, n(7, i), p2.P2, p2.P1H0.Value, Grid)
+				ProportionMath.TransformProportionPair(OptionFlag, passParams.ParmType, table(7, column), params.P2, params.P1H0.Value, adjustFlag)
 		End Select
 
-		ProportionMath.TransformProportionPair(2, 1, p2.P1H1.Difference, p2.P2, p2.P1H1.Value, Grid)
-		ProportionMath.TransformProportionPair(2, 2, p2.P1H1.Ratio, p2.P2, p2.P1H1.Value, Grid)
-		n(8, i) = p2.P1H1.Value
-		n(9, i) = p2.P1H1.Difference
-		n(10, i) = p2.P1H1.Ratio
-		ProportionMath.TransformProportionPair(2, 1, p2.P1H0.Difference, p2.P2, p2.P1H0.Value, Grid)
-		ProportionMath.TransformProportionPair(2, 2, p2.P1H0.Ratio, p2.P2, p2.P1H0.Value, Grid)
-		n(12, i) = p2.P1H0.Value
-		n(13, i) = p2.P1H0.Difference
-		n(14, i) = p2.P1H0.Ratio
-		p2.Alpha = n(3, i)
-		p2.Beta = n(4, i)
+		ProportionMath.TransformProportionPair(2, 1, params.P1H1.Difference, params.P2, params.P1H1.Value, adjustFlag)
+		ProportionMath.TransformProportionPair(2, 2, params.P1H1.Ratio, params.P2, params.P1H1.Value, adjustFlag)
+		table(8, column) = params.P1H1.Value
+		table(9, column) = params.P1H1.Difference
+		table(10, column) = params.P1H1.Ratio
+		ProportionMath.TransformProportionPair(2, 1, params.P1H0.Difference, params.P2, params.P1H0.Value, adjustFlag)
+		ProportionMath.TransformProportionPair(2, 2, params.P1H0.Ratio, params.P2, params.P1H0.Value, adjustFlag)
+		table(12, column) = params.P1H0.Value
+		table(13, column) = params.P1H0.Difference
+		table(14, column) = params.P1H0.Ratio
+		params.Alpha = table(3, column)
+		params.Beta = table(4, column)
 		' ICC is taken as an absolute value and kept just below 1.
-		p2.ICC = Math.Abs(n(16, i))
+		params.ICC = Math.Abs(table(16, column))
 
-		If p2.ICC >= 1 Then
-			p2.ICC = .9999999
+		If params.ICC >= 1 Then
+			params.ICC = .9999999
 		End If
 
-		n(16, i) = p2.ICC
-		PowerCalculator24.ComputeSampleSizeFactorsWithDenominator(n(5, i), -1, n(6, i), -1, p2.ICC, p2.K1, p2.MM1, p2.N1, p2.M1)
-		PowerCalculator24.ComputeSampleSizeFactorsWithDenominator(n(17, i), (n(21, i)), n(18, i), (n(22, i)), p2.ICC, p2.K2, p2.MM2, p2.N2, p2.M2)
-		p2.Power = 1 - p2.Beta
-		Sz = Answers.WhichTest
-		Answers.T(Answers.WhichTest).Active = 1
-		Answers.T(Answers.WhichTest).ActAlpha = 0
-		Answers.T(Answers.WhichTest).PowerTrial = 0
-		PowerCalculator6.ComputeZCritical(p2)
+		table(16, column) = params.ICC
+		PowerCalculator24.ComputeSampleSizeFactorsWithDenominator(table(5, column), -1, table(6, column), -1, params.ICC, params.K1, params.MM1, params.N1, params.M1)
+		PowerCalculator24.ComputeSampleSizeFactorsWithDenominator(table(17, column), (table(21, column)), table(18, column), (table(22, column)), params.ICC, params.K2, params.MM2, params.N2, params.M2)
+		params.Power = 1 - params.Beta
+		Sz = passParams.WhichTest
+		passParams.T(passParams.WhichTest).Active = 1
+		passParams.T(passParams.WhichTest).ActAlpha = 0
+		passParams.T(passParams.WhichTest).PowerTrial = 0
+		PowerCalculator6.ComputeZCritical(params)
 		' Both outputs are returned as the unset marker.
-		DoubleFromNumber = -1.7e+308
-		DoubleCheck = -1.7e+308
+		resultValue1 = -1.7e+308
+		resultValue2 = -1.7e+308
 	End Sub
 	
 	''' <summary>
@@ -149,7 +149,7 @@ Partial Module PowerCalculator24
 			Return
 		End If
         Dim j As Integer
-        Dim S1Temp As Double
+        Dim lastKey As Double
         Dim i As Integer = 0
         Dim TempArray(n) As Double
         Dim SourceIndex(n) As Integer
@@ -175,7 +175,7 @@ Partial Module PowerCalculator24
 		ReDim S2Sort(i)
 		ReDim S3Sort(i)
 		j = Order(1)
-		S1Temp = TempArray(j)
+		lastKey = TempArray(j)
 		nSort = 1
 		S1Sort(nSort) = TempArray(j)
 		S2Sort(nSort) = S2(SourceIndex(j))
@@ -186,9 +186,9 @@ Partial Module PowerCalculator24
 			j = Order(Index)
 			V = TempArray(j)
 
-			If V <> S1Temp Then
+			If V <> lastKey Then
 				nSort = nSort + 1
-				S1Temp = V
+				lastKey = V
 				S1Sort(nSort) = V
 				S2Sort(nSort) = S2(SourceIndex(j))
 				S3Sort(nSort) = S3(SourceIndex(j))
@@ -404,10 +404,10 @@ Partial Module PowerCalculator24
 			Next
 
 			FExact = CInt(MathHelper.Max2(n1, n2))
-			Dim Factl(FExact) As Double
+			Dim logTable(FExact) As Double
 
 			For jV = 1 To FExact
-				Factl(jV) = Math.Log(jV)
+				logTable(jV) = Math.Log(jV)
 			Next   'jV
 
 			Ln0 = CInt(n1)
@@ -435,14 +435,14 @@ Partial Module PowerCalculator24
 
 				' Log binomial probabilities are built step by step. Going from k-1 to k adds
 				' log(p/(1-p)) + log(n-k+1) - log(k), because C(n,k)/C(n,k-1) = (n-k+1)/k. Example
-				' with n=3 and k=1: this adds log 3, giving C(3,1)=3. Factl holds log(j), not
+				' with n=3 and k=1: this adds log 3, giving C(3,1)=3. logTable holds log(j), not
 				' log(j!).
 				If MCNT1 = 0 Then
 					DoneAlpha = DELTA0 * Ln0
 					DonePower = D1 * Ln0
 				Else
-					DoneAlpha = DoneAlpha + DD1 + Factl(Ln0 - MCNT1 + 1) - Factl(MCNT1)
-					DonePower = DonePower + D2 + Factl(Ln0 - MCNT1 + 1) - Factl(MCNT1)
+					DoneAlpha = DoneAlpha + DD1 + logTable(Ln0 - MCNT1 + 1) - logTable(MCNT1)
+					DonePower = DonePower + D2 + logTable(Ln0 - MCNT1 + 1) - logTable(MCNT1)
 				End If
 
 				For NCNT = 0 To LnS
@@ -450,7 +450,7 @@ Partial Module PowerCalculator24
 					If NCNT = 0 Then
 						IntPow = D12 * LnS
 					Else
-						IntPow = IntPow + DD3 + Factl(LnS - NCNT + 1) - Factl(NCNT)
+						IntPow = IntPow + DD3 + logTable(LnS - NCNT + 1) - logTable(NCNT)
 					End If
 
 					PowerCalculator6.ComputeZStatistics(MCNT1, NCNT, Ln0, LnS, p2, p2C)
@@ -543,14 +543,14 @@ Partial Module PowerCalculator24
 	''' </summary>
 	Public Function ComputeLogProbabilityTerm(ByRef X As Double, ByRef Y As Double, ByRef N1 As Double, ByRef N2 As Double) As Double
 		Dim Risk As Double
-		Dim Intrvl As Double
+		Dim XYSum As Double
 		Dim Nsum As Double
 
 		Nsum = N1 + N2
-		Intrvl = X + Y
+		XYSum = X + Y
 		Dim logn1 As Double = BrentSolver.LogCombination(N1, X)
 		Dim logn2 As Double = BrentSolver.LogCombination(N2, Y)
-		Dim lognsum As Double = BrentSolver.LogCombination(Nsum, Intrvl)
+		Dim lognsum As Double = BrentSolver.LogCombination(Nsum, XYSum)
 		Risk = logn1 + logn2 - lognsum
 		ComputeLogProbabilityTerm = Risk
 	End Function
@@ -750,7 +750,7 @@ Partial Module PowerCalculator24
 	''' (case 1), or an odds ratio (otherwise). When there is no real root, it falls back to the
 	''' pooled proportion (N X + M Y)/(N + M). Results are clamped to [0, 1].
 	''' </summary>
-	Public Sub SolveOddsRatioBounds(ByRef Case_Renamed As Integer, ByRef N As Double, ByRef M As Double, ByRef X As Double, ByRef Y As Double, ByRef B As Double, ByRef Hi As Double, ByRef Lo As Double)
+	Public Sub SolveOddsRatioBounds(ByRef effectKind As Integer, ByRef N As Double, ByRef M As Double, ByRef X As Double, ByRef Y As Double, ByRef B As Double, ByRef Hi As Double, ByRef Lo As Double)
 		Dim A As Double
 		Dim QQ As Double
 		Dim P1 As Double
@@ -761,7 +761,7 @@ Partial Module PowerCalculator24
 		Dim F1 As Double
 		Dim Disc As Double
 		Dim Rad As Double
-		Select Case Case_Renamed
+		Select Case effectKind
 			Case 0
 				C2 = M / N
 				A = 1 + C2
