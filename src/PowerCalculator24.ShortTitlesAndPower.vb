@@ -97,11 +97,11 @@ Partial Module PowerCalculator24
     End Sub
 
     Public Sub ComputeTrialPower(ByRef p2 As WinRatioTypes.P2Type, ByRef p1 As WinRatioTypes.PassP2Type, ByRef pn As PanelFrm)
-        Dim Ltar As Double
+        Dim critPos As Double
         Dim UU As Double
-        Dim UUtar As Double
-        Dim Lvar As Double
-        Dim Uvar As Double
+        Dim critNeg As Double
+        Dim lowerZ As Double
+        Dim upperZ As Double
         Dim UUdf As Double
         Dim L As Double
         Dim U As Double, LL1 As Double
@@ -115,20 +115,20 @@ Partial Module PowerCalculator24
                 ' through ComputeSampleSizeFactors.
                 n1 = .M1
                 n2 = .M2
-                ' Both critical values come from the one-sided Alpha. Ltar is forced positive and
-                ' UUtar negative, so Alpha 0.05 gives +1.645 and -1.645.
-                Ltar = DistributionFunctions.InverseNormalNewtonRefined(1 - .Alpha)
-                UUtar = DistributionFunctions.InverseNormalNewtonRefined(.Alpha)
-                Ltar = Abs(Ltar)
-                UUtar = Abs(UUtar) * -1
+                ' Both critical values come from the one-sided Alpha. critPos is forced positive and
+                ' critNeg negative, so Alpha 0.05 gives +1.645 and -1.645.
+                critPos = DistributionFunctions.InverseNormalNewtonRefined(1 - .Alpha)
+                critNeg = DistributionFunctions.InverseNormalNewtonRefined(.Alpha)
+                critPos = Abs(critPos)
+                critNeg = Abs(critNeg) * -1
                 Select Case p1.WhichTest
                     Case 0 ' equal
-                        Dim mmm As Double
+                        Dim pooledP As Double
                         ' Pooled proportion weighted by group size feeds the null SE. For n1 = n2
                         ' = 100, P1 = 0.3 and P2 = 0.2 it is 0.25. Both bounds share this value,
                         ' so LL1 equals U.
-                        mmm = (n2 * .P2 + n1 * .P1H1.Value) / (n1 + n2)
-                        U = ComputeStandardError2(mmm, mmm, n1, n2, -1)
+                        pooledP = (n2 * .P2 + n1 * .P1H1.Value) / (n1 + n2)
+                        U = ComputeStandardError2(pooledP, pooledP, n1, n2, -1)
                         LL1 = U
                         rU = ComputeStandardError2(.P1H1.Value, .P2, n1, n2, -1)
                         rL = rU
@@ -172,15 +172,15 @@ Partial Module PowerCalculator24
                                 UUdf = .P1H1.Value - .P2 * .P1H0L.Ratio
                         End Select
                 End Select
-                ' Lvar pairs the upper-margin shift UU with the positive critical value and the
-                ' upper-bound null SE U. Uvar pairs the lower-margin shift UUdf with the negative
+                ' lowerZ pairs the upper-margin shift UU with the positive critical value and the
+                ' upper-bound null SE U. upperZ pairs the lower-margin shift UUdf with the negative
                 ' critical value and LL1. Both are scaled by the SE under the alternative (rU,
                 ' rL).
-                Lvar = (UU + Ltar * U) / rU
-                Uvar = (UUdf + UUtar * LL1) / rL
-                ' Power is the normal mass between Lvar and Uvar. When Lvar exceeds Uvar the
+                lowerZ = (UU + critPos * U) / rU
+                upperZ = (UUdf + critNeg * LL1) / rL
+                ' Power is the normal mass between lowerZ and upperZ. When lowerZ exceeds upperZ the
                 ' difference turns negative, and the clamps below keep L within 0..1.
-                L = DistributionFunctions.NormalCdf2(Uvar) - DistributionFunctions.NormalCdf2(Lvar)
+                L = DistributionFunctions.NormalCdf2(upperZ) - DistributionFunctions.NormalCdf2(lowerZ)
                 If L < 0 Then
                     L = 0
                 End If
@@ -197,80 +197,80 @@ Partial Module PowerCalculator24
         End With
     End Sub
 
-    Public Sub InitFromTable(ByRef KFind As Integer, ByRef KNext As Integer, ByRef IBoth As Integer, ByRef zI1 As Double, ByRef z_I2 As Double, ByRef z_L As WinRatioTypes.P2Type, ByRef zX(,) As Double, ByRef zPassP2 As WinRatioTypes.PassP2Type)
-        KFind = 0
-        KNext = 0
-        z_L.AltHypo = zPassP2.AltHypo
-        z_L.P2 = zX(2, IBoth)
-        Dim Lim As Integer
-        Select Case zPassP2.SolveFor
+    Public Sub InitFromTable(ByRef errorFlag As Integer, ByRef warningFlag As Integer, ByRef column As Integer, ByRef resultValue1 As Double, ByRef resultValue2 As Double, ByRef params As WinRatioTypes.P2Type, ByRef table(,) As Double, ByRef passParams As WinRatioTypes.PassP2Type)
+        errorFlag = 0
+        warningFlag = 0
+        params.AltHypo = passParams.AltHypo
+        params.P2 = table(2, column)
+        Dim adjustFlag As Integer
+        Select Case passParams.SolveFor
             Case 2
                 ' -1.7E+308 marks an empty upper-bound cell. It defaults to P2, and that default
                 ' is written back into the table.
-                If zX(7, IBoth) = -1.7E+308 Then
-                    zX(7, IBoth) = z_L.P2
+                If table(7, column) = -1.7E+308 Then
+                    table(7, column) = params.P2
                 End If
                 ' When solving for the H1 proportion, row 1 of the table is ignored. The start is
                 ' the midpoint of 0..P2 (Search 0) or of P2..1, so P2 = 0.4 gives 0.2 or 0.7. The
                 ' start is written back to row 1.
-                If (zPassP2.Search = 0) Then
-                    z_L.P1H1.Value = z_L.P2 / 2
+                If (passParams.Search = 0) Then
+                    params.P1H1.Value = params.P2 / 2
                 Else
-                    z_L.P1H1.Value = (1 + z_L.P2) / 2
+                    params.P1H1.Value = (1 + params.P2) / 2
                 End If
-                zX(1, IBoth) = z_L.P1H1.Value
-                ProportionMath.TransformProportionPair(0, zPassP2.ParmType, zX(7, IBoth), z_L.P2, z_L.P1H0U.Value, Lim)
-                ProportionMath.TransformProportionPair(0, zPassP2.ParmType, zX(23, IBoth), z_L.P2, z_L.P1H0L.Value, Lim)
+                table(1, column) = params.P1H1.Value
+                ProportionMath.TransformProportionPair(0, passParams.ParmType, table(7, column), params.P2, params.P1H0U.Value, adjustFlag)
+                ProportionMath.TransformProportionPair(0, passParams.ParmType, table(23, column), params.P2, params.P1H0L.Value, adjustFlag)
             Case Else
-                If zX(7, IBoth) = -1.7E+308 Then
-                    zX(7, IBoth) = z_L.P2
+                If table(7, column) = -1.7E+308 Then
+                    table(7, column) = params.P2
                 End If
                 ' Mode 0 turns each entered value, read according to ParmType, into a proportion
                 ' given P2.
-                ProportionMath.TransformProportionPair(0, zPassP2.ParmType, zX(1, IBoth), z_L.P2, z_L.P1H1.Value, Lim)
-                ProportionMath.TransformProportionPair(0, zPassP2.ParmType, zX(7, IBoth), z_L.P2, z_L.P1H0U.Value, Lim)
-                ProportionMath.TransformProportionPair(0, zPassP2.ParmType, zX(23, IBoth), z_L.P2, z_L.P1H0L.Value, Lim)
+                ProportionMath.TransformProportionPair(0, passParams.ParmType, table(1, column), params.P2, params.P1H1.Value, adjustFlag)
+                ProportionMath.TransformProportionPair(0, passParams.ParmType, table(7, column), params.P2, params.P1H0U.Value, adjustFlag)
+                ProportionMath.TransformProportionPair(0, passParams.ParmType, table(23, column), params.P2, params.P1H0L.Value, adjustFlag)
         End Select
         ' Mode 2 derives the difference (1) and the ratio (2) from each proportion. All three
         ' forms go back into the table whichever form was entered: rows 8-10 for H1, 12-14 for the
         ' upper bound, 11, 19 and 15 for the lower.
-        ProportionMath.TransformProportionPair(2, 1, z_L.P1H1.Difference, z_L.P2, z_L.P1H1.Value, Lim)
-        ProportionMath.TransformProportionPair(2, 2, z_L.P1H1.Ratio, z_L.P2, z_L.P1H1.Value, Lim)
-        zX(8, IBoth) = z_L.P1H1.Value
-        zX(9, IBoth) = z_L.P1H1.Difference
-        zX(10, IBoth) = z_L.P1H1.Ratio
-        ProportionMath.TransformProportionPair(2, 1, z_L.P1H0U.Difference, z_L.P2, z_L.P1H0U.Value, Lim)
-        ProportionMath.TransformProportionPair(2, 2, z_L.P1H0U.Ratio, z_L.P2, z_L.P1H0U.Value, Lim)
-        zX(12, IBoth) = z_L.P1H0U.Value
-        zX(13, IBoth) = z_L.P1H0U.Difference
-        zX(14, IBoth) = z_L.P1H0U.Ratio
-        ProportionMath.TransformProportionPair(2, 1, z_L.P1H0L.Difference, z_L.P2, z_L.P1H0L.Value, Lim)
-        ProportionMath.TransformProportionPair(2, 2, z_L.P1H0L.Ratio, z_L.P2, z_L.P1H0L.Value, Lim)
-        zX(11, IBoth) = z_L.P1H0L.Value
-        zX(19, IBoth) = z_L.P1H0L.Difference
-        zX(15, IBoth) = z_L.P1H0L.Ratio
-        z_L.Alpha = zX(3, IBoth)
-        z_L.Beta = zX(4, IBoth)
+        ProportionMath.TransformProportionPair(2, 1, params.P1H1.Difference, params.P2, params.P1H1.Value, adjustFlag)
+        ProportionMath.TransformProportionPair(2, 2, params.P1H1.Ratio, params.P2, params.P1H1.Value, adjustFlag)
+        table(8, column) = params.P1H1.Value
+        table(9, column) = params.P1H1.Difference
+        table(10, column) = params.P1H1.Ratio
+        ProportionMath.TransformProportionPair(2, 1, params.P1H0U.Difference, params.P2, params.P1H0U.Value, adjustFlag)
+        ProportionMath.TransformProportionPair(2, 2, params.P1H0U.Ratio, params.P2, params.P1H0U.Value, adjustFlag)
+        table(12, column) = params.P1H0U.Value
+        table(13, column) = params.P1H0U.Difference
+        table(14, column) = params.P1H0U.Ratio
+        ProportionMath.TransformProportionPair(2, 1, params.P1H0L.Difference, params.P2, params.P1H0L.Value, adjustFlag)
+        ProportionMath.TransformProportionPair(2, 2, params.P1H0L.Ratio, params.P2, params.P1H0L.Value, adjustFlag)
+        table(11, column) = params.P1H0L.Value
+        table(19, column) = params.P1H0L.Difference
+        table(15, column) = params.P1H0L.Ratio
+        params.Alpha = table(3, column)
+        params.Beta = table(4, column)
         ' ICC is taken as an absolute value and capped just below 1. The adjusted value is written
         ' back to row 16.
-        z_L.ICC = Abs(zX(16, IBoth))
-        If z_L.ICC >= 1 Then
-            z_L.ICC = 0.9999999
+        params.ICC = Abs(table(16, column))
+        If params.ICC >= 1 Then
+            params.ICC = 0.9999999
         End If
-        zX(16, IBoth) = z_L.ICC
-        ComputeSampleSizeFactors(zX(5, IBoth), -1, zX(6, IBoth), -1, z_L.ICC, z_L.K1, z_L.MM1, z_L.N1, z_L.M1)
+        table(16, column) = params.ICC
+        ComputeSampleSizeFactors(table(5, column), -1, table(6, column), -1, params.ICC, params.K1, params.MM1, params.N1, params.M1)
         ' The second group reads rows 21 and 22 where the first group passes -1.
-        ComputeSampleSizeFactors(zX(17, IBoth), (zX(21, IBoth)), zX(18, IBoth), (zX(22, IBoth)), z_L.ICC, z_L.K2, z_L.MM2, z_L.N2, z_L.M2)
+        ComputeSampleSizeFactors(table(17, column), (table(21, column)), table(18, column), (table(22, column)), params.ICC, params.K2, params.MM2, params.N2, params.M2)
 
-        z_L.Power = 1 - z_L.Beta
-        zPassP2.T(zPassP2.WhichTest).Active = 1
-        zPassP2.T(zPassP2.WhichTest).ActAlpha = 0
-        zPassP2.T(zPassP2.WhichTest).PowerTrial = 0
+        params.Power = 1 - params.Beta
+        passParams.T(passParams.WhichTest).Active = 1
+        passParams.T(passParams.WhichTest).ActAlpha = 0
+        passParams.T(passParams.WhichTest).PowerTrial = 0
         ' Must run after Alpha is set above.
-        PowerCalculator6.ComputeZCritical(z_L)
+        PowerCalculator6.ComputeZCritical(params)
         ' Outputs start as the -1.7E+308 unset marker.
-        zI1 = -1.7E+308
-        z_I2 = -1.7E+308
+        resultValue1 = -1.7E+308
+        resultValue2 = -1.7E+308
     End Sub
 
 End Module
