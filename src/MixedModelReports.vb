@@ -8,7 +8,7 @@ Module MixedModelReports
 
         Dim p, NumCols As Integer
         Dim StringLine As String
-        Dim j, TempNumCols As Integer
+        Dim j, testCount As Integer
 
         If MxM.ShowComp = 0 Then Exit Sub
 
@@ -25,10 +25,10 @@ Module MixedModelReports
                 Call TestBuilder.SetupTermTestInfo(p, MxM)
 
                 'Find how many tests are to be set up
-                TempNumCols = MxM.MdlF.Terms(p).TestInfo.NumTests
+                testCount = MxM.MdlF.Terms(p).TestInfo.NumTests
 
                 'Dimension test array
-                ReDim MxM.MdlF.Terms(p).Test(TempNumCols, NumCols)
+                ReDim MxM.MdlF.Terms(p).Test(testCount, NumCols)
 
                 Dim cNumDetails As Integer
                 Dim g As Integer
@@ -117,8 +117,8 @@ Module MixedModelReports
         Dim cTheta As Double
         Dim r1, r2, g, i, j As Integer
         Dim g1(,), g2(,) As Double
-        Dim A1, A2, A4 As Integer
-        Dim A3 As Double
+        Dim guId1, guId2, numZero As Integer
+        Dim determ As Double
         Dim Grp_r As Object
 
         MxM.Pool(Centry).GOkay = 1
@@ -144,17 +144,17 @@ Module MixedModelReports
                         cTheta = TransformParameter(2, 1, BoundedTheta(i))
 
                         'set parmG id
-                        A1 = MxM.GR(g).GU(r1).Trm(1).GUid
+                        guId1 = MxM.GR(g).GU(r1).Trm(1).GUid
 
                         ' ParmG holds the log of the variance. The exp/log round trip on the next
                         ' step gives the variance itself for g1: BoundedTheta 4 gives ParmG ln 4,
                         ' about 1.386, and g1 4. Indexing by GUid matches indexing by r1, since
                         ' BuildGMatrices gives each single-term entry a GUid equal to its own
                         ' position.
-                        MxM.Pool(Centry).GR(g).Grp(j).ParmG(A1) = cTheta
+                        MxM.Pool(Centry).GR(g).Grp(j).ParmG(guId1) = cTheta
 
                         'set covariance matrix of random variables
-                        g1(A1, A1) = TransformParameter(2, 0, cTheta)
+                        g1(guId1, guId1) = TransformParameter(2, 0, cTheta)
                     End If
                 Next
 
@@ -166,8 +166,8 @@ Module MixedModelReports
 
                         If MxM.GR(g).GU(r1).NumTrms = 2 Then
 
-                            A1 = MxM.GR(g).GU(r1).Trm(1).GUid
-                            A2 = MxM.GR(g).GU(r1).Trm(2).GUid
+                            guId1 = MxM.GR(g).GU(r1).Trm(1).GUid
+                            guId2 = MxM.GR(g).GU(r1).Trm(2).GUid
 
                             ' With CorrPositive nonzero, Kind 4 replaces a negative covariance by
                             ' 0.00001; otherwise the value passes unchanged. Either way ParmG and
@@ -183,9 +183,9 @@ Module MixedModelReports
                             End If
 
                             'set covariance matrix of random variables
-                            g1(A1, A2) = cTheta
+                            g1(guId1, guId2) = cTheta
                             ' Mirroring keeps g1 symmetric for the inversion.
-                            g1(A2, A1) = g1(A1, A2)
+                            g1(guId2, guId1) = g1(guId1, guId2)
                         End If
                     Next
 
@@ -195,11 +195,11 @@ Module MixedModelReports
 
                 'Test G positive definite
                 If MxM.GR(g).OffDiag = 1 Then
-                    ' Only groups with covariances are inverted. A negative A3 marks this level
+                    ' Only groups with covariances are inverted. A negative determ marks this level
                     ' and the whole pool as failed.
-                    Call MatrixPrinter.InvertAndRank(0, g1, g2, MxM.GR(g).NumGUDiag, A3, A4, MxM.Azero)
+                    Call MatrixPrinter.InvertAndRank(0, g1, g2, MxM.GR(g).NumGUDiag, determ, numZero, MxM.Azero)
 
-                    If A3 < 0 Then
+                    If determ < 0 Then
                         MxM.Pool(Centry).GR(g).Grp(j).GOkay = 0
                         MxM.Pool(Centry).GOkay = 0
                     End If
@@ -496,57 +496,57 @@ Module MixedModelReports
     ''' </summary>
     Public Sub ParseCovItems(ByRef LineStr As String, ByRef CovItem As PanelObjects.CovItemType)
 
-        Dim LineStr1 As String
+        Dim itemText As String
         Dim items() As String
         Dim p As Integer
-        Dim LineStr2 As String
+        Dim lineText As String
 
         'Make sure not a null string in covariate
-        LineStr2 = Trim(UCase(LineStr))
+        lineText = Trim(UCase(LineStr))
         ' A blank line becomes NULL, which is not numeric, so it is stored as a missing code.
-        If Len(LineStr2) = 0 Then LineStr2 = "NULL"
+        If Len(lineText) = 0 Then lineText = "NULL"
 
         'Parse line contents into variable names or missing data
-        CovItem.NumCovItems = SeriesSpecParser.SplitItems(LineStr2, items)
+        CovItem.NumCovItems = SeriesSpecParser.SplitItems(lineText, items)
         ' Items are 1-based; slot 0 is not filled.
         ReDim CovItem.CovItem(CovItem.NumCovItems)
 
-        Dim Temp As Double
+        Dim itemValue As Double
 
         For p = 1 To CovItem.NumCovItems
-            LineStr1 = Trim(items(p))
-            If Len(LineStr1) = 0 Then
+            itemText = Trim(items(p))
+            If Len(itemText) = 0 Then
                 CovItem.CovItem(p).Type = 0 'By default, the item is a missing code
             Else
                 'Check to see if a Percentile variable
-                If InStr(LineStr1, "PCTL:") > 0 Then
+                If InStr(itemText, "PCTL:") > 0 Then
 
                     ' The line was upper-cased, so PCTL: is found in any case and anywhere in the
                     ' item.
-                    Call NumberFormatter.RemoveText(LineStr1, "PCTL:")
-                    If Len(LineStr1) = 0 Then LineStr1 = "0"
+                    Call NumberFormatter.RemoveText(itemText, "PCTL:")
+                    If Len(itemText) = 0 Then itemText = "0"
 
                     'If the % values is a numeric value, set it as such
-                    If Not IsNumeric(LineStr1) Then LineStr1 = "0"
-                    Temp = MathHelper.ToDoubleValue(LineStr1)
+                    If Not IsNumeric(itemText) Then itemText = "0"
+                    itemValue = MathHelper.ToDoubleValue(itemText)
 
                     ' The percentage is made positive, held to 1..99 and turned into a fraction.
                     ' PCTL:150 gives 0.99, PCTL:-25 gives 0.25, and an empty or non-numeric PCTL:
                     ' gives 0.01.
-                    Temp = Math.Abs(Temp)
-                    If Temp < 1.0R Then Temp = 1.0R
-                    If Temp > 99.0R Then Temp = 99.0R
-                    Temp = Temp / 100
+                    itemValue = Math.Abs(itemValue)
+                    If itemValue < 1.0R Then itemValue = 1.0R
+                    If itemValue > 99.0R Then itemValue = 99.0R
+                    itemValue = itemValue / 100
 
                     CovItem.CovItem(p).Type = 2
-                    CovItem.CovItem(p).Percentile = Temp
+                    CovItem.CovItem(p).Percentile = itemValue
 
-                ElseIf Not IsNumeric(LineStr1) Then
+                ElseIf Not IsNumeric(itemText) Then
                     CovItem.CovItem(p).Type = 0 'By default, the item is a missing code
                 Else
-                    Temp = MathHelper.ToDoubleValue(LineStr1)
+                    itemValue = MathHelper.ToDoubleValue(itemText)
                     CovItem.CovItem(p).Type = 1
-                    CovItem.CovItem(p).Value = Temp
+                    CovItem.CovItem(p).Value = itemValue
                 End If
             End If
         Next
@@ -957,20 +957,20 @@ Module MixedModelReports
     ''' run over active columns only.
     ''' </summary>
     Public Sub BuildDesignVector(ByRef [type] As Integer, ByRef i As Integer, ByRef MxM As MixedModelTypes.MxM_Type, ByRef XData() As Double, ByRef ZData As MixedModelTypes.MxM_ZrType)
-        Dim r1, TempCount, k, r2, NumZData2, x, ni, t As Integer
+        Dim r1, activeCount, k, r2, NumZData2, x, ni, t As Integer
         Dim termValue, contrastValue As Double
         Dim Zi_Temp() As Object
 
         Select Case [type]
             Case 0  'Transfer X model Information to arrays
-                TempCount = 0
+                activeCount = 0
                 ReDim XData(MxM.MdlF.NumXs + 1)
                 For r1 = 1 To MxM.MdlF.NumXs
                     If MxM.MdlF.df(r1).Active = 1 Then
-                        TempCount = TempCount + 1
+                        activeCount = activeCount + 1
                         ' A column with no variables gets the constant 1.
                         If MxM.MdlF.df(r1).NumVars = 0 Then
-                            XData(TempCount) = 1.0R
+                            XData(activeCount) = 1.0R
                         Else
                             ' The entry is the product over the column's variables: the raw value
                             ' for variables with at most one level, and the contrast code at the
@@ -993,7 +993,7 @@ Module MixedModelReports
                                     End If
                                 End If
                             Next
-                            XData(TempCount) = termValue
+                            XData(activeCount) = termValue
                         End If
                     End If
                 Next
@@ -1001,7 +1001,7 @@ Module MixedModelReports
                 XData(MxM.MdlF.NumXs + 1) = MxM.Raw(i).X(0)
 
             Case 1  'Transfer Z model Information to arrays
-                TempCount = 0
+                activeCount = 0
                 ' XData runs across all random groups in turn, while ZData.H(r1).i gives positions
                 ' within group r1's active columns.
                 ReDim XData(MxM.nz + 1)
@@ -1016,10 +1016,10 @@ Module MixedModelReports
                     t = 0 'initialize number of active variable
                     For r2 = 1 To NumZData2
                         If MxM.MdlR(r1).df(r2).Active = 1 Then
-                            TempCount = TempCount + 1
+                            activeCount = activeCount + 1
                             ni = ni + 1
                             If MxM.MdlR(r1).df(r2).NumVars = 0 Then
-                                XData(TempCount) = 1.0R
+                                XData(activeCount) = 1.0R
                                 t = t + 1
                                 ZData.H(r1).Z(t) = 1.0R
                                 ZData.H(r1).i(t) = ni
@@ -1050,7 +1050,7 @@ Module MixedModelReports
                                     ZData.H(r1).i(t) = ni
                                     ZData.H(r1).N = t
                                 End If
-                                XData(TempCount) = termValue
+                                XData(activeCount) = termValue
                             End If
                         End If
                     Next r2
