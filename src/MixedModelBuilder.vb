@@ -62,9 +62,9 @@ Module MixedModelBuilder
 	''' else 0. CInt throws OverflowException for x outside the Integer range.
 	''' </summary>
 	Function IsWholeNumber(ByRef x As Double) As Integer
-		Dim Test As Integer
-		Test = CInt(x)
-		If Math.Abs(x - Test) < 0.0000000001 Then
+		Dim rounded As Integer
+		rounded = CInt(x)
+		If Math.Abs(x - rounded) < 0.0000000001 Then
 			IsWholeNumber = -1
 		Else
 			IsWholeNumber = 0
@@ -74,9 +74,9 @@ Module MixedModelBuilder
 	''' Same test with a caller-chosen tolerance e, inclusive at the boundary.
 	''' </summary>
 	Function IsNearInteger(ByRef x As Double, ByVal e As Double) As Integer
-		Dim Test As Integer
-		Test = CInt(x)
-		If Math.Abs(x - Test) <= e Then
+		Dim rounded As Integer
+		rounded = CInt(x)
+		If Math.Abs(x - rounded) <= e Then
 			IsNearInteger = -1
 		Else
 			IsNearInteger = 0
@@ -88,17 +88,17 @@ Module MixedModelBuilder
 	''' BuildRepeatedMatrix. PListDiag and PListCorr must already hold the indexes set by
 	''' BuildParameterIndex.
 	''' </summary>
-	Sub BuildCovarianceBlocks(ByRef c As Integer, ByRef Match As MixedModelTypes.MxM_Type)
+	Sub BuildCovarianceBlocks(ByRef c As Integer, ByRef MxM As MixedModelTypes.MxM_Type)
 		Dim diagVal, diagJ, diagK, corrVal, pw As Double
 		Dim i, j, k, m, n, kr, re, rf, lag As Integer
 		Dim idDiag, idDiagK, idCorr As Integer
 		'
-		For re = 1 To Match.NumRepeated
-			For rf = 1 To Match.Pool(c).ParmR(re).NGrps
+		For re = 1 To MxM.NumRepeated
+			For rf = 1 To MxM.Pool(c).ParmR(re).NGrps
 				'
-				With Match.Pool(c).ParmR(re).Grp(rf)
+				With MxM.Pool(c).ParmR(re).Grp(rf)
 					'
-					.RDim = Match.NTmU
+					.RDim = MxM.NTmU
 					m = .RDim
 					kr = .RDim - 1
 					'
@@ -135,7 +135,7 @@ Module MixedModelBuilder
 						Case 2
 							If .Hetero = 1 Then
 								diagVal = MixedModelReports.TransformParameter(2, 0, .Diag(1))
-								corrVal = MixedModelReports.TransformParameter(Match.CorrPositive, 0, .Corr(1))
+								corrVal = MixedModelReports.TransformParameter(MxM.CorrPositive, 0, .Corr(1))
 								idDiag = .PListDiag(1)
 								idCorr = .PListCorr(1)
 								For j = 1 To m
@@ -159,7 +159,7 @@ Module MixedModelBuilder
 									Call SetDerivativeParameter(1, 0, idDiag, 1.0, 1.0, diagVal, .V(j, j))
 									Call FillDerivativeMatrix(.V(j, j))
 								Next j
-								corrVal = MixedModelReports.TransformParameter(Match.CorrPositive, 0, .Corr(1))
+								corrVal = MixedModelReports.TransformParameter(MxM.CorrPositive, 0, .Corr(1))
 								idCorr = .PListCorr(1)
 								For j = 1 To kr
 									idDiag = .PListDiag(j)
@@ -180,7 +180,7 @@ Module MixedModelBuilder
 						Case 3
 							If .Hetero = 1 Then
 								diagVal = MixedModelReports.TransformParameter(2, 0, .Diag(1))
-								corrVal = MixedModelReports.TransformParameter(Match.CorrPositive, 0, .Corr(1))
+								corrVal = MixedModelReports.TransformParameter(MxM.CorrPositive, 0, .Corr(1))
 								idDiag = .PListDiag(1)
 								idCorr = .PListCorr(1)
 								For j = 1 To m
@@ -199,7 +199,7 @@ Module MixedModelBuilder
 									Next k
 								Next j
 							Else
-								corrVal = MixedModelReports.TransformParameter(Match.CorrPositive, 0, .Corr(1))
+								corrVal = MixedModelReports.TransformParameter(MxM.CorrPositive, 0, .Corr(1))
 								idCorr = .PListCorr(1)
 								For j = 1 To m
 									diagVal = MixedModelReports.TransformParameter(2, 0, .Diag(j))
@@ -226,7 +226,7 @@ Module MixedModelBuilder
 							If .Hetero = 1 Then
 								'
 								diagVal = MixedModelReports.TransformParameter(2, 0, .Diag(1))
-								corrVal = MixedModelReports.TransformParameter(Match.CorrPositive, 0, .Corr(1))
+								corrVal = MixedModelReports.TransformParameter(MxM.CorrPositive, 0, .Corr(1))
 								idDiag = .PListDiag(1)
 								idCorr = .PListCorr(1)
 								For j = 1 To m
@@ -238,7 +238,7 @@ Module MixedModelBuilder
 										' Pattern 4 uses the distance between time values instead
 										' of the position lag, so TmU must be loaded first. Times
 										' 0, 2, 5 give powers 2, 5 and 3.
-										pw = Math.Abs(Match.TmU(j) - Match.TmU(k))
+										pw = Math.Abs(MxM.TmU(j) - MxM.TmU(k))
 										Call SetDerivativeParameter(1, 1, idDiag, 1.0, 1.0, diagVal, .V(j, k))
 										Call SetDerivativeParameter(3, 1, idCorr, 1.0, pw, corrVal, .V(j, k))
 										Call FillDerivativeMatrix(.V(j, k))
@@ -246,7 +246,7 @@ Module MixedModelBuilder
 									Next k
 								Next j
 							Else
-								corrVal = MixedModelReports.TransformParameter(Match.CorrPositive, 0, .Corr(1))
+								corrVal = MixedModelReports.TransformParameter(MxM.CorrPositive, 0, .Corr(1))
 								idCorr = .PListCorr(1)
 								For j = 1 To m
 									diagVal = MixedModelReports.TransformParameter(2, 0, .Diag(j))
@@ -260,7 +260,7 @@ Module MixedModelBuilder
 									For k = j + 1 To m
 										idDiagK = .PListDiag(k)
 										diagK = MixedModelReports.TransformParameter(2, 0, .Diag(k))
-										pw = Math.Abs(Match.TmU(j) - Match.TmU(k))
+										pw = Math.Abs(MxM.TmU(j) - MxM.TmU(k))
 										Call SetDerivativeParameter(1, 2, idDiag, 1.0, 0.5, diagJ, .V(j, k))
 										Call SetDerivativeParameter(2, 2, idDiagK, 1.0, 0.5, diagK, .V(j, k))
 										Call SetDerivativeParameter(3, 2, idCorr, 1.0, pw, corrVal, .V(j, k))
@@ -290,7 +290,7 @@ Module MixedModelBuilder
 									Call FillDerivativeMatrix(.V(j, j))
 								Next j
 								For lag = 1 To n
-									corrVal = MixedModelReports.TransformParameter(Match.CorrPositive, 0, .Corr(lag))
+									corrVal = MixedModelReports.TransformParameter(MxM.CorrPositive, 0, .Corr(lag))
 									idCorr = .PListCorr(lag)
 									For j = 1 To m - lag
 										k = j + lag
@@ -308,7 +308,7 @@ Module MixedModelBuilder
 									Call FillDerivativeMatrix(.V(j, j))
 								Next j
 								For lag = 1 To n
-									corrVal = MixedModelReports.TransformParameter(Match.CorrPositive, 0, .Corr(lag))
+									corrVal = MixedModelReports.TransformParameter(MxM.CorrPositive, 0, .Corr(lag))
 									idCorr = .PListCorr(lag)
 									For j = 1 To m - lag
 										k = j + lag
@@ -330,7 +330,7 @@ Module MixedModelBuilder
 							'
 							n = .Pattern - 9
 							If n > m - 1 Then n = m - 1
-							corrVal = MixedModelReports.TransformParameter(Match.CorrPositive, 0, .Corr(1))
+							corrVal = MixedModelReports.TransformParameter(MxM.CorrPositive, 0, .Corr(1))
 							idCorr = .PListCorr(1)
 							If .Hetero = 1 Then
 								diagVal = MixedModelReports.TransformParameter(2, 0, .Diag(1))
@@ -385,7 +385,7 @@ Module MixedModelBuilder
 								For j = 1 To kr
 									For k = j + 1 To m
 										i = i + 1
-										corrVal = MixedModelReports.TransformParameter(Match.CorrPositive, 0, .Corr(i))
+										corrVal = MixedModelReports.TransformParameter(MxM.CorrPositive, 0, .Corr(i))
 										idCorr = .PListCorr(i)
 										Call SetDerivativeParameter(1, 1, idDiag, 1.0, 1.0, diagVal, .V(j, k))
 										Call SetDerivativeParameter(3, 1, idCorr, 1.0, 1.0, corrVal, .V(j, k))
@@ -408,7 +408,7 @@ Module MixedModelBuilder
 										idDiag = .PListDiag(j)
 										diagK = MixedModelReports.TransformParameter(2, 0, .Diag(k))
 										idDiagK = .PListDiag(k)
-										corrVal = MixedModelReports.TransformParameter(Match.CorrPositive, 0, .Corr(i))
+										corrVal = MixedModelReports.TransformParameter(MxM.CorrPositive, 0, .Corr(i))
 										idCorr = .PListCorr(i)
 										Call SetDerivativeParameter(1, 2, idDiag, 1.0, 0.5, diagJ, .V(j, k))
 										Call SetDerivativeParameter(2, 2, idDiagK, 1.0, 0.5, diagK, .V(j, k))
@@ -432,65 +432,65 @@ Module MixedModelBuilder
 	''' raw-data column of each grouping variable. It then builds labels, contrasts, G matrices and
 	''' indexes, stopping at the first FormError.
 	''' </summary>
-	Sub PrepareModels(ByRef Match As MixedModelTypes.MxM_Type, ByRef Z As Pass2023.PanelFrm)
+	Sub PrepareModels(ByRef MxM As MixedModelTypes.MxM_Type, ByRef Panel As Pass2023.PanelFrm)
 		Dim d, e, g, h, i, j, nStart As Integer
 		'
-		Match.MdlF = CType(Match.MR.BaseModel.Clone(), ModelTypes.MdlModelType)
-		Match.MdlF.Intercept = Match.Fixed.Intercept
+		MxM.MdlF = CType(MxM.MR.BaseModel.Clone(), ModelTypes.MdlModelType)
+		MxM.MdlF.Intercept = MxM.Fixed.Intercept
 		' NoInt is the complement of Intercept, which must be 0 or 1.
-		Match.MdlF.NoInt = 1 - Match.MdlF.Intercept
-		Match.MdlF.OutModel = Match.Fixed.OutModel
+		MxM.MdlF.NoInt = 1 - MxM.MdlF.Intercept
+		MxM.MdlF.OutModel = MxM.Fixed.OutModel
 		' The fixed model is parsed with slot 0 of Random.
-		Call ParseModelTerms(0, Match.MdlF, Match.Random(0))
-		If Len(Match.MdlF.FormError) > 0 Then
-			Match.FormError = Match.MdlF.FormError
+		Call ParseModelTerms(0, MxM.MdlF, MxM.Random(0))
+		If Len(MxM.MdlF.FormError) > 0 Then
+			MxM.FormError = MxM.MdlF.FormError
 			Exit Sub
 		End If
-		ReDim Match.GR(Match.NumRandom)
+		ReDim MxM.GR(MxM.NumRandom)
 		nStart = 0
-		For j = 1 To Match.NumRandom
-			Match.MdlR(j) = CType(Match.MR.BaseModel.Clone(), ModelTypes.MdlModelType)
-			Match.MdlR(j).Intercept = Match.Random(j).Intercept
-			Match.MdlR(j).NoInt = 1 - Match.MdlR(j).Intercept
-			Match.MdlR(j).OutModel = Match.Random(j).OutModel
-			If Match.Random(j).GroupVar.Id > 0 Then
-				Match.Random(j).GroupVar.Var = CType(Match.MdlR(j).Vars(Match.Random(j).GroupVar.Id).Clone(), PanelObjects.FactorType)
+		For j = 1 To MxM.NumRandom
+			MxM.MdlR(j) = CType(MxM.MR.BaseModel.Clone(), ModelTypes.MdlModelType)
+			MxM.MdlR(j).Intercept = MxM.Random(j).Intercept
+			MxM.MdlR(j).NoInt = 1 - MxM.MdlR(j).Intercept
+			MxM.MdlR(j).OutModel = MxM.Random(j).OutModel
+			If MxM.Random(j).GroupVar.Id > 0 Then
+				MxM.Random(j).GroupVar.Var = CType(MxM.MdlR(j).Vars(MxM.Random(j).GroupVar.Id).Clone(), PanelObjects.FactorType)
 				' The grouping variable is found by VarNo among the model variables after
 				' VarOffset, and g is its raw position. With no match, NumGrpLevels stays 0 and is
 				' raised to 1 below.
-				For g = 1 To Match.MR.NumMV
-					e = g + Match.MR.VarOffset
-					h = Match.MR.BaseModel.Vars(e).Var.VarNo
-					If h = Match.Random(j).GroupVar.Var.Var.VarNo Then
-						Match.Random(j).GroupVar.IRawPos = g
-						Match.Random(j).GroupVar.NumLevels = Match.Random(j).GroupVar.Var.NumLevels
-						Match.GR(j).NumGrpLevels = Match.Random(j).GroupVar.NumLevels
+				For g = 1 To MxM.MR.NumMV
+					e = g + MxM.MR.VarOffset
+					h = MxM.MR.BaseModel.Vars(e).Var.VarNo
+					If h = MxM.Random(j).GroupVar.Var.Var.VarNo Then
+						MxM.Random(j).GroupVar.IRawPos = g
+						MxM.Random(j).GroupVar.NumLevels = MxM.Random(j).GroupVar.Var.NumLevels
+						MxM.GR(j).NumGrpLevels = MxM.Random(j).GroupVar.NumLevels
 						Exit For
 					End If
 				Next g
 			End If
-			Call ParseModelTerms(j, Match.MdlR(j), Match.Random(j))
-			If Len(Match.MdlR(j).FormError) > 0 Then
-				Match.FormError = Match.MdlR(j).FormError
+			Call ParseModelTerms(j, MxM.MdlR(j), MxM.Random(j))
+			If Len(MxM.MdlR(j).FormError) > 0 Then
+				MxM.FormError = MxM.MdlR(j).FormError
 				Exit Sub
 			End If
 			' Random design columns are laid end to end: models with 2 and 3 columns start at 0
 			' and 2, and nStart ends at 5.
-			Match.GR(j).IStart = nStart
-			Match.GR(j).N = Match.MdlR(j).NumXs
-			nStart = nStart + Match.GR(j).N
-			Match.GR(j).iStructure = Match.Random(j).iStructure
-			Match.GR(j).GroupVar = CType(Match.Random(j).GroupVar.Clone(), MixedModelTypes.MxM_VarType)
+			MxM.GR(j).IStart = nStart
+			MxM.GR(j).N = MxM.MdlR(j).NumXs
+			nStart = nStart + MxM.GR(j).N
+			MxM.GR(j).iStructure = MxM.Random(j).iStructure
+			MxM.GR(j).GroupVar = CType(MxM.Random(j).GroupVar.Clone(), MixedModelTypes.MxM_VarType)
 			' A model without a grouping variable counts as one group.
-			If Match.GR(j).NumGrpLevels < 1 Then Match.GR(j).NumGrpLevels = 1
+			If MxM.GR(j).NumGrpLevels < 1 Then MxM.GR(j).NumGrpLevels = 1
 		Next j
-		For j = 1 To Match.NumRepeated
-			With Match.Repeated(j)
+		For j = 1 To MxM.NumRepeated
+			With MxM.Repeated(j)
 				If .GroupVar.Id > 0 Then
-					.GroupVar.Var = CType(Match.MR.BaseModel.Vars(.GroupVar.Id).Clone(), PanelObjects.FactorType)
-					For g = 1 To Match.MR.NumMV
-						e = g + Match.MR.VarOffset
-						h = Match.MR.BaseModel.Vars(e).Var.VarNo
+					.GroupVar.Var = CType(MxM.MR.BaseModel.Vars(.GroupVar.Id).Clone(), PanelObjects.FactorType)
+					For g = 1 To MxM.MR.NumMV
+						e = g + MxM.MR.VarOffset
+						h = MxM.MR.BaseModel.Vars(e).Var.VarNo
 						If h = .GroupVar.Var.Var.VarNo Then
 							.GroupVar.IRawPos = g
 							.GroupVar.NumLevels = .GroupVar.Var.NumLevels
@@ -500,23 +500,23 @@ Module MixedModelBuilder
 				End If
 			End With
 		Next j
-		i = Match.MdlF.NoInt
-		Call ContrastStatistics.AssignCrossLabels(i, Match.MR.CrossVarStart, Match.MR.VarOffset, Match.MdlF)
-		If Len(Match.FormError) > 0 Then Exit Sub
-		For d = 1 To Match.NumRandom
-			i = Match.MdlR(d).NoInt
-			Call ContrastStatistics.AssignCrossLabels(i, Match.MR.CrossVarStart, Match.MR.VarOffset, Match.MdlR(d))
-			If Len(Match.FormError) > 0 Then Exit Sub
+		i = MxM.MdlF.NoInt
+		Call ContrastStatistics.AssignCrossLabels(i, MxM.MR.CrossVarStart, MxM.MR.VarOffset, MxM.MdlF)
+		If Len(MxM.FormError) > 0 Then Exit Sub
+		For d = 1 To MxM.NumRandom
+			i = MxM.MdlR(d).NoInt
+			Call ContrastStatistics.AssignCrossLabels(i, MxM.MR.CrossVarStart, MxM.MR.VarOffset, MxM.MdlR(d))
+			If Len(MxM.FormError) > 0 Then Exit Sub
 		Next d
-		Call ContrastStatistics.BuildContrastMatrices(Match.MR.VarOffset, Match.MR.NumMV, Match.MdlF)
-		If Len(Match.FormError) > 0 Then Exit Sub
-		For d = 1 To Match.NumRandom
-			Call ContrastStatistics.BuildContrastMatrices(Match.MR.VarOffset, Match.MR.NumMV, Match.MdlR(d))
-			If Len(Match.FormError) > 0 Then Exit Sub
+		Call ContrastStatistics.BuildContrastMatrices(MxM.MR.VarOffset, MxM.MR.NumMV, MxM.MdlF)
+		If Len(MxM.FormError) > 0 Then Exit Sub
+		For d = 1 To MxM.NumRandom
+			Call ContrastStatistics.BuildContrastMatrices(MxM.MR.VarOffset, MxM.MR.NumMV, MxM.MdlR(d))
+			If Len(MxM.FormError) > 0 Then Exit Sub
 		Next d
-		Call MixedModelReports.BuildGMatrices(Match, Z)
-		Call MixedModelReports.SetModelIndexes(Match, Z)
-		If Len(Match.FormError) > 0 Then Exit Sub
+		Call MixedModelReports.BuildGMatrices(MxM, Panel)
+		Call MixedModelReports.SetModelIndexes(MxM, Panel)
+		If Len(MxM.FormError) > 0 Then Exit Sub
 	End Sub
 	''' <summary>
 	''' Numbers every variance parameter into PList. Random components come first: per component and
@@ -525,7 +525,7 @@ Module MixedModelBuilder
 	''' last parameter of each repeated group. BuildCovarianceBlocks reads the positions stored in
 	''' PListDiag and PListCorr, so this must run first.
 	''' </summary>
-	Sub BuildParameterIndex(ByRef Match As MixedModelTypes.MxM_Type)
+	Sub BuildParameterIndex(ByRef MxM As MixedModelTypes.MxM_Type)
 		Dim x As Double
 		Dim i, j, k, ih, ir, ic, ire, nd, NSize, NMore As Integer
 		'
@@ -533,23 +533,23 @@ Module MixedModelBuilder
 		' PList grows in steps of 100: entry 101 resizes it to 201 slots, and the final ReDim
 		' trims it to nd.
 		NSize = NMore
-		ReDim Match.PList(NSize)
+		ReDim MxM.PList(NSize)
 		nd = 0
-		For i = 1 To Match.NumRandom
+		For i = 1 To MxM.NumRandom
 			'
-			For j = 1 To Match.GR(i).NumGrpLevels
+			For j = 1 To MxM.GR(i).NumGrpLevels
 				'
-				For ire = 1 To Match.GR(i).NumGU
+				For ire = 1 To MxM.GR(i).NumGU
 					'
-					If Match.GR(i).GU(ire).NumTrms = 1 Then
+					If MxM.GR(i).GU(ire).NumTrms = 1 Then
 						'
-						k = Match.GR(i).GU(ire).Trm(1).GUid
+						k = MxM.GR(i).GU(ire).Trm(1).GUid
 						nd = nd + 1
 						If nd > NSize Then
 							NSize = nd + NMore
-							ReDim Preserve Match.PList(NSize)
+							ReDim Preserve MxM.PList(NSize)
 						End If
-						With Match.PList(nd)
+						With MxM.PList(nd)
 							.CType_Renamed = 0
 							.Component = i
 							.grp = j
@@ -560,7 +560,7 @@ Module MixedModelBuilder
 							' Names get the group number only when the component has more than one
 							' group level.
 							.Name = StringTable.GetResourceString(1811783) & CStr(i) & StringTable.GetResourceString(39637) & CStr(ire)
-							If Match.GR(i).NumGrpLevels > 1 Then
+							If MxM.GR(i).NumGrpLevels > 1 Then
 								.Name = .Name & StringTable.GetResourceString(39637) & CStr(j) & StringTable.GetResourceString(39297)
 							Else
 								.Name = .Name & StringTable.GetResourceString(39297)
@@ -571,28 +571,28 @@ Module MixedModelBuilder
 					'
 				Next ire
 				'
-				If Match.GR(i).OffDiag = 1 Then
+				If MxM.GR(i).OffDiag = 1 Then
 					'
-					For ire = 1 To Match.GR(i).NumGU
+					For ire = 1 To MxM.GR(i).NumGU
 						'
-						If Match.GR(i).GU(ire).NumTrms = 2 Then
+						If MxM.GR(i).GU(ire).NumTrms = 2 Then
 							'
 							nd = nd + 1
 							If nd > NSize Then
 								NSize = nd + NMore
-								ReDim Preserve Match.PList(NSize)
+								ReDim Preserve MxM.PList(NSize)
 							End If
-							With Match.PList(nd)
+							With MxM.PList(nd)
 								.CType_Renamed = 0
 								.Component = i
 								.grp = j
 								.Parm = ire
 								.DiagType = 0
 								.FormR = 0
-								.Guid1 = Match.GR(i).GU(ire).Trm(1).GUid
-								.Guid2 = Match.GR(i).GU(ire).Trm(2).GUid
+								.Guid1 = MxM.GR(i).GU(ire).Trm(1).GUid
+								.Guid2 = MxM.GR(i).GU(ire).Trm(2).GUid
 								.Name = StringTable.GetResourceString(1811783) & CStr(i) & StringTable.GetResourceString(39637) & CStr(ire)
-								If Match.GR(i).NumGrpLevels > 1 Then
+								If MxM.GR(i).NumGrpLevels > 1 Then
 									.Name = .Name & StringTable.GetResourceString(39637) & CStr(j) & StringTable.GetResourceString(39297)
 								Else
 									.Name = .Name & StringTable.GetResourceString(39297)
@@ -605,11 +605,11 @@ Module MixedModelBuilder
 			'
 		Next i
 		'
-		For i = 1 To Match.NumRepeated
+		For i = 1 To MxM.NumRepeated
 			'
-			For j = 1 To Match.Pool(0).ParmR(i).NGrps
+			For j = 1 To MxM.Pool(0).ParmR(i).NGrps
 				'
-				With Match.Pool(0).ParmR(i).Grp(j)
+				With MxM.Pool(0).ParmR(i).Grp(j)
 					k = .Pattern
 					ih = .Hetero
 					ir = .NDiag
@@ -619,9 +619,9 @@ Module MixedModelBuilder
 						.PListDiag(ire) = nd
 						If nd > NSize Then
 							NSize = nd + NMore
-							ReDim Preserve Match.PList(NSize)
+							ReDim Preserve MxM.PList(NSize)
 						End If
-						With Match.PList(nd)
+						With MxM.PList(nd)
 							.CType_Renamed = 1
 							.Component = i
 							.grp = j
@@ -631,7 +631,7 @@ Module MixedModelBuilder
 							.Pattern = k
 							.Hetero = ih
 							.Name = StringTable.GetResourceString(1811975) & CStr(i) & StringTable.GetResourceString(39637) & CStr(ire)
-							If Match.Pool(0).ParmR(i).NGrps > 1 Then
+							If MxM.Pool(0).ParmR(i).NGrps > 1 Then
 								.Name = .Name & StringTable.GetResourceString(39637) & CStr(j) & StringTable.GetResourceString(39297)
 							Else
 								.Name = .Name & StringTable.GetResourceString(39297)
@@ -645,9 +645,9 @@ Module MixedModelBuilder
 						.PListCorr(ire) = nd
 						If nd > NSize Then
 							NSize = nd + NMore
-							ReDim Preserve Match.PList(NSize)
+							ReDim Preserve MxM.PList(NSize)
 						End If
-						With Match.PList(nd)
+						With MxM.PList(nd)
 							.CType_Renamed = 1
 							.Component = i
 							.grp = j
@@ -657,7 +657,7 @@ Module MixedModelBuilder
 							.Pattern = k
 							.Hetero = ih
 							.Name = StringTable.GetResourceString(1811975) & CStr(i) & StringTable.GetResourceString(39637) & CStr(ire)
-							If Match.Pool(0).ParmR(i).NGrps > 1 Then
+							If MxM.Pool(0).ParmR(i).NGrps > 1 Then
 								.Name = .Name & StringTable.GetResourceString(39637) & CStr(j) & StringTable.GetResourceString(39297)
 							Else
 								.Name = .Name & StringTable.GetResourceString(39297)
@@ -665,14 +665,14 @@ Module MixedModelBuilder
 						End With
 					Next ire
 					'
-					Match.PList(nd).FormR = 1
+					MxM.PList(nd).FormR = 1
 				End With
 			Next j
 			'
 		Next i
 		'
-		Match.NumPlist = nd
-		ReDim Preserve Match.PList(nd)
+		MxM.NumPlist = nd
+		ReDim Preserve MxM.PList(nd)
 		'
 		Return
 	End Sub
@@ -949,39 +949,39 @@ Module MixedModelBuilder
 	''' Loads time points, category levels, raw rows and subjects from Mdl for the chosen NArray and
 	''' Combo. It also computes the sample variance S2 of the responses.
 	''' </summary>
-	Sub InitializeData(ByRef Match As MixedModelTypes.MxM_Type, ByRef Z As Pass2023.PanelFrm)
+	Sub InitializeData(ByRef MxM As MixedModelTypes.MxM_Type, ByRef Panel As Pass2023.PanelFrm)
 		Dim i, iSub, j, k, m, ni, ir, ic, ire, pic, vn, NumC As Integer
 		Dim Sx, Sx2, n As Double
 		'
 		' GUID Category and Variable arrays
 		'
-		Match.MR.GV.Used = Match.MR.GV.Total
-		ReDim Match.MR.BaseModel.Cat(Match.MR.NumMV)
-		Match.MR.NumD = Match.MR.GV.Total
+		MxM.MR.GV.Used = MxM.MR.GV.Total
+		ReDim MxM.MR.BaseModel.Cat(MxM.MR.NumMV)
+		MxM.MR.NumD = MxM.MR.GV.Total
 		' load TmU
 		'
-		Match.NTmU = Match.Mdl.NumRows
-		ReDim Match.TmU(Match.NTmU)
-		For i = 1 To Match.NTmU
-			Match.TmU(i) = Match.Mdl.Tm(i)
+		MxM.NTmU = MxM.Mdl.NumRows
+		ReDim MxM.TmU(MxM.NTmU)
+		For i = 1 To MxM.NTmU
+			MxM.TmU(i) = MxM.Mdl.Tm(i)
 		Next i
 		' set up the levels (categories) for the vectors
-		For i = 1 To Match.MR.NumMV
-			vn = Match.MR.BaseModel.Vars(i).Var.VarNo
+		For i = 1 To MxM.MR.NumMV
+			vn = MxM.MR.BaseModel.Vars(i).Var.VarNo
 			Select Case vn
 				' Variable numbers 1 to 4 take their levels from the design terms. Number 5 is the
 				' subject, with one level per subject.
 				Case 1, 2, 3, 4
-					NumC = Match.Mdl.Term(vn).NumLevels
-					Match.MR.BaseModel.Vars(i).NumLevels = NumC
-					Match.MR.BaseModel.Cat(i).NumC = NumC
+					NumC = MxM.Mdl.Term(vn).NumLevels
+					MxM.MR.BaseModel.Vars(i).NumLevels = NumC
+					MxM.MR.BaseModel.Cat(i).NumC = NumC
 				Case 5
 					'
-					NumC = Match.Mdl.NumSubjects(Match.NArray)
-					Match.MR.BaseModel.Vars(i).NumLevels = NumC
-					Match.MR.BaseModel.Cat(i).NumC = NumC
+					NumC = MxM.Mdl.NumSubjects(MxM.NArray)
+					MxM.MR.BaseModel.Vars(i).NumLevels = NumC
+					MxM.MR.BaseModel.Cat(i).NumC = NumC
 			End Select
-			With Match.MR.BaseModel.Cat(i)
+			With MxM.MR.BaseModel.Cat(i)
 				.C = New Object(NumC) {}
 				.CI = New Integer(NumC) {}
 				.CIS = New Integer(NumC) {}
@@ -993,7 +993,7 @@ Module MixedModelBuilder
 					.CIS(m) = m
 				Next m
 			End With
-			With Match.MR.BaseModel.Vars(i)
+			With MxM.MR.BaseModel.Vars(i)
 				.Levels = New Integer(NumC) {}
 				.RefIndex = 1
 				.Ref = 1
@@ -1004,51 +1004,51 @@ Module MixedModelBuilder
 		Next i
 		' load the raw data array
 		'
-		Match.Raw = New MixedModelTypes.MxM_DataType(Match.MR.GV.Used) {}
+		MxM.Raw = New MixedModelTypes.MxM_DataType(MxM.MR.GV.Used) {}
 		' Rows are laid out by column, then subject within column, then time point, so row ir is
 		' time ire of subject iSub. The total must not exceed GV.Used.
-		With Match.Mdl.Combo(Match.Combo)
+		With MxM.Mdl.Combo(MxM.Combo)
 			'
 			iSub = 0
 			ir = 0
 			Sx = 0.0
 			Sx2 = 0.0
 			n = 0.0
-			For ic = 1 To Match.Mdl.NumCols
+			For ic = 1 To MxM.Mdl.NumCols
 				'
-				ni = Match.Mdl.NArray(Match.NArray).N(ic)
+				ni = MxM.Mdl.NArray(MxM.NArray).N(ic)
 				pic = .Group(ic)
 				For k = 1 To ni
 					iSub = iSub + 1
-					For ire = 1 To Match.Mdl.NumRows
+					For ire = 1 To MxM.Mdl.NumRows
 						ir = ir + 1
-						With Match.Raw(ir)
+						With MxM.Raw(ir)
 							'
-							.i = New Integer(Match.MR.NumMV) {}
-							.X = New Double(Match.MR.NumMV) {}
+							.i = New Integer(MxM.MR.NumMV) {}
+							.X = New Double(MxM.MR.NumMV) {}
 							.i(0) = ir
 							.Row = ir
-							.X(0) = Match.Mdl.Combo(Match.Combo).Subject(iSub).Y(ire)
+							.X(0) = MxM.Mdl.Combo(MxM.Combo).Subject(iSub).Y(ire)
 							n = n + 1.0
 							Sx = Sx + .X(0)
 							Sx2 = Sx2 + .X(0) * .X(0)
-							.Tm = Match.Mdl.Tm(ire)
-							For i = 1 To Match.MR.NumMV
-								Select Case Match.MR.MVars(i).Var.VarNo
+							.Tm = MxM.Mdl.Tm(ire)
+							For i = 1 To MxM.MR.NumMV
+								Select Case MxM.MR.MVars(i).Var.VarNo
 									Case 1
-										.i(i) = Match.Mdl.ColLevel(ic).Level(1)
+										.i(i) = MxM.Mdl.ColLevel(ic).Level(1)
 										.X(i) = .i(i)
 									Case 2
 										'
-										.i(i) = Match.Mdl.ColLevel(ic).Level(2)
+										.i(i) = MxM.Mdl.ColLevel(ic).Level(2)
 										.X(i) = .i(i)
 									Case 3
 										'
-										.i(i) = Match.Mdl.RowLevel(ire).Level(1)
+										.i(i) = MxM.Mdl.RowLevel(ire).Level(1)
 										.X(i) = .i(i)
 									Case 4
 										'
-										.i(i) = Match.Mdl.RowLevel(ire).Level(2)
+										.i(i) = MxM.Mdl.RowLevel(ire).Level(2)
 										.X(i) = .i(i)
 									Case 5
 										'
@@ -1069,32 +1069,32 @@ Module MixedModelBuilder
 			Sx = Sx / n
 			Sx2 = Sx2 - n * Sx * Sx
 			If Sx2 > 0 Then
-				Match.S2 = Sx2 / n
+				MxM.S2 = Sx2 / n
 			Else
-				Match.S2 = 1.0
+				MxM.S2 = 1.0
 			End If
 		Else
-			Match.S2 = 1.0
+			MxM.S2 = 1.0
 		End If
 		'
 		' load the subject arrays
 		'
-		Match.NumSubjects = Match.MR.BaseModel.Cat(Match.SubjectPos).NumC
+		MxM.NumSubjects = MxM.MR.BaseModel.Cat(MxM.SubjectPos).NumC
 		'
-		ReDim Match.Subject(Match.NumSubjects)
+		ReDim MxM.Subject(MxM.NumSubjects)
 		' Row numbers are appended to their subject in raw order. The subject code must lie in
 		' 1..NumSubjects.
-		For i = 1 To Match.MR.GV.Used
-			j = Match.Raw(i).i(Match.SubjectPos)
-			With Match.Subject(j)
+		For i = 1 To MxM.MR.GV.Used
+			j = MxM.Raw(i).i(MxM.SubjectPos)
+			With MxM.Subject(j)
 				.N = .N + 1
 				ReDim Preserve .Kus(.N)
 				.Kus(.N) = i
 			End With
 		Next i
 		'
-		For j = 1 To Match.NumSubjects
-			With Match.Subject(j)
+		For j = 1 To MxM.NumSubjects
+			With MxM.Subject(j)
 				ReDim .K(.N)
 				ReDim .Tm(.N)
 				ReDim .Tmi(.N)
@@ -1102,19 +1102,19 @@ Module MixedModelBuilder
 					.K(i) = .Kus(i)
 					' A subject's i-th row is taken as the i-th time point. This holds because
 					' each subject's rows were loaded in time order above.
-					.Tm(i) = Match.TmU(i)
+					.Tm(i) = MxM.TmU(i)
 					.Tmi(i) = i
 				Next i
 			End With
 		Next j
 		' assign null and base values
 		'
-		For i = 1 To Match.MR.NumMV
-			With Match.MR.BaseModel.Vars(i)
-				.MixedModel.Class_Item.NumCat = Match.MR.BaseModel.Cat(i).NumC
+		For i = 1 To MxM.MR.NumMV
+			With MxM.MR.BaseModel.Vars(i)
+				.MixedModel.Class_Item.NumCat = MxM.MR.BaseModel.Cat(i).NumC
 				ReDim .MixedModel.Class_Item.Cat(.MixedModel.Class_Item.NumCat)
 				For j = 1 To .MixedModel.Class_Item.NumCat
-					.MixedModel.Class_Item.Cat(j) = CStr(Match.MR.BaseModel.Cat(i).C(j))
+					.MixedModel.Class_Item.Cat(j) = CStr(MxM.MR.BaseModel.Cat(i).C(j))
 				Next j
 				' Convert to Category Index adjusting for null effect
 				Select Case .MixedModel.Class_Item.C_Type
@@ -1352,18 +1352,18 @@ Module MixedModelBuilder
 	''' Returns the position in GR(i1).GU of the two-term unit pairing df entries i2 and jf, in
 	''' either order, or 0 when none matches.
 	''' </summary>
-	Function FindCovarianceIndex(ByRef i1 As Integer, ByRef i2 As Integer, ByRef jf As Integer, ByRef Match As MixedModelTypes.MxM_Type) As Integer
+	Function FindCovarianceIndex(ByRef i1 As Integer, ByRef i2 As Integer, ByRef jf As Integer, ByRef MxM As MixedModelTypes.MxM_Type) As Integer
 		Dim i, n, iv, kv, k1, k2, l1, l2, v1, v2, v3, v4, vf As Integer
 		Dim C As ModelTypes.MLDFType
 		Dim C2 As ModelTypes.MLDFType
 		'
-		If Match.MdlR(i1).df(i2).NumVars < Match.MdlR(i1).df(jf).NumVars Then
+		If MxM.MdlR(i1).df(i2).NumVars < MxM.MdlR(i1).df(jf).NumVars Then
 			' C is the entry with fewer variables; on a tie it is jf.
-			C = CType(Match.MdlR(i1).df(i2).Clone(), ModelTypes.MLDFType)
-			C2 = CType(Match.MdlR(i1).df(jf).Clone(), ModelTypes.MLDFType)
+			C = CType(MxM.MdlR(i1).df(i2).Clone(), ModelTypes.MLDFType)
+			C2 = CType(MxM.MdlR(i1).df(jf).Clone(), ModelTypes.MLDFType)
 		Else
-			C = CType(Match.MdlR(i1).df(jf).Clone(), ModelTypes.MLDFType)
-			C2 = CType(Match.MdlR(i1).df(i2).Clone(), ModelTypes.MLDFType)
+			C = CType(MxM.MdlR(i1).df(jf).Clone(), ModelTypes.MLDFType)
+			C2 = CType(MxM.MdlR(i1).df(i2).Clone(), ModelTypes.MLDFType)
 		End If
 		v2 = 0
 		v4 = C.NumVars
@@ -1382,10 +1382,10 @@ Module MixedModelBuilder
 			l1 = C.GUid
 			l2 = C2.GUid
 			i = 0
-			For iv = 1 To Match.GR(i1).NumGU
-				If Match.GR(i1).GU(iv).NumTrms = 2 Then
-					v1 = Match.GR(i1).GU(iv).Trm(1).GUid
-					vf = Match.GR(i1).GU(iv).Trm(2).GUid
+			For iv = 1 To MxM.GR(i1).NumGU
+				If MxM.GR(i1).GU(iv).NumTrms = 2 Then
+					v1 = MxM.GR(i1).GU(iv).Trm(1).GUid
+					vf = MxM.GR(i1).GU(iv).Trm(2).GUid
 					n = 0
 					If v1 = l1 And vf = l2 Then n = 1
 					If v1 = l2 And vf = l1 Then n = 1
@@ -1403,33 +1403,33 @@ Module MixedModelBuilder
 	''' Builds each subject's design X, random design Zr, responses Yi and group indexes, along with
 	''' the totals NX, nz, MaxNi and NT.
 	''' </summary>
-	Sub BuildSubjectData(ByRef Match As MixedModelTypes.MxM_Type)
+	Sub BuildSubjectData(ByRef MxM As MixedModelTypes.MxM_Type)
 		Dim NumZ, n, N_Ti, i, j, Col, ir, a, isub, N_Rows As Integer
 		Dim Sd(0) As MixedModelTypes.MxM_SDataType
 		Dim zba(), s() As Double
 		Dim Zb As MixedModelTypes.MxM_ZrType
 
-		ReDim Match.S(Match.NumSubjects)
-		Sd(0).NX = Match.MdlF.NumXs
+		ReDim MxM.S(MxM.NumSubjects)
+		Sd(0).NX = MxM.MdlF.NumXs
 		Sd(0).nz = 0
-		For i = 1 To Match.NumRandom
-			Sd(0).nz = Sd(0).nz + Match.MdlR(i).NumXs
+		For i = 1 To MxM.NumRandom
+			Sd(0).nz = Sd(0).nz + MxM.MdlR(i).NumXs
 		Next i
 		NumZ = Sd(0).nz
-		Match.nz = NumZ
+		MxM.nz = NumZ
 		' BuildDesignVector with a = 0 returns the NX fixed columns followed by the response at NX
 		' + 1.
 		Col = Sd(0).NX + 1
 		N_Rows = Sd(0).NX
-		Match.NX = N_Rows
-		Match.nz = NumZ
-		Match.MaxNi = 0
-		Match.NT = 0
-		For isub = 1 To Match.NumSubjects
-			N_Ti = Match.Subject(isub).N
-			If N_Ti > Match.MaxNi Then Match.MaxNi = N_Ti
+		MxM.NX = N_Rows
+		MxM.nz = NumZ
+		MxM.MaxNi = 0
+		MxM.NT = 0
+		For isub = 1 To MxM.NumSubjects
+			N_Ti = MxM.Subject(isub).N
+			If N_Ti > MxM.MaxNi Then MxM.MaxNi = N_Ti
 			Sd(0).Ni = N_Ti
-			Match.NT = Match.NT + N_Ti
+			MxM.NT = MxM.NT + N_Ti
 			Sd(0).Subject = isub
 			ReDim Sd(0).Xi(N_Ti, N_Rows)
 			ReDim Sd(0).zi(N_Ti)
@@ -1440,34 +1440,34 @@ Module MixedModelBuilder
 			For i = 1 To N_Ti
 				n = 0
 				'
-				Sd(0).Ri(i).grp = New Integer(Match.NumRepeated) {}
-				Sd(0).zi(i).grp = New Integer(Match.NumRandom) {}
+				Sd(0).Ri(i).grp = New Integer(MxM.NumRepeated) {}
+				Sd(0).zi(i).grp = New Integer(MxM.NumRandom) {}
 				Sd(0).zi(i).i = New Integer(NumZ) {}
 				Sd(0).zi(i).Z = New Double(NumZ) {}
-				ir = Match.Subject(isub).K(i)    ' current row
+				ir = MxM.Subject(isub).K(i)    ' current row
 				Sd(0).Row(i) = ir
 				'  get x and z values
 				a = 0
-				Call MixedModelReports.BuildDesignVector(a, ir, Match, zba, Zb)
+				Call MixedModelReports.BuildDesignVector(a, ir, MxM, zba, Zb)
 				For j = 1 To N_Rows
 					Sd(0).Xi(i, j) = zba(j)
 				Next j
 				Sd(0).Yi(i) = zba(Col)
 				a = 1
-				Call MixedModelReports.BuildDesignVector(a, ir, Match, s, Sd(0).Zr(i))
+				Call MixedModelReports.BuildDesignVector(a, ir, MxM, s, Sd(0).Zr(i))
 				'*** set Random and Repeated group indexes
-				For j = 1 To Match.NumRandom
-					If Match.Random(j).GroupVar.Id > 0 Then Sd(0).zi(i).grp(j) = Match.Raw(ir).i(Match.Random(j).GroupVar.IRawPos)
+				For j = 1 To MxM.NumRandom
+					If MxM.Random(j).GroupVar.Id > 0 Then Sd(0).zi(i).grp(j) = MxM.Raw(ir).i(MxM.Random(j).GroupVar.IRawPos)
 					' Group 0 means no grouping variable and is stored as group 1.
 					If Sd(0).zi(i).grp(j) = 0 Then Sd(0).zi(i).grp(j) = 1
 				Next j
-				For j = 1 To Match.NumRepeated
-					If Match.Repeated(j).GroupVar.Id > 0 Then Sd(0).Ri(i).grp(j) = Match.Raw(ir).i(Match.Repeated(j).GroupVar.IRawPos)
+				For j = 1 To MxM.NumRepeated
+					If MxM.Repeated(j).GroupVar.Id > 0 Then Sd(0).Ri(i).grp(j) = MxM.Raw(ir).i(MxM.Repeated(j).GroupVar.IRawPos)
 					If Sd(0).Ri(i).grp(j) = 0 Then Sd(0).Ri(i).grp(j) = 1
 				Next j
 			Next i
 			' Sd(0) is rebuilt for each subject and stored through Clone.
-			Match.S(isub) = CType(Sd(0).Clone(), MixedModelTypes.MxM_SDataType)
+			MxM.S(isub) = CType(Sd(0).Clone(), MixedModelTypes.MxM_SDataType)
 		Next isub
 		'
 		Return
@@ -1476,24 +1476,24 @@ Module MixedModelBuilder
 	''' Resets both pools from one template with Subject sized 3, runs the solution chosen by
 	''' SolutionType and stores the elapsed seconds in DE.Time.
 	''' </summary>
-	Sub RunAnalysis(ByRef Match As MixedModelTypes.MxM_Type, ByRef Z As Pass2023.PanelFrm)
+	Sub RunAnalysis(ByRef MxM As MixedModelTypes.MxM_Type, ByRef Panel As Pass2023.PanelFrm)
 		Dim Pool(0) As MixedModelTypes.MxM_PoolType
 		Dim t0, t1 As Object
 		'
 		ReDim Pool(0).Subject(3)
-		Match.Pool(0) = CType(Pool(0).Clone(), MixedModelTypes.MxM_PoolType)
-		Match.Pool(1) = CType(Pool(0).Clone(), MixedModelTypes.MxM_PoolType)
+		MxM.Pool(0) = CType(Pool(0).Clone(), MixedModelTypes.MxM_PoolType)
+		MxM.Pool(1) = CType(Pool(0).Clone(), MixedModelTypes.MxM_PoolType)
 		' Timer counts seconds since midnight.
 		t0 = DateAndTime.Timer
-		Select Case Match.SolutionType
+		Select Case MxM.SolutionType
 			' Types 0 and 4 share the standard solution; every other value uses the alternate.
 			Case 0, 4
-				Call TestStatisticCalculator.RunStandardSolution(Match, Z)
+				Call TestStatisticCalculator.RunStandardSolution(MxM, Panel)
 			Case Else
-				Call TestStatisticCalculator.RunAlternateSolution(Match, Z)
+				Call TestStatisticCalculator.RunAlternateSolution(MxM, Panel)
 		End Select
 		t1 = DateAndTime.Timer
-		Match.DE.Time = CDbl(t1 - t0)
+		MxM.DE.Time = CDbl(t1 - t0)
 	End Sub
 	''' <summary>
 	''' Stores one parameter slot of a covariance entry: 1 and 2 are the variances, 3 the
