@@ -16,7 +16,7 @@ Module TrialSimulator
                     ByRef Sim As PairwiseComparison.PASSM1SimType,
                     ByRef PassTSim As WinRatioTypes.PassTSimSeqType,
                     ByRef SeqParms As WinRatioTypes.SequentialParmsType,
-                    ByRef SpendTime As Double, ByRef ErrType As Integer, ByRef Error_Renamed As Double, ByRef Testform As PanelFrm)
+                    ByRef SpendTime As Double, ByRef ErrType As Integer, ByRef cellCorrection As Double, ByRef Testform As PanelFrm)
 
         Dim b As Boolean
 
@@ -55,7 +55,7 @@ Module TrialSimulator
         ' ReDim without Preserve drops any look sizes left from an earlier call.
         ReDim SeqParms.N1Subs(SeqParms.NumLooks)
         ReDim SeqParms.N2Subs(SeqParms.NumLooks)
-        Dim Near As Double
+        Dim statistic As Double
         Dim Succ1Null As Integer(), Succ1Alt As Integer(), Succ2Null As Integer(), Succ2Alt As Integer()
         ' Interim look j uses the fraction Props(j) of each group, so N1Trial = 120 with
         ' Props(1) = 0.5 gives 60 at look 1. The last look always takes the full sizes,
@@ -88,14 +88,14 @@ Module TrialSimulator
                 ' Statistics from the null draws go to PowerForm, which the alpha-side steps
                 ' below read. Statistics from the alternative draws go to AlphaSpentForm,
                 ' which the power and beta steps read.
-                Call ComputeTestStatistic(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Null, Succ2Null, PassTSim.AltHypo, Near, ErrType, Error_Renamed)
+                Call ComputeTestStatistic(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Null, Succ2Null, PassTSim.AltHypo, statistic, ErrType, cellCorrection)
                 ' A sentinel leaves the cell at its initial 0, so the steps below see 0 for
                 ' that look, not the sentinel.
-                If Near <> -1.7E+308 Then PowerForm(j3, SimNum) = Near
+                If statistic <> -1.7E+308 Then PowerForm(j3, SimNum) = statistic
             Next
             For j3 = 1 To SeqParms.NumLooks
-                Call ComputeTestStatistic(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Alt, Succ2Alt, PassTSim.AltHypo, Near, ErrType, Error_Renamed)
-                If Near <> -1.7E+308 Then AlphaSpentForm(j3, SimNum) = Near
+                Call ComputeTestStatistic(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Alt, Succ2Alt, PassTSim.AltHypo, statistic, ErrType, cellCorrection)
+                If statistic <> -1.7E+308 Then AlphaSpentForm(j3, SimNum) = statistic
             Next
         Next
 
@@ -179,11 +179,11 @@ Module TrialSimulator
     ''' Computes one statistic from the first N1 outcomes of Succ1 and the first N2 of Succ2,
     ''' reading from index 1. TestType 0 is the pooled z, 1 the unpooled z, 2 and 3 the same
     ''' with a continuity term, 4 is built on the expected Success11 given the margins, 5 is a
-    ''' cross-product form, and 6 uses FisherExactTest. Any other TestType leaves Near as it was
+    ''' cross-product form, and 6 uses FisherExactTest. Any other TestType leaves statistic as it was
     ''' passed in.
     ''' </summary>
     Public Sub ComputeTestStatistic(ByRef TestType As Integer, ByRef N1 As Integer, ByRef N2 As Integer, ByRef Succ1 As Integer(), ByRef Succ2 As Integer(),
-                                ByRef AltHypo As Integer, ByRef Near As Double, ByRef ErrType As Integer, ByRef Error_Renamed As Double)
+                                ByRef AltHypo As Integer, ByRef statistic As Double, ByRef ErrType As Integer, ByRef cellCorrection As Double)
 
         Dim Success11 As Double = 0.0#
         Dim Success12 As Double = 0.0#
@@ -199,20 +199,20 @@ Module TrialSimulator
             If Succ2(j1) = 0 Then Success22 = Success22 + 1.0# Else Success21 = Success21 + 1.0#
         Next
 
-        ' ErrType 1 replaces only empty cells with Error_Renamed, and ErrType 2 adds it to
+        ' ErrType 1 replaces only empty cells with cellCorrection, and ErrType 2 adds it to
         ' every cell; any other value keeps the raw counts. For cells 0, 10, 3, 7 and a value
         ' of 0.5, type 1 gives 0.5, 10, 3, 7 and type 2 gives 0.5, 10.5, 3.5, 7.5.
         Select Case ErrType
             Case 1
-                If Success11 = 0.0# Then Success11 = Error_Renamed
-                If Success12 = 0.0# Then Success12 = Error_Renamed
-                If Success21 = 0.0# Then Success21 = Error_Renamed
-                If Success22 = 0.0# Then Success22 = Error_Renamed
+                If Success11 = 0.0# Then Success11 = cellCorrection
+                If Success12 = 0.0# Then Success12 = cellCorrection
+                If Success21 = 0.0# Then Success21 = cellCorrection
+                If Success22 = 0.0# Then Success22 = cellCorrection
             Case 2
-                Success11 = Success11 + Error_Renamed
-                Success12 = Success12 + Error_Renamed
-                Success21 = Success21 + Error_Renamed
-                Success22 = Success22 + Error_Renamed
+                Success11 = Success11 + cellCorrection
+                Success12 = Success12 + cellCorrection
+                Success21 = Success21 + cellCorrection
+                Success22 = Success22 + cellCorrection
         End Select
 
         Dim N11 As Double
@@ -256,29 +256,29 @@ Module TrialSimulator
                 ' Cases 0 to 3 and 5 need at least 3 outcomes in total and at least one in
                 ' each group, counted after the adjustment.
                 If N11 + N22 < 3.0# Or N11 < 1.0# Or N22 < 1.0# Then
-                    Near = -1.7E+308
+                    statistic = -1.7E+308
                 Else
                     ' VarP is 0 when every outcome in both groups is the same; that case gives
                     ' the sentinel instead of a division by zero.
                     If VarP > 0.0# Then
-                        Near = (P1 - P2) / VarP
+                        statistic = (P1 - P2) / VarP
                     Else
-                        Near = -1.7E+308
+                        statistic = -1.7E+308
                     End If
                 End If
             Case 1
                 If N11 + N22 < 3.0# Or N11 < 1.0# Or N22 < 1.0# Then
-                    Near = -1.7E+308
+                    statistic = -1.7E+308
                 Else
                     If DiffVar > 0.0# Then
-                        Near = (P1 - P2) / DiffVar
+                        statistic = (P1 - P2) / DiffVar
                     Else
-                        Near = -1.7E+308
+                        statistic = -1.7E+308
                     End If
                 End If
             Case 2
                 If N11 + N22 < 3.0# Or N11 < 1.0# Or N22 < 1.0# Then
-                    Near = -1.7E+308
+                    statistic = -1.7E+308
                 Else
                     If VarP > 0.0# Then
                         ' AltHypo 1 subtracts Cont and AltHypo 2 adds it; any other value
@@ -286,39 +286,39 @@ Module TrialSimulator
                         ' of 0.10 gives a numerator of 0.0775 and -0.10 gives -0.0775.
                         Select Case AltHypo
                             Case 1
-                                Near = (P1 - P2 - Cont) / VarP
+                                statistic = (P1 - P2 - Cont) / VarP
                             Case 2
-                                Near = (P1 - P2 + Cont) / VarP
+                                statistic = (P1 - P2 + Cont) / VarP
                             Case Else
                                 If P1 - P2 < 0.0# Then
-                                    Near = (P1 - P2 + Cont) / VarP
+                                    statistic = (P1 - P2 + Cont) / VarP
                                 Else
-                                    Near = (P1 - P2 - Cont) / VarP
+                                    statistic = (P1 - P2 - Cont) / VarP
                                 End If
                         End Select
                     Else
-                        Near = -1.7E+308
+                        statistic = -1.7E+308
                     End If
                 End If
             Case 3
                 If N11 + N22 < 3.0# Or N11 < 1.0# Or N22 < 1.0# Then
-                    Near = -1.7E+308
+                    statistic = -1.7E+308
                 Else
                     If DiffVar > 0.0# Then
                         Select Case AltHypo
                             Case 1
-                                Near = (P1 - P2 - Cont) / DiffVar
+                                statistic = (P1 - P2 - Cont) / DiffVar
                             Case 2
-                                Near = (P1 - P2 + Cont) / DiffVar
+                                statistic = (P1 - P2 + Cont) / DiffVar
                             Case Else
                                 If P1 - P2 < 0.0# Then
-                                    Near = (P1 - P2 + Cont) / DiffVar
+                                    statistic = (P1 - P2 + Cont) / DiffVar
                                 Else
-                                    Near = (P1 - P2 - Cont) / DiffVar
+                                    statistic = (P1 - P2 - Cont) / DiffVar
                                 End If
                         End Select
                     Else
-                        Near = -1.7E+308
+                        statistic = -1.7E+308
                     End If
                 End If
             Case 4
@@ -330,23 +330,23 @@ Module TrialSimulator
                     d1 = R1 * N1 / NTot * (C1 * N2 / NTot) / (NTot - 1.0#)
                     d2 = Math.Sqrt(Math.Abs(d1))
                     If d2 > 0.0# Then
-                        Near = (Success11 - TotAvg) / d2
+                        statistic = (Success11 - TotAvg) / d2
                     Else
-                        Near = -1.7E+308
+                        statistic = -1.7E+308
                     End If
                 End If
             Case 5
                 If N11 + N22 < 3.0# Or N11 < 1.0# Or N22 < 1.0# Then
-                    Near = -1.7E+308
+                    statistic = -1.7E+308
                 Else
                     ' Success11*Success22 - Success21*Success12 equals N11*N22*(P1 - P2). The
                     ' sum under the root is 0 when neither group has both outcomes, and that
                     ' case gives the sentinel.
                     If NTot * (N22 * Success11 * Success12 + N11 * Success21 * Success22) > 0.0# Then
-                        Near = (Success11 * Success22 - Success21 * Success12) *
+                        statistic = (Success11 * Success22 - Success21 * Success12) *
                             Math.Sqrt((NTot - 2.0#) / (NTot * (N22 * Success11 * Success12 + N11 * Success21 * Success22)))
                     Else
-                        Near = -1.7E+308
+                        statistic = -1.7E+308
                     End If
                 End If
 
@@ -355,22 +355,22 @@ Module TrialSimulator
                 ' Gamma and Delta the same for group 2. After ErrType 2 the cells may be
                 ' fractional. Mode 1 gives the sentinel; otherwise AltHypo picks Eta, Zeta or
                 ' Theta.
-                Dim PointAngles As FisherTypes.Parameters = New FisherTypes.Parameters()
-                PointAngles.Alpha = Success11
-                PointAngles.Beta = Success12
-                PointAngles.Gamma = Success21
-                PointAngles.Delta = Success22
-                Call FisherExactTest.ComputeFisherExact(PointAngles)
-                If PointAngles.Mode = 1 Then
-                    Near = -1.7E+308
+                Dim fisherCells As FisherTypes.Parameters = New FisherTypes.Parameters()
+                fisherCells.Alpha = Success11
+                fisherCells.Beta = Success12
+                fisherCells.Gamma = Success21
+                fisherCells.Delta = Success22
+                Call FisherExactTest.ComputeFisherExact(fisherCells)
+                If fisherCells.Mode = 1 Then
+                    statistic = -1.7E+308
                 Else
                     Select Case AltHypo
                         Case 1
-                            Near = PointAngles.Eta
+                            statistic = fisherCells.Eta
                         Case 2
-                            Near = PointAngles.Zeta
+                            statistic = fisherCells.Zeta
                         Case Else
-                            Near = PointAngles.Theta
+                            statistic = fisherCells.Theta
                     End Select
                 End If
         End Select
@@ -612,7 +612,7 @@ Module TrialSimulator
                     ByRef Sim As PairwiseComparison.PASSM1SimType,
                     ByRef PassTSim As WinRatioTypes.PassTSimSeqType,
                     ByRef SeqParms As WinRatioTypes.SequentialParmsType,
-                    ByRef SpendTime As Double, ByRef ErrType As Integer, ByRef Error_Renamed As Double, ByRef Testform As PanelFrm)
+                    ByRef SpendTime As Double, ByRef ErrType As Integer, ByRef cellCorrection As Double, ByRef Testform As PanelFrm)
 
         Dim b As Boolean
 
@@ -642,7 +642,7 @@ Module TrialSimulator
 
         ReDim SeqParms.N1Subs(SeqParms.NumLooks)
         ReDim SeqParms.N2Subs(SeqParms.NumLooks)
-        Dim Near As Double
+        Dim statistic As Double
         Dim Succ1Null As Integer(), Succ1Alt As Integer(), Succ2Null As Integer(), Succ2Alt As Integer()
         For j2 = 1 To SeqParms.NumLooks - 1
             SeqParms.N1Subs(j2) = MathHelper.ToInt(N1Trial * SeqParms.Props(j2))
@@ -684,26 +684,26 @@ Module TrialSimulator
                 ' data and the margin in the statistic agree.
                 Select Case ProcNum
                     Case 50, 51, 54, 55
-                        Call ComputeDiffBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Null, Succ2Null, PassTSim.AltHypo, Near, ErrType, Error_Renamed, Tau2)
+                        Call ComputeDiffBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Null, Succ2Null, PassTSim.AltHypo, statistic, ErrType, cellCorrection, Tau2)
                     Case 52, 56
-                        Call ComputeRatioBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Null, Succ2Null, PassTSim.AltHypo, Near, ErrType, Error_Renamed, Tau2)
+                        Call ComputeRatioBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Null, Succ2Null, PassTSim.AltHypo, statistic, ErrType, cellCorrection, Tau2)
                     Case Else
-                        Call ComputeOddsBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Null, Succ2Null, PassTSim.AltHypo, Near, ErrType, Error_Renamed, Tau2)
+                        Call ComputeOddsBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Null, Succ2Null, PassTSim.AltHypo, statistic, ErrType, cellCorrection, Tau2)
                 End Select
 
-                If Near <> -1.7E+308 Then PowerForm(j3, SimNum) = Near
+                If statistic <> -1.7E+308 Then PowerForm(j3, SimNum) = statistic
             Next
             For j3 = 1 To SeqParms.NumLooks
 
                 Select Case ProcNum
                     Case 50, 51, 54, 55
-                        Call ComputeDiffBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Alt, Succ2Alt, PassTSim.AltHypo, Near, ErrType, Error_Renamed, Tau2)
+                        Call ComputeDiffBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Alt, Succ2Alt, PassTSim.AltHypo, statistic, ErrType, cellCorrection, Tau2)
                     Case 52, 56
-                        Call ComputeRatioBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Alt, Succ2Alt, PassTSim.AltHypo, Near, ErrType, Error_Renamed, Tau2)
+                        Call ComputeRatioBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Alt, Succ2Alt, PassTSim.AltHypo, statistic, ErrType, cellCorrection, Tau2)
                     Case Else
-                        Call ComputeOddsBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Alt, Succ2Alt, PassTSim.AltHypo, Near, ErrType, Error_Renamed, Tau2)
+                        Call ComputeOddsBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Alt, Succ2Alt, PassTSim.AltHypo, statistic, ErrType, cellCorrection, Tau2)
                 End Select
-                If Near <> -1.7E+308 Then AlphaSpentForm(j3, SimNum) = Near
+                If statistic <> -1.7E+308 Then AlphaSpentForm(j3, SimNum) = statistic
             Next
         Next
 
@@ -778,7 +778,7 @@ Module TrialSimulator
                     ByRef Sim As PairwiseComparison.PASSM1SimType,
                     ByRef PassTSim As WinRatioTypes.PassTSimSeqType,
                     ByRef SeqParms As WinRatioTypes.SequentialParmsType,
-                    ByRef SpendTime As Double, ByRef ErrType As Integer, ByRef Error_Renamed As Double, ByRef Testform As PanelFrm)
+                    ByRef SpendTime As Double, ByRef ErrType As Integer, ByRef cellCorrection As Double, ByRef Testform As PanelFrm)
 
         Dim b As Boolean
 
@@ -808,7 +808,7 @@ Module TrialSimulator
 
         ReDim SeqParms.N1Subs(SeqParms.NumLooks)
         ReDim SeqParms.N2Subs(SeqParms.NumLooks)
-        Dim Near As Double
+        Dim statistic As Double
         Dim Succ1Null As Integer(), Succ1Alt As Integer(), Succ2Null As Integer(), Succ2Alt As Integer()
         For j2 = 1 To SeqParms.NumLooks - 1
             SeqParms.N1Subs(j2) = MathHelper.ToInt(N1Trial * SeqParms.Props(j2))
@@ -847,26 +847,26 @@ Module TrialSimulator
 
                 Select Case PassTSim.ParmType
                     Case Pass2023.Enums._ParmType.Prop, Pass2023.Enums._ParmType.Diff
-                        Call ComputeDiffBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Null, Succ2Null, PassTSim.AltHypo, Near, ErrType, Error_Renamed, Tau2)
+                        Call ComputeDiffBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Null, Succ2Null, PassTSim.AltHypo, statistic, ErrType, cellCorrection, Tau2)
                     Case Pass2023.Enums._ParmType.Ratio
-                        Call ComputeRatioBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Null, Succ2Null, PassTSim.AltHypo, Near, ErrType, Error_Renamed, Tau2)
+                        Call ComputeRatioBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Null, Succ2Null, PassTSim.AltHypo, statistic, ErrType, cellCorrection, Tau2)
                     Case Pass2023.Enums._ParmType.[OR]
-                        Call ComputeOddsBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Null, Succ2Null, PassTSim.AltHypo, Near, ErrType, Error_Renamed, Tau2)
+                        Call ComputeOddsBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Null, Succ2Null, PassTSim.AltHypo, statistic, ErrType, cellCorrection, Tau2)
                 End Select
 
-                If Near <> -1.7E+308 Then PowerForm(j3, SimNum) = Near
+                If statistic <> -1.7E+308 Then PowerForm(j3, SimNum) = statistic
             Next
             For j3 = 1 To SeqParms.NumLooks
 
                 Select Case PassTSim.ParmType
                     Case Pass2023.Enums._ParmType.Prop, Pass2023.Enums._ParmType.Diff
-                        Call ComputeDiffBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Alt, Succ2Alt, PassTSim.AltHypo, Near, ErrType, Error_Renamed, Tau2)
+                        Call ComputeDiffBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Alt, Succ2Alt, PassTSim.AltHypo, statistic, ErrType, cellCorrection, Tau2)
                     Case Pass2023.Enums._ParmType.Ratio
-                        Call ComputeRatioBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Alt, Succ2Alt, PassTSim.AltHypo, Near, ErrType, Error_Renamed, Tau2)
+                        Call ComputeRatioBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Alt, Succ2Alt, PassTSim.AltHypo, statistic, ErrType, cellCorrection, Tau2)
                     Case Pass2023.Enums._ParmType.[OR]
-                        Call ComputeOddsBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Alt, Succ2Alt, PassTSim.AltHypo, Near, ErrType, Error_Renamed, Tau2)
+                        Call ComputeOddsBoundary(PassTSim.TestType, SeqParms.N1Subs(j3), SeqParms.N2Subs(j3), Succ1Alt, Succ2Alt, PassTSim.AltHypo, statistic, ErrType, cellCorrection, Tau2)
                 End Select
-                If Near <> -1.7E+308 Then AlphaSpentForm(j3, SimNum) = Near
+                If statistic <> -1.7E+308 Then AlphaSpentForm(j3, SimNum) = statistic
             Next
         Next
 
@@ -935,10 +935,10 @@ Module TrialSimulator
     ''' <summary>
     ''' Tests P1 - P2 against NIM on the first N1 and N2 outcomes. TestType 0 uses the pooled
     ''' SE, 1 the unpooled SE, 2 and 3 the same with Cont, 4 the cross-product form, and 5 to 7
-    ''' score forms around restricted estimates. Other TestType values leave Near unchanged.
+    ''' score forms around restricted estimates. Other TestType values leave statistic unchanged.
     ''' </summary>
     Public Sub ComputeDiffBoundary(ByRef TestType As Integer, ByRef N1 As Integer, ByRef N2 As Integer, ByRef Succ1 As Integer(), ByRef Succ2 As Integer(),
-                                ByRef AltHypo As Integer, ByRef Near As Double, ByRef ErrType As Integer, ByRef Error_Renamed As Double,
+                                ByRef AltHypo As Integer, ByRef statistic As Double, ByRef ErrType As Integer, ByRef cellCorrection As Double,
                                 ByVal NIM As Double)
         Dim Root1 As Double, Root2 As Double
 
@@ -958,15 +958,15 @@ Module TrialSimulator
 
         Select Case ErrType
             Case 1
-                If Success11 = 0.0# Then Success11 = Error_Renamed
-                If Success12 = 0.0# Then Success12 = Error_Renamed
-                If Success21 = 0.0# Then Success21 = Error_Renamed
-                If Success22 = 0.0# Then Success22 = Error_Renamed
+                If Success11 = 0.0# Then Success11 = cellCorrection
+                If Success12 = 0.0# Then Success12 = cellCorrection
+                If Success21 = 0.0# Then Success21 = cellCorrection
+                If Success22 = 0.0# Then Success22 = cellCorrection
             Case 2
-                Success11 = Success11 + Error_Renamed
-                Success12 = Success12 + Error_Renamed
-                Success21 = Success21 + Error_Renamed
-                Success22 = Success22 + Error_Renamed
+                Success11 = Success11 + cellCorrection
+                Success12 = Success12 + cellCorrection
+                Success21 = Success21 + cellCorrection
+                Success22 = Success22 + cellCorrection
         End Select
 
         Dim N11 As Double
@@ -996,70 +996,70 @@ Module TrialSimulator
 
             Case 0
                 If N11 + N22 < 3.0# Or N11 < 1.0# Or N22 < 1.0# Then
-                    Near = -1.7E+308
+                    statistic = -1.7E+308
                 Else
                     If VarP > 0.0# Then
-                        Near = (P1 - P2 - NIM) / VarP
+                        statistic = (P1 - P2 - NIM) / VarP
                     Else
-                        Near = -1.7E+308
+                        statistic = -1.7E+308
                     End If
                 End If
 
             Case 1
                 If N11 + N22 < 3.0# Or N11 < 1.0# Or N22 < 1.0# Then
-                    Near = -1.7E+308
+                    statistic = -1.7E+308
                 Else
                     If DiffVar > 0.0# Then
-                        Near = (P1 - P2 - NIM) / DiffVar
+                        statistic = (P1 - P2 - NIM) / DiffVar
                     Else
-                        Near = -1.7E+308
+                        statistic = -1.7E+308
                     End If
                 End If
 
             Case 2
                 If N11 + N22 < 3.0# Or N11 < 1.0# Or N22 < 1.0# Then
-                    Near = -1.7E+308
+                    statistic = -1.7E+308
                 Else
                     If VarP > 0.0# Then
                         ' Only AltHypo 1 subtracts Cont; every other value adds it. There is
                         ' no branch on the sign of the difference here, unlike
                         ' ComputeTestStatistic.
                         If AltHypo = 1 Then
-                            Near = (P1 - P2 - NIM - Cont) / VarP
+                            statistic = (P1 - P2 - NIM - Cont) / VarP
                         Else
-                            Near = (P1 - P2 - NIM + Cont) / VarP
+                            statistic = (P1 - P2 - NIM + Cont) / VarP
                         End If
                     Else
-                        Near = -1.7E+308
+                        statistic = -1.7E+308
                     End If
                 End If
 
             Case 3
                 If N11 + N22 < 3.0# Or N11 < 1.0# Or N22 < 1.0# Then
-                    Near = -1.7E+308
+                    statistic = -1.7E+308
                 Else
                     If DiffVar > 0.0# Then
                         If AltHypo = 1 Then
-                            Near = (P1 - P2 - NIM - Cont) / DiffVar
+                            statistic = (P1 - P2 - NIM - Cont) / DiffVar
                         Else
-                            Near = (P1 - P2 - NIM + Cont) / DiffVar
+                            statistic = (P1 - P2 - NIM + Cont) / DiffVar
                         End If
                     Else
-                        Near = -1.7E+308
+                        statistic = -1.7E+308
                     End If
                 End If
 
             Case 4
                 If N11 + N22 < 3.0# Or N11 < 1.0# Or N22 < 1.0# Then
-                    Near = -1.7E+308
+                    statistic = -1.7E+308
                 Else
                     If NTot * (N22 * Success11 * Success12 + N11 * Success21 * Success22) > 0.0# Then
                         ' (Success11*Success22 - Success21*Success12) / (N11*N22) equals P1 -
                         ' P2, so the first factor is (P1 - P2 - NIM) * N11 * N22.
-                        Near = ((Success11 * Success22 - Success21 * Success12) / (N11 * N22) - NIM) * (N11 * N22) *
+                        statistic = ((Success11 * Success22 - Success21 * Success12) / (N11 * N22) - NIM) * (N11 * N22) *
                             Math.Sqrt((NTot - 2.0#) / (NTot * (N22 * Success11 * Success12 + N11 * Success21 * Success22)))
                     Else
-                        Near = -1.7E+308
+                        statistic = -1.7E+308
                     End If
                 End If
 
@@ -1068,7 +1068,7 @@ Module TrialSimulator
                 Dim Target As Double = NIM
                 ' P2Tilde is a root of L*x^3 + CoefB*x^2 + CoefC*x + CoefD = 0, found with the
                 ' cosine form of the cubic rather than by iteration. P1Tilde is then P2Tilde +
-                ' Target. With one outcome or fewer in total the cubic is not set up and Near
+                ' Target. With one outcome or fewer in total the cubic is not set up and statistic
                 ' is the sentinel.
                 If NTot > 1.0# Then
                     Dim L As Double = NTot
@@ -1109,14 +1109,14 @@ Module TrialSimulator
                             ' sentinel, so the statistic becomes the raw shifted difference P1
                             ' - P2 - Target.
                             If SE <= 0.0# Then SE = 1.0#
-                            Near = (P1 - P2 - Target) / SE
+                            statistic = (P1 - P2 - Target) / SE
                         Case 6
                             ' The factor NTot / (NTot - 1) widens the variance slightly; for
                             ' NTot = 100 it is about 1.0101. NTot > 1 holds here, so the
                             ' divisor is never zero.
                             SE = Math.Sqrt(Math.Abs(Var1 + Var2) * (NTot / (NTot - 1.0#)))
                             If SE <= 0.0# Then SE = 1.0#
-                            Near = (P1 - P2 - Target) / SE
+                            statistic = (P1 - P2 - Target) / SE
                         Case 7
                             SE = Math.Sqrt(Math.Abs(Var1 + Var2))
                             If SE <= 0.0# Then SE = 1.0#
@@ -1136,13 +1136,13 @@ Module TrialSimulator
                             ' the roots are about 1.97 and -101.97, so 1.97 is kept.
                             Call ProportionIntervals.SolveQuadratic(-Skew, -1.0#, ZStat + Skew, Root1, Root2)
                             If Math.Abs(Root1 - ZStat) < Math.Abs(Root2 - ZStat) Then
-                                Near = Root1
+                                statistic = Root1
                             Else
-                                Near = Root2
+                                statistic = Root2
                             End If
                     End Select
                 Else
-                    Near = -1.7E+308
+                    statistic = -1.7E+308
                 End If
 
         End Select
@@ -1150,7 +1150,7 @@ Module TrialSimulator
     End Sub
 
     Public Sub ComputeRatioBoundary(ByRef TestType As Integer, ByRef N1 As Integer, ByRef N2 As Integer, ByRef Succ1 As Integer(), ByRef Succ2 As Integer(),
-                                ByRef AltHypo As Integer, ByRef Near As Double, ByRef ErrType As Integer, ByRef Error_Renamed As Double,
+                                ByRef AltHypo As Integer, ByRef statistic As Double, ByRef ErrType As Integer, ByRef cellCorrection As Double,
                                 ByVal NIM As Double)
         Dim Root1 As Double, Root2 As Double, Edge1 As Double, Edge2 As Double
 
@@ -1170,15 +1170,15 @@ Module TrialSimulator
 
         Select Case ErrType
             Case 1
-                If Success11 = 0.0# Then Success11 = Error_Renamed
-                If Success12 = 0.0# Then Success12 = Error_Renamed
-                If Success21 = 0.0# Then Success21 = Error_Renamed
-                If Success22 = 0.0# Then Success22 = Error_Renamed
+                If Success11 = 0.0# Then Success11 = cellCorrection
+                If Success12 = 0.0# Then Success12 = cellCorrection
+                If Success21 = 0.0# Then Success21 = cellCorrection
+                If Success22 = 0.0# Then Success22 = cellCorrection
             Case 2
-                Success11 = Success11 + Error_Renamed
-                Success12 = Success12 + Error_Renamed
-                Success21 = Success21 + Error_Renamed
-                Success22 = Success22 + Error_Renamed
+                Success11 = Success11 + cellCorrection
+                Success12 = Success12 + cellCorrection
+                Success21 = Success21 + cellCorrection
+                Success22 = Success22 + cellCorrection
         End Select
 
         Dim N11 As Double
@@ -1198,7 +1198,7 @@ Module TrialSimulator
         ' Presetting the sentinel means every path that reaches no assignment below returns
         ' it. That covers a sentinel NIM, no root, NTot of 1 or less, and a TestType outside 0
         ' to 2.
-        Near = -1.7E+308
+        statistic = -1.7E+308
         If NIM <> -1.7E+308 Then
             ' Restricted estimates under H0: P1 / P2 = NIM
             Dim QA As Double = NTot * NIM
@@ -1228,11 +1228,11 @@ Module TrialSimulator
                             If SE <= 0.0# Then SE = 1.0#
                             ' The numerator is zero when P1 equals NIM * P2; for NIM = 0.8 and
                             ' P2 = 0.3 it is P1 - 0.24.
-                            Near = (P1 - P2 * NIM) / SE
+                            statistic = (P1 - P2 * NIM) / SE
                         Case 1
                             SE = Math.Sqrt(Math.Abs(Var1 + Ratio * Ratio * Var2) * (NTot / (NTot - 1.0#)))
                             If SE <= 0.0# Then SE = 1.0#
-                            Near = (P1 - P2 * NIM) / SE
+                            statistic = (P1 - P2 * NIM) / SE
                         Case 2
                             SE = Math.Sqrt(Math.Abs(Var1 + Ratio * Ratio * Var2))
                             If SE <= 0.0# Then SE = 1.0#
@@ -1249,12 +1249,12 @@ Module TrialSimulator
                                 Skew = Skew / 6.0# * VarSum ^ (-1.5)
                                 Call ProportionIntervals.SolveQuadratic(-Skew, -1.0#, ZStat + Skew, Edge1, Edge2)
                                 If Math.Abs(Edge1 - ZStat) < Math.Abs(Edge2 - ZStat) Then
-                                    Near = Edge1
+                                    statistic = Edge1
                                 Else
-                                    Near = Edge2
+                                    statistic = Edge2
                                 End If
                             Else
-                                Near = ZStat
+                                statistic = ZStat
                             End If
                     End Select
                 End If
@@ -1348,7 +1348,7 @@ Module TrialSimulator
     ''' form and 1 scales the variance by NTot / (NTot - 1).
     ''' </summary>
     Public Sub ComputeOddsBoundary(ByRef TestType As Integer, ByRef N1 As Integer, ByRef N2 As Integer, ByRef Succ1 As Integer(), ByRef Succ2 As Integer(),
-                                ByRef AltHypo As Integer, ByRef Near As Double, ByRef ErrType As Integer, ByRef Error_Renamed As Double,
+                                ByRef AltHypo As Integer, ByRef statistic As Double, ByRef ErrType As Integer, ByRef cellCorrection As Double,
                                 ByVal NIM As Double)
         Dim Root1 As Double, Root2 As Double
 
@@ -1368,15 +1368,15 @@ Module TrialSimulator
 
         Select Case ErrType
             Case 1
-                If Success11 = 0.0# Then Success11 = Error_Renamed
-                If Success12 = 0.0# Then Success12 = Error_Renamed
-                If Success21 = 0.0# Then Success21 = Error_Renamed
-                If Success22 = 0.0# Then Success22 = Error_Renamed
+                If Success11 = 0.0# Then Success11 = cellCorrection
+                If Success12 = 0.0# Then Success12 = cellCorrection
+                If Success21 = 0.0# Then Success21 = cellCorrection
+                If Success22 = 0.0# Then Success22 = cellCorrection
             Case 2
-                Success11 = Success11 + Error_Renamed
-                Success12 = Success12 + Error_Renamed
-                Success21 = Success21 + Error_Renamed
-                Success22 = Success22 + Error_Renamed
+                Success11 = Success11 + cellCorrection
+                Success12 = Success12 + cellCorrection
+                Success21 = Success21 + cellCorrection
+                Success22 = Success22 + cellCorrection
         End Select
 
         Dim N11 As Double
@@ -1396,7 +1396,7 @@ Module TrialSimulator
 
         ' The sentinel is preset here as well. NIM of 0 or less, no root, a zero SE, or a
         ' TestType other than 0 or 1 all return it.
-        Near = -1.7E+308
+        statistic = -1.7E+308
         If NIM > 0.0# Then
             ' Restricted estimates under H0: odds ratio = NIM
             Dim QA As Double = N22 * (NIM - 1.0#)
@@ -1438,16 +1438,16 @@ Module TrialSimulator
                                 ' Each group's gap from its restricted estimate is weighted by
                                 ' 1 / (p*(1 - p)). The difference is then divided by the
                                 ' square root of 1/(N11*PQ1) + 1/(N22*PQ2).
-                                Near = (P1 - P1Tilde) / PQ1 - (P2 - Root2) / PQ2
-                                Near = Near / SE
+                                statistic = (P1 - P1Tilde) / PQ1 - (P2 - Root2) / PQ2
+                                statistic = statistic / SE
                             End If
                         Case 1
                             SE = 1.0# / (PQ1 * N11) + 1.0# / (PQ2 * N22)
                             SE = SE * NTot / (NTot - 1.0#)
                             SE = Math.Sqrt(Math.Abs(SE))
                             If SE > 0.0# Then
-                                Near = (P1 - P1Tilde) / PQ1 - (P2 - Root2) / PQ2
-                                Near = Near / SE
+                                statistic = (P1 - P1Tilde) / PQ1 - (P2 - Root2) / PQ2
+                                statistic = statistic / SE
                             End If
                     End Select
                 End If
