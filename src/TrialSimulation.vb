@@ -300,14 +300,14 @@ Module TrialSimulation
         End If
     End Sub
     ''' <summary>
-    ''' Two-sample statistic chosen by Tst: 0 pooled t, 1 Welch t, 2 trimmed pooled, 3 trimmed
+    ''' Two-sample statistic chosen by testType: 0 pooled t, 1 Welch t, 2 trimmed pooled, 3 trimmed
     ''' Welch, 4 Mann–Whitney z. Data are 1-based, and d is subtracted from the difference of
     ''' centres. Any failure returns -1.7E+308, which callers leave out of both numerator and
     ''' denominator. Only cases 1–3 write DFOut; in cases 0 and 4 it keeps the caller's earlier
     ''' value.
     ''' </summary>
-    Public Sub ComputeTestStatistic(ByRef Tst As Integer, ByRef N1 As Integer, ByRef N2 As Integer, ByRef d As Double, ByRef Xdata() As Double, ByRef Ydata() As Double, ByRef ITS As Integer, ByRef TstOut As Double, ByRef Trim As Double, ByRef DFOut As Double)
-        Select Case Tst
+    Public Sub ComputeTestStatistic(ByRef testType As Integer, ByRef N1 As Integer, ByRef N2 As Integer, ByRef d As Double, ByRef Xdata() As Double, ByRef Ydata() As Double, ByRef ITS As Integer, ByRef TstOut As Double, ByRef Trim As Double, ByRef DFOut As Double)
+        Select Case testType
             Case 0
                 Dim SumSquaresX As Double
                 Dim SumSquaresY As Double
@@ -436,36 +436,36 @@ Module TrialSimulation
                             br = 1
                             Exit For
                         Else
-                            Dim Xtemp(.N) As Double
+                            Dim groupValues(.N) As Double
                             For i As Integer = 1 To .N
                                 If jk = 1 Then
-                                    Xtemp(i) = Xdata(i)
+                                    groupValues(i) = Xdata(i)
                                 Else
-                                    Xtemp(i) = Ydata(i)
+                                    groupValues(i) = Ydata(i)
 
                                 End If
 
                             Next
-                            ' The indices below assume Xtemp(1..N) is sorted ascending. Slot 0 is
+                            ' The indices below assume groupValues(1..N) is sorted ascending. Slot 0 is
                             ' unused.
-                            Call ArrayHelpers.SortValues(.N, Xtemp)
+                            Call ArrayHelpers.SortValues(.N, groupValues)
                             .SumT = 0
                             For i As Integer = .G + 1 To k
-                                .SumT += Xtemp(i)
+                                .SumT += groupValues(i)
                             Next
                             .TMean = .SumT / .H
-                            ' Winsorizing replaces the G lowest values by Xtemp(j) and the G
-                            ' highest by Xtemp(k). Each boundary value therefore appears G+1 = j
+                            ' Winsorizing replaces the G lowest values by groupValues(j) and the G
+                            ' highest by groupValues(k). Each boundary value therefore appears G+1 = j
                             ' times, and the winsorized sum is SumT plus G extra copies of each
                             ' boundary value.
-                            .SumW = .SumT + .G * (Xtemp(j) + Xtemp(k))
+                            .SumW = .SumT + .G * (groupValues(j) + groupValues(k))
                             .WMean = .SumW / .N
                             ' Squared deviations of the winsorized sample: both boundary values
                             ' carry weight j, and interior positions G+2..k−1 count once.
-                            .Ss = j * (Xtemp(j) - .WMean) * (Xtemp(j) - .WMean)
-                            .Ss += j * (Xtemp(k) - .WMean) * (Xtemp(k) - .WMean)
+                            .Ss = j * (groupValues(j) - .WMean) * (groupValues(j) - .WMean)
+                            .Ss += j * (groupValues(k) - .WMean) * (groupValues(k) - .WMean)
                             For i As Integer = .G + 2 To k - 1
-                                .Ss += (Xtemp(i) - .WMean) * (Xtemp(i) - .WMean)
+                                .Ss += (groupValues(i) - .WMean) * (groupValues(i) - .WMean)
                             Next
                         End If
                     End With
@@ -513,28 +513,28 @@ Module TrialSimulation
                             br = 1
                             Exit For
                         Else
-                            Dim Xtemp(.N) As Double
+                            Dim groupValues(.N) As Double
                             For i As Integer = 1 To .N
                                 If jk = 1 Then
-                                    Xtemp(i) = Xdata(i)
+                                    groupValues(i) = Xdata(i)
                                 Else
-                                    Xtemp(i) = Ydata(i)
+                                    groupValues(i) = Ydata(i)
 
                                 End If
 
                             Next
-                            Call ArrayHelpers.SortValues(.N, Xtemp)
+                            Call ArrayHelpers.SortValues(.N, groupValues)
                             .SumT = 0
                             For i As Integer = .G + 1 To k
-                                .SumT += Xtemp(i)
+                                .SumT += groupValues(i)
                             Next
                             .TMean = .SumT / .H
-                            .SumW = .SumT + .G * (Xtemp(j) + Xtemp(k))
+                            .SumW = .SumT + .G * (groupValues(j) + groupValues(k))
                             .WMean = .SumW / .N
-                            .Ss = j * (Xtemp(j) - .WMean) * (Xtemp(j) - .WMean)
-                            .Ss += j * (Xtemp(k) - .WMean) * (Xtemp(k) - .WMean)
+                            .Ss = j * (groupValues(j) - .WMean) * (groupValues(j) - .WMean)
+                            .Ss += j * (groupValues(k) - .WMean) * (groupValues(k) - .WMean)
                             For i As Integer = .G + 2 To k - 1
-                                .Ss += (Xtemp(i) - .WMean) * (Xtemp(i) - .WMean)
+                                .Ss += (groupValues(i) - .WMean) * (groupValues(i) - .WMean)
                             Next
 
                         End If
