@@ -14,26 +14,26 @@ Partial Module PowerCalculator24
         'Calculate z values for available tests
 
         Dim stats As New ModelTypes.ProbabilityResult
-        Dim Temp As New PanelObjects.ProbabilityState
+        Dim table As New PanelObjects.ProbabilityState
         'Local Variables
         Dim av2, dv2, nv2, p1, p2, v2, p1or2 As Double
         Dim se, assocdiff As Double
 
-        Temp.n1 = size1
-        Temp.n2 = size2
-        Temp.M = size1 + size2
-        Temp.aCasesCnt = cases1
-        Temp.bCasesCnt = cases2
+        table.n1 = size1
+        table.n2 = size2
+        table.M = size1 + size2
+        table.aCasesCnt = cases1
+        table.bCasesCnt = cases2
         ' Controls are group size minus cases, so cases1 above size1 would give a negative count.
-        Temp.cControlsCnt = size1 - cases1
-        Temp.dControlsCnt = size2 - cases2
-        Temp.DesignType = 0
-        Temp.ZeroMethod = passInfo.ZeroMethod
-        Temp.ZeroValue = passInfo.ZeroValue
-        ' Runs before assocdiff and all tests, because they read Temp.p1, Temp.p2 and Temp.pave
+        table.cControlsCnt = size1 - cases1
+        table.dControlsCnt = size2 - cases2
+        table.DesignType = 0
+        table.ZeroMethod = passInfo.ZeroMethod
+        table.ZeroValue = passInfo.ZeroValue
+        ' Runs before assocdiff and all tests, because they read table.p1, table.p2 and table.pave
         ' after this call.
-        BrentSolver.NormalizeProbabilities(Temp)
-        assocdiff = Temp.p2 - Temp.p1
+        BrentSolver.NormalizeProbabilities(table)
+        assocdiff = table.p2 - table.p1
 
         Select Case p2Info.ParmType
             Case 0, 1
@@ -55,51 +55,51 @@ Partial Module PowerCalculator24
         If passInfo.T(0).Active <> 0 Then
             ' Pooled standard error from pave. Abs keeps Sqrt from returning NaN on a negative
             ' product.
-            se = System.Math.Sqrt(System.Math.Abs(Temp.pave * (1.0# - Temp.pave) * (1.0# / Temp.n1 + 1.0# / Temp.n2)))
+            se = System.Math.Sqrt(System.Math.Abs(table.pave * (1.0# - table.pave) * (1.0# / table.n1 + 1.0# / table.n2)))
             If se > 0.0# Then
                 passInfo.T(0).ZCalc = -(assocdiff - p2Info.P1H0.Difference) / se
             End If
         End If
         'Row 2 Test
         If passInfo.T(1).Active <> 0 Then
-            se = System.Math.Sqrt(System.Math.Abs(Temp.p2 * (1.0# - Temp.p2) / Temp.n1 + Temp.p1 * (1.0# - Temp.p1) / Temp.n2))
+            se = System.Math.Sqrt(System.Math.Abs(table.p2 * (1.0# - table.p2) / table.n1 + table.p1 * (1.0# - table.p1) / table.n2))
             If se > 0.0# Then
                 passInfo.T(1).ZCalc = -(assocdiff - p2Info.P1H0.Difference) / se
             End If
         End If
         'Row 3 Test
         If passInfo.T(2).Active <> 0 Then
-            se = System.Math.Sqrt(System.Math.Abs(Temp.pave * (1.0# - Temp.pave) * (1.0# / Temp.n1 + 1.0# / Temp.n2)))
+            se = System.Math.Sqrt(System.Math.Abs(table.pave * (1.0# - table.pave) * (1.0# / table.n1 + 1.0# / table.n2)))
             If se > 0.0# Then
                 ' Continuity correction: 0.5 * (1/n1 + 1/n2) is taken off the absolute distance
                 ' and the sign is put back afterwards. With n1 = n2 = 50 the correction is 0.02. A
                 ' distance of exactly zero gives z = 0 because Sign returns 0. A distance smaller
                 ' than the correction gives a z of the opposite sign.
-                passInfo.T(2).ZCalc = (System.Math.Abs(-assocdiff + p2Info.P1H0.Difference) - 0.5 * (1.0# / Temp.n1 + 1.0# / Temp.n2)) / se * System.Math.Sign(-assocdiff + p2Info.P1H0.Difference)
+                passInfo.T(2).ZCalc = (System.Math.Abs(-assocdiff + p2Info.P1H0.Difference) - 0.5 * (1.0# / table.n1 + 1.0# / table.n2)) / se * System.Math.Sign(-assocdiff + p2Info.P1H0.Difference)
             End If
         End If
         'Row 4 Test
         If passInfo.T(3).Active <> 0 Then
-            se = System.Math.Sqrt(System.Math.Abs(Temp.p2 * (1.0# - Temp.p2) / Temp.n1 + Temp.p1 * (1.0# - Temp.p1) / Temp.n2))
+            se = System.Math.Sqrt(System.Math.Abs(table.p2 * (1.0# - table.p2) / table.n1 + table.p1 * (1.0# - table.p1) / table.n2))
             If se > 0.0# Then
-                passInfo.T(3).ZCalc = (System.Math.Abs(-assocdiff + p2Info.P1H0.Difference) - 0.5 * (1.0# / Temp.n1 + 1.0# / Temp.n2)) / se * System.Math.Sign(-assocdiff + p2Info.P1H0.Difference)
+                passInfo.T(3).ZCalc = (System.Math.Abs(-assocdiff + p2Info.P1H0.Difference) - 0.5 * (1.0# / table.n1 + 1.0# / table.n2)) / se * System.Math.Sign(-assocdiff + p2Info.P1H0.Difference)
             End If
         End If
         'Row 5 Test
         If passInfo.T(4).Active <> 0 Then
-            ' p1 and p2 are swapped locally, so dv2 = Temp.p2 - Temp.p1 minus the null difference.
+            ' p1 and p2 are swapped locally, so dv2 = table.p2 - table.p1 minus the null difference.
             ' That is the same quantity as assocdiff minus the null difference in tests 0 to 3,
             ' and the sign flip below matches theirs.
-            p1 = Temp.p2
-            p2 = Temp.p1
+            p1 = table.p2
+            p2 = table.p1
             v2 = 1.0# - p1
             nv2 = 1.0# - p2
             ' A total of at least three subjects keeps the n1 + n2 - 2 divisor at 1 or more.
             ' Smaller totals give z = 0.
             If (size1 + size2) >= 3.0# Then
-                av2 = Temp.aCasesCnt * v2 + Temp.bCasesCnt * nv2
-                av2 /= Temp.n1 + Temp.n2 - 2.0#
-                av2 *= 1.0# / Temp.n1 + 1.0# / Temp.n2
+                av2 = table.aCasesCnt * v2 + table.bCasesCnt * nv2
+                av2 /= table.n1 + table.n2 - 2.0#
+                av2 *= 1.0# / table.n1 + 1.0# / table.n2
                 av2 = System.Math.Sqrt(System.Math.Abs(av2))
                 dv2 = p1 - p2 - p2Info.P1H0.Difference
                 ' Unlike tests 0 to 3, a zero standard error here gives z = 0 instead of the
@@ -117,10 +117,10 @@ Partial Module PowerCalculator24
             ' stats is shared by tests 5, 6 and 7. Each block resets iMethod and the four cell
             ' counts before its call, and only z from that call is read.
             stats.iMethod = 0
-            stats.n.aCasesCnt = Temp.aCasesCnt
-            stats.n.bCasesCnt = Temp.bCasesCnt
-            stats.n.cControlsCnt = Temp.cControlsCnt
-            stats.n.dControlsCnt = Temp.dControlsCnt
+            stats.n.aCasesCnt = table.aCasesCnt
+            stats.n.bCasesCnt = table.bCasesCnt
+            stats.n.cControlsCnt = table.cControlsCnt
+            stats.n.dControlsCnt = table.dControlsCnt
             Select Case p2Info.ParmType
                 Case 0, 1
                     stats.RateP1_P2 = p2Info.P1H0.Difference
@@ -136,10 +136,10 @@ Partial Module PowerCalculator24
         End If
         If passInfo.T(6).Active <> 0 Then
             stats.iMethod = 1
-            stats.n.aCasesCnt = Temp.aCasesCnt
-            stats.n.bCasesCnt = Temp.bCasesCnt
-            stats.n.cControlsCnt = Temp.cControlsCnt
-            stats.n.dControlsCnt = Temp.dControlsCnt
+            stats.n.aCasesCnt = table.aCasesCnt
+            stats.n.bCasesCnt = table.bCasesCnt
+            stats.n.cControlsCnt = table.cControlsCnt
+            stats.n.dControlsCnt = table.dControlsCnt
             Select Case p2Info.ParmType
                 Case 0, 1
                     stats.RateP1_P2 = p2Info.P1H0.Difference
@@ -156,10 +156,10 @@ Partial Module PowerCalculator24
 
         If passInfo.T(7).Active <> 0 Then
             stats.iMethod = 2
-            stats.n.aCasesCnt = Temp.aCasesCnt
-            stats.n.bCasesCnt = Temp.bCasesCnt
-            stats.n.cControlsCnt = Temp.cControlsCnt
-            stats.n.dControlsCnt = Temp.dControlsCnt
+            stats.n.aCasesCnt = table.aCasesCnt
+            stats.n.bCasesCnt = table.bCasesCnt
+            stats.n.cControlsCnt = table.cControlsCnt
+            stats.n.dControlsCnt = table.dControlsCnt
             Select Case p2Info.ParmType
                 Case 0, 1
                     stats.RateP1_P2 = p2Info.P1H0.Difference
@@ -184,11 +184,11 @@ Partial Module PowerCalculator24
     ''' with their difference, ratio and odds-ratio forms, marks which tests run, and reads alpha,
     ''' beta, M and the group-size ratio. value1 and value2 are returned as -1.7E+308.
     ''' </summary>
-    Public Sub InitSampleSizeTests(ByRef caseCount As Integer, ByRef controlCount As Integer, ByRef column As Integer, ByRef value1 As Double _
+    Public Sub InitSampleSizeTests(ByRef errorFlag As Integer, ByRef warningFlag As Integer, ByRef column As Integer, ByRef value1 As Double _
                                         , ByRef value2 As Double, ByRef p2Info As WinRatioTypes.P2Type, ByRef grid As Double(,), ByRef passInfo As WinRatioTypes.PassP2Type)
 
-        caseCount = 0
-        controlCount = 0
+        errorFlag = 0
+        warningFlag = 0
         p2Info.AltHypo = passInfo.AltHypo
         Dim status As Integer
         Dim m1 As Integer
@@ -321,11 +321,11 @@ Partial Module PowerCalculator24
     ''' Same loading as InitSampleSizeTests, except that the alternative direction is derived from
     ''' P1H1 against P2 once P1H1 is set.
     ''' </summary>
-    Public Sub InitAltHypoTests(ByRef caseCount As Integer, ByRef controlCount As Integer, ByRef column As Integer, ByRef value1 As Double _
+    Public Sub InitAltHypoTests(ByRef errorFlag As Integer, ByRef warningFlag As Integer, ByRef column As Integer, ByRef value1 As Double _
                                         , ByRef value2 As Double, ByRef p2Info As WinRatioTypes.P2Type, ByRef grid As Double(,), ByRef passInfo As WinRatioTypes.PassP2Type)
 
-        caseCount = 0
-        controlCount = 0
+        errorFlag = 0
+        warningFlag = 0
         Dim status As Integer
         Dim m1 As Integer
         Dim s As Integer
