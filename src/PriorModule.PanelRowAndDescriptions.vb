@@ -39,15 +39,15 @@ Partial Module PriorModule
 
         ''' <summary>
         ''' Because this is a Structure, the routine changes the instance it is called on, so
-        ''' calling it on a copy loses every field it sets. a is the panel row holding the
-        ''' distribution code, Xend is the row holding the point count, and d holds every row of the
+        ''' calling it on a copy loses every field it sets. StartRow is the panel row holding the
+        ''' distribution code, EndRow is the row holding the point count, and PanelObj holds every row of the
         ''' form.
         ''' </summary>
-        Sub LoadFromPanelRow(ByVal a As Integer, ByVal Xend As Integer, ByVal d() As PanelObjects.PanelObjType)
+        Sub LoadFromPanelRow(ByVal StartRow As Integer, ByVal EndRow As Integer, ByVal PanelObj() As PanelObjects.PanelObjType)
 
-            '       a      - integer of prior location (PriorTop)
-            '       Xend   - integer of last parameter (PriorBase)
-            '       d      - array of data from entire form
+            '       StartRow - integer of prior location (PriorTop)
+            '       EndRow   - integer of last parameter (PriorBase)
+            '       PanelObj - array of data from entire form
 
             'actual program variables 
             Dim parseError As Integer
@@ -55,12 +55,12 @@ Partial Module PriorModule
 
             ' NumPoints comes from the last parameter row, not from the prior row, and is read
             ' before the distribution is known.
-            NumPoints = CInt(d(Xend).Values2(0))
+            NumPoints = CInt(PanelObj(EndRow).Values2(0))
 
-            PriorDistType = CInt(d(a).Values2(0))
+            PriorDistType = CInt(PanelObj(StartRow).Values2(0))
             ' Xstart keeps the prior row index for later lookups. It is the only record of where
             ' this prior sits on the form.
-            Xstart = a
+            Xstart = StartRow
 
             ' A code outside 0 to 12 matches no case. Only NumPoints, PriorDistType and Xstart
             ' change, and all other fields keep their earlier contents.
@@ -72,7 +72,7 @@ Partial Module PriorModule
                     ' PointCount + 1 so index PointCount is valid.
                     ReDim PriorParmsDbl(XNone.PointCount)
                     For I = 1 To XNone.PointCount
-                        MathHelper.TryParseNumber(d(XNone.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                        MathHelper.TryParseNumber(PanelObj(XNone.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                         ' An unreadable value sets ErrFlag to 16 but the loop keeps going, so
                         ' every slot is still attempted. A later failure overwrites the message. A
                         ' successful read never clears ErrFlag or ErrMsg, so an earlier error
@@ -92,7 +92,7 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XBeta.PointCount Then
-                            MathHelper.TryParseNumber(d(XBeta.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(PanelObj(XBeta.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1432896)
@@ -101,7 +101,7 @@ Partial Module PriorModule
                             ' Slots after the shape parameters take XMinMax.Points(1) and (2). If
                             ' XBeta.PointCount is 2, then I = 3 and 4 read the minimum and maximum
                             ' rows and NPriorParms is 4.
-                            MathHelper.TryParseNumber(d(XMinMax.Points(I - XBeta.PointCount)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(PanelObj(XMinMax.Points(I - XBeta.PointCount)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1432896)
@@ -111,14 +111,14 @@ Partial Module PriorModule
                 Case 2 'gamma
                     InitGamma(0)
                     InitBoundaries(0)
-                    LoadBoundaries(d)
+                    LoadBoundaries(PanelObj)
                     ' NumBoundary is only read after InitBoundaries and LoadBoundaries have run.
                     ' Moving this line above them sizes the array with the previous value.
                     NPriorParms = XGamma.PointCount + NumBoundary 'generalized gamma
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XGamma.PointCount Then
-                            MathHelper.TryParseNumber(d(XGamma.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(PanelObj(XGamma.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1432979)
@@ -132,12 +132,12 @@ Partial Module PriorModule
                 Case 3 'inverse gamma
                     InitInverseGamma(0)
                     InitBoundaries(0)
-                    LoadBoundaries(d)
+                    LoadBoundaries(PanelObj)
                     NPriorParms = XInvGamma.PointCount + NumBoundary
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XInvGamma.PointCount Then
-                            MathHelper.TryParseNumber(d(XInvGamma.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(PanelObj(XInvGamma.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433064)
@@ -149,12 +149,12 @@ Partial Module PriorModule
                 Case 4 'logistic
                     InitLogistic(0)
                     InitBoundaries(0)
-                    LoadBoundaries(d)
+                    LoadBoundaries(PanelObj)
                     NPriorParms = XLogistic.PointCount + NumBoundary
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XLogistic.PointCount Then
-                            MathHelper.TryParseNumber(d(XLogistic.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(PanelObj(XLogistic.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433167)
@@ -167,12 +167,12 @@ Partial Module PriorModule
                 Case 5 'lognormal
                     InitLogNormal(0)
                     InitBoundaries(0)
-                    LoadBoundaries(d)
+                    LoadBoundaries(PanelObj)
                     NPriorParms = XLogNorm.PointCount + NumBoundary
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XLogNorm.PointCount Then
-                            MathHelper.TryParseNumber(d(XLogNorm.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(PanelObj(XLogNorm.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433258)
@@ -184,12 +184,12 @@ Partial Module PriorModule
                 Case 6 'logt
                     InitLogT(0)
                     InitBoundaries(0)
-                    LoadBoundaries(d)
+                    LoadBoundaries(PanelObj)
                     NPriorParms = XLogT.PointCount + NumBoundary
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XLogT.PointCount Then
-                            MathHelper.TryParseNumber(d(XLogT.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(PanelObj(XLogT.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433351)
@@ -201,12 +201,12 @@ Partial Module PriorModule
                 Case 7 'normal
                     InitNormal(0)
                     InitBoundaries(0)
-                    LoadBoundaries(d)
+                    LoadBoundaries(PanelObj)
                     NPriorParms = XNormal.PointCount + NumBoundary
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XNormal.PointCount Then
-                            MathHelper.TryParseNumber(d(XNormal.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(PanelObj(XNormal.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433436)
@@ -218,12 +218,12 @@ Partial Module PriorModule
                 Case 8 'student_t
                     InitStudentT(0)
                     InitBoundaries(0)
-                    LoadBoundaries(d)
+                    LoadBoundaries(PanelObj)
                     NPriorParms = XStudentT.PointCount + NumBoundary
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XStudentT.PointCount Then
-                            MathHelper.TryParseNumber(d(XStudentT.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(PanelObj(XStudentT.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433523)
@@ -239,7 +239,7 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XTriangle.PointCount Then
-                            MathHelper.TryParseNumber(d(XTriangle.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(PanelObj(XTriangle.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433626)
@@ -248,7 +248,7 @@ Partial Module PriorModule
                             ' A failure in the minimum or maximum row reports the same message as
                             ' a failure in the shape rows, so the message does not say which row
                             ' failed.
-                            MathHelper.TryParseNumber(d(XMinMax.Points(I - XTriangle.PointCount)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(PanelObj(XMinMax.Points(I - XTriangle.PointCount)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433626)
@@ -263,13 +263,13 @@ Partial Module PriorModule
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XUniform.PointCount Then
-                            MathHelper.TryParseNumber(d(XUniform.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(PanelObj(XUniform.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433717)
                             End If
                         Else
-                            MathHelper.TryParseNumber(d(XMinMax.Points(I - XUniform.PointCount)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(PanelObj(XMinMax.Points(I - XUniform.PointCount)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433717)
@@ -280,12 +280,12 @@ Partial Module PriorModule
                 Case 11 'weibull
                     SetWeibullParameters(0)
                     InitBoundaries(0)
-                    LoadBoundaries(d)
+                    LoadBoundaries(PanelObj)
                     NPriorParms = XWeibull.PointCount + NumBoundary
                     ReDim PriorParmsDbl(NPriorParms)
                     For I = 1 To NPriorParms
                         If I <= XWeibull.PointCount Then
-                            MathHelper.TryParseNumber(d(XWeibull.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
+                            MathHelper.TryParseNumber(PanelObj(XWeibull.Points(I)).Values2(0), PriorParmsDbl(I), parseError)
                             If parseError <> 0 Then
                                 ErrFlag = 16
                                 ErrMsg = StringTable.GetResourceString(1433806)
@@ -304,7 +304,7 @@ Partial Module PriorModule
                     ' ColName entries are taken as text without any check.
                     ReDim ColName(XCustom1.PointCount)
                     For I = 1 To XCustom1.PointCount
-                        ColName(I) = CStr(d(XCustom1.Points(I)).Values2(0))
+                        ColName(I) = CStr(PanelObj(XCustom1.Points(I)).Values2(0))
                     Next I
             End Select
 
@@ -352,13 +352,13 @@ Partial Module PriorModule
         End Function
 
         ''' <summary>
-        ''' Xind runs from 1 to 6 and picks the matching numbered Symbol, flag, value and average.
+        ''' parmIndex runs from 1 to 6 and picks the matching numbered Symbol, flag, value and average.
         ''' Any other index returns an empty string. Unlike DescribePrior, there is no short form
         ''' for PriorDistType 0, so a non-flagged parameter always gets the long averaging form.
         ''' </summary>
-        Function DescribeParm(ByVal Xind As Integer) As String
+        Function DescribeParm(ByVal parmIndex As Integer) As String
             DescribeParm = ""
-            Select Case Xind
+            Select Case parmIndex
                 Case 1
                     If CustomPowerParmFlag1 = 1 Then
                         DescribeParm = Symbol1 & StringTable.GetResourceString(248742) & CustomPowerParmValue1.ToString
