@@ -12,7 +12,7 @@ Partial Module PriorModule
         ''' NumPriorVals, with index 0 left unused. On any input error it sets ErrFlag and ErrMsg
         ''' and returns at once, so the arrays may be left partly filled.
         ''' </summary>
-        Public Sub BuildPriorDistribution(ByRef sender As PanelFrm, ByVal gate As Integer)
+        Public Sub BuildPriorDistribution(ByRef xpform As PanelFrm, ByVal BndType As Integer)
 
             ' Grid-based priors use NumPoints values. The constant and empirical cases replace
             ' this count and clear UsePoints to show their values are not an equally spaced grid.
@@ -742,7 +742,7 @@ Partial Module PriorModule
                     ReDim PriorParmListofValues(2)
                     ' Any read error is passed on as the method's own error, and processing stops
                     ' before the probabilities are read.
-                    ReadVariable(ColName(1), valueCount, values, PriorParmListofValues(1), valueErr, valueErrMsg, sender) 'parameter values
+                    ReadVariable(ColName(1), valueCount, values, PriorParmListofValues(1), valueErr, valueErrMsg, xpform) 'parameter values
                     If valueErr > 0 Then
                         ErrFlag = valueErr
                         ErrMsg = valueErrMsg
@@ -750,7 +750,7 @@ Partial Module PriorModule
                     End If
                     probErrMsg = ""
                     probErr = 0
-                    ReadVariable(ColName(2), probCount, probs, PriorParmListofValues(2), probErr, probErrMsg, sender) 'elicited probabilities
+                    ReadVariable(ColName(2), probCount, probs, PriorParmListofValues(2), probErr, probErrMsg, xpform) 'elicited probabilities
                     If probErr > 0 Then
                         ErrFlag = probErr
                         ErrMsg = probErrMsg
