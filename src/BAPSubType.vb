@@ -522,18 +522,18 @@ Partial Module PriorModule
         End Sub
 
         ''' <summary>
-        ''' The PriorDistName parameter hides the field of the same name, so the caller's argument
-        ''' is wrapped, not the stored name. Type 0 returns the name unchanged; any other type
+        ''' The caller's distName is wrapped, not the PriorDistName field, which this function
+        ''' never reads. Type 0 returns the name unchanged; any other type
         ''' places it between two resource strings.
         ''' </summary>
-        Public Function WrapDistName(ByVal PriorDistName As String) As String
+        Public Function WrapDistName(ByVal distName As String) As String
 
             Dim Name As String = ""
 
             If PriorDistType = 0 Then
-                Name = PriorDistName
+                Name = distName
             Else
-                Name = StringTable.GetResourceString(1424349) + PriorDistName + StringTable.GetResourceString(39297)
+                Name = StringTable.GetResourceString(1424349) + distName + StringTable.GetResourceString(39297)
             End If
 
             Return Name
@@ -545,28 +545,28 @@ Partial Module PriorModule
         ''' callers can concatenate it without checking the type.
         ''' </summary>
         Public Function GetNamePrefix() As String
-            Dim Title As String = ""
+            Dim prefix As String = ""
             If PriorDistType = 0 Then
-                Title = ""
+                prefix = ""
             Else
-                Title = StringTable.GetResourceString(301300)
+                prefix = StringTable.GetResourceString(301300)
             End If
 
-            Return Title
+            Return prefix
         End Function
 
         ''' <summary>
         ''' Mirrors GetNamePrefix: empty for type 0, a resource string otherwise.
         ''' </summary>
         Public Function GetNameSuffix() As String
-            Dim Title As String = ""
+            Dim suffix As String = ""
             If PriorDistType = 0 Then
-                Title = ""
+                suffix = ""
             Else
-                Title = StringTable.GetResourceString(1424354)
+                suffix = StringTable.GetResourceString(1424354)
             End If
 
-            Return Title
+            Return suffix
         End Function
 
         ''' <summary>
@@ -576,7 +576,7 @@ Partial Module PriorModule
         ''' </summary>
         Public Function BuildFullDistName() As String
             Dim i As Integer
-            Dim ParmIndex, UpperParmIndex As String
+            Dim placeholder, valueText As String
 
             Dim Name As String = PriorDistName
             Select Case PriorDistType
@@ -585,8 +585,8 @@ Partial Module PriorModule
                 ' NPriorParms + 1 entries, with index 0 unused.
                 Case 12
                     For i = 1 To NPriorParms
-                        ParmIndex = StringTable.GetResourceString(271078) + i.ToString
-                        Name = NumberFormatter.ReplaceText(Name, ParmIndex, ColName(i))
+                        placeholder = StringTable.GetResourceString(271078) + i.ToString
+                        Name = NumberFormatter.ReplaceText(Name, placeholder, ColName(i))
                     Next
 
                 Case 0
@@ -595,13 +595,13 @@ Partial Module PriorModule
 
                 Case Else
                     For i = 1 To NPriorParms
-                        ParmIndex = StringTable.GetResourceString(271078) + i.ToString
+                        placeholder = StringTable.GetResourceString(271078) + i.ToString
                         ' Double.ToString without a format uses the current culture and full
                         ' precision, so the text can show a decimal comma and many more digits
                         ' than SigDigits. PriorParmsDbl is read from index 1, so it needs at least
                         ' NPriorParms + 1 elements.
-                        UpperParmIndex = PriorParmsDbl(i).ToString
-                        Name = NumberFormatter.ReplaceText(Name, ParmIndex, UpperParmIndex)
+                        valueText = PriorParmsDbl(i).ToString
+                        Name = NumberFormatter.ReplaceText(Name, placeholder, valueText)
                     Next
             End Select
             PriorDistNameFull = Name
