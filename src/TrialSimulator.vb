@@ -18,15 +18,15 @@ Module TrialSimulator
                     ByRef SeqParms As WinRatioTypes.SequentialParmsType,
                     ByRef SpendTime As Double, ByRef ErrType As Integer, ByRef cellCorrection As Double, ByRef Testform As PanelFrm)
 
-        Dim b As Boolean
+        Dim mean1Exceeds As Boolean
 
-        Dim a As Boolean
-        a = False
+        Dim isFisher As Boolean
+        isFisher = False
 
-        ' a is True only for TestType 6, the FisherExactTest path, and it is passed to every
+        ' isFisher is True only for TestType 6, the FisherExactTest path, and it is passed to every
         ' boundary step.
         If PassTSim.TestType = 6 Then
-            a = True
+            isFisher = True
         End If
 
         Dim N1Trial As Integer
@@ -99,8 +99,8 @@ Module TrialSimulator
             Next
         Next
 
-        ' b is True when Mean1 exceeds Mean2, since D0 = Mean2 - Mean1.
-        If Sim.D0 < 0 Then b = True Else b = False
+        ' mean1Exceeds is True when Mean1 exceeds Mean2, since D0 = Mean2 - Mean1.
+        If Sim.D0 < 0 Then mean1Exceeds = True Else mean1Exceeds = False
 
         ' SolveFor 10 skips the spending and boundary steps. Only alpha spent and power are
         ' recomputed, against whatever boundaries SeqParms already holds.
@@ -116,9 +116,9 @@ Module TrialSimulator
                     Call SequentialBoundaryCalc.ComputeAlphaFromPercents(Sim.Alpha, SpendTime, SeqParms)
                 End If
 
-                Call SequentialBoundaryCalc.ComputeAlphaBoundaries(PowerForm, PassTSim, SeqParms, b, a)
-                Call SequentialBoundaryCalc.ComputeAlphaSpent2(PowerForm, PassTSim, SeqParms, b, a)
-                Call SequentialBoundaryCalc.ComputePowerSpending(AlphaSpentForm, PassTSim, SeqParms, b, a)
+                Call SequentialBoundaryCalc.ComputeAlphaBoundaries(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                Call SequentialBoundaryCalc.ComputeAlphaSpent2(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                Call SequentialBoundaryCalc.ComputePowerSpending(AlphaSpentForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
             Else
                 If SeqParms.SimpleOrCustom = 0 Then
                     Call SequentialBoundaryCalc.ComputeAlphaSpending(Sim.Alpha, SpendTime, SeqParms)
@@ -129,23 +129,23 @@ Module TrialSimulator
                 ' boundaries from AlphaSpentForm in separate calls. Any other value passes
                 ' both tables to one call.
                 If SeqParms.TypeOfFutBoundary = 0 Then
-                    Call SequentialBoundaryCalc.ComputeAlphaBoundaries(PowerForm, PassTSim, SeqParms, b, a)
-                    Call SequentialBoundaryCalc.ComputeBetaBoundaries(AlphaSpentForm, PassTSim, SeqParms, Testform, b, a)
-                    Call SequentialBoundaryCalc.ComputePowerCumulative(AlphaSpentForm, PassTSim, SeqParms, b, a)
-                    Call SequentialBoundaryCalc.ComputeAlphaSpent(PowerForm, PassTSim, SeqParms, b, a)
+                    Call SequentialBoundaryCalc.ComputeAlphaBoundaries(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                    Call SequentialBoundaryCalc.ComputeBetaBoundaries(AlphaSpentForm, PassTSim, SeqParms, Testform, mean1Exceeds, isFisher)
+                    Call SequentialBoundaryCalc.ComputePowerCumulative(AlphaSpentForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                    Call SequentialBoundaryCalc.ComputeAlphaSpent(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
                 Else
-                    Call SequentialBoundaryCalc.ComputeBoundariesBothSides(PowerForm, AlphaSpentForm, PassTSim, SeqParms, Testform, b, a)
-                    Call SequentialBoundaryCalc.ComputePowerCumulative(AlphaSpentForm, PassTSim, SeqParms, b, a)
-                    Call SequentialBoundaryCalc.ComputeAlphaSpent(PowerForm, PassTSim, SeqParms, b, a)
+                    Call SequentialBoundaryCalc.ComputeBoundariesBothSides(PowerForm, AlphaSpentForm, PassTSim, SeqParms, Testform, mean1Exceeds, isFisher)
+                    Call SequentialBoundaryCalc.ComputePowerCumulative(AlphaSpentForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                    Call SequentialBoundaryCalc.ComputeAlphaSpent(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
                 End If
             End If
         Else
             If SeqParms.FutFlag = 0 Then
-                Call SequentialBoundaryCalc.ComputeAlphaSpent2(PowerForm, PassTSim, SeqParms, b, a)
-                Call SequentialBoundaryCalc.ComputePowerSpending(AlphaSpentForm, PassTSim, SeqParms, b, a)
+                Call SequentialBoundaryCalc.ComputeAlphaSpent2(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                Call SequentialBoundaryCalc.ComputePowerSpending(AlphaSpentForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
             Else
-                Call SequentialBoundaryCalc.ComputePowerCumulative(AlphaSpentForm, PassTSim, SeqParms, b, a)
-                Call SequentialBoundaryCalc.ComputeAlphaSpent(PowerForm, PassTSim, SeqParms, b, a)
+                Call SequentialBoundaryCalc.ComputePowerCumulative(AlphaSpentForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                Call SequentialBoundaryCalc.ComputeAlphaSpent(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
             End If
         End If
 
@@ -614,10 +614,10 @@ Module TrialSimulator
                     ByRef SeqParms As WinRatioTypes.SequentialParmsType,
                     ByRef SpendTime As Double, ByRef ErrType As Integer, ByRef cellCorrection As Double, ByRef Testform As PanelFrm)
 
-        Dim b As Boolean
+        Dim mean1Exceeds As Boolean
 
-        Dim a As Boolean
-        a = False
+        Dim isFisher As Boolean
+        isFisher = False
 
         Dim N1Trial As Integer
         Dim N2Trial As Integer
@@ -707,7 +707,7 @@ Module TrialSimulator
             Next
         Next
 
-        If Sim.D0 < 0 Then b = True Else b = False
+        If Sim.D0 < 0 Then mean1Exceeds = True Else mean1Exceeds = False
 
 
         ' Here SolveFor 11, not 10, selects the branch without spending or boundary steps.
@@ -720,9 +720,9 @@ Module TrialSimulator
                     Call SequentialBoundaryCalc.ComputeAlphaFromPercents(Sim.Alpha, SpendTime, SeqParms)
                 End If
 
-                Call SequentialBoundaryCalc.ComputeAlphaBoundaries(PowerForm, PassTSim, SeqParms, b, a)
-                Call SequentialBoundaryCalc.ComputeAlphaSpent2(PowerForm, PassTSim, SeqParms, b, a)
-                Call SequentialBoundaryCalc.ComputePowerSpending(AlphaSpentForm, PassTSim, SeqParms, b, a)
+                Call SequentialBoundaryCalc.ComputeAlphaBoundaries(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                Call SequentialBoundaryCalc.ComputeAlphaSpent2(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                Call SequentialBoundaryCalc.ComputePowerSpending(AlphaSpentForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
             Else
                 If SeqParms.SimpleOrCustom = 0 Then
                     Call SequentialBoundaryCalc.ComputeAlphaSpending(Sim.Alpha, SpendTime, SeqParms)
@@ -730,23 +730,23 @@ Module TrialSimulator
                     Call SequentialBoundaryCalc.ComputeAlphaFromPercents(Sim.Alpha, SpendTime, SeqParms)
                 End If
                 If SeqParms.TypeOfFutBoundary = 0 Then
-                    Call SequentialBoundaryCalc.ComputeAlphaBoundaries(PowerForm, PassTSim, SeqParms, b, a)
-                    Call SequentialBoundaryCalc.ComputeBetaBoundaries(AlphaSpentForm, PassTSim, SeqParms, Testform, b, a)
-                    Call SequentialBoundaryCalc.ComputePowerCumulative(AlphaSpentForm, PassTSim, SeqParms, b, a)
-                    Call SequentialBoundaryCalc.ComputeAlphaSpent(PowerForm, PassTSim, SeqParms, b, a)
+                    Call SequentialBoundaryCalc.ComputeAlphaBoundaries(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                    Call SequentialBoundaryCalc.ComputeBetaBoundaries(AlphaSpentForm, PassTSim, SeqParms, Testform, mean1Exceeds, isFisher)
+                    Call SequentialBoundaryCalc.ComputePowerCumulative(AlphaSpentForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                    Call SequentialBoundaryCalc.ComputeAlphaSpent(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
                 Else
-                    Call SequentialBoundaryCalc.ComputeBoundariesBothSides(PowerForm, AlphaSpentForm, PassTSim, SeqParms, Testform, b, a)
-                    Call SequentialBoundaryCalc.ComputePowerCumulative(AlphaSpentForm, PassTSim, SeqParms, b, a)
-                    Call SequentialBoundaryCalc.ComputeAlphaSpent(PowerForm, PassTSim, SeqParms, b, a)
+                    Call SequentialBoundaryCalc.ComputeBoundariesBothSides(PowerForm, AlphaSpentForm, PassTSim, SeqParms, Testform, mean1Exceeds, isFisher)
+                    Call SequentialBoundaryCalc.ComputePowerCumulative(AlphaSpentForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                    Call SequentialBoundaryCalc.ComputeAlphaSpent(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
                 End If
             End If
         Else
             If SeqParms.FutFlag = 0 Then
-                Call SequentialBoundaryCalc.ComputeAlphaSpent2(PowerForm, PassTSim, SeqParms, b, a)
-                Call SequentialBoundaryCalc.ComputePowerSpending(AlphaSpentForm, PassTSim, SeqParms, b, a)
+                Call SequentialBoundaryCalc.ComputeAlphaSpent2(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                Call SequentialBoundaryCalc.ComputePowerSpending(AlphaSpentForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
             Else
-                Call SequentialBoundaryCalc.ComputePowerCumulative(AlphaSpentForm, PassTSim, SeqParms, b, a)
-                Call SequentialBoundaryCalc.ComputeAlphaSpent(PowerForm, PassTSim, SeqParms, b, a)
+                Call SequentialBoundaryCalc.ComputePowerCumulative(AlphaSpentForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                Call SequentialBoundaryCalc.ComputeAlphaSpent(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
             End If
         End If
 
@@ -780,10 +780,10 @@ Module TrialSimulator
                     ByRef SeqParms As WinRatioTypes.SequentialParmsType,
                     ByRef SpendTime As Double, ByRef ErrType As Integer, ByRef cellCorrection As Double, ByRef Testform As PanelFrm)
 
-        Dim b As Boolean
+        Dim mean1Exceeds As Boolean
 
-        Dim a As Boolean
-        a = False
+        Dim isFisher As Boolean
+        isFisher = False
 
         Dim N1Trial As Integer
         Dim N2Trial As Integer
@@ -870,7 +870,7 @@ Module TrialSimulator
             Next
         Next
 
-        If Sim.D0 < 0 Then b = True Else b = False
+        If Sim.D0 < 0 Then mean1Exceeds = True Else mean1Exceeds = False
 
 
         If PassTSim.SolveFor <> 11 Then
@@ -882,9 +882,9 @@ Module TrialSimulator
                     Call SequentialBoundaryCalc.ComputeAlphaFromPercents(Sim.Alpha, SpendTime, SeqParms)
                 End If
 
-                Call SequentialBoundaryCalc.ComputeAlphaBoundaries(PowerForm, PassTSim, SeqParms, b, a)
-                Call SequentialBoundaryCalc.ComputeAlphaSpent2(PowerForm, PassTSim, SeqParms, b, a)
-                Call SequentialBoundaryCalc.ComputePowerSpending(AlphaSpentForm, PassTSim, SeqParms, b, a)
+                Call SequentialBoundaryCalc.ComputeAlphaBoundaries(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                Call SequentialBoundaryCalc.ComputeAlphaSpent2(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                Call SequentialBoundaryCalc.ComputePowerSpending(AlphaSpentForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
             Else
                 If SeqParms.SimpleOrCustom = 0 Then
                     Call SequentialBoundaryCalc.ComputeAlphaSpending(Sim.Alpha, SpendTime, SeqParms)
@@ -892,23 +892,23 @@ Module TrialSimulator
                     Call SequentialBoundaryCalc.ComputeAlphaFromPercents(Sim.Alpha, SpendTime, SeqParms)
                 End If
                 If SeqParms.TypeOfFutBoundary = 0 Then
-                    Call SequentialBoundaryCalc.ComputeAlphaBoundaries(PowerForm, PassTSim, SeqParms, b, a)
-                    Call SequentialBoundaryCalc.ComputeBetaBoundaries(AlphaSpentForm, PassTSim, SeqParms, Testform, b, a)
-                    Call SequentialBoundaryCalc.ComputePowerCumulative(AlphaSpentForm, PassTSim, SeqParms, b, a)
-                    Call SequentialBoundaryCalc.ComputeAlphaSpent(PowerForm, PassTSim, SeqParms, b, a)
+                    Call SequentialBoundaryCalc.ComputeAlphaBoundaries(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                    Call SequentialBoundaryCalc.ComputeBetaBoundaries(AlphaSpentForm, PassTSim, SeqParms, Testform, mean1Exceeds, isFisher)
+                    Call SequentialBoundaryCalc.ComputePowerCumulative(AlphaSpentForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                    Call SequentialBoundaryCalc.ComputeAlphaSpent(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
                 Else
-                    Call SequentialBoundaryCalc.ComputeBoundariesBothSides(PowerForm, AlphaSpentForm, PassTSim, SeqParms, Testform, b, a)
-                    Call SequentialBoundaryCalc.ComputePowerCumulative(AlphaSpentForm, PassTSim, SeqParms, b, a)
-                    Call SequentialBoundaryCalc.ComputeAlphaSpent(PowerForm, PassTSim, SeqParms, b, a)
+                    Call SequentialBoundaryCalc.ComputeBoundariesBothSides(PowerForm, AlphaSpentForm, PassTSim, SeqParms, Testform, mean1Exceeds, isFisher)
+                    Call SequentialBoundaryCalc.ComputePowerCumulative(AlphaSpentForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                    Call SequentialBoundaryCalc.ComputeAlphaSpent(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
                 End If
             End If
         Else
             If SeqParms.FutFlag = 0 Then
-                Call SequentialBoundaryCalc.ComputeAlphaSpent2(PowerForm, PassTSim, SeqParms, b, a)
-                Call SequentialBoundaryCalc.ComputePowerSpending(AlphaSpentForm, PassTSim, SeqParms, b, a)
+                Call SequentialBoundaryCalc.ComputeAlphaSpent2(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                Call SequentialBoundaryCalc.ComputePowerSpending(AlphaSpentForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
             Else
-                Call SequentialBoundaryCalc.ComputePowerCumulative(AlphaSpentForm, PassTSim, SeqParms, b, a)
-                Call SequentialBoundaryCalc.ComputeAlphaSpent(PowerForm, PassTSim, SeqParms, b, a)
+                Call SequentialBoundaryCalc.ComputePowerCumulative(AlphaSpentForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
+                Call SequentialBoundaryCalc.ComputeAlphaSpent(PowerForm, PassTSim, SeqParms, mean1Exceeds, isFisher)
             End If
         End If
 
