@@ -261,8 +261,8 @@ Module MixedModelReports
         ' Adds subject s's share to the sums held in Pool(Centry).Hy (H2r, H3r, G1, G2, Hrs2,
         ' H1rs, TrVVrVVs, Hrs3). Nothing is reset here, so these sums must be zeroed before the
         ' first subject, and this runs once per subject.
-        Dim Ni, Sim, InInt As Integer
-        Dim g, h, Component, ParmId, ParmV, r2, Grp_r, TmUi, TmUj, PermI, PermJ, GmUi, GmUj As Integer
+        Dim Ni, numX, InInt As Integer
+        Dim g, h, Component, ParmId, parmType, r2, Grp_r, TmUi, TmUj, PermI, PermJ, GmUi, GmUj As Integer
         Dim rc, InR As Integer
         Dim Coef, TrVal As Double
         Dim TempMat(,), TempMat2(,), TempMat3(,), Hdrs3(,) As Double
@@ -277,13 +277,13 @@ Module MixedModelReports
         SData2 = CType(MxM.Pool(Centry).Hy.Clone, MixedModelTypes.MxM_SData2Type)
 
         'Get total number of X fixed effects
-        Sim = MxM.MdlF.NumXs
+        numX = MxM.MdlF.NumXs
 
         'Setup design matrix of variables measured on subject
         Call SettingsLoader.ComputeResiduals(MxM.Pool(Centry), SData)
 
         'Setup reduced design matrix of variables measured on subject (at given covariate level)
-        Call MatrixPrinter.MultiplyMatricesAccumulate(0, Ni, Sim, Sim, SData.Xi, MxM.Pool(Centry).Hy.C, SData.XCi)
+        Call MatrixPrinter.MultiplyMatricesAccumulate(0, Ni, numX, numX, SData.Xi, MxM.Pool(Centry).Hy.C, SData.XCi)
 
         'Define derivative matrices for each parameter
         For h = 1 To MxM.NumPlist
@@ -291,10 +291,10 @@ Module MixedModelReports
             'Initialize 
             ReDim TempMat(Ni, Ni)
 
-            ParmV = MxM.PList(h).CType_Renamed
+            parmType = MxM.PList(h).CType_Renamed
             ' For a mean parameter the derivative matrix comes straight from CondI(Component,
             ' Parm).
-            If ParmV = 0 Then  'Fixed Effect in mean
+            If parmType = 0 Then  'Fixed Effect in mean
                 'if fixed effect in mean, derivatives are supplied in contrast codes
                 Component = MxM.PList(h).Component
                 ParmId = MxM.PList(h).Parm
@@ -350,18 +350,18 @@ Module MixedModelReports
             Call MatrixPrinter.MultiplyMatricesAccumulate(0, Ni, Ni, Ni, SData2.Pvec(h).VVr, MxM.Pool(Centry).Hy.V1, SData2.Pvec(h).VVrV)
 
             'Define Design Matrix for each parameter
-            Call MatrixPrinter.MultiplyMatricesAccumulate(1, Ni, Sim, Ni, SData.XCi, SData2.Pvec(h).VVrV, TempMat2)
+            Call MatrixPrinter.MultiplyMatricesAccumulate(1, Ni, numX, Ni, SData.XCi, SData2.Pvec(h).VVrV, TempMat2)
 
             'Setup yHatDi'Q'(y-xb)
-            Call MatrixPrinter.MultiplyMatricesAccumulate(0, Sim, Ni, 1, TempMat2, SData.EI, SData2.Pvec(h).H2r)
+            Call MatrixPrinter.MultiplyMatricesAccumulate(0, numX, Ni, 1, TempMat2, SData.EI, SData2.Pvec(h).H2r)
 
             'H2r = d(mui)/d(Th(h)) n by 1
-            Call MatrixPrinter.AddScaled(Sim, 1, 1.0R, SData2.Pvec(h).H2r, MxM.Pool(Centry).Hy.Pvec(h).H2r)
+            Call MatrixPrinter.AddScaled(numX, 1, 1.0R, SData2.Pvec(h).H2r, MxM.Pool(Centry).Hy.Pvec(h).H2r)
 
             'Setup Hdr3 = [d[Vr(Theta(h))i)/d Theta(h)]x][D_Xi] 'symmetric
-            Call MatrixPrinter.MultiplyMatricesAccumulate(0, Sim, Ni, Sim, TempMat2, SData.XCi, SData2.Pvec(h).H3r)
+            Call MatrixPrinter.MultiplyMatricesAccumulate(0, numX, Ni, numX, TempMat2, SData.XCi, SData2.Pvec(h).H3r)
 
-            Call MatrixPrinter.AddScaled(Sim, Sim, 1.0R, SData2.Pvec(h).H3r, MxM.Pool(Centry).Hy.Pvec(h).H3r)
+            Call MatrixPrinter.AddScaled(numX, numX, 1.0R, SData2.Pvec(h).H3r, MxM.Pool(Centry).Hy.Pvec(h).H3r)
 
             ' G1 adds trace(V1·dV) and G2 subtracts e'·V1·dV·V1·e, where e is SData.EI. The signs
             ' are part of the stored sums.
@@ -472,17 +472,17 @@ Module MixedModelReports
 
                 MxM.Pool(Centry).Hy.Pmat(h, g).H1rs = MxM.Pool(Centry).Hy.Pmat(h, g).H1rs - TrVal
 
-                Call MatrixPrinter.SandwichProduct(1, Ni, Sim, SData.XCi, SData2.Pmat(h, g).VVrVVsV, CrossMat1)
+                Call MatrixPrinter.SandwichProduct(1, Ni, numX, SData.XCi, SData2.Pmat(h, g).VVrVVsV, CrossMat1)
 
-                Call MatrixPrinter.SandwichProduct(1, Ni, Sim, SData.XCi, SData2.Pmat(h, g).VVrsV, CrossMat2)
+                Call MatrixPrinter.SandwichProduct(1, Ni, numX, SData.XCi, SData2.Pmat(h, g).VVrsV, CrossMat2)
 
                 ' Hrs3 gets twice CrossMat1 minus CrossMat2, the same weights Hrs2 gets for the
                 ' residual terms.
                 Coef = 2.0R
-                Call MatrixPrinter.AddScaled(Sim, Sim, Coef, CrossMat1, MxM.Pool(Centry).Hy.Pmat(h, g).Hrs3)
+                Call MatrixPrinter.AddScaled(numX, numX, Coef, CrossMat1, MxM.Pool(Centry).Hy.Pmat(h, g).Hrs3)
 
                 Coef = -1.0R
-                Call MatrixPrinter.AddScaled(Sim, Sim, Coef, CrossMat2, MxM.Pool(Centry).Hy.Pmat(h, g).Hrs3)
+                Call MatrixPrinter.AddScaled(numX, numX, Coef, CrossMat2, MxM.Pool(Centry).Hy.Pmat(h, g).Hrs3)
 
             Next g
 
@@ -861,9 +861,9 @@ Module MixedModelReports
     Public Sub BuildZMatrices(ByRef MxM As MixedModelTypes.MxM_Type, ByRef SData As MixedModelTypes.MxM_SDataType, ByRef CondI(,) As MatrixPrinter.MatrixType)
 
         ' Fills CondI(g, k) for each random group g and each of its parameters k, from a dense Ni
-        ' by Sim copy of the subject's sparse Z rows. The second dimension is the largest NumGU,
+        ' by numX copy of the subject's sparse Z rows. The second dimension is the largest NumGU,
         ' so groups with fewer parameters leave higher slots unset.
-        Dim Sim, i, j, g, k, NumGU, Ni As Integer
+        Dim numX, i, j, g, k, NumGU, Ni As Integer
         Dim DataY(,) As Double
 
         Ni = SData.Ni
@@ -886,10 +886,10 @@ Module MixedModelReports
             NumGU = MxM.GR(g).NumGU
 
             'Get total number of X random effects times the number of replicate variables
-            Sim = MxM.MdlR(g).NumXs
+            numX = MxM.MdlR(g).NumXs
 
             'Setup Z Design Matrix of X variables
-            ReDim DataY(Ni, Sim)
+            ReDim DataY(Ni, numX)
             ' Only listed non-zero entries are written; the rest of DataY stays 0 from the ReDim.
             For j = 1 To Ni
                 With SData.Zr(j).H(g)
@@ -901,7 +901,7 @@ Module MixedModelReports
 
             'For each parameter, setup ri Matrix
             For k = 1 To NumGU
-                Call MatrixPrinter.MultiplyByTransposeSkipZero(Ni, Sim, DataY, MxM.GR(g).GD(k).X, CondI(g, k).X)
+                Call MatrixPrinter.MultiplyByTransposeSkipZero(Ni, numX, DataY, MxM.GR(g).GD(k).X, CondI(g, k).X)
             Next k
 
         Next g
