@@ -7,91 +7,91 @@ Imports System.Runtime.InteropServices
 
 Partial Module PowerCalculator24
 
-    Public Sub SetDirectedShortTitles(ByRef anTest As String, ByRef iWhich As Integer, ByRef iAltHypoDirection2 As Enums._AltHypoDirection2, ByRef ngWhichMean2 As Integer, ByRef T As WinRatioTypes.PASSP2TitleType, Optional ByVal bRatio As Boolean = False)
-        ' Only T9 is always cleared. The other fields are set only when iWhich is -1..3; for any
+    Public Sub SetDirectedShortTitles(ByRef symbol As String, ByRef testType As Integer, ByRef direction As Enums._AltHypoDirection2, ByRef unitChoice As Integer, ByRef titles As WinRatioTypes.PASSP2TitleType, Optional ByVal isRatio As Boolean = False)
+        ' Only T9 is always cleared. The other fields are set only when testType is -1..3; for any
         ' other value they keep what they held before.
-        T.T9 = ""
-        Select Case iWhich
+        titles.T9 = ""
+        Select Case testType
             Case -1, 0, 1
-                T.T1 = StringTable.GetResourceString(1046369)
-                T.T2 = StringTable.GetResourceString(2641798)
-                T.T3 = anTest & StringTable.GetResourceString(2675)
-                T.T4 = anTest & StringTable.GetResourceString(21503)
+                titles.T1 = StringTable.GetResourceString(1046369)
+                titles.T2 = StringTable.GetResourceString(2641798)
+                titles.T3 = symbol & StringTable.GetResourceString(2675)
+                titles.T4 = symbol & StringTable.GetResourceString(21503)
                 ' T7 must be set before the direction Select, because every T8 is built from it.
-                If ngWhichMean2 = 0 Then
-                    T.T7 = StringTable.GetResourceString(2675)
+                If unitChoice = 0 Then
+                    titles.T7 = StringTable.GetResourceString(2675)
                 Else
-                    T.T7 = StringTable.GetResourceString(250573)
+                    titles.T7 = StringTable.GetResourceString(250573)
                 End If
-                Select Case iAltHypoDirection2
+                Select Case direction
                     Case Enums._AltHypoDirection2.Down
-                        T.T8 = StringTable.GetResourceString(2641813) & T.T7 & StringTable.GetResourceString(2641844) & T.T7 & StringTable.GetResourceString(39297)
+                        titles.T8 = StringTable.GetResourceString(2641813) & titles.T7 & StringTable.GetResourceString(2641844) & titles.T7 & StringTable.GetResourceString(39297)
                     Case Enums._AltHypoDirection2.Up
-                        T.T8 = StringTable.GetResourceString(2641889) & T.T7 & StringTable.GetResourceString(2641920) & T.T7 & StringTable.GetResourceString(39297)
+                        titles.T8 = StringTable.GetResourceString(2641889) & titles.T7 & StringTable.GetResourceString(2641920) & titles.T7 & StringTable.GetResourceString(39297)
                     Case Enums._AltHypoDirection2.UpAndDown
-                        T.T8 = StringTable.GetResourceString(2641889) & T.T7 & StringTable.GetResourceString(2641920) & T.T7 & StringTable.GetResourceString(2642303) & T.T7 & StringTable.GetResourceString(2640585) & T.T7 & StringTable.GetResourceString(39297)
+                        titles.T8 = StringTable.GetResourceString(2641889) & titles.T7 & StringTable.GetResourceString(2641920) & titles.T7 & StringTable.GetResourceString(2642303) & titles.T7 & StringTable.GetResourceString(2640585) & titles.T7 & StringTable.GetResourceString(39297)
                     Case Enums._AltHypoDirection2.Equivalence
                         ' Equivalence replaces T7 and adds T7U, and T8 then embeds both. T7U is
                         ' set only in Equivalence branches. A direction not listed leaves T8
                         ' unchanged.
-                        T.T7 = StringTable.GetResourceString(327906) & anTest & StringTable.GetResourceString(2642432)
-                        T.T7U = StringTable.GetResourceString(327906) & anTest & StringTable.GetResourceString(2642439)
-                        T.T8 = StringTable.GetResourceString(2641889) & T.T7 & StringTable.GetResourceString(2640883) & T.T7U & StringTable.GetResourceString(2641965) & T.T7 & StringTable.GetResourceString(2640912) & T.T7U & StringTable.GetResourceString(39297)
+                        titles.T7 = StringTable.GetResourceString(327906) & symbol & StringTable.GetResourceString(2642432)
+                        titles.T7U = StringTable.GetResourceString(327906) & symbol & StringTable.GetResourceString(2642439)
+                        titles.T8 = StringTable.GetResourceString(2641889) & titles.T7 & StringTable.GetResourceString(2640883) & titles.T7U & StringTable.GetResourceString(2641965) & titles.T7 & StringTable.GetResourceString(2640912) & titles.T7U & StringTable.GetResourceString(39297)
                     Case Enums._AltHypoDirection2.TwoSided
-                        T.T8 = StringTable.GetResourceString(2641990) & T.T7 & StringTable.GetResourceString(2642021) & T.T7 & StringTable.GetResourceString(39297)
+                        titles.T8 = StringTable.GetResourceString(2641990) & titles.T7 & StringTable.GetResourceString(2642021) & titles.T7 & StringTable.GetResourceString(39297)
                 End Select
             Case 2
-                ' bRatio affects only T1, and only when iWhich is 2.
-                If bRatio = True Then
-                    T.T1 = StringTable.GetResourceString(2642066)
+                ' isRatio affects only T1, and only when testType is 2.
+                If isRatio = True Then
+                    titles.T1 = StringTable.GetResourceString(2642066)
                 Else
-                    T.T1 = StringTable.GetResourceString(126275)
+                    titles.T1 = StringTable.GetResourceString(126275)
                 End If
-                T.T2 = StringTable.GetResourceString(2641096)
-                T.T3 = StringTable.GetResourceString(1073082)
-                T.T4 = StringTable.GetResourceString(922085)
-                If ngWhichMean2 = 0 Then
-                    T.T7 = StringTable.GetResourceString(21503)
+                titles.T2 = StringTable.GetResourceString(2641096)
+                titles.T3 = StringTable.GetResourceString(1073082)
+                titles.T4 = StringTable.GetResourceString(922085)
+                If unitChoice = 0 Then
+                    titles.T7 = StringTable.GetResourceString(21503)
                 Else
-                    T.T7 = StringTable.GetResourceString(250573)
+                    titles.T7 = StringTable.GetResourceString(250573)
                 End If
-                Select Case iAltHypoDirection2
+                Select Case direction
                     Case Enums._AltHypoDirection2.Down
-                        T.T8 = StringTable.GetResourceString(2642075) & T.T7 & StringTable.GetResourceString(2642106) & T.T7 & StringTable.GetResourceString(39297)
+                        titles.T8 = StringTable.GetResourceString(2642075) & titles.T7 & StringTable.GetResourceString(2642106) & titles.T7 & StringTable.GetResourceString(39297)
                     Case Enums._AltHypoDirection2.Up
-                        T.T8 = StringTable.GetResourceString(2642151) & T.T7 & StringTable.GetResourceString(2642182) & T.T7 & StringTable.GetResourceString(39297)
+                        titles.T8 = StringTable.GetResourceString(2642151) & titles.T7 & StringTable.GetResourceString(2642182) & titles.T7 & StringTable.GetResourceString(39297)
                     Case Enums._AltHypoDirection2.UpAndDown
-                        T.T8 = StringTable.GetResourceString(2642151) & T.T7 & StringTable.GetResourceString(2642182) & T.T7 & StringTable.GetResourceString(2642387) & T.T7 & StringTable.GetResourceString(2642106) & T.T7 & StringTable.GetResourceString(39297)
+                        titles.T8 = StringTable.GetResourceString(2642151) & titles.T7 & StringTable.GetResourceString(2642182) & titles.T7 & StringTable.GetResourceString(2642387) & titles.T7 & StringTable.GetResourceString(2642106) & titles.T7 & StringTable.GetResourceString(39297)
                     Case Enums._AltHypoDirection2.Equivalence
-                        T.T7 = StringTable.GetResourceString(327906) & anTest & StringTable.GetResourceString(2642432)
-                        T.T7U = StringTable.GetResourceString(327906) & anTest & StringTable.GetResourceString(2642439)
-                        T.T8 = StringTable.GetResourceString(2642151) & T.T7 & StringTable.GetResourceString(2641429) & T.T7U & StringTable.GetResourceString(2641965) & T.T7 & StringTable.GetResourceString(2641458) & T.T7U & StringTable.GetResourceString(39297)
+                        titles.T7 = StringTable.GetResourceString(327906) & symbol & StringTable.GetResourceString(2642432)
+                        titles.T7U = StringTable.GetResourceString(327906) & symbol & StringTable.GetResourceString(2642439)
+                        titles.T8 = StringTable.GetResourceString(2642151) & titles.T7 & StringTable.GetResourceString(2641429) & titles.T7U & StringTable.GetResourceString(2641965) & titles.T7 & StringTable.GetResourceString(2641458) & titles.T7U & StringTable.GetResourceString(39297)
                     Case Enums._AltHypoDirection2.TwoSided
-                        T.T8 = StringTable.GetResourceString(2642227) & T.T7 & StringTable.GetResourceString(2642258) & T.T7 & StringTable.GetResourceString(39297)
+                        titles.T8 = StringTable.GetResourceString(2642227) & titles.T7 & StringTable.GetResourceString(2642258) & titles.T7 & StringTable.GetResourceString(39297)
                 End Select
             Case 3
-                T.T1 = StringTable.GetResourceString(165012)
-                T.T2 = StringTable.GetResourceString(2641642)
-                T.T3 = StringTable.GetResourceString(1221074)
-                T.T4 = StringTable.GetResourceString(1083071)
-                If ngWhichMean2 = 0 Then
-                    T.T7 = StringTable.GetResourceString(21503)
+                titles.T1 = StringTable.GetResourceString(165012)
+                titles.T2 = StringTable.GetResourceString(2641642)
+                titles.T3 = StringTable.GetResourceString(1221074)
+                titles.T4 = StringTable.GetResourceString(1083071)
+                If unitChoice = 0 Then
+                    titles.T7 = StringTable.GetResourceString(21503)
                 Else
-                    T.T7 = StringTable.GetResourceString(250573)
+                    titles.T7 = StringTable.GetResourceString(250573)
                 End If
-                Select Case iAltHypoDirection2
+                Select Case direction
                     Case Enums._AltHypoDirection2.Down
-                        T.T8 = StringTable.GetResourceString(2640184) & T.T7 & StringTable.GetResourceString(2640205) & T.T7 & StringTable.GetResourceString(39297)
+                        titles.T8 = StringTable.GetResourceString(2640184) & titles.T7 & StringTable.GetResourceString(2640205) & titles.T7 & StringTable.GetResourceString(39297)
                     Case Enums._AltHypoDirection2.Up
-                        T.T8 = StringTable.GetResourceString(2640240) & T.T7 & StringTable.GetResourceString(2640261) & T.T7 & StringTable.GetResourceString(39297)
+                        titles.T8 = StringTable.GetResourceString(2640240) & titles.T7 & StringTable.GetResourceString(2640261) & titles.T7 & StringTable.GetResourceString(39297)
                     Case Enums._AltHypoDirection2.UpAndDown
-                        T.T8 = StringTable.GetResourceString(2640240) & T.T7 & StringTable.GetResourceString(2640261) & T.T7 & StringTable.GetResourceString(2639561) & T.T7 & StringTable.GetResourceString(2640205) & T.T7 & StringTable.GetResourceString(39297)
+                        titles.T8 = StringTable.GetResourceString(2640240) & titles.T7 & StringTable.GetResourceString(2640261) & titles.T7 & StringTable.GetResourceString(2639561) & titles.T7 & StringTable.GetResourceString(2640205) & titles.T7 & StringTable.GetResourceString(39297)
                     Case Enums._AltHypoDirection2.Equivalence
-                        T.T7 = StringTable.GetResourceString(327906) & anTest & StringTable.GetResourceString(2642432)
-                        T.T7U = StringTable.GetResourceString(327906) & anTest & StringTable.GetResourceString(2642439)
-                        T.T8 = StringTable.GetResourceString(2640240) & T.T7 & StringTable.GetResourceString(2639596) & T.T7U & StringTable.GetResourceString(2641965) & T.T7 & StringTable.GetResourceString(2639615) & T.T7U & StringTable.GetResourceString(39297)
+                        titles.T7 = StringTable.GetResourceString(327906) & symbol & StringTable.GetResourceString(2642432)
+                        titles.T7U = StringTable.GetResourceString(327906) & symbol & StringTable.GetResourceString(2642439)
+                        titles.T8 = StringTable.GetResourceString(2640240) & titles.T7 & StringTable.GetResourceString(2639596) & titles.T7U & StringTable.GetResourceString(2641965) & titles.T7 & StringTable.GetResourceString(2639615) & titles.T7U & StringTable.GetResourceString(39297)
                     Case Enums._AltHypoDirection2.TwoSided
-                        T.T8 = StringTable.GetResourceString(2640453) & T.T7 & StringTable.GetResourceString(2640474) & T.T7 & StringTable.GetResourceString(39297)
+                        titles.T8 = StringTable.GetResourceString(2640453) & titles.T7 & StringTable.GetResourceString(2640474) & titles.T7 & StringTable.GetResourceString(39297)
                 End Select
         End Select
     End Sub
