@@ -188,8 +188,8 @@ Partial Module PriorModule
         ''' </summary>
         Public Sub ValidateHypothesisType(ByVal number As Integer, ByRef header As PanelObjects.HeType)
             If Setting03 <> 1 Then
-                Dim Symbol As String = StringTable.GetResourceString(1434520) + number.ToString + StringTable.GetResourceString(87409)
-                ArgumentBridge.WriteFirstFooter(Symbol, 0, header, 0)
+                Dim footerText As String = StringTable.GetResourceString(1434520) + number.ToString + StringTable.GetResourceString(87409)
+                ArgumentBridge.WriteFirstFooter(footerText, 0, header, 0)
             End If
         End Sub
 
