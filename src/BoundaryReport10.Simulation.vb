@@ -4,36 +4,36 @@ Partial Module BoundaryReport10
 
     ''' <summary>
     ''' Simulates NSIM trials and, for each look after B up to the final look C, finds the share
-    ''' crossing the BE, BH, BFE and BFH bounds. It writes one report row per look into AA. It
+    ''' crossing the BE, BH, BFE and BFH bounds. It writes one report row per look into reportRows. It
     ''' returns the running stop share in AVGPW, the look-C share in AVGN and the expected group
     ''' sizes in AVG1 and AVG2. Looks 1 to B get no simulated rates, so they add 0 to every sum.
     ''' </summary>
-    Private Sub ComputeStoppingProbabilities(ByRef W As Integer, ByRef B As Integer, ByRef C As Integer, ByRef JN() As DesignModel.LookType, ByRef M As Integer, ByRef AVGPW As Double, ByRef AVGN As Double, ByRef AVG1 As Double, ByRef AVG2 As Double, ByRef NSIM As Integer, ByRef PanelForm As Pass2023.PanelFrm, ByRef GS As DesignModel.GSMeanType, ByRef PRINTSIM As Integer, ByRef SQRZ As Double, ByRef XLab As String, ByRef TLab As String, ByRef ZLab As String, ByRef RLab As String, ByRef AA(,) As Object, ByRef Ruler() As PanelObjects.RulerType, ByRef Herb As PanelObjects.HeType)
+    Private Sub ComputeStoppingProbabilities(ByRef W As Integer, ByRef B As Integer, ByRef C As Integer, ByRef looks() As DesignModel.LookType, ByRef M As Integer, ByRef AVGPW As Double, ByRef AVGN As Double, ByRef AVG1 As Double, ByRef AVG2 As Double, ByRef NSIM As Integer, ByRef PanelForm As Pass2023.PanelFrm, ByRef GS As DesignModel.GSMeanType, ByRef PRINTSIM As Integer, ByRef infiniteZ As Double, ByRef probFormat As String, ByRef boundaryFormat As String, ByRef zFormat As String, ByRef sizeFormat As String, ByRef reportRows(,) As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
 
         Dim POW, PE, FP, FE As Integer
         Dim N1SIM As Integer
         Dim N2SIM As Integer
         ' These are the sizes at the final look C. Each simulated trial is drawn once at this
         ' length and cut down for earlier looks.
-        Dim N1Max As Integer = MathHelper.ToInteger(JN(B).N1(C))
-        Dim N2Max As Integer = MathHelper.ToInteger(JN(B).N2(C))
+        Dim N1Max As Integer = MathHelper.ToInteger(looks(B).N1(C))
+        Dim N2Max As Integer = MathHelper.ToInteger(looks(B).N2(C))
         Dim M11 As Integer
         Dim M22 As Integer
 
-        M11 = CInt(JN(B).M1.N)
-        M22 = CInt(JN(B).M2.N)
+        M11 = CInt(looks(B).M1.N)
+        M22 = CInt(looks(B).M2.N)
         Dim XBR1(M11) As Double
         Dim XBR2(M22) As Double
         For I As Integer = 1 To M11
-            XBR1(I) = JN(B).X1(I)
+            XBR1(I) = looks(B).X1(I)
         Next I
         For J As Integer = 1 To M22
-            XBR2(J) = JN(B).X2(J)
+            XBR2(J) = looks(B).X2(J)
         Next J
 
         ' There is one slot per effect size, later look and trial. Only effect-size slot 1 is
         ' filled and read, because D stays 0.
-        Dim DELSIM(JN(0).NumDels, C - B, NSIM) As Double
+        Dim DELSIM(looks(0).NumDels, C - B, NSIM) As Double
         For S As Integer = 1 To NSIM
             ' A progress line is written every 1000 trials, so runs shorter than 1000 print none.
             If S Mod 1000 = 0 Then
@@ -49,31 +49,31 @@ Partial Module BoundaryReport10
                 ' With W = 0, group 1 is drawn at group 2's M2 moved by NIM: up when
                 ' AlternativeHypo is 1, down otherwise. Any other W draws group 1 at M1.
                 If W = 0 Then
-                    If JN(0).AlternativeHypo = 1 Then
-                        XBR1SIM(I) = CDbl(MixtureSimulator.SampleBernoulliObject(JN(0).Del(1).M2 + JN(0).NIM))
+                    If looks(0).AlternativeHypo = 1 Then
+                        XBR1SIM(I) = CDbl(MixtureSimulator.SampleBernoulliObject(looks(0).Del(1).M2 + looks(0).NIM))
                     Else
-                        XBR1SIM(I) = CDbl(MixtureSimulator.SampleBernoulliObject(JN(0).Del(1).M2 - JN(0).NIM))
+                        XBR1SIM(I) = CDbl(MixtureSimulator.SampleBernoulliObject(looks(0).Del(1).M2 - looks(0).NIM))
                     End If
                 Else
-                    XBR1SIM(I) = CDbl(MixtureSimulator.SampleBernoulliObject(JN(0).Del(1).M1))
+                    XBR1SIM(I) = CDbl(MixtureSimulator.SampleBernoulliObject(looks(0).Del(1).M1))
                 End If
             Next I
 
             For I As Integer = 1 To N2Max
-                XBR2SIM(I) = CDbl(MixtureSimulator.SampleBernoulliObject(JN(0).Del(1).M2))
+                XBR2SIM(I) = CDbl(MixtureSimulator.SampleBernoulliObject(looks(0).Del(1).M2))
             Next I
 
             ' Every later look passes the same two arrays with its own sizes N1(B+I) and N2(B+I).
             ' The looks of one trial therefore share draws rather than using new ones.
             For I As Integer = 1 To C - B
-                N1SIM = MathHelper.ToInteger(JN(B).N1(B + I))
-                N2SIM = MathHelper.ToInteger(JN(B).N2(B + I))
+                N1SIM = MathHelper.ToInteger(looks(B).N1(B + I))
+                N2SIM = MathHelper.ToInteger(looks(B).N2(B + I))
 
-                DELSIM(1, I, S) = CDbl(DesignModel.TEST(GS.VarEstType, GS.CCType, GS.ZeroMethod, GS.ZeroValue, N1SIM, N2SIM, XBR1SIM, XBR2SIM, GS.AltHypoBasic, JN(0).AlternativeHypo, JN(0).NIM))
+                DELSIM(1, I, S) = CDbl(DesignModel.TEST(GS.VarEstType, GS.CCType, GS.ZeroMethod, GS.ZeroValue, N1SIM, N2SIM, XBR1SIM, XBR2SIM, GS.AltHypoBasic, looks(0).AlternativeHypo, looks(0).NIM))
             Next I
         Next S
 
-        JN(B).BE.LoSpentCum(0) = 0
+        looks(B).BE.LoSpentCum(0) = 0
 
         'INITIALIZE A FEW VARIABLES
         Dim X0 As Object
@@ -99,32 +99,32 @@ Partial Module BoundaryReport10
         ' AVGPW is reset here, but AVG1 and AVG2 are not. They add onto whatever values the caller
         ' passes in.
         AVGPW = 0.0
-        ' Row 0 of AA is left empty. Rows 1 to C each take 21 columns from ARR.
-        ReDim AA(C, 20)
+        ' Row 0 of reportRows is left empty. Rows 1 to C each take 21 columns from rowValues.
+        ReDim reportRows(C, 20)
 
         For X As Integer = 1 To C
             ' Column layout: 0 is the look, 1-2 the group sizes, 3 is Z, and 4-5 the BE bound and
             ' rate. Columns 6-7 hold BH in designs 2 and 3 and BFE otherwise. In designs 5, 6, 8
             ' and 9, columns 8-9 hold BH and 10-11 hold BFH.
-            Dim ARR(20) As Object
-            Dim YKX As String = ""
+            Dim rowValues(20) As Object
+            Dim prefix As String = ""
             ' Sizes of looks after B carry a "G" prefix; looks up to B show none.
-            If X > B Then YKX = "G"
-            ARR(0) = X.ToString()
-            ARR(1) = YKX & NumberFormatter.FormatValue(JN(B).N1(X), RLab)
-            ARR(2) = YKX & NumberFormatter.FormatValue(JN(B).N2(X), RLab)
+            If X > B Then prefix = "G"
+            rowValues(0) = X.ToString()
+            rowValues(1) = prefix & NumberFormatter.FormatValue(looks(B).N1(X), sizeFormat)
+            rowValues(2) = prefix & NumberFormatter.FormatValue(looks(B).N2(X), sizeFormat)
             If X <= B Then
-                If JN(B).Z <> -1.7E+308 Then ARR(3) = NumberFormatter.FormatValue(JN(X).Z, ZLab)
+                If looks(B).Z <> -1.7E+308 Then rowValues(3) = NumberFormatter.FormatValue(looks(X).Z, zFormat)
             Else
-                ARR(3) = ""
+                rowValues(3) = ""
             End If
 
-            Select Case JN(0).GSDesign
+            Select Case looks(0).GSDesign
                 Case 1
 
-                    If JN(0).AlternativeHypo = 2 Then
+                    If looks(0).AlternativeHypo = 2 Then
 
-                        ARR(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BE.HiBndZ(X), SQRZ), TLab) 'HI-BE
+                        rowValues(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BE.HiBndZ(X), infiniteZ), boundaryFormat) 'HI-BE
                         If X > B Then
                             POW = 0
                             ' With PRINTSIM = 1, every trial past the bound at this look is
@@ -132,7 +132,7 @@ Partial Module BoundaryReport10
                             ' look, so their sum in AVGPW can exceed 1.
                             If PRINTSIM = 1 Then
                                 For I As Integer = 1 To NSIM
-                                    If DELSIM(D + 1, X - B, I) > JN(B).BE.HiBndZ(X) Then
+                                    If DELSIM(D + 1, X - B, I) > looks(B).BE.HiBndZ(X) Then
                                         POW += 1
                                     End If
                                 Next I
@@ -142,7 +142,7 @@ Partial Module BoundaryReport10
                                     ' POW at most once. POWSIM(X) is then the share first crossing
                                     ' at look X, and the sum over looks is cumulative.
                                     If CK(I) = 0 Then
-                                        If DELSIM(D + 1, X - B, I) > JN(B).BE.HiBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) > looks(B).BE.HiBndZ(X) Then
                                             POW += 1
                                             CK(I) = 1
                                         End If
@@ -156,18 +156,18 @@ Partial Module BoundaryReport10
 
                     Else
 
-                        ARR(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BE.LoBndZ(X), SQRZ), TLab) 'LO-BE
+                        rowValues(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BE.LoBndZ(X), infiniteZ), boundaryFormat) 'LO-BE
 
                         If X > B Then
                             POW = 0
                             If PRINTSIM = 1 Then
                                 For I As Integer = 1 To NSIM
-                                    If DELSIM(D + 1, X - B, I) < JN(B).BE.LoBndZ(X) Then POW += 1
+                                    If DELSIM(D + 1, X - B, I) < looks(B).BE.LoBndZ(X) Then POW += 1
                                 Next I
                             Else
                                 For I As Integer = 1 To NSIM
                                     If CK(I) = 0 Then
-                                        If DELSIM(D + 1, X - B, I) < JN(B).BE.LoBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) < looks(B).BE.LoBndZ(X) Then
                                             POW += 1
                                             CK(I) = 1
                                         End If
@@ -179,33 +179,33 @@ Partial Module BoundaryReport10
 
                     End If
 
-                    ARR(5) = FormatProbability(X, B, POWSIM(X), XLab)
+                    rowValues(5) = FormatProbability(X, B, POWSIM(X), probFormat)
 
                     ' Expected size is the sum of each look's size times its stop chance, plus the
                     ' look-C size times the chance of never stopping. Example: N1 = 50 and 100
                     ' with POWSIM = 0.3 and 0.5 gives 50*0.3 + 100*0.5 + 100*(1 - 0.8) = 85.
-                    AVG1 += JN(B).N1(X) * POWSIM(X)
-                    AVG2 += JN(B).N2(X) * POWSIM(X)
+                    AVG1 += looks(B).N1(X) * POWSIM(X)
+                    AVG2 += looks(B).N2(X) * POWSIM(X)
                     AVGPW += POWSIM(X)
 
                     If X = C Then
                         ' AVGN is the stop chance at look C alone, not the running total held in
                         ' AVGPW.
                         AVGN = POWSIM(X)
-                        AVG1 += JN(B).N1(C) * (1 - AVGPW)
-                        AVG2 += JN(B).N2(C) * (1 - AVGPW)
+                        AVG1 += looks(B).N1(C) * (1 - AVGPW)
+                        AVG2 += looks(B).N2(C) * (1 - AVGPW)
                     End If
 
                 Case 2, 3
 
                     ' Design 2 always takes the AlternativeHypo = 2 layout. This write goes to
-                    ' JN(0) and is still there after return.
-                    If JN(0).GSDesign = 2 Then JN(0).AlternativeHypo = 2
+                    ' looks(0) and is still there after return.
+                    If looks(0).GSDesign = 2 Then looks(0).AlternativeHypo = 2
 
-                    If JN(0).AlternativeHypo = 2 Then
+                    If looks(0).AlternativeHypo = 2 Then
 
-                        ARR(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BE.HiBndZ(X), SQRZ), TLab) 'HI-BE
-                        ARR(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BH.LoBndZ(X), SQRZ), TLab) 'LO-BH
+                        rowValues(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BE.HiBndZ(X), infiniteZ), boundaryFormat) 'HI-BE
+                        rowValues(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BH.LoBndZ(X), infiniteZ), boundaryFormat) 'LO-BH
 
                         If X > B Then
                             POW = 0
@@ -215,9 +215,9 @@ Partial Module BoundaryReport10
                                     ' In per-look mode, PE counts only when the BE bound is not
                                     ' crossed at the same look. The flag mode below does not have
                                     ' this exclusion.
-                                    If DELSIM(D + 1, X - B, I) > JN(B).BE.HiBndZ(X) Then
+                                    If DELSIM(D + 1, X - B, I) > looks(B).BE.HiBndZ(X) Then
                                         POW += 1
-                                    ElseIf DELSIM(D + 1, X - B, I) < JN(B).BH.LoBndZ(X) Then
+                                    ElseIf DELSIM(D + 1, X - B, I) < looks(B).BH.LoBndZ(X) Then
                                         PE += 1
                                     End If
                                 Next I
@@ -227,13 +227,13 @@ Partial Module BoundaryReport10
                                     ' counted for BE can still be counted for BH at a later look,
                                     ' and the reverse.
                                     If CK(I) = 0 Then
-                                        If DELSIM(D + 1, X - B, I) > JN(B).BE.HiBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) > looks(B).BE.HiBndZ(X) Then
                                             POW += 1
                                             CK(I) = 1
                                         End If
                                     End If
                                     If CM(I) = 0 Then
-                                        If DELSIM(D + 1, X - B, I) < JN(B).BH.LoBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) < looks(B).BH.LoBndZ(X) Then
                                             PE += 1
                                             CM(I) = 1
                                         End If
@@ -244,35 +244,35 @@ Partial Module BoundaryReport10
                             PESIM(X) = PE / NSIM
                         End If
 
-                        ARR(5) = FormatProbability(X, B, POWSIM(X), XLab)
-                        ARR(7) = FormatProbability(X, B, PESIM(X), XLab)
+                        rowValues(5) = FormatProbability(X, B, POWSIM(X), probFormat)
+                        rowValues(7) = FormatProbability(X, B, PESIM(X), probFormat)
 
                     Else
 
-                        ARR(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BE.LoBndZ(X), SQRZ), TLab) 'LO-BE
-                        ARR(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BH.HiBndZ(X), SQRZ), TLab) 'HI-BH
+                        rowValues(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BE.LoBndZ(X), infiniteZ), boundaryFormat) 'LO-BE
+                        rowValues(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BH.HiBndZ(X), infiniteZ), boundaryFormat) 'HI-BH
 
                         If X > B Then
                             POW = 0
                             PE = 0
                             If PRINTSIM = 1 Then
                                 For I As Integer = 1 To NSIM
-                                    If DELSIM(D + 1, X - B, I) < JN(B).BE.LoBndZ(X) Then
+                                    If DELSIM(D + 1, X - B, I) < looks(B).BE.LoBndZ(X) Then
                                         POW += 1
-                                    ElseIf DELSIM(D + 1, X - B, I) > JN(B).BH.HiBndZ(X) Then
+                                    ElseIf DELSIM(D + 1, X - B, I) > looks(B).BH.HiBndZ(X) Then
                                         PE += 1
                                     End If
                                 Next I
                             Else
                                 For I As Integer = 1 To NSIM
                                     If CK(I) = 0 Then
-                                        If DELSIM(D + 1, X - B, I) < JN(B).BE.LoBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) < looks(B).BE.LoBndZ(X) Then
                                             POW += 1
                                             CK(I) = 1
                                         End If
                                     End If
                                     If CM(I) = 0 Then
-                                        If DELSIM(D + 1, X - B, I) > JN(B).BH.HiBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) > looks(B).BH.HiBndZ(X) Then
                                             PE += 1
                                             CM(I) = 1
                                         End If
@@ -283,46 +283,46 @@ Partial Module BoundaryReport10
                             PESIM(X) = PE / NSIM
                         End If
 
-                        ARR(5) = FormatProbability(X, B, POWSIM(X), XLab)
-                        ARR(7) = FormatProbability(X, B, PESIM(X), XLab)
+                        rowValues(5) = FormatProbability(X, B, POWSIM(X), probFormat)
+                        rowValues(7) = FormatProbability(X, B, PESIM(X), probFormat)
 
                     End If
 
                     ' Here both POW and PE stops end the trial, so both weigh the sizes and both
                     ' enter AVGPW.
-                    AVG1 += JN(B).N1(X) * (POWSIM(X) + PESIM(X))
-                    AVG2 += JN(B).N2(X) * (POWSIM(X) + PESIM(X))
+                    AVG1 += looks(B).N1(X) * (POWSIM(X) + PESIM(X))
+                    AVG2 += looks(B).N2(X) * (POWSIM(X) + PESIM(X))
                     AVGPW += POWSIM(X) + PESIM(X)
 
                     If X = C Then
                         ' AVGN holds only the look-C share of POW plus PE.
                         AVGN = POWSIM(X) + PESIM(X)
-                        AVG1 += JN(B).N1(C) * (1 - AVGPW)
-                        AVG2 += JN(B).N2(C) * (1 - AVGPW)
+                        AVG1 += looks(B).N1(C) * (1 - AVGPW)
+                        AVG2 += looks(B).N2(C) * (1 - AVGPW)
                     End If
 
                 Case 4
 
-                    If JN(0).AlternativeHypo = 2 Then
+                    If looks(0).AlternativeHypo = 2 Then
 
-                        ARR(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BE.HiBndZ(X), SQRZ), TLab) 'HI-BE
-                        ARR(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BFE.LoBndZ(X), SQRZ), TLab) 'LO-BFE
+                        rowValues(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BE.HiBndZ(X), infiniteZ), boundaryFormat) 'HI-BE
+                        rowValues(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BFE.LoBndZ(X), infiniteZ), boundaryFormat) 'LO-BFE
 
                         If X > B Then
                             POW = 0
                             FP = 0
                             If PRINTSIM = 1 Then
                                 For I As Integer = 1 To NSIM
-                                    If DELSIM(D + 1, X - B, I) > JN(B).BE.HiBndZ(X) Then
+                                    If DELSIM(D + 1, X - B, I) > looks(B).BE.HiBndZ(X) Then
                                         POW += 1
-                                    ElseIf DELSIM(D + 1, X - B, I) < JN(B).BFE.LoBndZ(X) Then
+                                    ElseIf DELSIM(D + 1, X - B, I) < looks(B).BFE.LoBndZ(X) Then
                                         FP += 1
                                     End If
                                 Next I
                             Else
                                 For I As Integer = 1 To NSIM
                                     If CK(I) = 0 Then
-                                        If DELSIM(D + 1, X - B, I) > JN(B).BE.HiBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) > looks(B).BE.HiBndZ(X) Then
                                             POW += 1
                                             CK(I) = 1
                                         End If
@@ -331,15 +331,15 @@ Partial Module BoundaryReport10
                                     ' only after the BE check at the same look. With any other
                                     ' value, FP counts every look the statistic is past the bound,
                                     ' even for trials already stopped, and CK is not set.
-                                    If JN(0).BFE.Binding = 0 Then
+                                    If looks(0).BFE.Binding = 0 Then
                                         If CK(I) = 0 Then
-                                            If DELSIM(D + 1, X - B, I) < JN(B).BFE.LoBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) < looks(B).BFE.LoBndZ(X) Then
                                                 FP += 1
                                                 CK(I) = 1
                                             End If
                                         End If
                                     Else
-                                        If DELSIM(D + 1, X - B, I) < JN(B).BFE.LoBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) < looks(B).BFE.LoBndZ(X) Then
                                             FP += 1
                                         End If
                                     End If
@@ -349,44 +349,44 @@ Partial Module BoundaryReport10
                             FPSIM(X) = FP / NSIM
                         End If
 
-                        ARR(5) = FormatProbability(X, B, POWSIM(X), XLab)
-                        ARR(7) = FormatProbability(X, B, FPSIM(X), XLab)
+                        rowValues(5) = FormatProbability(X, B, POWSIM(X), probFormat)
+                        rowValues(7) = FormatProbability(X, B, FPSIM(X), probFormat)
 
                     Else
 
-                        ARR(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BE.LoBndZ(X), SQRZ), TLab) 'LO-BE
-                        ARR(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BFE.HiBndZ(X), SQRZ), TLab) 'HI-BFE
+                        rowValues(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BE.LoBndZ(X), infiniteZ), boundaryFormat) 'LO-BE
+                        rowValues(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BFE.HiBndZ(X), infiniteZ), boundaryFormat) 'HI-BFE
 
                         If X > B Then
                             POW = 0
                             FP = 0
                             If PRINTSIM = 1 Then
                                 For I As Integer = 1 To NSIM
-                                    If DELSIM(D + 1, X - B, I) < JN(B).BE.LoBndZ(X) Then
+                                    If DELSIM(D + 1, X - B, I) < looks(B).BE.LoBndZ(X) Then
                                         POW += 1
-                                    ElseIf DELSIM(D + 1, X - B, I) > JN(B).BFE.HiBndZ(X) Then
+                                    ElseIf DELSIM(D + 1, X - B, I) > looks(B).BFE.HiBndZ(X) Then
                                         FP += 1
                                     End If
                                 Next I
                             Else
                                 For I As Integer = 1 To NSIM
                                     If CK(I) = 0 Then
-                                        If DELSIM(D + 1, X - B, I) < JN(B).BE.LoBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) < looks(B).BE.LoBndZ(X) Then
                                             POW += 1
                                             CK(I) = 1
                                         End If
                                     End If
                                     ' The Binding rule is the same as above, with the BFE bound
                                     ' read from the upper side.
-                                    If JN(0).BFE.Binding = 0 Then
+                                    If looks(0).BFE.Binding = 0 Then
                                         If CK(I) = 0 Then
-                                            If DELSIM(D + 1, X - B, I) > JN(B).BFE.HiBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) > looks(B).BFE.HiBndZ(X) Then
                                                 FP += 1
                                                 CK(I) = 1
                                             End If
                                         End If
                                     Else
-                                        If DELSIM(D + 1, X - B, I) > JN(B).BFE.HiBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) > looks(B).BFE.HiBndZ(X) Then
                                             FP += 1
                                         End If
                                     End If
@@ -396,44 +396,44 @@ Partial Module BoundaryReport10
                             FPSIM(X) = FP / NSIM
                         End If
 
-                        ARR(5) = FormatProbability(X, B, POWSIM(X), XLab)
-                        ARR(7) = FormatProbability(X, B, FPSIM(X), XLab)
+                        rowValues(5) = FormatProbability(X, B, POWSIM(X), probFormat)
+                        rowValues(7) = FormatProbability(X, B, FPSIM(X), probFormat)
 
                     End If
 
                     ' With Binding 0, FP stops weigh the sizes, but AVGPW holds only POW. The
                     ' look-C remainder is added only for a nonzero Binding, so with Binding 0,
                     ' AVG1 and AVG2 cover only trials that stopped at some look.
-                    If JN(0).BFE.Binding = 0 Then
-                        AVG1 += JN(B).N1(X) * (POWSIM(X) + FPSIM(X))
-                        AVG2 += JN(B).N2(X) * (POWSIM(X) + FPSIM(X))
+                    If looks(0).BFE.Binding = 0 Then
+                        AVG1 += looks(B).N1(X) * (POWSIM(X) + FPSIM(X))
+                        AVG2 += looks(B).N2(X) * (POWSIM(X) + FPSIM(X))
                     Else
-                        AVG1 += JN(B).N1(X) * POWSIM(X)
-                        AVG2 += JN(B).N2(X) * POWSIM(X)
+                        AVG1 += looks(B).N1(X) * POWSIM(X)
+                        AVG2 += looks(B).N2(X) * POWSIM(X)
                     End If
 
                     AVGPW += POWSIM(X)
 
                     If X = C Then
                         AVGN = POWSIM(X)
-                        If JN(0).BFE.Binding <> 0 Then
-                            AVG1 += JN(B).N1(C) * (1 - AVGPW)
-                            AVG2 += JN(B).N2(C) * (1 - AVGPW)
+                        If looks(0).BFE.Binding <> 0 Then
+                            AVG1 += looks(B).N1(C) * (1 - AVGPW)
+                            AVG2 += looks(B).N2(C) * (1 - AVGPW)
                         End If
                     End If
 
                 Case 5, 6
 
                     ' Design 5 is forced to the AlternativeHypo = 2 layout. The change stays in
-                    ' JN(0) after return.
-                    If JN(0).GSDesign = 5 Then JN(0).AlternativeHypo = 2
+                    ' looks(0) after return.
+                    If looks(0).GSDesign = 5 Then looks(0).AlternativeHypo = 2
 
-                    If JN(0).AlternativeHypo = 2 Then
+                    If looks(0).AlternativeHypo = 2 Then
 
-                        ARR(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BE.HiBndZ(X), SQRZ), TLab) 'HI-BE
-                        ARR(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BFE.LoBndZ(X), SQRZ), TLab) 'LO-BFE
-                        ARR(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BH.LoBndZ(X), SQRZ), TLab) 'LO-BH
-                        ARR(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BFH.HiBndZ(X), SQRZ), TLab) 'HI-BFH
+                        rowValues(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BE.HiBndZ(X), infiniteZ), boundaryFormat) 'HI-BE
+                        rowValues(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BFE.LoBndZ(X), infiniteZ), boundaryFormat) 'LO-BFE
+                        rowValues(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BH.LoBndZ(X), infiniteZ), boundaryFormat) 'LO-BH
+                        rowValues(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BFH.HiBndZ(X), infiniteZ), boundaryFormat) 'HI-BFH
 
                         If X > B Then
                             POW = 0
@@ -442,24 +442,24 @@ Partial Module BoundaryReport10
                             FE = 0
                             If PRINTSIM = 1 Then
                                 For I As Integer = 1 To NSIM
-                                    If DELSIM(D + 1, X - B, I) > JN(B).BE.HiBndZ(X) Then
+                                    If DELSIM(D + 1, X - B, I) > looks(B).BE.HiBndZ(X) Then
                                         POW += 1
-                                    ElseIf DELSIM(D + 1, X - B, I) < JN(B).BFE.LoBndZ(X) Then
+                                    ElseIf DELSIM(D + 1, X - B, I) < looks(B).BFE.LoBndZ(X) Then
                                         FP += 1
                                     End If
                                     ' In per-look mode two separate pairs are scored: POW or FP,
                                     ' and PE or FE. One trial can add to one count in each pair at
                                     ' the same look.
-                                    If DELSIM(D + 1, X - B, I) < JN(B).BH.LoBndZ(X) Then
+                                    If DELSIM(D + 1, X - B, I) < looks(B).BH.LoBndZ(X) Then
                                         PE += 1
-                                    ElseIf DELSIM(D + 1, X - B, I) > JN(B).BFH.HiBndZ(X) Then
+                                    ElseIf DELSIM(D + 1, X - B, I) > looks(B).BFH.HiBndZ(X) Then
                                         FE += 1
                                     End If
                                 Next I
                             Else
                                 For I As Integer = 1 To NSIM
                                     If CK(I) = 0 Then
-                                        If DELSIM(D + 1, X - B, I) > JN(B).BE.HiBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) > looks(B).BE.HiBndZ(X) Then
                                             POW += 1
                                             CK(I) = 1
                                         End If
@@ -468,7 +468,7 @@ Partial Module BoundaryReport10
                                     ' by BE is never counted in PE here. Designs 2 and 3 keep the
                                     ' two apart with CM.
                                     If CK(I) = 0 Then
-                                        If DELSIM(D + 1, X - B, I) < JN(B).BH.LoBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) < looks(B).BH.LoBndZ(X) Then
                                             PE += 1
                                             CK(I) = 1
                                         End If
@@ -477,41 +477,41 @@ Partial Module BoundaryReport10
                                     ' the futility checks. At one look, BE outranks BH and BH
                                     ' outranks either futility bound.
                                     If CK(I) = 0 Then
-                                        If JN(0).BFE.Binding = 0 And JN(0).BFH.Binding = 0 Then
+                                        If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
                                             ' When both Binding flags are 0, futility stops a
                                             ' trial only when the statistic is below the BFE bound
                                             ' and above the BFH bound at the same look. FP and FE
                                             ' then rise together, so FESIM equals FPSIM in this
                                             ' mode.
-                                            If DELSIM(D + 1, X - B, I) < JN(B).BFE.LoBndZ(X) And DELSIM(D + 1, X - B, I) > JN(B).BFH.HiBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) < looks(B).BFE.LoBndZ(X) And DELSIM(D + 1, X - B, I) > looks(B).BFH.HiBndZ(X) Then
                                                 FP += 1
                                                 FE += 1
                                                 CK(I) = 1
                                             End If
-                                        ElseIf JN(0).BFE.Binding = 0 And JN(0).BFH.Binding = 1 Then
+                                        ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
                                             ' With BFE.Binding 0 and BFH.Binding 1, only that
                                             ' joint region stops the trial and adds to FP. FE
                                             ' counts every pending trial above the BFH bound
                                             ' without stopping it, including a trial just counted
                                             ' in FP.
-                                            If DELSIM(D + 1, X - B, I) < JN(B).BFE.LoBndZ(X) And DELSIM(D + 1, X - B, I) > JN(B).BFH.HiBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) < looks(B).BFE.LoBndZ(X) And DELSIM(D + 1, X - B, I) > looks(B).BFH.HiBndZ(X) Then
                                                 FP += 1
                                                 CK(I) = 1
                                             End If
 
-                                            If DELSIM(D + 1, X - B, I) > JN(B).BFH.HiBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) > looks(B).BFH.HiBndZ(X) Then
                                                 FE += 1
                                             End If
-                                        ElseIf JN(0).BFE.Binding = 1 And JN(0).BFH.Binding = 0 Then
+                                        ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
                                             ' With BFE.Binding 1 and BFH.Binding 0, the roles
                                             ' swap. FP counts every pending trial below the BFE
                                             ' bound without stopping it, while the joint region
                                             ' stops the trial and adds to FE.
-                                            If DELSIM(D + 1, X - B, I) < JN(B).BFE.LoBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) < looks(B).BFE.LoBndZ(X) Then
                                                 FP += 1
                                             End If
 
-                                            If DELSIM(D + 1, X - B, I) < JN(B).BFE.LoBndZ(X) And DELSIM(D + 1, X - B, I) > JN(B).BFH.HiBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) < looks(B).BFE.LoBndZ(X) And DELSIM(D + 1, X - B, I) > looks(B).BFH.HiBndZ(X) Then
                                                 FE += 1
                                                 CK(I) = 1
                                             End If
@@ -519,10 +519,10 @@ Partial Module BoundaryReport10
                                             ' Here neither futility bound stops a trial, so FP and
                                             ' FE count each pending trial past its bound at every
                                             ' look until a BE or BH crossing stops it.
-                                            If DELSIM(D + 1, X - B, I) < JN(B).BFE.LoBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) < looks(B).BFE.LoBndZ(X) Then
                                                 FP += 1
                                             End If
-                                            If DELSIM(D + 1, X - B, I) > JN(B).BFH.HiBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) > looks(B).BFH.HiBndZ(X) Then
                                                 FE += 1
                                             End If
                                         End If
@@ -535,17 +535,17 @@ Partial Module BoundaryReport10
                             FESIM(X) = FE / NSIM
                         End If
 
-                        ARR(5) = FormatProbability(X, B, POWSIM(X), XLab)
-                        ARR(7) = FormatProbability(X, B, FPSIM(X), XLab)
-                        ARR(9) = FormatProbability(X, B, PESIM(X), XLab)
-                        ARR(11) = FormatProbability(X, B, FESIM(X), XLab)
+                        rowValues(5) = FormatProbability(X, B, POWSIM(X), probFormat)
+                        rowValues(7) = FormatProbability(X, B, FPSIM(X), probFormat)
+                        rowValues(9) = FormatProbability(X, B, PESIM(X), probFormat)
+                        rowValues(11) = FormatProbability(X, B, FESIM(X), probFormat)
 
                     Else
 
-                        ARR(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BE.LoBndZ(X), SQRZ), TLab) 'LO-BE
-                        ARR(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BFE.HiBndZ(X), SQRZ), TLab) 'HI-BFE
-                        ARR(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BH.HiBndZ(X), SQRZ), TLab) 'HI-BH
-                        ARR(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BFH.LoBndZ(X), SQRZ), TLab) 'LO-BFH
+                        rowValues(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BE.LoBndZ(X), infiniteZ), boundaryFormat) 'LO-BE
+                        rowValues(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BFE.HiBndZ(X), infiniteZ), boundaryFormat) 'HI-BFE
+                        rowValues(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BH.HiBndZ(X), infiniteZ), boundaryFormat) 'HI-BH
+                        rowValues(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BFH.LoBndZ(X), infiniteZ), boundaryFormat) 'LO-BFH
 
                         If X > B Then
                             POW = 0
@@ -554,65 +554,65 @@ Partial Module BoundaryReport10
                             FE = 0
                             If PRINTSIM = 1 Then
                                 For I As Integer = 1 To NSIM
-                                    If DELSIM(D + 1, X - B, I) < JN(B).BE.LoBndZ(X) Then
+                                    If DELSIM(D + 1, X - B, I) < looks(B).BE.LoBndZ(X) Then
                                         POW += 1
-                                    ElseIf DELSIM(D + 1, X - B, I) > JN(B).BFE.HiBndZ(X) Then
+                                    ElseIf DELSIM(D + 1, X - B, I) > looks(B).BFE.HiBndZ(X) Then
                                         FP += 1
                                     End If
-                                    If DELSIM(D + 1, X - B, I) > JN(B).BH.HiBndZ(X) Then
+                                    If DELSIM(D + 1, X - B, I) > looks(B).BH.HiBndZ(X) Then
                                         PE += 1
-                                    ElseIf DELSIM(D + 1, X - B, I) < JN(B).BFH.LoBndZ(X) Then
+                                    ElseIf DELSIM(D + 1, X - B, I) < looks(B).BFH.LoBndZ(X) Then
                                         FE += 1
                                     End If
                                 Next I
                             Else
                                 For I As Integer = 1 To NSIM
                                     If CK(I) = 0 Then
-                                        If DELSIM(D + 1, X - B, I) < JN(B).BE.LoBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) < looks(B).BE.LoBndZ(X) Then
                                             POW += 1
                                             CK(I) = 1
                                         End If
                                     End If
                                     If CK(I) = 0 Then
-                                        If DELSIM(D + 1, X - B, I) > JN(B).BH.HiBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) > looks(B).BH.HiBndZ(X) Then
                                             PE += 1
                                             CK(I) = 1
                                         End If
                                     End If
                                     If CK(I) = 0 Then
-                                        If JN(0).BFE.Binding = 0 And JN(0).BFH.Binding = 0 Then
+                                        If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
                                             ' This is the same binding logic with directions
                                             ' reversed: the joint futility region lies above the
                                             ' BFE bound and below the BFH bound.
-                                            If DELSIM(D + 1, X - B, I) > JN(B).BFE.HiBndZ(X) And DELSIM(D + 1, X - B, I) < JN(B).BFH.LoBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) > looks(B).BFE.HiBndZ(X) And DELSIM(D + 1, X - B, I) < looks(B).BFH.LoBndZ(X) Then
                                                 FP += 1
                                                 FE += 1
                                                 CK(I) = 1
                                             End If
-                                        ElseIf JN(0).BFE.Binding = 0 And JN(0).BFH.Binding = 1 Then
-                                            If DELSIM(D + 1, X - B, I) > JN(B).BFE.HiBndZ(X) And DELSIM(D + 1, X - B, I) < JN(B).BFH.LoBndZ(X) Then
+                                        ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
+                                            If DELSIM(D + 1, X - B, I) > looks(B).BFE.HiBndZ(X) And DELSIM(D + 1, X - B, I) < looks(B).BFH.LoBndZ(X) Then
                                                 FP += 1
                                                 CK(I) = 1
                                             End If
 
-                                            If DELSIM(D + 1, X - B, I) < JN(B).BFH.LoBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) < looks(B).BFH.LoBndZ(X) Then
                                                 FE += 1
                                             End If
-                                        ElseIf JN(0).BFE.Binding = 1 And JN(0).BFH.Binding = 0 Then
-                                            If DELSIM(D + 1, X - B, I) > JN(B).BFE.HiBndZ(X) Then
+                                        ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
+                                            If DELSIM(D + 1, X - B, I) > looks(B).BFE.HiBndZ(X) Then
                                                 FP += 1
                                             End If
 
-                                            If DELSIM(D + 1, X - B, I) > JN(B).BFE.HiBndZ(X) And DELSIM(D + 1, X - B, I) < JN(B).BFH.LoBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) > looks(B).BFE.HiBndZ(X) And DELSIM(D + 1, X - B, I) < looks(B).BFH.LoBndZ(X) Then
                                                 FE += 1
                                                 CK(I) = 1
                                             End If
                                         Else
-                                            If DELSIM(D + 1, X - B, I) > JN(B).BFE.HiBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) > looks(B).BFE.HiBndZ(X) Then
                                                 FP += 1
                                             End If
 
-                                            If DELSIM(D + 1, X - B, I) < JN(B).BFH.LoBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) < looks(B).BFH.LoBndZ(X) Then
                                                 FE += 1
                                             End If
                                         End If
@@ -625,10 +625,10 @@ Partial Module BoundaryReport10
                             FESIM(X) = FE / NSIM
                         End If
 
-                        ARR(5) = FormatProbability(X, B, POWSIM(X), XLab)
-                        ARR(7) = FormatProbability(X, B, FPSIM(X), XLab)
-                        ARR(9) = FormatProbability(X, B, PESIM(X), XLab)
-                        ARR(11) = FormatProbability(X, B, FESIM(X), XLab)
+                        rowValues(5) = FormatProbability(X, B, POWSIM(X), probFormat)
+                        rowValues(7) = FormatProbability(X, B, FPSIM(X), probFormat)
+                        rowValues(9) = FormatProbability(X, B, PESIM(X), probFormat)
+                        rowValues(11) = FormatProbability(X, B, FESIM(X), probFormat)
 
                     End If
 
@@ -636,32 +636,32 @@ Partial Module BoundaryReport10
                     ' the BFE side stops it, including the both-0 mode, where FPSIM equals FESIM.
                     ' FESIM is used when only the BFH side stops it, and neither when no futility
                     ' bound stops.
-                    If JN(0).BFE.Binding = 0 And JN(0).BFH.Binding = 0 Then
-                        AVG1 += JN(B).N1(X) * POWSIM(X)
-                        AVG2 += JN(B).N2(X) * POWSIM(X)
-                        AVG1 += JN(B).N1(X) * FPSIM(X)
-                        AVG2 += JN(B).N2(X) * FPSIM(X)
-                        AVG1 += JN(B).N1(X) * PESIM(X)
-                        AVG2 += JN(B).N2(X) * PESIM(X)
-                    ElseIf JN(0).BFE.Binding = 0 And JN(0).BFH.Binding = 1 Then
-                        AVG1 += JN(B).N1(X) * POWSIM(X)
-                        AVG2 += JN(B).N2(X) * POWSIM(X)
-                        AVG1 += JN(B).N1(X) * FPSIM(X)
-                        AVG2 += JN(B).N2(X) * FPSIM(X)
-                        AVG1 += JN(B).N1(X) * PESIM(X)
-                        AVG2 += JN(B).N2(X) * PESIM(X)
-                    ElseIf JN(0).BFE.Binding = 1 And JN(0).BFH.Binding = 0 Then
-                        AVG1 += JN(B).N1(X) * POWSIM(X)
-                        AVG2 += JN(B).N2(X) * POWSIM(X)
-                        AVG1 += JN(B).N1(X) * FESIM(X)
-                        AVG2 += JN(B).N2(X) * FESIM(X)
-                        AVG1 += JN(B).N1(X) * PESIM(X)
-                        AVG2 += JN(B).N2(X) * PESIM(X)
+                    If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
+                        AVG1 += looks(B).N1(X) * POWSIM(X)
+                        AVG2 += looks(B).N2(X) * POWSIM(X)
+                        AVG1 += looks(B).N1(X) * FPSIM(X)
+                        AVG2 += looks(B).N2(X) * FPSIM(X)
+                        AVG1 += looks(B).N1(X) * PESIM(X)
+                        AVG2 += looks(B).N2(X) * PESIM(X)
+                    ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
+                        AVG1 += looks(B).N1(X) * POWSIM(X)
+                        AVG2 += looks(B).N2(X) * POWSIM(X)
+                        AVG1 += looks(B).N1(X) * FPSIM(X)
+                        AVG2 += looks(B).N2(X) * FPSIM(X)
+                        AVG1 += looks(B).N1(X) * PESIM(X)
+                        AVG2 += looks(B).N2(X) * PESIM(X)
+                    ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
+                        AVG1 += looks(B).N1(X) * POWSIM(X)
+                        AVG2 += looks(B).N2(X) * POWSIM(X)
+                        AVG1 += looks(B).N1(X) * FESIM(X)
+                        AVG2 += looks(B).N2(X) * FESIM(X)
+                        AVG1 += looks(B).N1(X) * PESIM(X)
+                        AVG2 += looks(B).N2(X) * PESIM(X)
                     Else
-                        AVG1 += JN(B).N1(X) * POWSIM(X)
-                        AVG2 += JN(B).N2(X) * POWSIM(X)
-                        AVG1 += JN(B).N1(X) * PESIM(X)
-                        AVG2 += JN(B).N2(X) * PESIM(X)
+                        AVG1 += looks(B).N1(X) * POWSIM(X)
+                        AVG2 += looks(B).N2(X) * POWSIM(X)
+                        AVG1 += looks(B).N1(X) * PESIM(X)
+                        AVG2 += looks(B).N2(X) * PESIM(X)
                     End If
 
                     ' AVGPW sums POW and PE stops only; futility stops never enter it.
@@ -672,50 +672,50 @@ Partial Module BoundaryReport10
                         ' The look-C remainder is added only when neither futility bound stops a
                         ' trial. The three empty branches leave AVG1 and AVG2 as summed over the
                         ' looks.
-                        If JN(0).BFE.Binding = 0 And JN(0).BFH.Binding = 0 Then
-                        ElseIf JN(0).BFE.Binding = 0 And JN(0).BFH.Binding = 1 Then
-                        ElseIf JN(0).BFE.Binding = 1 And JN(0).BFH.Binding = 0 Then
+                        If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
+                        ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
+                        ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
                         Else
-                            AVG1 += JN(B).N1(C) * (1 - AVGPW)
-                            AVG2 += JN(B).N2(C) * (1 - AVGPW)
+                            AVG1 += looks(B).N1(C) * (1 - AVGPW)
+                            AVG2 += looks(B).N2(C) * (1 - AVGPW)
                         End If
                     End If
 
                 ' Design 7 runs the same counting and size weighting as design 4.
                 Case 7
 
-                    If JN(0).AlternativeHypo = 2 Then
-                        ARR(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BE.HiBndZ(X), SQRZ), TLab) 'HI-BE
-                        ARR(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BFE.LoBndZ(X), SQRZ), TLab) 'LO-BFE
+                    If looks(0).AlternativeHypo = 2 Then
+                        rowValues(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BE.HiBndZ(X), infiniteZ), boundaryFormat) 'HI-BE
+                        rowValues(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BFE.LoBndZ(X), infiniteZ), boundaryFormat) 'LO-BFE
 
                         If X > B Then
                             POW = 0
                             FP = 0
                             If PRINTSIM = 1 Then
                                 For I As Integer = 1 To NSIM
-                                    If DELSIM(D + 1, X - B, I) > JN(B).BE.HiBndZ(X) Then
+                                    If DELSIM(D + 1, X - B, I) > looks(B).BE.HiBndZ(X) Then
                                         POW += 1
-                                    ElseIf DELSIM(D + 1, X - B, I) < JN(B).BFE.LoBndZ(X) Then
+                                    ElseIf DELSIM(D + 1, X - B, I) < looks(B).BFE.LoBndZ(X) Then
                                         FP += 1
                                     End If
                                 Next I
                             Else
                                 For I As Integer = 1 To NSIM
                                     If CK(I) = 0 Then
-                                        If DELSIM(D + 1, X - B, I) > JN(B).BE.HiBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) > looks(B).BE.HiBndZ(X) Then
                                             POW += 1
                                             CK(I) = 1
                                         End If
                                     End If
-                                    If JN(0).BFE.Binding = 0 Then
+                                    If looks(0).BFE.Binding = 0 Then
                                         If CK(I) = 0 Then
-                                            If DELSIM(D + 1, X - B, I) < JN(B).BFE.LoBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) < looks(B).BFE.LoBndZ(X) Then
                                                 FP += 1
                                                 CK(I) = 1
                                             End If
                                         End If
                                     Else
-                                        If DELSIM(D + 1, X - B, I) < JN(B).BFE.LoBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) < looks(B).BFE.LoBndZ(X) Then
                                             FP += 1
                                         End If
                                     End If
@@ -725,41 +725,41 @@ Partial Module BoundaryReport10
                             FPSIM(X) = FP / NSIM
                         End If
 
-                        ARR(5) = FormatProbability(X, B, POWSIM(X), XLab)
-                        ARR(7) = FormatProbability(X, B, FPSIM(X), XLab)
+                        rowValues(5) = FormatProbability(X, B, POWSIM(X), probFormat)
+                        rowValues(7) = FormatProbability(X, B, FPSIM(X), probFormat)
                     Else
 
-                        ARR(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BE.LoBndZ(X), SQRZ), TLab) 'LO-BE
-                        ARR(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BFE.HiBndZ(X), SQRZ), TLab) 'HI-BFE
+                        rowValues(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BE.LoBndZ(X), infiniteZ), boundaryFormat) 'LO-BE
+                        rowValues(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BFE.HiBndZ(X), infiniteZ), boundaryFormat) 'HI-BFE
 
                         If X > B Then
                             POW = 0
                             FP = 0
                             If PRINTSIM = 1 Then
                                 For I As Integer = 1 To NSIM
-                                    If DELSIM(D + 1, X - B, I) < JN(B).BE.LoBndZ(X) Then
+                                    If DELSIM(D + 1, X - B, I) < looks(B).BE.LoBndZ(X) Then
                                         POW += 1
-                                    ElseIf DELSIM(D + 1, X - B, I) > JN(B).BFE.HiBndZ(X) Then
+                                    ElseIf DELSIM(D + 1, X - B, I) > looks(B).BFE.HiBndZ(X) Then
                                         FP += 1
                                     End If
                                 Next I
                             Else
                                 For I As Integer = 1 To NSIM
                                     If CK(I) = 0 Then
-                                        If DELSIM(D + 1, X - B, I) < JN(B).BE.LoBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) < looks(B).BE.LoBndZ(X) Then
                                             POW += 1
                                             CK(I) = 1
                                         End If
                                     End If
-                                    If JN(0).BFE.Binding = 0 Then
+                                    If looks(0).BFE.Binding = 0 Then
                                         If CK(I) = 0 Then
-                                            If DELSIM(D + 1, X - B, I) > JN(B).BFE.HiBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) > looks(B).BFE.HiBndZ(X) Then
                                                 FP += 1
                                                 CK(I) = 1
                                             End If
                                         End If
                                     Else
-                                        If DELSIM(D + 1, X - B, I) > JN(B).BFE.HiBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) > looks(B).BFE.HiBndZ(X) Then
                                             FP += 1
                                         End If
                                     End If
@@ -769,26 +769,26 @@ Partial Module BoundaryReport10
                             FPSIM(X) = FP / NSIM
                         End If
 
-                        ARR(5) = FormatProbability(X, B, POWSIM(X), XLab)
-                        ARR(7) = FormatProbability(X, B, FPSIM(X), XLab)
+                        rowValues(5) = FormatProbability(X, B, POWSIM(X), probFormat)
+                        rowValues(7) = FormatProbability(X, B, FPSIM(X), probFormat)
 
                     End If
 
-                    If JN(0).BFE.Binding = 0 Then
-                        AVG1 += JN(B).N1(X) * (POWSIM(X) + FPSIM(X))
-                        AVG2 += JN(B).N2(X) * (POWSIM(X) + FPSIM(X))
+                    If looks(0).BFE.Binding = 0 Then
+                        AVG1 += looks(B).N1(X) * (POWSIM(X) + FPSIM(X))
+                        AVG2 += looks(B).N2(X) * (POWSIM(X) + FPSIM(X))
                     Else
-                        AVG1 += JN(B).N1(X) * POWSIM(X)
-                        AVG2 += JN(B).N2(X) * POWSIM(X)
+                        AVG1 += looks(B).N1(X) * POWSIM(X)
+                        AVG2 += looks(B).N2(X) * POWSIM(X)
                     End If
 
                     AVGPW += POWSIM(X)
 
                     If X = C Then
                         AVGN = POWSIM(X)
-                        If JN(0).BFE.Binding <> 0 Then
-                            AVG1 += JN(B).N1(C) * (1 - AVGPW)
-                            AVG2 += JN(B).N2(C) * (1 - AVGPW)
+                        If looks(0).BFE.Binding <> 0 Then
+                            AVG1 += looks(B).N1(C) * (1 - AVGPW)
+                            AVG2 += looks(B).N2(C) * (1 - AVGPW)
                         End If
                     End If
 
@@ -796,15 +796,15 @@ Partial Module BoundaryReport10
                 Case 8, 9
 
                     ' Design 8 is forced to the AlternativeHypo = 2 layout. The change stays in
-                    ' JN(0) after return.
-                    If JN(0).GSDesign = 8 Then JN(0).AlternativeHypo = 2
+                    ' looks(0) after return.
+                    If looks(0).GSDesign = 8 Then looks(0).AlternativeHypo = 2
 
-                    If JN(0).AlternativeHypo = 2 Then
+                    If looks(0).AlternativeHypo = 2 Then
 
-                        ARR(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BE.HiBndZ(X), SQRZ), TLab) 'HI-BE
-                        ARR(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BFE.LoBndZ(X), SQRZ), TLab) 'LO-BFE
-                        ARR(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BH.LoBndZ(X), SQRZ), TLab) 'LO-BH
-                        ARR(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BFH.HiBndZ(X), SQRZ), TLab) 'HI-BFH
+                        rowValues(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BE.HiBndZ(X), infiniteZ), boundaryFormat) 'HI-BE
+                        rowValues(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BFE.LoBndZ(X), infiniteZ), boundaryFormat) 'LO-BFE
+                        rowValues(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BH.LoBndZ(X), infiniteZ), boundaryFormat) 'LO-BH
+                        rowValues(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BFH.HiBndZ(X), infiniteZ), boundaryFormat) 'HI-BFH
 
                         If X > B Then
                             POW = 0
@@ -813,61 +813,61 @@ Partial Module BoundaryReport10
                             FE = 0
                             If PRINTSIM = 1 Then
                                 For I As Integer = 1 To NSIM
-                                    If DELSIM(D + 1, X - B, I) > JN(B).BE.HiBndZ(X) Then
+                                    If DELSIM(D + 1, X - B, I) > looks(B).BE.HiBndZ(X) Then
                                         POW += 1
-                                    ElseIf DELSIM(D + 1, X - B, I) < JN(B).BFE.LoBndZ(X) Then
+                                    ElseIf DELSIM(D + 1, X - B, I) < looks(B).BFE.LoBndZ(X) Then
                                         FP += 1
                                     End If
-                                    If DELSIM(D + 1, X - B, I) < JN(B).BH.LoBndZ(X) Then
+                                    If DELSIM(D + 1, X - B, I) < looks(B).BH.LoBndZ(X) Then
                                         PE += 1
-                                    ElseIf DELSIM(D + 1, X - B, I) > JN(B).BFH.HiBndZ(X) Then
+                                    ElseIf DELSIM(D + 1, X - B, I) > looks(B).BFH.HiBndZ(X) Then
                                         FE += 1
                                     End If
                                 Next I
                             Else
                                 For I As Integer = 1 To NSIM
                                     If CK(I) = 0 Then
-                                        If DELSIM(D + 1, X - B, I) > JN(B).BE.HiBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) > looks(B).BE.HiBndZ(X) Then
                                             POW += 1
                                             CK(I) = 1
                                         End If
                                     End If
                                     If CK(I) = 0 Then
-                                        If DELSIM(D + 1, X - B, I) < JN(B).BH.LoBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) < looks(B).BH.LoBndZ(X) Then
                                             PE += 1
                                             CK(I) = 1
                                         End If
                                     End If
                                     If CK(I) = 0 Then
-                                        If JN(0).BFE.Binding = 0 And JN(0).BFH.Binding = 0 Then
-                                            If DELSIM(D + 1, X - B, I) < JN(B).BFE.LoBndZ(X) And DELSIM(D + 1, X - B, I) > JN(B).BFH.HiBndZ(X) Then
+                                        If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
+                                            If DELSIM(D + 1, X - B, I) < looks(B).BFE.LoBndZ(X) And DELSIM(D + 1, X - B, I) > looks(B).BFH.HiBndZ(X) Then
                                                 FP += 1
                                                 FE += 1
                                                 CK(I) = 1
                                             End If
-                                        ElseIf JN(0).BFE.Binding = 0 And JN(0).BFH.Binding = 1 Then
-                                            If DELSIM(D + 1, X - B, I) < JN(B).BFE.LoBndZ(X) And DELSIM(D + 1, X - B, I) > JN(B).BFH.HiBndZ(X) Then
+                                        ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
+                                            If DELSIM(D + 1, X - B, I) < looks(B).BFE.LoBndZ(X) And DELSIM(D + 1, X - B, I) > looks(B).BFH.HiBndZ(X) Then
                                                 FP += 1
                                                 CK(I) = 1
                                             End If
 
-                                            If DELSIM(D + 1, X - B, I) > JN(B).BFH.HiBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) > looks(B).BFH.HiBndZ(X) Then
                                                 FE += 1
                                             End If
-                                        ElseIf JN(0).BFE.Binding = 1 And JN(0).BFH.Binding = 0 Then
-                                            If DELSIM(D + 1, X - B, I) < JN(B).BFE.LoBndZ(X) Then
+                                        ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
+                                            If DELSIM(D + 1, X - B, I) < looks(B).BFE.LoBndZ(X) Then
                                                 FP += 1
                                             End If
 
-                                            If DELSIM(D + 1, X - B, I) < JN(B).BFE.LoBndZ(X) And DELSIM(D + 1, X - B, I) > JN(B).BFH.HiBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) < looks(B).BFE.LoBndZ(X) And DELSIM(D + 1, X - B, I) > looks(B).BFH.HiBndZ(X) Then
                                                 FE += 1
                                                 CK(I) = 1
                                             End If
                                         Else
-                                            If DELSIM(D + 1, X - B, I) < JN(B).BFE.LoBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) < looks(B).BFE.LoBndZ(X) Then
                                                 FP += 1
                                             End If
-                                            If DELSIM(D + 1, X - B, I) > JN(B).BFH.HiBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) > looks(B).BFH.HiBndZ(X) Then
                                                 FE += 1
                                             End If
                                         End If
@@ -880,17 +880,17 @@ Partial Module BoundaryReport10
                             FESIM(X) = FE / NSIM
                         End If
 
-                        ARR(5) = FormatProbability(X, B, POWSIM(X), XLab)
-                        ARR(7) = FormatProbability(X, B, FPSIM(X), XLab)
-                        ARR(9) = FormatProbability(X, B, PESIM(X), XLab)
-                        ARR(11) = FormatProbability(X, B, FESIM(X), XLab)
+                        rowValues(5) = FormatProbability(X, B, POWSIM(X), probFormat)
+                        rowValues(7) = FormatProbability(X, B, FPSIM(X), probFormat)
+                        rowValues(9) = FormatProbability(X, B, PESIM(X), probFormat)
+                        rowValues(11) = FormatProbability(X, B, FESIM(X), probFormat)
 
                     Else
 
-                        ARR(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BE.LoBndZ(X), SQRZ), TLab) 'LO-BE
-                        ARR(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BFE.HiBndZ(X), SQRZ), TLab) 'HI-BFE
-                        ARR(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BH.HiBndZ(X), SQRZ), TLab) 'HI-BH
-                        ARR(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(JN(B).BFH.LoBndZ(X), SQRZ), TLab) 'LO-BFH
+                        rowValues(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BE.LoBndZ(X), infiniteZ), boundaryFormat) 'LO-BE
+                        rowValues(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BFE.HiBndZ(X), infiniteZ), boundaryFormat) 'HI-BFE
+                        rowValues(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BH.HiBndZ(X), infiniteZ), boundaryFormat) 'HI-BH
+                        rowValues(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(B).BFH.LoBndZ(X), infiniteZ), boundaryFormat) 'LO-BFH
 
                         If X > B Then
                             POW = 0
@@ -899,62 +899,62 @@ Partial Module BoundaryReport10
                             FE = 0
                             If PRINTSIM = 1 Then
                                 For I As Integer = 1 To NSIM
-                                    If DELSIM(D + 1, X - B, I) < JN(B).BE.LoBndZ(X) Then
+                                    If DELSIM(D + 1, X - B, I) < looks(B).BE.LoBndZ(X) Then
                                         POW += 1
-                                    ElseIf DELSIM(D + 1, X - B, I) > JN(B).BFE.HiBndZ(X) Then
+                                    ElseIf DELSIM(D + 1, X - B, I) > looks(B).BFE.HiBndZ(X) Then
                                         FP = FP + 1
                                     End If
-                                    If DELSIM(D + 1, X - B, I) > JN(B).BH.HiBndZ(X) Then
+                                    If DELSIM(D + 1, X - B, I) > looks(B).BH.HiBndZ(X) Then
                                         PE += 1
-                                    ElseIf DELSIM(D + 1, X - B, I) < JN(B).BFH.LoBndZ(X) Then
+                                    ElseIf DELSIM(D + 1, X - B, I) < looks(B).BFH.LoBndZ(X) Then
                                         FE = FE + 1
                                     End If
                                 Next I
                             Else
                                 For I As Integer = 1 To NSIM
                                     If CK(I) = 0 Then
-                                        If DELSIM(D + 1, X - B, I) < JN(B).BE.LoBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) < looks(B).BE.LoBndZ(X) Then
                                             POW += 1
                                             CK(I) = 1
                                         End If
                                     End If
                                     If CK(I) = 0 Then
-                                        If DELSIM(D + 1, X - B, I) > JN(B).BH.HiBndZ(X) Then
+                                        If DELSIM(D + 1, X - B, I) > looks(B).BH.HiBndZ(X) Then
                                             PE += 1
                                             CK(I) = 1
                                         End If
                                     End If
                                     If CK(I) = 0 Then
-                                        If JN(0).BFE.Binding = 0 And JN(0).BFH.Binding = 0 Then
-                                            If DELSIM(D + 1, X - B, I) > JN(B).BFE.HiBndZ(X) And DELSIM(D + 1, X - B, I) < JN(B).BFH.LoBndZ(X) Then
+                                        If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
+                                            If DELSIM(D + 1, X - B, I) > looks(B).BFE.HiBndZ(X) And DELSIM(D + 1, X - B, I) < looks(B).BFH.LoBndZ(X) Then
                                                 FP += 1
                                                 FE += 1
                                                 CK(I) = 1
                                             End If
-                                        ElseIf JN(0).BFE.Binding = 0 And JN(0).BFH.Binding = 1 Then
-                                            If DELSIM(D + 1, X - B, I) > JN(B).BFE.HiBndZ(X) And DELSIM(D + 1, X - B, I) < JN(B).BFH.LoBndZ(X) Then
+                                        ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
+                                            If DELSIM(D + 1, X - B, I) > looks(B).BFE.HiBndZ(X) And DELSIM(D + 1, X - B, I) < looks(B).BFH.LoBndZ(X) Then
                                                 FP += 1
                                                 CK(I) = 1
                                             End If
 
-                                            If DELSIM(D + 1, X - B, I) < JN(B).BFH.LoBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) < looks(B).BFH.LoBndZ(X) Then
                                                 FE += 1
                                             End If
-                                        ElseIf JN(0).BFE.Binding = 1 And JN(0).BFH.Binding = 0 Then
-                                            If DELSIM(D + 1, X - B, I) > JN(B).BFE.HiBndZ(X) Then
+                                        ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
+                                            If DELSIM(D + 1, X - B, I) > looks(B).BFE.HiBndZ(X) Then
                                                 FP += 1
                                             End If
 
-                                            If DELSIM(D + 1, X - B, I) > JN(B).BFE.HiBndZ(X) And DELSIM(D + 1, X - B, I) < JN(B).BFH.LoBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) > looks(B).BFE.HiBndZ(X) And DELSIM(D + 1, X - B, I) < looks(B).BFH.LoBndZ(X) Then
                                                 FE += 1
                                                 CK(I) = 1
                                             End If
                                         Else
-                                            If DELSIM(D + 1, X - B, I) > JN(B).BFE.HiBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) > looks(B).BFE.HiBndZ(X) Then
                                                 FP += 1
                                             End If
 
-                                            If DELSIM(D + 1, X - B, I) < JN(B).BFH.LoBndZ(X) Then
+                                            If DELSIM(D + 1, X - B, I) < looks(B).BFH.LoBndZ(X) Then
                                                 FE += 1
                                             End If
                                         End If
@@ -968,59 +968,59 @@ Partial Module BoundaryReport10
                             FESIM(X) = FE / NSIM
                         End If
 
-                        ARR(5) = FormatProbability(X, B, POWSIM(X), XLab)
-                        ARR(7) = FormatProbability(X, B, FPSIM(X), XLab)
-                        ARR(9) = FormatProbability(X, B, PESIM(X), XLab)
-                        ARR(11) = FormatProbability(X, B, FESIM(X), XLab)
+                        rowValues(5) = FormatProbability(X, B, POWSIM(X), probFormat)
+                        rowValues(7) = FormatProbability(X, B, FPSIM(X), probFormat)
+                        rowValues(9) = FormatProbability(X, B, PESIM(X), probFormat)
+                        rowValues(11) = FormatProbability(X, B, FESIM(X), probFormat)
 
                     End If
 
-                    If JN(0).BFE.Binding = 0 And JN(0).BFH.Binding = 0 Then
-                        AVG1 += JN(B).N1(X) * POWSIM(X)
-                        AVG2 += JN(B).N2(X) * POWSIM(X)
-                        AVG1 += JN(B).N1(X) * FPSIM(X)
-                        AVG2 += JN(B).N2(X) * FPSIM(X)
-                        AVG1 += JN(B).N1(X) * PESIM(X)
-                        AVG2 += JN(B).N2(X) * PESIM(X)
-                    ElseIf JN(0).BFE.Binding = 0 And JN(0).BFH.Binding = 1 Then
-                        AVG1 += JN(B).N1(X) * POWSIM(X)
-                        AVG2 += JN(B).N2(X) * POWSIM(X)
-                        AVG1 += JN(B).N1(X) * FPSIM(X)
-                        AVG2 += JN(B).N2(X) * FPSIM(X)
-                        AVG1 += JN(B).N1(X) * PESIM(X)
-                        AVG2 += JN(B).N2(X) * PESIM(X)
-                    ElseIf JN(0).BFE.Binding = 1 And JN(0).BFH.Binding = 0 Then
-                        AVG1 += JN(B).N1(X) * POWSIM(X)
-                        AVG2 += JN(B).N2(X) * POWSIM(X)
-                        AVG1 += JN(B).N1(X) * FESIM(X)
-                        AVG2 += JN(B).N2(X) * FESIM(X)
-                        AVG1 += JN(B).N1(X) * PESIM(X)
-                        AVG2 += JN(B).N2(X) * PESIM(X)
+                    If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
+                        AVG1 += looks(B).N1(X) * POWSIM(X)
+                        AVG2 += looks(B).N2(X) * POWSIM(X)
+                        AVG1 += looks(B).N1(X) * FPSIM(X)
+                        AVG2 += looks(B).N2(X) * FPSIM(X)
+                        AVG1 += looks(B).N1(X) * PESIM(X)
+                        AVG2 += looks(B).N2(X) * PESIM(X)
+                    ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
+                        AVG1 += looks(B).N1(X) * POWSIM(X)
+                        AVG2 += looks(B).N2(X) * POWSIM(X)
+                        AVG1 += looks(B).N1(X) * FPSIM(X)
+                        AVG2 += looks(B).N2(X) * FPSIM(X)
+                        AVG1 += looks(B).N1(X) * PESIM(X)
+                        AVG2 += looks(B).N2(X) * PESIM(X)
+                    ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
+                        AVG1 += looks(B).N1(X) * POWSIM(X)
+                        AVG2 += looks(B).N2(X) * POWSIM(X)
+                        AVG1 += looks(B).N1(X) * FESIM(X)
+                        AVG2 += looks(B).N2(X) * FESIM(X)
+                        AVG1 += looks(B).N1(X) * PESIM(X)
+                        AVG2 += looks(B).N2(X) * PESIM(X)
                     Else
-                        AVG1 += JN(B).N1(X) * POWSIM(X)
-                        AVG2 += JN(B).N2(X) * POWSIM(X)
-                        AVG1 += JN(B).N1(X) * PESIM(X)
-                        AVG2 += JN(B).N2(X) * PESIM(X)
+                        AVG1 += looks(B).N1(X) * POWSIM(X)
+                        AVG2 += looks(B).N2(X) * POWSIM(X)
+                        AVG1 += looks(B).N1(X) * PESIM(X)
+                        AVG2 += looks(B).N2(X) * PESIM(X)
                     End If
 
                     AVGPW += POWSIM(X) + PESIM(X)
 
                     If X = C Then
                         AVGN = POWSIM(X) + PESIM(X)
-                        If JN(0).BFE.Binding = 0 And JN(0).BFH.Binding = 0 Then
-                        ElseIf JN(0).BFE.Binding = 0 And JN(0).BFH.Binding = 1 Then
-                        ElseIf JN(0).BFE.Binding = 1 And JN(0).BFH.Binding = 0 Then
+                        If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
+                        ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
+                        ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
                         Else
-                            AVG1 += JN(B).N1(C) * (1 - AVGPW)
-                            AVG2 += JN(B).N2(C) * (1 - AVGPW)
+                            AVG1 += looks(B).N1(C) * (1 - AVGPW)
+                            AVG2 += looks(B).N2(C) * (1 - AVGPW)
                         End If
                     End If
 
             End Select
 
-            ' All 21 columns are copied, so any column a design leaves unset is Nothing in AA.
+            ' All 21 columns are copied, so any column a design leaves unset is Nothing in reportRows.
             For Col As Integer = 0 To 20
-                AA(X, Col) = ARR(Col)
+                reportRows(X, Col) = rowValues(Col)
             Next Col
         Next X
     End Sub
