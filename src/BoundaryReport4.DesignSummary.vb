@@ -3,15 +3,15 @@ Partial Module BoundaryReport4
 
     ''' <summary>
     ''' Writes the design-summary rows in a fixed order. Design-level fields come from element 0 of
-    ''' looks. Only the information value for look mv comes from element mv, so mv must be a
+    ''' looks. Only the information value for the look at lookIndex comes from element lookIndex, so lookIndex must be a
     ''' valid index.
     ''' </summary>
-    Private Sub WriteBoundaryReport(ByRef N As Integer, ByRef alpha As Integer, ByRef tails As Integer, ByRef rho As Double, ByRef H0 As Integer, ByRef K As Integer, ByRef delta As Double, ByRef om As Double, ByRef mv As Integer, ByRef alg As Integer, ByRef looks() As DesignModel.LookType, ByRef SS As Double, ByRef version As Integer, ByRef ColName As String, ByRef LookCount As String, ByRef rulers() As PanelObjects.RulerType, ByRef panelItems() As PanelObjects.PanelObjType, ByRef report As PanelObjects.HeType)
+    Private Sub WriteBoundaryReport(ByRef N As Integer, ByRef alpha As Integer, ByRef tails As Integer, ByRef rho As Double, ByRef H0 As Integer, ByRef K As Integer, ByRef delta As Double, ByRef om As Double, ByRef lookIndex As Integer, ByRef alg As Integer, ByRef looks() As DesignModel.LookType, ByRef SS As Double, ByRef version As Integer, ByRef ColName As String, ByRef infoFormat As String, ByRef rulers() As PanelObjects.RulerType, ByRef panelItems() As PanelObjects.PanelObjType, ByRef report As PanelObjects.HeType)
         ' alg is ByRef, so the caller always gets 0 back, whatever it passed in.
         alg = 0
-        ' This resets the first cumulative lower-spending entry for look mv in the caller's array.
+        ' This resets the first cumulative lower-spending entry for the look at lookIndex in the caller's array.
         ' LoSpentCum must have at least one element.
-        looks(mv).BE.LoSpentCum(0) = 0
+        looks(lookIndex).BE.LoSpentCum(0) = 0
         'Write the initial object values to the report spreadsheet
         If N = 1 Then
             ' When N is 1 the title stands alone. Otherwise alpha is appended as whole-number
@@ -24,7 +24,7 @@ Partial Module BoundaryReport4
         Call ArgumentBridge.InvokeLateCall(SectionTitle(0), 0, SectionTitle(1), 0, report)
         Call ArgumentBridge.WriteComboEntry(panelItems, report, "")
 
-        ' The stage count always comes from element 0, even when mv points at a later look.
+        ' The stage count always comes from element 0, even when lookIndex points at a later look.
         Call ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1940743), 0, looks(0).NumStages.ToString, 0, report, "", 0)
 
         ' A skipped-look row is written only for a boundary with NumSkipped > 0. BE is checked in
@@ -95,7 +95,7 @@ Partial Module BoundaryReport4
                 End If
         End Select
 
-        Call ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1940810), 0, mv.ToString, 0, report, "", 0)
+        Call ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1940810), 0, lookIndex.ToString, 0, report, "", 0)
         Call ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1935702), 0, looks(0).AltHypoStr, 0, report, "", 0)
 
         ' Only version 0 lists each boundary's spending-function name, using the same boundary
@@ -181,14 +181,14 @@ Partial Module BoundaryReport4
 
         Call ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941330), 0, delta, 0, report, "", 0)
 
-        ' At the final stage two rows are written: one from element 0 and one from element mv,
-        ' both at index mv. Before the final stage only the element-mv row is written. InfoMaxVal
-        ' must have at least mv+1 entries in every element read.
-        If mv = looks(0).NumStages Then
-            Call ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941379), 0, NumberFormatter.FormatValue(looks(0).InfoMaxVal(mv), LookCount), 0, report, "", 0)
-            Call ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941436), 0, NumberFormatter.FormatValue(looks(mv).InfoMaxVal(mv), LookCount), 0, report, "", 0)
+        ' At the final stage two rows are written: one from element 0 and one from element lookIndex,
+        ' both at index lookIndex. Before the final stage only the element-lookIndex row is written. InfoMaxVal
+        ' must have at least lookIndex+1 entries in every element read.
+        If lookIndex = looks(0).NumStages Then
+            Call ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941379), 0, NumberFormatter.FormatValue(looks(0).InfoMaxVal(lookIndex), infoFormat), 0, report, "", 0)
+            Call ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941436), 0, NumberFormatter.FormatValue(looks(lookIndex).InfoMaxVal(lookIndex), infoFormat), 0, report, "", 0)
         Else
-            Call ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941497), 0, NumberFormatter.FormatValue(looks(mv).InfoMaxVal(mv), LookCount), 0, report, "", 0)
+            Call ArgumentBridge.AppendNumberedValues(StringTable.GetResourceString(1941497), 0, NumberFormatter.FormatValue(looks(lookIndex).InfoMaxVal(lookIndex), infoFormat), 0, report, "", 0)
         End If
 
         'allow variable decimals for information levels
