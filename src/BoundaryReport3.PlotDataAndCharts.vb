@@ -5,7 +5,7 @@ Partial Module BoundaryReport3
     ''' correlation and limits of agreement. It then draws each group sequential chart whose panel
     ''' flag is set. Subject is re-dimensioned here, so callers get the new array back.
     ''' </summary>
-    Private Sub PrepareGroupSequentialData(ByRef NumLooks As Integer, ByRef GS As DesignModel.GroupSequentialType, ByRef Subject() As DesignModel.GSSubjectType, ByRef Look() As DesignModel.LookType, ByRef Findreal As Double, ByRef form As Pass2023.PanelFrm, ByRef PanelObj() As PanelObjects.PanelObjType, ByRef ZTypes() As Integer)
+    Private Sub PrepareGroupSequentialData(ByRef NumLooks As Integer, ByRef GS As DesignModel.GroupSequentialType, ByRef Subject() As DesignModel.GSSubjectType, ByRef Look() As DesignModel.LookType, ByRef boundLimit As Double, ByRef form As Pass2023.PanelFrm, ByRef PanelObj() As PanelObjects.PanelObjType, ByRef ZTypes() As Integer)
         Dim j As Integer
         Dim DiffVals() As Double
         Dim Groups() As Integer
@@ -175,17 +175,17 @@ Partial Module BoundaryReport3
 
         ' Each chart is produced only when its panel flag value is nonzero.
         If PanelObj(1166).Values2(0) <> 0 Then
-            CreateZBoundaryPlot(NumLooks, Look, PanelObj, GS, Subject, Findreal, ZTypes, form)
+            CreateZBoundaryPlot(NumLooks, Look, PanelObj, GS, Subject, boundLimit, ZTypes, form)
             DataFileUtils.HandleExpiredTrial()
         End If
 
         If PanelObj(1109).Values2(0) <> 0 Then
-            CreateCrossingPlot(NumLooks, Look, PanelObj, GS, Subject, Findreal, ZTypes, form)
+            CreateCrossingPlot(NumLooks, Look, PanelObj, GS, Subject, boundLimit, ZTypes, form)
             DataFileUtils.HandleExpiredTrial()
         End If
 
         If PanelObj(1163).Values2(0) <> 0 Then
-            BuildBoundaryPlot(NumLooks, Look, PanelObj, GS, Subject, Findreal, ZTypes, form)
+            BuildBoundaryPlot(NumLooks, Look, PanelObj, GS, Subject, boundLimit, ZTypes, form)
             DataFileUtils.HandleExpiredTrial()
         End If
     End Sub
@@ -194,7 +194,7 @@ Partial Module BoundaryReport3
     ''' Z boundary chart: for each stage, x is the information value and y is the observed Z.
     ''' Efficacy and futility bounds come from the last look.
     ''' </summary>
-    Private Sub CreateZBoundaryPlot(ByRef NumLooks As Integer, ByRef Look() As DesignModel.LookType, ByRef PanelObj() As PanelObjects.PanelObjType, ByRef GS As DesignModel.GroupSequentialType, ByRef Subject() As DesignModel.GSSubjectType, ByRef Findreal As Double, ByRef ZTypes() As Integer, ByRef form As Pass2023.PanelFrm)
+    Private Sub CreateZBoundaryPlot(ByRef NumLooks As Integer, ByRef Look() As DesignModel.LookType, ByRef PanelObj() As PanelObjects.PanelObjType, ByRef GS As DesignModel.GroupSequentialType, ByRef Subject() As DesignModel.GSSubjectType, ByRef boundLimit As Double, ByRef ZTypes() As Integer, ByRef form As Pass2023.PanelFrm)
         Dim EditType, PopupType As Integer
         Dim NumStages As Integer
         Dim SINParms As PlotDrawing.SpInParmsType2
@@ -344,13 +344,13 @@ Partial Module BoundaryReport3
                             .Fut2 = Look(NumLooks).BFH.LoBndZ(k)
                     End Select
 
-                    ' Findreal of either sign marks a bound that is not set. It is turned into the
+                    ' boundLimit of either sign marks a bound that is not set. It is turned into the
                     ' chart's no-value marker so that no line is drawn at that value.
-                    If .Fut1 = Findreal Or .Fut1 = -Findreal Then .Fut1 = -1.7E+308
-                    If .Fut2 = Findreal Or .Fut2 = -Findreal Then .Fut2 = -1.7E+308
+                    If .Fut1 = boundLimit Or .Fut1 = -boundLimit Then .Fut1 = -1.7E+308
+                    If .Fut2 = boundLimit Or .Fut2 = -boundLimit Then .Fut2 = -1.7E+308
 
-                    If .Eff1 = Findreal Or .Eff1 = -Findreal Then .Eff1 = -1.7E+308
-                    If .Eff2 = Findreal Or .Eff2 = -Findreal Then .Eff2 = -1.7E+308
+                    If .Eff1 = boundLimit Or .Eff1 = -boundLimit Then .Eff1 = -1.7E+308
+                    If .Eff2 = boundLimit Or .Eff2 = -boundLimit Then .Eff2 = -1.7E+308
 
                     .Info = Look(NumLooks).InfoVal(k)
                     ' N and N1 are both taken from N1.
@@ -383,7 +383,7 @@ Partial Module BoundaryReport3
     ''' Crossing chart: the same points and bounds as the Z boundary chart, but x is the look
     ''' number. It uses plot type 1, its own panel indices and its own x label.
     ''' </summary>
-    Private Sub CreateCrossingPlot(ByRef NumLooks As Integer, ByRef Look() As DesignModel.LookType, ByRef PanelObj() As PanelObjects.PanelObjType, ByRef GS As DesignModel.GroupSequentialType, ByRef Subject() As DesignModel.GSSubjectType, ByRef Findreal As Double, ByRef ZTypes() As Integer, ByRef form As Pass2023.PanelFrm)
+    Private Sub CreateCrossingPlot(ByRef NumLooks As Integer, ByRef Look() As DesignModel.LookType, ByRef PanelObj() As PanelObjects.PanelObjType, ByRef GS As DesignModel.GroupSequentialType, ByRef Subject() As DesignModel.GSSubjectType, ByRef boundLimit As Double, ByRef ZTypes() As Integer, ByRef form As Pass2023.PanelFrm)
         Dim EditType, PopupType As Integer
         Dim NumStages As Integer
         Dim SINParms As PlotDrawing.SpInParmsType2
@@ -519,11 +519,11 @@ Partial Module BoundaryReport3
                             .Fut2 = Look(NumLooks).BFH.LoBndZ(k)
                     End Select
 
-                    If .Fut1 = Findreal Or .Fut1 = -Findreal Then .Fut1 = -1.7E+308
-                    If .Fut2 = Findreal Or .Fut2 = -Findreal Then .Fut2 = -1.7E+308
+                    If .Fut1 = boundLimit Or .Fut1 = -boundLimit Then .Fut1 = -1.7E+308
+                    If .Fut2 = boundLimit Or .Fut2 = -boundLimit Then .Fut2 = -1.7E+308
 
-                    If .Eff1 = Findreal Or .Eff1 = -Findreal Then .Eff1 = -1.7E+308
-                    If .Eff2 = Findreal Or .Eff2 = -Findreal Then .Eff2 = -1.7E+308
+                    If .Eff1 = boundLimit Or .Eff1 = -boundLimit Then .Eff1 = -1.7E+308
+                    If .Eff2 = boundLimit Or .Eff2 = -boundLimit Then .Eff2 = -1.7E+308
 
                     .Info = Look(NumLooks).InfoVal(k)
                     .N = Look(NumLooks).N1(k)
