@@ -41,52 +41,52 @@ Partial Module BoundaryReport3
         look.InfoMaxVal(0) = look.InfoMaxVal(look.NumStages)
     End Sub
 
-    Private Sub CopyLooks(ByVal j As Integer, ByVal Sides As Double, ByRef LOOKUP As DesignModel.LookType(), ByRef LooklookA As DesignModel.LookType())
+    Private Sub CopyLooks(ByVal j As Integer, ByVal Sides As Double, ByRef source As DesignModel.LookType(), ByRef target As DesignModel.LookType())
         For i = 0 To j
-            LooklookA(i) = LOOKUP(i).Clone
+            target(i) = source(i).Clone
         Next i
     End Sub
 
-    Private Sub CopyLooksWithScaledAlpha(ByVal J As Integer, ByVal SIDES As Double, ByRef LOOKUP As DesignModel.LookType(), ByRef LooklookA As DesignModel.LookType())
+    Private Sub CopyLooksWithScaledAlpha(ByVal J As Integer, ByVal SIDES As Double, ByRef source As DesignModel.LookType(), ByRef target As DesignModel.LookType())
         For i = 0 To J
-            LooklookA(i) = LOOKUP(i).Clone
-            LooklookA(i).Sides = 1
+            target(i) = source(i).Clone
+            target(i).Sides = 1
             ' For example, SIDES=2 turns 0.05 into 0.025 per side.
-            LooklookA(i).TestAlpha /= SIDES
-            LooklookA(i).AlternativeHypo = DesignModel.HypoType.GreaterSuccessLower
+            target(i).TestAlpha /= SIDES
+            target(i).AlternativeHypo = DesignModel.HypoType.GreaterSuccessLower
         Next i
     End Sub
 
-    Private Sub CopyLooksWithAlphaSpending(ByVal J As Integer, ByVal SIDES As Double, ByRef LOOKUP As DesignModel.LookType(), ByRef LooklookA As DesignModel.LookType())
-        ' LooklookA needs at least J+1 elements, because index 0 is included.
+    Private Sub CopyLooksWithAlphaSpending(ByVal J As Integer, ByVal SIDES As Double, ByRef source As DesignModel.LookType(), ByRef target As DesignModel.LookType())
+        ' target needs at least J+1 elements, because index 0 is included.
         For i = 0 To J
-            LooklookA(i) = LOOKUP(i).Clone
-            LooklookA(i).Sides = 1
-            LooklookA(i).TestAlpha /= SIDES
-            LooklookA(i).AlternativeHypo = DesignModel.HypoType.GreaterSuccessLower
-            LooklookA(i).BE = LooklookA(i).BH.Clone
+            target(i) = source(i).Clone
+            target(i).Sides = 1
+            target(i).TestAlpha /= SIDES
+            target(i).AlternativeHypo = DesignModel.HypoType.GreaterSuccessLower
+            target(i).BE = target(i).BH.Clone
         Next i
     End Sub
 
-    Private Sub CopyLooksWithBetaSpending(ByVal J As Integer, ByVal SIDES As Double, ByRef LOOKUP As DesignModel.LookType(), ByRef LooklookA As DesignModel.LookType())
+    Private Sub CopyLooksWithBetaSpending(ByVal J As Integer, ByVal SIDES As Double, ByRef source As DesignModel.LookType(), ByRef target As DesignModel.LookType())
         For i = 0 To J
-            LooklookA(i) = LOOKUP(i).Clone
-            LooklookA(i).Sides = 1
+            target(i) = source(i).Clone
+            target(i).Sides = 1
             ' The beta is split by sides and placed in TestAlpha, so that the one-sided alpha
             ' path spends beta instead.
-            LooklookA(i).TestAlpha = LooklookA(i).TestBeta / SIDES
-            LooklookA(i).AlternativeHypo = DesignModel.HypoType.GreaterSuccessLower
-            LooklookA(i).BE = LooklookA(i).BFE.Clone
+            target(i).TestAlpha = target(i).TestBeta / SIDES
+            target(i).AlternativeHypo = DesignModel.HypoType.GreaterSuccessLower
+            target(i).BE = target(i).BFE.Clone
         Next i
     End Sub
 
-    Private Sub CopyLooksWithFutilitySpending(ByVal J As Integer, ByVal SIDES As Double, ByRef LOOKUP As DesignModel.LookType(), ByRef LooklookA As DesignModel.LookType())
+    Private Sub CopyLooksWithFutilitySpending(ByVal J As Integer, ByVal SIDES As Double, ByRef source As DesignModel.LookType(), ByRef target As DesignModel.LookType())
         For i = 0 To J
-            LooklookA(i) = LOOKUP(i).Clone
-            LooklookA(i).Sides = 1
-            LooklookA(i).TestAlpha = LooklookA(i).TestBeta / SIDES
-            LooklookA(i).AlternativeHypo = DesignModel.HypoType.GreaterSuccessLower
-            LooklookA(i).BE = LooklookA(i).BFH.Clone
+            target(i) = source(i).Clone
+            target(i).Sides = 1
+            target(i).TestAlpha = target(i).TestBeta / SIDES
+            target(i).AlternativeHypo = DesignModel.HypoType.GreaterSuccessLower
+            target(i).BE = target(i).BFH.Clone
         Next i
     End Sub
 
