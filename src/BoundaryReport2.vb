@@ -16,7 +16,7 @@ Partial Module BoundaryReport2
         Dim CntrlPctTbl1() As Double
         Dim SkipList() As Integer
         Dim AsMode As Integer
-        Dim PTO As PanelObjects.PassChartTitlesType
+        Dim chartTitles As PanelObjects.PassChartTitlesType
         Dim Boundary1, Boundary2, Boundary3, Boundary4 As Double
         Dim Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10 As String
         Dim StageCount, ColSpan2 As Integer
@@ -52,7 +52,7 @@ Partial Module BoundaryReport2
         Dim RandomFlag As Boolean
         Dim Setting2, Setting3, Setting4, Setting5, Setting6 As Integer
         Dim MC() As String
-        Dim schw As PanelObjects.SettingsSetQ
+        Dim settings As PanelObjects.SettingsSetQ
         Dim Col5Value, TotalNResult As Double
         Dim ArrayRAll(,) As Double
         Dim NumTI, RowIdx, xN1 As Integer
@@ -80,19 +80,19 @@ Partial Module BoundaryReport2
         Dim Rulers() As PanelObjects.RulerType
         Dim SectInfo(1) As PanelObjects.SectionListType
         Dim StatMet, Irow As Integer
-        Dim xvale As Double
-        Dim posn As Integer
+        Dim sizeAboveTarget As Double
+        Dim searchState As Integer
         Dim IStrs(1) As String
-        Dim gitdd As Double
+        Dim groupRatio As Double
         Dim cctr, i1x As Integer
 
         ' No2 is the default. It becomes Yes only in branches that also set SampleMode to 1 or 2,
         ' so it tells the row writer that the two extra columns, cells 12 and 13, exist.
         PowerOrNIn = Pass2023.Enums._YesNo.No2
-        schw.Plot.NumParameters = 8
+        settings.Plot.NumParameters = 8
         ' Parameter slots are numbered 1 to NumParameters, and slot 0 of these arrays is never
         ' filled.
-        ReDim TestArraySize(schw.Plot.NumParameters), TestArray(schw.Plot.NumParameters)
+        ReDim TestArraySize(settings.Plot.NumParameters), TestArray(settings.Plot.NumParameters)
 
         Globals.ProgressCount = 0
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
@@ -109,7 +109,7 @@ Partial Module BoundaryReport2
         xHead1(4) = StringTable.GetResourceString(87639)
         xHead1(6) = StringTable.GetResourceString(245105)
 
-        ReDim ArrayProb(schw.Plot.NumParameters), ArrayProbs(schw.Plot.NumParameters), xRowHead(schw.Plot.NumParameters + 1), NeedN(schw.Plot.NumParameters)
+        ReDim ArrayProb(settings.Plot.NumParameters), ArrayProbs(settings.Plot.NumParameters), xRowHead(settings.Plot.NumParameters + 1), NeedN(settings.Plot.NumParameters)
 
         ' The seed value is checked before anything is parsed. A non-empty dError stops the run
         ' with that message.
@@ -119,55 +119,55 @@ Partial Module BoundaryReport2
 
         ' The Math member is chosen by name at run time. Its result goes through CInt, so the
         ' panel value becomes a whole-number flag.
-        schw.ShowSummaryStatements = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {PanelObjs(196).Values2(0)}, Nothing, Nothing, Nothing))
-        schw.xColForCntl = UCase(Trim(CStr(PanelObjs(2).Values2(0))))
-        schw.xColForPower = UCase(Trim(CStr(PanelObjs(3).Values2(0))))
-        schw.xCntrlPct = UCase(Trim(CStr(PanelObjs(8).Values2(0))))
-        schw.xRefCntrl = UCase(Trim(CStr(PanelObjs(9).Values2(0))))
-        schw.xPowerPct = UCase(Trim(CStr(PanelObjs(10).Values2(0))))
-        schw.xRefPower = UCase(Trim(CStr(PanelObjs(11).Values2(0))))
+        settings.ShowSummaryStatements = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {PanelObjs(196).Values2(0)}, Nothing, Nothing, Nothing))
+        settings.xColForCntl = UCase(Trim(CStr(PanelObjs(2).Values2(0))))
+        settings.xColForPower = UCase(Trim(CStr(PanelObjs(3).Values2(0))))
+        settings.xCntrlPct = UCase(Trim(CStr(PanelObjs(8).Values2(0))))
+        settings.xRefCntrl = UCase(Trim(CStr(PanelObjs(9).Values2(0))))
+        settings.xPowerPct = UCase(Trim(CStr(PanelObjs(10).Values2(0))))
+        settings.xRefPower = UCase(Trim(CStr(PanelObjs(11).Values2(0))))
         ' A reference entry containing either marker string makes the run two-tailed. This later
         ' replaces parameter 4's list with a single zero entry.
-        If InStr(schw.xRefPower, StringTable.GetResourceString(323506)) > 0 Or InStr(schw.xRefPower, StringTable.GetResourceString(1968131)) > 0 Then
-            schw.TwoTailFlag = 1
+        If InStr(settings.xRefPower, StringTable.GetResourceString(323506)) > 0 Or InStr(settings.xRefPower, StringTable.GetResourceString(1968131)) > 0 Then
+            settings.TwoTailFlag = 1
         Else
-            schw.TwoTailFlag = 0
+            settings.TwoTailFlag = 0
         End If
         ' The panel value picks a 1-based character of the resource string, which is read as the
         ' digit of a parameter index for the axis. For a value of 0 or below the field is not
         ' assigned.
-        If PanelObjs(23).Values2(0) > 0 Then schw.xCAxis = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(23).Values2(0), 1)))
-        If PanelObjs(24).Values2(0) > 0 Then schw.xIAxis = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(24).Values2(0), 1)))
+        If PanelObjs(23).Values2(0) > 0 Then settings.xCAxis = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(23).Values2(0), 1)))
+        If PanelObjs(24).Values2(0) > 0 Then settings.xIAxis = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(24).Values2(0), 1)))
         SkipVal = CInt(MathHelper.ReadValue(PanelObjs(1045).Values2(0)))
-        schw.ShowReport = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {PanelObjs(180).Values2(0)}, Nothing, Nothing, Nothing))
-        schw.ShowDefinitions = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {PanelObjs(20).Values2(0)}, Nothing, Nothing, Nothing))
-        schw.Plot.ShowPlots = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {PanelObjs(12).Values2(0)}, Nothing, Nothing, Nothing))
-        schw.Plot.Show3VarPlots = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {PanelObjs(56).Values2(0)}, Nothing, Nothing, Nothing))
-        schw.Plot.Show4VarPlots = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {PanelObjs(57).Values2(0)}, Nothing, Nothing, Nothing))
-        schw.DisplayDiffs = CInt(PanelObjs(46).Values2(0))
-        schw.SaveDiffs = CInt(PanelObjs(46).Values2(0))
-        schw.cCovN = CInt(PanelObjs(308).Values2(0))
-        schw.cCovD = CInt(PanelObjs(166).Values2(0))
-        schw.SaveCovN = CInt(PanelObjs(309).Values2(0))
-        schw.SaveCovD = CInt(PanelObjs(145).Values2(0))
-        schw.rCovN = CInt(PanelObjs(331).Values2(0))
-        schw.rCovD = CInt(PanelObjs(342).Values2(0))
-        schw.SaveRelativeCovN = CInt(PanelObjs(47).Values2(0))
-        schw.SaveRelativeCovD = CInt(PanelObjs(343).Values2(0))
-        schw.DecimalPowers = CInt(PanelObjs(311).Values2(0))
-        schw.DecimalAlphas = CInt(PanelObjs(312).Values2(0))
-        schw.SaveAlphaBeta = CInt(PanelObjs(339).Values2(0))
-        schw.SaveAlphaBetaDif = CInt(PanelObjs(340).Values2(0))
+        settings.ShowReport = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {PanelObjs(180).Values2(0)}, Nothing, Nothing, Nothing))
+        settings.ShowDefinitions = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {PanelObjs(20).Values2(0)}, Nothing, Nothing, Nothing))
+        settings.Plot.ShowPlots = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {PanelObjs(12).Values2(0)}, Nothing, Nothing, Nothing))
+        settings.Plot.Show3VarPlots = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {PanelObjs(56).Values2(0)}, Nothing, Nothing, Nothing))
+        settings.Plot.Show4VarPlots = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {PanelObjs(57).Values2(0)}, Nothing, Nothing, Nothing))
+        settings.DisplayDiffs = CInt(PanelObjs(46).Values2(0))
+        settings.SaveDiffs = CInt(PanelObjs(46).Values2(0))
+        settings.cCovN = CInt(PanelObjs(308).Values2(0))
+        settings.cCovD = CInt(PanelObjs(166).Values2(0))
+        settings.SaveCovN = CInt(PanelObjs(309).Values2(0))
+        settings.SaveCovD = CInt(PanelObjs(145).Values2(0))
+        settings.rCovN = CInt(PanelObjs(331).Values2(0))
+        settings.rCovD = CInt(PanelObjs(342).Values2(0))
+        settings.SaveRelativeCovN = CInt(PanelObjs(47).Values2(0))
+        settings.SaveRelativeCovD = CInt(PanelObjs(343).Values2(0))
+        settings.DecimalPowers = CInt(PanelObjs(311).Values2(0))
+        settings.DecimalAlphas = CInt(PanelObjs(312).Values2(0))
+        settings.SaveAlphaBeta = CInt(PanelObjs(339).Values2(0))
+        settings.SaveAlphaBetaDif = CInt(PanelObjs(340).Values2(0))
         ' A fixed keyword in this entry asks for 5000 list rows. Any other entry is read as a
         ' count with its sign dropped, so "-20" gives 20.
         If PanelObjs(179).Values2(0) = StringTable.GetResourceString(246387) Then
-            schw.RowsForIList = 5000
+            settings.RowsForIList = 5000
         Else
-            schw.RowsForIList = Math.Abs(CInt(PanelObjs(179).Values2(0)))
+            settings.RowsForIList = Math.Abs(CInt(PanelObjs(179).Values2(0)))
         End If
         ' When this option is off, no list rows are written, and MC is never allocated.
-        If NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {PanelObjs(28).Values2(0)}, Nothing, Nothing, Nothing) = 0 Then schw.RowsForIList = 0
-        schw.Plot.DecimalPltProbs = CInt(PanelObjs(47).Values2(0))
+        If NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {PanelObjs(28).Values2(0)}, Nothing, Nothing, Nothing) = 0 Then settings.RowsForIList = 0
+        settings.Plot.DecimalPltProbs = CInt(PanelObjs(47).Values2(0))
         TestName = Trim(CStr(PanelObjs(22).Values2(0)))
         ' The panel stores a 0-based choice, so StatMet is 1 for its first option. StatMet 1
         ' solves for power (SolveFor 6). Every other choice searches a sample size, for group 1
@@ -175,7 +175,7 @@ Partial Module BoundaryReport2
         StatMet = CInt(PanelObjs(1).Values2(0) + 1)
         Select Case StatMet
             Case 1
-                schw.SolveFor = 6
+                settings.SolveFor = 6
             Case Else
                 ' Each case sets four linked settings together. The first is which group is
                 ' searched. The second is how parameter 8 is read: InputRatio 0 is the second
@@ -185,71 +185,71 @@ Partial Module BoundaryReport2
                 BFErrCode = CInt(PanelObjs(323).Values2(0))
                 Select Case BFErrCode
                     Case 0
-                        schw.SolveFor = 7
-                        schw.InputRatio = 1
-                        PTO.ARatio = 8
-                        schw.xLHypo1 = StringTable.GetResourceString(2681)
-                        schw.xLHypo2 = StringTable.GetResourceString(21503)
-                        schw.SampleMode = 0
+                        settings.SolveFor = 7
+                        settings.InputRatio = 1
+                        chartTitles.ARatio = 8
+                        settings.xLHypo1 = StringTable.GetResourceString(2681)
+                        settings.xLHypo2 = StringTable.GetResourceString(21503)
+                        settings.SampleMode = 0
                     Case 1
-                        schw.SolveFor = 8
-                        schw.InputRatio = 0
-                        schw.xLHypo1 = UCase(Trim(CStr(PanelObjs(320).Values2(0))))
-                        schw.xLHypo2 = StringTable.GetResourceString(2681)
-                        schw.SampleMode = 0
+                        settings.SolveFor = 8
+                        settings.InputRatio = 0
+                        settings.xLHypo1 = UCase(Trim(CStr(PanelObjs(320).Values2(0))))
+                        settings.xLHypo2 = StringTable.GetResourceString(2681)
+                        settings.SampleMode = 0
                     Case 2
-                        schw.SolveFor = 7
-                        schw.InputRatio = 0
-                        schw.xLHypo1 = StringTable.GetResourceString(2681)
-                        schw.xLHypo2 = UCase(Trim(CStr(PanelObjs(321).Values2(0))))
-                        schw.SampleMode = 0
+                        settings.SolveFor = 7
+                        settings.InputRatio = 0
+                        settings.xLHypo1 = StringTable.GetResourceString(2681)
+                        settings.xLHypo2 = UCase(Trim(CStr(PanelObjs(321).Values2(0))))
+                        settings.SampleMode = 0
                     Case 3
-                        schw.SolveFor = 7
-                        schw.InputRatio = 1
-                        schw.xLHypo1 = StringTable.GetResourceString(2681)
-                        schw.xLHypo2 = UCase(Trim(CStr(PanelObjs(322).Values2(0))))
+                        settings.SolveFor = 7
+                        settings.InputRatio = 1
+                        settings.xLHypo1 = StringTable.GetResourceString(2681)
+                        settings.xLHypo2 = UCase(Trim(CStr(PanelObjs(322).Values2(0))))
                         PowerOrNIn = Pass2023.Enums._YesNo.Yes
-                        schw.SampleMode = 1
+                        settings.SampleMode = 1
                     Case 4
-                        schw.SolveFor = 7
-                        schw.InputRatio = 2
-                        schw.xLHypo1 = StringTable.GetResourceString(2681)
-                        schw.xLHypo2 = UCase(Trim(CStr(PanelObjs(328).Values2(0))))
+                        settings.SolveFor = 7
+                        settings.InputRatio = 2
+                        settings.xLHypo1 = StringTable.GetResourceString(2681)
+                        settings.xLHypo2 = UCase(Trim(CStr(PanelObjs(328).Values2(0))))
                         PowerOrNIn = Pass2023.Enums._YesNo.Yes
-                        schw.SampleMode = 2
+                        settings.SampleMode = 2
                 End Select
         End Select
         ' In power mode the same four settings come from panel 313 instead, and BFErrCode takes
         ' that panel's value. Any code above 2 falls into Case Else and uses percent input.
-        If schw.SolveFor < 7 Then
+        If settings.SolveFor < 7 Then
             BFErrCode = CInt(PanelObjs(313).Values2(0))
             Select Case BFErrCode
                 Case 0
-                    schw.InputRatio = 1
-                    PTO.ARatio = 8
-                    schw.xLHypo1 = UCase(Trim(CStr(PanelObjs(6).Values2(0))))
-                    schw.xLHypo2 = StringTable.GetResourceString(21503)
-                    schw.SampleMode = 0
+                    settings.InputRatio = 1
+                    chartTitles.ARatio = 8
+                    settings.xLHypo1 = UCase(Trim(CStr(PanelObjs(6).Values2(0))))
+                    settings.xLHypo2 = StringTable.GetResourceString(21503)
+                    settings.SampleMode = 0
                 Case 1
-                    schw.InputRatio = 0
-                    schw.xLHypo1 = UCase(Trim(CStr(PanelObjs(317).Values2(0))))
-                    schw.xLHypo2 = UCase(Trim(CStr(PanelObjs(117).Values2(0))))
-                    schw.SampleMode = 0
+                    settings.InputRatio = 0
+                    settings.xLHypo1 = UCase(Trim(CStr(PanelObjs(317).Values2(0))))
+                    settings.xLHypo2 = UCase(Trim(CStr(PanelObjs(117).Values2(0))))
+                    settings.SampleMode = 0
                 Case 2
-                    schw.InputRatio = 1
-                    schw.xLHypo1 = UCase(Trim(CStr(PanelObjs(317).Values2(0))))
-                    schw.xLHypo2 = UCase(Trim(CStr(PanelObjs(118).Values2(0))))
+                    settings.InputRatio = 1
+                    settings.xLHypo1 = UCase(Trim(CStr(PanelObjs(317).Values2(0))))
+                    settings.xLHypo2 = UCase(Trim(CStr(PanelObjs(118).Values2(0))))
                     PowerOrNIn = Pass2023.Enums._YesNo.Yes
-                    schw.SampleMode = 1
+                    settings.SampleMode = 1
                 Case Else
-                    schw.InputRatio = 2
-                    schw.xLHypo1 = UCase(Trim(CStr(PanelObjs(329).Values2(0))))
-                    schw.xLHypo2 = UCase(Trim(CStr(PanelObjs(330).Values2(0))))
+                    settings.InputRatio = 2
+                    settings.xLHypo1 = UCase(Trim(CStr(PanelObjs(329).Values2(0))))
+                    settings.xLHypo2 = UCase(Trim(CStr(PanelObjs(330).Values2(0))))
                     PowerOrNIn = Pass2023.Enums._YesNo.Yes
-                    schw.SampleMode = 2
+                    settings.SampleMode = 2
             End Select
         End If
-        PlotHelpers.SetChartDisplayFlags(2, schw.Chart, schw.Plot, PanelObjs)
+        PlotHelpers.SetChartDisplayFlags(2, settings.Chart, settings.Plot, PanelObjs)
         NumTI = 2
         ReDim Rulers(4)
         ' Heads 0 to 6 come straight from panels 150 to 156. Heads 7 and 8 depend on SampleMode,
@@ -257,7 +257,7 @@ Partial Module BoundaryReport2
         For RowIdx = 0 To 6
             xRowHead(RowIdx) = CStr(PanelObjs(150 + RowIdx).Values2(0))
         Next
-        Select Case schw.SampleMode
+        Select Case settings.SampleMode
             Case 0
                 xRowHead(7) = CStr(PanelObjs(157).Values2(0))
                 xRowHead(8) = CStr(PanelObjs(158).Values2(0))
@@ -272,26 +272,26 @@ Partial Module BoundaryReport2
 
         ' These are the decimal places used when each parameter is shown in charts. Parameter 7 is
         ' a sample size and is always shown whole.
-        TestArray(1) = schw.DecimalPowers
-        TestArray(2) = schw.DecimalPowers
-        TestArray(3) = schw.DecimalAlphas
-        TestArray(4) = schw.DecimalAlphas
-        TestArray(5) = schw.SaveRelativeCovD
-        TestArray(6) = schw.SaveRelativeCovN
+        TestArray(1) = settings.DecimalPowers
+        TestArray(2) = settings.DecimalPowers
+        TestArray(3) = settings.DecimalAlphas
+        TestArray(4) = settings.DecimalAlphas
+        TestArray(5) = settings.SaveRelativeCovD
+        TestArray(6) = settings.SaveRelativeCovN
         TestArray(7) = 0
-        Select Case schw.SampleMode
+        Select Case settings.SampleMode
             Case 0
                 TestArray(8) = 0
             Case 1
-                TestArray(8) = schw.SaveAlphaBeta
+                TestArray(8) = settings.SaveAlphaBeta
             Case 2
-                TestArray(8) = schw.SaveAlphaBetaDif
+                TestArray(8) = settings.SaveAlphaBetaDif
         End Select
-        schw.Plot.PowerId = 6
+        settings.Plot.PowerId = 6
         ' This must follow the assignment of head 9. Row 6 of ArrayRAll is overwritten with the
         ' computed power for every combination, so its heading is replaced by the power heading in
         ' slot NumParameters + 1, which is 9.
-        xRowHead(schw.Plot.PowerId) = xRowHead(schw.Plot.NumParameters + 1)
+        xRowHead(settings.Plot.PowerId) = xRowHead(settings.Plot.NumParameters + 1)
 
         ArgumentBridge.ResetDocument(heTemp)
         Globals.Options2.LayoutPrimary = -1
@@ -304,39 +304,39 @@ Partial Module BoundaryReport2
         ' Each list is parsed between the given upper and lower bounds, with values stored from
         ' index 1. The returned count sets that parameter's loop range. Any message left in dError
         ' ends the run through L6.
-        TestArraySize(1) = FormLauncher.ParseSequence(schw.xColForCntl, 1.0E+100, -1.0E+100, L1ParmArr, 1, schw.SolveFor, dError, "", True, 0)
+        TestArraySize(1) = FormLauncher.ParseSequence(settings.xColForCntl, 1.0E+100, -1.0E+100, L1ParmArr, 1, settings.SolveFor, dError, "", True, 0)
         If dError > "" Then GoTo L6
-        TestArraySize(2) = FormLauncher.ParseSequence(schw.xColForPower, 1.0E+100, -1.0E+100, WorkArr, 2, schw.SolveFor, dError, "", True, 0)
+        TestArraySize(2) = FormLauncher.ParseSequence(settings.xColForPower, 1.0E+100, -1.0E+100, WorkArr, 2, settings.SolveFor, dError, "", True, 0)
         If dError > "" Then GoTo L6
-        TestArraySize(3) = FormLauncher.ParseSequence(schw.xPowerPct, 1.0E+200, 0.0#, AArray, 3, schw.SolveFor, dError, "", True, 0)
+        TestArraySize(3) = FormLauncher.ParseSequence(settings.xPowerPct, 1.0E+200, 0.0#, AArray, 3, settings.SolveFor, dError, "", True, 0)
         If dError > "" Then GoTo L6
 
         ' A two-tailed run has no separate values for parameter 4. The array is sized with
         ' parameter 3's count only so that index 1 exists. That entry holds the Double default of
         ' 0 and is the only one the loop reads.
-        If schw.TwoTailFlag = 1 Then
+        If settings.TwoTailFlag = 1 Then
             TestArraySize(4) = 1
             ReDim AlphaXtr1(TestArraySize(3))
         Else
-            TestArraySize(4) = FormLauncher.ParseSequence(schw.xRefPower, 1.0E+200, 0.0#, AlphaXtr1, 4, schw.SolveFor, dError, "", True, 0)
+            TestArraySize(4) = FormLauncher.ParseSequence(settings.xRefPower, 1.0E+200, 0.0#, AlphaXtr1, 4, settings.SolveFor, dError, "", True, 0)
             If dError > "" Then GoTo L6
         End If
 
         ' Parameters 5 and 6 are held to the range 0 to 1.
-        TestArraySize(5) = FormLauncher.ParseSequence(schw.xCntrlPct, 1.0#, 0.0#, CntrlTbl1, 5, schw.SolveFor, dError, "", True, 0)
+        TestArraySize(5) = FormLauncher.ParseSequence(settings.xCntrlPct, 1.0#, 0.0#, CntrlTbl1, 5, settings.SolveFor, dError, "", True, 0)
         If dError > "" Then GoTo L6
-        TestArraySize(6) = FormLauncher.ParseRangeValues(schw.xRefCntrl, 1.0#, 0.0#, CntrlPctTbl1, 6, schw.SolveFor, dError, "")
+        TestArraySize(6) = FormLauncher.ParseRangeValues(settings.xRefCntrl, 1.0#, 0.0#, CntrlPctTbl1, 6, settings.SolveFor, dError, "")
         If dError > "" Then GoTo L6
 
         ' If the entry for the searched group 1 size is empty, a fixed default text is parsed
         ' instead, so the list still yields a value.
-        If schw.SolveFor = 7 Then
-            If schw.xLHypo1 = "" Then
-                schw.xLHypo1 = StringTable.GetResourceString(2696)
+        If settings.SolveFor = 7 Then
+            If settings.xLHypo1 = "" Then
+                settings.xLHypo1 = StringTable.GetResourceString(2696)
             End If
         End If
 
-        TestArraySize(7) = FormLauncher.ParseSequence(schw.xLHypo1, 1.0E+200, 1.0#, LRange3, 7, schw.SolveFor, dError, "", True, 0)
+        TestArraySize(7) = FormLauncher.ParseSequence(settings.xLHypo1, 1.0E+200, 1.0#, LRange3, 7, settings.SolveFor, dError, "", True, 0)
         If dError > "" Then GoTo L6
         ' A first value of 0 is replaced by 50.
         If LRange3(1) = 0 Then LRange3(1) = 50.0#
@@ -344,24 +344,24 @@ Partial Module BoundaryReport2
         ' Parameter 8's bounds follow its meaning. InputRatio 0 needs a count of at least 1,
         ' InputRatio 1 a ratio above zero, and InputRatio 2 a percent above zero and just under
         ' 100. This keeps the later percent split from dividing by zero or leaving group 2 empty.
-        Select Case schw.InputRatio
+        Select Case settings.InputRatio
             Case 0
-                If schw.SolveFor = 8 Then
-                    If schw.xLHypo2 = "" Then
-                        schw.xLHypo2 = StringTable.GetResourceString(2696)
+                If settings.SolveFor = 8 Then
+                    If settings.xLHypo2 = "" Then
+                        settings.xLHypo2 = StringTable.GetResourceString(2696)
                     End If
                 End If
-                TestArraySize(8) = FormLauncher.ParseSequence(schw.xLHypo2, 1.0E+200, 1.0#, AlphaInputSet, 8, schw.SolveFor, dError, "", True, 0)
+                TestArraySize(8) = FormLauncher.ParseSequence(settings.xLHypo2, 1.0E+200, 1.0#, AlphaInputSet, 8, settings.SolveFor, dError, "", True, 0)
                 If dError > "" Then GoTo L6
                 ' A first value of 0 is replaced by 50.
                 If AlphaInputSet(1) = 0 Then AlphaInputSet(1) = 50.0#
             Case 1
-                TestArraySize(8) = FormLauncher.ParseSequence(schw.xLHypo2, 1.0E+200, 1.0E-200, AlphaInputSet, 8, schw.SolveFor, dError, "", True, 0)
+                TestArraySize(8) = FormLauncher.ParseSequence(settings.xLHypo2, 1.0E+200, 1.0E-200, AlphaInputSet, 8, settings.SolveFor, dError, "", True, 0)
                 If dError > "" Then GoTo L6
                 ' A first ratio of 0 is replaced by 1.
                 If AlphaInputSet(1) = 0 Then AlphaInputSet(1) = 1.0#
             Case Else
-                TestArraySize(8) = FormLauncher.ParseSequence(schw.xLHypo2, 99.9999999999999, 1.0E-200, AlphaInputSet, 8, schw.SolveFor, dError, "", True, 0)
+                TestArraySize(8) = FormLauncher.ParseSequence(settings.xLHypo2, 99.9999999999999, 1.0E-200, AlphaInputSet, 8, settings.SolveFor, dError, "", True, 0)
                 If dError > "" Then GoTo L6
                 If AlphaInputSet(1) = 0 Then AlphaInputSet(1) = 1.0#
         End Select
@@ -379,21 +379,21 @@ Partial Module BoundaryReport2
         ' ArrayRAll holds one column per combination, numbered 1 to TotalN. Rows 1 to 8 hold the
         ' parameter values. Row 9 (TitleCtr) keeps a copy of parameter 6, because row 6 is
         ' overwritten with power.
-        ReDim ArrayRAll(schw.Plot.NumParameters + 1, CInt(TotalN))
+        ReDim ArrayRAll(settings.Plot.NumParameters + 1, CInt(TotalN))
         TitleCtr = 9
         ' PTypeArray keeps each parameter's list index, not its value, for every combination; the
         ' chart data is built from it.
-        ReDim PTypeArray(schw.Plot.NumParameters, CInt(TotalN))
+        ReDim PTypeArray(settings.Plot.NumParameters, CInt(TotalN))
         ' TempArray keeps the 15 formatted cells of each combination until the table is written.
         ReDim TempArray(CInt(TotalN), 15)
-        PlotHelpers.AssignTopIndices(schw.Plot.NumParameters, TestArraySize, schw.SolveFor, schw.xCAxis, schw.xIAxis, 0)
+        PlotHelpers.AssignTopIndices(settings.Plot.NumParameters, TestArraySize, settings.SolveFor, settings.xCAxis, settings.xIAxis, 0)
 
         ' RowsForIList is cut to TotalN, so MC never has more entries than there are combinations.
         ' The check inside the loop writes only combinations 1 to RowsForIList, which keeps every
         ' index inside MC.
-        If schw.RowsForIList <> 0 Then
-            If schw.RowsForIList > TotalN Then schw.RowsForIList = CInt(TotalN)
-            ReDim MC(schw.RowsForIList)
+        If settings.RowsForIList <> 0 Then
+            If settings.RowsForIList > TotalN Then settings.RowsForIList = CInt(TotalN)
+            ReDim MC(settings.RowsForIList)
         End If
         ' TotalNXMaxRows counts combinations from 1 and ends equal to TotalN. It is the column
         ' used in every per-combination array.
@@ -431,12 +431,12 @@ Partial Module BoundaryReport2
                                         ' This copy must be taken before power is written into row
                                         ' 6. Cell 14 of the table is computed from it.
                                         ArrayRAll(TitleCtr, TotalNXMaxRows) = CntrlPctTbl1(xUB)
-                                        Select Case schw.SolveFor
+                                        Select Case settings.SolveFor
                                             Case 6
                                                 ' Power mode evaluates the design once with the
                                                 ' given sizes. Power is 1 minus AchievedValue, and
                                                 ' it replaces parameter 6 in row 6.
-                                                LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, schw)
+                                                LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, settings)
                                                 ComputeDesign(0, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, heTemp)
                                                 If dError > "" Then GoTo L6
                                                 Power = 1 - AchievedValue
@@ -452,23 +452,23 @@ Partial Module BoundaryReport2
                                                 i1 = 0
                                                 N1Value = 64
                                                 ColSpan2 = 0
-                                                posn = 0
+                                                searchState = 0
                                                 Do
                                                     i1 = i1 + 1
                                                     ' The trial size is written into the combination's
                                                     ' column before LoadStageValues, which receives the
                                                     ' whole array and the column number.
                                                     ArrayRAll(7, TotalNXMaxRows) = N1Value
-                                                    LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, schw)
+                                                    LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, settings)
                                                     ComputeDesign(1, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, heTemp)
                                                     If dError > "" Then GoTo L6
-                                                    ' Passing SkipVal sets posn to 2, which ends the
+                                                    ' Passing SkipVal sets searchState to 2, which ends the
                                                     ' search without bisection or stepping. Row 7 then
                                                     ' keeps the last evaluated size and its result,
                                                     ' although N1Value has been doubled once more.
                                                     If AchievedValue < TargetValue Then
                                                         If N1Value > SkipVal Then
-                                                            posn = 2
+                                                            searchState = 2
                                                         End If
                                                         N1Value = N1Value + N1Value
                                                     Else
@@ -485,10 +485,10 @@ Partial Module BoundaryReport2
                                                             xHalved = CInt(N1Value / 4.0#)
                                                         End If
                                                         N1Value = N1Value - xHalved
-                                                        posn = 1
+                                                        searchState = 1
                                                     End If
-                                                Loop Until posn > 0
-                                                If posn = 1 Then
+                                                Loop Until searchState > 0
+                                                If searchState = 1 Then
                                                     Do
                                                         i1 = i1 + 1
                                                         ' A step of 1 marks the last bisection pass.
@@ -498,7 +498,7 @@ Partial Module BoundaryReport2
                                                             ColSpan2 = 1
                                                         End If
                                                         ArrayRAll(7, TotalNXMaxRows) = N1Value
-                                                        LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, schw)
+                                                        LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, settings)
                                                         ComputeDesign(1, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, heTemp)
                                                         If dError > "" Then GoTo L6
                                                         ' CInt rounds halves to even, so a step of 1 becomes
@@ -510,7 +510,7 @@ Partial Module BoundaryReport2
                                                         ' A result equal to the target moves the size up,
                                                         ' just as a failing one does.
                                                         If AchievedValue > TargetValue Then
-                                                            xvale = N1Value
+                                                            sizeAboveTarget = N1Value
                                                             N1Value = N1Value - xHalved
                                                         Else
                                                             ZValue = N1Value
@@ -527,7 +527,7 @@ Partial Module BoundaryReport2
                                                             i1 = i1 + 1
                                                             N1Value = N1Value + 1
                                                             ArrayRAll(7, TotalNXMaxRows) = N1Value
-                                                            LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, schw)
+                                                            LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, settings)
                                                             ComputeDesign(1, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, heTemp)
                                                             If dError > "" Then GoTo L6
                                                         Loop Until AchievedValue > TargetValue
@@ -542,16 +542,16 @@ Partial Module BoundaryReport2
                                                 i1 = 0
                                                 N2Value = 64
                                                 ColSpan2 = 0
-                                                posn = 0
+                                                searchState = 0
                                                 Do
                                                     i1 = i1 + 1
                                                     ArrayRAll(8, TotalNXMaxRows) = N2Value
-                                                    LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, schw)
+                                                    LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, settings)
                                                     ComputeDesign(1, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, heTemp)
                                                     If dError > "" Then GoTo L6
                                                     If AchievedValue < TargetValue Then
                                                         If N2Value > SkipVal Then
-                                                            posn = 2
+                                                            searchState = 2
                                                         End If
                                                         N2Value = N2Value + N2Value
                                                     Else
@@ -561,22 +561,22 @@ Partial Module BoundaryReport2
                                                             xHalved = CInt(N2Value / 4.0#)
                                                         End If
                                                         N2Value = N2Value - xHalved
-                                                        posn = 1
+                                                        searchState = 1
                                                     End If
-                                                Loop Until posn > 0
-                                                If posn = 1 Then
+                                                Loop Until searchState > 0
+                                                If searchState = 1 Then
                                                     Do
                                                         i1 = i1 + 1
                                                         If xHalved = 1 Then
                                                             ColSpan2 = 1
                                                         End If
                                                         ArrayRAll(8, TotalNXMaxRows) = N2Value
-                                                        LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, schw)
+                                                        LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, settings)
                                                         ComputeDesign(1, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, heTemp)
                                                         If dError > "" Then GoTo L6
                                                         xHalved = CInt(xHalved / 2.0#)
                                                         If AchievedValue > TargetValue Then
-                                                            xvale = N2Value
+                                                            sizeAboveTarget = N2Value
                                                             N2Value = N2Value - xHalved
                                                         Else
                                                             ZValue = N2Value
@@ -590,7 +590,7 @@ Partial Module BoundaryReport2
                                                             i1 = i1 + 1
                                                             N2Value = N2Value + 1
                                                             ArrayRAll(8, TotalNXMaxRows) = N2Value
-                                                            LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, schw)
+                                                            LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, settings)
                                                             ComputeDesign(1, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, heTemp)
                                                             If dError > "" Then GoTo L6
                                                         Loop Until AchievedValue > TargetValue
@@ -610,25 +610,25 @@ Partial Module BoundaryReport2
                                         ' empty. A negative value in row 6 leaves cell 1 empty.
                                         ArrayResults = New Object(15) {}
                                         If ArrayRAll(6, TotalNXMaxRows) >= 0 Then
-                                            ArrayResults(1) = NumberFormatter.FormatValue(1 - ArrayRAll(6, TotalNXMaxRows), schw.SaveDiffs)
+                                            ArrayResults(1) = NumberFormatter.FormatValue(1 - ArrayRAll(6, TotalNXMaxRows), settings.SaveDiffs)
                                         End If
                                         ' Cell 14 is 1 minus the original parameter 6 value, taken
                                         ' from row 9. It is shown only in search modes.
-                                        If schw.SolveFor > 6 Then
-                                            ArrayResults(14) = NumberFormatter.FormatValue(1 - ArrayRAll(TitleCtr, TotalNXMaxRows), schw.rCovD)
+                                        If settings.SolveFor > 6 Then
+                                            ArrayResults(14) = NumberFormatter.FormatValue(1 - ArrayRAll(TitleCtr, TotalNXMaxRows), settings.rCovD)
                                         End If
                                         ' How the group sizes are formed depends on what row 8
                                         ' holds.
-                                        Select Case schw.InputRatio
+                                        Select Case settings.InputRatio
                                             ' Row 8 is the group 2 size, and the total is the
-                                            ' plain sum. gitdd gets -1.7E+308 as a missing marker
+                                            ' plain sum. groupRatio gets -1.7E+308 as a missing marker
                                             ' when either size is not positive.
                                             Case 0
                                                 ArrayResults(2) = NumberFormatter.FormatValue(ArrayRAll(7, TotalNXMaxRows), 0)
                                                 If ArrayRAll(7, TotalNXMaxRows) > 0 And ArrayRAll(8, TotalNXMaxRows) > 0 Then
-                                                    gitdd = ArrayRAll(8, TotalNXMaxRows) / ArrayRAll(7, TotalNXMaxRows)
+                                                    groupRatio = ArrayRAll(8, TotalNXMaxRows) / ArrayRAll(7, TotalNXMaxRows)
                                                 Else
-                                                    gitdd = -1.7E+308
+                                                    groupRatio = -1.7E+308
                                                 End If
                                                 ArrayResults(3) = NumberFormatter.FormatValue(ArrayRAll(8, TotalNXMaxRows), 0)
                                                 ArrayResults(11) = ArrayRAll(7, TotalNXMaxRows) + ArrayRAll(8, TotalNXMaxRows)
@@ -640,43 +640,43 @@ Partial Module BoundaryReport2
                                             Case 1
                                                 ArrayResults(2) = NumberFormatter.FormatValue(ArrayRAll(7, TotalNXMaxRows), 0)
                                                 If ArrayRAll(8, TotalNXMaxRows) <> -1.7E+308 Then
-                                                    gitdd = ArrayRAll(8, TotalNXMaxRows)
+                                                    groupRatio = ArrayRAll(8, TotalNXMaxRows)
                                                     ArrayResults(3) = NumberFormatter.FormatValue(Math.Abs(MathHelper.AbsValue(ArrayRAll(7, TotalNXMaxRows) * ArrayRAll(8, TotalNXMaxRows))), 0)
                                                 End If
                                                 ArrayResults(11) = ArrayRAll(7, TotalNXMaxRows) + Math.Abs(MathHelper.AbsValue(ArrayRAll(7, TotalNXMaxRows) * ArrayRAll(8, TotalNXMaxRows)))
-                                                ArrayResults(12) = NumberFormatter.FormatValue(ArrayRAll(8, TotalNXMaxRows), schw.SaveCovD)
-                                                ArrayResults(13) = NumberFormatter.FormatValue(Math.Abs(MathHelper.AbsValue(ArrayRAll(7, TotalNXMaxRows) * ArrayRAll(8, TotalNXMaxRows))) / ArrayRAll(7, TotalNXMaxRows), schw.SaveCovD)
+                                                ArrayResults(12) = NumberFormatter.FormatValue(ArrayRAll(8, TotalNXMaxRows), settings.SaveCovD)
+                                                ArrayResults(13) = NumberFormatter.FormatValue(Math.Abs(MathHelper.AbsValue(ArrayRAll(7, TotalNXMaxRows) * ArrayRAll(8, TotalNXMaxRows))) / ArrayRAll(7, TotalNXMaxRows), settings.SaveCovD)
                                             Case 2
                                                 ' Row 7 is group 1's size and row 8 its percent of
                                                 ' the total. For example, 60 at 40 percent gives 60
                                                 ' × 60 / 40 = 90 in group 2 and 150 in total. Cell
                                                 ' 13 gives back 100 × 60 / 150 = 40.
-                                                If schw.SolveFor = 7 Then
-                                                    gitdd = ArrayRAll(8, TotalNXMaxRows)
+                                                If settings.SolveFor = 7 Then
+                                                    groupRatio = ArrayRAll(8, TotalNXMaxRows)
                                                     N1Part = ArrayRAll(7, TotalNXMaxRows)
                                                     N2Part = Math.Abs(MathHelper.AbsValue(ArrayRAll(7, TotalNXMaxRows) * (100 - ArrayRAll(8, TotalNXMaxRows)) / ArrayRAll(8, TotalNXMaxRows)))
                                                     NSum = N1Part + N2Part
                                                     ArrayResults(2) = NumberFormatter.FormatValue(N1Part, 0)
                                                     ArrayResults(3) = NumberFormatter.FormatValue(N2Part, 0)
                                                     ArrayResults(11) = NumberFormatter.FormatValue(NSum, 0)
-                                                    ArrayResults(12) = NumberFormatter.FormatValue(ArrayRAll(8, TotalNXMaxRows), schw.rCovN)
-                                                    ArrayResults(13) = NumberFormatter.FormatValue(100 * N1Part / NSum, schw.rCovN)
+                                                    ArrayResults(12) = NumberFormatter.FormatValue(ArrayRAll(8, TotalNXMaxRows), settings.rCovN)
+                                                    ArrayResults(13) = NumberFormatter.FormatValue(100 * N1Part / NSum, settings.rCovN)
                                                 Else
-                                                    gitdd = ArrayRAll(8, TotalNXMaxRows)
+                                                    groupRatio = ArrayRAll(8, TotalNXMaxRows)
                                                     ArrayResults(2) = Math.Abs(MathHelper.AbsValue(MathHelper.AbsValue(ArrayRAll(7, TotalNXMaxRows)) * ArrayRAll(8, TotalNXMaxRows) / 100))
                                                     ArrayResults(3) = NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {MathHelper.AbsValue(ArrayRAll(7, TotalNXMaxRows)) - ArrayResults(2)}, Nothing, Nothing, Nothing)
                                                     ArrayResults(11) = Math.Abs(MathHelper.AbsValue(ArrayRAll(7, TotalNXMaxRows)))
-                                                    ArrayResults(12) = NumberFormatter.FormatValue(ArrayRAll(8, TotalNXMaxRows), schw.rCovN)
-                                                    ArrayResults(13) = NumberFormatter.FormatValue(100 * Math.Abs(MathHelper.AbsValue(MathHelper.AbsValue(ArrayRAll(7, TotalNXMaxRows)) * ArrayRAll(8, TotalNXMaxRows) / 100)) / Math.Abs(MathHelper.AbsValue(ArrayRAll(7, TotalNXMaxRows))), schw.rCovN)
+                                                    ArrayResults(12) = NumberFormatter.FormatValue(ArrayRAll(8, TotalNXMaxRows), settings.rCovN)
+                                                    ArrayResults(13) = NumberFormatter.FormatValue(100 * Math.Abs(MathHelper.AbsValue(MathHelper.AbsValue(ArrayRAll(7, TotalNXMaxRows)) * ArrayRAll(8, TotalNXMaxRows) / 100)) / Math.Abs(MathHelper.AbsValue(ArrayRAll(7, TotalNXMaxRows))), settings.rCovN)
                                                 End If
                                         End Select
-                                        ArrayResults(5) = NumberFormatter.FormatValue(TotalNResult, schw.cCovN)
-                                        ArrayResults(15) = NumberFormatter.FormatValue(Col5Value, schw.cCovN)
-                                        ArrayResults(10) = NumberFormatter.FormatValue(ArrayRAll(6, TotalNXMaxRows), schw.SaveDiffs)
-                                        ArrayResults(6) = NumberFormatter.FormatValue(ArrayRAll(1, TotalNXMaxRows), schw.cCovD)
-                                        ArrayResults(7) = NumberFormatter.FormatValue(ArrayRAll(2, TotalNXMaxRows), schw.cCovD)
-                                        ArrayResults(8) = NumberFormatter.FormatValue(ArrayRAll(3, TotalNXMaxRows), schw.SaveCovN)
-                                        ArrayResults(9) = NumberFormatter.FormatValue(ArrayRAll(4, TotalNXMaxRows), schw.SaveCovN)
+                                        ArrayResults(5) = NumberFormatter.FormatValue(TotalNResult, settings.cCovN)
+                                        ArrayResults(15) = NumberFormatter.FormatValue(Col5Value, settings.cCovN)
+                                        ArrayResults(10) = NumberFormatter.FormatValue(ArrayRAll(6, TotalNXMaxRows), settings.SaveDiffs)
+                                        ArrayResults(6) = NumberFormatter.FormatValue(ArrayRAll(1, TotalNXMaxRows), settings.cCovD)
+                                        ArrayResults(7) = NumberFormatter.FormatValue(ArrayRAll(2, TotalNXMaxRows), settings.cCovD)
+                                        ArrayResults(8) = NumberFormatter.FormatValue(ArrayRAll(3, TotalNXMaxRows), settings.SaveCovN)
+                                        ArrayResults(9) = NumberFormatter.FormatValue(ArrayRAll(4, TotalNXMaxRows), settings.SaveCovN)
 
                                         For cctr = 1 To 15
                                             TempArray(TotalNXMaxRows, cctr) = ArrayResults(cctr)
@@ -684,7 +684,7 @@ Partial Module BoundaryReport2
                                         ' Only the first RowsForIList combinations get a list
                                         ' paragraph. With RowsForIList at 0 this is never true,
                                         ' because the counter starts at 1.
-                                        If TotalNXMaxRows <= schw.RowsForIList Then
+                                        If TotalNXMaxRows <= settings.RowsForIList Then
                                             MC(TotalNXMaxRows) = StringTable.GetResourceString(1968151)
                                             MC(TotalNXMaxRows) = MC(TotalNXMaxRows) & StringTable.GetResourceString(1968409)
                                             MC(TotalNXMaxRows) = MC(TotalNXMaxRows) & StringTable.GetResourceString(1934901)
@@ -694,7 +694,7 @@ Partial Module BoundaryReport2
                                                 ' Power is shown as a percent, so two fewer decimals
                                                 ' keep the same precision: 0.8123 at 4 decimals
                                                 ' becomes 81.23 at 2.
-                                                RowHead4 = NumberFormatter.FormatValue((1 - ArrayRAll(6, TotalNXMaxRows)) * 100, schw.SaveDiffs - 2)
+                                                RowHead4 = NumberFormatter.FormatValue((1 - ArrayRAll(6, TotalNXMaxRows)) * 100, settings.SaveDiffs - 2)
                                             Else
                                                 RowHead4 = ""
                                             End If
@@ -705,7 +705,7 @@ Partial Module BoundaryReport2
                                             ' The difference is left blank when parameter 1 or 2
                                             ' holds the missing marker.
                                             If Not (ArrayRAll(1, TotalNXMaxRows) = -1.7E+308) And Not (ArrayRAll(2, TotalNXMaxRows) = -1.7E+308) Then
-                                                RowHead4 = NumberFormatter.FormatValue(ArrayRAll(1, TotalNXMaxRows) - ArrayRAll(2, TotalNXMaxRows), schw.cCovD)
+                                                RowHead4 = NumberFormatter.FormatValue(ArrayRAll(1, TotalNXMaxRows) - ArrayRAll(2, TotalNXMaxRows), settings.cCovD)
                                             Else
                                                 RowHead4 = ""
                                             End If
@@ -743,7 +743,7 @@ Partial Module BoundaryReport2
         If Globals.Flags.IsEnabled Then
             Globals.Flags.ExportPlot(ProcNum, 1 - ArrayRAll(6, 1))
         Else
-            If schw.ShowReport = 1 Then
+            If settings.ShowReport = 1 Then
                 ' Irow at 0 means the header has not been written yet. The block writes the title,
                 ' inputs, design subheadings and column headings once, before the first data row.
                 Irow = 0
@@ -827,9 +827,9 @@ Partial Module BoundaryReport2
                         ' cell 14, and SampleMode 1 or 2 adds two columns for cells 12 and 13. For
                         ' example, SampleMode 1 in a search gives 13 columns, while SampleMode 0
                         ' in power mode gives 10.
-                        Select Case schw.SampleMode
+                        Select Case settings.SampleMode
                             Case 0
-                                If schw.SolveFor > 6 Then
+                                If settings.SolveFor > 6 Then
                                     ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, heTemp)
                                     ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, heTemp)
                                 Else
@@ -837,7 +837,7 @@ Partial Module BoundaryReport2
                                     ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, heTemp)
                                 End If
                             Case 1
-                                If schw.SolveFor > 6 Then
+                                If settings.SolveFor > 6 Then
                                     ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, heTemp)
                                     ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, heTemp)
                                 Else
@@ -845,7 +845,7 @@ Partial Module BoundaryReport2
                                     ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, heTemp)
                                 End If
                             Case 2
-                                If schw.SolveFor > 6 Then
+                                If settings.SolveFor > 6 Then
                                     ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, heTemp)
                                     ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, heTemp)
                                 Else
@@ -856,7 +856,7 @@ Partial Module BoundaryReport2
                         ' In power mode one heading is highlighted. In search modes another
                         ' heading is highlighted, plus one or both size headings chosen by
                         ' BFErrCode: 1 and 2 each pick one, and any other value picks both.
-                        Select Case schw.SolveFor
+                        Select Case settings.SolveFor
                             Case 6
                                 ArgumentBridge.HighlightColumn(StringTable.GetResourceString(277655), heTemp)
                             Case Else
@@ -877,12 +877,12 @@ Partial Module BoundaryReport2
                     ' leads only in search modes, and cells 12 and 13 appear only when PowerOrNIn
                     ' is Yes.
                     If PowerOrNIn = Pass2023.Enums._YesNo.Yes Then
-                        If schw.SolveFor > 6 Then
+                        If settings.SolveFor > 6 Then
                             ArgumentBridge.InvokeLateBound(TempArray(i1x, 14), 2, TempArray(i1x, 1), 2, TempArray(i1x, 2), 2, TempArray(i1x, 3), 2, TempArray(i1x, 11), 2, TempArray(i1x, 12), 2, TempArray(i1x, 13), 2, TempArray(i1x, 6), 2, TempArray(i1x, 7), 2, TempArray(i1x, 8), 2, TempArray(i1x, 9), 2, TempArray(i1x, 15), 2, TempArray(i1x, 5), 2, heTemp, "", 0)
                         Else
                             ArgumentBridge.InvokeLateBound(TempArray(i1x, 1), 2, TempArray(i1x, 2), 2, TempArray(i1x, 3), 2, TempArray(i1x, 11), 2, TempArray(i1x, 12), 2, TempArray(i1x, 13), 2, TempArray(i1x, 6), 2, TempArray(i1x, 7), 2, TempArray(i1x, 8), 2, TempArray(i1x, 9), 2, TempArray(i1x, 15), 2, TempArray(i1x, 5), 2, heTemp, "", 0)
                         End If
-                    ElseIf schw.SolveFor > 6 Then
+                    ElseIf settings.SolveFor > 6 Then
                         ArgumentBridge.InvokeLateBound(TempArray(i1x, 14), 2, TempArray(i1x, 1), 2, TempArray(i1x, 2), 2, TempArray(i1x, 3), 2, TempArray(i1x, 11), 2, TempArray(i1x, 6), 2, TempArray(i1x, 7), 2, TempArray(i1x, 8), 2, TempArray(i1x, 9), 2, TempArray(i1x, 15), 2, TempArray(i1x, 5), 2, heTemp, "", 0)
                     Else
                         ArgumentBridge.InvokeLateBound(TempArray(i1x, 1), 2, TempArray(i1x, 2), 2, TempArray(i1x, 3), 2, TempArray(i1x, 11), 2, TempArray(i1x, 6), 2, TempArray(i1x, 7), 2, TempArray(i1x, 8), 2, TempArray(i1x, 9), 2, TempArray(i1x, 15), 2, TempArray(i1x, 5), 2, heTemp, "", 0)
@@ -890,7 +890,7 @@ Partial Module BoundaryReport2
                 Next
                 ' NumRow is the last index of outstr, so NumRow 9 writes ten lines. LookResults(1)
                 ' and LookResults(10) stay empty when NeedMode is neither 0 nor 1.
-                If schw.ShowDefinitions <> 0 Then
+                If settings.ShowDefinitions <> 0 Then
                     ReDim LookResults(14)
                     LookResults(0) = StringTable.GetResourceString(154765)
                     If NeedMode = 0 Then
@@ -916,9 +916,9 @@ Partial Module BoundaryReport2
                     LookResults(13) = MessageLookup.GetMessage(MessageLookup.MessageKind.Group3Value32)
                     LookResults(14) = MessageLookup.GetMessage(MessageLookup.MessageKind.Group3Value33)
 
-                    Select Case schw.InputRatio
+                    Select Case settings.InputRatio
                         Case 0
-                            If schw.SolveFor > 6 Then
+                            If settings.SolveFor > 6 Then
                                 NumRow = 9
                                 ReDim outstr(NumRow)
                                 outstr(0) = LookResults(0)
@@ -946,7 +946,7 @@ Partial Module BoundaryReport2
                             End If
                         Case 1
                             If BFErrCode = 0 Then
-                                If schw.SolveFor > 6 Then
+                                If settings.SolveFor > 6 Then
                                     NumRow = 9
                                     ReDim outstr(NumRow)
                                     outstr(0) = LookResults(0)
@@ -972,7 +972,7 @@ Partial Module BoundaryReport2
                                     outstr(7) = LookResults(6)
                                     outstr(8) = LookResults(10)
                                 End If
-                            ElseIf schw.SolveFor > 6 Then
+                            ElseIf settings.SolveFor > 6 Then
                                 NumRow = 11
                                 ReDim outstr(NumRow)
                                 outstr(0) = LookResults(0)
@@ -1003,7 +1003,7 @@ Partial Module BoundaryReport2
                                 outstr(10) = LookResults(10)
                             End If
                         Case Else
-                            If schw.SolveFor > 6 Then
+                            If settings.SolveFor > 6 Then
                                 NumRow = 11
                                 ReDim outstr(NumRow)
                                 outstr(0) = LookResults(0)
@@ -1040,9 +1040,9 @@ Partial Module BoundaryReport2
                 ArgumentBridge.ApplyReportSettings(heTemp, MatrixPrinter.ReportLayout.Center, ArgumentBridge.DecimalFormatKind.Minus1, "", "", ArgumentBridge.ReportTitleKind.Kind0, Pass2023.Enums._Precision.Double, 1.0F, 0.25F, 0.5F, 1, 0.5F, 0.5F, 0.5F, 0.5F, 0.25F, 0.25F, 0.25F, 0.5F, 0.5F)
             End If
             ' This writes the list paragraphs built in MC, limited to RowsForIList of them.
-            DropoutTables.WriteRulerSection(1, StringTable.GetResourceString(252569), 1, 6, MC, schw.RowsForIList, Irow, Rulers(1), TestName, heTemp)
+            DropoutTables.WriteRulerSection(1, StringTable.GetResourceString(252569), 1, 6, MC, settings.RowsForIList, Irow, Rulers(1), TestName, heTemp)
 
-            If schw.ShowSummaryStatements <> 0 Then
+            If settings.ShowSummaryStatements <> 0 Then
                 NumRow = 3
                 ReDim outstr(NumRow)
                 outstr(0) = StringTable.GetResourceString(87650)
@@ -1056,52 +1056,52 @@ Partial Module BoundaryReport2
             ' 17, 23 and 24, the line chart uses 52 and 62 to 64, and the bar chart uses 54 and 62
             ' to 64. Each chart's axis, legend and display fields are reassigned right before its
             ' ApplyPlotOption call, so moving a call changes which settings it gets.
-            If schw.Plot.ShowPlots = 1 Or schw.Plot.Show3VarPlots = 1 Or schw.Plot.Show4VarPlots = 1 Then
-                PTO.TestName = xRowHead(0)
-                schw.Plot.ProcIDNum = ProcNum
-                schw.Plot.PowerDisplay = ChartBuilder.PowerDisplayModes.SolvingForPower
-                schw.Plot.PlotDataInputType = Pass2023.Enums._PlotDataInputType.TwoSample
-                schw.Plot.SampleSize1Index = 7
-                schw.Plot.iN2_R_Perc = 8
-                schw.Plot.SampleSizeType = schw.SampleMode
-                schw.Plot.DisplayTotalN = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {PanelObjs(101).Values2(0)}, Nothing, Nothing, Nothing))
-                schw.Plot.TotalNTitle = CStr(PanelObjs(336).Values2(0))
-                schw.Plot.UseR = schw.InputRatio
+            If settings.Plot.ShowPlots = 1 Or settings.Plot.Show3VarPlots = 1 Or settings.Plot.Show4VarPlots = 1 Then
+                chartTitles.TestName = xRowHead(0)
+                settings.Plot.ProcIDNum = ProcNum
+                settings.Plot.PowerDisplay = ChartBuilder.PowerDisplayModes.SolvingForPower
+                settings.Plot.PlotDataInputType = Pass2023.Enums._PlotDataInputType.TwoSample
+                settings.Plot.SampleSize1Index = 7
+                settings.Plot.iN2_R_Perc = 8
+                settings.Plot.SampleSizeType = settings.SampleMode
+                settings.Plot.DisplayTotalN = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {PanelObjs(101).Values2(0)}, Nothing, Nothing, Nothing))
+                settings.Plot.TotalNTitle = CStr(PanelObjs(336).Values2(0))
+                settings.Plot.UseR = settings.InputRatio
                 ' The combination data is handed to the chart object once, before any chart
                 ' options are applied.
-                schw.Plot.ProcessPlotData(TotalN, TestArraySize, TestArray, PTypeArray, ArrayRAll, xRowHead, PTO, CntrlPctTbl1, True)
-                schw.Plot.PlotSubType = ChartBuilder.PlotSubTypeKind.ScatterSubType
-                schw.Plot.iYAxisParm = schw.SolveFor
+                settings.Plot.ProcessPlotData(TotalN, TestArraySize, TestArray, PTypeArray, ArrayRAll, xRowHead, chartTitles, CntrlPctTbl1, True)
+                settings.Plot.PlotSubType = ChartBuilder.PlotSubTypeKind.ScatterSubType
+                settings.Plot.iYAxisParm = settings.SolveFor
                 ' An axis or legend of 0 means the panel chose none.
-                If PanelObjs(23).Values2(0) > 0 Then schw.Plot.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(23).Values2(0), 1))) Else schw.Plot.iXAxisParm = 0
-                If PanelObjs(24).Values2(0) > 0 Then schw.Plot.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(24).Values2(0), 1))) Else schw.Plot.iLegendParm = 0
-                schw.Plot.Interactive = CInt(PanelObjs(25).Values2(0))
-                schw.Plot.ShowWhen = CInt(PanelObjs(70).Values2(0))
-                ChartBuilder.ApplyPlotOption(PanelObjs(17).Values2(0), schw.Plot, PanelForm)
-                schw.Plot.PlotSubType = ChartBuilder.PlotSubTypeKind.LineSubType
-                schw.Plot.iYAxisParm = schw.SolveFor
-                If PanelObjs(62).Values2(0) > 0 Then schw.Plot.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(62).Values2(0), 1))) Else schw.Plot.iXAxisParm = 0
-                If PanelObjs(63).Values2(0) > 0 Then schw.Plot.iZAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(63).Values2(0), 1))) Else schw.Plot.iZAxisParm = 0
-                If PanelObjs(64).Values2(0) > 0 Then schw.Plot.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(64).Values2(0), 1))) Else schw.Plot.iLegendParm = 0
-                schw.Plot.Interactive = CInt(PanelObjs(53).Values2(0))
-                schw.Plot.ShowWhen = CInt(PanelObjs(71).Values2(0))
-                ChartBuilder.ApplyPlotOption(PanelObjs(52).Values2(0), schw.Plot, PanelForm)
-                schw.Plot.PlotSubType = ChartBuilder.PlotSubTypeKind.BarSubType
-                schw.Plot.iYAxisParm = schw.SolveFor
-                If PanelObjs(62).Values2(0) > 0 Then schw.Plot.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(62).Values2(0), 1))) Else schw.Plot.iXAxisParm = 0
-                If PanelObjs(63).Values2(0) > 0 Then schw.Plot.iZAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(63).Values2(0), 1))) Else schw.Plot.iZAxisParm = 0
-                If PanelObjs(64).Values2(0) > 0 Then schw.Plot.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(64).Values2(0), 1))) Else schw.Plot.iLegendParm = 0
-                schw.Plot.Interactive = CInt(PanelObjs(55).Values2(0))
-                schw.Plot.ShowWhen = CInt(PanelObjs(72).Values2(0))
-                ChartBuilder.ApplyPlotOption(PanelObjs(54).Values2(0), schw.Plot, PanelForm)
+                If PanelObjs(23).Values2(0) > 0 Then settings.Plot.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(23).Values2(0), 1))) Else settings.Plot.iXAxisParm = 0
+                If PanelObjs(24).Values2(0) > 0 Then settings.Plot.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(24).Values2(0), 1))) Else settings.Plot.iLegendParm = 0
+                settings.Plot.Interactive = CInt(PanelObjs(25).Values2(0))
+                settings.Plot.ShowWhen = CInt(PanelObjs(70).Values2(0))
+                ChartBuilder.ApplyPlotOption(PanelObjs(17).Values2(0), settings.Plot, PanelForm)
+                settings.Plot.PlotSubType = ChartBuilder.PlotSubTypeKind.LineSubType
+                settings.Plot.iYAxisParm = settings.SolveFor
+                If PanelObjs(62).Values2(0) > 0 Then settings.Plot.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(62).Values2(0), 1))) Else settings.Plot.iXAxisParm = 0
+                If PanelObjs(63).Values2(0) > 0 Then settings.Plot.iZAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(63).Values2(0), 1))) Else settings.Plot.iZAxisParm = 0
+                If PanelObjs(64).Values2(0) > 0 Then settings.Plot.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(64).Values2(0), 1))) Else settings.Plot.iLegendParm = 0
+                settings.Plot.Interactive = CInt(PanelObjs(53).Values2(0))
+                settings.Plot.ShowWhen = CInt(PanelObjs(71).Values2(0))
+                ChartBuilder.ApplyPlotOption(PanelObjs(52).Values2(0), settings.Plot, PanelForm)
+                settings.Plot.PlotSubType = ChartBuilder.PlotSubTypeKind.BarSubType
+                settings.Plot.iYAxisParm = settings.SolveFor
+                If PanelObjs(62).Values2(0) > 0 Then settings.Plot.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(62).Values2(0), 1))) Else settings.Plot.iXAxisParm = 0
+                If PanelObjs(63).Values2(0) > 0 Then settings.Plot.iZAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(63).Values2(0), 1))) Else settings.Plot.iZAxisParm = 0
+                If PanelObjs(64).Values2(0) > 0 Then settings.Plot.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), PanelObjs(64).Values2(0), 1))) Else settings.Plot.iLegendParm = 0
+                settings.Plot.Interactive = CInt(PanelObjs(55).Values2(0))
+                settings.Plot.ShowWhen = CInt(PanelObjs(72).Values2(0))
+                ChartBuilder.ApplyPlotOption(PanelObjs(54).Values2(0), settings.Plot, PanelForm)
             End If
-            If schw.Plot.ShowPlots = 1 Or schw.Plot.Show3VarPlots = 1 Or schw.Plot.Show4VarPlots = 1 Then
+            If settings.Plot.ShowPlots = 1 Or settings.Plot.Show3VarPlots = 1 Or settings.Plot.Show4VarPlots = 1 Then
                 RtfFormatting.AppendText(PanelForm.RichTextBox_Notes, xHead1(6))
 
                 heTemp.PictureSizeFlag = 1
                 heTemp.FirstSectionTitle = 1
-                If schw.ShowReport = 1 Then ArgumentBridge.WriteEmptyLine(heTemp)
-                ArgumentBridge.LayoutRulers(schw.Plot, Rulers, heTemp, StringTable.GetResourceString(87639))
+                If settings.ShowReport = 1 Then ArgumentBridge.WriteEmptyLine(heTemp)
+                ArgumentBridge.LayoutRulers(settings.Plot, Rulers, heTemp, StringTable.GetResourceString(87639))
                 ArgumentBridge.WriteRulerParagraphs(RulerIndex, xHead1(4), 4, 4, 1, IStrs, SectionCount, xHead1, Rulers, SectInfo, heTemp)
             End If
             ArgumentBridge.ReadSectionLists(0, SectionCount, SectInfo, xHead1)
