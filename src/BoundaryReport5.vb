@@ -4,7 +4,7 @@ Partial Module BoundaryReport5
     ''' expands up to nine parameter lists into a grid of at most 5000 points. For each point it
     ''' either computes power (SolveFor 6) or searches for the sample size that reaches the target
     ''' power (SolveFor 7 or 8). It stores each point as a row of report cells, then writes the
-    ''' iteration table, summary, notes and plots into He. Validation failures set ErrorString and
+    ''' iteration table, summary, notes and plots into report. Validation failures set ErrorString and
     ''' jump to Errhand2. Runtime errors after the On Error line jump to Errhand.
     ''' </summary>
     Public Sub BuildReport(ByRef Index As Integer, ByRef Panel() As PanelObjects.PanelObjType, ByRef PanelOC As Pass2023.PanelFrm)
@@ -26,7 +26,7 @@ Partial Module BoundaryReport5
         Dim GSMean As DesignModel.GSMeanType
         Dim Subject() As DesignModel.GSSubjectType
         Dim StepSize As Integer
-        Dim He As PanelObjects.HeType
+        Dim report As PanelObjects.HeType
         Dim GSBound_crit As Double
         Dim ID1, ID2, ID3, ID4, ID5, ID6, ID7, ID8 As Object
         Dim NumLooks, NumRow, Num, NumColumns, NumRows As Integer
@@ -68,7 +68,7 @@ Partial Module BoundaryReport5
         Dim NumCol As Integer
         Dim iNumSS() As Integer
         Dim NumComputed As Double
-        Dim OutOfTheBox(,) As Object
+        Dim reportRows(,) As Object
         Dim LastBeta As Double
         Dim StartList() As Integer
         Dim InputList() As String
@@ -99,7 +99,7 @@ Partial Module BoundaryReport5
         Globals.ProgressCount = 0
         Cursor.Current = Cursors.WaitCursor
         Globals.ProgressCount = 0
-        Dim TempBE As Double
+        Dim groupRatio As Double
         Dim CurrentIteration As Integer
         With PanelOC
             ' This note is written before the error handler is installed, so a failure here does
@@ -325,13 +325,13 @@ Partial Module BoundaryReport5
         ' InputList(10), and its grid values in Z are replaced by 1 - power for every point.
         DesignSettings.PlotInfo.PowerId = 6
         InputList(DesignSettings.PlotInfo.PowerId) = InputList(DesignSettings.PlotInfo.NumParameters + 1)
-        ArgumentBridge.ResetDocument(He)
+        ArgumentBridge.ResetDocument(report)
         Globals.Options2.LayoutPrimary = -1
         Globals.Options2.LayoutSecondary = 0
         Globals.Options2.LayoutTertiary = 0
 
-        ArgumentBridge.ResetPageTitle(He.PageTitle)
-        He.PageTitle.Title = Subtitle(1)
+        ArgumentBridge.ResetPageTitle(report.PageTitle)
+        report.PageTitle.Title = Subtitle(1)
 
         ReDim HeaderNote(1)
         ' Lists 1, 2 and 9 are effectively unbounded, lists 3 and 4 are non-negative, and lists 5
@@ -409,11 +409,11 @@ Partial Module BoundaryReport5
         End If
         ' Z rows 1 to 9 hold each point's parameter values, and row 10 holds the saved parameter 6
         ' value. Columns run from 1 to NumComputed. IndexArray keeps each point's list positions
-        ' for the plots, and OutOfTheBox keeps its 16 report cells.
+        ' for the plots, and reportRows keeps its 16 report cells.
         ReDim Z(DesignSettings.PlotInfo.NumParameters + 1, CInt(NumComputed))
         RRIndex = 10
         ReDim IndexArray(DesignSettings.PlotInfo.NumParameters, CInt(NumComputed))
-        ReDim OutOfTheBox(CInt(NumComputed), 16)
+        ReDim reportRows(CInt(NumComputed), 16)
 
         PlotHelpers.AssignTopIndices(DesignSettings.PlotInfo.NumParameters, iNumSS, DesignSettings.SolveFor, DesignSettings.XAxisIndex, DesignSettings.LegendIndex, 0)
         If DesignSettings.NumSkip <> 0 Then
@@ -426,7 +426,7 @@ Partial Module BoundaryReport5
         ctot = 0
         ' The innermost loop (parameter 9) varies fastest. NumDispPts numbers the points 1 to
         ' NumComputed in this order, and the columns of Z and IndexArray and the rows of
-        ' OutOfTheBox all follow it.
+        ' reportRows all follow it.
         For Row = 1 To iNumSS(1)
             For ID1 = 1 To iNumSS(2)
                 For ID2 = 1 To iNumSS(3)
@@ -465,7 +465,7 @@ Partial Module BoundaryReport5
                                             Select Case DesignSettings.SolveFor
                                                 Case 6 'computed power screen
                                                     ComputeStageValues(StageIndex, NumLooks, NumDispPts, ControlRate, NullReturnRate, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, BaseRate, Param7Value, Param8Value, Z, DesPower, DesignSettings)
-                                                    RunDesign(0, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, He)
+                                                    RunDesign(0, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, report)
                                                     If ErrorString > "" Then GoTo Errhand2
                                                     ' GSBound_Prob from RunDesign is this point's power.
                                                     ' Beta, 1 - power, replaces the parameter 6 value in
@@ -491,7 +491,7 @@ Partial Module BoundaryReport5
                                                         TotN = TotN + 1
                                                         Z(7, NumDispPts) = Param7Value
                                                         ComputeStageValues(StageIndex, NumLooks, NumDispPts, ControlRate, NullReturnRate, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, BaseRate, Param7Value, Param8Value, Z, DesPower, DesignSettings)
-                                                        RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, He)
+                                                        RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, report)
                                                         If ErrorString > "" Then GoTo Errhand2
                                                         If GSBound_Prob < DesPower Then
                                                             ' A trial size above ScreenLimit that still falls
@@ -529,7 +529,7 @@ Partial Module BoundaryReport5
                                                             If StepSize = 1 Then Converged = 1
                                                             Z(7, NumDispPts) = Param7Value
                                                             ComputeStageValues(StageIndex, NumLooks, NumDispPts, ControlRate, NullReturnRate, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, BaseRate, Param7Value, Param8Value, Z, DesPower, DesignSettings)
-                                                            RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, He)
+                                                            RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, report)
                                                             If ErrorString > "" Then GoTo Errhand2
                                                             StepSize = CInt(StepSize / 2)
                                                             ' Power exactly equal to DesPower counts as short
@@ -557,7 +557,7 @@ Partial Module BoundaryReport5
                                                                 Param7Value = Param7Value + 1
                                                                 Z(7, NumDispPts) = Param7Value
                                                                 ComputeStageValues(StageIndex, NumLooks, NumDispPts, ControlRate, NullReturnRate, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, BaseRate, Param7Value, Param8Value, Z, DesPower, DesignSettings)
-                                                                RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, He) 'Get power for next larger sample size
+                                                                RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, report) 'Get power for next larger sample size
                                                                 If ErrorString > "" Then GoTo Errhand2
                                                             Loop Until GSBound_Prob > DesPower
                                                         End If
@@ -575,7 +575,7 @@ Partial Module BoundaryReport5
                                                         TotN = TotN + 1
                                                         Z(8, NumDispPts) = Param8Value
                                                         ComputeStageValues(StageIndex, NumLooks, NumDispPts, ControlRate, NullReturnRate, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, BaseRate, Param7Value, Param8Value, Z, DesPower, DesignSettings)
-                                                        RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, He)
+                                                        RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, report)
                                                         If ErrorString > "" Then GoTo Errhand2
                                                         If GSBound_Prob < DesPower Then
                                                             If Param8Value > ScreenLimit Then
@@ -598,7 +598,7 @@ Partial Module BoundaryReport5
                                                             If StepSize = 1 Then Converged = 1
                                                             Z(8, NumDispPts) = Param8Value
                                                             ComputeStageValues(StageIndex, NumLooks, NumDispPts, ControlRate, NullReturnRate, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, BaseRate, Param7Value, Param8Value, Z, DesPower, DesignSettings)
-                                                            RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, He)
+                                                            RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, report)
                                                             If ErrorString > "" Then GoTo Errhand2
                                                             StepSize = CInt(StepSize / 2)
                                                             If GSBound_Prob > DesPower Then
@@ -618,7 +618,7 @@ Partial Module BoundaryReport5
                                                                 Param8Value = Param8Value + 1
                                                                 Z(8, NumDispPts) = Param8Value
                                                                 ComputeStageValues(StageIndex, NumLooks, NumDispPts, ControlRate, NullReturnRate, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, BaseRate, Param7Value, Param8Value, Z, DesPower, DesignSettings)
-                                                                RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, He) 'Get power for next larger sample size
+                                                                RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, report) 'Get power for next larger sample size
                                                                 If ErrorString > "" Then GoTo Errhand2
                                                             Loop Until GSBound_Prob > DesPower
                                                         End If
@@ -656,11 +656,11 @@ Partial Module BoundaryReport5
                                                 Case 0
                                                     RowValues(2) = NumberFormatter.FormatValue(Z(7, NumDispPts), 0)
                                                     If Z(7, NumDispPts) > 0 And Z(8, NumDispPts) > 0 Then
-                                                        TempBE = Z(8, NumDispPts) / Z(7, NumDispPts)
+                                                        groupRatio = Z(8, NumDispPts) / Z(7, NumDispPts)
                                                     Else
                                                         ' -1.7E+308 is the no-value marker used throughout
                                                         ' this routine.
-                                                        TempBE = -1.7E+308
+                                                        groupRatio = -1.7E+308
                                                     End If
                                                     RowValues(3) = NumberFormatter.FormatValue(Z(8, NumDispPts), 0)
                                                     RowValues(11) = Z(7, NumDispPts) + Z(8, NumDispPts)
@@ -671,7 +671,7 @@ Partial Module BoundaryReport5
                                                 Case 1
                                                     RowValues(2) = NumberFormatter.FormatValue(Z(7, NumDispPts), 0)
                                                     If Z(8, NumDispPts) <> -1.7E+308 Then
-                                                        TempBE = Z(8, NumDispPts)
+                                                        groupRatio = Z(8, NumDispPts)
                                                         RowValues(3) = NumberFormatter.FormatValue(Math.Abs(MathHelper.AbsValue(Z(7, NumDispPts) * Z(8, NumDispPts))), 0)
                                                     End If
                                                     RowValues(11) = Z(7, NumDispPts) + Math.Abs(MathHelper.AbsValue(Z(7, NumDispPts) * Z(8, NumDispPts)))
@@ -684,7 +684,7 @@ Partial Module BoundaryReport5
                                                     ' and Z8 = 40 give k2 = 60 * 60 / 40 = 90, a total
                                                     ' of 150, and column 13 shows 100 * 60 / 150 = 40.
                                                     If DesignSettings.SolveFor = 7 Then
-                                                        TempBE = Z(8, NumDispPts)
+                                                        groupRatio = Z(8, NumDispPts)
                                                         ControlIncidence = Z(7, NumDispPts)
                                                         k2 = Math.Abs(MathHelper.AbsValue(Z(7, NumDispPts) * (100 - Z(8, NumDispPts)) / Z(8, NumDispPts)))
                                                         k3 = ControlIncidence + k2
@@ -694,7 +694,7 @@ Partial Module BoundaryReport5
                                                         RowValues(12) = NumberFormatter.FormatValue(Z(8, NumDispPts), DesignSettings.DecimalAR1Pct)
                                                         RowValues(13) = NumberFormatter.FormatValue(100 * ControlIncidence / k3, DesignSettings.DecimalAR1Pct)
                                                     Else
-                                                        TempBE = Z(8, NumDispPts)
+                                                        groupRatio = Z(8, NumDispPts)
                                                         RowValues(2) = Math.Abs(MathHelper.AbsValue(MathHelper.AbsValue(Z(7, NumDispPts)) * Z(8, NumDispPts) / 100))
                                                         RowValues(3) = Math.Abs(MathHelper.AbsValue(Z(7, NumDispPts)) - RowValues(2))
                                                         RowValues(11) = Math.Abs(MathHelper.AbsValue(Z(7, NumDispPts)))
@@ -711,10 +711,10 @@ Partial Module BoundaryReport5
                                             RowValues(8) = NumberFormatter.FormatValue(Z(3, NumDispPts), DesignSettings.DecimalNcStr)
                                             RowValues(9) = NumberFormatter.FormatValue(Z(4, NumDispPts), DesignSettings.DecimalNcStr)
                                             RowValues(16) = NumberFormatter.FormatValue(Z(9, NumDispPts), DesignSettings.DecimalDelta)
-                                            ' The report pass reads only OutOfTheBox, so every
+                                            ' The report pass reads only reportRows, so every
                                             ' cell needed later must be copied here.
                                             For i As Integer = 1 To 16
-                                                OutOfTheBox(NumDispPts, i) = RowValues(i)
+                                                reportRows(NumDispPts, i) = RowValues(i)
                                             Next
 
                                             ' Only the first NumSkip points get a summary line.
@@ -796,82 +796,82 @@ Partial Module BoundaryReport5
                 For CurrentIteration = 1 To CInt(NumComputed)
 
                     If ctot = 0 Then
-                        He.PageTitle.Line1a = tstr
-                        Call ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1935272), 0, He)
-                        Call ArgumentBridge.WritePanelValue(Panel, He, True, "")
+                        report.PageTitle.Line1a = tstr
+                        Call ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1935272), 0, report)
+                        Call ArgumentBridge.WritePanelValue(Panel, report, True, "")
                         ' These headings read PlotArray(0) and critBenefit from the last RunDesign
                         ' call, so they describe the design of the last grid point.
-                        Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935331), 0, PlotArray(0).NumStages.ToString, 0, He, 3)
+                        Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935331), 0, PlotArray(0).NumStages.ToString, 0, report, 3)
 
                         ' Design types 1 to 9 decide which boundaries (BE, BH, BFE, BFH) get a
                         ' line. A line appears only when that boundary's NumSkipped is above 0,
                         ' and it shows the matching Panel cell, 1058 to 1061.
                         Select Case PlotArray(0).GSDesign
                             Case 1
-                                If PlotArray(0).BE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, Panel(1058).Values2(0), 0, He, 3)  'N2 Treatment
+                                If PlotArray(0).BE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, Panel(1058).Values2(0), 0, report, 3)  'N2 Treatment
                             Case 2
-                                If PlotArray(0).BE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, Panel(1058).Values2(0), 0, He, 3)  'N2 Treatment
+                                If PlotArray(0).BE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, Panel(1058).Values2(0), 0, report, 3)  'N2 Treatment
                             Case 3
-                                If PlotArray(0).BE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, Panel(1058).Values2(0), 0, He, 3)
-                                If PlotArray(0).BH.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, Panel(1059).Values2(0), 0, He, 3)
+                                If PlotArray(0).BE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, Panel(1058).Values2(0), 0, report, 3)
+                                If PlotArray(0).BH.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, Panel(1059).Values2(0), 0, report, 3)
                             Case 4
-                                If PlotArray(0).BE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, Panel(1058).Values2(0), 0, He, 3)  'N2 Treatment
-                                If PlotArray(0).BFE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, Panel(1060).Values2(0), 0, He, 3)   'N2 for BFE Boundary
+                                If PlotArray(0).BE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, Panel(1058).Values2(0), 0, report, 3)  'N2 Treatment
+                                If PlotArray(0).BFE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, Panel(1060).Values2(0), 0, report, 3)   'N2 for BFE Boundary
                             Case 5
-                                If PlotArray(0).BE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, Panel(1058).Values2(0), 0, He, 3)
-                                If PlotArray(0).BFE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, Panel(1060).Values2(0), 0, He, 3)
+                                If PlotArray(0).BE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, Panel(1058).Values2(0), 0, report, 3)
+                                If PlotArray(0).BFE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, Panel(1060).Values2(0), 0, report, 3)
                             Case 6
-                                If PlotArray(0).BE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, Panel(1058).Values2(0), 0, He, 3)
-                                If PlotArray(0).BH.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, Panel(1059).Values2(0), 0, He, 3)    'N2 for BH Boundary
-                                If PlotArray(0).BFE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, Panel(1060).Values2(0), 0, He, 3)   'N2 for BFE Boundary
-                                If PlotArray(0).BFH.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, Panel(1061).Values2(0), 0, He, 3)
+                                If PlotArray(0).BE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, Panel(1058).Values2(0), 0, report, 3)
+                                If PlotArray(0).BH.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, Panel(1059).Values2(0), 0, report, 3)    'N2 for BH Boundary
+                                If PlotArray(0).BFE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, Panel(1060).Values2(0), 0, report, 3)   'N2 for BFE Boundary
+                                If PlotArray(0).BFH.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, Panel(1061).Values2(0), 0, report, 3)
                             Case 7
-                                If PlotArray(0).BFE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, Panel(1060).Values2(0), 0, He, 3)   'N2 for BFE Boundary Computation
+                                If PlotArray(0).BFE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, Panel(1060).Values2(0), 0, report, 3)   'N2 for BFE Boundary Computation
                             Case 8
-                                If PlotArray(0).BFE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, Panel(1060).Values2(0), 0, He, 3)   'N2 for BFE Boundary Computation
+                                If PlotArray(0).BFE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, Panel(1060).Values2(0), 0, report, 3)   'N2 for BFE Boundary Computation
                             Case 9
-                                If PlotArray(0).BFE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, Panel(1060).Values2(0), 0, He, 3)    'N2 for BFE Boundary Computation
-                                If PlotArray(0).BFH.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, Panel(1061).Values2(0), 0, He, 3)    'N2 for BFH Boundary Computation
+                                If PlotArray(0).BFE.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, Panel(1060).Values2(0), 0, report, 3)    'N2 for BFE Boundary Computation
+                                If PlotArray(0).BFH.NumSkipped > 0 Then Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, Panel(1061).Values2(0), 0, report, 3)    'N2 for BFH Boundary Computation
 
                         End Select
 
-                        Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935702), 0, PlotArray(0).AltHypoStr, 0, He, 3)
+                        Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935702), 0, PlotArray(0).AltHypoStr, 0, report, 3)
                         ' With critBenefit 0 the boundary names for the design type are listed.
                         ' Otherwise one fixed subheading replaces them.
                         If critBenefit = 0 Then
                             Select Case PlotArray(0).GSDesign
                                 Case 1
-                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, PlotArray(0).BE.Name, 0, He, 3)
+                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, PlotArray(0).BE.Name, 0, report, 3)
                                 Case 2
-                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, PlotArray(0).BE.Name, 0, He, 3)
+                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, PlotArray(0).BE.Name, 0, report, 3)
                                 Case 3
-                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935794), 0, PlotArray(0).BE.Name, 0, He, 3)
-                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935867), 0, PlotArray(0).BH.Name, 0, He, 3)
+                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935794), 0, PlotArray(0).BE.Name, 0, report, 3)
+                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935867), 0, PlotArray(0).BH.Name, 0, report, 3)
                                 Case 4
-                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, PlotArray(0).BE.Name, 0, He, 3)
-                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, PlotArray(0).BFE.Name, 0, He, 3)
+                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, PlotArray(0).BE.Name, 0, report, 3)
+                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, PlotArray(0).BFE.Name, 0, report, 3)
                                 Case 5
-                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, PlotArray(0).BE.Name, 0, He, 3)
-                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, PlotArray(0).BFE.Name, 0, He, 3)
+                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, PlotArray(0).BE.Name, 0, report, 3)
+                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, PlotArray(0).BFE.Name, 0, report, 3)
                                 Case 6
-                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935794), 0, PlotArray(0).BE.Name, 0, He, 3)
-                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935985), 0, PlotArray(0).BFE.Name, 0, He, 3)
-                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935867), 0, PlotArray(0).BH.Name, 0, He, 3)
-                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936056), 0, PlotArray(0).BFH.Name, 0, He, 3)
+                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935794), 0, PlotArray(0).BE.Name, 0, report, 3)
+                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935985), 0, PlotArray(0).BFE.Name, 0, report, 3)
+                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935867), 0, PlotArray(0).BH.Name, 0, report, 3)
+                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936056), 0, PlotArray(0).BFH.Name, 0, report, 3)
                                 Case 7
-                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, PlotArray(0).BFE.Name, 0, He, 3)
+                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, PlotArray(0).BFE.Name, 0, report, 3)
                                 Case 8
-                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, PlotArray(0).BFE.Name, 0, He, 3)
+                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, PlotArray(0).BFE.Name, 0, report, 3)
                                 Case 9
-                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935985), 0, PlotArray(0).BFE.Name, 0, He, 3)
-                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936056), 0, PlotArray(0).BFH.Name, 0, He, 3)
+                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935985), 0, PlotArray(0).BFE.Name, 0, report, 3)
+                                    Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936056), 0, PlotArray(0).BFH.Name, 0, report, 3)
 
                             End Select
                         Else
-                            Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936127), 0, "Marwood", 0, He, 3)
+                            Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936127), 0, "Marwood", 0, report, 3)
                         End If
-                        Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936241), 0, NumberFormatter.FormatValue(NumIterations, 0), 0, He, 3)
-                        Call ArgumentBridge.AddFirstSubheading(RandomSource.FormatObjective(StudyObjective, ObjectiveFlag, StringTable.GetResourceString(102516)), 2, He, 3)
+                        Call ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936241), 0, NumberFormatter.FormatValue(NumIterations, 0), 0, report, 3)
+                        Call ArgumentBridge.AddFirstSubheading(RandomSource.FormatObjective(StudyObjective, ObjectiveFlag, StringTable.GetResourceString(102516)), 2, report, 3)
 
                         ' Two heading rows. The layout depends on SampleSizeType and on whether
                         ' SolveFor is above 6. It must have as many columns as the row call
@@ -881,27 +881,27 @@ Partial Module BoundaryReport5
                         Select Case DesignSettings.SampleSizeType
                             Case 0
                                 If DesignSettings.SolveFor > 6 Then
-                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, He)
-                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(921681), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, He)
+                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, report)
+                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(921681), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, report)
                                 Else
-                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, He)
-                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(921681), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, He)
+                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, report)
+                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(921681), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, report)
                                 End If
                             Case 1
                                 If DesignSettings.SolveFor > 6 Then
-                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, He)
-                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(921681), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, He)
+                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, report)
+                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(921681), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, report)
                                 Else
-                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, He)
-                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(921681), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, He)
+                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, report)
+                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(921681), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, report)
                                 End If
                             Case 2
                                 If DesignSettings.SolveFor > 6 Then
-                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, He)
-                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(921681), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, He)
+                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, report)
+                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(921681), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, report)
                                 Else
-                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, He)
-                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(921681), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, He)
+                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, report)
+                                    Call ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(921681), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, report)
                                 End If
                         End Select
 
@@ -910,19 +910,19 @@ Partial Module BoundaryReport5
                         ' selection.
                         Select Case DesignSettings.SolveFor
                             Case 6
-                                Call ArgumentBridge.HighlightColumn(StringTable.GetResourceString(277655), He)
+                                Call ArgumentBridge.HighlightColumn(StringTable.GetResourceString(277655), report)
                             Case Else
-                                Call ArgumentBridge.HighlightColumn(StringTable.GetResourceString(74384), He)
+                                Call ArgumentBridge.HighlightColumn(StringTable.GetResourceString(74384), report)
                                 Select Case itemp2
                                     Case 1
-                                        Call ArgumentBridge.HighlightColumn(StringTable.GetResourceString(247329), He)
+                                        Call ArgumentBridge.HighlightColumn(StringTable.GetResourceString(247329), report)
                                     Case 2
-                                        Call ArgumentBridge.HighlightColumn(StringTable.GetResourceString(247324), He)
+                                        Call ArgumentBridge.HighlightColumn(StringTable.GetResourceString(247324), report)
                                     Case Else
                                         Dim HighlightCols(1) As String
                                         HighlightCols(0) = StringTable.GetResourceString(247324)
                                         HighlightCols(1) = StringTable.GetResourceString(247329)
-                                        Call ArgumentBridge.AddHighlightedColumns(HighlightCols, He)
+                                        Call ArgumentBridge.AddHighlightedColumns(HighlightCols, report)
                                 End Select
                         End Select
                         ctot = 1
@@ -934,14 +934,14 @@ Partial Module BoundaryReport5
                     ' is Yes, then 6, 7, 16, 8, 9, 15, 5.
                     If UseRatio = Pass2023.Enums._YesNo.Yes Then
                         If DesignSettings.SolveFor > 6 Then
-                            Call ArgumentBridge.InvokeLateBound(OutOfTheBox(CurrentIteration, 14), 2, OutOfTheBox(CurrentIteration, 1), 2, OutOfTheBox(CurrentIteration, 2), 2, OutOfTheBox(CurrentIteration, 3), 2, OutOfTheBox(CurrentIteration, 11), 2, OutOfTheBox(CurrentIteration, 12), 2, OutOfTheBox(CurrentIteration, 13), 2, OutOfTheBox(CurrentIteration, 6), 2, OutOfTheBox(CurrentIteration, 7), 2, OutOfTheBox(CurrentIteration, 16), 2, OutOfTheBox(CurrentIteration, 8), 2, OutOfTheBox(CurrentIteration, 9), 2, OutOfTheBox(CurrentIteration, 15), 2, OutOfTheBox(CurrentIteration, 5), 2, He, "", 0)
+                            Call ArgumentBridge.InvokeLateBound(reportRows(CurrentIteration, 14), 2, reportRows(CurrentIteration, 1), 2, reportRows(CurrentIteration, 2), 2, reportRows(CurrentIteration, 3), 2, reportRows(CurrentIteration, 11), 2, reportRows(CurrentIteration, 12), 2, reportRows(CurrentIteration, 13), 2, reportRows(CurrentIteration, 6), 2, reportRows(CurrentIteration, 7), 2, reportRows(CurrentIteration, 16), 2, reportRows(CurrentIteration, 8), 2, reportRows(CurrentIteration, 9), 2, reportRows(CurrentIteration, 15), 2, reportRows(CurrentIteration, 5), 2, report, "", 0)
                         Else
-                            Call ArgumentBridge.InvokeLateBound(OutOfTheBox(CurrentIteration, 1), 2, OutOfTheBox(CurrentIteration, 2), 2, OutOfTheBox(CurrentIteration, 3), 2, OutOfTheBox(CurrentIteration, 11), 2, OutOfTheBox(CurrentIteration, 12), 2, OutOfTheBox(CurrentIteration, 13), 2, OutOfTheBox(CurrentIteration, 6), 2, OutOfTheBox(CurrentIteration, 7), 2, OutOfTheBox(CurrentIteration, 16), 2, OutOfTheBox(CurrentIteration, 8), 2, OutOfTheBox(CurrentIteration, 9), 2, OutOfTheBox(CurrentIteration, 15), 2, OutOfTheBox(CurrentIteration, 5), 2, He, "", 0)
+                            Call ArgumentBridge.InvokeLateBound(reportRows(CurrentIteration, 1), 2, reportRows(CurrentIteration, 2), 2, reportRows(CurrentIteration, 3), 2, reportRows(CurrentIteration, 11), 2, reportRows(CurrentIteration, 12), 2, reportRows(CurrentIteration, 13), 2, reportRows(CurrentIteration, 6), 2, reportRows(CurrentIteration, 7), 2, reportRows(CurrentIteration, 16), 2, reportRows(CurrentIteration, 8), 2, reportRows(CurrentIteration, 9), 2, reportRows(CurrentIteration, 15), 2, reportRows(CurrentIteration, 5), 2, report, "", 0)
                         End If
                     ElseIf DesignSettings.SolveFor > 6 Then
-                        Call ArgumentBridge.InvokeLateBound(OutOfTheBox(CurrentIteration, 14), 2, OutOfTheBox(CurrentIteration, 1), 2, OutOfTheBox(CurrentIteration, 2), 2, OutOfTheBox(CurrentIteration, 3), 2, OutOfTheBox(CurrentIteration, 11), 2, OutOfTheBox(CurrentIteration, 6), 2, OutOfTheBox(CurrentIteration, 7), 2, OutOfTheBox(CurrentIteration, 16), 2, OutOfTheBox(CurrentIteration, 8), 2, OutOfTheBox(CurrentIteration, 9), 2, OutOfTheBox(CurrentIteration, 15), 2, OutOfTheBox(CurrentIteration, 5), 2, He, "", 0)
+                        Call ArgumentBridge.InvokeLateBound(reportRows(CurrentIteration, 14), 2, reportRows(CurrentIteration, 1), 2, reportRows(CurrentIteration, 2), 2, reportRows(CurrentIteration, 3), 2, reportRows(CurrentIteration, 11), 2, reportRows(CurrentIteration, 6), 2, reportRows(CurrentIteration, 7), 2, reportRows(CurrentIteration, 16), 2, reportRows(CurrentIteration, 8), 2, reportRows(CurrentIteration, 9), 2, reportRows(CurrentIteration, 15), 2, reportRows(CurrentIteration, 5), 2, report, "", 0)
                     Else
-                        Call ArgumentBridge.InvokeLateBound(OutOfTheBox(CurrentIteration, 1), 2, OutOfTheBox(CurrentIteration, 2), 2, OutOfTheBox(CurrentIteration, 3), 2, OutOfTheBox(CurrentIteration, 11), 2, OutOfTheBox(CurrentIteration, 6), 2, OutOfTheBox(CurrentIteration, 7), 2, OutOfTheBox(CurrentIteration, 16), 2, OutOfTheBox(CurrentIteration, 8), 2, OutOfTheBox(CurrentIteration, 9), 2, OutOfTheBox(CurrentIteration, 15), 2, OutOfTheBox(CurrentIteration, 5), 2, He, "", 0)
+                        Call ArgumentBridge.InvokeLateBound(reportRows(CurrentIteration, 1), 2, reportRows(CurrentIteration, 2), 2, reportRows(CurrentIteration, 3), 2, reportRows(CurrentIteration, 11), 2, reportRows(CurrentIteration, 6), 2, reportRows(CurrentIteration, 7), 2, reportRows(CurrentIteration, 16), 2, reportRows(CurrentIteration, 8), 2, reportRows(CurrentIteration, 9), 2, reportRows(CurrentIteration, 15), 2, reportRows(CurrentIteration, 5), 2, report, "", 0)
                     End If
 
                 Next  'CurrentIteration
@@ -1113,15 +1113,15 @@ Partial Module BoundaryReport5
                                 ColumnHead(11) = FN2(10)
                             End If
                     End Select
-                    Call ArgumentBridge.AddDefinitionLines(NumCol, ColumnHead, He)
+                    Call ArgumentBridge.AddDefinitionLines(NumCol, ColumnHead, report)
                 End If
 
-                Call ArgumentBridge.ApplyReportSettings(He, MatrixPrinter.ReportLayout.Center, ArgumentBridge.DecimalFormatKind.Minus1, "", "", ArgumentBridge.ReportTitleKind.Kind0, Pass2023.Enums._Precision.[Double], 1, 0.25, 0.5, 1, 0.5, 0.5, 0.5, 0.5, 0.25, 0.25, 0.25, 0.5, 0.5)
+                Call ArgumentBridge.ApplyReportSettings(report, MatrixPrinter.ReportLayout.Center, ArgumentBridge.DecimalFormatKind.Minus1, "", "", ArgumentBridge.ReportTitleKind.Kind0, Pass2023.Enums._Precision.[Double], 1, 0.25, 0.5, 1, 0.5, 0.5, 0.5, 0.5, 0.25, 0.25, 0.25, 0.5, 0.5)
             End If
 
             ' The summary section is written whether or not the table was. It receives the first
             ' NumSkip entries of PowerScreenResults.
-            Call DropoutTables.WriteRulerSection(1, "SUMMARY OF CALCULATED VALUES" & Chr(13), 1, 6, PowerScreenResults, DesignSettings.NumSkip, ctot, RulerList(1), tstr, He)
+            Call DropoutTables.WriteRulerSection(1, "SUMMARY OF CALCULATED VALUES" & Chr(13), 1, 6, PowerScreenResults, DesignSettings.NumSkip, ctot, RulerList(1), tstr, report)
 
             If DesignSettings.ShowNotes <> 0 Then
                 NumCol = 3
@@ -1130,7 +1130,7 @@ Partial Module BoundaryReport5
                 ColumnHead(1) = StringTable.GetResourceString(1939108)
                 ColumnHead(2) = StringTable.GetResourceString(1939378)
                 ColumnHead(3) = StringTable.GetResourceString(1939618)
-                Call DropoutTables.WriteGroupHeader(NumCol, ColumnHead, He, False)
+                Call DropoutTables.WriteGroupHeader(NumCol, ColumnHead, report, False)
             End If
 
             ' Any of the three plot flags stores the grid once. The three blocks that follow each
@@ -1225,21 +1225,21 @@ Partial Module BoundaryReport5
                     RtfFormatting.AppendText(.RichTextBox_Notes, Subtitle(6))
                 End With
 
-                He.PictureSizeFlag = 1
-                He.FirstSectionTitle = 1
+                report.PictureSizeFlag = 1
+                report.FirstSectionTitle = 1
 
                 ' A blank line separates the plots from the iteration table when both are written.
-                If DesignSettings.ShowIterationTable = 1 Then Call ArgumentBridge.WriteEmptyLine(He)
+                If DesignSettings.ShowIterationTable = 1 Then Call ArgumentBridge.WriteEmptyLine(report)
 
-                Call ArgumentBridge.LayoutRulers(DesignSettings.PlotInfo, RulerList, He, "Binary Endpoint")
+                Call ArgumentBridge.LayoutRulers(DesignSettings.PlotInfo, RulerList, report, "Binary Endpoint")
 
-                Call ArgumentBridge.WriteRulerParagraphs(NumPlots, Subtitle(4), 4, 4, 1, HeaderNote, row_num, Subtitle, RulerList, section_list, He)
+                Call ArgumentBridge.WriteRulerParagraphs(NumPlots, Subtitle(4), 4, 4, 1, HeaderNote, row_num, Subtitle, RulerList, section_list, report)
 
             End If
 
             Call ArgumentBridge.ReadSectionLists(0, row_num, section_list, Subtitle)
 
-            PanelOC.ShowPanelNotes(CInt(Panel(90).Values2(0)), He)
+            PanelOC.ShowPanelNotes(CInt(Panel(90).Values2(0)), report)
         End If
 ' The normal exit and Errhand both come here to re-enable editing and restore the cursor.
 errExit:
