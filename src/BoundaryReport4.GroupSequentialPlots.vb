@@ -231,57 +231,57 @@ Partial Module BoundaryReport4
 		
         'locals 
         Dim lookcount As PlotDrawing.SpInParmsType2
-        Dim crvpts, plotpanelindx As Integer
-        Dim playertype As Integer
+        Dim crvpts, editItemIndex As Integer
+        Dim styleItemIndex As Integer
 
         With lookcount
             .CurveFitFlag = 3
             .Formtype = PlotDrawing.FormType.Standard
             .VariableLabels = 0
-            ' The design code selects two panel objects. playertype supplies the plot style and
-            ' the display flag, and plotpanelindx supplies the interactive-edit flag. Any design
+            ' The design code selects two panel objects. styleItemIndex supplies the plot style and
+            ' the display flag, and editItemIndex supplies the interactive-edit flag. Any design
             ' code outside 1 to 9 leaves both indexes at 0.
             Select Case looks(0).GSDesign
                 'OBF
                 Case 1
-                    playertype = 1167
-                    plotpanelindx = 1168
+                    styleItemIndex = 1167
+                    editItemIndex = 1168
                     'Pocock
                 Case 2
-                    playertype = 1280
-                    plotpanelindx = 1281
+                    styleItemIndex = 1280
+                    editItemIndex = 1281
                     'ED
                 Case 3
-                    playertype = 1282
-                    plotpanelindx = 1283
+                    styleItemIndex = 1282
+                    editItemIndex = 1283
                     'Wang - Tsiatis
                 Case 4
-                    playertype = 1284
-                    plotpanelindx = 1285
+                    styleItemIndex = 1284
+                    editItemIndex = 1285
                     'Fleming - Harrington
                 Case 5
-                    playertype = 1286
-                    plotpanelindx = 1287
+                    styleItemIndex = 1286
+                    editItemIndex = 1287
                     'Inverse Normal
                 Case 6
-                    playertype = 1288
-                    plotpanelindx = 1289
+                    styleItemIndex = 1288
+                    editItemIndex = 1289
                     'Beta Spending 
                 Case 7
-                    playertype = 1290
-                    plotpanelindx = 1291
+                    styleItemIndex = 1290
+                    editItemIndex = 1291
                 Case 8
-                    playertype = 1292
-                    plotpanelindx = 1293
+                    styleItemIndex = 1292
+                    editItemIndex = 1293
                 Case 9
-                    playertype = 1294
-                    plotpanelindx = 1295
+                    styleItemIndex = 1294
+                    editItemIndex = 1295
             End Select
 
             .NumGroups = 1
             ReDim .GroupName(.NumGroups)
             .GroupName(1) = StringTable.GetResourceString(268918)
-            .EditInteractive = CInt(panelObjs(plotpanelindx).Values2(0))
+            .EditInteractive = CInt(panelObjs(editItemIndex).Values2(0))
             .Overlay = 0
 
 
@@ -298,9 +298,9 @@ Partial Module BoundaryReport4
 
             .Labels.YVarDataType = PlotDrawing.VariableDataType.Numeric
 
-            .PlotSubType = panelObjs(playertype).PlotSubType
-            .ShowRadiusPct = panelObjs(playertype).ShowRadiusPct
-            .ShowNoInt = panelObjs(playertype).ShowNoInt
+            .PlotSubType = panelObjs(styleItemIndex).PlotSubType
+            .ShowRadiusPct = panelObjs(styleItemIndex).ShowRadiusPct
+            .ShowNoInt = panelObjs(styleItemIndex).ShowNoInt
             .NumRows = numStages
         End With
 
@@ -411,7 +411,7 @@ Partial Module BoundaryReport4
         ' The panel output is built only when there is at least one stage.
         If numStages > 0 Then
             lookcount.NumRows = numStages
-            DesignModel.BuildPanelOutput(0, lookcount, kvalue, gs.NumPlots1, gs.WmfName1, panelObjs(playertype).Values2(0), panel)
+            DesignModel.BuildPanelOutput(0, lookcount, kvalue, gs.NumPlots1, gs.WmfName1, panelObjs(styleItemIndex).Values2(0), panel)
         End If
 
     End Sub
@@ -426,8 +426,8 @@ Partial Module BoundaryReport4
 		
         'locals 
         Dim lookcount As PlotDrawing.SpInParmsType2
-        Dim crvpts, plotpanelindx As Integer
-        Dim playertype As Integer
+        Dim crvpts, editItemIndex As Integer
+        Dim styleItemIndex As Integer
 
         With lookcount
             .CurveFitFlag = 3
@@ -436,44 +436,44 @@ Partial Module BoundaryReport4
             Select Case looks(0).GSDesign
                 'OBF
                 Case 1
-                    playertype = 1110
-                    plotpanelindx = 1111
+                    styleItemIndex = 1110
+                    editItemIndex = 1111
                     'Pocock
                 Case 2
-                    playertype = 1240
-                    plotpanelindx = 1241
+                    styleItemIndex = 1240
+                    editItemIndex = 1241
                     'ED
                 Case 3
-                    playertype = 1242
-                    plotpanelindx = 1243
+                    styleItemIndex = 1242
+                    editItemIndex = 1243
                     'Wang - Tsiatis
                 Case 4
-                    playertype = 1244
-                    plotpanelindx = 1245
+                    styleItemIndex = 1244
+                    editItemIndex = 1245
                     'Fleming - Harrington
                 Case 5
-                    playertype = 1246
-                    plotpanelindx = 1247
+                    styleItemIndex = 1246
+                    editItemIndex = 1247
                     'Inverse Normal
                 Case 6
-                    playertype = 1248
-                    plotpanelindx = 1249
+                    styleItemIndex = 1248
+                    editItemIndex = 1249
                     'Beta Spending 
                 Case 7
-                    playertype = 1250
-                    plotpanelindx = 1251
+                    styleItemIndex = 1250
+                    editItemIndex = 1251
                 Case 8
-                    playertype = 1252
-                    plotpanelindx = 1253
+                    styleItemIndex = 1252
+                    editItemIndex = 1253
                 Case 9
-                    playertype = 1254
-                    plotpanelindx = 1255
+                    styleItemIndex = 1254
+                    editItemIndex = 1255
             End Select
 
             .NumGroups = 1
             ReDim .GroupName(.NumGroups)
             .GroupName(1) = StringTable.GetResourceString(268918)
-            .EditInteractive = CInt(panelObjs(plotpanelindx).Values2(0))
+            .EditInteractive = CInt(panelObjs(editItemIndex).Values2(0))
             .Overlay = 0
 
 
@@ -490,9 +490,9 @@ Partial Module BoundaryReport4
 
             .Labels.YVarDataType = PlotDrawing.VariableDataType.Numeric
 
-            .PlotSubType = panelObjs(playertype).PlotSubType
-            .ShowRadiusPct = panelObjs(playertype).ShowRadiusPct
-            .ShowNoInt = panelObjs(playertype).ShowNoInt
+            .PlotSubType = panelObjs(styleItemIndex).PlotSubType
+            .ShowRadiusPct = panelObjs(styleItemIndex).ShowRadiusPct
+            .ShowNoInt = panelObjs(styleItemIndex).ShowNoInt
             .NumRows = numStages
         End With
 
@@ -581,7 +581,7 @@ Partial Module BoundaryReport4
 
         If numStages > 0 Then
             lookcount.NumRows = numStages
-            DesignModel.BuildPanelOutput(1, lookcount, kvalue, gs.NumPlots1, gs.WmfName1, panelObjs(playertype).Values2(0), panel)
+            DesignModel.BuildPanelOutput(1, lookcount, kvalue, gs.NumPlots1, gs.WmfName1, panelObjs(styleItemIndex).Values2(0), panel)
         End If
 
     End Sub
