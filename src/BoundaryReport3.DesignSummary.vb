@@ -26,8 +26,8 @@ Partial Module BoundaryReport3
             ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1940682) & reportIndex.ToString, 0, report)
         End If
 
-        Dim hscolumnarray() As String = {StringTable.GetResourceString(124842), StringTable.GetResourceString(281129)}
-        ArgumentBridge.InvokeLateCall(hscolumnarray(0), 0, hscolumnarray(1), 0, report)
+        Dim columnTitles() As String = {StringTable.GetResourceString(124842), StringTable.GetResourceString(281129)}
+        ArgumentBridge.InvokeLateCall(columnTitles(0), 0, columnTitles(1), 0, report)
 
         ArgumentBridge.WriteComboEntry(panelObjects, report, "")
 
