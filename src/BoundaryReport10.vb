@@ -1,12 +1,12 @@
 Partial Friend Module BoundaryReport10
 
     ''' <summary>
-    ''' Builds the full report for one run. d supplies the panel inputs by index, and e receives
-    ''' progress text and finally shows doc. b is cast to the procedure id for the charts and passed
+    ''' Builds the full report for one run. panelItems supplies the panel inputs by index, and panelForm receives
+    ''' progress text and finally shows doc. procedureId is cast to the procedure id for the charts and passed
     ''' to the export. Validation problems show a message box, and other runtime errors show the
     ''' load error.
     ''' </summary>
-    Public Sub BuildReport(ByRef b As Integer, ByRef d As PanelObjects.PanelObjType(), ByRef e As Pass2023.PanelFrm)
+    Public Sub BuildReport(ByRef procedureId As Integer, ByRef panelItems As PanelObjects.PanelObjType(), ByRef panelForm As Pass2023.PanelFrm)
         Dim sizeOption As Integer
         Dim designVal8, extraOut1, effectValue As Double
         Dim values3() As Double
@@ -94,7 +94,7 @@ Partial Friend Module BoundaryReport10
         Dim ratio As Double
         Dim col, combo As Integer
 
-        RtfFormatting.AppendText(e.RichTextBox_Notes, Globals.InfoMessages(53))
+        RtfFormatting.AppendText(panelForm.RichTextBox_Notes, Globals.InfoMessages(53))
         ' From here on, runtime errors go to ErrHndlr, while checks that set errorText jump to
         ' ShowError. The notes message above is written before the handler is set.
         On Error GoTo ErrHndlr
@@ -110,68 +110,68 @@ Partial Friend Module BoundaryReport10
 
         ' The seed is checked before any input is parsed, so a bad seed stops the run before
         ' anything is computed.
-        seedValue = MathHelper.ReadDouble(d(40).Values2(0))
+        seedValue = MathHelper.ReadDouble(panelItems(40).Values2(0))
         RandomSource.ValidateSeed(seedValue, seedFlag, errorText)
         If errorText <> "" Then GoTo ShowError
 
-        settings.ShowNotes = Math.Abs(d(196).Values2(0))
-        settings.Input1Text = UCase(Trim(d(2).Values2(0)))
-        settings.Input2Text = UCase(Trim(d(3).Values2(0)))
-        settings.Input7Text = UCase(Trim(d(1329).Values2(0)))
-        settings.Input3Text = UCase(Trim(d(8).Values2(0)))
-        settings.Input4Text = UCase(Trim(d(9).Values2(0)))
+        settings.ShowNotes = Math.Abs(panelItems(196).Values2(0))
+        settings.Input1Text = UCase(Trim(panelItems(2).Values2(0)))
+        settings.Input2Text = UCase(Trim(panelItems(3).Values2(0)))
+        settings.Input7Text = UCase(Trim(panelItems(1329).Values2(0)))
+        settings.Input3Text = UCase(Trim(panelItems(8).Values2(0)))
+        settings.Input4Text = UCase(Trim(panelItems(9).Values2(0)))
 
         ' The list position picks one character of the lookup string, which Val reads as a
         ' single-digit parameter index. A position of 0 or less leaves the index as it was.
-        If d(23).Values2(0) > 0 Then settings.XAxisIndex = Val(Mid(StringTable.GetResourceString(1966475), d(23).Values2(0), 1))
-        If d(24).Values2(0) > 0 Then settings.LegendIndex = Val(Mid(StringTable.GetResourceString(1966475), d(24).Values2(0), 1))
+        If panelItems(23).Values2(0) > 0 Then settings.XAxisIndex = Val(Mid(StringTable.GetResourceString(1966475), panelItems(23).Values2(0), 1))
+        If panelItems(24).Values2(0) > 0 Then settings.LegendIndex = Val(Mid(StringTable.GetResourceString(1966475), panelItems(24).Values2(0), 1))
 
         ' This is the size past which the doubling search stops.
-        maxSearch = MathHelper.ReadNumber(d(1045).Values2(0))
+        maxSearch = MathHelper.ReadNumber(panelItems(1045).Values2(0))
 
-        settings.ShowNumericReport = Math.Abs(d(180).Values2(0))
-        settings.ShowDefinitions = Math.Abs(d(20).Values2(0))
+        settings.ShowNumericReport = Math.Abs(panelItems(180).Values2(0))
+        settings.ShowDefinitions = Math.Abs(panelItems(20).Values2(0))
 
-        settings.Plot.ShowPlots = Math.Abs(d(12).Values2(0))
-        settings.Plot.Show3VarPlots = Math.Abs(d(56).Values2(0))
-        settings.Plot.Show4VarPlots = Math.Abs(d(57).Values2(0))
-        settings.AlphaDecimals = d(46).Values2(0)
-        settings.PowerDecimals = d(46).Values2(0)
-        settings.EffectDecimals = d(308).Values2(0)
+        settings.Plot.ShowPlots = Math.Abs(panelItems(12).Values2(0))
+        settings.Plot.Show3VarPlots = Math.Abs(panelItems(56).Values2(0))
+        settings.Plot.Show4VarPlots = Math.Abs(panelItems(57).Values2(0))
+        settings.AlphaDecimals = panelItems(46).Values2(0)
+        settings.PowerDecimals = panelItems(46).Values2(0)
+        settings.EffectDecimals = panelItems(308).Values2(0)
 
-        settings.MeanDecimals = d(166).Values2(0)
-        settings.RatioDecimals = d(145).Values2(0)
-        settings.PercentDecimals = d(331).Values2(0)
-        settings.BetaDecimals = d(342).Values2(0)
+        settings.MeanDecimals = panelItems(166).Values2(0)
+        settings.RatioDecimals = panelItems(145).Values2(0)
+        settings.PercentDecimals = panelItems(331).Values2(0)
+        settings.BetaDecimals = panelItems(342).Values2(0)
 
-        settings.VarDecimals4 = d(47).Values2(0)
-        settings.VarDecimals3 = d(343).Values2(0)
+        settings.VarDecimals4 = panelItems(47).Values2(0)
+        settings.VarDecimals3 = panelItems(343).Values2(0)
 
-        settings.VarDecimals1 = d(311).Values2(0)
-        settings.RatioVarDecimals = d(339).Values2(0)
-        settings.PercentVarDecimals = d(340).Values2(0)
+        settings.VarDecimals1 = panelItems(311).Values2(0)
+        settings.RatioVarDecimals = panelItems(339).Values2(0)
+        settings.PercentVarDecimals = panelItems(340).Values2(0)
 
         ' The resource text selects the 5000 limit, which equals the combination cap, so every
         ' line is kept. Any other entry is read as a number with its sign dropped. Text that CInt
         ' cannot convert raises an error that goes to ErrHndlr.
-        If d(179).Values2(0) = StringTable.GetResourceString(246387) Then
+        If panelItems(179).Values2(0) = StringTable.GetResourceString(246387) Then
             settings.LineLimit = 5000
         Else
-            settings.LineLimit = Math.Abs(CInt(d(179).Values2(0)))
+            settings.LineLimit = Math.Abs(CInt(panelItems(179).Values2(0)))
         End If
 
-        ' A zero in d(28) turns the detail lines off whatever d(179) holds.
-        If Math.Abs(d(28).Values2(0)) = 0 Then
+        ' A zero in panelItems(28) turns the detail lines off whatever panelItems(179) holds.
+        If Math.Abs(panelItems(28).Values2(0)) = 0 Then
             settings.LineLimit = 0
         End If
 
-        settings.Plot.DecimalPltProbs = d(47).Values2(0)
+        settings.Plot.DecimalPltProbs = panelItems(47).Values2(0)
 
-        titleLine = Trim(d(22).Values2(0))
+        titleLine = Trim(panelItems(22).Values2(0))
 
-        ' d(1) is zero-based, so solveChoice 1 means solving for power. That mode reads its sizing
-        ' choice from d(313) below.
-        solveChoice = d(1).Values2(0) + 1
+        ' panelItems(1) is zero-based, so solveChoice 1 means solving for power. That mode reads its sizing
+        ' choice from panelItems(313) below.
+        solveChoice = panelItems(1).Values2(0) + 1
 
         ' SolveFor names the table row that is computed: 4 the power row, 5 the n1 row, 6 the n2
         ' row. The charts later use it as the y-axis parameter.
@@ -179,7 +179,7 @@ Partial Friend Module BoundaryReport10
             Case 1
                 settings.SolveFor = 4
             Case Else
-                sizeOption = d(323).Values2(0)
+                sizeOption = panelItems(323).Values2(0)
                 ' UseR sets how row 6 is read: 0 as a second sample size, 1 as a ratio to n1, 2 as
                 ' a percentage. SampleSizeKind follows it except for option 0, which uses UseR 1
                 ' with SampleSizeKind 0, so no ratio columns are shown.
@@ -194,27 +194,27 @@ Partial Friend Module BoundaryReport10
                     Case 1
                         settings.SolveFor = 6
                         settings.UseR = 0
-                        settings.Input5Text = UCase(Trim(d(320).Values2(0)))
+                        settings.Input5Text = UCase(Trim(panelItems(320).Values2(0)))
                         settings.Input6Text = StringTable.GetResourceString(2681)
                         settings.SampleSizeKind = 0
                     Case 2
                         settings.SolveFor = 5
                         settings.UseR = 0
                         settings.Input5Text = StringTable.GetResourceString(2681)
-                        settings.Input6Text = UCase(Trim(d(321).Values2(0)))
+                        settings.Input6Text = UCase(Trim(panelItems(321).Values2(0)))
                         settings.SampleSizeKind = 0
                     Case 3
                         settings.SolveFor = 5
                         settings.UseR = 1
                         settings.Input5Text = StringTable.GetResourceString(2681)
-                        settings.Input6Text = UCase(Trim(d(322).Values2(0)))
+                        settings.Input6Text = UCase(Trim(panelItems(322).Values2(0)))
                         showRatio = Pass2023.Enums._YesNo.Yes
                         settings.SampleSizeKind = 1
                     Case 4
                         settings.SolveFor = 5
                         settings.UseR = 2
                         settings.Input5Text = StringTable.GetResourceString(2681)
-                        settings.Input6Text = UCase(Trim(d(328).Values2(0)))
+                        settings.Input6Text = UCase(Trim(panelItems(328).Values2(0)))
                         showRatio = Pass2023.Enums._YesNo.Yes
                         settings.SampleSizeKind = 2
                 End Select
@@ -222,59 +222,59 @@ Partial Friend Module BoundaryReport10
 
         ' Only power mode reaches this block, because the size modes set SolveFor 5 or 6 above.
         If settings.SolveFor < 5 Then
-            sizeOption = d(313).Values2(0)
+            sizeOption = panelItems(313).Values2(0)
             Select Case sizeOption
                 Case 0
                     settings.UseR = 1
                     chartTitles.ARatio = 6
-                    settings.Input5Text = UCase(Trim(d(6).Values2(0)))
+                    settings.Input5Text = UCase(Trim(panelItems(6).Values2(0)))
                     settings.Input6Text = StringTable.GetResourceString(21503)
                     settings.SampleSizeKind = 0
                 Case 1
                     settings.UseR = 0
-                    settings.Input5Text = UCase(Trim(d(317).Values2(0)))
-                    settings.Input6Text = UCase(Trim(d(117).Values2(0)))
+                    settings.Input5Text = UCase(Trim(panelItems(317).Values2(0)))
+                    settings.Input6Text = UCase(Trim(panelItems(117).Values2(0)))
                     settings.SampleSizeKind = 0
                 Case 2
                     settings.UseR = 1
-                    settings.Input5Text = UCase(Trim(d(317).Values2(0)))
-                    settings.Input6Text = UCase(Trim(d(118).Values2(0)))
+                    settings.Input5Text = UCase(Trim(panelItems(317).Values2(0)))
+                    settings.Input6Text = UCase(Trim(panelItems(118).Values2(0)))
                     showRatio = Pass2023.Enums._YesNo.Yes
                     settings.SampleSizeKind = 1
                 Case Else
                     settings.UseR = 2
-                    settings.Input5Text = UCase(Trim(d(329).Values2(0)))
-                    settings.Input6Text = UCase(Trim(d(330).Values2(0)))
+                    settings.Input5Text = UCase(Trim(panelItems(329).Values2(0)))
+                    settings.Input6Text = UCase(Trim(panelItems(330).Values2(0)))
                     showRatio = Pass2023.Enums._YesNo.Yes
                     settings.SampleSizeKind = 2
             End Select
         End If
 
-        PlotHelpers.SetChartDisplayFlags(2, settings.Chart, settings.Plot, d)
+        PlotHelpers.SetChartDisplayFlags(2, settings.Chart, settings.Plot, panelItems)
 
         cbMode = 2
         ReDim rulers(4)
 
         For ruleIndex = 0 To 4
-            varNames(ruleIndex) = d(150 + ruleIndex).Values2(0)
+            varNames(ruleIndex) = panelItems(150 + ruleIndex).Values2(0)
         Next
 
         ' varNames and decimals use the table's row numbers. Index 6 is a count, ratio or percent
         ' depending on SampleSizeKind, which sets both its name and its decimals.
         Select Case settings.SampleSizeKind
             Case 0
-                varNames(5) = d(157).Values2(0)
-                varNames(6) = d(158).Values2(0)
+                varNames(5) = panelItems(157).Values2(0)
+                varNames(6) = panelItems(158).Values2(0)
             Case 1
-                varNames(5) = d(157).Values2(0)
-                varNames(6) = d(337).Values2(0)
+                varNames(5) = panelItems(157).Values2(0)
+                varNames(6) = panelItems(337).Values2(0)
             Case 2
-                varNames(5) = d(336).Values2(0)
-                varNames(6) = d(338).Values2(0)
+                varNames(5) = panelItems(336).Values2(0)
+                varNames(6) = panelItems(338).Values2(0)
         End Select
 
-        varNames(7) = d(1330).Values2(0)
-        varNames(8) = d(159).Values2(0)
+        varNames(7) = panelItems(1330).Values2(0)
+        varNames(8) = panelItems(159).Values2(0)
 
         decimals(1) = settings.VarDecimals1
         decimals(2) = settings.VarDecimals1
@@ -295,7 +295,7 @@ Partial Friend Module BoundaryReport10
 
         settings.Plot.PowerId = 4
 
-        ' The power column's name comes from index NumParameters + 1 (d(159)) and replaces d(153)
+        ' The power column's name comes from index NumParameters + 1 (panelItems(159)) and replaces panelItems(153)
         ' from the name loop. It has to run after that loop.
         varNames(settings.Plot.PowerId) = varNames(settings.Plot.NumParameters + 1)
 
@@ -414,7 +414,7 @@ Partial Friend Module BoundaryReport10
                                 For index7 = 1 To counts(7)
 
                                     comboCount = comboCount + 1
-                                    RtfFormatting.AppendText(e.RichTextBox_Notes, StringTable.GetResourceString(1881014) & CStr(comboCount))
+                                    RtfFormatting.AppendText(panelForm.RichTextBox_Notes, StringTable.GetResourceString(1881014) & CStr(comboCount))
                                     ' indexTable records each combination's position in every
                                     ' input list, alongside the values stored in table.
                                     indexTable(1, comboCount) = index1
@@ -446,9 +446,9 @@ Partial Friend Module BoundaryReport10
                                             ExtractDesignParameters(extractCode, extractIndex, comboCount, designVal1, designVal2, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, designVal9, n1, n2, table, targetBeta, settings)
                                             ComputeBoundaries(0, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                               outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
-                                                              seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
+                                                              seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, panelItems, row,
                                                               sectionCount, combos, sections, boundaryMode, outputKind, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat,
-                                                              extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, e, doc)
+                                                              extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, panelForm, doc)
                                             If errorText > "" Then GoTo ShowError
                                             power = 1 - achievedBeta
                                             lastPower = power
@@ -474,9 +474,9 @@ Partial Friend Module BoundaryReport10
                                                 ExtractDesignParameters(extractCode, extractIndex, comboCount, designVal1, designVal2, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, designVal9, n1, n2, table, targetBeta, settings)
                                                 ComputeBoundaries(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                                   outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
-                                                                  seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
+                                                                  seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, panelItems, row,
                                                                   sectionCount, combos, sections, boundaryMode, outputKind, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat,
-                                                                  extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, e, doc)
+                                                                  extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, panelForm, doc)
                                                 If errorText > "" Then GoTo ShowError
                                                 ' While achievedBeta stays below targetBeta the size
                                                 ' doubles: 64, 128, 256 and so on. The maxSearch
@@ -520,9 +520,9 @@ Partial Friend Module BoundaryReport10
                                                     ExtractDesignParameters(extractCode, extractIndex, comboCount, designVal1, designVal2, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, designVal9, n1, n2, table, targetBeta, settings)
                                                     ComputeBoundaries(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                                       outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
-                                                                      seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
+                                                                      seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, panelItems, row,
                                                                       sectionCount, combos, sections, boundaryMode, outputKind, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat,
-                                                                      extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, e, doc)
+                                                                      extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, panelForm, doc)
                                                     If errorText > "" Then GoTo ShowError
                                                     ' CInt rounds halves to even, so CInt(1 / 2) is 0
                                                     ' and the final pass does not move n1. Starting from
@@ -556,9 +556,9 @@ Partial Friend Module BoundaryReport10
                                                         ExtractDesignParameters(extractCode, extractIndex, comboCount, designVal1, designVal2, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, designVal9, n1, n2, table, targetBeta, settings)
                                                         ComputeBoundaries(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                                           outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
-                                                                          seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
+                                                                          seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, panelItems, row,
                                                                           sectionCount, combos, sections, boundaryMode, outputKind, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat,
-                                                                          extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, e, doc)
+                                                                          extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, panelForm, doc)
                                                         If errorText > "" Then GoTo ShowError
                                                     Loop Until achievedBeta > targetBeta
                                                 End If
@@ -582,9 +582,9 @@ Partial Friend Module BoundaryReport10
                                                 ExtractDesignParameters(extractCode, extractIndex, comboCount, designVal1, designVal2, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, designVal9, n1, n2, table, targetBeta, settings)
                                                 ComputeBoundaries(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                                   outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
-                                                                  seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
+                                                                  seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, panelItems, row,
                                                                   sectionCount, combos, sections, boundaryMode, outputKind, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat,
-                                                                  extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, e, doc)
+                                                                  extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, panelForm, doc)
                                                 If errorText > "" Then GoTo ShowError
                                                 If achievedBeta < targetBeta Then
                                                     If n2 > maxSearch Then searchState = 2
@@ -609,9 +609,9 @@ Partial Friend Module BoundaryReport10
                                                     ExtractDesignParameters(extractCode, extractIndex, comboCount, designVal1, designVal2, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, designVal9, n1, n2, table, targetBeta, settings)
                                                     ComputeBoundaries(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                                       outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
-                                                                      seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
+                                                                      seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, panelItems, row,
                                                                       sectionCount, combos, sections, boundaryMode, outputKind, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat,
-                                                                      extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, e, doc)
+                                                                      extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, panelForm, doc)
                                                     If errorText > "" Then GoTo ShowError
                                                     stepSize = CInt(stepSize / 2)
                                                     If achievedBeta > targetBeta Then
@@ -633,9 +633,9 @@ Partial Friend Module BoundaryReport10
                                                         ExtractDesignParameters(extractCode, extractIndex, comboCount, designVal1, designVal2, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, designVal9, n1, n2, table, targetBeta, settings)
                                                         ComputeBoundaries(1, targetBeta, doneFlag, comboCount, designVal3, designVal4, designVal5, designVal6, designVal7, designVal8, n1, n2,
                                                                           outA, outB, outC, outD, achievedBeta, effectValue, outE, cbMode, outF, looks, intOut1, intOut2, intOut3, intOut4, intOut5,
-                                                                          seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, d, row,
+                                                                          seedValue, seedFlag, intList1, intList2, errorText, intArg1, intArg2, intArg3, intArg4, intArg5, intArg6, panelItems, row,
                                                                           sectionCount, combos, sections, boundaryMode, outputKind, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat,
-                                                                          extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, e, doc)
+                                                                          extraOut1, extraOut2, messages, gsSubjects, gsDesign, gsMeans, boundRulers, panelForm, doc)
                                                         If errorText > "" Then GoTo ShowError
                                                     Loop Until achievedBeta > targetBeta
                                                 End If
@@ -805,7 +805,7 @@ Partial Friend Module BoundaryReport10
         ' With export enabled, only 1 minus row 4 of the first combination is passed on. No table,
         ' notes or charts are written.
         If Globals.Flags.IsEnabled Then
-            Globals.Flags.ExportPlot(b, 1 - table(4, 1))
+            Globals.Flags.ExportPlot(procedureId, 1 - table(4, 1))
         Else
             If settings.ShowNumericReport = 1 Then
 
@@ -821,70 +821,70 @@ Partial Friend Module BoundaryReport10
                         doc.PageTitle.Line1a = titleLine
                         ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1935272), 0, doc)
 
-                        ArgumentBridge.WritePanelValue(d, doc, True, "")
+                        ArgumentBridge.WritePanelValue(panelItems, doc, True, "")
 
                         ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935331), 0, looks(0).NumStages.ToString(), 0, doc, 3)
 
                         ' Each GSDesign case lists only the boundary sets it uses (BE, BH, BFE,
-                        ' BFH), each paired with its own input, d(1058) to d(1061). A set is
+                        ' BFH), each paired with its own input, panelItems(1058) to panelItems(1061). A set is
                         ' listed only when it has skipped looks.
                         Select Case looks(0).GSDesign
                             Case 1
                                 If looks(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, d(1058).Values2(0), 0, doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, panelItems(1058).Values2(0), 0, doc, 3)
                                 End If
                             Case 2
                                 If looks(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, d(1058).Values2(0), 0, doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, panelItems(1058).Values2(0), 0, doc, 3)
                                 End If
                             Case 3
                                 If looks(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, d(1058).Values2(0), 0, doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, panelItems(1058).Values2(0), 0, doc, 3)
                                 End If
                                 If looks(0).BH.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, d(1059).Values2(0), 0, doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, panelItems(1059).Values2(0), 0, doc, 3)
                                 End If
                             Case 4
                                 If looks(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, d(1058).Values2(0), 0, doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, panelItems(1058).Values2(0), 0, doc, 3)
                                 End If
                                 If looks(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, d(1060).Values2(0), 0, doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, panelItems(1060).Values2(0), 0, doc, 3)
                                 End If
                             Case 5
                                 If looks(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, d(1058).Values2(0), 0, doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, panelItems(1058).Values2(0), 0, doc, 3)
                                 End If
                                 If looks(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, d(1060).Values2(0), 0, doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, panelItems(1060).Values2(0), 0, doc, 3)
                                 End If
                             Case 6
                                 If looks(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, d(1058).Values2(0), 0, doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, panelItems(1058).Values2(0), 0, doc, 3)
                                 End If
                                 If looks(0).BH.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, d(1059).Values2(0), 0, doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, panelItems(1059).Values2(0), 0, doc, 3)
                                 End If
                                 If looks(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, d(1060).Values2(0), 0, doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, panelItems(1060).Values2(0), 0, doc, 3)
                                 End If
                                 If looks(0).BFH.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, d(1061).Values2(0), 0, doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, panelItems(1061).Values2(0), 0, doc, 3)
                                 End If
                             Case 7
                                 If looks(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, d(1060).Values2(0), 0, doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, panelItems(1060).Values2(0), 0, doc, 3)
                                 End If
                             Case 8
                                 If looks(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, d(1060).Values2(0), 0, doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, panelItems(1060).Values2(0), 0, doc, 3)
                                 End If
                             Case 9
                                 If looks(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, d(1060).Values2(0), 0, doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, panelItems(1060).Values2(0), 0, doc, 3)
                                 End If
                                 If looks(0).BFH.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, d(1061).Values2(0), 0, doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, panelItems(1061).Values2(0), 0, doc, 3)
                                 End If
                         End Select
 
@@ -991,7 +991,7 @@ Partial Friend Module BoundaryReport10
                                 ArgumentBridge.HighlightColumn(StringTable.GetResourceString(277655), doc)
                             Case Else
                                 ArgumentBridge.HighlightColumn(StringTable.GetResourceString(74384), doc)
-                                ' sizeOption still holds the d(323) choice in the size modes.
+                                ' sizeOption still holds the panelItems(323) choice in the size modes.
                                 ' Option 1 (n2 solved) and option 2 (n1 solved with n2 entered)
                                 ' each highlight one size column. Options 0, 3 and 4, where n2
                                 ' follows from n1, highlight both.
@@ -1210,15 +1210,15 @@ Partial Friend Module BoundaryReport10
             If settings.Plot.ShowPlots = 1 Or settings.Plot.Show3VarPlots = 1 Or settings.Plot.Show4VarPlots = 1 Then
 
                 chartTitles.TestName = varNames(0)
-                settings.Plot.ProcIDNum = CType(b, Pass2023.Enums.ProcId)
+                settings.Plot.ProcIDNum = CType(procedureId, Pass2023.Enums.ProcId)
                 settings.Plot.PowerDisplay = ChartBuilder.PowerDisplayModes.Normal
                 settings.Plot.PlotDataInputType = Pass2023.Enums._PlotDataInputType.TwoSample
                 ' Rows 5 and 6 of table are the two size rows, matching SolveFor 5 and 6.
                 settings.Plot.SampleSize1Index = 5
                 settings.Plot.iN2_R_Perc = 6
                 settings.Plot.SampleSizeType = CType(settings.SampleSizeKind, Pass2023.Enums._SampleSizeType)
-                settings.Plot.DisplayTotalN = Math.Abs(d(101).Values2(0))
-                settings.Plot.TotalNTitle = d(336).Values2(0)
+                settings.Plot.DisplayTotalN = Math.Abs(panelItems(101).Values2(0))
+                settings.Plot.TotalNTitle = panelItems(336).Values2(0)
                 settings.Plot.UseR = CType(settings.UseR, Pass2023.Enums._UseRType)
                 settings.Plot.SetPlotData(combos, counts, decimals, indexTable, table, varNames, chartTitles, values4, True)
 
@@ -1228,68 +1228,68 @@ Partial Friend Module BoundaryReport10
                 settings.Plot.iYAxisParm = settings.SolveFor
                 ' This is the same lookup as above, but 0 is written explicitly because
                 ' settings.Plot carries values between passes.
-                If d(23).Values2(0) > 0 Then
-                    settings.Plot.iXAxisParm = Val(Mid(StringTable.GetResourceString(1966475), d(23).Values2(0), 1))
+                If panelItems(23).Values2(0) > 0 Then
+                    settings.Plot.iXAxisParm = Val(Mid(StringTable.GetResourceString(1966475), panelItems(23).Values2(0), 1))
                 Else
                     settings.Plot.iXAxisParm = 0
                 End If
-                If d(24).Values2(0) > 0 Then
-                    settings.Plot.iLegendParm = Val(Mid(StringTable.GetResourceString(1966475), d(24).Values2(0), 1))
+                If panelItems(24).Values2(0) > 0 Then
+                    settings.Plot.iLegendParm = Val(Mid(StringTable.GetResourceString(1966475), panelItems(24).Values2(0), 1))
                 Else
                     settings.Plot.iLegendParm = 0
                 End If
-                settings.Plot.Interactive = d(25).Values2(0)
-                settings.Plot.ShowWhen = CType(d(70).Values2(0), ChartBuilder.ShowWhenMode)
-                ChartBuilder.ApplyPlotOption(d(17).Values2(0), settings.Plot, e)
+                settings.Plot.Interactive = panelItems(25).Values2(0)
+                settings.Plot.ShowWhen = CType(panelItems(70).Values2(0), ChartBuilder.ShowWhenMode)
+                ChartBuilder.ApplyPlotOption(panelItems(17).Values2(0), settings.Plot, panelForm)
 
-                ' The line and bar charts share the axis, depth and legend choices d(62) to d(64).
+                ' The line and bar charts share the axis, depth and legend choices panelItems(62) to panelItems(64).
                 ' Only the interactive, show-when and option inputs differ.
                 settings.Plot.PlotSubType = ChartBuilder.PlotSubTypeKind.LineSubType
                 settings.Plot.iYAxisParm = settings.SolveFor
-                If d(62).Values2(0) > 0 Then
-                    settings.Plot.iXAxisParm = Val(Mid(StringTable.GetResourceString(1966475), d(62).Values2(0), 1))
+                If panelItems(62).Values2(0) > 0 Then
+                    settings.Plot.iXAxisParm = Val(Mid(StringTable.GetResourceString(1966475), panelItems(62).Values2(0), 1))
                 Else
                     settings.Plot.iXAxisParm = 0
                 End If
-                If d(63).Values2(0) > 0 Then
-                    settings.Plot.iZAxisParm = Val(Mid(StringTable.GetResourceString(1966475), d(63).Values2(0), 1))
+                If panelItems(63).Values2(0) > 0 Then
+                    settings.Plot.iZAxisParm = Val(Mid(StringTable.GetResourceString(1966475), panelItems(63).Values2(0), 1))
                 Else
                     settings.Plot.iZAxisParm = 0
                 End If
-                If d(64).Values2(0) > 0 Then
-                    settings.Plot.iLegendParm = Val(Mid(StringTable.GetResourceString(1966475), d(64).Values2(0), 1))
+                If panelItems(64).Values2(0) > 0 Then
+                    settings.Plot.iLegendParm = Val(Mid(StringTable.GetResourceString(1966475), panelItems(64).Values2(0), 1))
                 Else
                     settings.Plot.iLegendParm = 0
                 End If
-                settings.Plot.Interactive = d(53).Values2(0)
-                settings.Plot.ShowWhen = CType(d(71).Values2(0), ChartBuilder.ShowWhenMode)
-                ChartBuilder.ApplyPlotOption(d(52).Values2(0), settings.Plot, e)
+                settings.Plot.Interactive = panelItems(53).Values2(0)
+                settings.Plot.ShowWhen = CType(panelItems(71).Values2(0), ChartBuilder.ShowWhenMode)
+                ChartBuilder.ApplyPlotOption(panelItems(52).Values2(0), settings.Plot, panelForm)
 
                 settings.Plot.PlotSubType = ChartBuilder.PlotSubTypeKind.BarSubType
                 settings.Plot.iYAxisParm = settings.SolveFor
-                If d(62).Values2(0) > 0 Then
-                    settings.Plot.iXAxisParm = Val(Mid(StringTable.GetResourceString(1966475), d(62).Values2(0), 1))
+                If panelItems(62).Values2(0) > 0 Then
+                    settings.Plot.iXAxisParm = Val(Mid(StringTable.GetResourceString(1966475), panelItems(62).Values2(0), 1))
                 Else
                     settings.Plot.iXAxisParm = 0
                 End If
-                If d(63).Values2(0) > 0 Then
-                    settings.Plot.iZAxisParm = Val(Mid(StringTable.GetResourceString(1966475), d(63).Values2(0), 1))
+                If panelItems(63).Values2(0) > 0 Then
+                    settings.Plot.iZAxisParm = Val(Mid(StringTable.GetResourceString(1966475), panelItems(63).Values2(0), 1))
                 Else
                     settings.Plot.iZAxisParm = 0
                 End If
-                If d(64).Values2(0) > 0 Then
-                    settings.Plot.iLegendParm = Val(Mid(StringTable.GetResourceString(1966475), d(64).Values2(0), 1))
+                If panelItems(64).Values2(0) > 0 Then
+                    settings.Plot.iLegendParm = Val(Mid(StringTable.GetResourceString(1966475), panelItems(64).Values2(0), 1))
                 Else
                     settings.Plot.iLegendParm = 0
                 End If
-                settings.Plot.Interactive = d(55).Values2(0)
-                settings.Plot.ShowWhen = CType(d(72).Values2(0), ChartBuilder.ShowWhenMode)
-                ChartBuilder.ApplyPlotOption(d(54).Values2(0), settings.Plot, e)
+                settings.Plot.Interactive = panelItems(55).Values2(0)
+                settings.Plot.ShowWhen = CType(panelItems(72).Values2(0), ChartBuilder.ShowWhenMode)
+                ChartBuilder.ApplyPlotOption(panelItems(54).Values2(0), settings.Plot, panelForm)
             End If
 
             If settings.Plot.ShowPlots = 1 Or settings.Plot.Show3VarPlots = 1 Or settings.Plot.Show4VarPlots = 1 Then
 
-                RtfFormatting.AppendText(e.RichTextBox_Notes, messages(6))
+                RtfFormatting.AppendText(panelForm.RichTextBox_Notes, messages(6))
 
                 doc.PictureSizeFlag = 1
                 doc.FirstSectionTitle = 1
@@ -1305,7 +1305,7 @@ Partial Friend Module BoundaryReport10
             ' This runs on every non-export path, whether or not charts were drawn.
             ArgumentBridge.ReadSectionLists(0, sectionCount, sections, messages)
 
-            e.ShowPanelNotes(CInt(d(90).Values2(0)), doc)
+            panelForm.ShowPanelNotes(CInt(panelItems(90).Values2(0)), doc)
         End If
 
 ExitPoint:
