@@ -106,41 +106,41 @@ Partial Module BoundaryReport5
 #End Region
 
 #Region "   Designs - Sequential Functions"
-    Private Sub CloneLookDesigns(ByVal intSS As Integer, ByVal dblSides As Double, ByRef clsLStarOld() As DesignModel.LookType, ByRef LStar() As DesignModel.LookType)
+    Private Sub CloneLookDesigns(ByVal lastIndex As Integer, ByVal sides As Double, ByRef source() As DesignModel.LookType, ByRef target() As DesignModel.LookType)
         Dim intI As Integer
-        'Copy LStarOld() to LStar()
-        For intI = 0 To intSS
-            LStar(intI) = CType(clsLStarOld(intI).Clone(), DesignModel.LookType)
+        'Copy source() to target()
+        For intI = 0 To lastIndex
+            target(intI) = CType(source(intI).Clone(), DesignModel.LookType)
         Next
     End Sub
 
-    Private Sub CloneWithSplitAlpha(ByVal intSS As Integer, ByVal dblSides As Double, ByRef clsLStarOld() As DesignModel.LookType, ByRef LStar() As DesignModel.LookType)
+    Private Sub CloneWithSplitAlpha(ByVal lastIndex As Integer, ByVal sides As Double, ByRef source() As DesignModel.LookType, ByRef target() As DesignModel.LookType)
         Dim intI As Integer
-        'Copy LStarOld() to LStar()
-        For intI = 0 To intSS
-            LStar(intI) = CType(clsLStarOld(intI).Clone(), DesignModel.LookType)
+        'Copy source() to target()
+        For intI = 0 To lastIndex
+            target(intI) = CType(source(intI).Clone(), DesignModel.LookType)
 
-            With LStar(intI)
+            With target(intI)
                 .Sides = 1
                 ' A two-sided level is split per side, e.g. 0.05 with 2 sides gives 0.025.
-                .TestAlpha = .TestAlpha / dblSides 'Most tests are Test Alpha ans Test Beta not what is used here
+                .TestAlpha = .TestAlpha / sides 'Most tests are Test Alpha ans Test Beta not what is used here
                 .AlternativeHypo = 2
             End With
         Next
     End Sub
 
 
-    Private Sub CloneWithAlphaSpending(ByVal intSS As Integer, ByVal dblSides As Double, ByRef clsLStarOld() As DesignModel.LookType, ByRef LStar() As DesignModel.LookType)
+    Private Sub CloneWithAlphaSpending(ByVal lastIndex As Integer, ByVal sides As Double, ByRef source() As DesignModel.LookType, ByRef target() As DesignModel.LookType)
         Dim intI As Integer
         Dim clsND As DesignModel.SpendingFnType
 
-        'Copy LStarOld() to LStar()
-        For intI = 0 To intSS
-            LStar(intI) = CType(clsLStarOld(intI).Clone(), DesignModel.LookType)
+        'Copy source() to target()
+        For intI = 0 To lastIndex
+            target(intI) = CType(source(intI).Clone(), DesignModel.LookType)
 
-            With LStar(intI)
+            With target(intI)
                 .Sides = 1
-                .TestAlpha = .TestAlpha / dblSides 'Most tests are Test Alpha ans Test Beta not what is used here
+                .TestAlpha = .TestAlpha / sides 'Most tests are Test Alpha ans Test Beta not what is used here
                 .AlternativeHypo = 2
 
                 'Set BE for one sided
@@ -151,19 +151,19 @@ Partial Module BoundaryReport5
         Next
     End Sub
 
-    Private Sub CloneWithFutilitySpending(ByVal intSS As Integer, ByVal dblSides As Double, ByRef clsLStarOld() As DesignModel.LookType, ByRef LStar() As DesignModel.LookType)
+    Private Sub CloneWithFutilitySpending(ByVal lastIndex As Integer, ByVal sides As Double, ByRef source() As DesignModel.LookType, ByRef target() As DesignModel.LookType)
         Dim intI As Integer
         Dim clsND As DesignModel.SpendingFnType
 
-        'Copy LStarOld() to LStar()
-        For intI = 0 To intSS
-            LStar(intI) = CType(clsLStarOld(intI).Clone(), DesignModel.LookType)
+        'Copy source() to target()
+        For intI = 0 To lastIndex
+            target(intI) = CType(source(intI).Clone(), DesignModel.LookType)
 
-            With LStar(intI)
+            With target(intI)
                 .Sides = 1
                 ' The futility form carries TestBeta in the TestAlpha field, split by the number
                 ' of sides.
-                .TestAlpha = .TestBeta / dblSides 'Most tests are Test Alpha ans Test Beta not what is used here
+                .TestAlpha = .TestBeta / sides 'Most tests are Test Alpha ans Test Beta not what is used here
                 .AlternativeHypo = 2
 
                 'Set BE for one sided
@@ -174,17 +174,17 @@ Partial Module BoundaryReport5
         Next
     End Sub
 
-    Private Sub CloneWithHarmSpending(ByVal intSS As Integer, ByVal dblSides As Double, ByRef clsLStarOld() As DesignModel.LookType, ByRef LStar() As DesignModel.LookType)
+    Private Sub CloneWithHarmSpending(ByVal lastIndex As Integer, ByVal sides As Double, ByRef source() As DesignModel.LookType, ByRef target() As DesignModel.LookType)
         Dim intI As Integer
         Dim clsND As DesignModel.SpendingFnType
 
-        'Copy LStarOld() to LStar()
-        For intI = 0 To intSS
-            LStar(intI) = CType(clsLStarOld(intI).Clone(), DesignModel.LookType)
+        'Copy source() to target()
+        For intI = 0 To lastIndex
+            target(intI) = CType(source(intI).Clone(), DesignModel.LookType)
 
-            With LStar(intI)
+            With target(intI)
                 .Sides = 1
-                .TestAlpha = .TestBeta / dblSides 'Most tests are Test Alpha ans Test Beta not what is used here
+                .TestAlpha = .TestBeta / sides 'Most tests are Test Alpha ans Test Beta not what is used here
                 .AlternativeHypo = 2
 
                 'Set BE for one sided
