@@ -7,7 +7,7 @@ Partial Module BoundaryReport5
     ''' iteration table, summary, notes and plots into report. Validation failures set ErrorString and
     ''' jump to Errhand2. Runtime errors after the On Error line jump to Errhand.
     ''' </summary>
-    Public Sub BuildReport(ByRef Index As Integer, ByRef Panel() As PanelObjects.PanelObjType, ByRef PanelOC As Pass2023.PanelFrm)
+    Public Sub BuildReport(ByRef Index As Integer, ByRef Panel() As PanelObjects.PanelObjType, ByRef panelForm As Pass2023.PanelFrm)
         Dim itemp2 As Integer
         Dim Treatment_R, BE1, ControlMinute As Double
         Dim CovA() As Double
@@ -101,7 +101,7 @@ Partial Module BoundaryReport5
         Globals.ProgressCount = 0
         Dim groupRatio As Double
         Dim CurrentIteration As Integer
-        With PanelOC
+        With panelForm
             ' This note is written before the error handler is installed, so a failure here does
             ' not reach Errhand.
             RtfFormatting.AppendText(.RichTextBox_Notes, Globals.InfoMessages(53))
@@ -437,7 +437,7 @@ Partial Module BoundaryReport5
                                     For ID7 = 1 To iNumSS(8)
                                         For ID8 = 1 To iNumSS(9)
                                             NumDispPts = NumDispPts + 1
-                                            With PanelOC
+                                            With panelForm
                                                 RtfFormatting.AppendText(.RichTextBox_Notes, "Computing Iteration " & CStr(NumDispPts))
                                             End With
                                             IndexArray(1, NumDispPts) = Row
@@ -465,7 +465,7 @@ Partial Module BoundaryReport5
                                             Select Case DesignSettings.SolveFor
                                                 Case 6 'computed power screen
                                                     ComputeStageValues(StageIndex, NumLooks, NumDispPts, ControlRate, NullReturnRate, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, BaseRate, Param7Value, Param8Value, Z, DesPower, DesignSettings)
-                                                    RunDesign(0, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, report)
+                                                    RunDesign(0, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, panelForm, report)
                                                     If ErrorString > "" Then GoTo Errhand2
                                                     ' GSBound_Prob from RunDesign is this point's power.
                                                     ' Beta, 1 - power, replaces the parameter 6 value in
@@ -491,7 +491,7 @@ Partial Module BoundaryReport5
                                                         TotN = TotN + 1
                                                         Z(7, NumDispPts) = Param7Value
                                                         ComputeStageValues(StageIndex, NumLooks, NumDispPts, ControlRate, NullReturnRate, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, BaseRate, Param7Value, Param8Value, Z, DesPower, DesignSettings)
-                                                        RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, report)
+                                                        RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, panelForm, report)
                                                         If ErrorString > "" Then GoTo Errhand2
                                                         If GSBound_Prob < DesPower Then
                                                             ' A trial size above ScreenLimit that still falls
@@ -529,7 +529,7 @@ Partial Module BoundaryReport5
                                                             If StepSize = 1 Then Converged = 1
                                                             Z(7, NumDispPts) = Param7Value
                                                             ComputeStageValues(StageIndex, NumLooks, NumDispPts, ControlRate, NullReturnRate, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, BaseRate, Param7Value, Param8Value, Z, DesPower, DesignSettings)
-                                                            RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, report)
+                                                            RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, panelForm, report)
                                                             If ErrorString > "" Then GoTo Errhand2
                                                             StepSize = CInt(StepSize / 2)
                                                             ' Power exactly equal to DesPower counts as short
@@ -557,7 +557,7 @@ Partial Module BoundaryReport5
                                                                 Param7Value = Param7Value + 1
                                                                 Z(7, NumDispPts) = Param7Value
                                                                 ComputeStageValues(StageIndex, NumLooks, NumDispPts, ControlRate, NullReturnRate, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, BaseRate, Param7Value, Param8Value, Z, DesPower, DesignSettings)
-                                                                RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, report) 'Get power for next larger sample size
+                                                                RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, panelForm, report) 'Get power for next larger sample size
                                                                 If ErrorString > "" Then GoTo Errhand2
                                                             Loop Until GSBound_Prob > DesPower
                                                         End If
@@ -575,7 +575,7 @@ Partial Module BoundaryReport5
                                                         TotN = TotN + 1
                                                         Z(8, NumDispPts) = Param8Value
                                                         ComputeStageValues(StageIndex, NumLooks, NumDispPts, ControlRate, NullReturnRate, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, BaseRate, Param7Value, Param8Value, Z, DesPower, DesignSettings)
-                                                        RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, report)
+                                                        RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, panelForm, report)
                                                         If ErrorString > "" Then GoTo Errhand2
                                                         If GSBound_Prob < DesPower Then
                                                             If Param8Value > ScreenLimit Then
@@ -598,7 +598,7 @@ Partial Module BoundaryReport5
                                                             If StepSize = 1 Then Converged = 1
                                                             Z(8, NumDispPts) = Param8Value
                                                             ComputeStageValues(StageIndex, NumLooks, NumDispPts, ControlRate, NullReturnRate, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, BaseRate, Param7Value, Param8Value, Z, DesPower, DesignSettings)
-                                                            RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, report)
+                                                            RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, panelForm, report)
                                                             If ErrorString > "" Then GoTo Errhand2
                                                             StepSize = CInt(StepSize / 2)
                                                             If GSBound_Prob > DesPower Then
@@ -618,7 +618,7 @@ Partial Module BoundaryReport5
                                                                 Param8Value = Param8Value + 1
                                                                 Z(8, NumDispPts) = Param8Value
                                                                 ComputeStageValues(StageIndex, NumLooks, NumDispPts, ControlRate, NullReturnRate, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, BaseRate, Param7Value, Param8Value, Z, DesPower, DesignSettings)
-                                                                RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, PanelOC, report) 'Get power for next larger sample size
+                                                                RunDesign(1, DesPower, Converged, NumDispPts, NP1MinusNPStar1, NP2R1MinusNP_R_Star1, NP1MinusNPStar2, NP2R1MinusNP_R_Star2, ControlRatio, Treatment_R, Param7Value, Param8Value, Sample1Mean, Sample2Mean, Sample1SD, Sample2SD, GSBound_Prob, ControlMinute, TestStat, iSampSzType, GSBound_crit, PlotArray, NumRows, NumColumns, NumRow, Num, NumIterations, StudyObjective, ObjectiveFlag, Idx1, Idx2, ErrorString, CurrentRow, Denom, LenRow1, LenRow2, RowTitle, ColCount, Panel, RowValues, row_num, NumComputed, section_list, critBenefit, critDirection, TestTitleStr, DesignTitle, AltString, TxtStr, IDNotes, Lo3, SubTitleStr, TempDT, Lo4, Lo2, BE1, BE2, Subtitle, Subject, GroupSeq, GSMean, Rulers, panelForm, report) 'Get power for next larger sample size
                                                                 If ErrorString > "" Then GoTo Errhand2
                                                             Loop Until GSBound_Prob > DesPower
                                                         End If
@@ -1169,7 +1169,7 @@ Partial Module BoundaryReport5
                 End If
                 DesignSettings.PlotInfo.Interactive = CInt(Panel(25).Values2(0))
                 DesignSettings.PlotInfo.ShowWhen = CInt(Panel(70).Values2(0))
-                Call ChartBuilder.ApplyPlotOption(Panel(17).Values2(0), DesignSettings.PlotInfo, PanelOC)
+                Call ChartBuilder.ApplyPlotOption(Panel(17).Values2(0), DesignSettings.PlotInfo, panelForm)
 
                 'Four variable Plots
 
@@ -1192,7 +1192,7 @@ Partial Module BoundaryReport5
                 End If
                 DesignSettings.PlotInfo.Interactive = CInt(Panel(53).Values2(0))
                 DesignSettings.PlotInfo.ShowWhen = CInt(Panel(71).Values2(0))
-                Call ChartBuilder.ApplyPlotOption(Panel(52).Values2(0), DesignSettings.PlotInfo, PanelOC)
+                Call ChartBuilder.ApplyPlotOption(Panel(52).Values2(0), DesignSettings.PlotInfo, panelForm)
 
                 'Many variable Plots
 
@@ -1217,11 +1217,11 @@ Partial Module BoundaryReport5
                 End If
                 DesignSettings.PlotInfo.Interactive = CInt(Panel(55).Values2(0))
                 DesignSettings.PlotInfo.ShowWhen = CInt(Panel(72).Values2(0))
-                Call ChartBuilder.ApplyPlotOption(Panel(54).Values2(0), DesignSettings.PlotInfo, PanelOC)
+                Call ChartBuilder.ApplyPlotOption(Panel(54).Values2(0), DesignSettings.PlotInfo, panelForm)
             End If
 
             If DesignSettings.PlotInfo.ShowPlots = 1 Or DesignSettings.PlotInfo.Show3VarPlots = 1 Or DesignSettings.PlotInfo.Show4VarPlots = 1 Then
-                With PanelOC
+                With panelForm
                     RtfFormatting.AppendText(.RichTextBox_Notes, Subtitle(6))
                 End With
 
@@ -1239,7 +1239,7 @@ Partial Module BoundaryReport5
 
             Call ArgumentBridge.ReadSectionLists(0, row_num, section_list, Subtitle)
 
-            PanelOC.ShowPanelNotes(CInt(Panel(90).Values2(0)), report)
+            panelForm.ShowPanelNotes(CInt(Panel(90).Values2(0)), report)
         End If
 ' The normal exit and Errhand both come here to re-enable editing and restore the cursor.
 errExit:
