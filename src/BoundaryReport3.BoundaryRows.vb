@@ -5,10 +5,10 @@ Partial Module BoundaryReport3
     ''' <summary>
     ''' Writes one table row per stage, from 1 to stageCount, and writes the column header once
     ''' before the first row. The design type and the side are read from looks(0), while the
-    ''' boundaries and information fractions come from looks(lookIndex). rowCount and AllObjInfo
+    ''' boundaries and information fractions come from looks(lookIndex). rowCount and rowValues
     ''' are passed ByRef, so the caller sees the final row count and the last row's array.
     ''' </summary>
-    Private Sub WriteBoundaryRows(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef stageCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType, ByRef boundScale As Double, ByRef maxFormat As String, ByRef extraFormat As String, ByRef boundFormat As String, ByRef infoFormat As String, ByRef AllObjInfo() As Object, ByRef report As PanelObjects.HeType)
+    Private Sub WriteBoundaryRows(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef stageCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rulers() As PanelObjects.RulerType, ByRef boundScale As Double, ByRef maxFormat As String, ByRef extraFormat As String, ByRef boundFormat As String, ByRef infoFormat As String, ByRef rowValues() As Object, ByRef report As PanelObjects.HeType)
         Dim Effstr As String
         Dim headerShown As Integer
         ' Spent
@@ -93,26 +93,26 @@ Partial Module BoundaryReport3
             ' A fresh 21-slot array replaces the previous row each time, so no cell from an
             ' earlier stage can carry into this one. Slot 1 is left empty and is not passed
             ' on.
-            ReDim AllObjInfo(20)
+            ReDim rowValues(20)
 
             Select Case looks(0).GSDesign
                 Case 1
-                    AllObjInfo(0) = IFi.ToString
+                    rowValues(0) = IFi.ToString
                     ' AlternativeHypo 2 is the upper side and reads HiBndZ for efficacy. Any
                     ' other value takes the lower side and reads LoBndZ.
                     If looks(0).AlternativeHypo = 2 Then
                         ' Every bound passes through FormatBound with boundScale before
                         ' boundFormat is applied. The information fraction is formatted with
                         ' infoFormat directly.
-                        AllObjInfo(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(IFi), boundScale), boundFormat)
+                        rowValues(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(IFi), boundScale), boundFormat)
                     Else
-                        AllObjInfo(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(IFi), boundScale), boundFormat)
+                        rowValues(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(IFi), boundScale), boundFormat)
                     End If
-                    AllObjInfo(3) = Effstr & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(IFi), infoFormat)
-                    ArgumentBridge.AppendNumberedValues(AllObjInfo(0), 0, AllObjInfo(2), 0, AllObjInfo(3), 0, report, "", 0)
+                    rowValues(3) = Effstr & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(IFi), infoFormat)
+                    ArgumentBridge.AppendNumberedValues(rowValues(0), 0, rowValues(2), 0, rowValues(3), 0, report, "", 0)
                 Case 2, 3
                     ' Design Beta
-                    AllObjInfo(0) = IFi.ToString
+                    rowValues(0) = IFi.ToString
                     ' The header block already forced this on the first stage. Repeating it
                     ' here keeps every row on the same side as the heading.
                     If looks(0).GSDesign = 2 Then looks(0).AlternativeHypo = 2
@@ -121,84 +121,84 @@ Partial Module BoundaryReport3
                     ' BH.LoBndZ. On the lower side, column 2 is BE.LoBndZ and column 3 is
                     ' BH.HiBndZ.
                     If looks(0).AlternativeHypo = 2 Then
-                        AllObjInfo(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(IFi), boundScale), boundFormat)
-                        AllObjInfo(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.LoBndZ(IFi), boundScale), boundFormat)
+                        rowValues(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(IFi), boundScale), boundFormat)
+                        rowValues(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.LoBndZ(IFi), boundScale), boundFormat)
                     Else
                         ' Lower
-                        AllObjInfo(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(IFi), boundScale), boundFormat)
-                        AllObjInfo(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.HiBndZ(IFi), boundScale), boundFormat)
+                        rowValues(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(IFi), boundScale), boundFormat)
+                        rowValues(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.HiBndZ(IFi), boundScale), boundFormat)
                     End If
-                    AllObjInfo(4) = Effstr & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(IFi), infoFormat)
-                    ArgumentBridge.AppendNumberedValues(AllObjInfo(0), 0, AllObjInfo(2), 0, AllObjInfo(3), 0, AllObjInfo(4), 0, report, "", 0)
+                    rowValues(4) = Effstr & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(IFi), infoFormat)
+                    ArgumentBridge.AppendNumberedValues(rowValues(0), 0, rowValues(2), 0, rowValues(3), 0, rowValues(4), 0, report, "", 0)
                 Case 4
                     ' Design Beta directional
-                    AllObjInfo(0) = IFi.ToString
+                    rowValues(0) = IFi.ToString
                     If looks(0).AlternativeHypo = 2 Then
-                        AllObjInfo(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(IFi), boundScale), boundFormat)
-                        AllObjInfo(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(IFi), boundScale), boundFormat)
+                        rowValues(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(IFi), boundScale), boundFormat)
+                        rowValues(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(IFi), boundScale), boundFormat)
                     Else
                         ' Lower
-                        AllObjInfo(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(IFi), boundScale), boundFormat)
-                        AllObjInfo(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(IFi), boundScale), boundFormat)
+                        rowValues(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(IFi), boundScale), boundFormat)
+                        rowValues(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(IFi), boundScale), boundFormat)
                     End If
-                    AllObjInfo(4) = Effstr & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(IFi), infoFormat)
-                    ArgumentBridge.AppendNumberedValues(AllObjInfo(0), 0, AllObjInfo(2), 0, AllObjInfo(3), 0, AllObjInfo(4), 0, report, "", 0)
+                    rowValues(4) = Effstr & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(IFi), infoFormat)
+                    ArgumentBridge.AppendNumberedValues(rowValues(0), 0, rowValues(2), 0, rowValues(3), 0, rowValues(4), 0, report, "", 0)
                 Case 5, 6
                     ' Binding FUT gamma
-                    AllObjInfo(0) = IFi.ToString
+                    rowValues(0) = IFi.ToString
                     If looks(0).GSDesign = 5 Then looks(0).AlternativeHypo = 2
                     ' Four bounds per row, each mirrored by side. The upper side reads BE.Hi,
                     ' BFE.Lo, BH.Lo and BFH.Hi. The lower side reads BE.Lo, BFE.Hi, BH.Hi and
                     ' BFH.Lo.
                     If looks(0).AlternativeHypo = 2 Then
                         ' Change project object f. beta
-                        AllObjInfo(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(IFi), boundScale), boundFormat)
-                        AllObjInfo(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(IFi), boundScale), boundFormat)
-                        AllObjInfo(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.LoBndZ(IFi), boundScale), boundFormat)
-                        AllObjInfo(5) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFH.HiBndZ(IFi), boundScale), boundFormat)
+                        rowValues(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(IFi), boundScale), boundFormat)
+                        rowValues(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(IFi), boundScale), boundFormat)
+                        rowValues(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.LoBndZ(IFi), boundScale), boundFormat)
+                        rowValues(5) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFH.HiBndZ(IFi), boundScale), boundFormat)
                     Else
                         ' Lower
-                        AllObjInfo(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(IFi), boundScale), boundFormat)
-                        AllObjInfo(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(IFi), boundScale), boundFormat)
-                        AllObjInfo(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.HiBndZ(IFi), boundScale), boundFormat)
-                        AllObjInfo(5) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFH.LoBndZ(IFi), boundScale), boundFormat)
+                        rowValues(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(IFi), boundScale), boundFormat)
+                        rowValues(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(IFi), boundScale), boundFormat)
+                        rowValues(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.HiBndZ(IFi), boundScale), boundFormat)
+                        rowValues(5) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFH.LoBndZ(IFi), boundScale), boundFormat)
                     End If
-                    AllObjInfo(6) = Effstr & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(IFi), infoFormat)
-                    ArgumentBridge.AppendNumberedValues(AllObjInfo(0), 0, AllObjInfo(2), 0, AllObjInfo(3), 0, AllObjInfo(4), 0, AllObjInfo(5), 0, AllObjInfo(6), 0, report, "", 0)
+                    rowValues(6) = Effstr & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(IFi), infoFormat)
+                    ArgumentBridge.AppendNumberedValues(rowValues(0), 0, rowValues(2), 0, rowValues(3), 0, rowValues(4), 0, rowValues(5), 0, rowValues(6), 0, report, "", 0)
                 Case 7
                     ' Non-binding efficacy gamma
-                    AllObjInfo(0) = IFi.ToString
+                    rowValues(0) = IFi.ToString
                     If looks(0).AlternativeHypo = 2 Then
-                        AllObjInfo(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(IFi), boundScale), boundFormat)
-                        AllObjInfo(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(IFi), boundScale), boundFormat)
+                        rowValues(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(IFi), boundScale), boundFormat)
+                        rowValues(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(IFi), boundScale), boundFormat)
                     Else
                         ' Lower
-                        AllObjInfo(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(IFi), boundScale), boundFormat)
-                        AllObjInfo(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(IFi), boundScale), boundFormat)
+                        rowValues(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(IFi), boundScale), boundFormat)
+                        rowValues(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(IFi), boundScale), boundFormat)
                     End If
-                    AllObjInfo(4) = Effstr & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(IFi), infoFormat)
-                    ArgumentBridge.AppendNumberedValues(AllObjInfo(0), 0, AllObjInfo(2), 0, AllObjInfo(3), 0, AllObjInfo(4), 0, report, "", 0)
+                    rowValues(4) = Effstr & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(IFi), infoFormat)
+                    ArgumentBridge.AppendNumberedValues(rowValues(0), 0, rowValues(2), 0, rowValues(3), 0, rowValues(4), 0, report, "", 0)
                 Case 8, 9
                     ' DESIGN GAMMA
                     ' Change project object f. beta
-                    AllObjInfo(0) = IFi.ToString
+                    rowValues(0) = IFi.ToString
                     If looks(0).GSDesign = 8 Then looks(0).AlternativeHypo = 2
                     If looks(0).AlternativeHypo = 2 Then
-                        AllObjInfo(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(IFi), boundScale), boundFormat)
-                        AllObjInfo(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(IFi), boundScale), boundFormat)
-                        AllObjInfo(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.LoBndZ(IFi), boundScale), boundFormat)
-                        AllObjInfo(5) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFH.HiBndZ(IFi), boundScale), boundFormat)
+                        rowValues(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.HiBndZ(IFi), boundScale), boundFormat)
+                        rowValues(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.LoBndZ(IFi), boundScale), boundFormat)
+                        rowValues(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.LoBndZ(IFi), boundScale), boundFormat)
+                        rowValues(5) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFH.HiBndZ(IFi), boundScale), boundFormat)
                     Else
                         ' Lower
-                        AllObjInfo(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(IFi), boundScale), boundFormat)
-                        AllObjInfo(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(IFi), boundScale), boundFormat)
-                        AllObjInfo(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.HiBndZ(IFi), boundScale), boundFormat)
-                        AllObjInfo(5) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFH.LoBndZ(IFi), boundScale), boundFormat)
+                        rowValues(2) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BE.LoBndZ(IFi), boundScale), boundFormat)
+                        rowValues(3) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFE.HiBndZ(IFi), boundScale), boundFormat)
+                        rowValues(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BH.HiBndZ(IFi), boundScale), boundFormat)
+                        rowValues(5) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(lookIndex).BFH.LoBndZ(IFi), boundScale), boundFormat)
                     End If
-                    AllObjInfo(6) = Effstr & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(IFi), infoFormat)
+                    rowValues(6) = Effstr & NumberFormatter.FormatValue(looks(lookIndex).InfoPropsAct(IFi), infoFormat)
                     ' The cells are passed in slot order 0, 2, 3, 4, 5, 6 to match the six
                     ' headings written for this design.
-                    ArgumentBridge.AppendNumberedValues(AllObjInfo(0), 0, AllObjInfo(2), 0, AllObjInfo(3), 0, AllObjInfo(4), 0, AllObjInfo(5), 0, AllObjInfo(6), 0, report, "", 0)
+                    ArgumentBridge.AppendNumberedValues(rowValues(0), 0, rowValues(2), 0, rowValues(3), 0, rowValues(4), 0, rowValues(5), 0, rowValues(6), 0, report, "", 0)
             End Select
 
         Next IFi
