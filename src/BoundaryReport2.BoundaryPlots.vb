@@ -1,6 +1,6 @@
 Partial Module BoundaryReport2
-    Private Sub RunGroupSequentialAnalysis(ByRef Look As Integer, ByRef GS As DesignModel.GroupSequentialType, ByRef Subj() As DesignModel.GSSubjectType, ByRef L() As DesignModel.LookType,
-                                           ByRef Inf As Double, ByRef PanelForm As Pass2023.PanelFrm, ByRef P() As PanelObjects.PanelObjType, ByRef ZType() As Integer)
+    Private Sub RunGroupSequentialAnalysis(ByRef Look As Integer, ByRef GS As DesignModel.GroupSequentialType, ByRef Subj() As DesignModel.GSSubjectType, ByRef looks() As DesignModel.LookType,
+                                           ByRef boundLimit As Double, ByRef PanelForm As Pass2023.PanelFrm, ByRef panelObjs() As PanelObjects.PanelObjType, ByRef ZType() As Integer)
         Dim j As Integer
         Dim DiffVals() As Double
         Dim Weights() As Integer
@@ -159,30 +159,30 @@ Partial Module BoundaryReport2
 
         ' Each panel flag turns on one chart independently, so any combination, or none, may be
         ' drawn.
-        If P(1166).Values2(0) <> 0 Then
-            Call BuildInformationPlot(Look, L, P, GS, Subj, Inf, ZType, PanelForm)
+        If panelObjs(1166).Values2(0) <> 0 Then
+            Call BuildInformationPlot(Look, looks, panelObjs, GS, Subj, boundLimit, ZType, PanelForm)
             DataFileUtils.HandleExpiredTrial()
         End If
-        If P(1109).Values2(0) <> 0 Then
-            Call BuildLookPlot(Look, L, P, GS, Subj, Inf, ZType, PanelForm)
+        If panelObjs(1109).Values2(0) <> 0 Then
+            Call BuildLookPlot(Look, looks, panelObjs, GS, Subj, boundLimit, ZType, PanelForm)
             DataFileUtils.HandleExpiredTrial()
         End If
-        If P(1163).Values2(0) <> 0 Then
-            Call BuildGroupSequentialPlot(Look, L, P, GS, Subj, Inf, ZType, PanelForm)
+        If panelObjs(1163).Values2(0) <> 0 Then
+            Call BuildGroupSequentialPlot(Look, looks, panelObjs, GS, Subj, boundLimit, ZType, PanelForm)
             DataFileUtils.HandleExpiredTrial()
         End If
     End Sub
 
     ''' <summary>
     ''' Builds the boundary chart plotted against information for the current look. Subj, ZType,
-    ''' L(Look)'s bound arrays, InfoVal, N1 and N2 must all reach index NStages.
+    ''' looks(Look)'s bound arrays, InfoVal, N1 and N2 must all reach index NStages.
     ''' </summary>
-    Private Sub BuildInformationPlot(ByRef Look As Integer, ByRef L() As DesignModel.LookType, ByRef P() As PanelObjects.PanelObjType, ByRef GS As DesignModel.GroupSequentialType,
-                                     ByRef Subj() As DesignModel.GSSubjectType, ByRef Inf As Double, ByRef ZType() As Integer, ByRef PanelForm As Pass2023.PanelFrm)
+    Private Sub BuildInformationPlot(ByRef Look As Integer, ByRef looks() As DesignModel.LookType, ByRef panelObjs() As PanelObjects.PanelObjType, ByRef GS As DesignModel.GroupSequentialType,
+                                     ByRef Subj() As DesignModel.GSSubjectType, ByRef boundLimit As Double, ByRef ZType() As Integer, ByRef PanelForm As Pass2023.PanelFrm)
         Dim i, All_Plt As Integer
         Dim Plt_Idx As Integer
         Dim PlotData() As PlotDrawing.PlotArrayType2
-        Dim NStages As Integer = L(0).NumStages
+        Dim NStages As Integer = looks(0).NumStages
 
         ' NStages of 0 passes this check but produces no chart, because of the test before
         ' BuildPanelOutput.
@@ -194,8 +194,8 @@ Partial Module BoundaryReport2
         SPIn.VariableLabels = 0
 
         ' GSDesign 1 to 9 picks a panel pair where the edit flag index is always the chart index
-        ' plus one. Any other value leaves both indices at 0, so P(0) is read.
-        Select Case L(0).GSDesign
+        ' plus one. Any other value leaves both indices at 0, so panelObjs(0) is read.
+        Select Case looks(0).GSDesign
             Case 1
                 All_Plt = 1167: Plt_Idx = 1168
             Case 2
@@ -219,7 +219,7 @@ Partial Module BoundaryReport2
         SPIn.NumGroups = 1
         ReDim SPIn.GroupName(SPIn.NumGroups)
         SPIn.GroupName(1) = "Primary"
-        SPIn.EditInteractive = P(Plt_Idx).Values2(0)
+        SPIn.EditInteractive = panelObjs(Plt_Idx).Values2(0)
         SPIn.Overlay = 0
 
         SPIn.Labels.XVar = "Sample Size" & vbCrLf & " "
@@ -234,9 +234,9 @@ Partial Module BoundaryReport2
         SPIn.Labels.XVarDataType = PlotDrawing.VariableDataType.Numeric
         SPIn.Labels.YVarDataType = PlotDrawing.VariableDataType.Numeric
 
-        SPIn.PlotSubType = P(All_Plt).PlotSubType
-        SPIn.ShowRadiusPct = P(All_Plt).ShowRadiusPct
-        SPIn.ShowNoInt = P(All_Plt).ShowNoInt
+        SPIn.PlotSubType = panelObjs(All_Plt).PlotSubType
+        SPIn.ShowRadiusPct = panelObjs(All_Plt).ShowRadiusPct
+        SPIn.ShowNoInt = panelObjs(All_Plt).ShowNoInt
         SPIn.NumRows = NStages
         ReDim PlotData(NStages)
 
@@ -244,8 +244,8 @@ Partial Module BoundaryReport2
         SPIn.GSParms.GSPlotType = 3
         SPIn.GSParms.CrossedEfficacy = 3
         SPIn.GSParms.CrossedFutility = 2
-        SPIn.GSParms.GSDesign = L(0).GSDesign
-        SPIn.GSParms.GSDirection = L(0).AlternativeHypo
+        SPIn.GSParms.GSDesign = looks(0).GSDesign
+        SPIn.GSParms.GSDirection = looks(0).AlternativeHypo
 
         ReDim SPIn.GSParms.OrigLabel(9)
         ReDim SPIn.GSParms.ActiveLabel(9)
@@ -259,17 +259,17 @@ Partial Module BoundaryReport2
         SPIn.GSParms.OrigLabel(7) = "Net acceptance"
 
         ' Design 4 gets both relabels, "Acpt H0" and "Rej H0". Designs 1 and 7 get one each.
-        If L(0).GSDesign = 1 Or L(0).GSDesign = 4 Then
+        If looks(0).GSDesign = 1 Or looks(0).GSDesign = 4 Then
             SPIn.GSParms.OrigLabel(2) = "Acpt H0"
         End If
-        If L(0).GSDesign = 7 Or L(0).GSDesign = 4 Then
+        If looks(0).GSDesign = 7 Or looks(0).GSDesign = 4 Then
             SPIn.GSParms.OrigLabel(4) = "Rej H0"
         End If
         ' All label overrides are made before BuildActiveLabels is called.
         SPIn.GSParms.BuildActiveLabels()
 
         ReDim SPIn.GSParms.LineUpDown(9)
-        Call SetupBoundaryAxis(SPIn, L)
+        Call SetupBoundaryAxis(SPIn, looks)
 
         For i = 1 To NStages
             With PlotData(i)
@@ -279,10 +279,10 @@ Partial Module BoundaryReport2
                 ' Stages after the current look are plotted with the -1.7E+308 placeholder in
                 ' place of an observed Z.
                 If i <= Look Then
-                    ' The observed Z comes from each look's own record L(i), while every boundary
-                    ' below is read from the latest look L(Look), indexed by stage. Stages after
+                    ' The observed Z comes from each look's own record looks(i), while every boundary
+                    ' below is read from the latest look looks(Look), indexed by stage. Stages after
                     ' Look have no observed Z yet.
-                    .Y = L(i).Z
+                    .Y = looks(i).Z
                 Else
                     .Y = -1.7E+308
                 End If
@@ -293,40 +293,40 @@ Partial Module BoundaryReport2
                     ' A TestDirection of 1 takes the upper efficacy and lower futility bounds, and
                     ' 0 mirrors them. Any other value leaves Eff1, Eff2, Fut1 and Fut2 unassigned
                     ' by this block.
-                    Select Case L(Look).BE.TestDirection
+                    Select Case looks(Look).BE.TestDirection
                         Case 1
-                            .Eff1 = L(Look).BE.HiBndZ(i)
-                            .Eff2 = L(Look).BH.LoBndZ(i)
-                            .Fut1 = L(Look).BFE.LoBndZ(i)
-                            .Fut2 = L(Look).BFH.HiBndZ(i)
+                            .Eff1 = looks(Look).BE.HiBndZ(i)
+                            .Eff2 = looks(Look).BH.LoBndZ(i)
+                            .Fut1 = looks(Look).BFE.LoBndZ(i)
+                            .Fut2 = looks(Look).BFH.HiBndZ(i)
 
                         Case 0
-                            .Eff1 = L(Look).BE.LoBndZ(i)
-                            .Eff2 = L(Look).BH.HiBndZ(i)
-                            .Fut1 = L(Look).BFE.HiBndZ(i)
-                            .Fut2 = L(Look).BFH.LoBndZ(i)
+                            .Eff1 = looks(Look).BE.LoBndZ(i)
+                            .Eff2 = looks(Look).BH.HiBndZ(i)
+                            .Fut1 = looks(Look).BFE.HiBndZ(i)
+                            .Fut2 = looks(Look).BFH.LoBndZ(i)
 
                     End Select
 
                     ' An infinite bound means the stage has no boundary on that side. It is
                     ' swapped for the same -1.7E+308 placeholder used for unobserved Z, so the
                     ' chart never receives an infinity.
-                    If .Fut1 = Inf Or .Fut1 = -Inf Then .Fut1 = -1.7E+308
-                    If .Fut2 = Inf Or .Fut2 = -Inf Then .Fut2 = -1.7E+308
-                    If .Eff1 = Inf Or .Eff1 = -Inf Then .Eff1 = -1.7E+308
-                    If .Eff2 = Inf Or .Eff2 = -Inf Then .Eff2 = -1.7E+308
+                    If .Fut1 = boundLimit Or .Fut1 = -boundLimit Then .Fut1 = -1.7E+308
+                    If .Fut2 = boundLimit Or .Fut2 = -boundLimit Then .Fut2 = -1.7E+308
+                    If .Eff1 = boundLimit Or .Eff1 = -boundLimit Then .Eff1 = -1.7E+308
+                    If .Eff2 = boundLimit Or .Eff2 = -boundLimit Then .Eff2 = -1.7E+308
 
-                    .Info = L(Look).InfoVal(i)
-                    .N = L(Look).N1(i) + L(Look).N2(i)
-                    .N1 = L(Look).N1(i)
-                    .N2 = L(Look).N2(i)
+                    .Info = looks(Look).InfoVal(i)
+                    .N = looks(Look).N1(i) + looks(Look).N2(i)
+                    .N1 = looks(Look).N1(i)
+                    .N2 = looks(Look).N2(i)
                     .Look = i
                     .ZType = ZType(i)
                 End With
 
-                ' Both branches give L(Look).InfoVal(i), because Info was just set from it.
+                ' Both branches give looks(Look).InfoVal(i), because Info was just set from it.
                 If i > Look Then
-                    .X = L(Look).InfoVal(i)
+                    .X = looks(Look).InfoVal(i)
                 Else
                     .X = .GS(0).Info
                 End If
@@ -336,7 +336,7 @@ Partial Module BoundaryReport2
         ' BuildPanelOutput mode 0 is the information layout, and the look chart passes 1.
         If NStages > 0 Then
             SPIn.NumRows = NStages
-            Call DesignModel.BuildPanelOutput(0, SPIn, PlotData, GS.NumPlots1, GS.WmfName1, P(All_Plt).Values2(0), PanelForm)
+            Call DesignModel.BuildPanelOutput(0, SPIn, PlotData, GS.NumPlots1, GS.WmfName1, panelObjs(All_Plt).Values2(0), PanelForm)
         End If
     End Sub
 
@@ -344,12 +344,12 @@ Partial Module BoundaryReport2
     ''' Same as BuildInformationPlot, but the x-axis is the look number and GSPlotType is 1, not 3.
     ''' The panel indices come from a separate table, 1110 to 1255.
     ''' </summary>
-    Private Sub BuildLookPlot(ByRef Look As Integer, ByRef L() As DesignModel.LookType, ByRef P() As PanelObjects.PanelObjType, ByRef GS As DesignModel.GroupSequentialType,
-                              ByRef Subj() As DesignModel.GSSubjectType, ByRef Inf As Double, ByRef ZType() As Integer, ByRef PanelForm As Pass2023.PanelFrm)
+    Private Sub BuildLookPlot(ByRef Look As Integer, ByRef looks() As DesignModel.LookType, ByRef panelObjs() As PanelObjects.PanelObjType, ByRef GS As DesignModel.GroupSequentialType,
+                              ByRef Subj() As DesignModel.GSSubjectType, ByRef boundLimit As Double, ByRef ZType() As Integer, ByRef PanelForm As Pass2023.PanelFrm)
         Dim i, All_Plt As Integer
         Dim Plt_Idx As Integer
         Dim PlotData() As PlotDrawing.PlotArrayType2
-        Dim NStages As Integer = L(0).NumStages
+        Dim NStages As Integer = looks(0).NumStages
 
         If NStages < 0 Then Exit Sub
 
@@ -358,7 +358,7 @@ Partial Module BoundaryReport2
         SPIn.Formtype = PlotDrawing.FormType.Standard
         SPIn.VariableLabels = 0
 
-        Select Case L(0).GSDesign
+        Select Case looks(0).GSDesign
             Case 1
                 All_Plt = 1110: Plt_Idx = 1111
             Case 2
@@ -382,7 +382,7 @@ Partial Module BoundaryReport2
         SPIn.NumGroups = 1
         ReDim SPIn.GroupName(SPIn.NumGroups)
         SPIn.GroupName(1) = "Primary"
-        SPIn.EditInteractive = P(Plt_Idx).Values2(0)
+        SPIn.EditInteractive = panelObjs(Plt_Idx).Values2(0)
         SPIn.Overlay = 0
 
         SPIn.Labels.XVar = "Sample Size" & vbCrLf & " "
@@ -397,9 +397,9 @@ Partial Module BoundaryReport2
         SPIn.Labels.XVarDataType = PlotDrawing.VariableDataType.Numeric
         SPIn.Labels.YVarDataType = PlotDrawing.VariableDataType.Numeric
 
-        SPIn.PlotSubType = P(All_Plt).PlotSubType
-        SPIn.ShowRadiusPct = P(All_Plt).ShowRadiusPct
-        SPIn.ShowNoInt = P(All_Plt).ShowNoInt
+        SPIn.PlotSubType = panelObjs(All_Plt).PlotSubType
+        SPIn.ShowRadiusPct = panelObjs(All_Plt).ShowRadiusPct
+        SPIn.ShowNoInt = panelObjs(All_Plt).ShowNoInt
         SPIn.NumRows = NStages
         ReDim PlotData(NStages)
 
@@ -407,8 +407,8 @@ Partial Module BoundaryReport2
         SPIn.GSParms.GSPlotType = 1
         SPIn.GSParms.CrossedEfficacy = 3
         SPIn.GSParms.CrossedFutility = 2
-        SPIn.GSParms.GSDesign = L(0).GSDesign
-        SPIn.GSParms.GSDirection = L(0).AlternativeHypo
+        SPIn.GSParms.GSDesign = looks(0).GSDesign
+        SPIn.GSParms.GSDirection = looks(0).AlternativeHypo
 
         ReDim SPIn.GSParms.OrigLabel(9)
         ReDim SPIn.GSParms.ActiveLabel(9)
@@ -421,16 +421,16 @@ Partial Module BoundaryReport2
         SPIn.GSParms.OrigLabel(6) = "1-sided tests both-acceptances"
         SPIn.GSParms.OrigLabel(7) = "Net acceptance"
 
-        If L(0).GSDesign = 1 Or L(0).GSDesign = 4 Then
+        If looks(0).GSDesign = 1 Or looks(0).GSDesign = 4 Then
             SPIn.GSParms.OrigLabel(2) = "Acpt H0"
         End If
-        If L(0).GSDesign = 7 Or L(0).GSDesign = 4 Then
+        If looks(0).GSDesign = 7 Or looks(0).GSDesign = 4 Then
             SPIn.GSParms.OrigLabel(4) = "Rej H0"
         End If
         SPIn.GSParms.BuildActiveLabels()
 
         ReDim SPIn.GSParms.LineUpDown(9)
-        Call SetupBoundaryAxis(SPIn, L)
+        Call SetupBoundaryAxis(SPIn, looks)
 
         For i = 1 To NStages
             With PlotData(i)
@@ -442,7 +442,7 @@ Partial Module BoundaryReport2
                 ' The -1.7E+308 placeholder marks stages after the current look, which have no
                 ' observed Z.
                 If i <= Look Then
-                    .Y = L(i).Z
+                    .Y = looks(i).Z
                 Else
                     .Y = -1.7E+308
                 End If
@@ -450,32 +450,32 @@ Partial Module BoundaryReport2
 
                 ReDim .GS(0)
                 With .GS(0)
-                    Select Case L(Look).BE.TestDirection
+                    Select Case looks(Look).BE.TestDirection
                         Case 1
-                            .Eff1 = L(Look).BE.HiBndZ(i)
-                            .Eff2 = L(Look).BH.LoBndZ(i)
-                            .Fut1 = L(Look).BFE.LoBndZ(i)
-                            .Fut2 = L(Look).BFH.HiBndZ(i)
+                            .Eff1 = looks(Look).BE.HiBndZ(i)
+                            .Eff2 = looks(Look).BH.LoBndZ(i)
+                            .Fut1 = looks(Look).BFE.LoBndZ(i)
+                            .Fut2 = looks(Look).BFH.HiBndZ(i)
 
                         Case 0
-                            .Eff1 = L(Look).BE.LoBndZ(i)
-                            .Eff2 = L(Look).BH.HiBndZ(i)
-                            .Fut1 = L(Look).BFE.HiBndZ(i)
-                            .Fut2 = L(Look).BFH.LoBndZ(i)
+                            .Eff1 = looks(Look).BE.LoBndZ(i)
+                            .Eff2 = looks(Look).BH.HiBndZ(i)
+                            .Fut1 = looks(Look).BFE.HiBndZ(i)
+                            .Fut2 = looks(Look).BFH.LoBndZ(i)
 
                     End Select
 
                     ' An infinite bound means no boundary on that side. It is replaced with the
                     ' placeholder so no infinity reaches the chart.
-                    If .Fut1 = Inf Or .Fut1 = -Inf Then .Fut1 = -1.7E+308
-                    If .Fut2 = Inf Or .Fut2 = -Inf Then .Fut2 = -1.7E+308
-                    If .Eff1 = Inf Or .Eff1 = -Inf Then .Eff1 = -1.7E+308
-                    If .Eff2 = Inf Or .Eff2 = -Inf Then .Eff2 = -1.7E+308
+                    If .Fut1 = boundLimit Or .Fut1 = -boundLimit Then .Fut1 = -1.7E+308
+                    If .Fut2 = boundLimit Or .Fut2 = -boundLimit Then .Fut2 = -1.7E+308
+                    If .Eff1 = boundLimit Or .Eff1 = -boundLimit Then .Eff1 = -1.7E+308
+                    If .Eff2 = boundLimit Or .Eff2 = -boundLimit Then .Eff2 = -1.7E+308
 
-                    .Info = L(Look).InfoVal(i)
-                    .N = L(Look).N1(i) + L(Look).N2(i)
-                    .N1 = L(Look).N1(i)
-                    .N2 = L(Look).N2(i)
+                    .Info = looks(Look).InfoVal(i)
+                    .N = looks(Look).N1(i) + looks(Look).N2(i)
+                    .N1 = looks(Look).N1(i)
+                    .N2 = looks(Look).N2(i)
                     .Look = i
                     .ZType = ZType(i)
                 End With
@@ -485,7 +485,7 @@ Partial Module BoundaryReport2
         ' Zero stages skip output, and mode 1 selects the by-look layout.
         If NStages > 0 Then
             SPIn.NumRows = NStages
-            Call DesignModel.BuildPanelOutput(1, SPIn, PlotData, GS.NumPlots1, GS.WmfName1, P(All_Plt).Values2(0), PanelForm)
+            Call DesignModel.BuildPanelOutput(1, SPIn, PlotData, GS.NumPlots1, GS.WmfName1, panelObjs(All_Plt).Values2(0), PanelForm)
         End If
     End Sub
 End Module
