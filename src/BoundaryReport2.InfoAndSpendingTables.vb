@@ -72,79 +72,79 @@ Partial Module BoundaryReport2
     ''' Writes the group sections the design needs. Designs 3, 6 and 9 use groups 1 to 3, and the
     ''' other listed designs use group 0. A GSDesign value outside 1 to 9 writes nothing.
     ''' </summary>
-    Private Sub DispatchByDesign(ByRef iLook As Integer, ByRef iNoPrinted As Integer, ByRef looks As DesignModel.LookType(),
-                                 ByRef iGroup As Integer, ByRef iGroupSel As Integer, ByRef dValue As Double, ByRef strFmt1 As String, ByRef strFmt2 As String,
-                                 ByRef strFmt3 As String, ByRef strFmt4 As String, ByRef strFmt5 As String, ByRef rowValues As Object(), ByRef rulers As PanelObjects.RulerType(), ByRef report As PanelObjects.HeType)
+    Private Sub DispatchByDesign(ByRef lookIndex As Integer, ByRef lookCount As Integer, ByRef looks As DesignModel.LookType(),
+                                 ByRef rowCount As Integer, ByRef status As Integer, ByRef totalAlpha As Double, ByRef spentFormat As String, ByRef boundaryFormat As String,
+                                 ByRef infoFormat As String, ByRef nominalFormat As String, ByRef pctFormat As String, ByRef rowValues As Object(), ByRef rulers As PanelObjects.RulerType(), ByRef report As PanelObjects.HeType)
 
 
-        Dim bGr As Integer
+        Dim boundType As Integer
 
         Select Case looks(0).GSDesign
             Case 1
-                bGr = 0
-                WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                boundType = 0
+                WriteSpendingRows(boundType, lookIndex, lookCount, looks, rowCount, status, totalAlpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
 
             Case 2
-                bGr = 0
-                WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                boundType = 0
+                WriteSpendingRows(boundType, lookIndex, lookCount, looks, rowCount, status, totalAlpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
 
             Case 3
-                ' Any nonzero iGroupSel writes group 1 alone, whatever its value, and zero writes
+                ' Any nonzero status writes group 1 alone, whatever its value, and zero writes
                 ' groups 1, 2 and 3 in that order.
-                If iGroupSel = 0 Then
-                    ' bGr is set again before every call, so a value the ByRef call leaves behind
+                If status = 0 Then
+                    ' boundType is set again before every call, so a value the ByRef call leaves behind
                     ' never carries into the next group.
-                    bGr = 1
-                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
-                    bGr = 2
-                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
-                    bGr = 3
-                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                    boundType = 1
+                    WriteSpendingRows(boundType, lookIndex, lookCount, looks, rowCount, status, totalAlpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
+                    boundType = 2
+                    WriteSpendingRows(boundType, lookIndex, lookCount, looks, rowCount, status, totalAlpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
+                    boundType = 3
+                    WriteSpendingRows(boundType, lookIndex, lookCount, looks, rowCount, status, totalAlpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
                 Else
-                    bGr = 1
-                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                    boundType = 1
+                    WriteSpendingRows(boundType, lookIndex, lookCount, looks, rowCount, status, totalAlpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
                 End If
 
             Case 4
-                bGr = 0
-                WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                boundType = 0
+                WriteSpendingRows(boundType, lookIndex, lookCount, looks, rowCount, status, totalAlpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
 
             Case 5
-                bGr = 0
-                WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                boundType = 0
+                WriteSpendingRows(boundType, lookIndex, lookCount, looks, rowCount, status, totalAlpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
 
             Case 6
-                If iGroupSel = 0 Then
-                    bGr = 1
-                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
-                    bGr = 2
-                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
-                    bGr = 3
-                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                If status = 0 Then
+                    boundType = 1
+                    WriteSpendingRows(boundType, lookIndex, lookCount, looks, rowCount, status, totalAlpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
+                    boundType = 2
+                    WriteSpendingRows(boundType, lookIndex, lookCount, looks, rowCount, status, totalAlpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
+                    boundType = 3
+                    WriteSpendingRows(boundType, lookIndex, lookCount, looks, rowCount, status, totalAlpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
                 Else
-                    bGr = 1
-                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                    boundType = 1
+                    WriteSpendingRows(boundType, lookIndex, lookCount, looks, rowCount, status, totalAlpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
                 End If
 
             Case 7
-                bGr = 0
-                WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                boundType = 0
+                WriteSpendingRows(boundType, lookIndex, lookCount, looks, rowCount, status, totalAlpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
 
             Case 8
-                bGr = 0
-                WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                boundType = 0
+                WriteSpendingRows(boundType, lookIndex, lookCount, looks, rowCount, status, totalAlpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
 
             Case 9
-                If iGroupSel = 0 Then
-                    bGr = 1
-                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
-                    bGr = 2
-                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
-                    bGr = 3
-                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                If status = 0 Then
+                    boundType = 1
+                    WriteSpendingRows(boundType, lookIndex, lookCount, looks, rowCount, status, totalAlpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
+                    boundType = 2
+                    WriteSpendingRows(boundType, lookIndex, lookCount, looks, rowCount, status, totalAlpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
+                    boundType = 3
+                    WriteSpendingRows(boundType, lookIndex, lookCount, looks, rowCount, status, totalAlpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
                 Else
-                    bGr = 1
-                    WriteSpendingRows(bGr, iLook, iNoPrinted, looks, iGroup, iGroupSel, dValue, strFmt1, strFmt2, strFmt3, strFmt4, strFmt5, rowValues, rulers, report)
+                    boundType = 1
+                    WriteSpendingRows(boundType, lookIndex, lookCount, looks, rowCount, status, totalAlpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, pctFormat, rowValues, rulers, report)
                 End If
 
         End Select
