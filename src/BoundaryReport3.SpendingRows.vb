@@ -58,69 +58,69 @@ Partial Module BoundaryReport3
                     End Select
                     ' Each array holds one header row's labels, one per row cell rowValues(0) to rowValues(6);
                     ' entries 7 to 12 are blank and are not passed to the header calls.
-                    Dim HH(12), Ne(12), Lw(12), Tp(12) As String
-                    HH(0) = StringTable.GetResourceString(281104)
-                    HH(1) = StringTable.GetResourceString(1478227)
-                    HH(2) = StringTable.GetResourceString(1478227)
-                    HH(3) = StringTable.GetResourceString(1478227)
-                    HH(4) = StringTable.GetResourceString(1942525)
-                    HH(5) = StringTable.GetResourceString(1478227)
-                    HH(6) = StringTable.GetResourceString(1478074)
-                    HH(7) = ""
-                    HH(8) = ""
-                    HH(9) = ""
-                    HH(10) = ""
-                    HH(11) = ""
-                    HH(12) = ""
-                    Tp(0) = StringTable.GetResourceString(281104)
-                    Tp(1) = StringTable.GetResourceString(1478227)
-                    Tp(2) = StringTable.GetResourceString(1478227)
-                    Tp(3) = StringTable.GetResourceString(1478227)
-                    Tp(4) = StringTable.GetResourceString(1942546)
-                    Tp(5) = StringTable.GetResourceString(1942567)
-                    Tp(6) = StringTable.GetResourceString(1942590)
-                    Tp(7) = ""
-                    Tp(8) = ""
-                    Tp(9) = ""
-                    Tp(10) = ""
-                    Tp(11) = ""
-                    Tp(12) = ""
-                    Lw(0) = StringTable.GetResourceString(281104)
-                    Lw(1) = StringTable.GetResourceString(74411)
-                    Lw(2) = StringTable.GetResourceString(74434)
-                    Lw(3) = StringTable.GetResourceString(1942590)
-                    Lw(4) = StringTable.GetResourceString(1942613)
-                    Lw(5) = StringTable.GetResourceString(74434)
-                    Lw(6) = StringTable.GetResourceString(1942567)
-                    Lw(7) = ""
-                    Lw(8) = ""
-                    Lw(9) = ""
-                    Lw(10) = ""
-                    Lw(11) = ""
-                    Lw(12) = ""
-                    Ne(0) = StringTable.GetResourceString(74400)
-                    Ne(1) = StringTable.GetResourceString(1942634)
-                    Ne(2) = StringTable.GetResourceString(1942657)
-                    Ne(3) = StringTable.GetResourceString(74434)
-                    Ne(4) = StringTable.GetResourceString(1942680)
-                    Ne(5) = StringTable.GetResourceString(1942657)
-                    Ne(6) = StringTable.GetResourceString(74434)
-                    Ne(7) = ""
-                    Ne(8) = ""
-                    Ne(9) = ""
-                    Ne(10) = ""
-                    Ne(11) = ""
-                    Ne(12) = ""
+                    Dim headerLine1(12), headerLine4(12), headerLine3(12), headerLine2(12) As String
+                    headerLine1(0) = StringTable.GetResourceString(281104)
+                    headerLine1(1) = StringTable.GetResourceString(1478227)
+                    headerLine1(2) = StringTable.GetResourceString(1478227)
+                    headerLine1(3) = StringTable.GetResourceString(1478227)
+                    headerLine1(4) = StringTable.GetResourceString(1942525)
+                    headerLine1(5) = StringTable.GetResourceString(1478227)
+                    headerLine1(6) = StringTable.GetResourceString(1478074)
+                    headerLine1(7) = ""
+                    headerLine1(8) = ""
+                    headerLine1(9) = ""
+                    headerLine1(10) = ""
+                    headerLine1(11) = ""
+                    headerLine1(12) = ""
+                    headerLine2(0) = StringTable.GetResourceString(281104)
+                    headerLine2(1) = StringTable.GetResourceString(1478227)
+                    headerLine2(2) = StringTable.GetResourceString(1478227)
+                    headerLine2(3) = StringTable.GetResourceString(1478227)
+                    headerLine2(4) = StringTable.GetResourceString(1942546)
+                    headerLine2(5) = StringTable.GetResourceString(1942567)
+                    headerLine2(6) = StringTable.GetResourceString(1942590)
+                    headerLine2(7) = ""
+                    headerLine2(8) = ""
+                    headerLine2(9) = ""
+                    headerLine2(10) = ""
+                    headerLine2(11) = ""
+                    headerLine2(12) = ""
+                    headerLine3(0) = StringTable.GetResourceString(281104)
+                    headerLine3(1) = StringTable.GetResourceString(74411)
+                    headerLine3(2) = StringTable.GetResourceString(74434)
+                    headerLine3(3) = StringTable.GetResourceString(1942590)
+                    headerLine3(4) = StringTable.GetResourceString(1942613)
+                    headerLine3(5) = StringTable.GetResourceString(74434)
+                    headerLine3(6) = StringTable.GetResourceString(1942567)
+                    headerLine3(7) = ""
+                    headerLine3(8) = ""
+                    headerLine3(9) = ""
+                    headerLine3(10) = ""
+                    headerLine3(11) = ""
+                    headerLine3(12) = ""
+                    headerLine4(0) = StringTable.GetResourceString(74400)
+                    headerLine4(1) = StringTable.GetResourceString(1942634)
+                    headerLine4(2) = StringTable.GetResourceString(1942657)
+                    headerLine4(3) = StringTable.GetResourceString(74434)
+                    headerLine4(4) = StringTable.GetResourceString(1942680)
+                    headerLine4(5) = StringTable.GetResourceString(1942657)
+                    headerLine4(6) = StringTable.GetResourceString(74434)
+                    headerLine4(7) = ""
+                    headerLine4(8) = ""
+                    headerLine4(9) = ""
+                    headerLine4(10) = ""
+                    headerLine4(11) = ""
+                    headerLine4(12) = ""
 
-                    ' The HH row is written only for these designs; for the rest the heading
-                    ' starts at the Tp row.
+                    ' The headerLine1 row is written only for these designs; for the rest the heading
+                    ' starts at the headerLine2 row.
                     Select Case looks(0).GSDesign
                         Case PASS_Design.GS_2, PASS_Design.GS_3, PASS_Design.GS_5, PASS_Design.GS_6, PASS_Design.GS_8, PASS_Design.GS_9
-                            Call ArgumentBridge.InvokeLateCall(HH(0), 0, HH(1), 0, HH(2), 0, HH(3), 0, HH(4), 0, HH(5), 0, HH(6), 0, report)
+                            Call ArgumentBridge.InvokeLateCall(headerLine1(0), 0, headerLine1(1), 0, headerLine1(2), 0, headerLine1(3), 0, headerLine1(4), 0, headerLine1(5), 0, headerLine1(6), 0, report)
                     End Select
-                    Call ArgumentBridge.InvokeLateCall(Tp(0), 0, Tp(1), 0, Tp(2), 0, Tp(3), 0, Tp(4), 0, Tp(5), 0, Tp(6), 0, report)
-                    Call ArgumentBridge.InvokeLateCall(Lw(0), 0, Lw(1), 0, Lw(2), 0, Lw(3), 0, Lw(4), 0, Lw(5), 0, Lw(6), 0, report)
-                    Call ArgumentBridge.InvokeLateCall(Ne(0), 0, Ne(1), 0, Ne(2), 0, Ne(3), 0, Ne(4), 0, Ne(5), 0, Ne(6), 0, report)
+                    Call ArgumentBridge.InvokeLateCall(headerLine2(0), 0, headerLine2(1), 0, headerLine2(2), 0, headerLine2(3), 0, headerLine2(4), 0, headerLine2(5), 0, headerLine2(6), 0, report)
+                    Call ArgumentBridge.InvokeLateCall(headerLine3(0), 0, headerLine3(1), 0, headerLine3(2), 0, headerLine3(3), 0, headerLine3(4), 0, headerLine3(5), 0, headerLine3(6), 0, report)
+                    Call ArgumentBridge.InvokeLateCall(headerLine4(0), 0, headerLine4(1), 0, headerLine4(2), 0, headerLine4(3), 0, headerLine4(4), 0, headerLine4(5), 0, headerLine4(6), 0, report)
                 End If
                 ' ReDim without Preserve gives a fresh array for each row, so any cell no branch
                 ' below assigns stays Nothing. For example, GS_4 or GS_7 with a boundSide other than 0,
