@@ -63,11 +63,11 @@ Partial Module BoundaryReport5
         Prob2 = -1.7E+308
     End Sub
 
-    Private Sub InitializeSignificance(ByRef clsLU As DesignModel.LookType)
-        Dim intStages As Integer = clsLU.NumStages
+    Private Sub InitializeSignificance(ByRef look As DesignModel.LookType)
+        Dim intStages As Integer = look.NumStages
         Dim intI As Integer
         Dim intJ As Integer
-        With clsLU
+        With look
             For intI = 1 To intStages
                 ' Every stage takes the value held in slot 0, so the arrays need NumStages + 1
                 ' entries.
@@ -81,8 +81,8 @@ Partial Module BoundaryReport5
         End With
     End Sub
 
-    Private Sub ComputeInformation(ByRef clsLU As DesignModel.LookType)
-        With clsLU
+    Private Sub ComputeInformation(ByRef look As DesignModel.LookType)
+        With look
             ' ReDim without Preserve clears any earlier values. N1 and N2 are not resized here, so
             ' they must already hold NumStages + 1 entries.
             ReDim .InfoVal(.NumStages)
