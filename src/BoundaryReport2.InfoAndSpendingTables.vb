@@ -4,29 +4,29 @@ Imports ValueFormatter
 Partial Module BoundaryReport2
 
     ''' <summary>
-    ''' Writes one table of iRows rows, numbered from 1, so every per-look array used here must
-    ''' reach index iRows. Row data comes from looks(iLook) and looks(0). The caller's rowValues
+    ''' Writes one table of lookCount rows, numbered from 1, so every per-look array used here must
+    ''' reach index lookCount. Row data comes from looks(lookIndex) and looks(0). The caller's rowValues
     ''' ends up holding the last row written.
     ''' </summary>
-    Private Sub WriteReport(ByRef iLook As Integer, ByRef iNoPrinted As Integer, ByRef iRows As Integer, ByRef looks As DesignModel.LookType(), ByRef rulers As PanelObjects.RulerType(), ByRef dValue As Double, ByRef strValFmt As String, ByRef strFmt2 As String, ByRef strFmt3 As String, ByRef strPropFmt As String, ByRef rowValues As Object(), ByRef dAlpha As Double, ByRef strAlphaFmt As String, ByRef strNFmt As String, ByRef strSigFmt As String, ByRef report As PanelObjects.HeType)
+    Private Sub WriteReport(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef lookCount As Integer, ByRef looks As DesignModel.LookType(), ByRef rulers As PanelObjects.RulerType(), ByRef dValue As Double, ByRef infoFormat As String, ByRef strFmt2 As String, ByRef strFmt3 As String, ByRef strPropFmt As String, ByRef rowValues As Object(), ByRef dAlpha As Double, ByRef strAlphaFmt As String, ByRef strNFmt As String, ByRef strSigFmt As String, ByRef report As PanelObjects.HeType)
         Dim strCmd As String
         Dim iJ As Integer
-        Dim iPrintCalc As Integer
+        Dim headerDone As Integer
         Dim dSum As Double
 
-        ' iNoPrinted is reset here, so the caller sees the row count of this table only.
-        iNoPrinted = 0
-        iPrintCalc = 0
+        ' rowCount is reset here, so the caller sees the row count of this table only.
+        rowCount = 0
+        headerDone = 0
         strCmd = ""
-        For iJ = 1 To iRows
+        For iJ = 1 To lookCount
 
             ' Both flags are zero only on the first pass, so the title, subheadings and column
-            ' headers are written once, above row 1. If iRows is below 1, neither headers nor rows
+            ' headers are written once, above row 1. If lookCount is below 1, neither headers nor rows
             ' are written.
-            If iNoPrinted = 0 Or iPrintCalc = 0 Then
-                iPrintCalc = 1
+            If rowCount = 0 Or headerDone = 0 Then
+                headerDone = 1
                 SetReportTitle(StringTable.GetResourceString(1109662), 0, report)
-                AddFirstSubheading(StringTable.GetResourceString(1941573), 0, FormatValue(looks(iLook).InfoMaxVal(iLook), strValFmt),
+                AddFirstSubheading(StringTable.GetResourceString(1941573), 0, FormatValue(looks(lookIndex).InfoMaxVal(lookIndex), infoFormat),
                                    0, report, 3)
                 AddFirstSubheading(StringTable.GetResourceString(878214), 0, looks(0).AltHypoStr, 0, report, 3)
                 AddFirstSubheading(StringTable.GetResourceString(841731), 0, FormatValue(dAlpha, strAlphaFmt), 0, report, 3)
@@ -45,17 +45,17 @@ Partial Module BoundaryReport2
             ' non-negative. For example, proportion 0.5 times maximum 200 gives 100.
             dSum = -1.7E+308
             If looks(0).InfoMaxVal(iJ) > 0 And looks(0).InfoPropsAct(iJ) >= 0 Then
-                dSum = looks(0).InfoPropsAct(iJ) * looks(0).InfoMaxVal(iLook)
+                dSum = looks(0).InfoPropsAct(iJ) * looks(0).InfoMaxVal(lookIndex)
             End If
-            rowValues(4) = FormatValue(dSum, strValFmt)
-            rowValues(5) = FormatValue(looks(iLook).InfoVal(iJ), strValFmt)
-            rowValues(6) = FormatValue(looks(iLook).N1(iJ), strNFmt)
-            rowValues(7) = FormatValue(looks(iLook).N2(iJ), strNFmt)
+            rowValues(4) = FormatValue(dSum, infoFormat)
+            rowValues(5) = FormatValue(looks(lookIndex).InfoVal(iJ), infoFormat)
+            rowValues(6) = FormatValue(looks(lookIndex).N1(iJ), strNFmt)
+            rowValues(7) = FormatValue(looks(lookIndex).N2(iJ), strNFmt)
             ' Both significance columns read index 0, so they show the same value on every row.
             rowValues(8) = FormatValue(looks(0).Sig1K(0), strSigFmt)
             rowValues(9) = FormatValue(looks(0).Sig2K(0), strSigFmt)
 
-            iNoPrinted = iNoPrinted + 1
+            rowCount = rowCount + 1
 
 
             AppendNumberedValues(rowValues(1), 0, rowValues(2), 0, rowValues(4), 0, rowValues(6), 0, rowValues(7), 0, rowValues(8), 0, rowValues(9), 0, report, "", 0)
