@@ -1,55 +1,55 @@
 Partial Module BoundaryReport5
 #Region " DesignsInitial Functions "
 
-    Private Sub ComputeStageValues(ByRef IntN1 As Integer, ByRef IntN2 As Integer, ByRef IntDesIndx As Integer,
+    Private Sub ComputeStageValues(ByRef IntN1 As Integer, ByRef IntN2 As Integer, ByRef designIndex As Integer,
                                    ByRef Prob1 As Double, ByRef Prob2 As Double, ByRef Power As Double,
                                    ByRef Alpha As Double, ByRef InfoProp As Double, ByRef CKF1 As Double,
                                    ByRef CKF2 As Double, ByRef Sig1Hat As Double, ByRef R1 As Double,
                                    ByRef N1Size As Double, ByRef N2Size As Double,
                                    ByRef DesignData(,) As Double, ByRef RLeft As Double,
-                                   ByRef clsLU As PanelObjects.SettingsSetQ)
+                                   ByRef settings As PanelObjects.SettingsSetQ)
         IntN1 = 0
         IntN2 = 0
-        Power = DesignData(1, IntDesIndx)
-        Alpha = DesignData(2, IntDesIndx)
-        CKF1 = DesignData(3, IntDesIndx)
+        Power = DesignData(1, designIndex)
+        Alpha = DesignData(2, designIndex)
+        CKF1 = DesignData(3, designIndex)
 
         'Set CKF2 which is used only when unequal sample sizes are used
-        If clsLU.RatioApp <> 0 Then
+        If settings.RatioApp <> 0 Then
             CKF2 = CKF1
             ' The copied value is also written back into the design table, so later reads of row 4
             ' see CKF1.
-            DesignData(4, IntDesIndx) = CKF2
+            DesignData(4, designIndex) = CKF2
         Else
-            CKF2 = DesignData(4, IntDesIndx)
+            CKF2 = DesignData(4, designIndex)
         End If
 
-        Sig1Hat = DesignData(5, IntDesIndx)
-        R1 = DesignData(6, IntDesIndx)
+        Sig1Hat = DesignData(5, designIndex)
+        R1 = DesignData(6, designIndex)
 
-        Select Case clsLU.UseR
+        Select Case settings.UseR
             Case 0      'Both sizes entered
-                N1Size = MathHelper.AbsValue(DesignData(7, IntDesIndx))
+                N1Size = MathHelper.AbsValue(DesignData(7, designIndex))
                 If N1Size < 1 Then N1Size = 1
-                N2Size = MathHelper.AbsValue(DesignData(8, IntDesIndx))
+                N2Size = MathHelper.AbsValue(DesignData(8, designIndex))
             Case 1      'Ratio of sizes
-                N1Size = MathHelper.AbsValue(DesignData(7, IntDesIndx))
+                N1Size = MathHelper.AbsValue(DesignData(7, designIndex))
                 If N1Size < 1 Then N1Size = 1
                 ' Row 8 is the ratio N2/N1, e.g. 50 * 2 gives N2 = 100.
-                N2Size = Math.Abs(MathHelper.AbsValue(N1Size * DesignData(8, IntDesIndx)))
+                N2Size = Math.Abs(MathHelper.AbsValue(N1Size * DesignData(8, designIndex)))
             Case 2      'Percentage
-                If clsLU.SolveFor = 6 Then
+                If settings.SolveFor = 6 Then
                     ' Row 7 is the total size and row 8 is group 1's percent of it, e.g. 200 at
                     ' 30% gives N1 = 60 and N2 = 140.
-                    N1Size = Math.Abs(MathHelper.AbsValue(MathHelper.AbsValue(DesignData(7, IntDesIndx)) * DesignData(8, IntDesIndx) / 100))
+                    N1Size = Math.Abs(MathHelper.AbsValue(MathHelper.AbsValue(DesignData(7, designIndex)) * DesignData(8, designIndex) / 100))
                     If N1Size < 1 Then N1Size = 1
-                    N2Size = Math.Abs(DesignData(7, IntDesIndx) - N1Size)
+                    N2Size = Math.Abs(DesignData(7, designIndex) - N1Size)
                 Else
-                    N1Size = MathHelper.AbsValue(DesignData(7, IntDesIndx))
+                    N1Size = MathHelper.AbsValue(DesignData(7, designIndex))
                     If N1Size < 1 Then N1Size = 1
                     ' Row 7 is N1 and row 8 is its percent of the total, e.g. 60 at 30% gives a
                     ' total of 200 and N2 = 140.
-                    N2Size = Math.Abs(MathHelper.AbsValue(N1Size / (DesignData(8, IntDesIndx) / 100)) - N1Size)
+                    N2Size = Math.Abs(MathHelper.AbsValue(N1Size / (DesignData(8, designIndex) / 100)) - N1Size)
                 End If
         End Select
 
@@ -57,7 +57,7 @@ Partial Module BoundaryReport5
         ' computed.
         If N2Size < 1 Then N2Size = 1
 
-        InfoProp = Math.Abs(DesignData(9, IntDesIndx))
+        InfoProp = Math.Abs(DesignData(9, designIndex))
         RLeft = 1 - R1
         Prob1 = -1.7E+308
         Prob2 = -1.7E+308
