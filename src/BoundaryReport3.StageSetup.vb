@@ -4,7 +4,7 @@ Option Explicit On
 Imports System.Math
 
 Partial Module BoundaryReport3
-    Private Sub InitializeStageState(ByRef N1 As Integer, ByRef N2 As Integer, ByRef T As Integer, ByRef Hi As Double, ByRef Lo As Double, ByRef Up As Double, ByRef Lp As Double, ByRef Beta As Double, ByRef Alpha As Double, ByRef AlphaTrunc As Double, ByRef L As Double, ByRef U As Double, ByRef C As Double, ByRef GAMMA As Double, ByRef X As Double(,), ByRef MeanXold As Double, ByRef PowerPro As PanelObjects.SettingsSetQ)
+    Private Sub InitializeStageState(ByRef N1 As Integer, ByRef N2 As Integer, ByRef T As Integer, ByRef Hi As Double, ByRef Lo As Double, ByRef Up As Double, ByRef Lp As Double, ByRef Beta As Double, ByRef Alpha As Double, ByRef AlphaTrunc As Double, ByRef L As Double, ByRef U As Double, ByRef C As Double, ByRef GAMMA As Double, ByRef X As Double(,), ByRef MeanXold As Double, ByRef settings As PanelObjects.SettingsSetQ)
         N1 = 0
         N2 = 0
         ' X must hold rows 1 to 6 at column T.
@@ -91,14 +91,14 @@ Partial Module BoundaryReport3
     End Sub
 
     ''' <summary>
-    ''' Returns v/esti when both are positive. Otherwise it returns the -1.7E+308 sentinel, so
-    ''' callers must test for it. Example: esti=4, v=100 gives 25.
+    ''' Returns denominator/numerator when both are positive. Otherwise it returns the -1.7E+308 sentinel, so
+    ''' callers must test for it. Example: numerator=4, denominator=100 gives 25.
     ''' </summary>
-    Private Function SafeReciprocalRatio(ByVal esti As Double, ByVal v As Double) As Double
+    Private Function SafeReciprocalRatio(ByVal numerator As Double, ByVal denominator As Double) As Double
         Dim ratio As Double
 
-        If v > 0.0 Then
-            ratio = esti / v
+        If denominator > 0.0 Then
+            ratio = numerator / denominator
         Else
             ratio = 0.0
         End If
