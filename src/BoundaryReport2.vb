@@ -5,7 +5,7 @@ Partial Module BoundaryReport2
     ''' Builds the whole report for one run of the panel. Every combination of the eight parameter
     ''' lists is evaluated once. When SolveFor is 7 or 8, the sample size of group 1 or group 2 is
     ''' searched for instead of taken from the list. Results are held per combination in ArrayRAll
-    ''' (numbers) and TempArray (formatted cells). They are then written as table rows, optional
+    ''' (numbers) and formattedCells (formatted cells). They are then written as table rows, optional
     ''' list paragraphs, definitions, summary lines and charts.
     ''' </summary>
     Public Sub BuildReport(ByRef ProcNum As Integer, ByRef PanelObjs() As PanelObjects.PanelObjType, ByRef PanelForm As Pass2023.PanelFrm)
@@ -26,7 +26,7 @@ Partial Module BoundaryReport2
         Dim MeanType As DesignModel.GSMeanType
         Dim Subjects() As DesignModel.GSSubjectType
         Dim xHalved As Integer
-        Dim heTemp As PanelObjects.HeType
+        Dim report As PanelObjects.HeType
         Dim Tolerance As Double
         Dim xN2, xAlpha, xBeta, xLB, xUB, xPower, xTotalN As Object
         Dim LookIndex As Integer
@@ -67,7 +67,7 @@ Partial Module BoundaryReport2
         Dim NumRow As Integer
         Dim TestArraySize() As Integer
         Dim TotalN As Double
-        Dim TempArray(,) As Object
+        Dim formattedCells(,) As Object
         Dim SavedPower As Double
         Dim NeedN() As Integer
         Dim xRowHead() As String
@@ -293,12 +293,12 @@ Partial Module BoundaryReport2
         ' slot NumParameters + 1, which is 9.
         xRowHead(settings.Plot.PowerId) = xRowHead(settings.Plot.NumParameters + 1)
 
-        ArgumentBridge.ResetDocument(heTemp)
+        ArgumentBridge.ResetDocument(report)
         Globals.Options2.LayoutPrimary = -1
         Globals.Options2.LayoutSecondary = 0
         Globals.Options2.LayoutTertiary = 0
-        ArgumentBridge.ResetPageTitle(heTemp.PageTitle)
-        heTemp.PageTitle.Title = xHead1(1)
+        ArgumentBridge.ResetPageTitle(report.PageTitle)
+        report.PageTitle.Title = xHead1(1)
         ReDim IStrs(1)
 
         ' Each list is parsed between the given upper and lower bounds, with values stored from
@@ -384,8 +384,8 @@ Partial Module BoundaryReport2
         ' PTypeArray keeps each parameter's list index, not its value, for every combination; the
         ' chart data is built from it.
         ReDim PTypeArray(settings.Plot.NumParameters, CInt(TotalN))
-        ' TempArray keeps the 15 formatted cells of each combination until the table is written.
-        ReDim TempArray(CInt(TotalN), 15)
+        ' formattedCells keeps the 15 formatted cells of each combination until the table is written.
+        ReDim formattedCells(CInt(TotalN), 15)
         PlotHelpers.AssignTopIndices(settings.Plot.NumParameters, TestArraySize, settings.SolveFor, settings.xCAxis, settings.xIAxis, 0)
 
         ' RowsForIList is cut to TotalN, so MC never has more entries than there are combinations.
@@ -437,7 +437,7 @@ Partial Module BoundaryReport2
                                                 ' given sizes. Power is 1 minus AchievedValue, and
                                                 ' it replaces parameter 6 in row 6.
                                                 LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, settings)
-                                                ComputeDesign(0, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, heTemp)
+                                                ComputeDesign(0, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, report)
                                                 If dError > "" Then GoTo L6
                                                 Power = 1 - AchievedValue
                                                 SavedPower = Power
@@ -460,7 +460,7 @@ Partial Module BoundaryReport2
                                                     ' whole array and the column number.
                                                     ArrayRAll(7, TotalNXMaxRows) = N1Value
                                                     LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, settings)
-                                                    ComputeDesign(1, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, heTemp)
+                                                    ComputeDesign(1, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, report)
                                                     If dError > "" Then GoTo L6
                                                     ' Passing SkipVal sets searchState to 2, which ends the
                                                     ' search without bisection or stepping. Row 7 then
@@ -499,7 +499,7 @@ Partial Module BoundaryReport2
                                                         End If
                                                         ArrayRAll(7, TotalNXMaxRows) = N1Value
                                                         LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, settings)
-                                                        ComputeDesign(1, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, heTemp)
+                                                        ComputeDesign(1, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, report)
                                                         If dError > "" Then GoTo L6
                                                         ' CInt rounds halves to even, so a step of 1 becomes
                                                         ' 0. The pass that set ColSpan2 therefore leaves
@@ -528,7 +528,7 @@ Partial Module BoundaryReport2
                                                             N1Value = N1Value + 1
                                                             ArrayRAll(7, TotalNXMaxRows) = N1Value
                                                             LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, settings)
-                                                            ComputeDesign(1, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, heTemp)
+                                                            ComputeDesign(1, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, report)
                                                             If dError > "" Then GoTo L6
                                                         Loop Until AchievedValue > TargetValue
                                                     End If
@@ -547,7 +547,7 @@ Partial Module BoundaryReport2
                                                     i1 = i1 + 1
                                                     ArrayRAll(8, TotalNXMaxRows) = N2Value
                                                     LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, settings)
-                                                    ComputeDesign(1, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, heTemp)
+                                                    ComputeDesign(1, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, report)
                                                     If dError > "" Then GoTo L6
                                                     If AchievedValue < TargetValue Then
                                                         If N2Value > SkipVal Then
@@ -572,7 +572,7 @@ Partial Module BoundaryReport2
                                                         End If
                                                         ArrayRAll(8, TotalNXMaxRows) = N2Value
                                                         LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, settings)
-                                                        ComputeDesign(1, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, heTemp)
+                                                        ComputeDesign(1, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, report)
                                                         If dError > "" Then GoTo L6
                                                         xHalved = CInt(xHalved / 2.0#)
                                                         If AchievedValue > TargetValue Then
@@ -591,7 +591,7 @@ Partial Module BoundaryReport2
                                                             N2Value = N2Value + 1
                                                             ArrayRAll(8, TotalNXMaxRows) = N2Value
                                                             LoadStageValues(StageCount, LookIndex, TotalNXMaxRows, AlphaValue, BetaValue, Mean1, Mean2, Sigma1, Sigma2, DiffValue, Allocation, N1Value, N2Value, ArrayRAll, TargetValue, settings)
-                                                            ComputeDesign(1, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, heTemp)
+                                                            ComputeDesign(1, TargetValue, ColSpan2, TotalNXMaxRows, Mean1, Mean2, Sigma1, Sigma2, DiffValue, N1Value, N2Value, Boundary1, Boundary2, Boundary3, Boundary4, AchievedValue, TotalNValue, ExtraValue, NumTI, Tolerance, LookType1, DesignOpt1, DesignOpt2, DesignOpt3, DesignOpt4, SimCount, ObsR, RandomFlag, StageList, SkipList, dError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, PanelObjs, ArrayResults, SectionCount, TotalN, SectInfo, AsMode, NeedMode, Label1, Label2, Label3, Label4, Label5, Label6, Label7, Label8, Label9, Label10, Extra1, Extra2, xHead1, Subjects, Method, MeanType, RulerList, PanelForm, report)
                                                             If dError > "" Then GoTo L6
                                                         Loop Until AchievedValue > TargetValue
                                                     End If
@@ -679,7 +679,7 @@ Partial Module BoundaryReport2
                                         ArrayResults(9) = NumberFormatter.FormatValue(ArrayRAll(4, TotalNXMaxRows), settings.SaveCovN)
 
                                         For cctr = 1 To 15
-                                            TempArray(TotalNXMaxRows, cctr) = ArrayResults(cctr)
+                                            formattedCells(TotalNXMaxRows, cctr) = ArrayResults(cctr)
                                         Next
                                         ' Only the first RowsForIList combinations get a list
                                         ' paragraph. With RowsForIList at 0 this is never true,
@@ -749,79 +749,79 @@ Partial Module BoundaryReport2
                 Irow = 0
                 For i1x = 1 To CInt(TotalN)
                     If Irow = 0 Then
-                        heTemp.PageTitle.Line1a = TestName
-                        ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1935272), 0, heTemp)
-                        ArgumentBridge.WritePanelValue(PanelObjs, heTemp, True, "")
-                        ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935331), 0, LookType1(0).NumStages.ToString, 0, heTemp, 3)
+                        report.PageTitle.Line1a = TestName
+                        ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1935272), 0, report)
+                        ArgumentBridge.WritePanelValue(PanelObjs, report, True, "")
+                        ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935331), 0, LookType1(0).NumStages.ToString, 0, report, 3)
                         ' The skipped-look notes depend on the design. Designs 1 and 2 use BE, 3
                         ' uses BE and BH, and 4 and 5 use BE and BFE. Design 6 uses all four, 7
                         ' and 8 use BFE, and 9 uses BFE and BFH. Panels 1058 to 1061 hold the text
                         ' for BE, BH, BFE and BFH in that order.
                         Select Case LookType1(0).GSDesign
                             Case 1
-                                If LookType1(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, PanelObjs(1058).Values2(0), 0, heTemp, 3)
+                                If LookType1(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, PanelObjs(1058).Values2(0), 0, report, 3)
                             Case 2
-                                If LookType1(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, PanelObjs(1058).Values2(0), 0, heTemp, 3)
+                                If LookType1(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, PanelObjs(1058).Values2(0), 0, report, 3)
                             Case 3
-                                If LookType1(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, PanelObjs(1058).Values2(0), 0, heTemp, 3)
-                                If LookType1(0).BH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, PanelObjs(1059).Values2(0), 0, heTemp, 3)
+                                If LookType1(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, PanelObjs(1058).Values2(0), 0, report, 3)
+                                If LookType1(0).BH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, PanelObjs(1059).Values2(0), 0, report, 3)
                             Case 4
-                                If LookType1(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, PanelObjs(1058).Values2(0), 0, heTemp, 3)
-                                If LookType1(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, PanelObjs(1060).Values2(0), 0, heTemp, 3)
+                                If LookType1(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, PanelObjs(1058).Values2(0), 0, report, 3)
+                                If LookType1(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, PanelObjs(1060).Values2(0), 0, report, 3)
                             Case 5
-                                If LookType1(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, PanelObjs(1058).Values2(0), 0, heTemp, 3)
-                                If LookType1(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, PanelObjs(1060).Values2(0), 0, heTemp, 3)
+                                If LookType1(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, PanelObjs(1058).Values2(0), 0, report, 3)
+                                If LookType1(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, PanelObjs(1060).Values2(0), 0, report, 3)
                             Case 6
-                                If LookType1(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, PanelObjs(1058).Values2(0), 0, heTemp, 3)
-                                If LookType1(0).BH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, PanelObjs(1059).Values2(0), 0, heTemp, 3)
-                                If LookType1(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, PanelObjs(1060).Values2(0), 0, heTemp, 3)
-                                If LookType1(0).BFH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, PanelObjs(1061).Values2(0), 0, heTemp, 3)
+                                If LookType1(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, PanelObjs(1058).Values2(0), 0, report, 3)
+                                If LookType1(0).BH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, PanelObjs(1059).Values2(0), 0, report, 3)
+                                If LookType1(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, PanelObjs(1060).Values2(0), 0, report, 3)
+                                If LookType1(0).BFH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, PanelObjs(1061).Values2(0), 0, report, 3)
                             Case 7
-                                If LookType1(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, PanelObjs(1060).Values2(0), 0, heTemp, 3)
+                                If LookType1(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, PanelObjs(1060).Values2(0), 0, report, 3)
                             Case 8
-                                If LookType1(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, PanelObjs(1060).Values2(0), 0, heTemp, 3)
+                                If LookType1(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, PanelObjs(1060).Values2(0), 0, report, 3)
                             Case 9
-                                If LookType1(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, PanelObjs(1060).Values2(0), 0, heTemp, 3)
-                                If LookType1(0).BFH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, PanelObjs(1061).Values2(0), 0, heTemp, 3)
+                                If LookType1(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, PanelObjs(1060).Values2(0), 0, report, 3)
+                                If LookType1(0).BFH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, PanelObjs(1061).Values2(0), 0, report, 3)
                         End Select
 
-                        ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935702), 0, LookType1(0).AltHypoStr, 0, heTemp, 3)
+                        ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935702), 0, LookType1(0).AltHypoStr, 0, report, 3)
                         ' AsMode 0 lists the boundary names for the design's boundary sets. Any
                         ' other value writes one fixed line instead.
                         If AsMode = 0 Then
                             Select Case LookType1(0).GSDesign
                                 Case 1
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968605), 0, LookType1(0).BE.Name, 0, heTemp, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968605), 0, LookType1(0).BE.Name, 0, report, 3)
                                 Case 2
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968605), 0, LookType1(0).BE.Name, 0, heTemp, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968605), 0, LookType1(0).BE.Name, 0, report, 3)
                                 Case 3
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968654), 0, LookType1(0).BE.Name, 0, heTemp, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968729), 0, LookType1(0).BH.Name, 0, heTemp, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968654), 0, LookType1(0).BE.Name, 0, report, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968729), 0, LookType1(0).BH.Name, 0, report, 3)
                                 Case 4
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968605), 0, LookType1(0).BE.Name, 0, heTemp, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968804), 0, LookType1(0).BFE.Name, 0, heTemp, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968605), 0, LookType1(0).BE.Name, 0, report, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968804), 0, LookType1(0).BFE.Name, 0, report, 3)
                                 Case 5
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968605), 0, LookType1(0).BE.Name, 0, heTemp, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968804), 0, LookType1(0).BFE.Name, 0, heTemp, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968605), 0, LookType1(0).BE.Name, 0, report, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968804), 0, LookType1(0).BFE.Name, 0, report, 3)
                                 Case 6
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968654), 0, LookType1(0).BE.Name, 0, heTemp, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968851), 0, LookType1(0).BFE.Name, 0, heTemp, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968729), 0, LookType1(0).BH.Name, 0, heTemp, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968924), 0, LookType1(0).BFH.Name, 0, heTemp, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968654), 0, LookType1(0).BE.Name, 0, report, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968851), 0, LookType1(0).BFE.Name, 0, report, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968729), 0, LookType1(0).BH.Name, 0, report, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968924), 0, LookType1(0).BFH.Name, 0, report, 3)
                                 Case 7
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968804), 0, LookType1(0).BFE.Name, 0, heTemp, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968804), 0, LookType1(0).BFE.Name, 0, report, 3)
                                 Case 8
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968804), 0, LookType1(0).BFE.Name, 0, heTemp, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968804), 0, LookType1(0).BFE.Name, 0, report, 3)
                                 Case 9
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968851), 0, LookType1(0).BFE.Name, 0, heTemp, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968924), 0, LookType1(0).BFH.Name, 0, heTemp, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968851), 0, LookType1(0).BFE.Name, 0, report, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968924), 0, LookType1(0).BFH.Name, 0, report, 3)
                             End Select
                         Else
-                            ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936127), 0, StringTable.GetResourceString(1936172), 0, heTemp, 3)
+                            ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936127), 0, StringTable.GetResourceString(1936172), 0, report, 3)
                         End If
 
-                        ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968997), 0, NumberFormatter.FormatValue(SimCount, 0), 0, heTemp, 3)
-                        ArgumentBridge.AddFirstSubheading(RandomSource.SeedLabel(ObsR, RandomFlag, StringTable.GetResourceString(102516)), 2, heTemp, 3)
+                        ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1968997), 0, NumberFormatter.FormatValue(SimCount, 0), 0, report, 3)
+                        ArgumentBridge.AddFirstSubheading(RandomSource.SeedLabel(ObsR, RandomFlag, StringTable.GetResourceString(102516)), 2, report, 3)
                         ' Each pair of calls writes the two heading rows, and their column count
                         ' must match the row calls below. Search modes add a leading column for
                         ' cell 14, and SampleMode 1 or 2 adds two columns for cells 12 and 13. For
@@ -830,27 +830,27 @@ Partial Module BoundaryReport2
                         Select Case settings.SampleMode
                             Case 0
                                 If settings.SolveFor > 6 Then
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, heTemp)
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, heTemp)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, report)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, report)
                                 Else
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, heTemp)
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, heTemp)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, report)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, report)
                                 End If
                             Case 1
                                 If settings.SolveFor > 6 Then
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, heTemp)
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, heTemp)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, report)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, report)
                                 Else
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, heTemp)
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, heTemp)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, report)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, report)
                                 End If
                             Case 2
                                 If settings.SolveFor > 6 Then
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, heTemp)
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, heTemp)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, report)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, report)
                                 Else
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, heTemp)
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, heTemp)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, report)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(921232), 0, StringTable.GetResourceString(1075122), 0, StringTable.GetResourceString(317409), 0, StringTable.GetResourceString(921212), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, report)
                                 End If
                         End Select
                         ' In power mode one heading is highlighted. In search modes another
@@ -858,16 +858,16 @@ Partial Module BoundaryReport2
                         ' BFErrCode: 1 and 2 each pick one, and any other value picks both.
                         Select Case settings.SolveFor
                             Case 6
-                                ArgumentBridge.HighlightColumn(StringTable.GetResourceString(277655), heTemp)
+                                ArgumentBridge.HighlightColumn(StringTable.GetResourceString(277655), report)
                             Case Else
-                                ArgumentBridge.HighlightColumn(StringTable.GetResourceString(74384), heTemp)
+                                ArgumentBridge.HighlightColumn(StringTable.GetResourceString(74384), report)
                                 Select Case BFErrCode
                                     Case 1
-                                        ArgumentBridge.HighlightColumn(StringTable.GetResourceString(247329), heTemp)
+                                        ArgumentBridge.HighlightColumn(StringTable.GetResourceString(247329), report)
                                     Case 2
-                                        ArgumentBridge.HighlightColumn(StringTable.GetResourceString(247324), heTemp)
+                                        ArgumentBridge.HighlightColumn(StringTable.GetResourceString(247324), report)
                                     Case Else
-                                        ArgumentBridge.AddHighlightedColumns(New String() {StringTable.GetResourceString(247324), StringTable.GetResourceString(247329)}, heTemp)
+                                        ArgumentBridge.AddHighlightedColumns(New String() {StringTable.GetResourceString(247324), StringTable.GetResourceString(247329)}, report)
                                 End Select
                         End Select
                         Irow = 1
@@ -878,14 +878,14 @@ Partial Module BoundaryReport2
                     ' is Yes.
                     If PowerOrNIn = Pass2023.Enums._YesNo.Yes Then
                         If settings.SolveFor > 6 Then
-                            ArgumentBridge.InvokeLateBound(TempArray(i1x, 14), 2, TempArray(i1x, 1), 2, TempArray(i1x, 2), 2, TempArray(i1x, 3), 2, TempArray(i1x, 11), 2, TempArray(i1x, 12), 2, TempArray(i1x, 13), 2, TempArray(i1x, 6), 2, TempArray(i1x, 7), 2, TempArray(i1x, 8), 2, TempArray(i1x, 9), 2, TempArray(i1x, 15), 2, TempArray(i1x, 5), 2, heTemp, "", 0)
+                            ArgumentBridge.InvokeLateBound(formattedCells(i1x, 14), 2, formattedCells(i1x, 1), 2, formattedCells(i1x, 2), 2, formattedCells(i1x, 3), 2, formattedCells(i1x, 11), 2, formattedCells(i1x, 12), 2, formattedCells(i1x, 13), 2, formattedCells(i1x, 6), 2, formattedCells(i1x, 7), 2, formattedCells(i1x, 8), 2, formattedCells(i1x, 9), 2, formattedCells(i1x, 15), 2, formattedCells(i1x, 5), 2, report, "", 0)
                         Else
-                            ArgumentBridge.InvokeLateBound(TempArray(i1x, 1), 2, TempArray(i1x, 2), 2, TempArray(i1x, 3), 2, TempArray(i1x, 11), 2, TempArray(i1x, 12), 2, TempArray(i1x, 13), 2, TempArray(i1x, 6), 2, TempArray(i1x, 7), 2, TempArray(i1x, 8), 2, TempArray(i1x, 9), 2, TempArray(i1x, 15), 2, TempArray(i1x, 5), 2, heTemp, "", 0)
+                            ArgumentBridge.InvokeLateBound(formattedCells(i1x, 1), 2, formattedCells(i1x, 2), 2, formattedCells(i1x, 3), 2, formattedCells(i1x, 11), 2, formattedCells(i1x, 12), 2, formattedCells(i1x, 13), 2, formattedCells(i1x, 6), 2, formattedCells(i1x, 7), 2, formattedCells(i1x, 8), 2, formattedCells(i1x, 9), 2, formattedCells(i1x, 15), 2, formattedCells(i1x, 5), 2, report, "", 0)
                         End If
                     ElseIf settings.SolveFor > 6 Then
-                        ArgumentBridge.InvokeLateBound(TempArray(i1x, 14), 2, TempArray(i1x, 1), 2, TempArray(i1x, 2), 2, TempArray(i1x, 3), 2, TempArray(i1x, 11), 2, TempArray(i1x, 6), 2, TempArray(i1x, 7), 2, TempArray(i1x, 8), 2, TempArray(i1x, 9), 2, TempArray(i1x, 15), 2, TempArray(i1x, 5), 2, heTemp, "", 0)
+                        ArgumentBridge.InvokeLateBound(formattedCells(i1x, 14), 2, formattedCells(i1x, 1), 2, formattedCells(i1x, 2), 2, formattedCells(i1x, 3), 2, formattedCells(i1x, 11), 2, formattedCells(i1x, 6), 2, formattedCells(i1x, 7), 2, formattedCells(i1x, 8), 2, formattedCells(i1x, 9), 2, formattedCells(i1x, 15), 2, formattedCells(i1x, 5), 2, report, "", 0)
                     Else
-                        ArgumentBridge.InvokeLateBound(TempArray(i1x, 1), 2, TempArray(i1x, 2), 2, TempArray(i1x, 3), 2, TempArray(i1x, 11), 2, TempArray(i1x, 6), 2, TempArray(i1x, 7), 2, TempArray(i1x, 8), 2, TempArray(i1x, 9), 2, TempArray(i1x, 15), 2, TempArray(i1x, 5), 2, heTemp, "", 0)
+                        ArgumentBridge.InvokeLateBound(formattedCells(i1x, 1), 2, formattedCells(i1x, 2), 2, formattedCells(i1x, 3), 2, formattedCells(i1x, 11), 2, formattedCells(i1x, 6), 2, formattedCells(i1x, 7), 2, formattedCells(i1x, 8), 2, formattedCells(i1x, 9), 2, formattedCells(i1x, 15), 2, formattedCells(i1x, 5), 2, report, "", 0)
                     End If
                 Next
                 ' NumRow is the last index of outstr, so NumRow 9 writes ten lines. LookResults(1)
@@ -1034,13 +1034,13 @@ Partial Module BoundaryReport2
                                 outstr(10) = LookResults(10)
                             End If
                     End Select
-                    ArgumentBridge.AddDefinitionLines(NumRow, outstr, heTemp)
+                    ArgumentBridge.AddDefinitionLines(NumRow, outstr, report)
                 End If
 
-                ArgumentBridge.ApplyReportSettings(heTemp, MatrixPrinter.ReportLayout.Center, ArgumentBridge.DecimalFormatKind.Minus1, "", "", ArgumentBridge.ReportTitleKind.Kind0, Pass2023.Enums._Precision.Double, 1.0F, 0.25F, 0.5F, 1, 0.5F, 0.5F, 0.5F, 0.5F, 0.25F, 0.25F, 0.25F, 0.5F, 0.5F)
+                ArgumentBridge.ApplyReportSettings(report, MatrixPrinter.ReportLayout.Center, ArgumentBridge.DecimalFormatKind.Minus1, "", "", ArgumentBridge.ReportTitleKind.Kind0, Pass2023.Enums._Precision.Double, 1.0F, 0.25F, 0.5F, 1, 0.5F, 0.5F, 0.5F, 0.5F, 0.25F, 0.25F, 0.25F, 0.5F, 0.5F)
             End If
             ' This writes the list paragraphs built in MC, limited to RowsForIList of them.
-            DropoutTables.WriteRulerSection(1, StringTable.GetResourceString(252569), 1, 6, MC, settings.RowsForIList, Irow, Rulers(1), TestName, heTemp)
+            DropoutTables.WriteRulerSection(1, StringTable.GetResourceString(252569), 1, 6, MC, settings.RowsForIList, Irow, Rulers(1), TestName, report)
 
             If settings.ShowSummaryStatements <> 0 Then
                 NumRow = 3
@@ -1049,7 +1049,7 @@ Partial Module BoundaryReport2
                 outstr(1) = StringTable.GetResourceString(1939108)
                 outstr(2) = StringTable.GetResourceString(1939378)
                 outstr(3) = StringTable.GetResourceString(1939618)
-                DropoutTables.WriteGroupHeader(NumRow, outstr, heTemp, False)
+                DropoutTables.WriteGroupHeader(NumRow, outstr, report, False)
             End If
 
             ' One Plot settings object serves three charts in turn. The scatter chart uses panels
@@ -1098,14 +1098,14 @@ Partial Module BoundaryReport2
             If settings.Plot.ShowPlots = 1 Or settings.Plot.Show3VarPlots = 1 Or settings.Plot.Show4VarPlots = 1 Then
                 RtfFormatting.AppendText(PanelForm.RichTextBox_Notes, xHead1(6))
 
-                heTemp.PictureSizeFlag = 1
-                heTemp.FirstSectionTitle = 1
-                If settings.ShowReport = 1 Then ArgumentBridge.WriteEmptyLine(heTemp)
-                ArgumentBridge.LayoutRulers(settings.Plot, Rulers, heTemp, StringTable.GetResourceString(87639))
-                ArgumentBridge.WriteRulerParagraphs(RulerIndex, xHead1(4), 4, 4, 1, IStrs, SectionCount, xHead1, Rulers, SectInfo, heTemp)
+                report.PictureSizeFlag = 1
+                report.FirstSectionTitle = 1
+                If settings.ShowReport = 1 Then ArgumentBridge.WriteEmptyLine(report)
+                ArgumentBridge.LayoutRulers(settings.Plot, Rulers, report, StringTable.GetResourceString(87639))
+                ArgumentBridge.WriteRulerParagraphs(RulerIndex, xHead1(4), 4, 4, 1, IStrs, SectionCount, xHead1, Rulers, SectInfo, report)
             End If
             ArgumentBridge.ReadSectionLists(0, SectionCount, SectInfo, xHead1)
-            PanelForm.ShowPanelNotes(CInt(PanelObjs(90).Values2(0)), heTemp)
+            PanelForm.ShowPanelNotes(CInt(PanelObjs(90).Values2(0)), report)
         End If
 ' This is the normal end, and also the resume point after a runtime error. Editing is enabled
 ' again and the cursor restored.
