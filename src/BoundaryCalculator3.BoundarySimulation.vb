@@ -6,8 +6,8 @@ Partial Module BoundaryCalculator3
     ''' at least 1, because with 0 each probability becomes 0/0, which is NaN.
     ''' </summary>
     Private Sub RunSimulation(ByRef hypothesis As Integer, ByRef currentLook As Integer, ByRef numLooks As Integer, ByRef looks() As DesignModel.LookType, ByRef reportIndex As Integer, ByRef cumStopProb As Double, ByRef finalStopProb As Double, ByRef expectedN1 As Double, ByRef expectedN2 As Double, ByRef numSims As Integer, ByRef Panel1Frm As Pass2023.PanelFrm, ByRef meanType As DesignModel.GSMeanType, ByRef countMode As Integer, ByRef boundParam As Double, ByRef probFormat As String, ByRef boundFormat As String, ByRef zFormat As String, ByRef nFormat As String, ByRef reportTable(,) As Object, ByRef rulers() As PanelObjects.RulerType, ByRef header As PanelObjects.HeType)
-        Dim NEV(), NEV2() As Integer
-        Dim NEV3(), NEV4() As Integer
+        Dim stoppedFlags(), harmFlags() As Integer
+        Dim spareFlags1(), spareFlags2() As Integer
         Dim n2Count As Integer, n1Count As Integer
         ' The final look's size sets the length of every simulated group-1 sample, since each
         ' simulation draws its data up to the last look at once.
@@ -17,16 +17,16 @@ Partial Module BoundaryCalculator3
         n1Count = looks(currentLook).M1.N
         n2Count = looks(currentLook).M2.N
         Dim delIndex As Integer
-        Dim naux As Object(), PE(), PL(), PLL(), PEE() As Double
+        Dim row As Object(), probEff(), probHarm(), probFutEff(), probFutHarm() As Double
         Dim simStats(,,) As Double
         Dim copyX1(n1Count) As Double
-        Dim NUM1() As Double
+        Dim draws1() As Double
         Dim copyX2(n2Count) As Double
-        Dim NUM2() As Double
+        Dim draws2() As Double
         Dim statValue As Double
         Dim lookIndex As Integer
-        Dim nauu As String
-        Dim nauj As Integer
+        Dim prefix As String
+        Dim col As Integer
         Dim x1Index As Integer, x2Index As Integer, sample1 As Integer, sample2 As Integer, futureLook As Integer, sim As Integer
         Dim simIndex As Integer  'Auxiliar para detectar el loop de los sims. para H0 i Ha/Auxiliary to detect loop of sims. for H0 i Ha
         For x1Index = 1 To n1Count
@@ -47,32 +47,32 @@ Partial Module BoundaryCalculator3
             End If
             ' Fresh arrays for every simulation, sized to the final look. No draw carries over
             ' between simulations, and index 0 stays 0.
-            ReDim NUM1(n1Final)
-            ReDim NUM2(n2Final)
+            ReDim draws1(n1Final)
+            ReDim draws2(n2Final)
             For sample1 = 1 To n1Final
                 ' Under hypothesis 0, group 1 is drawn from the group-2 parameter shifted by NIM:
                 ' up when AlternativeHypo is 1, down otherwise. Under any other hypothesis it uses
                 ' its own M1. Group 2 always uses M2.
                 If hypothesis = 0 Then
                     If looks(0).AlternativeHypo = 1 Then
-                        NUM1(sample1) = MixtureSimulator.SampleChiSquared(looks(0).Del(delIndex).M2 + looks(0).NIM)
+                        draws1(sample1) = MixtureSimulator.SampleChiSquared(looks(0).Del(delIndex).M2 + looks(0).NIM)
                     Else
-                        NUM1(sample1) = MixtureSimulator.SampleChiSquared(looks(0).Del(delIndex).M2 - looks(0).NIM)
+                        draws1(sample1) = MixtureSimulator.SampleChiSquared(looks(0).Del(delIndex).M2 - looks(0).NIM)
                     End If
                 Else
-                    NUM1(sample1) = MixtureSimulator.SampleChiSquared(looks(0).Del(delIndex).M1)
+                    draws1(sample1) = MixtureSimulator.SampleChiSquared(looks(0).Del(delIndex).M1)
                 End If
             Next sample1
             For sample2 = 1 To n2Final
-                NUM2(sample2) = MixtureSimulator.SampleChiSquared(looks(0).Del(delIndex).M2)
+                draws2(sample2) = MixtureSimulator.SampleChiSquared(looks(0).Del(delIndex).M2)
             Next sample2
-            ' All future looks of one simulation are computed from the same NUM1 and NUM2 arrays,
+            ' All future looks of one simulation are computed from the same draws1 and draws2 arrays,
             ' passed with that look's sizes. The statistics across looks therefore come from one
             ' shared sample. When currentLook equals numLooks, this loop runs zero times.
             For futureLook = 1 To numLooks - currentLook
                 n1Future = MathHelper.SampleSize(looks(currentLook).N1(currentLook + futureLook))
                 n2Future = MathHelper.SampleSize(looks(currentLook).N2(currentLook + futureLook))
-                statValue = CDbl(DesignModel.SimulateStatistic(n1Future, n2Future, NUM1, NUM2, looks(0).AlternativeHypo, looks(0).NIM))
+                statValue = CDbl(DesignModel.SimulateStatistic(n1Future, n2Future, draws1, draws2, looks(0).AlternativeHypo, looks(0).NIM))
                 simStats(delIndex, futureLook, simIndex) = statValue
             Next futureLook
         Next simIndex
@@ -80,19 +80,19 @@ Partial Module BoundaryCalculator3
         ' before the table is built.
         looks(currentLook).BE.LoSpentCum(0) = 0
         Dim lookSpan As Object = MathHelper.LookSpan(currentLook, numLooks - 1)
-        Dim KONTE As Integer = 0
-        ' Numers selects the slot of simStats that delIndex = 1 filled. The two must stay equal,
+        Dim effCount As Integer = 0
+        ' altIndex selects the slot of simStats that delIndex = 1 filled. The two must stay equal,
         ' or every count reads unfilled zeros.
-        Dim Numers As Integer = 1
+        Dim altIndex As Integer = 1
         ' The stopping flags are allocated only in counting mode 0, the only mode that reads them.
         ' They keep their values across all looks, so a flagged simulation is skipped at every
         ' later look.
         If countMode = 0 Then
-            ReDim NEV(numSims), NEV2(numSims), NEV3(numSims), NEV4(numSims)
+            ReDim stoppedFlags(numSims), harmFlags(numSims), spareFlags1(numSims), spareFlags2(numSims)
         End If
         ' Indices run from 1 to numLooks. Entries for looks up to currentLook are never assigned
         ' and stay 0, so those looks add nothing to the expected sizes or to cumStopProb.
-        ReDim PE(numLooks), PL(numLooks), PLL(numLooks), PEE(numLooks)
+        ReDim probEff(numLooks), probHarm(numLooks), probFutEff(numLooks), probFutHarm(numLooks)
         ' cumStopProb starts from 0 here, but expectedN1 and expectedN2 are only added to.
         ' Whatever values the caller passes in become part of the result.
         cumStopProb = 0
@@ -102,27 +102,27 @@ Partial Module BoundaryCalculator3
         '"Se establecen los strings y el array que los contiene/ Strings and array that contains them
         For lookIndex = 1 To numLooks
             '"lookIndex es el contador interno del loop/ lookIndex is internal counter of loop
-            ReDim naux(20)
+            ReDim row(20)
             With looks(currentLook)
                 ' Sample sizes of looks after the current one get a resource-string prefix; past
                 ' and current looks get none.
                 If lookIndex > currentLook Then
-                    nauu = StringTable.GetResourceString(81221)
+                    prefix = StringTable.GetResourceString(81221)
                 Else
-                    nauu = ""
+                    prefix = ""
                 End If
-                naux(0) = lookIndex.ToString
-                naux(1) = nauu & NumberFormatter.FormatValue(.N1(lookIndex), nFormat)
-                naux(2) = nauu & NumberFormatter.FormatValue(.N2(lookIndex), nFormat)
+                row(0) = lookIndex.ToString
+                row(1) = prefix & NumberFormatter.FormatValue(.N1(lookIndex), nFormat)
+                row(2) = prefix & NumberFormatter.FormatValue(.N2(lookIndex), nFormat)
                 If lookIndex <= currentLook Then
                     ' For a past or current look, the Z column is filled only when the current
                     ' look's Z differs from -1.7E+308; otherwise it stays Nothing. The test reads
                     ' the current look's Z, while the value shown comes from looks(lookIndex).
                     If (.Z <> -1.7E+308) Then
-                        naux(3) = NumberFormatter.FormatValue(looks(lookIndex).Z, zFormat)
+                        row(3) = NumberFormatter.FormatValue(looks(lookIndex).Z, zFormat)
                     End If
                 Else
-                    naux(3) = ""
+                    row(3) = ""
                 End If
             End With
             ' GSDesign picks the bounds. Design 1 uses BE only; 2 and 3 add BH; 4 and 7 add BFE;
@@ -134,76 +134,76 @@ Partial Module BoundaryCalculator3
                         ' counts. Any other value uses the lower bound and counts statistics below
                         ' it.
                         If looks(0).AlternativeHypo = 2 Then
-                            naux(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.HiBndZ(lookIndex), boundParam), boundFormat)
+                            row(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.HiBndZ(lookIndex), boundParam), boundFormat)
                             ' Only looks after the current one are simulated. Earlier looks keep
-                            ' PE = 0 from the ReDim.
+                            ' probEff = 0 from the ReDim.
                             If lookIndex > currentLook Then
-                                ' KONTE restarts at each look, but in mode 0 the NEV flags from
-                                ' earlier looks still exclude simulations that already stopped. PE
+                                ' effCount restarts at each look, but in mode 0 the stoppedFlags entries from
+                                ' earlier looks still exclude simulations that already stopped. probEff
                                 ' is then the chance of stopping first at this look.
-                                KONTE = 0
+                                effCount = 0
                                 If countMode = 1 Then
                                     ' Counting mode 1 counts every crossing at this look,
                                     ' including simulations that already crossed at earlier looks.
                                     For sim = 1 To numSims
                                         ' "Para cada simulación/ For each simulation
-                                        If (simStats(Numers, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
-                                            KONTE = KONTE + 1
+                                        If (simStats(altIndex, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
+                                            effCount = effCount + 1
                                         End If
                                     Next
                                 Else
                                     ' Counting mode 0 counts a simulation only at its first
-                                    ' crossing. The NEV flag then removes it from all later looks.
+                                    ' crossing. Its stoppedFlags entry then removes it from all later looks.
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (NEV(sim) = 0) Then
-                                            If (simStats(Numers, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
-                                                KONTE = KONTE + 1
-                                                NEV(sim) = 1
+                                        If (stoppedFlags(sim) = 0) Then
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
+                                                effCount = effCount + 1
+                                                stoppedFlags(sim) = 1
                                             End If
                                         End If
                                     Next
                                 End If
                                 ' This is a fraction of all simulations, not of those still
                                 ' running. For example, 250 crossings out of 10000 gives 0.025.
-                                PE(lookIndex) = KONTE / numSims
+                                probEff(lookIndex) = effCount / numSims
                             End If
                         Else
-                            naux(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.LoBndZ(lookIndex), boundParam), boundFormat)
+                            row(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.LoBndZ(lookIndex), boundParam), boundFormat)
                             If lookIndex > currentLook Then
-                                KONTE = 0
+                                effCount = 0
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (simStats(Numers, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
-                                            KONTE = KONTE + 1
+                                        If (simStats(altIndex, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
+                                            effCount = effCount + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (NEV(sim) = 0) Then
-                                            If (simStats(Numers, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
-                                                KONTE = KONTE + 1
-                                                NEV(sim) = 1
+                                        If (stoppedFlags(sim) = 0) Then
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
+                                                effCount = effCount + 1
+                                                stoppedFlags(sim) = 1
                                             End If
                                         End If
                                     Next
                                 End If
-                                PE(lookIndex) = KONTE / numSims
+                                probEff(lookIndex) = effCount / numSims
                             End If
                         End If
-                        naux(5) = FormatProbability(lookIndex, currentLook, PE(lookIndex), probFormat)
+                        row(5) = FormatProbability(lookIndex, currentLook, probEff(lookIndex), probFormat)
                         ' Each look adds its sizes times its stopping probability.
-                        expectedN1 = expectedN1 + .N1(lookIndex) * PE(lookIndex)
-                        expectedN2 = expectedN2 + .N2(lookIndex) * PE(lookIndex)
-                        cumStopProb = cumStopProb + PE(lookIndex)
+                        expectedN1 = expectedN1 + .N1(lookIndex) * probEff(lookIndex)
+                        expectedN2 = expectedN2 + .N2(lookIndex) * probEff(lookIndex)
+                        cumStopProb = cumStopProb + probEff(lookIndex)
                         ' At the last look, the mass that never stopped (1 - cumStopProb) is
-                        ' charged at the final sizes, on top of the PE term already added for that
+                        ' charged at the final sizes, on top of the probEff term already added for that
                         ' look. For example, with cumStopProb 0.3 and a final N1 of 100 this adds
                         ' 70.
                         If lookIndex = numLooks Then
-                            finalStopProb = PE(lookIndex)
+                            finalStopProb = probEff(lookIndex)
                             expectedN1 = expectedN1 + looks(currentLook).N1(numLooks) * (1 - cumStopProb)
                             expectedN2 = expectedN2 + looks(currentLook).N2(numLooks) * (1 - cumStopProb)
                         End If
@@ -217,13 +217,13 @@ Partial Module BoundaryCalculator3
                             looks(0).AlternativeHypo = 2
                         End If
                         If looks(0).AlternativeHypo = 2 Then
-                            naux(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.HiBndZ(lookIndex), boundParam), boundFormat)
-                            naux(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BH.LoBndZ(lookIndex), boundParam), boundFormat)
+                            row(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.HiBndZ(lookIndex), boundParam), boundFormat)
+                            row(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BH.LoBndZ(lookIndex), boundParam), boundFormat)
                             If lookIndex > currentLook Then
-                                KONTE = 0
+                                effCount = 0
                                 ' Declared with an initializer inside the block, so it starts at 0
                                 ' each time a look is counted.
-                                Dim KONTE2 As Integer = 0
+                                Dim harmCount As Integer = 0
                                 ' Counting mode 1 uses no flags and treats each look on its own.
                                 ' Every simulation beyond a bound at this look counts, even if it
                                 ' crossed at an earlier look. The ElseIf lets it count for at most
@@ -231,84 +231,84 @@ Partial Module BoundaryCalculator3
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (simStats(Numers, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
-                                            KONTE = KONTE + 1
-                                        ElseIf (simStats(Numers, lookIndex - currentLook, sim) < .BH.LoBndZ(lookIndex)) Then
-                                            KONTE2 = KONTE2 + 1
+                                        If (simStats(altIndex, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
+                                            effCount = effCount + 1
+                                        ElseIf (simStats(altIndex, lookIndex - currentLook, sim) < .BH.LoBndZ(lookIndex)) Then
+                                            harmCount = harmCount + 1
                                         End If
                                     Next
                                 Else
                                     ' In counting mode 0, efficacy and BH crossings keep separate
-                                    ' flags, NEV and NEV2. A simulation that crossed one bound can
+                                    ' flags, stoppedFlags and harmFlags. A simulation that crossed one bound can
                                     ' therefore still be counted on the other at a later look.
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (NEV(sim) = 0) Then
-                                            If (simStats(Numers, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
-                                                KONTE = KONTE + 1
-                                                NEV(sim) = 1
+                                        If (stoppedFlags(sim) = 0) Then
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
+                                                effCount = effCount + 1
+                                                stoppedFlags(sim) = 1
                                             End If
                                         End If
-                                        If (NEV2(sim) = 0) Then
-                                            If (simStats(Numers, lookIndex - currentLook, sim) < .BH.LoBndZ(lookIndex)) Then
-                                                KONTE2 = KONTE2 + 1
-                                                NEV2(sim) = 1
+                                        If (harmFlags(sim) = 0) Then
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) < .BH.LoBndZ(lookIndex)) Then
+                                                harmCount = harmCount + 1
+                                                harmFlags(sim) = 1
                                             End If
                                         End If
                                     Next
                                 End If
-                                PE(lookIndex) = KONTE / numSims
-                                PL(lookIndex) = KONTE2 / numSims
+                                probEff(lookIndex) = effCount / numSims
+                                probHarm(lookIndex) = harmCount / numSims
                             End If
-                            naux(5) = FormatProbability(lookIndex, currentLook, PE(lookIndex), probFormat)
-                            naux(7) = FormatProbability(lookIndex, currentLook, PL(lookIndex), probFormat)
+                            row(5) = FormatProbability(lookIndex, currentLook, probEff(lookIndex), probFormat)
+                            row(7) = FormatProbability(lookIndex, currentLook, probHarm(lookIndex), probFormat)
                         Else
                             ' Reversed direction: BE uses its lower bound and BH its upper bound,
                             ' with every comparison flipped.
-                            naux(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.LoBndZ(lookIndex), boundParam), boundFormat)
-                            naux(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BH.HiBndZ(lookIndex), boundParam), boundFormat)
+                            row(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.LoBndZ(lookIndex), boundParam), boundFormat)
+                            row(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BH.HiBndZ(lookIndex), boundParam), boundFormat)
                             If lookIndex > currentLook Then
-                                KONTE = 0
-                                Dim KONTE2 As Integer = 0
+                                effCount = 0
+                                Dim harmCount As Integer = 0
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (simStats(Numers, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
-                                            KONTE = KONTE + 1
-                                        ElseIf (simStats(Numers, lookIndex - currentLook, sim) > .BH.HiBndZ(lookIndex)) Then
-                                            KONTE2 = KONTE2 + 1
+                                        If (simStats(altIndex, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
+                                            effCount = effCount + 1
+                                        ElseIf (simStats(altIndex, lookIndex - currentLook, sim) > .BH.HiBndZ(lookIndex)) Then
+                                            harmCount = harmCount + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (NEV(sim) = 0) Then
-                                            If (simStats(Numers, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
-                                                KONTE = KONTE + 1
-                                                NEV(sim) = 1
+                                        If (stoppedFlags(sim) = 0) Then
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
+                                                effCount = effCount + 1
+                                                stoppedFlags(sim) = 1
                                             End If
                                         End If
-                                        If (NEV2(sim) = 0) Then
-                                            If (simStats(Numers, lookIndex - currentLook, sim) > .BH.HiBndZ(lookIndex)) Then
-                                                KONTE2 = KONTE2 + 1
-                                                NEV2(sim) = 1
+                                        If (harmFlags(sim) = 0) Then
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) > .BH.HiBndZ(lookIndex)) Then
+                                                harmCount = harmCount + 1
+                                                harmFlags(sim) = 1
                                             End If
                                         End If
                                     Next
                                 End If
-                                PE(lookIndex) = KONTE / numSims
-                                PL(lookIndex) = KONTE2 / numSims
+                                probEff(lookIndex) = effCount / numSims
+                                probHarm(lookIndex) = harmCount / numSims
                             End If
-                            naux(5) = FormatProbability(lookIndex, currentLook, PE(lookIndex), probFormat)
-                            naux(7) = FormatProbability(lookIndex, currentLook, PL(lookIndex), probFormat)
+                            row(5) = FormatProbability(lookIndex, currentLook, probEff(lookIndex), probFormat)
+                            row(7) = FormatProbability(lookIndex, currentLook, probHarm(lookIndex), probFormat)
                         End If
                         ' In designs 2 and 3, both efficacy and BH crossings count as stopping,
                         ' for the expected sizes and for cumStopProb alike.
-                        expectedN1 = expectedN1 + .N1(lookIndex) * (PE(lookIndex) + PL(lookIndex))
-                        expectedN2 = expectedN2 + .N2(lookIndex) * (PE(lookIndex) + PL(lookIndex))
-                        cumStopProb = cumStopProb + (PE(lookIndex) + PL(lookIndex))
+                        expectedN1 = expectedN1 + .N1(lookIndex) * (probEff(lookIndex) + probHarm(lookIndex))
+                        expectedN2 = expectedN2 + .N2(lookIndex) * (probEff(lookIndex) + probHarm(lookIndex))
+                        cumStopProb = cumStopProb + (probEff(lookIndex) + probHarm(lookIndex))
                         If lookIndex = numLooks Then
-                            finalStopProb = PE(lookIndex) + PL(lookIndex)
+                            finalStopProb = probEff(lookIndex) + probHarm(lookIndex)
                             expectedN1 = expectedN1 + looks(currentLook).N1(numLooks) * (1 - cumStopProb)
                             expectedN2 = expectedN2 + looks(currentLook).N2(numLooks) * (1 - cumStopProb)
                         End If
@@ -316,114 +316,114 @@ Partial Module BoundaryCalculator3
                 Case 4
                     With looks(currentLook)
                         If looks(0).AlternativeHypo = 2 Then
-                            naux(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.HiBndZ(lookIndex), boundParam), boundFormat)
-                            naux(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFE.LoBndZ(lookIndex), boundParam), boundFormat)
+                            row(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.HiBndZ(lookIndex), boundParam), boundFormat)
+                            row(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFE.LoBndZ(lookIndex), boundParam), boundFormat)
                             If lookIndex > currentLook Then
-                                KONTE = 0
-                                Dim KONTE2 As Integer = 0
+                                effCount = 0
+                                Dim futEffCount As Integer = 0
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (simStats(Numers, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
-                                            KONTE = KONTE + 1
-                                        ElseIf (simStats(Numers, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
-                                            KONTE2 = KONTE2 + 1
+                                        If (simStats(altIndex, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
+                                            effCount = effCount + 1
+                                        ElseIf (simStats(altIndex, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
+                                            futEffCount = futEffCount + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (NEV(sim) = 0) Then
-                                            If (simStats(Numers, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
-                                                KONTE = KONTE + 1
-                                                NEV(sim) = 1
+                                        If (stoppedFlags(sim) = 0) Then
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
+                                                effCount = effCount + 1
+                                                stoppedFlags(sim) = 1
                                             End If
                                         End If
                                         ' When BFE.Binding is 0, a futility crossing sets the same
-                                        ' NEV flag as efficacy, so that simulation drops out of
+                                        ' stoppedFlags flag as efficacy, so that simulation drops out of
                                         ' every later look. Otherwise the crossing is counted but
                                         ' the simulation stays in play and can still cross either
                                         ' bound later.
                                         If (looks(0).BFE.Binding = 0) Then
-                                            If (NEV(sim) = 0) Then
-                                                If (simStats(Numers, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
-                                                    NEV(sim) = 1
+                                            If (stoppedFlags(sim) = 0) Then
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
+                                                    stoppedFlags(sim) = 1
                                                 End If
                                             End If
                                         Else
-                                            If (simStats(Numers, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
-                                                KONTE2 = KONTE2 + 1
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
+                                                futEffCount = futEffCount + 1
                                             End If
                                         End If
                                     Next
                                 End If
-                                PE(lookIndex) = KONTE / numSims
-                                PLL(lookIndex) = KONTE2 / numSims
+                                probEff(lookIndex) = effCount / numSims
+                                probFutEff(lookIndex) = futEffCount / numSims
                             End If
-                            naux(5) = FormatProbability(lookIndex, currentLook, PE(lookIndex), probFormat)
-                            naux(7) = FormatProbability(lookIndex, currentLook, PLL(lookIndex), probFormat)
+                            row(5) = FormatProbability(lookIndex, currentLook, probEff(lookIndex), probFormat)
+                            row(7) = FormatProbability(lookIndex, currentLook, probFutEff(lookIndex), probFormat)
                         Else
                             ' Reversed direction: BE uses its lower bound and BFE its upper bound.
-                            naux(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.LoBndZ(lookIndex), boundParam), boundFormat)
-                            naux(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFE.HiBndZ(lookIndex), boundParam), boundFormat)
+                            row(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.LoBndZ(lookIndex), boundParam), boundFormat)
+                            row(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFE.HiBndZ(lookIndex), boundParam), boundFormat)
                             If lookIndex > currentLook Then
-                                KONTE = 0
-                                Dim KONTE2 As Integer = 0
+                                effCount = 0
+                                Dim futEffCount As Integer = 0
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (simStats(Numers, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
-                                            KONTE = KONTE + 1
-                                        ElseIf (simStats(Numers, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
-                                            KONTE2 = KONTE2 + 1
+                                        If (simStats(altIndex, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
+                                            effCount = effCount + 1
+                                        ElseIf (simStats(altIndex, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
+                                            futEffCount = futEffCount + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (NEV(sim) = 0) Then
-                                            If (simStats(Numers, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
-                                                KONTE = KONTE + 1
-                                                NEV(sim) = 1
+                                        If (stoppedFlags(sim) = 0) Then
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
+                                                effCount = effCount + 1
+                                                stoppedFlags(sim) = 1
                                             End If
                                         End If
                                         ' Same flag rule as the upper-bound form: only BFE.Binding
                                         ' = 0 removes a futility crossing from later looks.
                                         If (looks(0).BFE.Binding = 0) Then
-                                            If (NEV(sim) = 0) Then
-                                                If (simStats(Numers, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
-                                                    NEV(sim) = 1
+                                            If (stoppedFlags(sim) = 0) Then
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
+                                                    stoppedFlags(sim) = 1
                                                 End If
                                             End If
                                         Else
-                                            If (simStats(Numers, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
-                                                KONTE2 = KONTE2 + 1
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
+                                                futEffCount = futEffCount + 1
                                             End If
                                         End If
                                     Next
                                 End If
-                                PE(lookIndex) = KONTE / numSims
-                                PLL(lookIndex) = KONTE2 / numSims
+                                probEff(lookIndex) = effCount / numSims
+                                probFutEff(lookIndex) = futEffCount / numSims
                             End If
-                            naux(5) = FormatProbability(lookIndex, currentLook, PE(lookIndex), probFormat)
-                            naux(7) = FormatProbability(lookIndex, currentLook, PLL(lookIndex), probFormat)
+                            row(5) = FormatProbability(lookIndex, currentLook, probEff(lookIndex), probFormat)
+                            row(7) = FormatProbability(lookIndex, currentLook, probFutEff(lookIndex), probFormat)
                         End If
-                        ' The futility probability PLL enters the expected sizes only when
-                        ' BFE.Binding is 0. cumStopProb below takes PE alone in both cases.
+                        ' The futility probability probFutEff enters the expected sizes only when
+                        ' BFE.Binding is 0. cumStopProb below takes probEff alone in both cases.
                         If looks(0).BFE.Binding = 0 Then
-                            expectedN1 = expectedN1 + .N1(lookIndex) * (PE(lookIndex) + PLL(lookIndex))
-                            expectedN2 = expectedN2 + .N2(lookIndex) * (PE(lookIndex) + PLL(lookIndex))
+                            expectedN1 = expectedN1 + .N1(lookIndex) * (probEff(lookIndex) + probFutEff(lookIndex))
+                            expectedN2 = expectedN2 + .N2(lookIndex) * (probEff(lookIndex) + probFutEff(lookIndex))
                         Else
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PE(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PE(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probEff(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probEff(lookIndex)
                         End If
-                        ' cumStopProb takes PE alone, so futility crossings never reduce the
+                        ' cumStopProb takes probEff alone, so futility crossings never reduce the
                         ' remaining mass charged at the last look.
-                        cumStopProb = cumStopProb + (PE(lookIndex))
+                        cumStopProb = cumStopProb + (probEff(lookIndex))
                         If lookIndex = numLooks Then
-                            finalStopProb = PE(lookIndex)
+                            finalStopProb = probEff(lookIndex)
                             ' The mass left after the last look, 1 - cumStopProb, is added at the
                             ' final sizes only when BFE.Binding is not 0. With Binding 0, the
                             ' expected sizes hold only the per-look stopping terms.
@@ -441,224 +441,224 @@ Partial Module BoundaryCalculator3
                             looks(0).AlternativeHypo = 2
                         End If
                         If looks(0).AlternativeHypo = 2 Then
-                            naux(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.HiBndZ(lookIndex), boundParam), boundFormat)
-                            naux(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFE.LoBndZ(lookIndex), boundParam), boundFormat)
-                            naux(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BH.LoBndZ(lookIndex), boundParam), boundFormat)
-                            naux(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFH.HiBndZ(lookIndex), boundParam), boundFormat)
+                            row(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.HiBndZ(lookIndex), boundParam), boundFormat)
+                            row(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFE.LoBndZ(lookIndex), boundParam), boundFormat)
+                            row(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BH.LoBndZ(lookIndex), boundParam), boundFormat)
+                            row(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFH.HiBndZ(lookIndex), boundParam), boundFormat)
                             If lookIndex > currentLook Then
-                                KONTE = 0
-                                Dim KONTE2 As Integer = 0
-                                Dim KONTE3 As Integer = 0
-                                Dim KONTE4 As Integer = 0
+                                effCount = 0
+                                Dim futEffCount As Integer = 0
+                                Dim harmCount As Integer = 0
+                                Dim futHarmCount As Integer = 0
                                 ' In counting mode 1, the BE/BFE pair and the BH/BFH pair are
                                 ' tested separately. One simulation can add to one counter from
                                 ' each pair at the same look.
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (simStats(Numers, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
-                                            KONTE = KONTE + 1
-                                        ElseIf (simStats(Numers, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
-                                            KONTE2 = KONTE2 + 1
+                                        If (simStats(altIndex, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
+                                            effCount = effCount + 1
+                                        ElseIf (simStats(altIndex, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
+                                            futEffCount = futEffCount + 1
                                         End If
-                                        If (simStats(Numers, lookIndex - currentLook, sim) < .BH.LoBndZ(lookIndex)) Then
-                                            KONTE3 = KONTE3 + 1
-                                        ElseIf (simStats(Numers, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
-                                            KONTE4 = KONTE4 + 1
+                                        If (simStats(altIndex, lookIndex - currentLook, sim) < .BH.LoBndZ(lookIndex)) Then
+                                            harmCount = harmCount + 1
+                                        ElseIf (simStats(altIndex, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
+                                            futHarmCount = futHarmCount + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (NEV(sim) = 0) Then
-                                            If (simStats(Numers, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
-                                                KONTE = KONTE + 1
-                                                NEV(sim) = 1
+                                        If (stoppedFlags(sim) = 0) Then
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
+                                                effCount = effCount + 1
+                                                stoppedFlags(sim) = 1
                                             End If
                                         End If
-                                        If (NEV(sim) = 0) Then
-                                            If (simStats(Numers, lookIndex - currentLook, sim) < .BH.LoBndZ(lookIndex)) Then
-                                                KONTE3 = KONTE3 + 1
-                                                NEV(sim) = 1
+                                        If (stoppedFlags(sim) = 0) Then
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) < .BH.LoBndZ(lookIndex)) Then
+                                                harmCount = harmCount + 1
+                                                stoppedFlags(sim) = 1
                                             End If
                                         End If
                                         ' Order matters here. Efficacy (BE) is tested first, then
                                         ' BH, then futility, and each test is skipped once
-                                        ' NEV(sim) is set. So a simulation that crosses several
+                                        ' stoppedFlags(sim) is set. So a simulation that crosses several
                                         ' bounds at the same look counts only under the first of
                                         ' them.
-                                        If (NEV(sim) = 0) Then
+                                        If (stoppedFlags(sim) = 0) Then
                                             ' With both Binding flags 0, a simulation counts for
                                             ' futility only when it is below BFE.LoBndZ and above
-                                            ' BFH.HiBndZ at once. It then adds to both KONTE2 and
-                                            ' KONTE4 and is flagged as stopped.
+                                            ' BFH.HiBndZ at once. It then adds to both futEffCount and
+                                            ' futHarmCount and is flagged as stopped.
                                             If (looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0) Then
-                                                If (simStats(Numers, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex) And simStats(Numers, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
-                                                    KONTE4 = KONTE4 + 1
-                                                    NEV(sim) = 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex) And simStats(altIndex, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
+                                                    futHarmCount = futHarmCount + 1
+                                                    stoppedFlags(sim) = 1
                                                 End If
                                             ElseIf (looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1) Then
-                                                If (simStats(Numers, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex) And simStats(Numers, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
-                                                    NEV(sim) = 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex) And simStats(altIndex, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
+                                                    stoppedFlags(sim) = 1
                                                 End If
-                                                If (simStats(Numers, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
-                                                    KONTE4 = KONTE4 + 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
+                                                    futHarmCount = futHarmCount + 1
                                                 End If
                                             ElseIf (looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0) Then
-                                                If (simStats(Numers, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
                                                 End If
-                                                If (simStats(Numers, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex) And simStats(Numers, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
-                                                    KONTE4 = KONTE4 + 1
-                                                    NEV(sim) = 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex) And simStats(altIndex, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
+                                                    futHarmCount = futHarmCount + 1
+                                                    stoppedFlags(sim) = 1
                                                 End If
                                             Else
-                                                If (simStats(Numers, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
                                                 End If
-                                                If (simStats(Numers, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
-                                                    KONTE4 = KONTE4 + 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
+                                                    futHarmCount = futHarmCount + 1
                                                 End If
                                             End If
                                         End If
                                     Next
                                 End If
-                                PE(lookIndex) = KONTE / numSims
-                                PLL(lookIndex) = KONTE2 / numSims
-                                PL(lookIndex) = KONTE3 / numSims
-                                PEE(lookIndex) = KONTE4 / numSims
+                                probEff(lookIndex) = effCount / numSims
+                                probFutEff(lookIndex) = futEffCount / numSims
+                                probHarm(lookIndex) = harmCount / numSims
+                                probFutHarm(lookIndex) = futHarmCount / numSims
                             End If
-                            naux(5) = FormatProbability(lookIndex, currentLook, PE(lookIndex), probFormat)
-                            naux(7) = FormatProbability(lookIndex, currentLook, PLL(lookIndex), probFormat)
-                            naux(9) = FormatProbability(lookIndex, currentLook, PL(lookIndex), probFormat)
-                            naux(11) = FormatProbability(lookIndex, currentLook, PEE(lookIndex), probFormat)
+                            row(5) = FormatProbability(lookIndex, currentLook, probEff(lookIndex), probFormat)
+                            row(7) = FormatProbability(lookIndex, currentLook, probFutEff(lookIndex), probFormat)
+                            row(9) = FormatProbability(lookIndex, currentLook, probHarm(lookIndex), probFormat)
+                            row(11) = FormatProbability(lookIndex, currentLook, probFutHarm(lookIndex), probFormat)
                         Else
                             ' This mirrors the AlternativeHypo 2 block with every comparison
                             ' reversed. BE and BFH use their lower bounds, and BFE and BH their
                             ' upper bounds.
-                            naux(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.LoBndZ(lookIndex), boundParam), boundFormat)
-                            naux(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFE.HiBndZ(lookIndex), boundParam), boundFormat)
-                            naux(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BH.HiBndZ(lookIndex), boundParam), boundFormat)
-                            naux(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFH.LoBndZ(lookIndex), boundParam), boundFormat)
+                            row(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.LoBndZ(lookIndex), boundParam), boundFormat)
+                            row(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFE.HiBndZ(lookIndex), boundParam), boundFormat)
+                            row(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BH.HiBndZ(lookIndex), boundParam), boundFormat)
+                            row(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFH.LoBndZ(lookIndex), boundParam), boundFormat)
                             If lookIndex > currentLook Then
-                                KONTE = 0
-                                Dim KONTE2 As Integer = 0
-                                Dim KONTE3 As Integer = 0
-                                Dim KONTE4 As Integer = 0
+                                effCount = 0
+                                Dim futEffCount As Integer = 0
+                                Dim harmCount As Integer = 0
+                                Dim futHarmCount As Integer = 0
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (simStats(Numers, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
-                                            KONTE = KONTE + 1
-                                        ElseIf (simStats(Numers, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
-                                            KONTE2 = KONTE2 + 1
+                                        If (simStats(altIndex, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
+                                            effCount = effCount + 1
+                                        ElseIf (simStats(altIndex, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
+                                            futEffCount = futEffCount + 1
                                         End If
-                                        If (simStats(Numers, lookIndex - currentLook, sim) > .BH.HiBndZ(lookIndex)) Then
-                                            KONTE3 = KONTE3 + 1
-                                        ElseIf (simStats(Numers, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
-                                            KONTE4 = KONTE4 + 1
+                                        If (simStats(altIndex, lookIndex - currentLook, sim) > .BH.HiBndZ(lookIndex)) Then
+                                            harmCount = harmCount + 1
+                                        ElseIf (simStats(altIndex, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
+                                            futHarmCount = futHarmCount + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (NEV(sim) = 0) Then
-                                            If (simStats(Numers, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
-                                                KONTE = KONTE + 1
-                                                NEV(sim) = 1
+                                        If (stoppedFlags(sim) = 0) Then
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
+                                                effCount = effCount + 1
+                                                stoppedFlags(sim) = 1
                                             End If
                                         End If
-                                        If (NEV(sim) = 0) Then
-                                            If (simStats(Numers, lookIndex - currentLook, sim) > .BH.HiBndZ(lookIndex)) Then
-                                                KONTE3 = KONTE3 + 1
-                                                NEV(sim) = 1
+                                        If (stoppedFlags(sim) = 0) Then
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) > .BH.HiBndZ(lookIndex)) Then
+                                                harmCount = harmCount + 1
+                                                stoppedFlags(sim) = 1
                                             End If
                                         End If
-                                        If (NEV(sim) = 0) Then
+                                        If (stoppedFlags(sim) = 0) Then
                                             ' Reversed form of the joint futility test. Here the
                                             ' simulation must be above BFE.HiBndZ and below
                                             ' BFH.LoBndZ at once to add to both counters and be
                                             ' flagged.
                                             If (looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0) Then
-                                                If (simStats(Numers, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex) And simStats(Numers, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
-                                                    KONTE4 = KONTE4 + 1
-                                                    NEV(sim) = 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex) And simStats(altIndex, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
+                                                    futHarmCount = futHarmCount + 1
+                                                    stoppedFlags(sim) = 1
                                                 End If
                                             ElseIf (looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1) Then
-                                                If (simStats(Numers, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex) And simStats(Numers, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
-                                                    NEV(sim) = 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex) And simStats(altIndex, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
+                                                    stoppedFlags(sim) = 1
                                                 End If
-                                                If (simStats(Numers, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
-                                                    KONTE4 = KONTE4 + 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
+                                                    futHarmCount = futHarmCount + 1
                                                 End If
                                             ElseIf (looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0) Then
-                                                If (simStats(Numers, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
                                                 End If
-                                                If (simStats(Numers, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex) And simStats(Numers, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
-                                                    KONTE4 = KONTE4 + 1
-                                                    NEV(sim) = 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex) And simStats(altIndex, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
+                                                    futHarmCount = futHarmCount + 1
+                                                    stoppedFlags(sim) = 1
                                                 End If
                                             Else
-                                                If (simStats(Numers, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
                                                 End If
-                                                If (simStats(Numers, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
-                                                    KONTE4 = KONTE4 + 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
+                                                    futHarmCount = futHarmCount + 1
                                                 End If
                                             End If
                                         End If
                                     Next
                                 End If
-                                PE(lookIndex) = KONTE / numSims
-                                PLL(lookIndex) = KONTE2 / numSims
-                                PL(lookIndex) = KONTE3 / numSims
-                                PEE(lookIndex) = KONTE4 / numSims
+                                probEff(lookIndex) = effCount / numSims
+                                probFutEff(lookIndex) = futEffCount / numSims
+                                probHarm(lookIndex) = harmCount / numSims
+                                probFutHarm(lookIndex) = futHarmCount / numSims
                             End If
-                            naux(5) = FormatProbability(lookIndex, currentLook, PE(lookIndex), probFormat)
-                            naux(7) = FormatProbability(lookIndex, currentLook, PLL(lookIndex), probFormat)
-                            naux(9) = FormatProbability(lookIndex, currentLook, PL(lookIndex), probFormat)
-                            naux(11) = FormatProbability(lookIndex, currentLook, PEE(lookIndex), probFormat)
+                            row(5) = FormatProbability(lookIndex, currentLook, probEff(lookIndex), probFormat)
+                            row(7) = FormatProbability(lookIndex, currentLook, probFutEff(lookIndex), probFormat)
+                            row(9) = FormatProbability(lookIndex, currentLook, probHarm(lookIndex), probFormat)
+                            row(11) = FormatProbability(lookIndex, currentLook, probFutHarm(lookIndex), probFormat)
                         End If
                         ' Which probabilities enter the expected sizes depends on the Binding
-                        ' pair. Pairs 0/0 and 0/1 add PE, PLL and PL. Pair 1/0 adds PE, PEE and
-                        ' PL. Any other pair adds PE and PL only.
+                        ' pair. Pairs 0/0 and 0/1 add probEff, probFutEff and probHarm. Pair 1/0 adds probEff, probFutHarm and
+                        ' probHarm. Any other pair adds probEff and probHarm only.
                         If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PE(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PE(lookIndex)
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PLL(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PLL(lookIndex)
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PL(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PL(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probEff(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probEff(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probFutEff(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probFutEff(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probHarm(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probHarm(lookIndex)
                         ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PE(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PE(lookIndex)
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PLL(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PLL(lookIndex)
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PL(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PL(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probEff(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probEff(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probFutEff(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probFutEff(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probHarm(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probHarm(lookIndex)
                         ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PE(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PE(lookIndex)
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PEE(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PEE(lookIndex)
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PL(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PL(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probEff(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probEff(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probFutHarm(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probFutHarm(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probHarm(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probHarm(lookIndex)
                         Else
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PE(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PE(lookIndex)
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PL(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PL(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probEff(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probEff(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probHarm(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probHarm(lookIndex)
                         End If
-                        ' cumStopProb and finalStopProb take only PE and PL. The futility terms
-                        ' PLL and PEE never enter them.
-                        cumStopProb = cumStopProb + (PE(lookIndex) + PL(lookIndex))
+                        ' cumStopProb and finalStopProb take only probEff and probHarm. The futility terms
+                        ' probFutEff and probFutHarm never enter them.
+                        cumStopProb = cumStopProb + (probEff(lookIndex) + probHarm(lookIndex))
                         If lookIndex = numLooks Then
-                            finalStopProb = PE(lookIndex) + PL(lookIndex)
+                            finalStopProb = probEff(lookIndex) + probHarm(lookIndex)
                             ' At the last look, the mass that never stopped (1 - cumStopProb) is
                             ' charged at the final sizes only when the Binding pair matches none
                             ' of the three listed pairs. For example, with cumStopProb = 0.4 and a
@@ -681,108 +681,108 @@ Partial Module BoundaryCalculator3
                 Case 7
                     With looks(currentLook)
                         If looks(0).AlternativeHypo = 2 Then
-                            naux(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.HiBndZ(lookIndex), boundParam), boundFormat)
-                            naux(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFE.LoBndZ(lookIndex), boundParam), boundFormat)
+                            row(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.HiBndZ(lookIndex), boundParam), boundFormat)
+                            row(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFE.LoBndZ(lookIndex), boundParam), boundFormat)
                             If lookIndex > currentLook Then
-                                KONTE = 0
-                                Dim KONTE2 As Integer = 0
+                                effCount = 0
+                                Dim futEffCount As Integer = 0
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (simStats(Numers, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
-                                            KONTE = KONTE + 1
-                                        ElseIf (simStats(Numers, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
-                                            KONTE2 = KONTE2 + 1
+                                        If (simStats(altIndex, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
+                                            effCount = effCount + 1
+                                        ElseIf (simStats(altIndex, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
+                                            futEffCount = futEffCount + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (NEV(sim) = 0) Then
-                                            If (simStats(Numers, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
-                                                KONTE = KONTE + 1
-                                                NEV(sim) = 1
+                                        If (stoppedFlags(sim) = 0) Then
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
+                                                effCount = effCount + 1
+                                                stoppedFlags(sim) = 1
                                             End If
                                         End If
                                         ' When BFE.Binding is 0, a futility crossing shares the
                                         ' efficacy flag and removes the simulation from later
                                         ' looks. Otherwise it is counted and left in play.
                                         If (looks(0).BFE.Binding = 0) Then
-                                            If (NEV(sim) = 0) Then
-                                                If (simStats(Numers, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
-                                                    NEV(sim) = 1
+                                            If (stoppedFlags(sim) = 0) Then
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
+                                                    stoppedFlags(sim) = 1
                                                 End If
                                             End If
                                         Else
-                                            If (simStats(Numers, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
-                                                KONTE2 = KONTE2 + 1
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
+                                                futEffCount = futEffCount + 1
                                             End If
                                         End If
                                     Next
                                 End If
-                                PE(lookIndex) = KONTE / numSims
-                                PLL(lookIndex) = KONTE2 / numSims
+                                probEff(lookIndex) = effCount / numSims
+                                probFutEff(lookIndex) = futEffCount / numSims
                             End If
-                            naux(5) = FormatProbability(lookIndex, currentLook, PE(lookIndex), probFormat)
-                            naux(7) = FormatProbability(lookIndex, currentLook, PLL(lookIndex), probFormat)
+                            row(5) = FormatProbability(lookIndex, currentLook, probEff(lookIndex), probFormat)
+                            row(7) = FormatProbability(lookIndex, currentLook, probFutEff(lookIndex), probFormat)
                         Else
                             ' Reversed direction: BE uses its lower bound and BFE its upper bound.
-                            naux(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.LoBndZ(lookIndex), boundParam), boundFormat)
-                            naux(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFE.HiBndZ(lookIndex), boundParam), boundFormat)
+                            row(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.LoBndZ(lookIndex), boundParam), boundFormat)
+                            row(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFE.HiBndZ(lookIndex), boundParam), boundFormat)
                             If lookIndex > currentLook Then
-                                KONTE = 0
-                                Dim KONTE2 As Integer = 0
+                                effCount = 0
+                                Dim futEffCount As Integer = 0
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (simStats(Numers, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
-                                            KONTE = KONTE + 1
-                                        ElseIf (simStats(Numers, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
-                                            KONTE2 = KONTE2 + 1
+                                        If (simStats(altIndex, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
+                                            effCount = effCount + 1
+                                        ElseIf (simStats(altIndex, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
+                                            futEffCount = futEffCount + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (NEV(sim) = 0) Then
-                                            If (simStats(Numers, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
-                                                KONTE = KONTE + 1
-                                                NEV(sim) = 1
+                                        If (stoppedFlags(sim) = 0) Then
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
+                                                effCount = effCount + 1
+                                                stoppedFlags(sim) = 1
                                             End If
                                         End If
                                         If (looks(0).BFE.Binding = 0) Then
-                                            If (NEV(sim) = 0) Then
-                                                If (simStats(Numers, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
-                                                    NEV(sim) = 1
+                                            If (stoppedFlags(sim) = 0) Then
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
+                                                    stoppedFlags(sim) = 1
                                                 End If
                                             End If
                                         Else
-                                            If (simStats(Numers, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
-                                                KONTE2 = KONTE2 + 1
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
+                                                futEffCount = futEffCount + 1
                                             End If
                                         End If
                                     Next
                                 End If
-                                PE(lookIndex) = KONTE / numSims
-                                PLL(lookIndex) = KONTE2 / numSims
+                                probEff(lookIndex) = effCount / numSims
+                                probFutEff(lookIndex) = futEffCount / numSims
                             End If
-                            naux(5) = FormatProbability(lookIndex, currentLook, PE(lookIndex), probFormat)
-                            naux(7) = FormatProbability(lookIndex, currentLook, PLL(lookIndex), probFormat)
+                            row(5) = FormatProbability(lookIndex, currentLook, probEff(lookIndex), probFormat)
+                            row(7) = FormatProbability(lookIndex, currentLook, probFutEff(lookIndex), probFormat)
                         End If
-                        ' PLL enters the expected sizes only when BFE.Binding is 0. cumStopProb
-                        ' below takes PE alone either way.
+                        ' probFutEff enters the expected sizes only when BFE.Binding is 0. cumStopProb
+                        ' below takes probEff alone either way.
                         If looks(0).BFE.Binding = 0 Then
-                            expectedN1 = expectedN1 + .N1(lookIndex) * (PE(lookIndex) + PLL(lookIndex))
-                            expectedN2 = expectedN2 + .N2(lookIndex) * (PE(lookIndex) + PLL(lookIndex))
+                            expectedN1 = expectedN1 + .N1(lookIndex) * (probEff(lookIndex) + probFutEff(lookIndex))
+                            expectedN2 = expectedN2 + .N2(lookIndex) * (probEff(lookIndex) + probFutEff(lookIndex))
                         Else
-                            expectedN1 = expectedN1 + .N1(lookIndex) * (PE(lookIndex))
-                            expectedN2 = expectedN2 + .N2(lookIndex) * (PE(lookIndex))
+                            expectedN1 = expectedN1 + .N1(lookIndex) * (probEff(lookIndex))
+                            expectedN2 = expectedN2 + .N2(lookIndex) * (probEff(lookIndex))
                         End If
-                        cumStopProb = cumStopProb + (PE(lookIndex))
+                        cumStopProb = cumStopProb + (probEff(lookIndex))
                         If lookIndex = numLooks Then
-                            finalStopProb = PE(lookIndex)
+                            finalStopProb = probEff(lookIndex)
                             ' The remaining mass, 1 - cumStopProb, is charged at the final sizes
                             ' only when BFE.Binding is not 0.
                             If looks(0).BFE.Binding <> 0 Then
@@ -799,210 +799,210 @@ Partial Module BoundaryCalculator3
                             looks(0).AlternativeHypo = 2
                         End If
                         If looks(0).AlternativeHypo = 2 Then
-                            naux(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.HiBndZ(lookIndex), boundParam), boundFormat)
-                            naux(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFE.LoBndZ(lookIndex), boundParam), boundFormat)
-                            naux(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BH.LoBndZ(lookIndex), boundParam), boundFormat)
-                            naux(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFH.HiBndZ(lookIndex), boundParam), boundFormat)
+                            row(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.HiBndZ(lookIndex), boundParam), boundFormat)
+                            row(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFE.LoBndZ(lookIndex), boundParam), boundFormat)
+                            row(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BH.LoBndZ(lookIndex), boundParam), boundFormat)
+                            row(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFH.HiBndZ(lookIndex), boundParam), boundFormat)
                             If lookIndex > currentLook Then
-                                KONTE = 0
-                                Dim KONTE2 As Integer = 0
-                                Dim KONTE3 As Integer = 0
-                                Dim KONTE4 As Integer = 0
+                                effCount = 0
+                                Dim futEffCount As Integer = 0
+                                Dim harmCount As Integer = 0
+                                Dim futHarmCount As Integer = 0
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (simStats(Numers, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
-                                            KONTE = KONTE + 1
-                                        ElseIf (simStats(Numers, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
-                                            KONTE2 = KONTE2 + 1
+                                        If (simStats(altIndex, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
+                                            effCount = effCount + 1
+                                        ElseIf (simStats(altIndex, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
+                                            futEffCount = futEffCount + 1
                                         End If
-                                        If (simStats(Numers, lookIndex - currentLook, sim) < .BH.LoBndZ(lookIndex)) Then
-                                            KONTE3 = KONTE3 + 1
-                                        ElseIf (simStats(Numers, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
-                                            KONTE4 = KONTE4 + 1
+                                        If (simStats(altIndex, lookIndex - currentLook, sim) < .BH.LoBndZ(lookIndex)) Then
+                                            harmCount = harmCount + 1
+                                        ElseIf (simStats(altIndex, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
+                                            futHarmCount = futHarmCount + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (NEV(sim) = 0) Then
-                                            If (simStats(Numers, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
-                                                KONTE = KONTE + 1
-                                                NEV(sim) = 1
+                                        If (stoppedFlags(sim) = 0) Then
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) > .BE.HiBndZ(lookIndex)) Then
+                                                effCount = effCount + 1
+                                                stoppedFlags(sim) = 1
                                             End If
                                         End If
-                                        If (NEV(sim) = 0) Then
-                                            If (simStats(Numers, lookIndex - currentLook, sim) < .BH.LoBndZ(lookIndex)) Then
-                                                KONTE3 = KONTE3 + 1
-                                                NEV(sim) = 1
+                                        If (stoppedFlags(sim) = 0) Then
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) < .BH.LoBndZ(lookIndex)) Then
+                                                harmCount = harmCount + 1
+                                                stoppedFlags(sim) = 1
                                             End If
                                         End If
                                         ' Order matters here. BE is tested first, then BH, then
-                                        ' futility, and each test is skipped once NEV(sim) is set.
+                                        ' futility, and each test is skipped once stoppedFlags(sim) is set.
                                         ' So a simulation crossing several bounds at one look
                                         ' counts only under the first.
-                                        If (NEV(sim) = 0) Then
+                                        If (stoppedFlags(sim) = 0) Then
                                             If (looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0) Then
-                                                If (simStats(Numers, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex) And simStats(Numers, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
-                                                    KONTE4 = KONTE4 + 1
-                                                    NEV(sim) = 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex) And simStats(altIndex, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
+                                                    futHarmCount = futHarmCount + 1
+                                                    stoppedFlags(sim) = 1
                                                 End If
                                             ElseIf (looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1) Then
-                                                If (simStats(Numers, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex) And simStats(Numers, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
-                                                    NEV(sim) = 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex) And simStats(altIndex, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
+                                                    stoppedFlags(sim) = 1
                                                 End If
-                                                If (simStats(Numers, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
-                                                    KONTE4 = KONTE4 + 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
+                                                    futHarmCount = futHarmCount + 1
                                                 End If
                                             ElseIf (looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0) Then
-                                                If (simStats(Numers, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
                                                 End If
-                                                If (simStats(Numers, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex) And simStats(Numers, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
-                                                    KONTE4 = KONTE4 + 1
-                                                    NEV(sim) = 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex) And simStats(altIndex, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
+                                                    futHarmCount = futHarmCount + 1
+                                                    stoppedFlags(sim) = 1
                                                 End If
                                             Else
-                                                If (simStats(Numers, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) < .BFE.LoBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
                                                 End If
-                                                If (simStats(Numers, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
-                                                    KONTE4 = KONTE4 + 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) > .BFH.HiBndZ(lookIndex)) Then
+                                                    futHarmCount = futHarmCount + 1
                                                 End If
                                             End If
                                         End If
                                     Next
                                 End If
-                                PE(lookIndex) = KONTE / numSims
-                                PLL(lookIndex) = KONTE2 / numSims
-                                PL(lookIndex) = KONTE3 / numSims
-                                PEE(lookIndex) = KONTE4 / numSims
+                                probEff(lookIndex) = effCount / numSims
+                                probFutEff(lookIndex) = futEffCount / numSims
+                                probHarm(lookIndex) = harmCount / numSims
+                                probFutHarm(lookIndex) = futHarmCount / numSims
                             End If
-                            naux(5) = FormatProbability(lookIndex, currentLook, PE(lookIndex), probFormat)
-                            naux(7) = FormatProbability(lookIndex, currentLook, PLL(lookIndex), probFormat)
-                            naux(9) = FormatProbability(lookIndex, currentLook, PL(lookIndex), probFormat)
-                            naux(11) = FormatProbability(lookIndex, currentLook, PEE(lookIndex), probFormat)
+                            row(5) = FormatProbability(lookIndex, currentLook, probEff(lookIndex), probFormat)
+                            row(7) = FormatProbability(lookIndex, currentLook, probFutEff(lookIndex), probFormat)
+                            row(9) = FormatProbability(lookIndex, currentLook, probHarm(lookIndex), probFormat)
+                            row(11) = FormatProbability(lookIndex, currentLook, probFutHarm(lookIndex), probFormat)
                         Else
                             ' This mirrors the block above with every comparison reversed: BE and
                             ' BFH lower, BFE and BH upper.
-                            naux(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.LoBndZ(lookIndex), boundParam), boundFormat)
-                            naux(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFE.HiBndZ(lookIndex), boundParam), boundFormat)
-                            naux(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BH.HiBndZ(lookIndex), boundParam), boundFormat)
-                            naux(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFH.LoBndZ(lookIndex), boundParam), boundFormat)
+                            row(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BE.LoBndZ(lookIndex), boundParam), boundFormat)
+                            row(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFE.HiBndZ(lookIndex), boundParam), boundFormat)
+                            row(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BH.HiBndZ(lookIndex), boundParam), boundFormat)
+                            row(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(.BFH.LoBndZ(lookIndex), boundParam), boundFormat)
                             If lookIndex > currentLook Then
-                                KONTE = 0
-                                Dim KONTE2 As Integer = 0
-                                Dim KONTE3 As Integer = 0
-                                Dim KONTE4 As Integer = 0
+                                effCount = 0
+                                Dim futEffCount As Integer = 0
+                                Dim harmCount As Integer = 0
+                                Dim futHarmCount As Integer = 0
                                 If countMode = 1 Then
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (simStats(Numers, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
-                                            KONTE = KONTE + 1
-                                        ElseIf (simStats(Numers, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
-                                            KONTE2 = KONTE2 + 1
+                                        If (simStats(altIndex, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
+                                            effCount = effCount + 1
+                                        ElseIf (simStats(altIndex, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
+                                            futEffCount = futEffCount + 1
                                         End If
-                                        If (simStats(Numers, lookIndex - currentLook, sim) > .BH.HiBndZ(lookIndex)) Then
-                                            KONTE3 = KONTE3 + 1
-                                        ElseIf (simStats(Numers, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
-                                            KONTE4 = KONTE4 + 1
+                                        If (simStats(altIndex, lookIndex - currentLook, sim) > .BH.HiBndZ(lookIndex)) Then
+                                            harmCount = harmCount + 1
+                                        ElseIf (simStats(altIndex, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
+                                            futHarmCount = futHarmCount + 1
                                         End If
                                     Next
                                 Else
                                     For sim = 1 To numSims
                                         ' 'Para cada simulación/ For each simulation
-                                        If (NEV(sim) = 0) Then
-                                            If (simStats(Numers, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
-                                                KONTE = KONTE + 1
-                                                NEV(sim) = 1
+                                        If (stoppedFlags(sim) = 0) Then
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) < .BE.LoBndZ(lookIndex)) Then
+                                                effCount = effCount + 1
+                                                stoppedFlags(sim) = 1
                                             End If
                                         End If
-                                        If (NEV(sim) = 0) Then
-                                            If (simStats(Numers, lookIndex - currentLook, sim) > .BH.HiBndZ(lookIndex)) Then
-                                                KONTE3 = KONTE3 + 1
-                                                NEV(sim) = 1
+                                        If (stoppedFlags(sim) = 0) Then
+                                            If (simStats(altIndex, lookIndex - currentLook, sim) > .BH.HiBndZ(lookIndex)) Then
+                                                harmCount = harmCount + 1
+                                                stoppedFlags(sim) = 1
                                             End If
                                         End If
-                                        If (NEV(sim) = 0) Then
+                                        If (stoppedFlags(sim) = 0) Then
                                             If (looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0) Then
-                                                If (simStats(Numers, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex) And simStats(Numers, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
-                                                    KONTE4 = KONTE4 + 1
-                                                    NEV(sim) = 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex) And simStats(altIndex, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
+                                                    futHarmCount = futHarmCount + 1
+                                                    stoppedFlags(sim) = 1
                                                 End If
                                             ElseIf (looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1) Then
-                                                If (simStats(Numers, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex) And simStats(Numers, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
-                                                    NEV(sim) = 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex) And simStats(altIndex, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
+                                                    stoppedFlags(sim) = 1
                                                 End If
-                                                If (simStats(Numers, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
-                                                    KONTE4 = KONTE4 + 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
+                                                    futHarmCount = futHarmCount + 1
                                                 End If
                                             ElseIf (looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0) Then
-                                                If (simStats(Numers, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
                                                 End If
-                                                If (simStats(Numers, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex) And simStats(Numers, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
-                                                    KONTE4 = KONTE4 + 1
-                                                    NEV(sim) = 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex) And simStats(altIndex, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
+                                                    futHarmCount = futHarmCount + 1
+                                                    stoppedFlags(sim) = 1
                                                 End If
                                             Else
-                                                If (simStats(Numers, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
-                                                    KONTE2 = KONTE2 + 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) > .BFE.HiBndZ(lookIndex)) Then
+                                                    futEffCount = futEffCount + 1
                                                 End If
-                                                If (simStats(Numers, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
-                                                    KONTE4 = KONTE4 + 1
+                                                If (simStats(altIndex, lookIndex - currentLook, sim) < .BFH.LoBndZ(lookIndex)) Then
+                                                    futHarmCount = futHarmCount + 1
                                                 End If
                                             End If
                                         End If
                                     Next
                                 End If
-                                PE(lookIndex) = KONTE / numSims
-                                PLL(lookIndex) = KONTE2 / numSims
-                                PL(lookIndex) = KONTE3 / numSims
-                                PEE(lookIndex) = KONTE4 / numSims
+                                probEff(lookIndex) = effCount / numSims
+                                probFutEff(lookIndex) = futEffCount / numSims
+                                probHarm(lookIndex) = harmCount / numSims
+                                probFutHarm(lookIndex) = futHarmCount / numSims
                             End If
-                            naux(5) = FormatProbability(lookIndex, currentLook, PE(lookIndex), probFormat)
-                            naux(7) = FormatProbability(lookIndex, currentLook, PLL(lookIndex), probFormat)
-                            naux(9) = FormatProbability(lookIndex, currentLook, PL(lookIndex), probFormat)
-                            naux(11) = FormatProbability(lookIndex, currentLook, PEE(lookIndex), probFormat)
+                            row(5) = FormatProbability(lookIndex, currentLook, probEff(lookIndex), probFormat)
+                            row(7) = FormatProbability(lookIndex, currentLook, probFutEff(lookIndex), probFormat)
+                            row(9) = FormatProbability(lookIndex, currentLook, probHarm(lookIndex), probFormat)
+                            row(11) = FormatProbability(lookIndex, currentLook, probFutHarm(lookIndex), probFormat)
                         End If
-                        ' Same rule as designs 5 and 6. Pairs 0/0 and 0/1 add PE, PLL and PL; pair
-                        ' 1/0 adds PE, PEE and PL; any other pair adds PE and PL.
+                        ' Same rule as designs 5 and 6. Pairs 0/0 and 0/1 add probEff, probFutEff and probHarm; pair
+                        ' 1/0 adds probEff, probFutHarm and probHarm; any other pair adds probEff and probHarm.
                         If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PE(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PE(lookIndex)
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PLL(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PLL(lookIndex)
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PL(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PL(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probEff(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probEff(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probFutEff(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probFutEff(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probHarm(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probHarm(lookIndex)
                         ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PE(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PE(lookIndex)
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PLL(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PLL(lookIndex)
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PL(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PL(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probEff(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probEff(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probFutEff(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probFutEff(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probHarm(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probHarm(lookIndex)
                         ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PE(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PE(lookIndex)
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PEE(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PEE(lookIndex)
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PL(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PL(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probEff(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probEff(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probFutHarm(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probFutHarm(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probHarm(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probHarm(lookIndex)
                         Else
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PE(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PE(lookIndex)
-                            expectedN1 = expectedN1 + .N1(lookIndex) * PL(lookIndex)
-                            expectedN2 = expectedN2 + .N2(lookIndex) * PL(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probEff(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probEff(lookIndex)
+                            expectedN1 = expectedN1 + .N1(lookIndex) * probHarm(lookIndex)
+                            expectedN2 = expectedN2 + .N2(lookIndex) * probHarm(lookIndex)
                         End If
-                        ' Only PE and PL count toward cumStopProb and finalStopProb; PLL and PEE
+                        ' Only probEff and probHarm count toward cumStopProb and finalStopProb; probFutEff and probFutHarm
                         ' do not.
-                        cumStopProb = cumStopProb + (PE(lookIndex) + PL(lookIndex))
+                        cumStopProb = cumStopProb + (probEff(lookIndex) + probHarm(lookIndex))
                         If lookIndex = numLooks Then
-                            finalStopProb = PE(lookIndex) + PL(lookIndex)
+                            finalStopProb = probEff(lookIndex) + probHarm(lookIndex)
                             ' With any of the three listed Binding pairs, Exit Select ends the
                             ' case at once and the row copy below still runs. Only the remaining
                             ' pair charges the mass left after the last look, 1 - cumStopProb, at
@@ -1023,9 +1023,9 @@ Partial Module BoundaryCalculator3
                     End With
             End Select
             ' All 21 columns are copied, including those left Nothing for this design or look.
-            For nauj = 0 To 20
-                reportTable(lookIndex, nauj) = naux(nauj)
-            Next nauj
+            For col = 0 To 20
+                reportTable(lookIndex, col) = row(col)
+            Next col
         Next lookIndex
     End Sub
 End Module
