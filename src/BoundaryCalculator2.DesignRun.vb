@@ -11,8 +11,8 @@ Partial Module BoundaryCalculator2
     Private Sub RunGroupSequentialDesign(ByRef solveFor As Integer, ByRef targetPower As Double, ByRef checkPower As Integer, ByRef reportOption As Integer, _
             ByRef m1 As Double, ByRef m0 As Double, ByRef nim As Double, ByRef sigma1 As Double, ByRef sigma2 As Double, ByRef alpha As Double, ByRef n1 As Double, ByRef n2 As Double, _
             ByRef finalPowerA As Double, ByRef finalPowerB As Double, ByRef powerA As Double, ByRef powerB As Double, ByRef power As Double, ByRef finalPower As Double, _
-            ByRef minBndZ As Double, ByRef nudgePVal As Double, ByRef mean1 As Double, ByRef design() As DesignModel.LookType, ByRef nSt As Integer, ByRef firstPanel As Integer, _
-            ByRef ja As Integer, ByRef panNoOBF As Integer, ByRef cPow As Integer, ByRef seed As Double, ByRef seedFlag As Boolean, ByRef ind() As Integer, ByRef stageCounts() As Integer, _
+            ByRef minBndZ As Double, ByRef nudgePVal As Double, ByRef mean1 As Double, ByRef design() As DesignModel.LookType, ByRef lookCount As Integer, ByRef firstPanel As Integer, _
+            ByRef lookIndex As Integer, ByRef panNoOBF As Integer, ByRef cPow As Integer, ByRef seed As Double, ByRef seedFlag As Boolean, ByRef ind() As Integer, ByRef stageCounts() As Integer, _
             ByRef designNote As String, ByRef testDirs As Integer, ByRef testThreeZn As Integer, ByRef extraBoundaries As Integer, ByRef erParms As Integer, _
             ByRef showDenominators As Integer, ByRef extraDesign As Integer, ByRef tMode As Integer, ByRef panel() As PanelObjects.PanelObjType, ByRef reportCells() As Object, _
             ByRef indexNum As Integer, ByRef reportRow As Double, ByRef sectionList() As PanelObjects.SectionListType, ByRef multPower As Integer, ByRef drugRateFlag As Integer, _
@@ -33,32 +33,32 @@ Partial Module BoundaryCalculator2
         design(0).NIM = nim
         InitializeSignificanceStages(design(0))
         ComputeInformation(design(0), 0)
-        GSSolveBounds(design, multPower, minBndZ, ind, panelForm, nSt)
-        firstPanel = 0 : panNoOBF = 0 : ja = 0
-        ComputeBoundaryProbabilities(1, ja, nSt, design, ist, p1, p2, stat1, stat2, cPow, panelForm, meanType, drugRateFlag, minBndZ, tMode, _
+        GSSolveBounds(design, multPower, minBndZ, ind, panelForm, lookCount)
+        firstPanel = 0 : panNoOBF = 0 : lookIndex = 0
+        ComputeBoundaryProbabilities(1, lookIndex, lookCount, design, ist, p1, p2, stat1, stat2, cPow, panelForm, meanType, drugRateFlag, minBndZ, tMode, _
                                      sdFormat, meanFormat, betaFormat, powerFormat, table, rulers, header)
         powerA = p1 : powerB = p2
         power = If(drugRateFlag = 0, powerA, powerB)
         If solveFor = 0 OrElse (checkPower = 1 AndAlso power > targetPower) Then
             stat1 = 0 : stat2 = 0
-            ComputeBoundaryProbabilities(0, ja, nSt, design, ist, p1, p2, stat1, stat2, cPow, panelForm, meanType, drugRateFlag, minBndZ, tMode, _
+            ComputeBoundaryProbabilities(0, lookIndex, lookCount, design, ist, p1, p2, stat1, stat2, cPow, panelForm, meanType, drugRateFlag, minBndZ, tMode, _
                                          sdFormat, meanFormat, betaFormat, powerFormat, table, rulers, header)
             finalPowerA = p1 : finalPowerB = p2
             finalPower = If(drugRateFlag = 0, finalPowerA, finalPowerB)
-            ja = design(0).NumStagesFinal
-            WriteDesignReport(reportRow, reportOption, solveFor, targetPower, n1, n2, power, finalPower, ja, nSt, ist, design, testAlpha, multPower, nFormat, alphaFormat, rulers, panel, header)
+            lookIndex = design(0).NumStagesFinal
+            WriteDesignReport(reportRow, reportOption, solveFor, targetPower, n1, n2, power, finalPower, lookIndex, lookCount, ist, design, testAlpha, multPower, nFormat, alphaFormat, rulers, panel, header)
             header.PageTitle.Title = StringTable.GetResourceString(1940567)
-            ja = 0
-            If testThreeZn <> 0 Then WriteBoundaryReport(ja, ist, nSt, 0, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, reportCells, header)
+            lookIndex = 0
+            If testThreeZn <> 0 Then WriteBoundaryReport(lookIndex, ist, lookCount, 0, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, reportCells, header)
             If panel(1109).Values2(0) <> 0 Or panel(1163).Values2(0) <> 0 Or panel(1166).Values2(0) <> 0 Then
-                ReDim stageCounts(nSt)
-                BuildCorrelationReport(ja, groupSeq, subjects, design, minBndZ, tMode, panelForm, panel, stageCounts)
+                ReDim stageCounts(lookCount)
+                BuildCorrelationReport(lookIndex, groupSeq, subjects, design, minBndZ, tMode, panelForm, panel, stageCounts)
             End If
             GSPlotParagraphs(groupSeq, indexNum, rows, sectionList, header)
-            If extraBoundaries <> 0 Then WriteBoundaryReport(ja, ist, nSt, 0, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, reportCells, header)
-            If erParms <> 0 Then WriteRows(ja, ist, nSt, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, reportCells, testAlpha, nFormat, powerFormat, infoFormat, dfFormat, header)
-            If showDenominators <> 0 Then WriteDesignStages(ja, nSt, design, ist, multPower, testAlpha, nFormat, alphaFormat, sdFormat, zFormat, timeFormat, reportCells, rulers, header)
-            If extraDesign <> 0 Then RunDesignPasses(ja, nSt, design, ist, multPower, testBeta, nFormat, alphaFormat, sdFormat, zFormat, timeFormat, reportCells, rulers, header)
+            If extraBoundaries <> 0 Then WriteBoundaryReport(lookIndex, ist, lookCount, 0, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, reportCells, header)
+            If erParms <> 0 Then WriteRows(lookIndex, ist, lookCount, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, reportCells, testAlpha, nFormat, powerFormat, infoFormat, dfFormat, header)
+            If showDenominators <> 0 Then WriteDesignStages(lookIndex, lookCount, design, ist, multPower, testAlpha, nFormat, alphaFormat, sdFormat, zFormat, timeFormat, reportCells, rulers, header)
+            If extraDesign <> 0 Then RunDesignPasses(lookIndex, lookCount, design, ist, multPower, testBeta, nFormat, alphaFormat, sdFormat, zFormat, timeFormat, reportCells, rulers, header)
         End If
     End Sub
 End Module

@@ -16,8 +16,8 @@ Partial Module GroupSequentialPlotBuilder
             ByRef m1 As Double, ByRef m2 As Double, ByRef nim As Double, ByRef sigma1 As Double, ByRef sigma2 As Double, ByRef alpha As Double, ByRef n1 As Double, ByRef n2 As Double, _
             ByRef finalPowerA As Double, ByRef finalPowerB As Double, ByRef powerA As Double, ByRef powerB As Double, ByRef power As Double, ByRef finalPower As Double, _
             ByRef minBndZ As Double, ByRef testType As Integer, ByRef weight1 As Double, ByRef weight2 As Double, ByRef nudgePVal As Double, ByRef mean1 As Double, _
-            ByRef design() As DesignModel.LookType, ByRef nSt As Integer, ByRef firstPanel As Integer, _
-            ByRef ja As Integer, ByRef panNoOBF As Integer, ByRef cPow As Integer, ByRef seed As Double, ByRef seedFlag As Boolean, ByRef ind() As Integer, ByRef stageCounts() As Integer, _
+            ByRef design() As DesignModel.LookType, ByRef lookCount As Integer, ByRef firstPanel As Integer, _
+            ByRef lookIndex As Integer, ByRef panNoOBF As Integer, ByRef cPow As Integer, ByRef seed As Double, ByRef seedFlag As Boolean, ByRef ind() As Integer, ByRef stageCounts() As Integer, _
             ByRef designNote As String, ByRef testDirs As Integer, ByRef testThreeZn As Integer, ByRef extraBoundaries As Integer, ByRef erParms As Integer, _
             ByRef showDenominators As Integer, ByRef extraDesign As Integer, ByRef panel() As PanelObjects.PanelObjType, ByRef reportCells() As Object, _
             ByRef indexNum As Integer, ByRef reportRow As Double, ByRef sectionList() As PanelObjects.SectionListType, ByRef multPower As Integer, ByRef drugRateFlag As Integer, _
@@ -42,35 +42,35 @@ Partial Module GroupSequentialPlotBuilder
         End With
         ComputeInformation(design(0), 0, loss1, loss2, accrualTime, totalTime, accrualMode, accrualShape, accrualRate)
         lookTimes = CType(design(0).TimeVal.Clone(), Double())
-        GSSolveBounds(design, multPower, minBndZ, ind, panelForm, nSt)
-        firstPanel = 0 : panNoOBF = 0 : ja = 0
-        ComputeBoundaryTable(1, ja, nSt, design, ist, powerA, powerB, stat1, stat2, cPow, panelForm, meanType, accrualShape, accrualTime, loss1, loss2, lookTimes, _
+        GSSolveBounds(design, multPower, minBndZ, ind, panelForm, lookCount)
+        firstPanel = 0 : panNoOBF = 0 : lookIndex = 0
+        ComputeBoundaryTable(1, lookIndex, lookCount, design, ist, powerA, powerB, stat1, stat2, cPow, panelForm, meanType, accrualShape, accrualTime, loss1, loss2, lookTimes, _
             drugRateFlag, minBndZ, testType, weight1, weight2, sdFormat, meanFormat, betaFormat, powerFormat, designTable, fails1, delay, delaySpent, rulers, header)
         power = If(drugRateFlag = 0, powerA, powerB)
         If solveFor = 0 OrElse (checkPower = 1 AndAlso power > targetPower) Then
-            ComputeBoundaryTable(0, ja, nSt, design, ist, finalPowerA, finalPowerB, fin1, fin2, cPow, panelForm, meanType, accrualShape, accrualTime, loss1, loss2, lookTimes, _
+            ComputeBoundaryTable(0, lookIndex, lookCount, design, ist, finalPowerA, finalPowerB, fin1, fin2, cPow, panelForm, meanType, accrualShape, accrualTime, loss1, loss2, lookTimes, _
                 drugRateFlag, minBndZ, testType, weight1, weight2, sdFormat, meanFormat, betaFormat, powerFormat, finalTable, fails0, delay, delaySpent, rulers, header)
             finalPower = If(drugRateFlag = 0, finalPowerA, finalPowerB)
-            ja = design(0).NumStagesFinal
-            WriteDesignReport(reportRow, reportOption, solveFor, targetPower, n1, n2, power, finalPower, ja, ist, design, testAlpha, multPower, accrualTime, _
+            lookIndex = design(0).NumStagesFinal
+            WriteDesignReport(reportRow, reportOption, solveFor, targetPower, n1, n2, power, finalPower, lookIndex, ist, design, testAlpha, multPower, accrualTime, _
                 accrualMode, accrualShape, accrualRate, totalTime, loss1, loss2, nFormat, alphaFormat, rulers, panel, header)
             header.PageTitle.Title = StringTable.GetResourceString(1940567)
-            ja = 0
-            If testThreeZn <> 0 Then WriteBoundsTable(ja, ist, nSt, lookTimes, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, timeFormat, reportCells, header)
-            ReDim stageCounts(nSt)
+            lookIndex = 0
+            If testThreeZn <> 0 Then WriteBoundsTable(lookIndex, ist, lookCount, lookTimes, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, timeFormat, reportCells, header)
+            ReDim stageCounts(lookCount)
             groupSeq.NumPlots = 0
             groupSeq.NumPlots1 = 0
-            If panel(1166).Values2(0) <> 0 Then BuildInformationPlot(ja, design, panel, groupSeq, subjects, minBndZ, stageCounts, panelForm)
-            If panel(1109).Values2(0) <> 0 Then BuildBoundaryPlot(ja, design, panel, groupSeq, subjects, minBndZ, stageCounts, panelForm)
-            If panel(1163).Values2(0) <> 0 Then BuildTimePlot(ja, design, panel, groupSeq, subjects, minBndZ, stageCounts, panelForm)
+            If panel(1166).Values2(0) <> 0 Then BuildInformationPlot(lookIndex, design, panel, groupSeq, subjects, minBndZ, stageCounts, panelForm)
+            If panel(1109).Values2(0) <> 0 Then BuildBoundaryPlot(lookIndex, design, panel, groupSeq, subjects, minBndZ, stageCounts, panelForm)
+            If panel(1163).Values2(0) <> 0 Then BuildTimePlot(lookIndex, design, panel, groupSeq, subjects, minBndZ, stageCounts, panelForm)
             GSPlotParagraphs(groupSeq, indexNum, rows, sectionList, header)
-            If extraBoundaries <> 0 Then WriteDesignReport(ja, ist, nSt, lookTimes, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, timeFormat, deltaFormat, zFormat, reportCells, header)
-            If erParms <> 0 Then WriteLookRows(ja, ist, nSt, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, fractionFormat, reportCells, testAlpha, nFormat, powerFormat, infoFormat, header)
-            If showDenominators <> 0 Then DispatchByDesign(ja, nSt, design, ist, multPower, testAlpha, nFormat, alphaFormat, sdFormat, zFormat, timeFormat, reportCells, rulers, header)
-            If extraDesign <> 0 Then DispatchDesign(ja, nSt, design, ist, multPower, testBeta, nFormat, alphaFormat, sdFormat, zFormat, timeFormat, reportCells, rulers, header)
-            WriteDesignReport(1, ja, nSt, design, ist, powerA, powerB, stat1, stat2, cPow, seed, seedFlag, panelForm, meanType, drugRateFlag, minBndZ, testType, weight1, weight2, _
+            If extraBoundaries <> 0 Then WriteDesignReport(lookIndex, ist, lookCount, lookTimes, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, timeFormat, deltaFormat, zFormat, reportCells, header)
+            If erParms <> 0 Then WriteLookRows(lookIndex, ist, lookCount, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, fractionFormat, reportCells, testAlpha, nFormat, powerFormat, infoFormat, header)
+            If showDenominators <> 0 Then DispatchByDesign(lookIndex, lookCount, design, ist, multPower, testAlpha, nFormat, alphaFormat, sdFormat, zFormat, timeFormat, reportCells, rulers, header)
+            If extraDesign <> 0 Then DispatchDesign(lookIndex, lookCount, design, ist, multPower, testBeta, nFormat, alphaFormat, sdFormat, zFormat, timeFormat, reportCells, rulers, header)
+            WriteDesignReport(1, lookIndex, lookCount, design, ist, powerA, powerB, stat1, stat2, cPow, seed, seedFlag, panelForm, meanType, drugRateFlag, minBndZ, testType, weight1, weight2, _
                 sdFormat, meanFormat, betaFormat, powerFormat, designTable, fails1, rulers, header)
-            WriteDesignReport(0, ja, nSt, design, ist, finalPowerA, finalPowerB, fin1, fin2, cPow, seed, seedFlag, panelForm, meanType, drugRateFlag, minBndZ, testType, weight1, weight2, _
+            WriteDesignReport(0, lookIndex, lookCount, design, ist, finalPowerA, finalPowerB, fin1, fin2, cPow, seed, seedFlag, panelForm, meanType, drugRateFlag, minBndZ, testType, weight1, weight2, _
                 sdFormat, meanFormat, betaFormat, powerFormat, finalTable, fails0, rulers, header)
         End If
     End Sub

@@ -11,8 +11,8 @@ Partial Module GroupSequentialPlotBuilder2
     Private Sub ComputeDesignParameters(ByRef solveFor As Integer, ByRef targetPower As Double, ByRef checkPower As Integer, ByRef reportOption As Integer, _
             ByRef m1 As Double, ByRef m2 As Double, ByRef nim As Double, ByRef sigma1 As Double, ByRef sigma2 As Double, ByRef alpha As Double, ByRef n1 As Double, ByRef n2 As Double, _
             ByRef finalPowerA As Double, ByRef finalPowerB As Double, ByRef powerA As Double, ByRef powerB As Double, ByRef power As Double, ByRef finalPower As Double, _
-            ByRef minBndZ As Double, ByRef nudgePVal As Double, ByRef mean1 As Double, ByRef design() As DesignModel.LookType, ByRef nSt As Integer, ByRef firstPanel As Integer, _
-            ByRef ja As Integer, ByRef panNoOBF As Integer, ByRef cPow As Integer, ByRef seed As Double, ByRef seedFlag As Boolean, ByRef ind() As Integer, ByRef stageCounts() As Integer, _
+            ByRef minBndZ As Double, ByRef nudgePVal As Double, ByRef mean1 As Double, ByRef design() As DesignModel.LookType, ByRef lookCount As Integer, ByRef firstPanel As Integer, _
+            ByRef lookIndex As Integer, ByRef panNoOBF As Integer, ByRef cPow As Integer, ByRef seed As Double, ByRef seedFlag As Boolean, ByRef ind() As Integer, ByRef stageCounts() As Integer, _
             ByRef designNote As String, ByRef testDirs As Integer, ByRef testThreeZn As Integer, ByRef extraBoundaries As Integer, ByRef erParms As Integer, _
             ByRef showDenominators As Integer, ByRef extraDesign As Integer, ByRef panel() As PanelObjects.PanelObjType, ByRef reportCells() As Object, _
             ByRef indexNum As Integer, ByRef reportRow As Double, ByRef sectionList() As PanelObjects.SectionListType, ByRef multPower As Integer, ByRef drugRateFlag As Integer, _
@@ -30,27 +30,27 @@ Partial Module GroupSequentialPlotBuilder2
         design(0).NIM = nim
         CopyInitialSignals(design(0))
         ComputeInfoValues(design(0))
-        GSSolveBounds(design, multPower, minBndZ, ind, panelForm, nSt)
-        firstPanel = 0 : panNoOBF = 0 : ja = 0
-        ComputeBounds(1, ja, nSt, design, ist, powerA, powerB, stat1, stat2, cPow, panelForm, meanType, drugRateFlag, minBndZ, sdFormat, meanFormat, betaFormat, powerFormat, designTable, rulers, header)
+        GSSolveBounds(design, multPower, minBndZ, ind, panelForm, lookCount)
+        firstPanel = 0 : panNoOBF = 0 : lookIndex = 0
+        ComputeBounds(1, lookIndex, lookCount, design, ist, powerA, powerB, stat1, stat2, cPow, panelForm, meanType, drugRateFlag, minBndZ, sdFormat, meanFormat, betaFormat, powerFormat, designTable, rulers, header)
         power = If(drugRateFlag = 0, powerA, powerB)
         If solveFor = 0 OrElse (checkPower = 1 AndAlso power > targetPower) Then
-            ComputeBounds(0, ja, nSt, design, ist, finalPowerA, finalPowerB, fin1, fin2, cPow, panelForm, meanType, drugRateFlag, minBndZ, sdFormat, meanFormat, betaFormat, powerFormat, finalTable, rulers, header)
+            ComputeBounds(0, lookIndex, lookCount, design, ist, finalPowerA, finalPowerB, fin1, fin2, cPow, panelForm, meanType, drugRateFlag, minBndZ, sdFormat, meanFormat, betaFormat, powerFormat, finalTable, rulers, header)
             finalPower = If(drugRateFlag = 0, finalPowerA, finalPowerB)
-            ja = design(0).NumStagesFinal
-            WriteDesignSummary(reportRow, reportOption, solveFor, targetPower, n1, n2, power, finalPower, ja, ist, design, testAlpha, multPower, nFormat, alphaFormat, rulers, panel, header)
+            lookIndex = design(0).NumStagesFinal
+            WriteDesignSummary(reportRow, reportOption, solveFor, targetPower, n1, n2, power, finalPower, lookIndex, ist, design, testAlpha, multPower, nFormat, alphaFormat, rulers, panel, header)
             header.PageTitle.Title = StringTable.GetResourceString(1940567)
-            ja = 0
-            If testThreeZn <> 0 Then WriteDesignReport(ja, ist, nSt, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, reportCells, header)
+            lookIndex = 0
+            If testThreeZn <> 0 Then WriteDesignReport(lookIndex, ist, lookCount, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, reportCells, header)
             If panel(1109).Values2(0) <> 0 Or panel(1163).Values2(0) <> 0 Or panel(1166).Values2(0) <> 0 Then
-                ReDim stageCounts(nSt)
-                PopulateGroupSequentialDesign(ja, groupSeq, subjects, design, minBndZ, panelForm, panel, stageCounts)
+                ReDim stageCounts(lookCount)
+                PopulateGroupSequentialDesign(lookIndex, groupSeq, subjects, design, minBndZ, panelForm, panel, stageCounts)
             End If
             GSPlotParagraphs(groupSeq, indexNum, rows, sectionList, header)
-            If extraBoundaries <> 0 Then WriteBoundaryTable(ja, ist, nSt, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, reportCells, header)
-            If erParms <> 0 Then WriteRows(ja, ist, nSt, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, reportCells, testAlpha, nFormat, powerFormat, infoFormat, header)
-            If showDenominators <> 0 Then RunDesignStages(ja, nSt, design, ist, multPower, testAlpha, nFormat, alphaFormat, sdFormat, zFormat, timeFormat, reportCells, rulers, header)
-            If extraDesign <> 0 Then ApplyDesignStages(ja, nSt, design, ist, multPower, testBeta, nFormat, alphaFormat, sdFormat, zFormat, timeFormat, reportCells, rulers, header)
+            If extraBoundaries <> 0 Then WriteBoundaryTable(lookIndex, ist, lookCount, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, reportCells, header)
+            If erParms <> 0 Then WriteRows(lookIndex, ist, lookCount, design, rulers, minBndZ, alphaFormat, betaFormat, meanFormat, sdFormat, reportCells, testAlpha, nFormat, powerFormat, infoFormat, header)
+            If showDenominators <> 0 Then RunDesignStages(lookIndex, lookCount, design, ist, multPower, testAlpha, nFormat, alphaFormat, sdFormat, zFormat, timeFormat, reportCells, rulers, header)
+            If extraDesign <> 0 Then ApplyDesignStages(lookIndex, lookCount, design, ist, multPower, testBeta, nFormat, alphaFormat, sdFormat, zFormat, timeFormat, reportCells, rulers, header)
         End If
     End Sub
 End Module
