@@ -23,84 +23,84 @@ ByRef Q As Double, ByRef P As Double, ByRef O As Double, ByRef NN As Double, ByR
 #End Region
 
 #Region "SetInfoVals"
-    Private Sub ComputeInformation(ByRef A As DesignModel.LookType, ByRef I As Integer)
+    Private Sub ComputeInformation(ByRef look As DesignModel.LookType, ByRef I As Integer)
         '////////////////////////////////////////////////////////////
         '            Set Expected Sample Size and Information Values
         '////////////////////////////////////////////////////////////
-        ReDim A.InfoVal(A.NumStages)
-        ReDim A.InfoMaxVal(A.NumStages)
-        For AB As Integer = 1 To A.NumStages
+        ReDim look.InfoVal(look.NumStages)
+        ReDim look.InfoMaxVal(look.NumStages)
+        For AB As Integer = 1 To look.NumStages
             ' N1(0) 200 with proportion 0.5 gives 100 at that stage.
-            A.N1(AB) = A.N1(0) * A.InfoPropsAct(AB)
-            A.N2(AB) = A.N2(0) * A.InfoPropsAct(AB)
+            look.N1(AB) = look.N1(0) * look.InfoPropsAct(AB)
+            look.N2(AB) = look.N2(0) * look.InfoPropsAct(AB)
             ' Every stage gets the same maximum information, taken from the full group size N1(0)
             ' rather than from the stage size.
-            A.InfoMaxVal(AB) = ComputeInverseVariance(A.Mean2Design, A.N1(0))
-            A.InfoVal(AB) = A.InfoPropsAct(AB) * A.InfoMaxVal(AB)
+            look.InfoMaxVal(AB) = ComputeInverseVariance(look.Mean2Design, look.N1(0))
+            look.InfoVal(AB) = look.InfoPropsAct(AB) * look.InfoMaxVal(AB)
         Next AB
         ' Index 0 holds the last stage's value; when NumStages is 0 the loop is skipped and it
         ' stays 0.
-        A.InfoMaxVal(0) = A.InfoMaxVal(A.NumStages)
+        look.InfoMaxVal(0) = look.InfoMaxVal(look.NumStages)
     End Sub
 #End Region
 
 #Region "ChgLooksBoundaries"
 
-    Private Sub CloneLookTable(ByVal N As Integer, ByVal NDiv2 As Double, ByRef Looks() As DesignModel.LookType, ByRef ChgLooks() As DesignModel.LookType)
+    Private Sub CloneLookTable(ByVal lastIndex As Integer, ByVal alphaDivisor As Double, ByRef sourceLooks() As DesignModel.LookType, ByRef targetLooks() As DesignModel.LookType)
 
-        For I As Integer = 0 To N
-            ChgLooks(I) = Looks(I).Clone
+        For I As Integer = 0 To lastIndex
+            targetLooks(I) = sourceLooks(I).Clone
         Next
 
     End Sub
 
-    Private Sub CopyOneSidedTests(ByVal N As Integer, ByVal NDiv2 As Double, ByRef Looks() As DesignModel.LookType, ByRef ChgLooks() As DesignModel.LookType)
+    Private Sub CopyOneSidedTests(ByVal lastIndex As Integer, ByVal alphaDivisor As Double, ByRef sourceLooks() As DesignModel.LookType, ByRef targetLooks() As DesignModel.LookType)
 
-        For I As Integer = 0 To N
-            ' Each entry is cloned first, so the edits below leave Looks unchanged.
-            ChgLooks(I) = Looks(I).Clone
-            ChgLooks(I).Sides = 1.0#
-            ' TestAlpha 0.05 with NDiv2 2 gives 0.025.
-            ChgLooks(I).TestAlpha = ChgLooks(I).TestAlpha / NDiv2
-            ChgLooks(I).AlternativeHypo = 2
+        For I As Integer = 0 To lastIndex
+            ' Each entry is cloned first, so the edits below leave sourceLooks unchanged.
+            targetLooks(I) = sourceLooks(I).Clone
+            targetLooks(I).Sides = 1.0#
+            ' TestAlpha 0.05 with alphaDivisor 2 gives 0.025.
+            targetLooks(I).TestAlpha = targetLooks(I).TestAlpha / alphaDivisor
+            targetLooks(I).AlternativeHypo = 2
         Next
 
     End Sub
 
-    Private Sub CopyAlphaSpending(ByVal N As Integer, ByVal NDiv2 As Double, ByRef Looks() As DesignModel.LookType, ByRef ChgLooks() As DesignModel.LookType)
+    Private Sub CopyAlphaSpending(ByVal lastIndex As Integer, ByVal alphaDivisor As Double, ByRef sourceLooks() As DesignModel.LookType, ByRef targetLooks() As DesignModel.LookType)
 
-        For I As Integer = 0 To N
-            ChgLooks(I) = Looks(I).Clone
-            ChgLooks(I).Sides = 1.0#
-            ChgLooks(I).TestAlpha = ChgLooks(I).TestAlpha / NDiv2
-            ChgLooks(I).AlternativeHypo = 2
-            ChgLooks(I).BE = CType(ChgLooks(I).BH.Clone, DesignModel.SpendingFnType)
+        For I As Integer = 0 To lastIndex
+            targetLooks(I) = sourceLooks(I).Clone
+            targetLooks(I).Sides = 1.0#
+            targetLooks(I).TestAlpha = targetLooks(I).TestAlpha / alphaDivisor
+            targetLooks(I).AlternativeHypo = 2
+            targetLooks(I).BE = CType(targetLooks(I).BH.Clone, DesignModel.SpendingFnType)
 
         Next
 
     End Sub
 
-    Private Sub CopyBetaSpending(ByVal N As Integer, ByVal NDiv2 As Double, ByRef Looks() As DesignModel.LookType, ByRef ChgLooks() As DesignModel.LookType)
+    Private Sub CopyBetaSpending(ByVal lastIndex As Integer, ByVal alphaDivisor As Double, ByRef sourceLooks() As DesignModel.LookType, ByRef targetLooks() As DesignModel.LookType)
 
-        For I As Integer = 0 To N
-            ChgLooks(I) = Looks(I).Clone
-            ChgLooks(I).Sides = 1.0#
-            ' Beta versions store TestBeta/NDiv2 in the TestAlpha field.
-            ChgLooks(I).TestAlpha = ChgLooks(I).TestBeta / NDiv2
-            ChgLooks(I).AlternativeHypo = 2
-            ChgLooks(I).BE = CType(ChgLooks(I).BFE.Clone, DesignModel.SpendingFnType)
+        For I As Integer = 0 To lastIndex
+            targetLooks(I) = sourceLooks(I).Clone
+            targetLooks(I).Sides = 1.0#
+            ' Beta versions store TestBeta/alphaDivisor in the TestAlpha field.
+            targetLooks(I).TestAlpha = targetLooks(I).TestBeta / alphaDivisor
+            targetLooks(I).AlternativeHypo = 2
+            targetLooks(I).BE = CType(targetLooks(I).BFE.Clone, DesignModel.SpendingFnType)
         Next
 
     End Sub
 
-    Private Sub CopyBetaFutility(ByVal N As Integer, ByVal NDiv2 As Double, ByRef Looks() As DesignModel.LookType, ByRef ChgLooks() As DesignModel.LookType)
+    Private Sub CopyBetaFutility(ByVal lastIndex As Integer, ByVal alphaDivisor As Double, ByRef sourceLooks() As DesignModel.LookType, ByRef targetLooks() As DesignModel.LookType)
 
-        For I As Integer = 0 To N
-            ChgLooks(I) = Looks(I).Clone
-            ChgLooks(I).Sides = 1.0#
-            ChgLooks(I).TestAlpha = ChgLooks(I).TestBeta / NDiv2
-            ChgLooks(I).AlternativeHypo = 2
-            ChgLooks(I).BE = CType(ChgLooks(I).BFH.Clone, DesignModel.SpendingFnType)
+        For I As Integer = 0 To lastIndex
+            targetLooks(I) = sourceLooks(I).Clone
+            targetLooks(I).Sides = 1.0#
+            targetLooks(I).TestAlpha = targetLooks(I).TestBeta / alphaDivisor
+            targetLooks(I).AlternativeHypo = 2
+            targetLooks(I).BE = CType(targetLooks(I).BFH.Clone, DesignModel.SpendingFnType)
         Next
 
     End Sub
