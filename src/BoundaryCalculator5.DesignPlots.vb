@@ -8,7 +8,7 @@ Partial Module BoundaryCalculator5
     ''' Fills a 60-subject demonstration set of paired log values and derives the means, sums of
     ''' squares and their correlation. It then builds whichever boundary charts are switched on.
     ''' </summary>
-    Private Sub BuildGroupSequentialResults(ByRef NS As Integer, ByRef GSParms As DesignModel.GroupSequentialType, ByRef GS() As DesignModel.GSSubjectType, ByRef II() As DesignModel.LookType, ByRef CrossedTri As Double, ByRef PanelForm As Pass2023.PanelFrm, ByRef PanelObj() As PanelObjects.PanelObjType, ByRef ZTypes() As Integer)
+    Private Sub BuildGroupSequentialResults(ByRef currentLook As Integer, ByRef design As DesignModel.GroupSequentialType, ByRef subjects() As DesignModel.GSSubjectType, ByRef looks() As DesignModel.LookType, ByRef boundLimit As Double, ByRef PanelForm As Pass2023.PanelFrm, ByRef panelItems() As PanelObjects.PanelObjType, ByRef ZTypes() As Integer)
         Dim I As Integer
         Dim DiffVals() As Double
         Dim Freq() As Integer
@@ -21,35 +21,35 @@ Partial Module BoundaryCalculator5
         Dim X1Sorted(), X2Sorted(), X1Vals(), X2Vals() As Double
         Dim Dev1, Dev2 As Double
 
-        GSParms.Layout = 1
-        GSParms.MeanDiffType = 0
-        GSParms.LoaCiType = 1
-        GSParms.NumVars1 = 1
-        GSParms.NumVars2 = 2
-        GSParms.CILevel = 95
-        GSParms.D.ZMult = 1.96
-        GSParms.X.ZMult = 1.96
-        GSParms.Y.ZMult = 1.96
-        GSParms.AlphaAssumptions = 0.05
-        GSParms.Alpha = GSParms.AlphaAssumptions
-        GSParms.CIAlpha = 1 - GSParms.CILevel / 100
+        design.Layout = 1
+        design.MeanDiffType = 0
+        design.LoaCiType = 1
+        design.NumVars1 = 1
+        design.NumVars2 = 2
+        design.CILevel = 95
+        design.D.ZMult = 1.96
+        design.X.ZMult = 1.96
+        design.Y.ZMult = 1.96
+        design.AlphaAssumptions = 0.05
+        design.Alpha = design.AlphaAssumptions
+        design.CIAlpha = 1 - design.CILevel / 100
         ' The lower-tail quantile at CIAlpha / 2 is negative, so Abs turns it into the positive
         ' two-sided multiplier. For CILevel 95, CIAlpha is 0.05 and the multiplier is about 1.96,
         ' matching the ZMult values above.
-        GSParms.D.ZCIAlpha = Abs(DistributionFunctions.InverseNormalNewtonRefined(GSParms.CIAlpha / 2))
-        GSParms.X.ZCIAlpha = GSParms.D.ZCIAlpha
-        GSParms.Y.ZCIAlpha = GSParms.D.ZCIAlpha
-        GSParms.CLAlphaStr = Format(GSParms.CILevel, StringTable.GetResourceString(27325))
-        GSParms.Corr = Globals.NullValue
+        design.D.ZCIAlpha = Abs(DistributionFunctions.InverseNormalNewtonRefined(design.CIAlpha / 2))
+        design.X.ZCIAlpha = design.D.ZCIAlpha
+        design.Y.ZCIAlpha = design.D.ZCIAlpha
+        design.CLAlphaStr = Format(design.CILevel, StringTable.GetResourceString(27325))
+        design.Corr = Globals.NullValue
 
-        GSParms.NumSubjects = 0
-        GSParms.NumMeasurements = 0
+        design.NumSubjects = 0
+        design.NumMeasurements = 0
 
-        GSParms.NumRows = 60
-        ' GS runs from 0 to NumRows, and rows and subject numbers run from 1 to 60.
-        ReDim GS(GSParms.NumRows)
-        For I = 1 To GSParms.NumRows
-            With GS(I)
+        design.NumRows = 60
+        ' subjects runs from 0 to NumRows, and rows and subject numbers run from 1 to 60.
+        ReDim subjects(design.NumRows)
+        For I = 1 To design.NumRows
+            With subjects(I)
                 .Row = I
                 .SubjectNo = I
                 .X.mi = 1
@@ -67,35 +67,35 @@ Partial Module BoundaryCalculator5
                 .D.Mean = MathHelper.SafeDifference(.X.Mean, -.Y.Mean)
             End With
         Next
-        GSParms.NumSubjects = GSParms.NumRows
+        design.NumSubjects = design.NumRows
         ' There are two measurements per subject, so 60 rows give 120.
-        GSParms.NumMeasurements = 2 * GSParms.NumRows
+        design.NumMeasurements = 2 * design.NumRows
 
         ' The Sorted copies are sorted in place further down, while the Vals copies keep row order
         ' for the cross-products. All of them are 1-based with slot 0 unused.
-        ReDim X1Sorted(GSParms.NumRows)
-        ReDim X2Sorted(GSParms.NumRows)
-        ReDim X1Vals(GSParms.NumRows)
-        ReDim X2Vals(GSParms.NumRows)
-        ReDim DiffVals(GSParms.NumRows)
-        ReDim Freq(GSParms.NumRows)
-        ReDim RowLabels(GSParms.NumRows)
-        DesignModel.InitMeasurement(GSParms.M1)
-        DesignModel.InitMeasurement(GSParms.M2)
-        DesignModel.InitMeasurement(GSParms.Diff)
-        GSParms.M1.N = GSParms.NumRows
-        GSParms.M2.N = GSParms.NumRows
-        GSParms.Diff.N = GSParms.NumRows
-        For I = 1 To GSParms.NumSubjects
-            With GS(I)
+        ReDim X1Sorted(design.NumRows)
+        ReDim X2Sorted(design.NumRows)
+        ReDim X1Vals(design.NumRows)
+        ReDim X2Vals(design.NumRows)
+        ReDim DiffVals(design.NumRows)
+        ReDim Freq(design.NumRows)
+        ReDim RowLabels(design.NumRows)
+        DesignModel.InitMeasurement(design.M1)
+        DesignModel.InitMeasurement(design.M2)
+        DesignModel.InitMeasurement(design.Diff)
+        design.M1.N = design.NumRows
+        design.M2.N = design.NumRows
+        design.Diff.N = design.NumRows
+        For I = 1 To design.NumSubjects
+            With subjects(I)
                 X1Sorted(I) = .X1(1)
                 X2Sorted(I) = .X2(1)
                 X1Vals(I) = .X1(1)
                 X2Vals(I) = .X2(1)
                 DiffVals(I) = .Diff(1)
-                GSParms.M1.Mean = GSParms.M1.Mean + .X1(1)
-                GSParms.M2.Mean = GSParms.M2.Mean + .X2(1)
-                GSParms.Diff.Mean = GSParms.Diff.Mean + .Diff(1)
+                design.M1.Mean = design.M1.Mean + .X1(1)
+                design.M2.Mean = design.M2.Mean + .X2(1)
+                design.Diff.Mean = design.Diff.Mean + .Diff(1)
                 RowLabels(I) = .Row.ToString
                 Freq(I) = 1
             End With
@@ -104,77 +104,77 @@ Partial Module BoundaryCalculator5
         ' each product pairs the two measurements of the same row. Moving it after SortValues
         ' would pair ranks instead of subjects.
         CrossSum = 0
-        If GSParms.NumRows > 0 Then
+        If design.NumRows > 0 Then
             ' Guarded by NumRows. Every N equals NumRows here, so none of these divisors is zero.
-            GSParms.M1.Mean = GSParms.M1.Mean / GSParms.M1.N
-            GSParms.M2.Mean = GSParms.M2.Mean / GSParms.M2.N
-            GSParms.Diff.Mean = GSParms.Diff.Mean / GSParms.Diff.N
-            For I = 1 To GSParms.NumRows
-                Dev1 = X1Vals(I) - GSParms.M1.Mean
-                Dev2 = X2Vals(I) - GSParms.M2.Mean
+            design.M1.Mean = design.M1.Mean / design.M1.N
+            design.M2.Mean = design.M2.Mean / design.M2.N
+            design.Diff.Mean = design.Diff.Mean / design.Diff.N
+            For I = 1 To design.NumRows
+                Dev1 = X1Vals(I) - design.M1.Mean
+                Dev2 = X2Vals(I) - design.M2.Mean
                 CrossSum = CrossSum + Dev1 * Dev2
             Next
         End If
 
         MsgText = ""
-        If GSParms.M1.N > 0 Then
-            ReDim Preserve X1Sorted(CInt(GSParms.M1.N))
-            ReDim Preserve X1Vals(CInt(GSParms.M1.N))
+        If design.M1.N > 0 Then
+            ReDim Preserve X1Sorted(CInt(design.M1.N))
+            ReDim Preserve X1Vals(CInt(design.M1.N))
             ' X2Vals is sized from M1.N because the paired columns share one count.
-            ReDim Preserve X2Vals(CInt(GSParms.M1.N))
-            ArrayHelpers.SortValues(CInt(GSParms.M1.N), X1Sorted)
-            ReDim Preserve X2Sorted(CInt(GSParms.M2.N))
+            ReDim Preserve X2Vals(CInt(design.M1.N))
+            ArrayHelpers.SortValues(CInt(design.M1.N), X1Sorted)
+            ReDim Preserve X2Sorted(CInt(design.M2.N))
             DataFileUtils.HandleExpiredTrial()
-            ArrayHelpers.SortValues(CInt(GSParms.M2.N), X2Sorted)
+            ArrayHelpers.SortValues(CInt(design.M2.N), X2Sorted)
             DataFileUtils.HandleExpiredTrial()
-            ReDim Preserve DiffVals(CInt(GSParms.Diff.N))
-            ArrayHelpers.SortValues(CInt(GSParms.Diff.N), DiffVals)
+            ReDim Preserve DiffVals(CInt(design.Diff.N))
+            ArrayHelpers.SortValues(CInt(design.Diff.N), DiffVals)
         End If
 
-        GSParms.M1.Alpha = GSParms.CIAlpha
-        GSParms.M2.Alpha = GSParms.CIAlpha
-        GSParms.Diff.Alpha = GSParms.CIAlpha
+        design.M1.Alpha = design.CIAlpha
+        design.M2.Alpha = design.CIAlpha
+        design.Diff.Alpha = design.CIAlpha
         Global.ArrayHelpers.ResetOutput(Stats1)
         Global.ArrayHelpers.ResetOutput(Stats2)
         Global.ArrayHelpers.ResetOutput(Stats3)
         ' ResetOutput has already run on all three records, so an empty dataset leaves them reset
         ' rather than holding earlier results.
-        If GSParms.M1.N <= 0 Then
+        If design.M1.N <= 0 Then
             Exit Sub
         End If
 
-        DesignModel.ComputeMeanStatistics(GSParms.M1.N, X1Sorted, GSParms.M1.Mean, Stats1.Count, Sums1, Work1, PanelForm)
-        DesignModel.ComputeMeanStatistics(GSParms.M2.N, X2Sorted, GSParms.M2.Mean, Stats2.Count, Sums2, Work2, PanelForm)
-        DesignModel.ComputeMeanStatistics(GSParms.Diff.N, DiffVals, GSParms.Diff.Mean, Stats3.Count, Sums3, Work3, PanelForm)
-        GSParms.M1.SumSquares = Sums1(2)
-        GSParms.M2.SumSquares = Sums2(2)
-        GSParms.Diff.SumSquares = Sums3(2)
+        DesignModel.ComputeMeanStatistics(design.M1.N, X1Sorted, design.M1.Mean, Stats1.Count, Sums1, Work1, PanelForm)
+        DesignModel.ComputeMeanStatistics(design.M2.N, X2Sorted, design.M2.Mean, Stats2.Count, Sums2, Work2, PanelForm)
+        DesignModel.ComputeMeanStatistics(design.Diff.N, DiffVals, design.Diff.Mean, Stats3.Count, Sums3, Work3, PanelForm)
+        design.M1.SumSquares = Sums1(2)
+        design.M2.SumSquares = Sums2(2)
+        design.Diff.SumSquares = Sums3(2)
         If Sums1(2) > 0 And Sums2(2) > 0 Then
             ' This is the Pearson correlation, taking Sums(2) as the sums of squares stored above:
             ' CrossSum / sqrt(SS1 * SS2), split into two roots. When either sum is zero, as with a
             ' constant column, Corr keeps the NullValue set at the start instead of dividing by
             ' zero.
-            GSParms.Corr = CrossSum / Sqrt(Sums1(2)) / Sqrt(Sums2(2))
+            design.Corr = CrossSum / Sqrt(Sums1(2)) / Sqrt(Sums2(2))
         End If
-        DesignModel.FinalizeMeasurement(GSParms.M1)
-        DesignModel.FinalizeMeasurement(GSParms.M2)
-        DesignModel.FinalizeMeasurement(GSParms.Diff)
-        Global.ArrayHelpers.ComputeLimitsOfAgreement(GSParms.Diff.N, Sums3, Work3, Stats3)
+        DesignModel.FinalizeMeasurement(design.M1)
+        DesignModel.FinalizeMeasurement(design.M2)
+        DesignModel.FinalizeMeasurement(design.Diff)
+        Global.ArrayHelpers.ComputeLimitsOfAgreement(design.Diff.N, Sums3, Work3, Stats3)
 
-        GSParms.NumPlots = 0
-        GSParms.NumPlots1 = 0
+        design.NumPlots = 0
+        design.NumPlots1 = 0
         ' Each chart is built only when its panel option is nonzero. Both plot counters are set to
         ' zero before any chart is built.
-        If PanelObj(1166).Values2(0) <> 0 Then
-            Call BuildInfoBoundaryPlot(NS, II, PanelObj, GSParms, GS, CrossedTri, ZTypes, PanelForm)
+        If panelItems(1166).Values2(0) <> 0 Then
+            Call BuildInfoBoundaryPlot(currentLook, looks, panelItems, design, subjects, boundLimit, ZTypes, PanelForm)
             Call DataFileUtils.HandleExpiredTrial()
         End If
-        If PanelObj(1109).Values2(0) <> 0 Then
-            Call BuildLookBoundaryPlot(NS, II, PanelObj, GSParms, GS, CrossedTri, ZTypes, PanelForm)
+        If panelItems(1109).Values2(0) <> 0 Then
+            Call BuildLookBoundaryPlot(currentLook, looks, panelItems, design, subjects, boundLimit, ZTypes, PanelForm)
             Call DataFileUtils.HandleExpiredTrial()
         End If
-        If PanelObj(1163).Values2(0) <> 0 Then
-            Call BuildGroupSequentialPlot(NS, II, PanelObj, GSParms, GS, CrossedTri, ZTypes, PanelForm)
+        If panelItems(1163).Values2(0) <> 0 Then
+            Call BuildGroupSequentialPlot(currentLook, looks, panelItems, design, subjects, boundLimit, ZTypes, PanelForm)
             Call DataFileUtils.HandleExpiredTrial()
         End If
     End Sub
@@ -183,14 +183,14 @@ Partial Module BoundaryCalculator5
     ''' Charts observed Z and the efficacy and futility boundaries against information for each
     ''' look.
     ''' </summary>
-    Private Sub BuildInfoBoundaryPlot(ByRef NS As Integer, ByRef II() As DesignModel.LookType, ByRef PanelObj() As PanelObjects.PanelObjType,
-                        ByRef GSParms As DesignModel.GroupSequentialType, ByRef GS() As DesignModel.GSSubjectType,
-                        ByRef CrossedTri As Double, ByRef ZTypes() As Integer, ByRef PanelForm As Pass2023.PanelFrm)
+    Private Sub BuildInfoBoundaryPlot(ByRef currentLook As Integer, ByRef looks() As DesignModel.LookType, ByRef panelItems() As PanelObjects.PanelObjType,
+                        ByRef design As DesignModel.GroupSequentialType, ByRef subjects() As DesignModel.GSSubjectType,
+                        ByRef boundLimit As Double, ByRef ZTypes() As Integer, ByRef PanelForm As Pass2023.PanelFrm)
         '------------------------------------------------
         Dim IBPRow, IPRow As Integer
         ' A negative stage count draws nothing. Zero still fills the settings but skips
         ' BuildPanelOutput below.
-        Dim NumStages As Integer = II(0).NumStages
+        Dim NumStages As Integer = looks(0).NumStages
         If NumStages < 0 Then
             Exit Sub
         End If
@@ -202,7 +202,7 @@ Partial Module BoundaryCalculator5
         '-----------------------------------------
 
         'Boundary Plot:
-        Select Case II(0).GSDesign
+        Select Case looks(0).GSDesign
 
             ' Only designs 1 to 9 are mapped to panel rows. Any other GSDesign leaves IPRow and
             ' IBPRow at 0.
@@ -246,7 +246,7 @@ Partial Module BoundaryCalculator5
             .NumGroups = 1
             ReDim .GroupName(.NumGroups)
             .GroupName(1) = StringTable.GetResourceString(268918)
-            .EditInteractive = CInt(PanelObj(IBPRow).Values2(0))
+            .EditInteractive = CInt(panelItems(IBPRow).Values2(0))
             .Overlay = 0
 
             .Labels.XVar = StringTable.GetResourceString(74411)
@@ -259,23 +259,23 @@ Partial Module BoundaryCalculator5
             .OutMsg = .Labels.T
             .Labels.XVarDataType = PlotDrawing.VariableDataType.Numeric
             .Labels.YVarDataType = PlotDrawing.VariableDataType.Numeric
-            .PlotSubType = PanelObj(IPRow).PlotSubType
-            .ShowRadiusPct = PanelObj(IPRow).ShowRadiusPct
-            .ShowNoInt = PanelObj(IPRow).ShowNoInt
+            .PlotSubType = panelItems(IPRow).PlotSubType
+            .ShowRadiusPct = panelItems(IPRow).ShowRadiusPct
+            .ShowNoInt = panelItems(IPRow).ShowNoInt
 
             .NumRows = NumStages
-            ' Sized 0 to NumStages with slot 0 unused. GS, ZTypes and the II(NS) bound and
+            ' Sized 0 to NumStages with slot 0 unused. subjects, ZTypes and the looks(currentLook) bound and
             ' information arrays must also reach index NumStages.
             Dim GrpSeq(NumStages) As PlotDrawing.PlotArrayType2
 
-            .GSParms = CType(GSParms.GSParms.Clone, PlotDrawing.SPL_GSType)
+            .GSParms = CType(design.GSParms.Clone, PlotDrawing.SPL_GSType)
             ' Type 3 here and type 1 in the look-number chart. Otherwise the two builders differ
             ' only in the x label, the x values and the first BuildPanelOutput argument.
             .GSParms.GSPlotType = 3
             .GSParms.CrossedEfficacy = 3
             .GSParms.CrossedFutility = 2
-            .GSParms.GSDesign = II(0).GSDesign
-            .GSParms.GSDirection = II(0).AlternativeHypo
+            .GSParms.GSDesign = looks(0).GSDesign
+            .GSParms.GSDirection = looks(0).AlternativeHypo
 
             ReDim .GSParms.OrigLabel(9)        '   Original User defined labels
             ReDim .GSParms.ActiveLabel(9)      '   Active (if PlotBType = -1, then user edited labels)
@@ -287,28 +287,28 @@ Partial Module BoundaryCalculator5
             .GSParms.OrigLabel(6) = StringTable.GetResourceString(269006)
             .GSParms.OrigLabel(7) = StringTable.GetResourceString(269045)
             ' Design 4 matches both tests, so it gets the replacement labels for slots 2 and 4.
-            If II(0).GSDesign = 1 Or II(0).GSDesign = 4 Then
+            If looks(0).GSDesign = 1 Or looks(0).GSDesign = 4 Then
                 .GSParms.OrigLabel(2) = StringTable.GetResourceString(74792)
             End If
-            If II(0).GSDesign = 7 Or II(0).GSDesign = 4 Then
+            If looks(0).GSDesign = 7 Or looks(0).GSDesign = 4 Then
                 .GSParms.OrigLabel(4) = StringTable.GetResourceString(74827)
             End If
 
             ' Built after the design-specific overrides so the active labels include them.
             .GSParms.BuildActiveLabels()
             .GSParms.LineUpDown = New Integer(9) {}
-            LabelDire(InParms, II)
+            LabelDire(InParms, looks)
 
             For I = 1 To NumStages
                 With GrpSeq(I)
-                    .Text = GS(I).Row.ToString
+                    .Text = subjects(I).Row.ToString
 
                     .W = 1
                     .F = 1
-                    If I <= NS Then
-                        .Y = II(I).Z
+                    If I <= currentLook Then
+                        .Y = looks(I).Z
                     Else
-                        ' Looks after NS have no observed Z yet. -1.7E+308 sits near the bottom of
+                        ' Looks after currentLook have no observed Z yet. -1.7E+308 sits near the bottom of
                         ' the Double range and marks the point as having no value.
                         .Y = -1.7E+308
                     End If
@@ -316,39 +316,39 @@ Partial Module BoundaryCalculator5
                     .Group = 1
                     ReDim .GS(0)
                     With .GS(0)
-                        ' Boundaries for every stage come from the current look II(NS). Direction
+                        ' Boundaries for every stage come from the current look looks(currentLook). Direction
                         ' 1 takes the high efficacy and low futility bounds, and direction 0 takes
                         ' the mirror image. Any other direction leaves all four at zero.
-                        Select Case II(NS).BE.TestDirection
+                        Select Case looks(currentLook).BE.TestDirection
                             Case 1
-                                .Eff1 = II(NS).BE.HiBndZ(I)
-                                .Eff2 = II(NS).BH.LoBndZ(I)
-                                .Fut1 = II(NS).BFE.LoBndZ(I)
-                                .Fut2 = II(NS).BFH.HiBndZ(I)
+                                .Eff1 = looks(currentLook).BE.HiBndZ(I)
+                                .Eff2 = looks(currentLook).BH.LoBndZ(I)
+                                .Fut1 = looks(currentLook).BFE.LoBndZ(I)
+                                .Fut2 = looks(currentLook).BFH.HiBndZ(I)
                             Case 0
-                                .Eff1 = II(NS).BE.LoBndZ(I)
-                                .Eff2 = II(NS).BH.HiBndZ(I)
-                                .Fut1 = II(NS).BFE.HiBndZ(I)
-                                .Fut2 = II(NS).BFH.LoBndZ(I)
+                                .Eff1 = looks(currentLook).BE.LoBndZ(I)
+                                .Eff2 = looks(currentLook).BH.HiBndZ(I)
+                                .Fut1 = looks(currentLook).BFE.HiBndZ(I)
+                                .Fut2 = looks(currentLook).BFH.LoBndZ(I)
                         End Select
-                        ' A boundary equal to plus or minus CrossedTri gets the same no-value
+                        ' A boundary equal to plus or minus boundLimit gets the same no-value
                         ' marker, so it is not plotted as a real boundary value.
-                        If .Fut1 = CrossedTri Or .Fut1 = -CrossedTri Then .Fut1 = -1.7E+308
-                        If .Fut2 = CrossedTri Or .Fut2 = -CrossedTri Then .Fut2 = -1.7E+308
-                        If .Eff1 = CrossedTri Or .Eff1 = -CrossedTri Then .Eff1 = -1.7E+308
-                        If .Eff2 = CrossedTri Or .Eff2 = -CrossedTri Then .Eff2 = -1.7E+308
+                        If .Fut1 = boundLimit Or .Fut1 = -boundLimit Then .Fut1 = -1.7E+308
+                        If .Fut2 = boundLimit Or .Fut2 = -boundLimit Then .Fut2 = -1.7E+308
+                        If .Eff1 = boundLimit Or .Eff1 = -boundLimit Then .Eff1 = -1.7E+308
+                        If .Eff2 = boundLimit Or .Eff2 = -boundLimit Then .Eff2 = -1.7E+308
 
-                        .Info = II(NS).InfoVal(I)
-                        .N = II(NS).N1(I)
-                        .N1 = II(NS).N1(I)
-                        .N2 = II(NS).N2(I)
+                        .Info = looks(currentLook).InfoVal(I)
+                        .N = looks(currentLook).N1(I)
+                        .N1 = looks(currentLook).N1(I)
+                        .N2 = looks(currentLook).N2(I)
                         .Look = I
                         .ZType = ZTypes(I)
                     End With
-                    ' Both branches give II(NS).InfoVal(I), since Info was just set from it, so
+                    ' Both branches give looks(currentLook).InfoVal(I), since Info was just set from it, so
                     ' each point sits at the information of look I.
-                    If I > NS Then
-                        .X = II(NS).InfoVal(I)
+                    If I > currentLook Then
+                        .X = looks(currentLook).InfoVal(I)
                     Else
                         .X = .GS(0).Info
                     End If
@@ -358,7 +358,7 @@ Partial Module BoundaryCalculator5
             If NumStages > 0 Then
                 .NumRows = NumStages
 
-                Call DesignModel.BuildPanelOutput(0, InParms, GrpSeq, GSParms.NumPlots1, GSParms.WmfName1, PanelObj(IPRow).Values2(0), PanelForm)
+                Call DesignModel.BuildPanelOutput(0, InParms, GrpSeq, design.NumPlots1, design.WmfName1, panelItems(IPRow).Values2(0), PanelForm)
             End If
 
         End With
@@ -367,12 +367,12 @@ Partial Module BoundaryCalculator5
     ''' <summary>
     ''' Same chart as BuildInfoBoundaryPlot, but against look number.
     ''' </summary>
-    Private Sub BuildLookBoundaryPlot(ByRef NS As Integer, ByRef II() As DesignModel.LookType, ByRef PanelObj() As PanelObjects.PanelObjType,
-                        ByRef GSParms As DesignModel.GroupSequentialType, ByRef GS() As DesignModel.GSSubjectType,
-                        ByRef CrossedTri As Double, ByRef ZTypes() As Integer, ByRef PanelForm As Pass2023.PanelFrm)
+    Private Sub BuildLookBoundaryPlot(ByRef currentLook As Integer, ByRef looks() As DesignModel.LookType, ByRef panelItems() As PanelObjects.PanelObjType,
+                        ByRef design As DesignModel.GroupSequentialType, ByRef subjects() As DesignModel.GSSubjectType,
+                        ByRef boundLimit As Double, ByRef ZTypes() As Integer, ByRef PanelForm As Pass2023.PanelFrm)
         '------------------------------------------------
         Dim IBPRow, IPRow As Integer
-        Dim NumStages As Integer = II(0).NumStages
+        Dim NumStages As Integer = looks(0).NumStages
         If NumStages < 0 Then
             Exit Sub
         End If
@@ -384,7 +384,7 @@ Partial Module BoundaryCalculator5
         '-----------------------------------------
 
         'Boundary Plot:
-        Select Case II(0).GSDesign
+        Select Case looks(0).GSDesign
 
             ' Only designs 1 to 9 are mapped to panel rows. Any other GSDesign leaves IPRow and
             ' IBPRow at 0.
@@ -428,7 +428,7 @@ Partial Module BoundaryCalculator5
             .NumGroups = 1
             ReDim .GroupName(.NumGroups)
             .GroupName(1) = StringTable.GetResourceString(268918)
-            .EditInteractive = CInt(PanelObj(IBPRow).Values2(0))
+            .EditInteractive = CInt(panelItems(IBPRow).Values2(0))
             .Overlay = 0
 
             .Labels.XVar = StringTable.GetResourceString(74400)
@@ -441,19 +441,19 @@ Partial Module BoundaryCalculator5
             .OutMsg = .Labels.T
             .Labels.XVarDataType = PlotDrawing.VariableDataType.Numeric
             .Labels.YVarDataType = PlotDrawing.VariableDataType.Numeric
-            .PlotSubType = PanelObj(IPRow).PlotSubType
-            .ShowRadiusPct = PanelObj(IPRow).ShowRadiusPct
-            .ShowNoInt = PanelObj(IPRow).ShowNoInt
+            .PlotSubType = panelItems(IPRow).PlotSubType
+            .ShowRadiusPct = panelItems(IPRow).ShowRadiusPct
+            .ShowNoInt = panelItems(IPRow).ShowNoInt
 
             .NumRows = NumStages
             Dim GrpSeq(NumStages) As PlotDrawing.PlotArrayType2
 
-            .GSParms = CType(GSParms.GSParms.Clone, PlotDrawing.SPL_GSType)
+            .GSParms = CType(design.GSParms.Clone, PlotDrawing.SPL_GSType)
             .GSParms.GSPlotType = 1
             .GSParms.CrossedEfficacy = 3
             .GSParms.CrossedFutility = 2
-            .GSParms.GSDesign = II(0).GSDesign
-            .GSParms.GSDirection = II(0).AlternativeHypo
+            .GSParms.GSDesign = looks(0).GSDesign
+            .GSParms.GSDirection = looks(0).AlternativeHypo
 
             ReDim .GSParms.OrigLabel(9)        '   Original User defined labels
             ReDim .GSParms.ActiveLabel(9)      '   Active (if PlotBType = -1, then user edited labels)
@@ -464,27 +464,27 @@ Partial Module BoundaryCalculator5
             .GSParms.OrigLabel(5) = StringTable.GetResourceString(55388)
             .GSParms.OrigLabel(6) = StringTable.GetResourceString(269006)
             .GSParms.OrigLabel(7) = StringTable.GetResourceString(269045)
-            If II(0).GSDesign = 1 Or II(0).GSDesign = 4 Then
+            If looks(0).GSDesign = 1 Or looks(0).GSDesign = 4 Then
                 .GSParms.OrigLabel(2) = StringTable.GetResourceString(74792)
             End If
-            If II(0).GSDesign = 7 Or II(0).GSDesign = 4 Then
+            If looks(0).GSDesign = 7 Or looks(0).GSDesign = 4 Then
                 .GSParms.OrigLabel(4) = StringTable.GetResourceString(74827)
             End If
 
             .GSParms.BuildActiveLabels()
             .GSParms.LineUpDown = New Integer(9) {}
-            LabelDire(InParms, II)
+            LabelDire(InParms, looks)
 
             For I = 1 To NumStages
                 With GrpSeq(I)
-                    .Text = GS(I).Row.ToString
+                    .Text = subjects(I).Row.ToString
 
                     .W = 1
                     .F = 1
                     ' Points are spaced evenly by look number here instead of by information.
                     .X = I
-                    If I <= NS Then
-                        .Y = II(I).Z
+                    If I <= currentLook Then
+                        .Y = looks(I).Z
                     Else
                         .Y = -1.7E+308
                     End If
@@ -492,27 +492,27 @@ Partial Module BoundaryCalculator5
                     .Group = 1
                     ReDim .GS(0)
                     With .GS(0)
-                        Select Case II(NS).BE.TestDirection
+                        Select Case looks(currentLook).BE.TestDirection
                             Case 1
-                                .Eff1 = II(NS).BE.HiBndZ(I)
-                                .Eff2 = II(NS).BH.LoBndZ(I)
-                                .Fut1 = II(NS).BFE.LoBndZ(I)
-                                .Fut2 = II(NS).BFH.HiBndZ(I)
+                                .Eff1 = looks(currentLook).BE.HiBndZ(I)
+                                .Eff2 = looks(currentLook).BH.LoBndZ(I)
+                                .Fut1 = looks(currentLook).BFE.LoBndZ(I)
+                                .Fut2 = looks(currentLook).BFH.HiBndZ(I)
                             Case 0
-                                .Eff1 = II(NS).BE.LoBndZ(I)
-                                .Eff2 = II(NS).BH.HiBndZ(I)
-                                .Fut1 = II(NS).BFE.HiBndZ(I)
-                                .Fut2 = II(NS).BFH.LoBndZ(I)
+                                .Eff1 = looks(currentLook).BE.LoBndZ(I)
+                                .Eff2 = looks(currentLook).BH.HiBndZ(I)
+                                .Fut1 = looks(currentLook).BFE.HiBndZ(I)
+                                .Fut2 = looks(currentLook).BFH.LoBndZ(I)
                         End Select
-                        If .Fut1 = CrossedTri Or .Fut1 = -CrossedTri Then .Fut1 = -1.7E+308
-                        If .Fut2 = CrossedTri Or .Fut2 = -CrossedTri Then .Fut2 = -1.7E+308
-                        If .Eff1 = CrossedTri Or .Eff1 = -CrossedTri Then .Eff1 = -1.7E+308
-                        If .Eff2 = CrossedTri Or .Eff2 = -CrossedTri Then .Eff2 = -1.7E+308
+                        If .Fut1 = boundLimit Or .Fut1 = -boundLimit Then .Fut1 = -1.7E+308
+                        If .Fut2 = boundLimit Or .Fut2 = -boundLimit Then .Fut2 = -1.7E+308
+                        If .Eff1 = boundLimit Or .Eff1 = -boundLimit Then .Eff1 = -1.7E+308
+                        If .Eff2 = boundLimit Or .Eff2 = -boundLimit Then .Eff2 = -1.7E+308
 
-                        .Info = II(NS).InfoVal(I)
-                        .N = II(NS).N1(I)
-                        .N1 = II(NS).N1(I)
-                        .N2 = II(NS).N2(I)
+                        .Info = looks(currentLook).InfoVal(I)
+                        .N = looks(currentLook).N1(I)
+                        .N1 = looks(currentLook).N1(I)
+                        .N2 = looks(currentLook).N2(I)
                         .Look = I
                         .ZType = ZTypes(I)
                     End With
@@ -523,7 +523,7 @@ Partial Module BoundaryCalculator5
             If NumStages > 0 Then
                 .NumRows = NumStages
 
-                Call DesignModel.BuildPanelOutput(1, InParms, GrpSeq, GSParms.NumPlots1, GSParms.WmfName1, PanelObj(IPRow).Values2(0), PanelForm)
+                Call DesignModel.BuildPanelOutput(1, InParms, GrpSeq, design.NumPlots1, design.WmfName1, panelItems(IPRow).Values2(0), PanelForm)
             End If
 
         End With
