@@ -2,12 +2,12 @@ Imports System.Math
 
 Partial Module BoundaryCalculator2
 	''' <summary>
-	''' Fills GroupSeq with a fixed 60-subject paired example, computes means, sums of squares,
+	''' Fills design with a fixed 60-subject paired example, computes means, sums of squares,
 	''' correlation and limits of agreement, then draws each plot whose panel flag is set.
 	''' </summary>
-	Private Sub BuildCorrelationReport(ByRef Level As Integer, ByRef GroupSeq As DesignModel.GroupSequentialType, ByRef SavedParms() As DesignModel.GSSubjectType, ByRef SavedArray() As DesignModel.LookType, ByRef Infinity As Double, ByRef maxZLookup As Integer, ByRef ModalForm As Pass2023.PanelFrm, ByRef FormArray2() As PanelObjects.PanelObjType, ByRef NumBounds() As Integer)
+	Private Sub BuildCorrelationReport(ByRef currentLook As Integer, ByRef design As DesignModel.GroupSequentialType, ByRef subjects() As DesignModel.GSSubjectType, ByRef looks() As DesignModel.LookType, ByRef boundLimit As Double, ByRef maxZLookup As Integer, ByRef panel As Pass2023.PanelFrm, ByRef panelObjs() As PanelObjects.PanelObjType, ByRef zTypes() As Integer)
 
-		With GroupSeq
+		With design
 			.Layout = 1
 			.MeanDiffType = 0
 			.LoaCiType = 1
@@ -24,11 +24,11 @@ Partial Module BoundaryCalculator2
 			With .D
 				' CIAlpha is 1 - 95/100 = 0.05, so this is the absolute 0.025 lower-tail normal
 				' quantile, about 1.96. Abs is needed because that quantile is negative.
-				.ZCIAlpha = System.Math.Abs(DistributionFunctions.InverseNormalNewtonRefined(GroupSeq.CIAlpha / 2.0))
+				.ZCIAlpha = System.Math.Abs(DistributionFunctions.InverseNormalNewtonRefined(design.CIAlpha / 2.0))
 			End With
 			.X.ZCIAlpha = .D.ZCIAlpha
 			.Y.ZCIAlpha = .D.ZCIAlpha
-			.CLAlphaStr = Format(GroupSeq.CILevel, StringTable.GetResourceString(27325))
+			.CLAlphaStr = Format(design.CILevel, StringTable.GetResourceString(27325))
 			.Corr = Globals.NullValue
 
 			.NumSubjects = 0
@@ -36,11 +36,11 @@ Partial Module BoundaryCalculator2
 			.NumRows = 60
 			' Indices run 0 to NumRows, but subjects use 1 to NumRows only, and slot 0 stays
 			' unused.
-			ReDim SavedParms(.NumRows)
+			ReDim subjects(.NumRows)
 
 			Dim I As Integer
 			For I = 1 To .NumRows
-				With SavedParms(I)
+				With subjects(I)
 					.Row = I
 					.SubjectNo = I
 					.X.mi = 1
@@ -76,24 +76,24 @@ Partial Module BoundaryCalculator2
 			DesignModel.InitMeasurement(.M2)
 			DesignModel.InitMeasurement(.Diff)
 			With .M1
-				.N = GroupSeq.NumRows
+				.N = design.NumRows
 			End With
 			With .M2
-				.N = GroupSeq.NumRows
+				.N = design.NumRows
 			End With
 			With .Diff
-				.N = GroupSeq.NumRows
+				.N = design.NumRows
 			End With
 			For I = 1 To .NumSubjects
-				With SavedParms(I)
+				With subjects(I)
 					TempX1(I) = .X1(1)
 					TempX2(I) = .X2(1)
 					TempX1a(I) = .X1(1)
 					TempX2a(I) = .X2(1)
 					TempDif(I) = .Diff(1)
-					GroupSeq.M1.Mean += .X1(1)
-					GroupSeq.M2.Mean += .X2(1)
-					GroupSeq.Diff.Mean += .Diff(1)
+					design.M1.Mean += .X1(1)
+					design.M2.Mean += .X2(1)
+					design.Diff.Mean += .Diff(1)
 					Label(I) = .Row.ToString()
 					ID(I) = 1
 				End With
@@ -152,9 +152,9 @@ Partial Module BoundaryCalculator2
 			' With no rows, statistics and all plots are skipped.
 			If .M1.N <= 0 Then Exit Sub
 
-			DesignModel.ComputeMeanStatistics(.M1.N, TempX1, .M1.Mean, M1Report.Count, Fitx1, Esterrorx1, ModalForm)
-			DesignModel.ComputeMeanStatistics(.M2.N, TempX2, .M2.Mean, M2Report.Count, Fitx2, Esterrorx2, ModalForm)
-			DesignModel.ComputeMeanStatistics(.Diff.N, TempDif, .Diff.Mean, DiffReport.Count, FitDiff, ErrDiff, ModalForm)
+			DesignModel.ComputeMeanStatistics(.M1.N, TempX1, .M1.Mean, M1Report.Count, Fitx1, Esterrorx1, panel)
+			DesignModel.ComputeMeanStatistics(.M2.N, TempX2, .M2.Mean, M2Report.Count, Fitx2, Esterrorx2, panel)
+			DesignModel.ComputeMeanStatistics(.Diff.N, TempDif, .Diff.Mean, DiffReport.Count, FitDiff, ErrDiff, panel)
 			.M1.SumSquares = Fitx1(2)
 			.M2.SumSquares = Fitx2(2)
 			.Diff.SumSquares = FitDiff(2)
@@ -180,18 +180,18 @@ Partial Module BoundaryCalculator2
 			.NumPlots1 = 0
 
 			' Each plot is built only when its panel flag is nonzero.
-			If FormArray2(1166).Values2(0) <> 0 Then
-				BuildBoundaryPlot(Level, SavedArray, FormArray2, GroupSeq, SavedParms, Infinity, maxZLookup, NumBounds, ModalForm)
+			If panelObjs(1166).Values2(0) <> 0 Then
+				BuildBoundaryPlot(currentLook, looks, panelObjs, design, subjects, boundLimit, maxZLookup, zTypes, panel)
 				DataFileUtils.HandleExpiredTrial()
 			End If
 
-			If FormArray2(1109).Values2(0) <> 0 Then
-				BuildBoundaryPlot2(Level, SavedArray, FormArray2, GroupSeq, SavedParms, Infinity, maxZLookup, NumBounds, ModalForm)
+			If panelObjs(1109).Values2(0) <> 0 Then
+				BuildBoundaryPlot2(currentLook, looks, panelObjs, design, subjects, boundLimit, maxZLookup, zTypes, panel)
 				DataFileUtils.HandleExpiredTrial()
 			End If
 
-			If FormArray2(1163).Values2(0) <> 0 Then
-				BuildPowerPlot(Level, SavedArray, FormArray2, GroupSeq, SavedParms, Infinity, maxZLookup, NumBounds, ModalForm)
+			If panelObjs(1163).Values2(0) <> 0 Then
+				BuildPowerPlot(currentLook, looks, panelObjs, design, subjects, boundLimit, maxZLookup, zTypes, panel)
 				DataFileUtils.HandleExpiredTrial()
 			End If
 
@@ -202,13 +202,13 @@ Partial Module BoundaryCalculator2
 	''' Plots the test statistic against information for every look, with efficacy and futility
 	''' bounds taken from the current look's plan.
 	''' </summary>
-	Private Sub BuildBoundaryPlot(ByRef Level As Integer, ByRef SavedArray() As DesignModel.LookType, ByRef FormArray2() As PanelObjects.PanelObjType, ByRef GroupSeq As DesignModel.GroupSequentialType, ByRef SavedParms() As DesignModel.GSSubjectType, ByRef Infinity As Double, ByRef maxZLookup As Integer, ByRef NumBounds() As Integer, ByRef ModalForm As Pass2023.PanelFrm)
+	Private Sub BuildBoundaryPlot(ByRef currentLook As Integer, ByRef looks() As DesignModel.LookType, ByRef panelObjs() As PanelObjects.PanelObjType, ByRef design As DesignModel.GroupSequentialType, ByRef subjects() As DesignModel.GSSubjectType, ByRef boundLimit As Double, ByRef maxZLookup As Integer, ByRef zTypes() As Integer, ByRef panel As Pass2023.PanelFrm)
 		Dim I As Integer
 		Dim NR As Integer
 		Dim DisplayNum As Integer
 
 
-		With SavedArray(0)
+		With looks(0)
 			NR = .NumStages
 			' NR = 0 passes this check, but the later NR > 0 test then skips the output.
 			If NR < 0 Then Exit Sub
@@ -223,7 +223,7 @@ Partial Module BoundaryCalculator2
 
 			.VariableLabels = 0
 
-			Select Case SavedArray(0).GSDesign
+			Select Case looks(0).GSDesign
 			Case 1
 				I = 1167
 				DisplayNum = 1168
@@ -256,7 +256,7 @@ Partial Module BoundaryCalculator2
 			.NumGroups = 1
 			ReDim .GroupName(.NumGroups)
 			.GroupName(1) = StringTable.GetResourceString(268918)
-			.EditInteractive = FormArray2(DisplayNum).Values2(0)
+			.EditInteractive = panelObjs(DisplayNum).Values2(0)
 			.Overlay = 0
 			.Labels.XVar = StringTable.GetResourceString(74411)
 			.Labels.YVar = StringTable.GetResourceString(268948)
@@ -270,7 +270,7 @@ Partial Module BoundaryCalculator2
 			.Labels.XVarDataType = PlotDrawing.VariableDataType.Numeric
 			.Labels.YVarDataType = PlotDrawing.VariableDataType.Numeric
 
-			With FormArray2(I)
+			With panelObjs(I)
 				SpInParms.PlotSubType = .PlotSubType
 				SpInParms.ShowRadiusPct = .ShowRadiusPct
 				SpInParms.ShowNoInt = .ShowNoInt
@@ -280,12 +280,12 @@ Partial Module BoundaryCalculator2
 			' XY is filled from index 1, so element 0 is unused.
 			ReDim XY(.NumRows)
 
-			.GSParms = CType(GroupSeq.GSParms.Clone, PlotDrawing.SPL_GSType)
+			.GSParms = CType(design.GSParms.Clone, PlotDrawing.SPL_GSType)
 			.GSParms.GSPlotType = 3
 			.GSParms.CrossedEfficacy = 3
 			.GSParms.CrossedFutility = 2
-			.GSParms.GSDesign = SavedArray(0).GSDesign
-			.GSParms.GSDirection = SavedArray(0).AlternativeHypo
+			.GSParms.GSDesign = looks(0).GSDesign
+			.GSParms.GSDirection = looks(0).AlternativeHypo
 			ReDim .GSParms.OrigLabel(9)
 			ReDim .GSParms.ActiveLabel(9)
 			'Setup other Labels
@@ -298,28 +298,28 @@ Partial Module BoundaryCalculator2
 			.GSParms.OrigLabel(7) = StringTable.GetResourceString(269138)
 
 			' These overrides come before BuildActiveLabels so that call sees the final labels.
-			If (SavedArray(0).GSDesign = 1) Or (SavedArray(0).GSDesign = 4) Then
+			If (looks(0).GSDesign = 1) Or (looks(0).GSDesign = 4) Then
 				.GSParms.OrigLabel(2) = StringTable.GetResourceString(74792)
 			End If
 
-			If (SavedArray(0).GSDesign = 7) Or (SavedArray(0).GSDesign = 4) Then
+			If (looks(0).GSDesign = 7) Or (looks(0).GSDesign = 4) Then
 				.GSParms.OrigLabel(4) = StringTable.GetResourceString(74827)
 			End If
 
 			.GSParms.BuildActiveLabels()
 			ReDim .GSParms.LineUpDown(9)
-			CPMAssignGSLabels2(SpInParms, SavedArray)
+			CPMAssignGSLabels2(SpInParms, looks)
 
 			Dim PointNum As Integer
 			For PointNum = 1 To NR
 				With XY(PointNum)
-					.Text = SavedParms(PointNum).Row.ToString()
+					.Text = subjects(PointNum).Row.ToString()
 					.W = 1.0
 					.F = 1.0
-					' Looks after Level have no observed statistic yet. They get -1.7E+308, the
+					' Looks after currentLook have no observed statistic yet. They get -1.7E+308, the
 					' same marker used below for infinite bounds.
-					If PointNum <= Level Then
-						.Y = SavedArray(PointNum).Z
+					If PointNum <= currentLook Then
+						.Y = looks(PointNum).Z
 					Else
 						.Y = -1.7E+308
 					End If
@@ -329,35 +329,35 @@ Partial Module BoundaryCalculator2
 					With .GS(0)
 						' Any TestDirection other than 0 or 1 leaves all four bounds at their
 						' defaults.
-						Select Case SavedArray(Level).BE.TestDirection
+						Select Case looks(currentLook).BE.TestDirection
 							Case 1
-								' Bounds for every look are read from SavedArray(Level), so later
+								' Bounds for every look are read from looks(currentLook), so later
 								' looks show the bounds planned as of the current look.
-								.Eff1 = BoundedAdjust(SavedArray(Level).BE.HiBndZ(PointNum), SavedArray(Level).df(PointNum), Infinity, maxZLookup)
-								.Eff2 = BoundedAdjust(SavedArray(Level).BH.LoBndZ(PointNum), SavedArray(Level).df(PointNum), Infinity, maxZLookup)
-								.Fut1 = BoundedAdjust(SavedArray(Level).BFE.LoBndZ(PointNum), SavedArray(Level).df(PointNum), Infinity, maxZLookup)
-								.Fut2 = BoundedAdjust(SavedArray(Level).BFH.HiBndZ(PointNum), SavedArray(Level).df(PointNum), Infinity, maxZLookup)
+								.Eff1 = BoundedAdjust(looks(currentLook).BE.HiBndZ(PointNum), looks(currentLook).df(PointNum), boundLimit, maxZLookup)
+								.Eff2 = BoundedAdjust(looks(currentLook).BH.LoBndZ(PointNum), looks(currentLook).df(PointNum), boundLimit, maxZLookup)
+								.Fut1 = BoundedAdjust(looks(currentLook).BFE.LoBndZ(PointNum), looks(currentLook).df(PointNum), boundLimit, maxZLookup)
+								.Fut2 = BoundedAdjust(looks(currentLook).BFH.HiBndZ(PointNum), looks(currentLook).df(PointNum), boundLimit, maxZLookup)
 							Case 0
-								.Eff1 = BoundedAdjust(SavedArray(Level).BE.LoBndZ(PointNum), SavedArray(Level).df(PointNum), Infinity, maxZLookup)
-								.Eff2 = BoundedAdjust(SavedArray(Level).BH.HiBndZ(PointNum), SavedArray(Level).df(PointNum), Infinity, maxZLookup)
-								.Fut1 = BoundedAdjust(SavedArray(Level).BFE.HiBndZ(PointNum), SavedArray(Level).df(PointNum), Infinity, maxZLookup)
-								.Fut2 = BoundedAdjust(SavedArray(Level).BFH.LoBndZ(PointNum), SavedArray(Level).df(PointNum), Infinity, maxZLookup)
+								.Eff1 = BoundedAdjust(looks(currentLook).BE.LoBndZ(PointNum), looks(currentLook).df(PointNum), boundLimit, maxZLookup)
+								.Eff2 = BoundedAdjust(looks(currentLook).BH.HiBndZ(PointNum), looks(currentLook).df(PointNum), boundLimit, maxZLookup)
+								.Fut1 = BoundedAdjust(looks(currentLook).BFE.HiBndZ(PointNum), looks(currentLook).df(PointNum), boundLimit, maxZLookup)
+								.Fut2 = BoundedAdjust(looks(currentLook).BFH.LoBndZ(PointNum), looks(currentLook).df(PointNum), boundLimit, maxZLookup)
 						End Select
 						' Infinite bounds are replaced by the marker value so no infinity is
 						' passed to the plot.
-						If .Fut1 = (Infinity) Or .Fut1 = (-Infinity) Then .Fut1 = -1.7E+308
-						If .Fut2 = (Infinity) Or .Fut2 = (-Infinity) Then .Fut2 = -1.7E+308
-						If .Eff1 = (Infinity) Or .Eff1 = (-Infinity) Then .Eff1 = -1.7E+308
-						If .Eff2 = (Infinity) Or .Eff2 = (-Infinity) Then .Eff2 = -1.7E+308
-						.Info = SavedArray(Level).InfoVal(PointNum)
-						.N = SavedArray(Level).N1(PointNum)
-						.N1 = SavedArray(Level).N1(PointNum)
-						.N2 = SavedArray(Level).N2(PointNum)
+						If .Fut1 = (boundLimit) Or .Fut1 = (-boundLimit) Then .Fut1 = -1.7E+308
+						If .Fut2 = (boundLimit) Or .Fut2 = (-boundLimit) Then .Fut2 = -1.7E+308
+						If .Eff1 = (boundLimit) Or .Eff1 = (-boundLimit) Then .Eff1 = -1.7E+308
+						If .Eff2 = (boundLimit) Or .Eff2 = (-boundLimit) Then .Eff2 = -1.7E+308
+						.Info = looks(currentLook).InfoVal(PointNum)
+						.N = looks(currentLook).N1(PointNum)
+						.N1 = looks(currentLook).N1(PointNum)
+						.N2 = looks(currentLook).N2(PointNum)
 						.Look = PointNum
-						.ZType = NumBounds(PointNum)
+						.ZType = zTypes(PointNum)
 					End With
-					If PointNum > Level Then
-						.X = SavedArray(Level).InfoVal(PointNum)
+					If PointNum > currentLook Then
+						.X = looks(currentLook).InfoVal(PointNum)
 					Else
 						.X = .GS(0).Info
 					End If
@@ -366,7 +366,7 @@ Partial Module BoundaryCalculator2
 			Next PointNum
 			If NR > 0 Then
 				.NumRows = NR
-				Call DesignModel.BuildPanelOutput(0, SpInParms, XY, GroupSeq.NumPlots1, GroupSeq.WmfName1, FormArray2(I).Values2(0), ModalForm)
+				Call DesignModel.BuildPanelOutput(0, SpInParms, XY, design.NumPlots1, design.WmfName1, panelObjs(I).Values2(0), panel)
 			End If
 		End With
 
