@@ -6,7 +6,7 @@ Partial Module BoundaryCalculator2
     ''' size that reaches the target (FindParm 6). It then writes the summary lines, report table,
     ''' definitions, references and charts.
     ''' </summary>
-    Public Sub BuildGroupSequentialReport(ByRef ProcIDNum As Integer, ByRef Parms() As PanelObjects.PanelObjType, ByRef xfrm As Pass2023.PanelFrm)
+    Public Sub BuildGroupSequentialReport(ByRef procId As Integer, ByRef panelObjs() As PanelObjects.PanelObjType, ByRef panel As Pass2023.PanelFrm)
 
         Dim DesignValue8 As Double, OutValue2 As Double, ActualAlpha As Double
         Dim Param4Values() As Double
@@ -84,7 +84,7 @@ Partial Module BoundaryCalculator2
         Cursor.Current = Cursors.WaitCursor
 
         Globals.ProgressCount = 0
-        RtfFormatting.AppendText(xfrm.RichTextBox_Notes, Globals.InfoMessages(53))
+        RtfFormatting.AppendText(panel.RichTextBox_Notes, Globals.InfoMessages(53))
 
         ' Runtime errors from here on go to ErrHandler. Validation and calculation failures that
         ' come back in CalcError jump to ErrHandler1 instead.
@@ -99,7 +99,7 @@ Partial Module BoundaryCalculator2
         ' further down.
         ReDim TestName(Settings.PlotSettings.NumParameters + 1)
 
-        AlphaLevel = MathHelper.ReadDouble(Parms(40).Values2(0))
+        AlphaLevel = MathHelper.ReadDouble(panelObjs(40).Values2(0))
         ' The alpha level is validated before any list is parsed, so a bad level stops the run
         ' before any work is done.
         RandomSource.ValidateLevel(AlphaLevel, AlphaFlag, CalcError)
@@ -107,64 +107,64 @@ Partial Module BoundaryCalculator2
 
         ' Math.Abs maps both -1 and 1 to 1, so the later "= 1" and "<> 0" tests hold for either
         ' form of a checked option.
-        Settings.ShowReferences = Math.Abs(Parms(196).Values2(0))
-        Settings.Param1Text = UCase(Trim(CStr(Parms(2).Values2(0))))
-        Settings.Param2Text = UCase(Trim(CStr(Parms(3).Values2(0))))
-        Settings.Param7Text = UCase(Trim(CStr(Parms(1324).Values2(0))))
-        Settings.Param4Text = UCase(Trim(CStr(Parms(8).Values2(0))))
-        Settings.Param5Text = UCase(Trim(CStr(Parms(9).Values2(0))))
-        Settings.Param3Text = UCase(Trim(CStr(Parms(10).Values2(0))))
-        If Parms(23).Values2(0) > 0 Then
+        Settings.ShowReferences = Math.Abs(panelObjs(196).Values2(0))
+        Settings.Param1Text = UCase(Trim(CStr(panelObjs(2).Values2(0))))
+        Settings.Param2Text = UCase(Trim(CStr(panelObjs(3).Values2(0))))
+        Settings.Param7Text = UCase(Trim(CStr(panelObjs(1324).Values2(0))))
+        Settings.Param4Text = UCase(Trim(CStr(panelObjs(8).Values2(0))))
+        Settings.Param5Text = UCase(Trim(CStr(panelObjs(9).Values2(0))))
+        Settings.Param3Text = UCase(Trim(CStr(panelObjs(10).Values2(0))))
+        If panelObjs(23).Values2(0) > 0 Then
             ' The entered choice picks one character position in the resource string. Val of that
             ' single character gives the parameter number, and a non-digit character gives 0.
-            Settings.XAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(Parms(23).Values2(0)), 1)))
+            Settings.XAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(panelObjs(23).Values2(0)), 1)))
         End If
-        If Parms(24).Values2(0) > 0 Then
-            Settings.LegendParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(Parms(24).Values2(0)), 1)))
+        If panelObjs(24).Values2(0) > 0 Then
+            Settings.LegendParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(panelObjs(24).Values2(0)), 1)))
         End If
 
-        MaxSampleSize = CInt(MathHelper.ReadNumber(Parms(1045).Values2(0)))
-        Settings.ShowReport = Math.Abs(Parms(180).Values2(0))
+        MaxSampleSize = CInt(MathHelper.ReadNumber(panelObjs(1045).Values2(0)))
+        Settings.ShowReport = Math.Abs(panelObjs(180).Values2(0))
 
-        Settings.ShowDefinitions = Math.Abs(Parms(20).Values2(0))
+        Settings.ShowDefinitions = Math.Abs(panelObjs(20).Values2(0))
 
-        Settings.PlotSettings.ShowPlots = Math.Abs(Parms(12).Values2(0))
-        Settings.PlotSettings.Show3VarPlots = Math.Abs(Parms(56).Values2(0))
-        Settings.PlotSettings.Show4VarPlots = Math.Abs(Parms(57).Values2(0))
+        Settings.PlotSettings.ShowPlots = Math.Abs(panelObjs(12).Values2(0))
+        Settings.PlotSettings.Show3VarPlots = Math.Abs(panelObjs(56).Values2(0))
+        Settings.PlotSettings.Show4VarPlots = Math.Abs(panelObjs(57).Values2(0))
 
-        Settings.DecimalsTotalN = CInt(Parms(46).Values2(0))
-        Settings.DecimalsProbability = CInt(Parms(46).Values2(0))
-        Settings.DecimalsAlpha = CInt(Parms(308).Values2(0))
-        Settings.DecimalsMean = CInt(Parms(166).Values2(0))
-        Settings.DecimalsStdDev = CInt(Parms(309).Values2(0))
-        Settings.DecimalsMeanRatio = CInt(Parms(145).Values2(0))
-        Settings.DecimalsMeanDiff = CInt(Parms(331).Values2(0))
-        Settings.DecimalsBeta = CInt(Parms(342).Values2(0))
-        Settings.DecimalsSampleSize = CInt(Parms(47).Values2(0))
-        Settings.DecimalsAllocation = CInt(Parms(343).Values2(0))
-        Settings.DecimalsStatistic = CInt(Parms(311).Values2(0))
-        Settings.DecimalsBoundary = CInt(Parms(312).Values2(0))
-        Settings.DecimalsWithin = CInt(Parms(339).Values2(0))
-        Settings.DecimalsBetween = CInt(Parms(340).Values2(0))
+        Settings.DecimalsTotalN = CInt(panelObjs(46).Values2(0))
+        Settings.DecimalsProbability = CInt(panelObjs(46).Values2(0))
+        Settings.DecimalsAlpha = CInt(panelObjs(308).Values2(0))
+        Settings.DecimalsMean = CInt(panelObjs(166).Values2(0))
+        Settings.DecimalsStdDev = CInt(panelObjs(309).Values2(0))
+        Settings.DecimalsMeanRatio = CInt(panelObjs(145).Values2(0))
+        Settings.DecimalsMeanDiff = CInt(panelObjs(331).Values2(0))
+        Settings.DecimalsBeta = CInt(panelObjs(342).Values2(0))
+        Settings.DecimalsSampleSize = CInt(panelObjs(47).Values2(0))
+        Settings.DecimalsAllocation = CInt(panelObjs(343).Values2(0))
+        Settings.DecimalsStatistic = CInt(panelObjs(311).Values2(0))
+        Settings.DecimalsBoundary = CInt(panelObjs(312).Values2(0))
+        Settings.DecimalsWithin = CInt(panelObjs(339).Values2(0))
+        Settings.DecimalsBetween = CInt(panelObjs(340).Values2(0))
 
         ' Matching the resource keyword selects 5000 rows, which equals the case limit checked
         ' after parsing, so every case can get a summary line.
-        If Parms(179).Values2(0) = StringTable.GetResourceString(246387) Then
+        If panelObjs(179).Values2(0) = StringTable.GetResourceString(246387) Then
             Settings.MaxSummaryRows = 5000
         Else
-            Settings.MaxSummaryRows = Math.Abs(CInt(Parms(179).Values2(0)))
+            Settings.MaxSummaryRows = Math.Abs(CInt(panelObjs(179).Values2(0)))
         End If
 
         ' A zero here turns summaries off. With MaxSummaryRows 0, SummaryLines is never allocated
         ' and the "NVal <= MaxSummaryRows" test never holds, because NVal starts at 1.
-        If Math.Abs(Parms(28).Values2(0)) = 0 Then Settings.MaxSummaryRows = 0
+        If Math.Abs(panelObjs(28).Values2(0)) = 0 Then Settings.MaxSummaryRows = 0
 
-        Settings.PlotSettings.DecimalPltProbs = CInt(Parms(47).Values2(0))
-        Tails = Trim(CStr(Parms(22).Values2(0)))
+        Settings.PlotSettings.DecimalPltProbs = CInt(panelObjs(47).Values2(0))
+        Tails = Trim(CStr(panelObjs(22).Values2(0)))
 
         ' An entered 0 gives NPV 1, which solves for power. Any other entry solves for sample
         ' size.
-        NPV = Parms(1).Values2(0) + 1
+        NPV = panelObjs(1).Values2(0) + 1
 
         Select Case NPV
             Case 1
@@ -172,7 +172,7 @@ Partial Module BoundaryCalculator2
                 ' input: 5 is power and 6 is sample size.
                 Settings.FindParm = 5
                 Settings.UseRValue = 0
-                Settings.Param6Text = UCase(Trim(CStr(Parms(317).Values2(0))))
+                Settings.Param6Text = UCase(Trim(CStr(panelObjs(317).Values2(0))))
                 Settings.SampleSizeTypeValue = 0
             Case Else
                 Settings.FindParm = 6
@@ -182,19 +182,19 @@ Partial Module BoundaryCalculator2
                 Settings.SampleSizeTypeValue = 0
         End Select
 
-        PlotHelpers.SetChartDisplayFlags(2, Settings.ChartSettings, Settings.PlotSettings, Parms)
+        PlotHelpers.SetChartDisplayFlags(2, Settings.ChartSettings, Settings.PlotSettings, panelObjs)
 
         NumColumns = 2
         ReDim RulerArr(4)
 
         For Idx = 0 To 3
-            TestName(Idx) = CStr(Parms(150 + Idx).Values2(0))
+            TestName(Idx) = CStr(panelObjs(150 + Idx).Values2(0))
         Next
-        TestName(4) = CStr(Parms(155).Values2(0))
-        TestName(5) = CStr(Parms(159).Values2(0))
-        TestName(6) = CStr(Parms(336).Values2(0))
-        TestName(7) = CStr(Parms(1325).Values2(0))
-        TestName(8) = CStr(Parms(159).Values2(0))
+        TestName(4) = CStr(panelObjs(155).Values2(0))
+        TestName(5) = CStr(panelObjs(159).Values2(0))
+        TestName(6) = CStr(panelObjs(336).Values2(0))
+        TestName(7) = CStr(panelObjs(1325).Values2(0))
+        TestName(8) = CStr(panelObjs(159).Values2(0))
 
         DecPlaces(1) = Settings.DecimalsStatistic
         DecPlaces(2) = Settings.DecimalsStatistic
@@ -295,7 +295,7 @@ Partial Module BoundaryCalculator2
 
                                     NVal = NVal + 1
 
-                                    RtfFormatting.AppendText(xfrm.RichTextBox_Notes, StringTable.GetResourceString(1881014) & NVal)
+                                    RtfFormatting.AppendText(panel.RichTextBox_Notes, StringTable.GetResourceString(1881014) & NVal)
 
                                     IndexArr(1, NVal) = Index1
                                     IndexArr(2, NVal) = Index2
@@ -323,7 +323,7 @@ Partial Module BoundaryCalculator2
                                             ' because LoadStageState receives ValArr together with
                                             ' NVal.
                                             LoadStageState(StageCount, LookCount, NVal, DesignValue1, DesignValue2, DesignValue3, DesignValue4, DesignValue5, DesignValue6, DesignValue7, DesignValue8, DesignValue9, SampleSize, DesignValue10, ValArr, Target, Settings)
-                                            RunGroupSequentialDesign(0, Target, SearchDone, NVal, DesignValue3, DesignValue4, DesignValue5, DesignValue6, DesignValue7, DesignValue8, SampleSize, DesignValue10, Bound1, Bound2, Bound3, Bound4, Achieved, ActualAlpha, Bound5, NumColumns, Bound6, Looks, LookSetting1, LookSetting2, LookSetting3, LookSetting4, IterationCount, AlphaLevel, AlphaFlag, LookIndex, StageIndex, CalcError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, Setting7, Parms, ResultRow, SectionCount, NumberVectorCases, RptListArr, ReportKind, SpendingKind, BoundaryText1, BoundaryText2, BoundaryText3, BoundaryText4, BoundaryText5, BoundaryText6, BoundaryText7, BoundaryText8, BoundaryText9, BoundaryText10, BoundaryText11, OutValue1, OutValue2, RptStr, Subjects, SequentialDesign, MeanDesign, Rulers, xfrm, RptDoc)
+                                            RunGroupSequentialDesign(0, Target, SearchDone, NVal, DesignValue3, DesignValue4, DesignValue5, DesignValue6, DesignValue7, DesignValue8, SampleSize, DesignValue10, Bound1, Bound2, Bound3, Bound4, Achieved, ActualAlpha, Bound5, NumColumns, Bound6, Looks, LookSetting1, LookSetting2, LookSetting3, LookSetting4, IterationCount, AlphaLevel, AlphaFlag, LookIndex, StageIndex, CalcError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, Setting7, panelObjs, ResultRow, SectionCount, NumberVectorCases, RptListArr, ReportKind, SpendingKind, BoundaryText1, BoundaryText2, BoundaryText3, BoundaryText4, BoundaryText5, BoundaryText6, BoundaryText7, BoundaryText8, BoundaryText9, BoundaryText10, BoundaryText11, OutValue1, OutValue2, RptStr, Subjects, SequentialDesign, MeanDesign, Rulers, panel, RptDoc)
                                             If CalcError > "" Then GoTo ErrHandler1
 
                                             ' Worked example: Achieved 0.2 gives Power 0.8, stored
@@ -351,7 +351,7 @@ Partial Module BoundaryCalculator2
                                                 ValArr(6, NVal) = SampleSize
 
                                                 LoadStageState(StageCount, LookCount, NVal, DesignValue1, DesignValue2, DesignValue3, DesignValue4, DesignValue5, DesignValue6, DesignValue7, DesignValue8, DesignValue9, SampleSize, DesignValue10, ValArr, Target, Settings)
-                                                RunGroupSequentialDesign(1, Target, SearchDone, NVal, DesignValue3, DesignValue4, DesignValue5, DesignValue6, DesignValue7, DesignValue8, SampleSize, DesignValue10, Bound1, Bound2, Bound3, Bound4, Achieved, ActualAlpha, Bound5, NumColumns, Bound6, Looks, LookSetting1, LookSetting2, LookSetting3, LookSetting4, IterationCount, AlphaLevel, AlphaFlag, LookIndex, StageIndex, CalcError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, Setting7, Parms, ResultRow, SectionCount, NumberVectorCases, RptListArr, ReportKind, SpendingKind, BoundaryText1, BoundaryText2, BoundaryText3, BoundaryText4, BoundaryText5, BoundaryText6, BoundaryText7, BoundaryText8, BoundaryText9, BoundaryText10, BoundaryText11, OutValue1, OutValue2, RptStr, Subjects, SequentialDesign, MeanDesign, Rulers, xfrm, RptDoc)
+                                                RunGroupSequentialDesign(1, Target, SearchDone, NVal, DesignValue3, DesignValue4, DesignValue5, DesignValue6, DesignValue7, DesignValue8, SampleSize, DesignValue10, Bound1, Bound2, Bound3, Bound4, Achieved, ActualAlpha, Bound5, NumColumns, Bound6, Looks, LookSetting1, LookSetting2, LookSetting3, LookSetting4, IterationCount, AlphaLevel, AlphaFlag, LookIndex, StageIndex, CalcError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, Setting7, panelObjs, ResultRow, SectionCount, NumberVectorCases, RptListArr, ReportKind, SpendingKind, BoundaryText1, BoundaryText2, BoundaryText3, BoundaryText4, BoundaryText5, BoundaryText6, BoundaryText7, BoundaryText8, BoundaryText9, BoundaryText10, BoundaryText11, OutValue1, OutValue2, RptStr, Subjects, SequentialDesign, MeanDesign, Rulers, panel, RptDoc)
                                                 If CalcError > "" Then GoTo ErrHandler1
 
                                                 If Achieved < Target Then
@@ -397,7 +397,7 @@ Partial Module BoundaryCalculator2
                                                     ValArr(6, NVal) = SampleSize
 
                                                     LoadStageState(StageCount, LookCount, NVal, DesignValue1, DesignValue2, DesignValue3, DesignValue4, DesignValue5, DesignValue6, DesignValue7, DesignValue8, DesignValue9, SampleSize, DesignValue10, ValArr, Target, Settings)
-                                                    RunGroupSequentialDesign(1, Target, SearchDone, NVal, DesignValue3, DesignValue4, DesignValue5, DesignValue6, DesignValue7, DesignValue8, SampleSize, DesignValue10, Bound1, Bound2, Bound3, Bound4, Achieved, ActualAlpha, Bound5, NumColumns, Bound6, Looks, LookSetting1, LookSetting2, LookSetting3, LookSetting4, IterationCount, AlphaLevel, AlphaFlag, LookIndex, StageIndex, CalcError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, Setting7, Parms, ResultRow, SectionCount, NumberVectorCases, RptListArr, ReportKind, SpendingKind, BoundaryText1, BoundaryText2, BoundaryText3, BoundaryText4, BoundaryText5, BoundaryText6, BoundaryText7, BoundaryText8, BoundaryText9, BoundaryText10, BoundaryText11, OutValue1, OutValue2, RptStr, Subjects, SequentialDesign, MeanDesign, Rulers, xfrm, RptDoc)
+                                                    RunGroupSequentialDesign(1, Target, SearchDone, NVal, DesignValue3, DesignValue4, DesignValue5, DesignValue6, DesignValue7, DesignValue8, SampleSize, DesignValue10, Bound1, Bound2, Bound3, Bound4, Achieved, ActualAlpha, Bound5, NumColumns, Bound6, Looks, LookSetting1, LookSetting2, LookSetting3, LookSetting4, IterationCount, AlphaLevel, AlphaFlag, LookIndex, StageIndex, CalcError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, Setting7, panelObjs, ResultRow, SectionCount, NumberVectorCases, RptListArr, ReportKind, SpendingKind, BoundaryText1, BoundaryText2, BoundaryText3, BoundaryText4, BoundaryText5, BoundaryText6, BoundaryText7, BoundaryText8, BoundaryText9, BoundaryText10, BoundaryText11, OutValue1, OutValue2, RptStr, Subjects, SequentialDesign, MeanDesign, Rulers, panel, RptDoc)
                                                     If CalcError > "" Then GoTo ErrHandler1
 
                                                     ' The step is halved after the trial and before the
@@ -428,7 +428,7 @@ Partial Module BoundaryCalculator2
                                                         ValArr(6, NVal) = SampleSize
 
                                                         LoadStageState(StageCount, LookCount, NVal, DesignValue1, DesignValue2, DesignValue3, DesignValue4, DesignValue5, DesignValue6, DesignValue7, DesignValue8, DesignValue9, SampleSize, DesignValue10, ValArr, Target, Settings)
-                                                        RunGroupSequentialDesign(1, Target, SearchDone, NVal, DesignValue3, DesignValue4, DesignValue5, DesignValue6, DesignValue7, DesignValue8, SampleSize, DesignValue10, Bound1, Bound2, Bound3, Bound4, Achieved, ActualAlpha, Bound5, NumColumns, Bound6, Looks, LookSetting1, LookSetting2, LookSetting3, LookSetting4, IterationCount, AlphaLevel, AlphaFlag, LookIndex, StageIndex, CalcError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, Setting7, Parms, ResultRow, SectionCount, NumberVectorCases, RptListArr, ReportKind, SpendingKind, BoundaryText1, BoundaryText2, BoundaryText3, BoundaryText4, BoundaryText5, BoundaryText6, BoundaryText7, BoundaryText8, BoundaryText9, BoundaryText10, BoundaryText11, OutValue1, OutValue2, RptStr, Subjects, SequentialDesign, MeanDesign, Rulers, xfrm, RptDoc)
+                                                        RunGroupSequentialDesign(1, Target, SearchDone, NVal, DesignValue3, DesignValue4, DesignValue5, DesignValue6, DesignValue7, DesignValue8, SampleSize, DesignValue10, Bound1, Bound2, Bound3, Bound4, Achieved, ActualAlpha, Bound5, NumColumns, Bound6, Looks, LookSetting1, LookSetting2, LookSetting3, LookSetting4, IterationCount, AlphaLevel, AlphaFlag, LookIndex, StageIndex, CalcError, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, Setting7, panelObjs, ResultRow, SectionCount, NumberVectorCases, RptListArr, ReportKind, SpendingKind, BoundaryText1, BoundaryText2, BoundaryText3, BoundaryText4, BoundaryText5, BoundaryText6, BoundaryText7, BoundaryText8, BoundaryText9, BoundaryText10, BoundaryText11, OutValue1, OutValue2, RptStr, Subjects, SequentialDesign, MeanDesign, Rulers, panel, RptDoc)
                                                         If CalcError > "" Then GoTo ErrHandler1
                                                     Loop Until Achieved > Target
                                                 End If
@@ -545,7 +545,7 @@ Partial Module BoundaryCalculator2
         ' When export is enabled, only the first case's value is sent. No report, summary or
         ' charts are written.
         If Globals.Flags.IsEnabled Then
-            Globals.Flags.ExportPlot(ProcIDNum, 1 - ValArr(5, 1))
+            Globals.Flags.ExportPlot(procId, 1 - ValArr(5, 1))
         Else
             If Settings.ShowReport = 1 Then
                 HeadingWritten = 0
@@ -556,69 +556,69 @@ Partial Module BoundaryCalculator2
                         RptDoc.PageTitle.Line1a = Tails
                         ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1935272), 0, RptDoc)
 
-                        ArgumentBridge.WritePanelValue(Parms, RptDoc, True, "")
+                        ArgumentBridge.WritePanelValue(panelObjs, RptDoc, True, "")
 
                         ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935331), 0, Looks(0).NumStages.ToString(), 0, RptDoc, 3)
                         ' Each design kind lists its own set of boundaries, and a skipped-looks
-                        ' line appears only for boundaries with a positive NumSkipped. Parms 1058
+                        ' line appears only for boundaries with a positive NumSkipped. panelObjs 1058
                         ' to 1061 pair with BE, BH, BFE and BFH in that order.
                         Select Case Looks(0).GSDesign
                             Case 1
                                 If Looks(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, Parms(1058).Values2(0), 0, RptDoc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, panelObjs(1058).Values2(0), 0, RptDoc, 3)
                                 End If
                             Case 2
                                 If Looks(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, Parms(1058).Values2(0), 0, RptDoc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, panelObjs(1058).Values2(0), 0, RptDoc, 3)
                                 End If
                             Case 3
                                 If Looks(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, Parms(1058).Values2(0), 0, RptDoc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, panelObjs(1058).Values2(0), 0, RptDoc, 3)
                                 End If
                                 If Looks(0).BH.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, Parms(1059).Values2(0), 0, RptDoc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, panelObjs(1059).Values2(0), 0, RptDoc, 3)
                                 End If
                             Case 4
                                 If Looks(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, Parms(1058).Values2(0), 0, RptDoc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, panelObjs(1058).Values2(0), 0, RptDoc, 3)
                                 End If
                                 If Looks(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, Parms(1060).Values2(0), 0, RptDoc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, panelObjs(1060).Values2(0), 0, RptDoc, 3)
                                 End If
                             Case 5
                                 If Looks(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, Parms(1058).Values2(0), 0, RptDoc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, panelObjs(1058).Values2(0), 0, RptDoc, 3)
                                 End If
                                 If Looks(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, Parms(1060).Values2(0), 0, RptDoc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, panelObjs(1060).Values2(0), 0, RptDoc, 3)
                                 End If
                             Case 6
                                 If Looks(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, Parms(1058).Values2(0), 0, RptDoc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, panelObjs(1058).Values2(0), 0, RptDoc, 3)
                                 End If
                                 If Looks(0).BH.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, Parms(1059).Values2(0), 0, RptDoc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, panelObjs(1059).Values2(0), 0, RptDoc, 3)
                                 End If
                                 If Looks(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, Parms(1060).Values2(0), 0, RptDoc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, panelObjs(1060).Values2(0), 0, RptDoc, 3)
                                 End If
                                 If Looks(0).BFH.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, Parms(1061).Values2(0), 0, RptDoc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, panelObjs(1061).Values2(0), 0, RptDoc, 3)
                                 End If
                             Case 7
                                 If Looks(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, Parms(1060).Values2(0), 0, RptDoc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, panelObjs(1060).Values2(0), 0, RptDoc, 3)
                                 End If
                             Case 8
                                 If Looks(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, Parms(1060).Values2(0), 0, RptDoc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, panelObjs(1060).Values2(0), 0, RptDoc, 3)
                                 End If
                             Case 9
                                 If Looks(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, Parms(1060).Values2(0), 0, RptDoc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, panelObjs(1060).Values2(0), 0, RptDoc, 3)
                                 End If
                                 If Looks(0).BFH.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, Parms(1061).Values2(0), 0, RptDoc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, panelObjs(1061).Values2(0), 0, RptDoc, 3)
                                 End If
                         End Select
 
@@ -773,7 +773,7 @@ Partial Module BoundaryCalculator2
             If Settings.PlotSettings.ShowPlots = 1 Or Settings.PlotSettings.Show3VarPlots = 1 Or Settings.PlotSettings.Show4VarPlots = 1 Then
 
                 ChartTitles.TestName = TestName(0)
-                Settings.PlotSettings.ProcIDNum = CType(ProcIDNum, Pass2023.Enums.ProcId)
+                Settings.PlotSettings.ProcIDNum = CType(procId, Pass2023.Enums.ProcId)
                 Settings.PlotSettings.PowerDisplay = ChartBuilder.PowerDisplayModes.Rows
 
                 Settings.PlotSettings.PlotDataInputType = Pass2023.Enums._PlotDataInputType.TwoSample
@@ -781,8 +781,8 @@ Partial Module BoundaryCalculator2
                 Settings.PlotSettings.iN2_R_Perc = 8
                 Settings.PlotSettings.SampleSizeType = CType(Settings.SampleSizeTypeValue, Pass2023.Enums._SampleSizeType)
 
-                Settings.PlotSettings.DisplayTotalN = Math.Abs(Parms(101).Values2(0))
-                Settings.PlotSettings.TotalNTitle = CStr(Parms(336).Values2(0))
+                Settings.PlotSettings.DisplayTotalN = Math.Abs(panelObjs(101).Values2(0))
+                Settings.PlotSettings.TotalNTitle = CStr(panelObjs(336).Values2(0))
                 Settings.PlotSettings.UseR = CType(Settings.UseRValue, Pass2023.Enums._UseRType)
 
                 ' LoadData must follow the case loop because ValArr rows 5 and 6 hold the computed
@@ -791,82 +791,82 @@ Partial Module BoundaryCalculator2
 
                 Settings.PlotSettings.PlotSubType = ChartBuilder.PlotSubTypeKind.ScatterSubType
                 Settings.PlotSettings.iYAxisParm = Settings.FindParm
-                If Parms(23).Values2(0) > 0 Then
-                    Settings.PlotSettings.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(Parms(23).Values2(0)), 1)))
+                If panelObjs(23).Values2(0) > 0 Then
+                    Settings.PlotSettings.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(panelObjs(23).Values2(0)), 1)))
                 Else
                     Settings.PlotSettings.iXAxisParm = 0
                 End If
 
-                If Parms(24).Values2(0) > 0 Then
-                    Settings.PlotSettings.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(Parms(24).Values2(0)), 1)))
+                If panelObjs(24).Values2(0) > 0 Then
+                    Settings.PlotSettings.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(panelObjs(24).Values2(0)), 1)))
                 Else
                     Settings.PlotSettings.iLegendParm = 0
                 End If
-                Settings.PlotSettings.Interactive = CInt(Parms(25).Values2(0))
-                Settings.PlotSettings.ShowWhen = CType(CInt(Parms(70).Values2(0)), ChartBuilder.ShowWhenMode)
+                Settings.PlotSettings.Interactive = CInt(panelObjs(25).Values2(0))
+                Settings.PlotSettings.ShowWhen = CType(CInt(panelObjs(70).Values2(0)), ChartBuilder.ShowWhenMode)
 
-                ChartBuilder.ApplyPlotOption(Parms(17).Values2(0), Settings.PlotSettings, xfrm)
+                ChartBuilder.ApplyPlotOption(panelObjs(17).Values2(0), Settings.PlotSettings, panel)
 
-                ' The line and bar charts share the axis and legend choices from Parms 62 to 64.
+                ' The line and bar charts share the axis and legend choices from panelObjs 62 to 64.
                 ' They differ only in their interactivity, ShowWhen and option entries.
                 Settings.PlotSettings.PlotSubType = ChartBuilder.PlotSubTypeKind.LineSubType
                 Settings.PlotSettings.iYAxisParm = Settings.FindParm
 
-                If Parms(62).Values2(0) > 0 Then
-                    Settings.PlotSettings.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(Parms(62).Values2(0)), 1)))
+                If panelObjs(62).Values2(0) > 0 Then
+                    Settings.PlotSettings.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(panelObjs(62).Values2(0)), 1)))
                 Else
                     Settings.PlotSettings.iXAxisParm = 0
                 End If
 
-                If Parms(63).Values2(0) > 0 Then
-                    Settings.PlotSettings.iZAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(Parms(63).Values2(0)), 1)))
+                If panelObjs(63).Values2(0) > 0 Then
+                    Settings.PlotSettings.iZAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(panelObjs(63).Values2(0)), 1)))
                 Else
                     Settings.PlotSettings.iZAxisParm = 0
                 End If
 
-                If Parms(64).Values2(0) > 0 Then
-                    Settings.PlotSettings.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(Parms(64).Values2(0)), 1)))
+                If panelObjs(64).Values2(0) > 0 Then
+                    Settings.PlotSettings.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(panelObjs(64).Values2(0)), 1)))
                 Else
                     Settings.PlotSettings.iLegendParm = 0
                 End If
 
-                Settings.PlotSettings.Interactive = CInt(Parms(53).Values2(0))
-                Settings.PlotSettings.ShowWhen = CType(CInt(Parms(71).Values2(0)), ChartBuilder.ShowWhenMode)
+                Settings.PlotSettings.Interactive = CInt(panelObjs(53).Values2(0))
+                Settings.PlotSettings.ShowWhen = CType(CInt(panelObjs(71).Values2(0)), ChartBuilder.ShowWhenMode)
 
-                ChartBuilder.ApplyPlotOption(Parms(52).Values2(0), Settings.PlotSettings, xfrm)
+                ChartBuilder.ApplyPlotOption(panelObjs(52).Values2(0), Settings.PlotSettings, panel)
 
                 Settings.PlotSettings.PlotSubType = ChartBuilder.PlotSubTypeKind.BarSubType
                 Settings.PlotSettings.iYAxisParm = Settings.FindParm
 
-                If Parms(62).Values2(0) > 0 Then
-                    Settings.PlotSettings.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(Parms(62).Values2(0)), 1)))
+                If panelObjs(62).Values2(0) > 0 Then
+                    Settings.PlotSettings.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(panelObjs(62).Values2(0)), 1)))
                 Else
                     Settings.PlotSettings.iXAxisParm = 0
                 End If
 
-                If Parms(63).Values2(0) > 0 Then
-                    Settings.PlotSettings.iZAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(Parms(63).Values2(0)), 1)))
+                If panelObjs(63).Values2(0) > 0 Then
+                    Settings.PlotSettings.iZAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(panelObjs(63).Values2(0)), 1)))
                 Else
                     Settings.PlotSettings.iZAxisParm = 0
                 End If
 
-                If Parms(64).Values2(0) > 0 Then
-                    Settings.PlotSettings.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(Parms(64).Values2(0)), 1)))
+                If panelObjs(64).Values2(0) > 0 Then
+                    Settings.PlotSettings.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1950911), CInt(panelObjs(64).Values2(0)), 1)))
                 Else
                     Settings.PlotSettings.iLegendParm = 0
                 End If
 
-                Settings.PlotSettings.Interactive = CInt(Parms(55).Values2(0))
-                Settings.PlotSettings.ShowWhen = CType(CInt(Parms(72).Values2(0)), ChartBuilder.ShowWhenMode)
+                Settings.PlotSettings.Interactive = CInt(panelObjs(55).Values2(0))
+                Settings.PlotSettings.ShowWhen = CType(CInt(panelObjs(72).Values2(0)), ChartBuilder.ShowWhenMode)
 
-                ChartBuilder.ApplyPlotOption(Parms(54).Values2(0), Settings.PlotSettings, xfrm)
+                ChartBuilder.ApplyPlotOption(panelObjs(54).Values2(0), Settings.PlotSettings, panel)
 
             End If
 
             ' The plot sections are laid out after all three charts have been drawn, using the
             ' same show-plot test.
             If Settings.PlotSettings.ShowPlots = 1 Or Settings.PlotSettings.Show3VarPlots = 1 Or Settings.PlotSettings.Show4VarPlots = 1 Then
-                RtfFormatting.AppendText(xfrm.RichTextBox_Notes, RptStr(6))
+                RtfFormatting.AppendText(panel.RichTextBox_Notes, RptStr(6))
 
                 RptDoc.PictureSizeFlag = 1
                 RptDoc.FirstSectionTitle = 1
@@ -883,7 +883,7 @@ Partial Module BoundaryCalculator2
 
             ' Section lists are read on both paths, including when no charts were drawn.
             ArgumentBridge.ReadSectionLists(0, SectionCount, RptListArr, RptStr)
-            xfrm.ShowPanelNotes(CInt(Parms(90).Values2(0)), RptDoc)
+            panel.ShowPanelNotes(CInt(panelObjs(90).Values2(0)), RptDoc)
         End If
 
 ' Reached after normal completion, and from ErrHandler through Resume.

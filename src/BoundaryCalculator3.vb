@@ -1,8 +1,8 @@
 Imports Microsoft.VisualBasic.CompilerServices
 
 Partial Module BoundaryCalculator3
-    Public Sub BuildReport(ByRef DoingWhich As Integer, ByRef ptArray() As PanelObjects.PanelObjType, _
-                           ByRef wf As Pass2023.PanelFrm)
+    Public Sub BuildReport(ByRef procId As Integer, ByRef panelObjs() As PanelObjects.PanelObjType, _
+                           ByRef panel As Pass2023.PanelFrm)
         Dim TargetCase As Integer
         Dim designA, designB, designC, designD, designE, designF, designG As Double
         Dim initA, initB As Integer
@@ -65,7 +65,7 @@ Partial Module BoundaryCalculator3
         Globals.ProgressCount = 0
         System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor
         Globals.ProgressCount = 0
-        RtfFormatting.AppendText(wf.RichTextBox_Notes, Globals.InfoMessages(53))
+        RtfFormatting.AppendText(panel.RichTextBox_Notes, Globals.InfoMessages(53))
 
         ' From here on, any runtime error jumps to FileErr. Failures reported through
         ' TempErrMsg go to NumbersNoGood instead.
@@ -80,7 +80,7 @@ Partial Module BoundaryCalculator3
         ' The seed is checked before any list is parsed, and a rejected seed stops the run
         ' with the checker's message. The seed and its status go to every RunDesign call and
         ' to the header.
-        RandomSeed = MathHelper.ToNumber(ptArray(40).Values2(0))
+        RandomSeed = MathHelper.ToNumber(panelObjs(40).Values2(0))
         RandomSource.CheckSeed(RandomSeed, seedOk, TempErrMsg)
         If TempErrMsg <> "" Then
             GoTo NumbersNoGood
@@ -89,63 +89,63 @@ Partial Module BoundaryCalculator3
         ' These flags come from a Math member named by a resource string, called late-bound on
         ' the raw entry. A result of 0 turns the section off, and ShowReport and the plot
         ' flags are later compared to 1 exactly.
-        PlotData.ShowReferences = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {ptArray(196).Values2(0)}, Nothing, Nothing, Nothing))
-        PlotData.ParamText1 = UCase(Trim(CStr(ptArray(2).Values2(0))))
-        PlotData.ParamText2 = UCase(Trim(CStr(ptArray(3).Values2(0))))
-        PlotData.ParamText7 = UCase(Trim(CStr(ptArray(1329).Values2(0))))
-        PlotData.ParamText3 = UCase(Trim(CStr(ptArray(8).Values2(0))))
-        PlotData.ParamText4 = UCase(Trim(CStr(ptArray(9).Values2(0))))
+        PlotData.ShowReferences = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {panelObjs(196).Values2(0)}, Nothing, Nothing, Nothing))
+        PlotData.ParamText1 = UCase(Trim(CStr(panelObjs(2).Values2(0))))
+        PlotData.ParamText2 = UCase(Trim(CStr(panelObjs(3).Values2(0))))
+        PlotData.ParamText7 = UCase(Trim(CStr(panelObjs(1329).Values2(0))))
+        PlotData.ParamText3 = UCase(Trim(CStr(panelObjs(8).Values2(0))))
+        PlotData.ParamText4 = UCase(Trim(CStr(panelObjs(9).Values2(0))))
         ' The entry's position selects one character of a lookup string, and Val turns that
         ' character into the parameter index. A zero or negative entry leaves the index at its
         ' default.
-        If ptArray(23).Values2(0) > 0 Then
-            PlotData.XAxisIndex = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(ptArray(23).Values2(0)), 1)))
+        If panelObjs(23).Values2(0) > 0 Then
+            PlotData.XAxisIndex = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(panelObjs(23).Values2(0)), 1)))
         End If
-        If ptArray(24).Values2(0) > 0 Then
-            PlotData.LegendIndex = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(ptArray(24).Values2(0)), 1)))
+        If panelObjs(24).Values2(0) > 0 Then
+            PlotData.LegendIndex = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(panelObjs(24).Values2(0)), 1)))
         End If
 
         ' TempCol is the upper limit for the doubling phase of both size searches.
-        TempCol = CInt(MathHelper.ToDoubleValue(ptArray(1045).Values2(0)))
-        PlotData.ShowReport = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {ptArray(180).Values2(0)}, Nothing, Nothing, Nothing))
-        PlotData.ShowDefinitions = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {ptArray(20).Values2(0)}, Nothing, Nothing, Nothing))
-        PlotData.Plot.ShowPlots = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {ptArray(12).Values2(0)}, Nothing, Nothing, Nothing))
-        PlotData.Plot.Show3VarPlots = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {ptArray(56).Values2(0)}, Nothing, Nothing, Nothing))
-        PlotData.Plot.Show4VarPlots = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {ptArray(57).Values2(0)}, Nothing, Nothing, Nothing))
-        PlotData.NumOfVarPlots = CInt(ptArray(46).Values2(0))
-        PlotData.iVarPlots = CInt(ptArray(46).Values2(0))
-        PlotData.ControlClick = CInt(ptArray(308).Values2(0))
-        PlotData.TextFontSize = CInt(ptArray(166).Values2(0))
-        PlotData.PlotHeightEnterPos = CInt(ptArray(145).Values2(0))
-        PlotData.PlotBoldLineWidth = CInt(ptArray(331).Values2(0))
-        PlotData.LegendFontSize = CInt(ptArray(342).Values2(0))
-        PlotData.LFEOffSetOverride = CInt(ptArray(47).Values2(0))
-        PlotData.LegendEndOffset = CInt(ptArray(343).Values2(0))
-        PlotData.ShowZFrom = CInt(ptArray(311).Values2(0))
-        PlotData.XAxisMin = CInt(ptArray(339).Values2(0))
-        PlotData.XAxisMax = CInt(ptArray(340).Values2(0))
+        TempCol = CInt(MathHelper.ToDoubleValue(panelObjs(1045).Values2(0)))
+        PlotData.ShowReport = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {panelObjs(180).Values2(0)}, Nothing, Nothing, Nothing))
+        PlotData.ShowDefinitions = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {panelObjs(20).Values2(0)}, Nothing, Nothing, Nothing))
+        PlotData.Plot.ShowPlots = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {panelObjs(12).Values2(0)}, Nothing, Nothing, Nothing))
+        PlotData.Plot.Show3VarPlots = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {panelObjs(56).Values2(0)}, Nothing, Nothing, Nothing))
+        PlotData.Plot.Show4VarPlots = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {panelObjs(57).Values2(0)}, Nothing, Nothing, Nothing))
+        PlotData.NumOfVarPlots = CInt(panelObjs(46).Values2(0))
+        PlotData.iVarPlots = CInt(panelObjs(46).Values2(0))
+        PlotData.ControlClick = CInt(panelObjs(308).Values2(0))
+        PlotData.TextFontSize = CInt(panelObjs(166).Values2(0))
+        PlotData.PlotHeightEnterPos = CInt(panelObjs(145).Values2(0))
+        PlotData.PlotBoldLineWidth = CInt(panelObjs(331).Values2(0))
+        PlotData.LegendFontSize = CInt(panelObjs(342).Values2(0))
+        PlotData.LFEOffSetOverride = CInt(panelObjs(47).Values2(0))
+        PlotData.LegendEndOffset = CInt(panelObjs(343).Values2(0))
+        PlotData.ShowZFrom = CInt(panelObjs(311).Values2(0))
+        PlotData.XAxisMin = CInt(panelObjs(339).Values2(0))
+        PlotData.XAxisMax = CInt(panelObjs(340).Values2(0))
         ' When the entry equals a fixed resource text, the detail limit becomes 5000, the same
         ' as the case limit, so every case can get a detail row. Any other entry is read as a
         ' count with its sign dropped.
-        If ptArray(179).Values2(0) = StringTable.GetResourceString(246387) Then
+        If panelObjs(179).Values2(0) = StringTable.GetResourceString(246387) Then
             PlotData.PlotSaveIndex = 5000
         Else
-            PlotData.PlotSaveIndex = Math.Abs(CInt(ptArray(179).Values2(0)))
+            PlotData.PlotSaveIndex = Math.Abs(CInt(panelObjs(179).Values2(0)))
         End If
         ' A zero result for entry 28 overrides entry 179 and turns detail rows off.
-        If NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {ptArray(28).Values2(0)}, Nothing, Nothing, Nothing) = 0 Then PlotData.PlotSaveIndex = 0
-        PlotData.Plot.DecimalPltProbs = CInt(ptArray(47).Values2(0))
+        If NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {panelObjs(28).Values2(0)}, Nothing, Nothing, Nothing) = 0 Then PlotData.PlotSaveIndex = 0
+        PlotData.Plot.DecimalPltProbs = CInt(panelObjs(47).Values2(0))
 
-        PlotTitle = Trim(CStr(ptArray(22).Values2(0)))
+        PlotTitle = Trim(CStr(panelObjs(22).Values2(0)))
         ' The entry is zero-based, so adding 1 gives the case number. Case 1 computes power,
-        ' and any other case lets ptArray(323) choose what is solved. NumOfGroups is later
+        ' and any other case lets panelObjs(323) choose what is solved. NumOfGroups is later
         ' used as the PlotSFR column being solved and as the plot's y-axis parameter: 4 for
         ' power, 5 for the column-5 size and 6 for the column-6 value.
-        InstructionCase = CInt(ptArray(1).Values2(0) + 1)
+        InstructionCase = CInt(panelObjs(1).Values2(0) + 1)
         Select Case InstructionCase
             Case 1 : PlotData.NumOfGroups = 4
             Case Else
-                TargetCase = CInt(ptArray(323).Values2(0))
+                TargetCase = CInt(panelObjs(323).Values2(0))
                 ' NumTTests decides how column 6 is read: 0 is a second size, 1 a multiplier
                 ' of column 5, and 2 a percentage. TargetToVary picks the title and axis
                 ' entries. SPPtPt is Yes exactly when TargetToVary is 1 or 2, and it adds two
@@ -161,86 +161,86 @@ Partial Module BoundaryCalculator3
                     Case 1
                         PlotData.NumOfGroups = 6
                         PlotData.NumTTests = 0
-                        PlotData.Xaxis = UCase(Trim(CStr(ptArray(320).Values2(0))))
+                        PlotData.Xaxis = UCase(Trim(CStr(panelObjs(320).Values2(0))))
                         PlotData.YAxis = StringTable.GetResourceString(2681)
                         PlotData.TargetToVary = 0
                     Case 2
                         PlotData.NumOfGroups = 5
                         PlotData.NumTTests = 0
                         PlotData.Xaxis = StringTable.GetResourceString(2681)
-                        PlotData.YAxis = UCase(Trim(CStr(ptArray(321).Values2(0))))
+                        PlotData.YAxis = UCase(Trim(CStr(panelObjs(321).Values2(0))))
                         PlotData.TargetToVary = 0
                     Case 3
                         PlotData.NumOfGroups = 5
                         PlotData.NumTTests = 1
                         PlotData.Xaxis = StringTable.GetResourceString(2681)
-                        PlotData.YAxis = UCase(Trim(CStr(ptArray(322).Values2(0))))
+                        PlotData.YAxis = UCase(Trim(CStr(panelObjs(322).Values2(0))))
                         SPPtPt = Pass2023.Enums._YesNo.Yes
                         PlotData.TargetToVary = 1
                     Case 4
                         PlotData.NumOfGroups = 5
                         PlotData.NumTTests = 2
                         PlotData.Xaxis = StringTable.GetResourceString(2681)
-                        PlotData.YAxis = UCase(Trim(CStr(ptArray(328).Values2(0))))
+                        PlotData.YAxis = UCase(Trim(CStr(panelObjs(328).Values2(0))))
                         SPPtPt = Pass2023.Enums._YesNo.Yes
                         PlotData.TargetToVary = 2
                 End Select
         End Select
 
-        ' Only power runs reach this block. They read their own selector, ptArray(313), into
-        ' TargetCase. As a result, TargetCase below holds ptArray(313) for power runs and
-        ' ptArray(323) for the others.
+        ' Only power runs reach this block. They read their own selector, panelObjs(313), into
+        ' TargetCase. As a result, TargetCase below holds panelObjs(313) for power runs and
+        ' panelObjs(323) for the others.
         If PlotData.NumOfGroups < 5 Then
-            TargetCase = CInt(ptArray(313).Values2(0))
+            TargetCase = CInt(panelObjs(313).Values2(0))
             Select Case TargetCase
                 Case 0
                     PlotData.NumTTests = 1
                     PPtPt.ARatio = 6
-                    PlotData.Xaxis = UCase(Trim(CStr(ptArray(6).Values2(0))))
+                    PlotData.Xaxis = UCase(Trim(CStr(panelObjs(6).Values2(0))))
                     PlotData.YAxis = StringTable.GetResourceString(21503)
                     PlotData.TargetToVary = 0
                 Case 1
                     PlotData.NumTTests = 0
-                    PlotData.Xaxis = UCase(Trim(CStr(ptArray(317).Values2(0))))
-                    PlotData.YAxis = UCase(Trim(CStr(ptArray(117).Values2(0))))
+                    PlotData.Xaxis = UCase(Trim(CStr(panelObjs(317).Values2(0))))
+                    PlotData.YAxis = UCase(Trim(CStr(panelObjs(117).Values2(0))))
                     PlotData.TargetToVary = 0
                 Case 2
                     PlotData.NumTTests = 1
-                    PlotData.Xaxis = UCase(Trim(CStr(ptArray(317).Values2(0))))
-                    PlotData.YAxis = UCase(Trim(CStr(ptArray(118).Values2(0))))
+                    PlotData.Xaxis = UCase(Trim(CStr(panelObjs(317).Values2(0))))
+                    PlotData.YAxis = UCase(Trim(CStr(panelObjs(118).Values2(0))))
                     SPPtPt = Pass2023.Enums._YesNo.Yes
                     PlotData.TargetToVary = 1
                 Case Else
                     PlotData.NumTTests = 2
-                    PlotData.Xaxis = UCase(Trim(CStr(ptArray(329).Values2(0))))
-                    PlotData.YAxis = UCase(Trim(CStr(ptArray(330).Values2(0))))
+                    PlotData.Xaxis = UCase(Trim(CStr(panelObjs(329).Values2(0))))
+                    PlotData.YAxis = UCase(Trim(CStr(panelObjs(330).Values2(0))))
                     SPPtPt = Pass2023.Enums._YesNo.Yes
                     PlotData.TargetToVary = 2
             End Select
         End If
 
-        PlotHelpers.SetChartDisplayFlags(2, PlotData.Chart, PlotData.Plot, ptArray)
+        PlotHelpers.SetChartDisplayFlags(2, PlotData.Chart, PlotData.Plot, panelObjs)
         callMode = 2
         ReDim RTArray(4)
 
         For TitleCntr = 0 To 4
-            TestNames(TitleCntr) = CStr(ptArray(150 + TitleCntr).Values2(0))
+            TestNames(TitleCntr) = CStr(panelObjs(150 + TitleCntr).Values2(0))
         Next
         ' TestNames 5 and 6 follow the meaning of column 6, so their source entries change
         ' with TargetToVary.
         Select Case PlotData.TargetToVary
             Case 0
-                TestNames(5) = CStr(ptArray(157).Values2(0))
-                TestNames(6) = CStr(ptArray(158).Values2(0))
+                TestNames(5) = CStr(panelObjs(157).Values2(0))
+                TestNames(6) = CStr(panelObjs(158).Values2(0))
             Case 1
-                TestNames(5) = CStr(ptArray(157).Values2(0))
-                TestNames(6) = CStr(ptArray(337).Values2(0))
+                TestNames(5) = CStr(panelObjs(157).Values2(0))
+                TestNames(6) = CStr(panelObjs(337).Values2(0))
             Case 2
-                TestNames(5) = CStr(ptArray(336).Values2(0))
-                TestNames(6) = CStr(ptArray(338).Values2(0))
+                TestNames(5) = CStr(panelObjs(336).Values2(0))
+                TestNames(6) = CStr(panelObjs(338).Values2(0))
         End Select
-        TestNames(7) = CStr(ptArray(1330).Values2(0))
-        TestNames(8) = CStr(ptArray(159).Values2(0))
+        TestNames(7) = CStr(panelObjs(1330).Values2(0))
+        TestNames(8) = CStr(panelObjs(159).Values2(0))
 
         ' There is one entry per parameter, passed with the plot arrays. Entry 6 follows
         ' TargetToVary in the same way as the titles.
@@ -260,7 +260,7 @@ Partial Module BoundaryCalculator3
         N3ArrFixed(7) = PlotData.ShowZFrom
         PlotData.Plot.PowerId = 4
         ' PowerId 4 marks the power column, and its title becomes TestNames(8). The
-        ' parameter-4 title read from ptArray(154) is therefore replaced on plots.
+        ' parameter-4 title read from panelObjs(154) is therefore replaced on plots.
         TestNames(PlotData.Plot.PowerId) = TestNames(PlotData.Plot.NumParameters + 1)
 
         ArgumentBridge.ResetDocument(AAHd)
@@ -370,7 +370,7 @@ Partial Module BoundaryCalculator3
                                     ' NumPlots is the row number of this case in every case
                                     ' array.
                                     NumPlots = NumPlots + 1
-                                    RtfFormatting.AppendText(wf.RichTextBox_Notes, StringTable.GetResourceString(1881014) & CStr(NumPlots))
+                                    RtfFormatting.AppendText(panel.RichTextBox_Notes, StringTable.GetResourceString(1881014) & CStr(NumPlots))
 
                                     TempInts(1, NumPlots) = Cntr
                                     TempInts(2, NumPlots) = IVal
@@ -397,7 +397,7 @@ Partial Module BoundaryCalculator3
                                             ' in mode 0 runs at the entered sizes, and the
                                             ' shortfall 1 − power replaces the column-4 input.
                                             InitializeStageState(initA, initB, NumPlots, initC, initD, designA, designB, designC, designD, designE, designF, designG, ABpt, BValR, PlotSFR, targetPower, PlotData)
-                                            RunDesign(0, targetPower, VIL, NumPlots, designA, designB, designC, designD, designE, designF, ABpt, BValR, result1, result2, result3, result4, powerValue, alphaValue, result5, callMode, result6, looks, runOptA, runOptB, runOptC, runOptD, countValue, RandomSeed, seedOk, lookIndex1, lookIndex2, TempErrMsg, opt1, opt2, opt3, opt4, opt5, opt6, ptArray, rowValues, sectionCount, TPD4, SectList, powerMethod, boundaryType, label1, label2, label3, label4, label5, label6, label7, label8, label9, label10, result7, result8, SectionTitles, subjects, gsDesign, gsMean, rulers, wf, AAHd)
+                                            RunDesign(0, targetPower, VIL, NumPlots, designA, designB, designC, designD, designE, designF, ABpt, BValR, result1, result2, result3, result4, powerValue, alphaValue, result5, callMode, result6, looks, runOptA, runOptB, runOptC, runOptD, countValue, RandomSeed, seedOk, lookIndex1, lookIndex2, TempErrMsg, opt1, opt2, opt3, opt4, opt5, opt6, panelObjs, rowValues, sectionCount, TPD4, SectList, powerMethod, boundaryType, label1, label2, label3, label4, label5, label6, label7, label8, label9, label10, result7, result8, SectionTitles, subjects, gsDesign, gsMean, rulers, panel, AAHd)
                                             If TempErrMsg > "" Then GoTo NumbersNoGood
                                             BetaVal = 1 - powerValue
                                             Dsfrc = BetaVal
@@ -425,7 +425,7 @@ Partial Module BoundaryCalculator3
                                                 ' size reported.
                                                 PlotSFR(5, NumPlots) = ABpt
                                                 InitializeStageState(initA, initB, NumPlots, initC, initD, designA, designB, designC, designD, designE, designF, designG, ABpt, BValR, PlotSFR, targetPower, PlotData)
-                                                RunDesign(1, targetPower, VIL, NumPlots, designA, designB, designC, designD, designE, designF, ABpt, BValR, result1, result2, result3, result4, powerValue, alphaValue, result5, callMode, result6, looks, runOptA, runOptB, runOptC, runOptD, countValue, RandomSeed, seedOk, lookIndex1, lookIndex2, TempErrMsg, opt1, opt2, opt3, opt4, opt5, opt6, ptArray, rowValues, sectionCount, TPD4, SectList, powerMethod, boundaryType, label1, label2, label3, label4, label5, label6, label7, label8, label9, label10, result7, result8, SectionTitles, subjects, gsDesign, gsMean, rulers, wf, AAHd)
+                                                RunDesign(1, targetPower, VIL, NumPlots, designA, designB, designC, designD, designE, designF, ABpt, BValR, result1, result2, result3, result4, powerValue, alphaValue, result5, callMode, result6, looks, runOptA, runOptB, runOptC, runOptD, countValue, RandomSeed, seedOk, lookIndex1, lookIndex2, TempErrMsg, opt1, opt2, opt3, opt4, opt5, opt6, panelObjs, rowValues, sectionCount, TPD4, SectList, powerMethod, boundaryType, label1, label2, label3, label4, label5, label6, label7, label8, label9, label10, result7, result8, SectionTitles, subjects, gsDesign, gsMean, rulers, panel, AAHd)
                                                 If TempErrMsg > "" Then GoTo NumbersNoGood
 
                                                 ' Doubling stops when a size already above TempCol
@@ -472,7 +472,7 @@ Partial Module BoundaryCalculator3
                                                     If rdn = 1 Then VIL = 1
                                                     PlotSFR(5, NumPlots) = ABpt
                                                     InitializeStageState(initA, initB, NumPlots, initC, initD, designA, designB, designC, designD, designE, designF, designG, ABpt, BValR, PlotSFR, targetPower, PlotData)
-                                                    RunDesign(1, targetPower, VIL, NumPlots, designA, designB, designC, designD, designE, designF, ABpt, BValR, result1, result2, result3, result4, powerValue, alphaValue, result5, callMode, result6, looks, runOptA, runOptB, runOptC, runOptD, countValue, RandomSeed, seedOk, lookIndex1, lookIndex2, TempErrMsg, opt1, opt2, opt3, opt4, opt5, opt6, ptArray, rowValues, sectionCount, TPD4, SectList, powerMethod, boundaryType, label1, label2, label3, label4, label5, label6, label7, label8, label9, label10, result7, result8, SectionTitles, subjects, gsDesign, gsMean, rulers, wf, AAHd)
+                                                    RunDesign(1, targetPower, VIL, NumPlots, designA, designB, designC, designD, designE, designF, ABpt, BValR, result1, result2, result3, result4, powerValue, alphaValue, result5, callMode, result6, looks, runOptA, runOptB, runOptC, runOptD, countValue, RandomSeed, seedOk, lookIndex1, lookIndex2, TempErrMsg, opt1, opt2, opt3, opt4, opt5, opt6, panelObjs, rowValues, sectionCount, TPD4, SectList, powerMethod, boundaryType, label1, label2, label3, label4, label5, label6, label7, label8, label9, label10, result7, result8, SectionTitles, subjects, gsDesign, gsMean, rulers, panel, AAHd)
                                                     If TempErrMsg > "" Then GoTo NumbersNoGood
                                                     ' CInt rounds halves to the even integer, so CInt(1
                                                     ' / 2) is 0. This is what makes the move after the
@@ -498,7 +498,7 @@ Partial Module BoundaryCalculator3
                                                         ABpt = ABpt + 1
                                                         PlotSFR(5, NumPlots) = ABpt
                                                         InitializeStageState(initA, initB, NumPlots, initC, initD, designA, designB, designC, designD, designE, designF, designG, ABpt, BValR, PlotSFR, targetPower, PlotData)
-                                                        RunDesign(1, targetPower, VIL, NumPlots, designA, designB, designC, designD, designE, designF, ABpt, BValR, result1, result2, result3, result4, powerValue, alphaValue, result5, callMode, result6, looks, runOptA, runOptB, runOptC, runOptD, countValue, RandomSeed, seedOk, lookIndex1, lookIndex2, TempErrMsg, opt1, opt2, opt3, opt4, opt5, opt6, ptArray, rowValues, sectionCount, TPD4, SectList, powerMethod, boundaryType, label1, label2, label3, label4, label5, label6, label7, label8, label9, label10, result7, result8, SectionTitles, subjects, gsDesign, gsMean, rulers, wf, AAHd)
+                                                        RunDesign(1, targetPower, VIL, NumPlots, designA, designB, designC, designD, designE, designF, ABpt, BValR, result1, result2, result3, result4, powerValue, alphaValue, result5, callMode, result6, looks, runOptA, runOptB, runOptC, runOptD, countValue, RandomSeed, seedOk, lookIndex1, lookIndex2, TempErrMsg, opt1, opt2, opt3, opt4, opt5, opt6, panelObjs, rowValues, sectionCount, TPD4, SectList, powerMethod, boundaryType, label1, label2, label3, label4, label5, label6, label7, label8, label9, label10, result7, result8, SectionTitles, subjects, gsDesign, gsMean, rulers, panel, AAHd)
                                                         If TempErrMsg > "" Then GoTo NumbersNoGood
                                                     Loop Until powerValue > targetPower
                                                 End If
@@ -518,7 +518,7 @@ Partial Module BoundaryCalculator3
                                                 iA = iA + 1
                                                 PlotSFR(6, NumPlots) = BValR
                                                 InitializeStageState(initA, initB, NumPlots, initC, initD, designA, designB, designC, designD, designE, designF, designG, ABpt, BValR, PlotSFR, targetPower, PlotData)
-                                                RunDesign(1, targetPower, VIL, NumPlots, designA, designB, designC, designD, designE, designF, ABpt, BValR, result1, result2, result3, result4, powerValue, alphaValue, result5, callMode, result6, looks, runOptA, runOptB, runOptC, runOptD, countValue, RandomSeed, seedOk, lookIndex1, lookIndex2, TempErrMsg, opt1, opt2, opt3, opt4, opt5, opt6, ptArray, rowValues, sectionCount, TPD4, SectList, powerMethod, boundaryType, label1, label2, label3, label4, label5, label6, label7, label8, label9, label10, result7, result8, SectionTitles, subjects, gsDesign, gsMean, rulers, wf, AAHd)
+                                                RunDesign(1, targetPower, VIL, NumPlots, designA, designB, designC, designD, designE, designF, ABpt, BValR, result1, result2, result3, result4, powerValue, alphaValue, result5, callMode, result6, looks, runOptA, runOptB, runOptC, runOptD, countValue, RandomSeed, seedOk, lookIndex1, lookIndex2, TempErrMsg, opt1, opt2, opt3, opt4, opt5, opt6, panelObjs, rowValues, sectionCount, TPD4, SectList, powerMethod, boundaryType, label1, label2, label3, label4, label5, label6, label7, label8, label9, label10, result7, result8, SectionTitles, subjects, gsDesign, gsMean, rulers, panel, AAHd)
                                                 If TempErrMsg > "" Then GoTo NumbersNoGood
 
                                                 If powerValue < targetPower Then
@@ -540,7 +540,7 @@ Partial Module BoundaryCalculator3
                                                     If rdn = 1 Then VIL = 1
                                                     PlotSFR(6, NumPlots) = BValR
                                                     InitializeStageState(initA, initB, NumPlots, initC, initD, designA, designB, designC, designD, designE, designF, designG, ABpt, BValR, PlotSFR, targetPower, PlotData)
-                                                    RunDesign(1, targetPower, VIL, NumPlots, designA, designB, designC, designD, designE, designF, ABpt, BValR, result1, result2, result3, result4, powerValue, alphaValue, result5, callMode, result6, looks, runOptA, runOptB, runOptC, runOptD, countValue, RandomSeed, seedOk, lookIndex1, lookIndex2, TempErrMsg, opt1, opt2, opt3, opt4, opt5, opt6, ptArray, rowValues, sectionCount, TPD4, SectList, powerMethod, boundaryType, label1, label2, label3, label4, label5, label6, label7, label8, label9, label10, result7, result8, SectionTitles, subjects, gsDesign, gsMean, rulers, wf, AAHd)
+                                                    RunDesign(1, targetPower, VIL, NumPlots, designA, designB, designC, designD, designE, designF, ABpt, BValR, result1, result2, result3, result4, powerValue, alphaValue, result5, callMode, result6, looks, runOptA, runOptB, runOptC, runOptD, countValue, RandomSeed, seedOk, lookIndex1, lookIndex2, TempErrMsg, opt1, opt2, opt3, opt4, opt5, opt6, panelObjs, rowValues, sectionCount, TPD4, SectList, powerMethod, boundaryType, label1, label2, label3, label4, label5, label6, label7, label8, label9, label10, result7, result8, SectionTitles, subjects, gsDesign, gsMean, rulers, panel, AAHd)
                                                     If TempErrMsg > "" Then GoTo NumbersNoGood
                                                     rdn = CInt(rdn / 2)
                                                     If powerValue > targetPower Then
@@ -559,7 +559,7 @@ Partial Module BoundaryCalculator3
                                                         BValR = BValR + 1
                                                         PlotSFR(6, NumPlots) = BValR
                                                         InitializeStageState(initA, initB, NumPlots, initC, initD, designA, designB, designC, designD, designE, designF, designG, ABpt, BValR, PlotSFR, targetPower, PlotData)
-                                                        RunDesign(1, targetPower, VIL, NumPlots, designA, designB, designC, designD, designE, designF, ABpt, BValR, result1, result2, result3, result4, powerValue, alphaValue, result5, callMode, result6, looks, runOptA, runOptB, runOptC, runOptD, countValue, RandomSeed, seedOk, lookIndex1, lookIndex2, TempErrMsg, opt1, opt2, opt3, opt4, opt5, opt6, ptArray, rowValues, sectionCount, TPD4, SectList, powerMethod, boundaryType, label1, label2, label3, label4, label5, label6, label7, label8, label9, label10, result7, result8, SectionTitles, subjects, gsDesign, gsMean, rulers, wf, AAHd)
+                                                        RunDesign(1, targetPower, VIL, NumPlots, designA, designB, designC, designD, designE, designF, ABpt, BValR, result1, result2, result3, result4, powerValue, alphaValue, result5, callMode, result6, looks, runOptA, runOptB, runOptC, runOptD, countValue, RandomSeed, seedOk, lookIndex1, lookIndex2, TempErrMsg, opt1, opt2, opt3, opt4, opt5, opt6, panelObjs, rowValues, sectionCount, TPD4, SectList, powerMethod, boundaryType, label1, label2, label3, label4, label5, label6, label7, label8, label9, label10, result7, result8, SectionTitles, subjects, gsDesign, gsMean, rulers, panel, AAHd)
                                                         If TempErrMsg > "" Then GoTo NumbersNoGood
                                                     Loop Until powerValue > targetPower
                                                 End If
@@ -713,7 +713,7 @@ Partial Module BoundaryCalculator3
         ' With export enabled, only the first case's power (1 − column 4 of row 1) is passed
         ' on. No report, detail rows, references or plots are written.
         If Globals.Flags.IsEnabled Then
-            Globals.Flags.ExportPlot(DoingWhich, 1 - PlotSFR(4, 1))
+            Globals.Flags.ExportPlot(procId, 1 - PlotSFR(4, 1))
         Else
             If PlotData.ShowReport = 1 Then
                 SG = 0
@@ -723,7 +723,7 @@ Partial Module BoundaryCalculator3
                     If SG = 0 Then
                         AAHd.PageTitle.Line1a = PlotTitle
                         ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1935272), 0, AAHd)
-                        ArgumentBridge.WritePanelValue(ptArray, AAHd, True, "")
+                        ArgumentBridge.WritePanelValue(panelObjs, AAHd, True, "")
                         ' looks(0), countValue and powerMethod still hold what the last case
                         ' evaluated left, so the header describes that case.
                         ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935331), 0, looks(0).NumStages.ToString(), 0, AAHd, 3)
@@ -731,30 +731,30 @@ Partial Module BoundaryCalculator3
                         ' entries 1058 to 1061 supply the skipped-look text for each boundary.
                         Select Case looks(0).GSDesign
                             Case 1
-                                If looks(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, ptArray(1058).Values2(0), 0, AAHd, 3)
+                                If looks(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, panelObjs(1058).Values2(0), 0, AAHd, 3)
                             Case 2
-                                If looks(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, ptArray(1058).Values2(0), 0, AAHd, 3)
+                                If looks(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, panelObjs(1058).Values2(0), 0, AAHd, 3)
                             Case 3
-                                If looks(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, ptArray(1058).Values2(0), 0, AAHd, 3)
-                                If looks(0).BH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, ptArray(1059).Values2(0), 0, AAHd, 3)
+                                If looks(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, panelObjs(1058).Values2(0), 0, AAHd, 3)
+                                If looks(0).BH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, panelObjs(1059).Values2(0), 0, AAHd, 3)
                             Case 4
-                                If looks(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, ptArray(1058).Values2(0), 0, AAHd, 3)
-                                If looks(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, ptArray(1060).Values2(0), 0, AAHd, 3)
+                                If looks(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, panelObjs(1058).Values2(0), 0, AAHd, 3)
+                                If looks(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, panelObjs(1060).Values2(0), 0, AAHd, 3)
                             Case 5
-                                If looks(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, ptArray(1058).Values2(0), 0, AAHd, 3)
-                                If looks(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, ptArray(1060).Values2(0), 0, AAHd, 3)
+                                If looks(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, panelObjs(1058).Values2(0), 0, AAHd, 3)
+                                If looks(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, panelObjs(1060).Values2(0), 0, AAHd, 3)
                             Case 6
-                                If looks(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, ptArray(1058).Values2(0), 0, AAHd, 3)
-                                If looks(0).BH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, ptArray(1059).Values2(0), 0, AAHd, 3)
-                                If looks(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, ptArray(1060).Values2(0), 0, AAHd, 3)
-                                If looks(0).BFH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, ptArray(1061).Values2(0), 0, AAHd, 3)
+                                If looks(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, panelObjs(1058).Values2(0), 0, AAHd, 3)
+                                If looks(0).BH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, panelObjs(1059).Values2(0), 0, AAHd, 3)
+                                If looks(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, panelObjs(1060).Values2(0), 0, AAHd, 3)
+                                If looks(0).BFH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, panelObjs(1061).Values2(0), 0, AAHd, 3)
                             Case 7
-                                If looks(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, ptArray(1060).Values2(0), 0, AAHd, 3)
+                                If looks(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, panelObjs(1060).Values2(0), 0, AAHd, 3)
                             Case 8
-                                If looks(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, ptArray(1060).Values2(0), 0, AAHd, 3)
+                                If looks(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, panelObjs(1060).Values2(0), 0, AAHd, 3)
                             Case 9
-                                If looks(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, ptArray(1060).Values2(0), 0, AAHd, 3)
-                                If looks(0).BFH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, ptArray(1061).Values2(0), 0, AAHd, 3)
+                                If looks(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, panelObjs(1060).Values2(0), 0, AAHd, 3)
+                                If looks(0).BFH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, panelObjs(1061).Values2(0), 0, AAHd, 3)
                         End Select
                         ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935702), 0, looks(0).AltHypoStr, 0, AAHd, 3)
                         If powerMethod = 0 Then
@@ -830,7 +830,7 @@ Partial Module BoundaryCalculator3
                             Case Else
                                 ArgumentBridge.HighlightColumn(StringTable.GetResourceString(74384), AAHd)
                                 ' Only runs that are not power runs get here, so TargetCase
-                                ' holds the ptArray(323) selector.
+                                ' holds the panelObjs(323) selector.
                                 Select Case TargetCase
                                     Case 1
                                         ArgumentBridge.HighlightColumn(StringTable.GetResourceString(247329), AAHd)
@@ -1028,7 +1028,7 @@ Partial Module BoundaryCalculator3
             ' parameters. The scatter pass sets no z parameter.
             If PlotData.Plot.ShowPlots = 1 Or PlotData.Plot.Show3VarPlots = 1 Or PlotData.Plot.Show4VarPlots = 1 Then
                 PPtPt.TestName = TestNames(0)
-                PlotData.Plot.ProcIDNum = CType(DoingWhich, Pass2023.Enums.ProcId)
+                PlotData.Plot.ProcIDNum = CType(procId, Pass2023.Enums.ProcId)
                 PlotData.Plot.PowerDisplay = ChartBuilder.PowerDisplayModes.Standard
                 PlotData.Plot.PlotDataInputType = Pass2023.Enums._PlotDataInputType.TwoSample
                 PlotData.Plot.SampleSize1Index = 5
@@ -1036,8 +1036,8 @@ Partial Module BoundaryCalculator3
                 ' TargetToVary and NumTTests are cast straight to plot enums, so their values
                 ' 0, 1 and 2 must stay aligned with those enums.
                 PlotData.Plot.SampleSizeType = CType(PlotData.TargetToVary, Pass2023.Enums._SampleSizeType)
-                PlotData.Plot.DisplayTotalN = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {ptArray(101).Values2(0)}, Nothing, Nothing, Nothing))
-                PlotData.Plot.TotalNTitle = CStr(ptArray(336).Values2(0))
+                PlotData.Plot.DisplayTotalN = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {panelObjs(101).Values2(0)}, Nothing, Nothing, Nothing))
+                PlotData.Plot.TotalNTitle = CStr(panelObjs(336).Values2(0))
                 PlotData.Plot.UseR = CType(PlotData.NumTTests, Pass2023.Enums._UseRType)
                 ' LoadPlotArrays receives the whole case table: list lengths, fixed entries,
                 ' per-case list positions and values, titles, and Vals4.
@@ -1045,65 +1045,65 @@ Partial Module BoundaryCalculator3
 
                 PlotData.Plot.PlotSubType = ChartBuilder.PlotSubTypeKind.ScatterSubType
                 PlotData.Plot.iYAxisParm = PlotData.NumOfGroups
-                If ptArray(23).Values2(0) > 0 Then
-                    PlotData.Plot.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(ptArray(23).Values2(0)), 1)))
+                If panelObjs(23).Values2(0) > 0 Then
+                    PlotData.Plot.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(panelObjs(23).Values2(0)), 1)))
                 Else
                     PlotData.Plot.iXAxisParm = 0
                 End If
-                If ptArray(24).Values2(0) > 0 Then
-                    PlotData.Plot.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(ptArray(24).Values2(0)), 1)))
+                If panelObjs(24).Values2(0) > 0 Then
+                    PlotData.Plot.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(panelObjs(24).Values2(0)), 1)))
                 Else
                     PlotData.Plot.iLegendParm = 0
                 End If
-                PlotData.Plot.Interactive = CInt(ptArray(25).Values2(0))
-                PlotData.Plot.ShowWhen = CType(CInt(ptArray(70).Values2(0)), ChartBuilder.ShowWhenMode)
-                ChartBuilder.ApplyPlotOption(ptArray(17).Values2(0), PlotData.Plot, wf)
+                PlotData.Plot.Interactive = CInt(panelObjs(25).Values2(0))
+                PlotData.Plot.ShowWhen = CType(CInt(panelObjs(70).Values2(0)), ChartBuilder.ShowWhenMode)
+                ChartBuilder.ApplyPlotOption(panelObjs(17).Values2(0), PlotData.Plot, panel)
 
                 PlotData.Plot.PlotSubType = ChartBuilder.PlotSubTypeKind.LineSubType
                 PlotData.Plot.iYAxisParm = PlotData.NumOfGroups
-                If ptArray(62).Values2(0) > 0 Then
-                    PlotData.Plot.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(ptArray(62).Values2(0)), 1)))
+                If panelObjs(62).Values2(0) > 0 Then
+                    PlotData.Plot.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(panelObjs(62).Values2(0)), 1)))
                 Else
                     PlotData.Plot.iXAxisParm = 0
                 End If
-                If ptArray(63).Values2(0) > 0 Then
-                    PlotData.Plot.iZAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(ptArray(63).Values2(0)), 1)))
+                If panelObjs(63).Values2(0) > 0 Then
+                    PlotData.Plot.iZAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(panelObjs(63).Values2(0)), 1)))
                 Else
                     PlotData.Plot.iZAxisParm = 0
                 End If
-                If ptArray(64).Values2(0) > 0 Then
-                    PlotData.Plot.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(ptArray(64).Values2(0)), 1)))
+                If panelObjs(64).Values2(0) > 0 Then
+                    PlotData.Plot.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(panelObjs(64).Values2(0)), 1)))
                 Else
                     PlotData.Plot.iLegendParm = 0
                 End If
-                PlotData.Plot.Interactive = CInt(ptArray(53).Values2(0))
-                PlotData.Plot.ShowWhen = CType(CInt(ptArray(71).Values2(0)), ChartBuilder.ShowWhenMode)
-                ChartBuilder.ApplyPlotOption(ptArray(52).Values2(0), PlotData.Plot, wf)
+                PlotData.Plot.Interactive = CInt(panelObjs(53).Values2(0))
+                PlotData.Plot.ShowWhen = CType(CInt(panelObjs(71).Values2(0)), ChartBuilder.ShowWhenMode)
+                ChartBuilder.ApplyPlotOption(panelObjs(52).Values2(0), PlotData.Plot, panel)
 
                 PlotData.Plot.PlotSubType = ChartBuilder.PlotSubTypeKind.BarSubType
                 PlotData.Plot.iYAxisParm = PlotData.NumOfGroups
-                If ptArray(62).Values2(0) > 0 Then
-                    PlotData.Plot.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(ptArray(62).Values2(0)), 1)))
+                If panelObjs(62).Values2(0) > 0 Then
+                    PlotData.Plot.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(panelObjs(62).Values2(0)), 1)))
                 Else
                     PlotData.Plot.iXAxisParm = 0
                 End If
-                If ptArray(63).Values2(0) > 0 Then
-                    PlotData.Plot.iZAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(ptArray(63).Values2(0)), 1)))
+                If panelObjs(63).Values2(0) > 0 Then
+                    PlotData.Plot.iZAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(panelObjs(63).Values2(0)), 1)))
                 Else
                     PlotData.Plot.iZAxisParm = 0
                 End If
-                If ptArray(64).Values2(0) > 0 Then
-                    PlotData.Plot.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(ptArray(64).Values2(0)), 1)))
+                If panelObjs(64).Values2(0) > 0 Then
+                    PlotData.Plot.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1966475), CInt(panelObjs(64).Values2(0)), 1)))
                 Else
                     PlotData.Plot.iLegendParm = 0
                 End If
-                PlotData.Plot.Interactive = CInt(ptArray(55).Values2(0))
-                PlotData.Plot.ShowWhen = CType(CInt(ptArray(72).Values2(0)), ChartBuilder.ShowWhenMode)
-                ChartBuilder.ApplyPlotOption(ptArray(54).Values2(0), PlotData.Plot, wf)
+                PlotData.Plot.Interactive = CInt(panelObjs(55).Values2(0))
+                PlotData.Plot.ShowWhen = CType(CInt(panelObjs(72).Values2(0)), ChartBuilder.ShowWhenMode)
+                ChartBuilder.ApplyPlotOption(panelObjs(54).Values2(0), PlotData.Plot, panel)
             End If
 
             If PlotData.Plot.ShowPlots = 1 Or PlotData.Plot.Show3VarPlots = 1 Or PlotData.Plot.Show4VarPlots = 1 Then
-                RtfFormatting.AppendText(wf.RichTextBox_Notes, SectionTitles(6))
+                RtfFormatting.AppendText(panel.RichTextBox_Notes, SectionTitles(6))
                 AAHd.PictureSizeFlag = 1
                 AAHd.FirstSectionTitle = 1
                 If PlotData.ShowReport = 1 Then
@@ -1113,7 +1113,7 @@ Partial Module BoundaryCalculator3
                 ArgumentBridge.WriteRulerParagraphs(paraIndex, SectionTitles(4), 4, 4, 1, SubTitles, sectionCount, SectionTitles, RTArray, SectList, AAHd)
             End If
             ArgumentBridge.ReadSectionLists(0, sectionCount, SectList, SectionTitles)
-            wf.ShowPanelNotes(CInt(ptArray(90).Values2(0)), AAHd)
+            panel.ShowPanelNotes(CInt(panelObjs(90).Values2(0)), AAHd)
         End If
 
 ' The normal end and FileErr both finish here, where editing is re-enabled and the cursor reset.

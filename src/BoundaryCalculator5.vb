@@ -6,9 +6,9 @@ Partial Module BoundaryCalculator5
     ''' Runs every combination of the five parameter lists. For each one it either computes
     ''' power for a given sample size or searches for the smallest sample size reaching the
     ''' target power. It then writes the table, summaries, definitions, references and plots
-    ''' into Doc and f1. All panel input is read from fixed PanelObjs slots.
+    ''' into Doc and panel. All panel input is read from fixed PanelObjs slots.
     ''' </summary>
-    Public Sub GeneratePowerPlotReport(ByRef PltProcID As Int32, ByRef PanelObjs() As PanelObjects.PanelObjType, ByRef f1 As Pass2023.PanelFrm)
+    Public Sub GeneratePowerPlotReport(ByRef procId As Int32, ByRef PanelObjs() As PanelObjects.PanelObjType, ByRef panel As Pass2023.PanelFrm)
 
         Dim StageParm7, DesignParm7, Boundary As Double
         Dim Parm3Values() As Double
@@ -89,7 +89,7 @@ Partial Module BoundaryCalculator5
         Cursor.Current = Cursors.WaitCursor
         Globals.ProgressCount = 0
 
-        RtfFormatting.AppendText(f1.RichTextBox_Notes, Globals.InfoMessages(53))
+        RtfFormatting.AppendText(panel.RichTextBox_Notes, Globals.InfoMessages(53))
 
         ' The error trap is armed only here. Anything failing before this line is not handled
         ' by ErrorHandler.
@@ -282,7 +282,7 @@ Partial Module BoundaryCalculator5
                             ' The scenario number is written to the notes before it is
                             ' computed, so if a run stops with an error the notes end at that
                             ' scenario.
-                            RtfFormatting.AppendText(f1.RichTextBox_Notes, StringTable.GetResourceString(1881014) & CStr(ScenarioNumber))
+                            RtfFormatting.AppendText(panel.RichTextBox_Notes, StringTable.GetResourceString(1881014) & CStr(ScenarioNumber))
 
                             ValueIndex(1, ScenarioNumber) = Index1
                             ValueIndex(2, ScenarioNumber) = CInt(Index2)
@@ -306,7 +306,7 @@ Partial Module BoundaryCalculator5
                                     ' from the Results columns, and ConfigureDesign runs once
                                     ' in mode 0 with the given sample size.
                                     InitStageState(StageInt1, StageInt2, ScenarioNumber, StageParm1, StageParm2, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, StageParm8, SampleSize, StageParm9, Results, TargetPower, Settings)
-                                    ConfigureDesign(0, TargetPower, SearchDone, ScenarioNumber, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, SampleSize, StageParm9, DesignParm1, DesignParm2, DesignParm3, DesignParm4, Power, Boundary, DesignParm5, DesignCounter, DesignParm6, Looks, DesignInt1, DesignInt2, DesignInt3, DesignInt4, DesignCount, RandomSeed, UseSeed, DesignArray1, DesignArray2, ErrorText, DesignInt5, DesignInt6, DesignInt7, DesignInt8, DesignInt9, DesignInt10, PanelObjs, RowValues, SectionCount, NumScenarios, SectionList, BoundaryKind, DesignVariant, DesignText1, DesignText4, DesignText10, DesignText3, DesignText5, DesignText9, DesignText2, DesignText6, DesignText8, DesignText7, DesignParm7, DesignParm8, SectionNames, GSSubjects, GSDesign, GSMean, DesignRulers, f1, Doc)
+                                    ConfigureDesign(0, TargetPower, SearchDone, ScenarioNumber, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, SampleSize, StageParm9, DesignParm1, DesignParm2, DesignParm3, DesignParm4, Power, Boundary, DesignParm5, DesignCounter, DesignParm6, Looks, DesignInt1, DesignInt2, DesignInt3, DesignInt4, DesignCount, RandomSeed, UseSeed, DesignArray1, DesignArray2, ErrorText, DesignInt5, DesignInt6, DesignInt7, DesignInt8, DesignInt9, DesignInt10, PanelObjs, RowValues, SectionCount, NumScenarios, SectionList, BoundaryKind, DesignVariant, DesignText1, DesignText4, DesignText10, DesignText3, DesignText5, DesignText9, DesignText2, DesignText6, DesignText8, DesignText7, DesignParm7, DesignParm8, SectionNames, GSSubjects, GSDesign, GSMean, DesignRulers, panel, Doc)
                                     If ErrorText > "" Then GoTo ShowError
                                     Beta = 1 - Power
                                     LastBeta = Beta
@@ -328,7 +328,7 @@ Partial Module BoundaryCalculator5
                                         Iteration = Iteration + 1
                                         Results(5, ScenarioNumber) = SampleSize
                                         InitStageState(StageInt1, StageInt2, ScenarioNumber, StageParm1, StageParm2, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, StageParm8, SampleSize, StageParm9, Results, TargetPower, Settings)
-                                        ConfigureDesign(1, TargetPower, SearchDone, ScenarioNumber, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, SampleSize, StageParm9, DesignParm1, DesignParm2, DesignParm3, DesignParm4, Power, Boundary, DesignParm5, DesignCounter, DesignParm6, Looks, DesignInt1, DesignInt2, DesignInt3, DesignInt4, DesignCount, RandomSeed, UseSeed, DesignArray1, DesignArray2, ErrorText, DesignInt5, DesignInt6, DesignInt7, DesignInt8, DesignInt9, DesignInt10, PanelObjs, RowValues, SectionCount, NumScenarios, SectionList, BoundaryKind, DesignVariant, DesignText1, DesignText4, DesignText10, DesignText3, DesignText5, DesignText9, DesignText2, DesignText6, DesignText8, DesignText7, DesignParm7, DesignParm8, SectionNames, GSSubjects, GSDesign, GSMean, DesignRulers, f1, Doc)
+                                        ConfigureDesign(1, TargetPower, SearchDone, ScenarioNumber, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, SampleSize, StageParm9, DesignParm1, DesignParm2, DesignParm3, DesignParm4, Power, Boundary, DesignParm5, DesignCounter, DesignParm6, Looks, DesignInt1, DesignInt2, DesignInt3, DesignInt4, DesignCount, RandomSeed, UseSeed, DesignArray1, DesignArray2, ErrorText, DesignInt5, DesignInt6, DesignInt7, DesignInt8, DesignInt9, DesignInt10, PanelObjs, RowValues, SectionCount, NumScenarios, SectionList, BoundaryKind, DesignVariant, DesignText1, DesignText4, DesignText10, DesignText3, DesignText5, DesignText9, DesignText2, DesignText6, DesignText8, DesignText7, DesignParm7, DesignParm8, SectionNames, GSSubjects, GSDesign, GSMean, DesignRulers, panel, Doc)
                                         If ErrorText > "" Then GoTo ShowError
                                         If Power < TargetPower Then
                                             ' Passing MaxSampleSize sets SearchState to 2 and
@@ -375,7 +375,7 @@ Partial Module BoundaryCalculator5
                                             End If
                                             Results(5, ScenarioNumber) = SampleSize
                                             InitStageState(StageInt1, StageInt2, ScenarioNumber, StageParm1, StageParm2, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, StageParm8, SampleSize, StageParm9, Results, TargetPower, Settings)
-                                            ConfigureDesign(1, TargetPower, SearchDone, ScenarioNumber, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, SampleSize, StageParm9, DesignParm1, DesignParm2, DesignParm3, DesignParm4, Power, Boundary, DesignParm5, DesignCounter, DesignParm6, Looks, DesignInt1, DesignInt2, DesignInt3, DesignInt4, DesignCount, RandomSeed, UseSeed, DesignArray1, DesignArray2, ErrorText, DesignInt5, DesignInt6, DesignInt7, DesignInt8, DesignInt9, DesignInt10, PanelObjs, RowValues, SectionCount, NumScenarios, SectionList, BoundaryKind, DesignVariant, DesignText1, DesignText4, DesignText10, DesignText3, DesignText5, DesignText9, DesignText2, DesignText6, DesignText8, DesignText7, DesignParm7, DesignParm8, SectionNames, GSSubjects, GSDesign, GSMean, DesignRulers, f1, Doc)
+                                            ConfigureDesign(1, TargetPower, SearchDone, ScenarioNumber, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, SampleSize, StageParm9, DesignParm1, DesignParm2, DesignParm3, DesignParm4, Power, Boundary, DesignParm5, DesignCounter, DesignParm6, Looks, DesignInt1, DesignInt2, DesignInt3, DesignInt4, DesignCount, RandomSeed, UseSeed, DesignArray1, DesignArray2, ErrorText, DesignInt5, DesignInt6, DesignInt7, DesignInt8, DesignInt9, DesignInt10, PanelObjs, RowValues, SectionCount, NumScenarios, SectionList, BoundaryKind, DesignVariant, DesignText1, DesignText4, DesignText10, DesignText3, DesignText5, DesignText9, DesignText2, DesignText6, DesignText8, DesignText7, DesignParm7, DesignParm8, SectionNames, GSSubjects, GSDesign, GSMean, DesignRulers, panel, Doc)
                                             If ErrorText > "" Then GoTo ShowError
                                             StepSize = CInt(StepSize / 2)
                                             If Power > TargetPower Then
@@ -399,7 +399,7 @@ Partial Module BoundaryCalculator5
                                                 SampleSize += 1
                                                 Results(5, ScenarioNumber) = SampleSize
                                                 InitStageState(StageInt1, StageInt2, ScenarioNumber, StageParm1, StageParm2, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, StageParm8, SampleSize, StageParm9, Results, TargetPower, Settings)
-                                                ConfigureDesign(1, TargetPower, SearchDone, ScenarioNumber, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, SampleSize, StageParm9, DesignParm1, DesignParm2, DesignParm3, DesignParm4, Power, Boundary, DesignParm5, DesignCounter, DesignParm6, Looks, DesignInt1, DesignInt2, DesignInt3, DesignInt4, DesignCount, RandomSeed, UseSeed, DesignArray1, DesignArray2, ErrorText, DesignInt5, DesignInt6, DesignInt7, DesignInt8, DesignInt9, DesignInt10, PanelObjs, RowValues, SectionCount, NumScenarios, SectionList, BoundaryKind, DesignVariant, DesignText1, DesignText4, DesignText10, DesignText3, DesignText5, DesignText9, DesignText2, DesignText6, DesignText8, DesignText7, DesignParm7, DesignParm8, SectionNames, GSSubjects, GSDesign, GSMean, DesignRulers, f1, Doc)
+                                                ConfigureDesign(1, TargetPower, SearchDone, ScenarioNumber, StageParm3, StageParm4, StageParm5, StageParm6, StageParm7, SampleSize, StageParm9, DesignParm1, DesignParm2, DesignParm3, DesignParm4, Power, Boundary, DesignParm5, DesignCounter, DesignParm6, Looks, DesignInt1, DesignInt2, DesignInt3, DesignInt4, DesignCount, RandomSeed, UseSeed, DesignArray1, DesignArray2, ErrorText, DesignInt5, DesignInt6, DesignInt7, DesignInt8, DesignInt9, DesignInt10, PanelObjs, RowValues, SectionCount, NumScenarios, SectionList, BoundaryKind, DesignVariant, DesignText1, DesignText4, DesignText10, DesignText3, DesignText5, DesignText9, DesignText2, DesignText6, DesignText8, DesignText7, DesignParm7, DesignParm8, SectionNames, GSSubjects, GSDesign, GSMean, DesignRulers, panel, Doc)
                                                 If ErrorText > "" Then GoTo ShowError
                                             Loop Until Power > TargetPower
                                         End If
@@ -491,7 +491,7 @@ Partial Module BoundaryCalculator5
         ' With export enabled only scenario 1's power is passed on. No report, summary or plot
         ' is written.
         If Globals.Flags.IsEnabled Then
-            Globals.Flags.ExportPlot(PltProcID, 1 - Results(4, 1))
+            Globals.Flags.ExportPlot(procId, 1 - Results(4, 1))
         Else
             If Settings.ShowReport = 1 Then
                 HeaderWritten = 0
@@ -712,7 +712,7 @@ Partial Module BoundaryCalculator5
             ' the settings of the one before.
             If Settings.Plot.ShowPlots = 1 Or Settings.Plot.Show3VarPlots = 1 Or Settings.Plot.Show4VarPlots = 1 Then
                 ChartTitles.TestName = ParmNames(0)
-                Settings.Plot.ProcIDNum = CType(PltProcID, Pass2023.Enums.ProcId)
+                Settings.Plot.ProcIDNum = CType(procId, Pass2023.Enums.ProcId)
                 Settings.Plot.PowerDisplay = ChartBuilder.PowerDisplayModes.PowerOnly
                 Settings.Plot.PlotDataInputType = Pass2023.Enums._PlotDataInputType.TwoSample
                 Settings.Plot.SampleSize1Index = 5
@@ -741,7 +741,7 @@ Partial Module BoundaryCalculator5
                 End If
                 Settings.Plot.Interactive = CInt(PanelObjs(25).Values2(0))
                 Settings.Plot.ShowWhen = CType(CInt(PanelObjs(70).Values2(0)), ChartBuilder.ShowWhenMode)
-                ChartBuilder.ApplyPlotOption(PanelObjs(17).Values2(0), Settings.Plot, f1)
+                ChartBuilder.ApplyPlotOption(PanelObjs(17).Values2(0), Settings.Plot, panel)
 
                 ' The line and bar passes read the same axis selectors (62 to 64) and differ
                 ' only in subtype, interactivity (53/55), show-when (71/72) and option panel
@@ -765,7 +765,7 @@ Partial Module BoundaryCalculator5
                 End If
                 Settings.Plot.Interactive = CInt(PanelObjs(53).Values2(0))
                 Settings.Plot.ShowWhen = CType(CInt(PanelObjs(71).Values2(0)), ChartBuilder.ShowWhenMode)
-                ChartBuilder.ApplyPlotOption(PanelObjs(52).Values2(0), Settings.Plot, f1)
+                ChartBuilder.ApplyPlotOption(PanelObjs(52).Values2(0), Settings.Plot, panel)
 
                 Settings.Plot.PlotSubType = ChartBuilder.PlotSubTypeKind.BarSubType
                 Settings.Plot.iYAxisParm = Settings.SolveFor
@@ -786,11 +786,11 @@ Partial Module BoundaryCalculator5
                 End If
                 Settings.Plot.Interactive = CInt(PanelObjs(55).Values2(0))
                 Settings.Plot.ShowWhen = CType(CInt(PanelObjs(72).Values2(0)), ChartBuilder.ShowWhenMode)
-                ChartBuilder.ApplyPlotOption(PanelObjs(54).Values2(0), Settings.Plot, f1)
+                ChartBuilder.ApplyPlotOption(PanelObjs(54).Values2(0), Settings.Plot, panel)
             End If
 
             If Settings.Plot.ShowPlots = 1 Or Settings.Plot.Show3VarPlots = 1 Or Settings.Plot.Show4VarPlots = 1 Then
-                RtfFormatting.AppendText(f1.RichTextBox_Notes, SectionNames(6))
+                RtfFormatting.AppendText(panel.RichTextBox_Notes, SectionNames(6))
                 Doc.PictureSizeFlag = 1
                 Doc.FirstSectionTitle = 1
                 If Settings.ShowReport = 1 Then
@@ -801,7 +801,7 @@ Partial Module BoundaryCalculator5
             End If
 
             ArgumentBridge.ReadSectionLists(0, SectionCount, SectionList, SectionNames)
-            f1.ShowPanelNotes(CInt(PanelObjs(90).Values2(0)), Doc)
+            panel.ShowPanelNotes(CInt(PanelObjs(90).Values2(0)), Doc)
         End If
 
 ' The normal exit and ErrorHandler both come here to restore editing and the default cursor.
