@@ -48,68 +48,68 @@ Partial Module GroupSequentialPlotBuilder2
         ' Layout settings are applied once, after every row has been appended.
         Call ArgumentBridge.ApplyReportSettings(report, MatrixPrinter.ReportLayout.Center, ArgumentBridge.DecimalFormatKind.Minus1, "", "", ArgumentBridge.ReportTitleKind.Kind0, Pass2023.Enums._Precision.Double, 1.0F, 0.25F, 0.5F, 1, 0.5F, 0.5F, 0.5F, 0.5F, 0.25F, 0.25F, 0.25F, 0.5F, 0.5F)
     End Sub
-    Private Sub RunDesignStages(ByRef reportIndex As Integer, ByRef rowCount As Integer, ByRef looks() As LookType, ByRef designIndex As Integer, ByRef sideOption As Integer, ByRef designValue As Double, ByRef format1 As String, _
-                                     ByRef format2 As String, ByRef format3 As String, ByRef format4 As String, ByRef format5 As String, ByRef cells() As Object, ByRef rulers() As RulerType, ByRef report As HeType)
+    Private Sub RunDesignStages(ByRef lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As LookType, ByRef rowCount As Integer, ByRef errorFlag As Integer, ByRef alpha As Double, ByRef spentFormat As String, _
+                                     ByRef otherFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As RulerType, ByRef report As HeType)
         ' boundaryKind is reset before each call. Because it is passed ByRef, any change
         ' BuildSpendRows makes to it does not carry into the next table.
         Dim boundaryKind As Integer
         ' Designs 1, 2, 4, 5, 7 and 8 build a single kind-0 table. Designs 3, 6 and 9 build kinds
-        ' 1, 2 and 3 in that order when sideOption is 0, and only kind 1 otherwise. Any other
+        ' 1, 2 and 3 in that order when errorFlag is 0, and only kind 1 otherwise. Any other
         ' GSDesign value builds nothing and leaves rowCount untouched.
         Select Case looks(0).GSDesign
             Case 1
                 boundaryKind = 0
-                Call BuildSpendRows(boundaryKind, reportIndex, rowCount, looks, designIndex, sideOption, designValue, format1, format2, format3, format4, format5, cells, rulers, report)
+                Call BuildSpendRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorFlag, alpha, spentFormat, otherFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 2
                 boundaryKind = 0
-                Call BuildSpendRows(boundaryKind, reportIndex, rowCount, looks, designIndex, sideOption, designValue, format1, format2, format3, format4, format5, cells, rulers, report)
+                Call BuildSpendRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorFlag, alpha, spentFormat, otherFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 3
-                If sideOption = 0 Then
+                If errorFlag = 0 Then
                     boundaryKind = 1
-                    Call BuildSpendRows(boundaryKind, reportIndex, rowCount, looks, designIndex, sideOption, designValue, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorFlag, alpha, spentFormat, otherFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     boundaryKind = 2
-                    Call BuildSpendRows(boundaryKind, reportIndex, rowCount, looks, designIndex, sideOption, designValue, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorFlag, alpha, spentFormat, otherFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     boundaryKind = 3
-                    Call BuildSpendRows(boundaryKind, reportIndex, rowCount, looks, designIndex, sideOption, designValue, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorFlag, alpha, spentFormat, otherFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 Else
                     boundaryKind = 1
-                    Call BuildSpendRows(boundaryKind, reportIndex, rowCount, looks, designIndex, sideOption, designValue, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorFlag, alpha, spentFormat, otherFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 End If
             Case 4
                 boundaryKind = 0
-                Call BuildSpendRows(boundaryKind, reportIndex, rowCount, looks, designIndex, sideOption, designValue, format1, format2, format3, format4, format5, cells, rulers, report)
+                Call BuildSpendRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorFlag, alpha, spentFormat, otherFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 5
                 boundaryKind = 0
-                Call BuildSpendRows(boundaryKind, reportIndex, rowCount, looks, designIndex, sideOption, designValue, format1, format2, format3, format4, format5, cells, rulers, report)
+                Call BuildSpendRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorFlag, alpha, spentFormat, otherFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 6
-                If sideOption = 0 Then
+                If errorFlag = 0 Then
                     boundaryKind = 1
-                    Call BuildSpendRows(boundaryKind, reportIndex, rowCount, looks, designIndex, sideOption, designValue, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorFlag, alpha, spentFormat, otherFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     boundaryKind = 2
-                    Call BuildSpendRows(boundaryKind, reportIndex, rowCount, looks, designIndex, sideOption, designValue, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorFlag, alpha, spentFormat, otherFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     boundaryKind = 3
-                    Call BuildSpendRows(boundaryKind, reportIndex, rowCount, looks, designIndex, sideOption, designValue, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorFlag, alpha, spentFormat, otherFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 Else
                     boundaryKind = 1
-                    Call BuildSpendRows(boundaryKind, reportIndex, rowCount, looks, designIndex, sideOption, designValue, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorFlag, alpha, spentFormat, otherFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 End If
             Case 7
                 boundaryKind = 0
-                Call BuildSpendRows(boundaryKind, reportIndex, rowCount, looks, designIndex, sideOption, designValue, format1, format2, format3, format4, format5, cells, rulers, report)
+                Call BuildSpendRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorFlag, alpha, spentFormat, otherFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 8
                 boundaryKind = 0
-                Call BuildSpendRows(boundaryKind, reportIndex, rowCount, looks, designIndex, sideOption, designValue, format1, format2, format3, format4, format5, cells, rulers, report)
+                Call BuildSpendRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorFlag, alpha, spentFormat, otherFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 9
-                If sideOption = 0 Then
+                If errorFlag = 0 Then
                     boundaryKind = 1
-                    Call BuildSpendRows(boundaryKind, reportIndex, rowCount, looks, designIndex, sideOption, designValue, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorFlag, alpha, spentFormat, otherFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     boundaryKind = 2
-                    Call BuildSpendRows(boundaryKind, reportIndex, rowCount, looks, designIndex, sideOption, designValue, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorFlag, alpha, spentFormat, otherFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                     boundaryKind = 3
-                    Call BuildSpendRows(boundaryKind, reportIndex, rowCount, looks, designIndex, sideOption, designValue, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorFlag, alpha, spentFormat, otherFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 Else
                     boundaryKind = 1
-                    Call BuildSpendRows(boundaryKind, reportIndex, rowCount, looks, designIndex, sideOption, designValue, format1, format2, format3, format4, format5, cells, rulers, report)
+                    Call BuildSpendRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorFlag, alpha, spentFormat, otherFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 End If
         End Select
     End Sub
