@@ -56,66 +56,66 @@ Partial Module BoundaryCalculator6
     End Sub
     ''' <summary>
     ''' Chooses which boundary tables to write from the design type. Designs 3, 6 and 9 with
-    ''' boundOption 0 write tables 1, 2 and 3 in that order. With any other boundOption they write
+    ''' errorCode 0 write tables 1, 2 and 3 in that order. With any other errorCode they write
     ''' table 1 only. Designs 1, 2, 4, 5, 7 and 8 write table 0. Any other GSDesign value writes
     ''' nothing.
     ''' </summary>
-    Private Sub DispatchByGsDesign(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef results() As DesignModel.LookType, ByRef lookCount As Integer, ByRef boundOption As Integer, ByRef value As Double, ByRef format1 As String, ByRef format2 As String, ByRef format3 As String, ByRef format4 As String, ByRef format5 As String, ByRef cells() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef output As PanelObjects.HeType)
-        Dim tableIndex As Integer
-        Select Case results(0).GSDesign
+    Private Sub DispatchByGsDesign(ByRef currentLook As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef spentFormat As String, ByRef extraFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef percentFormat As String, ByRef cells() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
+        Dim tableKind As Integer
+        Select Case looks(0).GSDesign
             Case 1
-                tableIndex = 0
-                WriteBoundaryTable(tableIndex, lookIndex, rowCount, results, lookCount, boundOption, value, format1, format2, format3, format4, format5, cells, rulers, output)
+                tableKind = 0
+                WriteBoundaryTable(tableKind, currentLook, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, cells, rulers, report)
             Case 2
-                tableIndex = 0
-                WriteBoundaryTable(tableIndex, lookIndex, rowCount, results, lookCount, boundOption, value, format1, format2, format3, format4, format5, cells, rulers, output)
+                tableKind = 0
+                WriteBoundaryTable(tableKind, currentLook, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, cells, rulers, report)
             Case 3
-                If boundOption = 0 Then
-                    tableIndex = 1
-                    WriteBoundaryTable(tableIndex, lookIndex, rowCount, results, lookCount, boundOption, value, format1, format2, format3, format4, format5, cells, rulers, output)
-                    tableIndex = 2
-                    WriteBoundaryTable(tableIndex, lookIndex, rowCount, results, lookCount, boundOption, value, format1, format2, format3, format4, format5, cells, rulers, output)
-                    tableIndex = 3
-                    WriteBoundaryTable(tableIndex, lookIndex, rowCount, results, lookCount, boundOption, value, format1, format2, format3, format4, format5, cells, rulers, output)
+                If errorCode = 0 Then
+                    tableKind = 1
+                    WriteBoundaryTable(tableKind, currentLook, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, cells, rulers, report)
+                    tableKind = 2
+                    WriteBoundaryTable(tableKind, currentLook, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, cells, rulers, report)
+                    tableKind = 3
+                    WriteBoundaryTable(tableKind, currentLook, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, cells, rulers, report)
                 Else
-                    tableIndex = 1
-                    WriteBoundaryTable(tableIndex, lookIndex, rowCount, results, lookCount, boundOption, value, format1, format2, format3, format4, format5, cells, rulers, output)
+                    tableKind = 1
+                    WriteBoundaryTable(tableKind, currentLook, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, cells, rulers, report)
                 End If
             Case 4
-                tableIndex = 0
-                WriteBoundaryTable(tableIndex, lookIndex, rowCount, results, lookCount, boundOption, value, format1, format2, format3, format4, format5, cells, rulers, output)
+                tableKind = 0
+                WriteBoundaryTable(tableKind, currentLook, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, cells, rulers, report)
             Case 5
-                tableIndex = 0
-                WriteBoundaryTable(tableIndex, lookIndex, rowCount, results, lookCount, boundOption, value, format1, format2, format3, format4, format5, cells, rulers, output)
+                tableKind = 0
+                WriteBoundaryTable(tableKind, currentLook, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, cells, rulers, report)
             Case 6
-                If boundOption = 0 Then
-                    tableIndex = 1
-                    WriteBoundaryTable(tableIndex, lookIndex, rowCount, results, lookCount, boundOption, value, format1, format2, format3, format4, format5, cells, rulers, output)
-                    tableIndex = 2
-                    WriteBoundaryTable(tableIndex, lookIndex, rowCount, results, lookCount, boundOption, value, format1, format2, format3, format4, format5, cells, rulers, output)
-                    tableIndex = 3
-                    WriteBoundaryTable(tableIndex, lookIndex, rowCount, results, lookCount, boundOption, value, format1, format2, format3, format4, format5, cells, rulers, output)
+                If errorCode = 0 Then
+                    tableKind = 1
+                    WriteBoundaryTable(tableKind, currentLook, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, cells, rulers, report)
+                    tableKind = 2
+                    WriteBoundaryTable(tableKind, currentLook, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, cells, rulers, report)
+                    tableKind = 3
+                    WriteBoundaryTable(tableKind, currentLook, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, cells, rulers, report)
                 Else
-                    tableIndex = 1
-                    WriteBoundaryTable(tableIndex, lookIndex, rowCount, results, lookCount, boundOption, value, format1, format2, format3, format4, format5, cells, rulers, output)
+                    tableKind = 1
+                    WriteBoundaryTable(tableKind, currentLook, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, cells, rulers, report)
                 End If
             Case 7
-                tableIndex = 0
-                WriteBoundaryTable(tableIndex, lookIndex, rowCount, results, lookCount, boundOption, value, format1, format2, format3, format4, format5, cells, rulers, output)
+                tableKind = 0
+                WriteBoundaryTable(tableKind, currentLook, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, cells, rulers, report)
             Case 8
-                tableIndex = 0
-                WriteBoundaryTable(tableIndex, lookIndex, rowCount, results, lookCount, boundOption, value, format1, format2, format3, format4, format5, cells, rulers, output)
+                tableKind = 0
+                WriteBoundaryTable(tableKind, currentLook, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, cells, rulers, report)
             Case 9
-                If boundOption = 0 Then
-                    tableIndex = 1
-                    WriteBoundaryTable(tableIndex, lookIndex, rowCount, results, lookCount, boundOption, value, format1, format2, format3, format4, format5, cells, rulers, output)
-                    tableIndex = 2
-                    WriteBoundaryTable(tableIndex, lookIndex, rowCount, results, lookCount, boundOption, value, format1, format2, format3, format4, format5, cells, rulers, output)
-                    tableIndex = 3
-                    WriteBoundaryTable(tableIndex, lookIndex, rowCount, results, lookCount, boundOption, value, format1, format2, format3, format4, format5, cells, rulers, output)
+                If errorCode = 0 Then
+                    tableKind = 1
+                    WriteBoundaryTable(tableKind, currentLook, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, cells, rulers, report)
+                    tableKind = 2
+                    WriteBoundaryTable(tableKind, currentLook, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, cells, rulers, report)
+                    tableKind = 3
+                    WriteBoundaryTable(tableKind, currentLook, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, cells, rulers, report)
                 Else
-                    tableIndex = 1
-                    WriteBoundaryTable(tableIndex, lookIndex, rowCount, results, lookCount, boundOption, value, format1, format2, format3, format4, format5, cells, rulers, output)
+                    tableKind = 1
+                    WriteBoundaryTable(tableKind, currentLook, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, cells, rulers, report)
                 End If
         End Select
     End Sub
