@@ -42,38 +42,38 @@ Partial Module GroupSequentialPlotBuilder
         ArgumentBridge.ApplyReportSettings(output, MatrixPrinter.ReportLayout.Center, ArgumentBridge.DecimalFormatKind.Minus1, "", "", ArgumentBridge.ReportTitleKind.Kind0, Pass2023.Enums._Precision.Double, 1.0!, 0.25!, 0.5!, 1, 0.5!, 0.5!, 0.5!, 0.5!, 0.25!, 0.25!, 0.25!, 0.5!, 0.5!)
     End Sub
     ''' <summary>
-    ''' Picks which spending reports to write from looks(0).GSDesign and sideMode. A GSDesign value
+    ''' Picks which spending reports to write from looks(0).GSDesign and errorCode. A GSDesign value
     ''' outside 1 to 9 writes nothing.
     ''' </summary>
-    Private Sub DispatchByDesign(ByRef scenarioIndex As Integer, ByRef rowCount As Integer, ByRef looks As DesignModel.LookType(), ByRef stageCount As Integer, ByRef sideMode As Integer, ByRef numericOption As Double, ByRef infoFormat As String, ByRef timeFormat As String, ByRef extraFormat1 As String, ByRef extraFormat2 As String, ByRef proportionFormat As String, ByRef cells() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef output As PanelObjects.HeType)
+    Private Sub DispatchByDesign(ByRef lookIndex As Integer, ByRef lookCount As Integer, ByRef looks As DesignModel.LookType(), ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef spentFormat As String, ByRef extraFormat As String, ByRef infoFormat As String, ByRef levelFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
         Dim reportKind As Integer = 0
         Select Case looks(0).GSDesign
             Case 1
                 ' Designs 1, 2, 4, 5, 7 and 8 always write a single report of kind 0, whatever
-                ' sideMode is.
-                reportKind = 0 : WriteSpentReport(reportKind, scenarioIndex, rowCount, looks, stageCount, sideMode, numericOption, infoFormat, timeFormat, extraFormat1, extraFormat2, proportionFormat, cells, rulers, output)
+                ' errorCode is.
+                reportKind = 0 : WriteSpentReport(reportKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
             Case 2
-                reportKind = 0 : WriteSpentReport(reportKind, scenarioIndex, rowCount, looks, stageCount, sideMode, numericOption, infoFormat, timeFormat, extraFormat1, extraFormat2, proportionFormat, cells, rulers, output)
+                reportKind = 0 : WriteSpentReport(reportKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
             Case 3
                 ' In this single-line If, every statement between Then and Else belongs to the
-                ' true branch. With sideMode 0, kinds 1, 2 and 3 are written in that order. Any
-                ' other sideMode writes kind 1 only. Keep that grouping if this is split into a
+                ' true branch. With errorCode 0, kinds 1, 2 and 3 are written in that order. Any
+                ' other errorCode writes kind 1 only. Keep that grouping if this is split into a
                 ' block If.
-                If sideMode = 0 Then reportKind = 1 : WriteSpentReport(reportKind, scenarioIndex, rowCount, looks, stageCount, sideMode, numericOption, infoFormat, timeFormat, extraFormat1, extraFormat2, proportionFormat, cells, rulers, output) : reportKind = 2 : WriteSpentReport(reportKind, scenarioIndex, rowCount, looks, stageCount, sideMode, numericOption, infoFormat, timeFormat, extraFormat1, extraFormat2, proportionFormat, cells, rulers, output) : reportKind = 3 : WriteSpentReport(reportKind, scenarioIndex, rowCount, looks, stageCount, sideMode, numericOption, infoFormat, timeFormat, extraFormat1, extraFormat2, proportionFormat, cells, rulers, output) Else reportKind = 1 : WriteSpentReport(reportKind, scenarioIndex, rowCount, looks, stageCount, sideMode, numericOption, infoFormat, timeFormat, extraFormat1, extraFormat2, proportionFormat, cells, rulers, output)
+                If errorCode = 0 Then reportKind = 1 : WriteSpentReport(reportKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report) : reportKind = 2 : WriteSpentReport(reportKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report) : reportKind = 3 : WriteSpentReport(reportKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report) Else reportKind = 1 : WriteSpentReport(reportKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
             Case 4
-                reportKind = 0 : WriteSpentReport(reportKind, scenarioIndex, rowCount, looks, stageCount, sideMode, numericOption, infoFormat, timeFormat, extraFormat1, extraFormat2, proportionFormat, cells, rulers, output)
+                reportKind = 0 : WriteSpentReport(reportKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
             Case 5
-                reportKind = 0 : WriteSpentReport(reportKind, scenarioIndex, rowCount, looks, stageCount, sideMode, numericOption, infoFormat, timeFormat, extraFormat1, extraFormat2, proportionFormat, cells, rulers, output)
+                reportKind = 0 : WriteSpentReport(reportKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
             Case 6
-                ' Same rule as design 3: three reports when sideMode is 0, otherwise only kind 1.
-                If sideMode = 0 Then reportKind = 1 : WriteSpentReport(reportKind, scenarioIndex, rowCount, looks, stageCount, sideMode, numericOption, infoFormat, timeFormat, extraFormat1, extraFormat2, proportionFormat, cells, rulers, output) : reportKind = 2 : WriteSpentReport(reportKind, scenarioIndex, rowCount, looks, stageCount, sideMode, numericOption, infoFormat, timeFormat, extraFormat1, extraFormat2, proportionFormat, cells, rulers, output) : reportKind = 3 : WriteSpentReport(reportKind, scenarioIndex, rowCount, looks, stageCount, sideMode, numericOption, infoFormat, timeFormat, extraFormat1, extraFormat2, proportionFormat, cells, rulers, output) Else reportKind = 1 : WriteSpentReport(reportKind, scenarioIndex, rowCount, looks, stageCount, sideMode, numericOption, infoFormat, timeFormat, extraFormat1, extraFormat2, proportionFormat, cells, rulers, output)
+                ' Same rule as design 3: three reports when errorCode is 0, otherwise only kind 1.
+                If errorCode = 0 Then reportKind = 1 : WriteSpentReport(reportKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report) : reportKind = 2 : WriteSpentReport(reportKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report) : reportKind = 3 : WriteSpentReport(reportKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report) Else reportKind = 1 : WriteSpentReport(reportKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
             Case 7
-                reportKind = 0 : WriteSpentReport(reportKind, scenarioIndex, rowCount, looks, stageCount, sideMode, numericOption, infoFormat, timeFormat, extraFormat1, extraFormat2, proportionFormat, cells, rulers, output)
+                reportKind = 0 : WriteSpentReport(reportKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
             Case 8
-                reportKind = 0 : WriteSpentReport(reportKind, scenarioIndex, rowCount, looks, stageCount, sideMode, numericOption, infoFormat, timeFormat, extraFormat1, extraFormat2, proportionFormat, cells, rulers, output)
+                reportKind = 0 : WriteSpentReport(reportKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
             Case 9
                 ' Same rule as designs 3 and 6.
-                If sideMode = 0 Then reportKind = 1 : WriteSpentReport(reportKind, scenarioIndex, rowCount, looks, stageCount, sideMode, numericOption, infoFormat, timeFormat, extraFormat1, extraFormat2, proportionFormat, cells, rulers, output) : reportKind = 2 : WriteSpentReport(reportKind, scenarioIndex, rowCount, looks, stageCount, sideMode, numericOption, infoFormat, timeFormat, extraFormat1, extraFormat2, proportionFormat, cells, rulers, output) : reportKind = 3 : WriteSpentReport(reportKind, scenarioIndex, rowCount, looks, stageCount, sideMode, numericOption, infoFormat, timeFormat, extraFormat1, extraFormat2, proportionFormat, cells, rulers, output) Else reportKind = 1 : WriteSpentReport(reportKind, scenarioIndex, rowCount, looks, stageCount, sideMode, numericOption, infoFormat, timeFormat, extraFormat1, extraFormat2, proportionFormat, cells, rulers, output)
+                If errorCode = 0 Then reportKind = 1 : WriteSpentReport(reportKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report) : reportKind = 2 : WriteSpentReport(reportKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report) : reportKind = 3 : WriteSpentReport(reportKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report) Else reportKind = 1 : WriteSpentReport(reportKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, extraFormat, infoFormat, levelFormat, percentFormat, rowValues, rulers, report)
         End Select
     End Sub
 End Module
