@@ -36,12 +36,12 @@ Partial Module GroupSequentialReport3
         Dim GSMean As DesignModel.GSMeanType
         Dim GSSubjects() As DesignModel.GSSubjectType
         Dim w As Integer
-        Dim Ptt As PanelObjects.HeType
+        Dim Doc As PanelObjects.HeType
         Dim TAlphaF As Double
         Dim N21, N22, N32, N_Stage_Fact, I_Add_fact As Object
         Dim InterimIndex As Integer
         Dim StageA, StageB, StageC, StageD As Integer
-        Dim Tables() As DesignModel.LookType
+        Dim Looks() As DesignModel.LookType
         Dim TestType As Integer
         Dim Param1Values(), Param2Values() As Double
         Dim Alpha, Beta, sdev, N1s As Double
@@ -65,7 +65,7 @@ Partial Module GroupSequentialReport3
         Dim ip12, pp1 As Double
         Dim pltprbs(,) As Double
         Dim LineCount, i, N11 As Integer
-        Dim Used() As Integer
+        Dim PlotDecimals() As Integer
         Dim lbl(,) As Integer
         Dim PltPrbRw As Integer
         Dim ds As Enums._YesNo = Enums._YesNo.No2
@@ -82,12 +82,12 @@ Partial Module GroupSequentialReport3
         Dim V() As String
         Dim StDev(), SubStract() As Double
         Dim RandomSeed As Double
-        Dim temp As String
+        Dim CellText As String
         Dim msg(), Defs() As String
-        Dim WVariable_In As String
+        Dim TitleLine As String
         Dim MsgLn() As String
         Dim Rulers() As PanelObjects.RulerType
-        Dim GotSS As PanelObjects.SectionListType() = New PanelObjects.SectionListType(1) {}
+        Dim SectionList As PanelObjects.SectionListType() = New PanelObjects.SectionListType(1) {}
         Dim p, i1 As Integer
         Dim EOS1 As Double
         Dim SearchPhase As Integer
@@ -95,12 +95,12 @@ Partial Module GroupSequentialReport3
         Dim theta As Double
         Dim k As Integer
 
-        ' NumParameters must be set first, because NumValues, Used and the input arrays below
+        ' NumParameters must be set first, because NumValues, PlotDecimals and the input arrays below
         ' are all sized from it. Index 0 is unused, and 1 to 6 hold one entry per parameter.
         Settings.Plot.NumParameters = 6
 
         ReDim NumValues(Settings.Plot.NumParameters)
-        ReDim Used(Settings.Plot.NumParameters)
+        ReDim PlotDecimals(Settings.Plot.NumParameters)
 
         Globals.ProgressCount = 0
         Cursor.Current = Cursors.WaitCursor
@@ -180,7 +180,7 @@ Partial Module GroupSequentialReport3
         Settings.Plot.DecimalPltProbs = d(47).Values2(0)
 
         'Store Input Variables
-        WVariable_In = Trim(CStr(d(22).Values2(0)))
+        TitleLine = Trim(CStr(d(22).Values2(0)))
 
         ' p is 1 when d(1) is 0, which selects power mode (SolveFor 4). Any other value
         ' searches for a group size, with d(323) choosing which group and how group 2 is
@@ -332,25 +332,25 @@ Partial Module GroupSequentialReport3
 
         ' These are the decimal places for each parameter's plot labels. Group sizes are whole
         ' numbers, so parameter 5, and parameter 6 when it holds sizes, get 0.
-        Used(1) = Settings.DecimalPlaces4
-        Used(2) = Settings.DecimalPlaces4
-        Used(3) = Settings.DecimalPlaces3
-        Used(4) = Settings.DecimalPlaces2
-        Used(5) = 0
+        PlotDecimals(1) = Settings.DecimalPlaces4
+        PlotDecimals(2) = Settings.DecimalPlaces4
+        PlotDecimals(3) = Settings.DecimalPlaces3
+        PlotDecimals(4) = Settings.DecimalPlaces2
+        PlotDecimals(5) = 0
 
         Select Case Settings.SampleRatio
 
             Case 0
 
-                Used(6) = 0
+                PlotDecimals(6) = 0
 
             Case 1
 
-                Used(6) = Settings.DecimalPlaces9
+                PlotDecimals(6) = Settings.DecimalPlaces9
 
             Case 2
 
-                Used(6) = Settings.DecimalPlaces7
+                PlotDecimals(6) = Settings.DecimalPlaces7
 
         End Select
 
@@ -360,15 +360,15 @@ Partial Module GroupSequentialReport3
         ' holds gamma rather than the parameter 4 input, and the label has to match.
         V(Settings.Plot.PowerId) = V(Settings.Plot.NumParameters + 1)
 
-        ArgumentBridge.ResetDocument(Ptt)
+        ArgumentBridge.ResetDocument(Doc)
 
         Globals.Options2.LayoutPrimary = -1
         Globals.Options2.LayoutSecondary = 0
         Globals.Options2.LayoutTertiary = 0
 
-        ArgumentBridge.ResetPageTitle(Ptt.PageTitle)
+        ArgumentBridge.ResetPageTitle(Doc.PageTitle)
 
-        Ptt.PageTitle.Title = MsgLn(1)
+        Doc.PageTitle.Title = MsgLn(1)
 
         ReDim Bullet_Vals(1)
         ' Each parse returns its value count into NumValues, and the value arrays are read
@@ -483,7 +483,7 @@ Partial Module GroupSequentialReport3
                                         ' - PowerOrProb.
                                         ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                        BuildDesignReport(0, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Tables, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, GotSS, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Ptt)
+                                        BuildDesignReport(0, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                         If Failure > "" Then GoTo ShowFailure
 
@@ -511,7 +511,7 @@ EOS_R:
 
                                         ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                        BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Tables, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, GotSS, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Ptt)
+                                        BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                         If Failure > "" Then GoTo ShowFailure
 
@@ -583,7 +583,7 @@ EOS_R:
 
                                                 ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                                BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Tables, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, GotSS, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Ptt)
+                                                BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                                 If Failure > "" Then GoTo ShowFailure
 
@@ -615,7 +615,7 @@ EOS_R:
 
                                                     ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                                    BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Tables, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, GotSS, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Ptt)
+                                                    BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                                     If Failure > "" Then GoTo ShowFailure
 
@@ -648,7 +648,7 @@ EOS_O:
 
                                         ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                        BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Tables, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, GotSS, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Ptt)
+                                        BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                         If Failure > "" Then GoTo ShowFailure
 
@@ -695,7 +695,7 @@ EOS_O:
 
                                                 ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                                BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Tables, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, GotSS, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Ptt)
+                                                BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                                 If Failure > "" Then GoTo ShowFailure
 
@@ -725,7 +725,7 @@ EOS_O:
 
                                                     ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                                    BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Tables, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, GotSS, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Ptt)
+                                                    BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                                     If Failure > "" Then GoTo ShowFailure
 
@@ -854,36 +854,36 @@ EOS_O:
                                         ' This writes PowerOrProb as a percentage with two
                                         ' fewer decimals, so 0.8123 at four places becomes
                                         ' 81.23.
-                                        temp = NumberFormatter.FormatValue((1.0# - pltprbs(4, i5)) * 100.0#, Settings.DecimalPlaces - 2)
+                                        CellText = NumberFormatter.FormatValue((1.0# - pltprbs(4, i5)) * 100.0#, Settings.DecimalPlaces - 2)
                                     Else
-                                        temp = ""
+                                        CellText = ""
                                     End If
-                                    RowText(i5) = NumberFormatter.AppendText(RowText(i5), StringTable.GetResourceString(250618), temp, StringTable.GetResourceString(249219))
+                                    RowText(i5) = NumberFormatter.AppendText(RowText(i5), StringTable.GetResourceString(250618), CellText, StringTable.GetResourceString(249219))
                                     RowText(i5) = NumberFormatter.AppendText(RowText(i5), StringTable.GetResourceString(250625), xp(15), StringTable.GetResourceString(249219))
                                     RowText(i5) = NumberFormatter.AppendText(RowText(i5), StringTable.GetResourceString(250600), xp(6), StringTable.GetResourceString(249219))
                                     RowText(i5) = NumberFormatter.AppendText(RowText(i5), StringTable.GetResourceString(250609), xp(7), StringTable.GetResourceString(249219))
                                     If Not (pltprbs(1, i5) = -1.7E+308) And Not (pltprbs(2, i5) = -1.7E+308) Then
-                                        temp = NumberFormatter.FormatValue(pltprbs(1, i5) - pltprbs(2, i5), Settings.DecimalPlaces5)
+                                        CellText = NumberFormatter.FormatValue(pltprbs(1, i5) - pltprbs(2, i5), Settings.DecimalPlaces5)
                                     Else
-                                        temp = ""
+                                        CellText = ""
                                     End If
-                                    RowText(i5) = NumberFormatter.AppendText(RowText(i5), StringTable.GetResourceString(265128), temp, StringTable.GetResourceString(249219))
-                                    ' Tables is filled by BuildDesignReport. These lines read
+                                    RowText(i5) = NumberFormatter.AppendText(RowText(i5), StringTable.GetResourceString(265128), CellText, StringTable.GetResourceString(249219))
+                                    ' Looks is filled by BuildDesignReport. These lines read
                                     ' what the evaluation of this combination left there.
-                                    If Tables(0).AlternativeHypo = 0 Then
-                                        temp = StringTable.GetResourceString(250650)
+                                    If Looks(0).AlternativeHypo = 0 Then
+                                        CellText = StringTable.GetResourceString(250650)
                                     Else
-                                        temp = StringTable.GetResourceString(250657)
+                                        CellText = StringTable.GetResourceString(250657)
                                     End If
-                                    RowText(i5) = NumberFormatter.BuildIndexedLabel(0, RowText(i5), StringTable.GetResourceString(265336), temp)
-                                    temp = Tables(0).NumStages.ToString()
-                                    RowText(i5) = NumberFormatter.AppendText(RowText(i5), StringTable.GetResourceString(260119), temp, StringTable.GetResourceString(249219))
+                                    RowText(i5) = NumberFormatter.BuildIndexedLabel(0, RowText(i5), StringTable.GetResourceString(265336), CellText)
+                                    CellText = Looks(0).NumStages.ToString()
+                                    RowText(i5) = NumberFormatter.AppendText(RowText(i5), StringTable.GetResourceString(260119), CellText, StringTable.GetResourceString(249219))
                                     If SpendingType = 0 Then
-                                        temp = StringTable.GetResourceString(1935141)
+                                        CellText = StringTable.GetResourceString(1935141)
                                     Else
-                                        temp = StringTable.GetResourceString(1935210)
+                                        CellText = StringTable.GetResourceString(1935210)
                                     End If
-                                    RowText(i5) = NumberFormatter.AppendText(RowText(i5), StringTable.GetResourceString(1935263), temp, StringTable.GetResourceString(249219))
+                                    RowText(i5) = NumberFormatter.AppendText(RowText(i5), StringTable.GetResourceString(1935263), CellText, StringTable.GetResourceString(249219))
                                 End If
 
                             Next I_Add_fact
@@ -906,81 +906,81 @@ EOS_O:
                 For k = 1 To TotalSampleSize
                     ' The header is written once, before the first row, after which i1 becomes
                     ' 1. WriteRulerSection also receives i1, which tells it whether a table
-                    ' was written. The header reads Tables(0), which holds the design left by
+                    ' was written. The header reads Looks(0), which holds the design left by
                     ' the last combination evaluated.
                     If i1 = 0 Then
-                        Ptt.PageTitle.Line1a = WVariable_In
-                        ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1935272), 0, Ptt)
-                        ArgumentBridge.WritePanelValue(d, Ptt, True, "")
-                        ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935331), 0, Tables(0).NumStages.ToString(), 0, Ptt, 3)
+                        Doc.PageTitle.Line1a = TitleLine
+                        ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1935272), 0, Doc)
+                        ArgumentBridge.WritePanelValue(d, Doc, True, "")
+                        ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935331), 0, Looks(0).NumStages.ToString(), 0, Doc, 3)
                         ' Each boundary the design uses gets a subheading listing its skipped
                         ' looks, taken from the matching input: BE from d(1058), BH from
                         ' d(1059), BFE from d(1060) and BFH from d(1061). The subheading
                         ' appears only when that boundary's NumSkipped is above zero.
-                        Select Case Tables(0).GSDesign
+                        Select Case Looks(0).GSDesign
                             Case 1
-                                If Tables(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, d(1058).Values2(0), 0, Ptt, 3)
+                                If Looks(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, d(1058).Values2(0), 0, Doc, 3)
                             Case 2
-                                If Tables(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, d(1058).Values2(0), 0, Ptt, 3)
+                                If Looks(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, d(1058).Values2(0), 0, Doc, 3)
                             Case 3
-                                If Tables(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, d(1058).Values2(0), 0, Ptt, 3)
-                                If Tables(0).BH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, d(1059).Values2(0), 0, Ptt, 3)
+                                If Looks(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, d(1058).Values2(0), 0, Doc, 3)
+                                If Looks(0).BH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, d(1059).Values2(0), 0, Doc, 3)
                             Case 4
-                                If Tables(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, d(1058).Values2(0), 0, Ptt, 3)
-                                If Tables(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, d(1060).Values2(0), 0, Ptt, 3)
+                                If Looks(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, d(1058).Values2(0), 0, Doc, 3)
+                                If Looks(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, d(1060).Values2(0), 0, Doc, 3)
                             Case 5
-                                If Tables(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, d(1058).Values2(0), 0, Ptt, 3)
-                                If Tables(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, d(1060).Values2(0), 0, Ptt, 3)
+                                If Looks(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, d(1058).Values2(0), 0, Doc, 3)
+                                If Looks(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, d(1060).Values2(0), 0, Doc, 3)
                             Case 6
-                                If Tables(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, d(1058).Values2(0), 0, Ptt, 3)
-                                If Tables(0).BH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, d(1059).Values2(0), 0, Ptt, 3)
-                                If Tables(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, d(1060).Values2(0), 0, Ptt, 3)
-                                If Tables(0).BFH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, d(1061).Values2(0), 0, Ptt, 3)
+                                If Looks(0).BE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, d(1058).Values2(0), 0, Doc, 3)
+                                If Looks(0).BH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, d(1059).Values2(0), 0, Doc, 3)
+                                If Looks(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, d(1060).Values2(0), 0, Doc, 3)
+                                If Looks(0).BFH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, d(1061).Values2(0), 0, Doc, 3)
                             Case 7
-                                If Tables(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, d(1060).Values2(0), 0, Ptt, 3)
+                                If Looks(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, d(1060).Values2(0), 0, Doc, 3)
                             Case 8
-                                If Tables(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, d(1060).Values2(0), 0, Ptt, 3)
+                                If Looks(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, d(1060).Values2(0), 0, Doc, 3)
                             Case 9
-                                If Tables(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, d(1060).Values2(0), 0, Ptt, 3)
-                                If Tables(0).BFH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, d(1061).Values2(0), 0, Ptt, 3)
+                                If Looks(0).BFE.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, d(1060).Values2(0), 0, Doc, 3)
+                                If Looks(0).BFH.NumSkipped > 0 Then ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, d(1061).Values2(0), 0, Doc, 3)
                         End Select
 
-                        ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935702), 0, Tables(0).AltHypoStr, 0, Ptt, 3)
+                        ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935702), 0, Looks(0).AltHypoStr, 0, Doc, 3)
 
                         If SpendingType = 0 Then
-                            Select Case Tables(0).GSDesign
+                            Select Case Looks(0).GSDesign
                                 Case 1
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, Tables(0).BE.Name, 0, Ptt, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, Looks(0).BE.Name, 0, Doc, 3)
                                 Case 2
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, Tables(0).BE.Name, 0, Ptt, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, Looks(0).BE.Name, 0, Doc, 3)
                                 Case 3
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935794), 0, Tables(0).BE.Name, 0, Ptt, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935867), 0, Tables(0).BH.Name, 0, Ptt, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935794), 0, Looks(0).BE.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935867), 0, Looks(0).BH.Name, 0, Doc, 3)
                                 Case 4
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, Tables(0).BE.Name, 0, Ptt, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, Tables(0).BFE.Name, 0, Ptt, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, Looks(0).BE.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, Looks(0).BFE.Name, 0, Doc, 3)
                                 Case 5
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, Tables(0).BE.Name, 0, Ptt, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, Tables(0).BFE.Name, 0, Ptt, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, Looks(0).BE.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, Looks(0).BFE.Name, 0, Doc, 3)
                                 Case 6
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935794), 0, Tables(0).BE.Name, 0, Ptt, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935985), 0, Tables(0).BFE.Name, 0, Ptt, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935867), 0, Tables(0).BH.Name, 0, Ptt, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936056), 0, Tables(0).BFH.Name, 0, Ptt, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935794), 0, Looks(0).BE.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935985), 0, Looks(0).BFE.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935867), 0, Looks(0).BH.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936056), 0, Looks(0).BFH.Name, 0, Doc, 3)
                                 Case 7
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, Tables(0).BFE.Name, 0, Ptt, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, Looks(0).BFE.Name, 0, Doc, 3)
                                 Case 8
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, Tables(0).BFE.Name, 0, Ptt, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, Looks(0).BFE.Name, 0, Doc, 3)
                                 Case 9
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935985), 0, Tables(0).BFE.Name, 0, Ptt, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936056), 0, Tables(0).BFH.Name, 0, Ptt, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935985), 0, Looks(0).BFE.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936056), 0, Looks(0).BFH.Name, 0, Doc, 3)
                             End Select
                         Else
-                            ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936127), 0, StringTable.GetResourceString(1936172), 0, Ptt, 3)
+                            ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936127), 0, StringTable.GetResourceString(1936172), 0, Doc, 3)
                         End If
 
-                        ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936241), 0, NumberFormatter.FormatValue(NumLooks, 0), 0, Ptt, 3)
-                        ArgumentBridge.AddFirstSubheading(RandomSource.SeedText(RandomSeed, UseRandomSeed, StringTable.GetResourceString(102516)), 2, Ptt, 3)
+                        ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936241), 0, NumberFormatter.FormatValue(NumLooks, 0), 0, Doc, 3)
+                        ArgumentBridge.AddFirstSubheading(RandomSource.SeedText(RandomSeed, UseRandomSeed, StringTable.GetResourceString(102516)), 2, Doc, 3)
 
                         ' Each layout writes two heading rows. The second names one column per
                         ' value written in the row calls below, so a column added here needs a
@@ -988,45 +988,45 @@ EOS_O:
                         Select Case Settings.SampleRatio
                             Case 0
                                 If Settings.SolveFor > 4 Then
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, Ptt)
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(941651), 0, StringTable.GetResourceString(942570), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, Ptt)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, Doc)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(941651), 0, StringTable.GetResourceString(942570), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, Doc)
                                 Else
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, Ptt)
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(941651), 0, StringTable.GetResourceString(942570), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, Ptt)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, Doc)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(941651), 0, StringTable.GetResourceString(942570), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, Doc)
                                 End If
                             Case 1
                                 If Settings.SolveFor > 4 Then
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, Ptt)
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(941651), 0, StringTable.GetResourceString(942570), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, Ptt)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, Doc)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(941651), 0, StringTable.GetResourceString(942570), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, Doc)
                                 Else
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, Ptt)
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(941651), 0, StringTable.GetResourceString(942570), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, Ptt)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, Doc)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(247314), 0, StringTable.GetResourceString(941651), 0, StringTable.GetResourceString(942570), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, Doc)
                                 End If
                             Case 2
                                 If Settings.SolveFor > 4 Then
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, Ptt)
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(941651), 0, StringTable.GetResourceString(942570), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, Ptt)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, Doc)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(941651), 0, StringTable.GetResourceString(942570), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, Doc)
                                 Else
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, Ptt)
-                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(941651), 0, StringTable.GetResourceString(942570), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, Ptt)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(1936284), 0, "", 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(247216), 0, "", 0, "", 0, StringTable.GetResourceString(247266), 0, StringTable.GetResourceString(1936284), 0, Doc)
+                                    ArgumentBridge.InvokeLateCall(StringTable.GetResourceString(277655), 0, StringTable.GetResourceString(247324), 0, StringTable.GetResourceString(247329), 0, StringTable.GetResourceString(74384), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(247317), 0, StringTable.GetResourceString(941651), 0, StringTable.GetResourceString(942570), 0, StringTable.GetResourceString(247586), 0, StringTable.GetResourceString(247586), 0, Doc)
                                 End If
                         End Select
 
                         Select Case Settings.SolveFor
                             Case 4
-                                ArgumentBridge.HighlightColumn(StringTable.GetResourceString(277655), Ptt)
+                                ArgumentBridge.HighlightColumn(StringTable.GetResourceString(277655), Doc)
                             Case Else
-                                ArgumentBridge.HighlightColumn(StringTable.GetResourceString(74384), Ptt)
+                                ArgumentBridge.HighlightColumn(StringTable.GetResourceString(74384), Doc)
                                 ' This branch runs only when SolveFor is 5 or 6, so pa holds
                                 ' the d(323) choice here, not the d(313) one read for power
                                 ' mode.
                                 Select Case pa
                                     Case 1
-                                        ArgumentBridge.HighlightColumn(StringTable.GetResourceString(247329), Ptt)
+                                        ArgumentBridge.HighlightColumn(StringTable.GetResourceString(247329), Doc)
                                     Case 2
-                                        ArgumentBridge.HighlightColumn(StringTable.GetResourceString(247324), Ptt)
+                                        ArgumentBridge.HighlightColumn(StringTable.GetResourceString(247324), Doc)
                                     Case Else
-                                        ArgumentBridge.AddHighlightedColumns(New String() {StringTable.GetResourceString(247324), StringTable.GetResourceString(247329)}, Ptt)
+                                        ArgumentBridge.AddHighlightedColumns(New String() {StringTable.GetResourceString(247324), StringTable.GetResourceString(247329)}, Doc)
                                 End Select
                         End Select
                         i1 = 1
@@ -1039,14 +1039,14 @@ EOS_O:
                     ' 5.
                     If ds = Enums._YesNo.Yes Then
                         If Settings.SolveFor > 4 Then
-                            ArgumentBridge.InvokeLateBound(ReportRows(k, 14), 2, ReportRows(k, 1), 2, ReportRows(k, 2), 2, ReportRows(k, 3), 2, ReportRows(k, 11), 2, ReportRows(k, 12), 2, ReportRows(k, 13), 2, ReportRows(k, 6), 2, ReportRows(k, 7), 2, ReportRows(k, 15), 2, ReportRows(k, 5), 2, Ptt, "", 0)
+                            ArgumentBridge.InvokeLateBound(ReportRows(k, 14), 2, ReportRows(k, 1), 2, ReportRows(k, 2), 2, ReportRows(k, 3), 2, ReportRows(k, 11), 2, ReportRows(k, 12), 2, ReportRows(k, 13), 2, ReportRows(k, 6), 2, ReportRows(k, 7), 2, ReportRows(k, 15), 2, ReportRows(k, 5), 2, Doc, "", 0)
                         Else
-                            ArgumentBridge.InvokeLateBound(ReportRows(k, 1), 2, ReportRows(k, 2), 2, ReportRows(k, 3), 2, ReportRows(k, 11), 2, ReportRows(k, 12), 2, ReportRows(k, 13), 2, ReportRows(k, 6), 2, ReportRows(k, 7), 2, ReportRows(k, 15), 2, ReportRows(k, 5), 2, Ptt, "", 0)
+                            ArgumentBridge.InvokeLateBound(ReportRows(k, 1), 2, ReportRows(k, 2), 2, ReportRows(k, 3), 2, ReportRows(k, 11), 2, ReportRows(k, 12), 2, ReportRows(k, 13), 2, ReportRows(k, 6), 2, ReportRows(k, 7), 2, ReportRows(k, 15), 2, ReportRows(k, 5), 2, Doc, "", 0)
                         End If
                     ElseIf Settings.SolveFor > 4 Then
-                        ArgumentBridge.AppendNumberedValues(ReportRows(k, 14), 2, ReportRows(k, 1), 2, ReportRows(k, 2), 2, ReportRows(k, 3), 2, ReportRows(k, 11), 2, ReportRows(k, 6), 2, ReportRows(k, 7), 2, ReportRows(k, 15), 2, ReportRows(k, 5), 2, Ptt, "", 0)
+                        ArgumentBridge.AppendNumberedValues(ReportRows(k, 14), 2, ReportRows(k, 1), 2, ReportRows(k, 2), 2, ReportRows(k, 3), 2, ReportRows(k, 11), 2, ReportRows(k, 6), 2, ReportRows(k, 7), 2, ReportRows(k, 15), 2, ReportRows(k, 5), 2, Doc, "", 0)
                     Else
-                        ArgumentBridge.AppendNumberedValues(ReportRows(k, 1), 2, ReportRows(k, 2), 2, ReportRows(k, 3), 2, ReportRows(k, 11), 2, ReportRows(k, 6), 2, ReportRows(k, 7), 2, ReportRows(k, 15), 2, ReportRows(k, 5), 2, Ptt, "", 0)
+                        ArgumentBridge.AppendNumberedValues(ReportRows(k, 1), 2, ReportRows(k, 2), 2, ReportRows(k, 3), 2, ReportRows(k, 11), 2, ReportRows(k, 6), 2, ReportRows(k, 7), 2, ReportRows(k, 15), 2, ReportRows(k, 5), 2, Doc, "", 0)
                     End If
                 Next k
 
@@ -1191,14 +1191,14 @@ EOS_O:
                                 msg(9) = Defs(10)
                             End If
                     End Select
-                    ArgumentBridge.AddDefinitionLines(NumLines, msg, Ptt)
+                    ArgumentBridge.AddDefinitionLines(NumLines, msg, Doc)
                 End If
 
-                ArgumentBridge.ApplyReportSettings(Ptt, MatrixPrinter.ReportLayout.Center, ArgumentBridge.DecimalFormatKind.Minus1, "", "", ArgumentBridge.ReportTitleKind.Kind0, Enums._Precision.[Double], 1.0F, 0.25F, 0.5F, 1, 0.5F, 0.5F, 0.5F, 0.5F, 0.25F, 0.25F, 0.25F, 0.5F, 0.5F)
+                ArgumentBridge.ApplyReportSettings(Doc, MatrixPrinter.ReportLayout.Center, ArgumentBridge.DecimalFormatKind.Minus1, "", "", ArgumentBridge.ReportTitleKind.Kind0, Enums._Precision.[Double], 1.0F, 0.25F, 0.5F, 1, 0.5F, 0.5F, 0.5F, 0.5F, 0.25F, 0.25F, 0.25F, 0.5F, 0.5F)
 
             End If
 
-            DropoutTables.WriteRulerSection(1, StringTable.GetResourceString(252569), 1, 6, RowText, Settings.SampleSizeMax, i1, Rulers(1), WVariable_In, Ptt)
+            DropoutTables.WriteRulerSection(1, StringTable.GetResourceString(252569), 1, 6, RowText, Settings.SampleSizeMax, i1, Rulers(1), TitleLine, Doc)
 
             ' Extra notes are added when DecMax is non-zero. NumLines 3 again means four
             ' lines, msg(0) to msg(3).
@@ -1209,7 +1209,7 @@ EOS_O:
                 msg(1) = StringTable.GetResourceString(1939108)
                 msg(2) = StringTable.GetResourceString(1939378)
                 msg(3) = StringTable.GetResourceString(1939618)
-                DropoutTables.WriteGroupHeader(NumLines, msg, Ptt, False)
+                DropoutTables.WriteGroupHeader(NumLines, msg, Doc, False)
             End If
 
             ' Three charts are configured in turn from separate inputs: scatter from d(17),
@@ -1229,7 +1229,7 @@ EOS_O:
                 Settings.Plot.UseR = Settings.VW1
                 ' SetPlotData receives the full grid: value counts, label indices, the pltprbs
                 ' rows and the labels in V.
-                Settings.Plot.SetPlotData(TotalSampleSize, NumValues, Used, lbl, pltprbs, V, RPlotType, Param4Values, True)
+                Settings.Plot.SetPlotData(TotalSampleSize, NumValues, PlotDecimals, lbl, pltprbs, V, RPlotType, Param4Values, True)
 
                 Settings.Plot.PlotSubType = ChartBuilder.PlotSubTypeKind.ScatterSubType
                 ' SolveFor doubles as the pltprbs row of the solved quantity: row 4 holds
@@ -1301,21 +1301,21 @@ EOS_O:
 
                 RtfFormatting.AppendText(PanelFormG.RichTextBox_Notes, MsgLn(6))
 
-                Ptt.PictureSizeFlag = 1
-                Ptt.FirstSectionTitle = 1
+                Doc.PictureSizeFlag = 1
+                Doc.FirstSectionTitle = 1
                 If Settings.XP_Opt = 1 Then
-                    ArgumentBridge.WriteEmptyLine(Ptt)
+                    ArgumentBridge.WriteEmptyLine(Doc)
                 End If
 
-                ArgumentBridge.LayoutRulers(Settings.Plot, Rulers, Ptt, StringTable.GetResourceString(87639))
+                ArgumentBridge.LayoutRulers(Settings.Plot, Rulers, Doc, StringTable.GetResourceString(87639))
 
-                ArgumentBridge.WriteRulerParagraphs(pq, MsgLn(4), 4, 4, 1, Bullet_Vals, SectionCount, MsgLn, Rulers, GotSS, Ptt)
+                ArgumentBridge.WriteRulerParagraphs(pq, MsgLn(4), 4, 4, 1, Bullet_Vals, SectionCount, MsgLn, Rulers, SectionList, Doc)
 
             End If
 
-            ArgumentBridge.ReadSectionLists(0, SectionCount, GotSS, MsgLn)
+            ArgumentBridge.ReadSectionLists(0, SectionCount, SectionList, MsgLn)
 
-            PanelFormG.ShowPanelNotes(d(90).Values2(0), Ptt)
+            PanelFormG.ShowPanelNotes(d(90).Values2(0), Doc)
 
         End If
 
