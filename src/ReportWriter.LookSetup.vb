@@ -159,12 +159,12 @@ Partial Module ReportWriter
 
     '    -----------------------------------------------------------------------------------------------------------------------------
     Private Function InvertSquaredRatio(ByVal Sig1 As Double, ByVal N1 As Double) As Double
-      Dim Temp As Double
+      Dim Result As Double
 
         ' The result is N1 divided by Sig1 squared. For Sig1 = 2 and N1 = 100, 4 / 100 = 0.04 is
         ' inverted to 25. A zero or negative ratio is returned as it is, not inverted.
-        Temp = Sig1 * Sig1 / N1
-        If Temp > 0 Then Temp = 1 / Temp
-        Return Temp
+        Result = Sig1 * Sig1 / N1
+        If Result > 0 Then Result = 1 / Result
+        Return Result
     End Function
 End Module
