@@ -120,7 +120,7 @@ Partial Module SpendingTableBuilder
         Dim CritValue() As Double
         Dim GSAlpha As Double
         Dim SeedValue As Double
-        Dim tmpStr As String
+        Dim CellText As String
         Dim NoteArray() As String
         Dim DefinitionArray() As String
         Dim PrecisionStr As String
@@ -555,12 +555,12 @@ Partial Module SpendingTableBuilder
                                     ' A row value equal to -1.7E+308 is treated as absent and
                                     ' written as an empty field rather than a number.
                                     If ResultMatrix(6, Counter) <> -1.7E+308 Then
-                                        tmpStr = NumberFormatter.FormatValue((1 - ResultMatrix(4, Counter)) * 100, ProcessPlotInfo.dYPowerValue - 2)
+                                        CellText = NumberFormatter.FormatValue((1 - ResultMatrix(4, Counter)) * 100, ProcessPlotInfo.dYPowerValue - 2)
                                     Else
-                                        tmpStr = ""
+                                        CellText = ""
                                     End If
 
-                                    StrArray(Counter) = NumberFormatter.AppendText(StrArray(Counter), StringTable.GetResourceString(250618), tmpStr, StringTable.GetResourceString(249219))
+                                    StrArray(Counter) = NumberFormatter.AppendText(StrArray(Counter), StringTable.GetResourceString(250618), CellText, StringTable.GetResourceString(249219))
                                     StrArray(Counter) = NumberFormatter.AppendText(StrArray(Counter), StringTable.GetResourceString(250625), DynamicArray(15), StringTable.GetResourceString(249219))
                                     StrArray(Counter) = NumberFormatter.AppendText(StrArray(Counter), StringTable.GetResourceString(1935123), DynamicArray(6), StringTable.GetResourceString(249219))
                                     StrArray(Counter) = NumberFormatter.AppendText(StrArray(Counter), StringTable.GetResourceString(1935132), DynamicArray(7), StringTable.GetResourceString(249219))
@@ -570,31 +570,31 @@ Partial Module SpendingTableBuilder
                                     ' values. One value equal to -1.7E+308 would otherwise produce
                                     ' a meaningless difference.
                                     If Not (ResultMatrix(1, Counter) = -1.7E+308) And Not (ResultMatrix(2, Counter) = -1.7E+308) Then
-                                        tmpStr = NumberFormatter.FormatValue(ResultMatrix(1, Counter) - ResultMatrix(2, Counter), ProcessPlotInfo.dLPowerValue)
+                                        CellText = NumberFormatter.FormatValue(ResultMatrix(1, Counter) - ResultMatrix(2, Counter), ProcessPlotInfo.dLPowerValue)
                                     Else
-                                        tmpStr = ""
+                                        CellText = ""
                                     End If
 
-                                    StrArray(Counter) = NumberFormatter.AppendText(StrArray(Counter), StringTable.GetResourceString(265128), tmpStr, StringTable.GetResourceString(249219))
+                                    StrArray(Counter) = NumberFormatter.AppendText(StrArray(Counter), StringTable.GetResourceString(265128), CellText, StringTable.GetResourceString(249219))
 
                                     If Looks(0).AlternativeHypo = 0 Then
-                                        tmpStr = StringTable.GetResourceString(250650)
+                                        CellText = StringTable.GetResourceString(250650)
                                     Else
-                                        tmpStr = StringTable.GetResourceString(250657)
+                                        CellText = StringTable.GetResourceString(250657)
                                     End If
 
-                                    StrArray(Counter) = NumberFormatter.BuildIndexedLabel(0, StrArray(Counter), StringTable.GetResourceString(265336), tmpStr)
+                                    StrArray(Counter) = NumberFormatter.BuildIndexedLabel(0, StrArray(Counter), StringTable.GetResourceString(265336), CellText)
 
-                                    tmpStr = Looks(0).NumStages.ToString()
-                                    StrArray(Counter) = NumberFormatter.AppendText(StrArray(Counter), StringTable.GetResourceString(260119), tmpStr, StringTable.GetResourceString(249219))
+                                    CellText = Looks(0).NumStages.ToString()
+                                    StrArray(Counter) = NumberFormatter.AppendText(StrArray(Counter), StringTable.GetResourceString(260119), CellText, StringTable.GetResourceString(249219))
 
                                     If SingleSideFlag = 0 Then
-                                        tmpStr = StringTable.GetResourceString(1935141)
+                                        CellText = StringTable.GetResourceString(1935141)
                                     Else
-                                        tmpStr = StringTable.GetResourceString(1935210)
+                                        CellText = StringTable.GetResourceString(1935210)
                                     End If
 
-                                    StrArray(Counter) = NumberFormatter.AppendText(StrArray(Counter), StringTable.GetResourceString(1935263), tmpStr, StringTable.GetResourceString(249219))
+                                    StrArray(Counter) = NumberFormatter.AppendText(StrArray(Counter), StringTable.GetResourceString(1935263), CellText, StringTable.GetResourceString(249219))
 
                                 End If
 
