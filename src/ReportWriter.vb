@@ -8,11 +8,11 @@ Partial Friend Module ReportWriter
     Public Sub BuildPassReport(ByRef ProcNum As Integer, ByRef ProcDataGrids() As PanelObjects.PanelObjType, ByRef PanelDef2 As Pass2023.PanelFrm)
 
         Dim ParamValue6 As Double
-        Dim Extra1 As Double
+        Dim TestAlpha As Double
         Dim AchievedAlpha As Double
         Dim Param4Values() As Double
         Dim ParamValue7 As Double
-        Dim Extra2 As Double
+        Dim TestBeta As Double
         Dim BetaValue As Double
         Dim Param5Values() As Double
         Dim StageFlags() As Integer
@@ -20,16 +20,16 @@ Partial Friend Module ReportWriter
         Dim ChartTitles As PanelObjects.PassChartTitlesType
         Dim Result1 As Double
         Dim Result3 As Double
-        Dim Name1 As String
-        Dim Name7 As String
-        Dim Name4 As String
-        Dim Name2 As String
-        Dim Name5 As String
-        Dim Name8 As String
-        Dim Name10 As String
-        Dim Name6 As String
-        Dim Name9 As String
-        Dim Name3 As String
+        Dim NFormat As String
+        Dim ZFormat As String
+        Dim MeanFormat As String
+        Dim AlphaFormat As String
+        Dim SdFormat As String
+        Dim PowerFormat As String
+        Dim TimeFormat As String
+        Dim DeltaFormat As String
+        Dim InfoFormat As String
+        Dim BetaFormat As String
         Dim Result2 As Double
         Dim Result4 As Double
         Dim StageIndex As Integer
@@ -53,7 +53,7 @@ Partial Friend Module ReportWriter
         Dim LookInt4 As Integer
         Dim LookInt2 As Integer
         Dim LookInt1 As Integer
-        Dim TestList() As DesignModel.LookType
+        Dim Looks() As DesignModel.LookType
         Dim SideMode As Integer
         Dim Param1Values() As Double
         Dim Param2Values() As Double
@@ -70,7 +70,7 @@ Partial Friend Module ReportWriter
         Dim RowValues As Object
         Dim StageValueA As Double
         Dim StageValueB As Double
-        Dim Setting1 As Integer
+        Dim TestDirs As Integer
         Dim TargetPower As Double
         Dim AchievedPower As Double
         Dim Rulers() As PanelObjects.RulerType
@@ -79,11 +79,11 @@ Partial Friend Module ReportWriter
         Dim ParamValue5 As Double
         Dim SectionCount As Integer
         Dim UseClockSeed As Boolean
-        Dim Setting5 As Integer
-        Dim Setting6 As Integer
-        Dim Setting4 As Integer
-        Dim Setting3 As Integer
-        Dim Setting2 As Integer
+        Dim ShowDenominators As Integer
+        Dim ExtraDesign As Integer
+        Dim ErParms As Integer
+        Dim ExtraBoundaries As Integer
+        Dim TestThreeZn As Integer
         Dim DetailReports() As String
         Dim Settings As PanelObjects.SettingsSetQ
         Dim Param4Value As Double
@@ -371,7 +371,7 @@ Partial Friend Module ReportWriter
                                     Select Case Settings.FindType
                                         Case 5
                                             ReadStageParameters(StageIndex, StageCount, Count, StageValueA, StageValueB, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, ParamValue7, SampleSize, ParamValue8, SampleArray, TargetPower, Settings)
-                                            BuildGroupSequentialDesign(0, TargetPower, Converged, Count, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, SampleSize, ParamValue8, Result1, Result2, Result3, Result4, AchievedPower, AchievedAlpha, Result5, ReportCount, Result6, TestList, LookInt1, LookInt2, LookInt3, LookInt4, Simulations, RandomSeed, UseClockSeed, StageSizes, StageFlags, ErrorText, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, ProcDataGrids, RowValues, SectionCount, TotalCombinations, SectionList, BoundaryMode, SideMode, Name1, Name2, Name3, Name4, Name5, Name6, Name7, Name8, Name9, Name10, Extra1, Extra2, SectionTitles, Subjects, GroupSeq, Mean, Rulers, PanelDef2, Doc)
+                                            BuildGroupSequentialDesign(0, TargetPower, Converged, Count, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, SampleSize, ParamValue8, Result1, Result2, Result3, Result4, AchievedPower, AchievedAlpha, Result5, ReportCount, Result6, Looks, LookInt1, LookInt2, LookInt3, LookInt4, Simulations, RandomSeed, UseClockSeed, StageSizes, StageFlags, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ProcDataGrids, RowValues, SectionCount, TotalCombinations, SectionList, BoundaryMode, SideMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, SectionTitles, Subjects, GroupSeq, Mean, Rulers, PanelDef2, Doc)
                                             If ErrorText > "" Then GoTo NoErrors
                                             ' In solve-for-power mode, row 5 holds beta (1 minus
                                             ' achieved power) from here on, not the entered
@@ -398,7 +398,7 @@ Partial Friend Module ReportWriter
                                                 ' which is what the table prints.
                                                 SampleArray(6, Count) = SampleSize
                                                 ReadStageParameters(StageIndex, StageCount, Count, StageValueA, StageValueB, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, ParamValue7, SampleSize, ParamValue8, SampleArray, TargetPower, Settings)
-                                                BuildGroupSequentialDesign(1, TargetPower, Converged, Count, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, SampleSize, ParamValue8, Result1, Result2, Result3, Result4, AchievedPower, AchievedAlpha, Result5, ReportCount, Result6, TestList, LookInt1, LookInt2, LookInt3, LookInt4, Simulations, RandomSeed, UseClockSeed, StageSizes, StageFlags, ErrorText, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, ProcDataGrids, RowValues, SectionCount, TotalCombinations, SectionList, BoundaryMode, SideMode, Name1, Name2, Name3, Name4, Name5, Name6, Name7, Name8, Name9, Name10, Extra1, Extra2, SectionTitles, Subjects, GroupSeq, Mean, Rulers, PanelDef2, Doc)
+                                                BuildGroupSequentialDesign(1, TargetPower, Converged, Count, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, SampleSize, ParamValue8, Result1, Result2, Result3, Result4, AchievedPower, AchievedAlpha, Result5, ReportCount, Result6, Looks, LookInt1, LookInt2, LookInt3, LookInt4, Simulations, RandomSeed, UseClockSeed, StageSizes, StageFlags, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ProcDataGrids, RowValues, SectionCount, TotalCombinations, SectionList, BoundaryMode, SideMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, SectionTitles, Subjects, GroupSeq, Mean, Rulers, PanelDef2, Doc)
                                                 If ErrorText > "" Then GoTo NoErrors
                                                 ' The doubling phase counts power equal to the
                                                 ' target as reached. Bisection and the unit-step
@@ -445,7 +445,7 @@ Partial Friend Module ReportWriter
                                                     End If
                                                     SampleArray(6, Count) = SampleSize
                                                     ReadStageParameters(StageIndex, StageCount, Count, StageValueA, StageValueB, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, ParamValue7, SampleSize, ParamValue8, SampleArray, TargetPower, Settings)
-                                                    BuildGroupSequentialDesign(1, TargetPower, Converged, Count, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, SampleSize, ParamValue8, Result1, Result2, Result3, Result4, AchievedPower, AchievedAlpha, Result5, ReportCount, Result6, TestList, LookInt1, LookInt2, LookInt3, LookInt4, Simulations, RandomSeed, UseClockSeed, StageSizes, StageFlags, ErrorText, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, ProcDataGrids, RowValues, SectionCount, TotalCombinations, SectionList, BoundaryMode, SideMode, Name1, Name2, Name3, Name4, Name5, Name6, Name7, Name8, Name9, Name10, Extra1, Extra2, SectionTitles, Subjects, GroupSeq, Mean, Rulers, PanelDef2, Doc)
+                                                    BuildGroupSequentialDesign(1, TargetPower, Converged, Count, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, SampleSize, ParamValue8, Result1, Result2, Result3, Result4, AchievedPower, AchievedAlpha, Result5, ReportCount, Result6, Looks, LookInt1, LookInt2, LookInt3, LookInt4, Simulations, RandomSeed, UseClockSeed, StageSizes, StageFlags, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ProcDataGrids, RowValues, SectionCount, TotalCombinations, SectionList, BoundaryMode, SideMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, SectionTitles, Subjects, GroupSeq, Mean, Rulers, PanelDef2, Doc)
                                                     If ErrorText > "" Then GoTo NoErrors
                                                     ' Halving happens after the run, so a size reached
                                                     ' by step S moves next by S/2. For example, 192
@@ -472,7 +472,7 @@ Partial Friend Module ReportWriter
                                                         SampleSize += 1
                                                         SampleArray(6, Count) = SampleSize
                                                         ReadStageParameters(StageIndex, StageCount, Count, StageValueA, StageValueB, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, ParamValue7, SampleSize, ParamValue8, SampleArray, TargetPower, Settings)
-                                                        BuildGroupSequentialDesign(1, TargetPower, Converged, Count, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, SampleSize, ParamValue8, Result1, Result2, Result3, Result4, AchievedPower, AchievedAlpha, Result5, ReportCount, Result6, TestList, LookInt1, LookInt2, LookInt3, LookInt4, Simulations, RandomSeed, UseClockSeed, StageSizes, StageFlags, ErrorText, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, ProcDataGrids, RowValues, SectionCount, TotalCombinations, SectionList, BoundaryMode, SideMode, Name1, Name2, Name3, Name4, Name5, Name6, Name7, Name8, Name9, Name10, Extra1, Extra2, SectionTitles, Subjects, GroupSeq, Mean, Rulers, PanelDef2, Doc)
+                                                        BuildGroupSequentialDesign(1, TargetPower, Converged, Count, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, SampleSize, ParamValue8, Result1, Result2, Result3, Result4, AchievedPower, AchievedAlpha, Result5, ReportCount, Result6, Looks, LookInt1, LookInt2, LookInt3, LookInt4, Simulations, RandomSeed, UseClockSeed, StageSizes, StageFlags, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ProcDataGrids, RowValues, SectionCount, TotalCombinations, SectionList, BoundaryMode, SideMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, SectionTitles, Subjects, GroupSeq, Mean, Rulers, PanelDef2, Doc)
                                                         If ErrorText > "" Then GoTo NoErrors
                                                     Loop Until AchievedPower > TargetPower
                                                 End If
@@ -535,15 +535,15 @@ Partial Friend Module ReportWriter
                                         DetailReports(Count) = NumberFormatter.AppendText(DetailReports(Count), StringTable.GetResourceString(265128), CellText, StringTable.GetResourceString(249219))
                                         DetailReports(Count) = NumberFormatter.BuildIndexedLabel(0, DetailReports(Count), StringTable.GetResourceString(1437942), RowValues(8))
                                         DetailReports(Count) = NumberFormatter.BuildIndexedLabel(0, DetailReports(Count), StringTable.GetResourceString(1456519), RowValues(9))
-                                        ' TestList(0) is read as left by
+                                        ' Looks(0) is read as left by
                                         ' BuildGroupSequentialDesign for this scenario.
-                                        If TestList(0).AlternativeHypo = 0 Then
+                                        If Looks(0).AlternativeHypo = 0 Then
                                             CellText = StringTable.GetResourceString(250650)
                                         Else
                                             CellText = StringTable.GetResourceString(250657)
                                         End If
                                         DetailReports(Count) = NumberFormatter.BuildIndexedLabel(0, DetailReports(Count), StringTable.GetResourceString(265336), CellText)
-                                        CellText = TestList(0).NumStages.ToString()
+                                        CellText = Looks(0).NumStages.ToString()
                                         DetailReports(Count) = NumberFormatter.AppendText(DetailReports(Count), StringTable.GetResourceString(260119), CellText, StringTable.GetResourceString(249219))
                                         If BoundaryMode = 0 Then
                                             CellText = StringTable.GetResourceString(1935141)
@@ -568,104 +568,104 @@ Partial Friend Module ReportWriter
             If Settings.ShowNumericReport = 1 Then
                 HeaderDone = 0
                 For Row = 1 To CInt(TotalCombinations)
-                    ' The header is written once, before the first row. It uses TestList(0) as
+                    ' The header is written once, before the first row. It uses Looks(0) as
                     ' it stands after all scenarios have run, so stage count, design and
                     ' boundary names come from the last scenario.
                     If HeaderDone = 0 Then
                         Doc.PageTitle.Line1a = TitleLine
                         ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1935272), 0, Doc)
                         ArgumentBridge.WritePanelValue(ProcDataGrids, Doc, True, "")
-                        ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935331), 0, TestList(0).NumStages.ToString(), 0, Doc, 3)
+                        ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935331), 0, Looks(0).NumStages.ToString(), 0, Doc, 3)
 
-                        Select Case TestList(0).GSDesign
+                        Select Case Looks(0).GSDesign
                             Case 1
-                                If TestList(0).BE.NumSkipped > 0 Then
+                                If Looks(0).BE.NumSkipped > 0 Then
                                     ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, ProcDataGrids(1058).Values2(0), 0, Doc, 3)
                                 End If
                             Case 2
-                                If TestList(0).BE.NumSkipped > 0 Then
+                                If Looks(0).BE.NumSkipped > 0 Then
                                     ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, ProcDataGrids(1058).Values2(0), 0, Doc, 3)
                                 End If
                             Case 3
-                                If TestList(0).BE.NumSkipped > 0 Then
+                                If Looks(0).BE.NumSkipped > 0 Then
                                     ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, ProcDataGrids(1058).Values2(0), 0, Doc, 3)
                                 End If
-                                If TestList(0).BH.NumSkipped > 0 Then
+                                If Looks(0).BH.NumSkipped > 0 Then
                                     ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, ProcDataGrids(1059).Values2(0), 0, Doc, 3)
                                 End If
                             Case 4
-                                If TestList(0).BE.NumSkipped > 0 Then
+                                If Looks(0).BE.NumSkipped > 0 Then
                                     ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, ProcDataGrids(1058).Values2(0), 0, Doc, 3)
                                 End If
-                                If TestList(0).BFE.NumSkipped > 0 Then
+                                If Looks(0).BFE.NumSkipped > 0 Then
                                     ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, ProcDataGrids(1060).Values2(0), 0, Doc, 3)
                                 End If
                             Case 5
-                                If TestList(0).BE.NumSkipped > 0 Then
+                                If Looks(0).BE.NumSkipped > 0 Then
                                     ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, ProcDataGrids(1058).Values2(0), 0, Doc, 3)
                                 End If
-                                If TestList(0).BFE.NumSkipped > 0 Then
+                                If Looks(0).BFE.NumSkipped > 0 Then
                                     ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, ProcDataGrids(1060).Values2(0), 0, Doc, 3)
                                 End If
                             Case 6
-                                If TestList(0).BE.NumSkipped > 0 Then
+                                If Looks(0).BE.NumSkipped > 0 Then
                                     ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, ProcDataGrids(1058).Values2(0), 0, Doc, 3)
                                 End If
-                                If TestList(0).BH.NumSkipped > 0 Then
+                                If Looks(0).BH.NumSkipped > 0 Then
                                     ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, ProcDataGrids(1059).Values2(0), 0, Doc, 3)
                                 End If
-                                If TestList(0).BFE.NumSkipped > 0 Then
+                                If Looks(0).BFE.NumSkipped > 0 Then
                                     ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, ProcDataGrids(1060).Values2(0), 0, Doc, 3)
                                 End If
-                                If TestList(0).BFH.NumSkipped > 0 Then
+                                If Looks(0).BFH.NumSkipped > 0 Then
                                     ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, ProcDataGrids(1061).Values2(0), 0, Doc, 3)
                                 End If
                             Case 7
-                                If TestList(0).BFE.NumSkipped > 0 Then
+                                If Looks(0).BFE.NumSkipped > 0 Then
                                     ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, ProcDataGrids(1060).Values2(0), 0, Doc, 3)
                                 End If
                             Case 8
-                                If TestList(0).BFE.NumSkipped > 0 Then
+                                If Looks(0).BFE.NumSkipped > 0 Then
                                     ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, ProcDataGrids(1060).Values2(0), 0, Doc, 3)
                                 End If
                             Case 9
-                                If TestList(0).BFE.NumSkipped > 0 Then
+                                If Looks(0).BFE.NumSkipped > 0 Then
                                     ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, ProcDataGrids(1060).Values2(0), 0, Doc, 3)
                                 End If
-                                If TestList(0).BFH.NumSkipped > 0 Then
+                                If Looks(0).BFH.NumSkipped > 0 Then
                                     ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, ProcDataGrids(1061).Values2(0), 0, Doc, 3)
                                 End If
                         End Select
 
-                        ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935702), 0, TestList(0).AltHypoStr, 0, Doc, 3)
+                        ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935702), 0, Looks(0).AltHypoStr, 0, Doc, 3)
 
                         If BoundaryMode = 0 Then
-                            Select Case TestList(0).GSDesign
+                            Select Case Looks(0).GSDesign
                                 Case 1
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, TestList(0).BE.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, Looks(0).BE.Name, 0, Doc, 3)
                                 Case 2
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, TestList(0).BE.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, Looks(0).BE.Name, 0, Doc, 3)
                                 Case 3
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935794), 0, TestList(0).BE.Name, 0, Doc, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935867), 0, TestList(0).BH.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935794), 0, Looks(0).BE.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935867), 0, Looks(0).BH.Name, 0, Doc, 3)
                                 Case 4
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, TestList(0).BE.Name, 0, Doc, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, TestList(0).BFE.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, Looks(0).BE.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, Looks(0).BFE.Name, 0, Doc, 3)
                                 Case 5
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, TestList(0).BE.Name, 0, Doc, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, TestList(0).BFE.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935747), 0, Looks(0).BE.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, Looks(0).BFE.Name, 0, Doc, 3)
                                 Case 6
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935794), 0, TestList(0).BE.Name, 0, Doc, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935985), 0, TestList(0).BFE.Name, 0, Doc, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935867), 0, TestList(0).BH.Name, 0, Doc, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936056), 0, TestList(0).BFH.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935794), 0, Looks(0).BE.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935985), 0, Looks(0).BFE.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935867), 0, Looks(0).BH.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936056), 0, Looks(0).BFH.Name, 0, Doc, 3)
                                 Case 7
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, TestList(0).BFE.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, Looks(0).BFE.Name, 0, Doc, 3)
                                 Case 8
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, TestList(0).BFE.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935940), 0, Looks(0).BFE.Name, 0, Doc, 3)
                                 Case 9
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935985), 0, TestList(0).BFE.Name, 0, Doc, 3)
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936056), 0, TestList(0).BFH.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935985), 0, Looks(0).BFE.Name, 0, Doc, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936056), 0, Looks(0).BFH.Name, 0, Doc, 3)
                             End Select
                         Else
                             ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1936127), 0, StringTable.GetResourceString(1936172), 0, Doc, 3)
