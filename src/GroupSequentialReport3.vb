@@ -13,11 +13,11 @@ Partial Module GroupSequentialReport3
 
         Dim pa As Integer
         Dim StdDev As Double
-        Dim Result1 As Double
+        Dim TestAlpha As Double
         Dim AchievedAlpha As Double
         Dim Param3Values() As Double
         Dim Delta As Double
-        Dim Result2 As Double
+        Dim TestBeta As Double
         Dim gamma As Double
         Dim Param4Values() As Double
         Dim StageSizes2() As Integer
@@ -25,7 +25,7 @@ Partial Module GroupSequentialReport3
         Dim RPlotType As PanelObjects.PassChartTitlesType
         Dim ExpN As Double
         Dim MaxN1 As Double
-        Dim Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10 As String
+        Dim NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat As String
         Dim ExpN2 As Double
         Dim MaxN2 As Double
         Dim InterimCount As Integer
@@ -52,13 +52,13 @@ Partial Module GroupSequentialReport3
         Dim NumLooks As Integer
         Dim xp As Object
         Dim ZUpper, ZLower As Double
-        Dim Setting1 As Integer
+        Dim TestDirs As Integer
         Dim LevelOfSig, PowerOrProb As Double
         Dim DesignRulers() As PanelObjects.RulerType
         Dim Mean1, Mean2 As Double
         Dim SectionCount As Integer
         Dim UseRandomSeed As Boolean
-        Dim Setting2, Setting3, Setting4, Setting5, Setting6 As Integer
+        Dim TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign As Integer
         Dim RowText() As String
         Dim Settings As PanelObjects.SettingsSetQ
 
@@ -483,7 +483,7 @@ Partial Module GroupSequentialReport3
                                         ' - PowerOrProb.
                                         ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                        BuildDesignReport(0, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
+                                        BuildDesignReport(0, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                         If Failure > "" Then GoTo ShowFailure
 
@@ -511,7 +511,7 @@ EOS_R:
 
                                         ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                        BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
+                                        BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                         If Failure > "" Then GoTo ShowFailure
 
@@ -583,7 +583,7 @@ EOS_R:
 
                                                 ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                                BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
+                                                BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                                 If Failure > "" Then GoTo ShowFailure
 
@@ -615,7 +615,7 @@ EOS_R:
 
                                                     ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                                    BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
+                                                    BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                                     If Failure > "" Then GoTo ShowFailure
 
@@ -648,7 +648,7 @@ EOS_O:
 
                                         ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                        BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
+                                        BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                         If Failure > "" Then GoTo ShowFailure
 
@@ -695,7 +695,7 @@ EOS_O:
 
                                                 ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                                BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
+                                                BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                                 If Failure > "" Then GoTo ShowFailure
 
@@ -725,7 +725,7 @@ EOS_O:
 
                                                     ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                                    BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, Setting1, Setting2, Setting3, Setting4, Setting5, Setting6, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, Caption1, Caption2, Caption3, Caption4, Caption5, Caption6, Caption7, Caption8, Caption9, Caption10, Result1, Result2, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
+                                                    BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                                     If Failure > "" Then GoTo ShowFailure
 
