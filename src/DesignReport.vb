@@ -11,50 +11,50 @@ Partial Module DesignReport
     ''' references and charts written to report and shown on PanForm.
     ''' </summary>
     Public Sub GeneratePanelReport(ByRef panel_number As Integer, ByRef PanelMgr() As PanelObjects.PanelObjType, ByRef PanForm As Pass2023.PanelFrm)
-        Dim colValue8 As Double, outValue9 As Double, expectedSampleSize As Double
+        Dim colValue8 As Double, testAlpha As Double, expectedSampleSize As Double
         Dim param3Values() As Double
-        Dim colValue9 As Double, outValue10 As Double, beta As Double
+        Dim colValue9 As Double, testBeta As Double, beta As Double
         Dim param4Values() As Double
-        Dim outList2() As Integer
+        Dim stageCounts() As Integer
         Dim futilityBinding As Integer
         Dim chartTitles As PanelObjects.PassChartTitlesType
-        Dim outValue1 As Double, outValue3 As Double
-        Dim outText1 As String, outText8 As String, outText4 As String, outText2 As String, outText5 As String, outText9 As String, outText11 As String, outText10 As String, outText7 As String, outText6 As String, outText3 As String
-        Dim outValue2 As Double, outValue4 As Double
+        Dim finalPowerA As Double, powerA As Double
+        Dim nFormat As String, powerFormat As String, meanFormat As String, alphaFormat As String, sdFormat As String, infoFormat As String, fractionFormat As String, timeFormat As String, zFormat As String, deltaFormat As String, betaFormat As String
+        Dim finalPowerB As Double, powerB As Double
         Dim colIndex As Integer, finalStep As Integer
         Dim errorMessage As String
-        Dim outList1() As Integer
+        Dim ind() As Integer
         Dim gsDesign As DesignModel.GroupSequentialType
         Dim gsMean As DesignModel.GSMeanType
         Dim gsSubjects() As DesignModel.GSSubjectType
         Dim stepSize As Integer
         Dim report As PanelObjects.HeType
-        Dim outValue8 As Double
+        Dim mean1 As Double
         ' These five loop counters are declared As Object, so the nested loops below run
         ' late-bound and every use of them is wrapped in CInt before it indexes an array.
         Dim index2 As Object, index3 As Object, index4 As Object, index5 As Object, index6 As Object
-        Dim colCount As Integer, outCount4 As Integer, outCount5 As Integer, outCount3 As Integer, outCount2 As Integer
+        Dim colCount As Integer, ja As Integer, panNoOBF As Integer, firstPanel As Integer, nSt As Integer
         Dim looks() As DesignModel.LookType
         Dim definitionType As Integer
         Dim param1Values() As Double, param2Values() As Double
-        Dim colValue3 As Double, colValue4 As Double, outValue5 As Double, sampleSize As Double
+        Dim colValue3 As Double, colValue4 As Double, minBndZ As Double, sampleSize As Double
         Dim param5Values() As Double
         Dim colValue10 As Double, colValue5 As Double
         Dim param6Values() As Double
         Dim rulerIndex As Integer, simulationCount As Integer
         Dim rowCells As Object
         Dim colValue1 As Double, colValue2 As Double
-        Dim outCount6 As Integer
-        Dim outValue6 As Double, targetPower As Double, power As Double, outValue7 As Double
+        Dim testDirs As Integer
+        Dim weight1 As Double, targetPower As Double, power As Double, weight2 As Double
         Dim designRulers() As PanelObjects.RulerType
         Dim colValue6 As Double, colValue7 As Double
         Dim sectionNumber As Integer
         Dim seedFlag As Boolean
-        Dim outCount10 As Integer, outCount11 As Integer, outCount9 As Integer, outCount8 As Integer, outCount7 As Integer
+        Dim showDenominators As Integer, extraDesign As Integer, erParms As Integer, extraBoundaries As Integer, testThreeZn As Integer
         Dim summaryLines() As String
         Dim inputList() As Double
         Dim settings As PanelObjects.SettingsSetQ
-        Dim outCount1 As Integer
+        Dim testType As Integer
         Dim spacingValue As Double
         Dim gridPoints As Integer
         Dim baseValue As Double, param3Value As Double, expectedN As Double
@@ -370,11 +370,11 @@ Partial Module DesignReport
                                         ' from the last call are what the summaries, report header
                                         ' and definitions later use.
                                         BuildSequentialDesign(0, targetPower, finalStep, scenario, lowerLimit, upperLimit, baseValue, altValue, gridPoints, timeFraction, spacingValue, inputList,
-                                            colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, sampleSize, colValue10, outValue1, outValue2, outValue3, outValue4, power,
-                                            expectedSampleSize, outValue5, outCount1, outValue6, outValue7, sectionCount, outValue8, looks, outCount2, outCount3, outCount4, outCount5,
-                                            simulationCount, seed, seedFlag, outList1, outList2, errorMessage, outCount6, outCount7, outCount8, outCount9, outCount10, outCount11,
-                                            PanelMgr, rowCells, sectionNumber, numScenarios, sections, futilityBinding, definitionType, outText1, outText2, outText3, outText4, outText5,
-                                            outText6, outText7, outText8, outText9, outText10, outText11, outValue9, outValue10, sectionTitles, gsSubjects, gsDesign, gsMean, designRulers,
+                                            colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, sampleSize, colValue10, finalPowerA, finalPowerB, powerA, powerB, power,
+                                            expectedSampleSize, minBndZ, testType, weight1, weight2, sectionCount, mean1, looks, nSt, firstPanel, ja, panNoOBF,
+                                            simulationCount, seed, seedFlag, ind, stageCounts, errorMessage, testDirs, testThreeZn, extraBoundaries, erParms, showDenominators, extraDesign,
+                                            PanelMgr, rowCells, sectionNumber, numScenarios, sections, futilityBinding, definitionType, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat,
+                                            deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, fractionFormat, testAlpha, testBeta, sectionTitles, gsSubjects, gsDesign, gsMean, designRulers,
                                             PanForm, report)
                                         If errorMessage > "" Then GoTo ShowMessage
                                         ' For example, power 0.83 gives beta 0.17, which becomes
@@ -397,11 +397,11 @@ Partial Module DesignReport
                                             results(5, scenario) = sampleSize
                                             ReadColumnParameters(colIndex, colCount, scenario, colValue1, colValue2, colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, colValue9, sampleSize, colValue10, results, targetPower, settings)
                                             BuildSequentialDesign(1, targetPower, finalStep, scenario, lowerLimit, upperLimit, baseValue, altValue, gridPoints, timeFraction, spacingValue, inputList,
-                                                colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, sampleSize, colValue10, outValue1, outValue2, outValue3, outValue4, power,
-                                                expectedSampleSize, outValue5, outCount1, outValue6, outValue7, sectionCount, outValue8, looks, outCount2, outCount3, outCount4, outCount5,
-                                                simulationCount, seed, seedFlag, outList1, outList2, errorMessage, outCount6, outCount7, outCount8, outCount9, outCount10, outCount11,
-                                                PanelMgr, rowCells, sectionNumber, numScenarios, sections, futilityBinding, definitionType, outText1, outText2, outText3, outText4, outText5,
-                                                outText6, outText7, outText8, outText9, outText10, outText11, outValue9, outValue10, sectionTitles, gsSubjects, gsDesign, gsMean, designRulers,
+                                                colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, sampleSize, colValue10, finalPowerA, finalPowerB, powerA, powerB, power,
+                                                expectedSampleSize, minBndZ, testType, weight1, weight2, sectionCount, mean1, looks, nSt, firstPanel, ja, panNoOBF,
+                                                simulationCount, seed, seedFlag, ind, stageCounts, errorMessage, testDirs, testThreeZn, extraBoundaries, erParms, showDenominators, extraDesign,
+                                                PanelMgr, rowCells, sectionNumber, numScenarios, sections, futilityBinding, definitionType, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat,
+                                                deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, fractionFormat, testAlpha, testBeta, sectionTitles, gsSubjects, gsDesign, gsMean, designRulers,
                                                 PanForm, report)
                                             If errorMessage > "" Then GoTo ShowMessage
                                             If power < targetPower Then
@@ -448,11 +448,11 @@ Partial Module DesignReport
                                                 results(5, scenario) = sampleSize
                                                 ReadColumnParameters(colIndex, colCount, scenario, colValue1, colValue2, colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, colValue9, sampleSize, colValue10, results, targetPower, settings)
                                                 BuildSequentialDesign(1, targetPower, finalStep, scenario, lowerLimit, upperLimit, baseValue, altValue, gridPoints, timeFraction, spacingValue, inputList,
-                                                    colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, sampleSize, colValue10, outValue1, outValue2, outValue3, outValue4, power,
-                                                    expectedSampleSize, outValue5, outCount1, outValue6, outValue7, sectionCount, outValue8, looks, outCount2, outCount3, outCount4, outCount5,
-                                                    simulationCount, seed, seedFlag, outList1, outList2, errorMessage, outCount6, outCount7, outCount8, outCount9, outCount10, outCount11,
-                                                    PanelMgr, rowCells, sectionNumber, numScenarios, sections, futilityBinding, definitionType, outText1, outText2, outText3, outText4, outText5,
-                                                    outText6, outText7, outText8, outText9, outText10, outText11, outValue9, outValue10, sectionTitles, gsSubjects, gsDesign, gsMean, designRulers,
+                                                    colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, sampleSize, colValue10, finalPowerA, finalPowerB, powerA, powerB, power,
+                                                    expectedSampleSize, minBndZ, testType, weight1, weight2, sectionCount, mean1, looks, nSt, firstPanel, ja, panNoOBF,
+                                                    simulationCount, seed, seedFlag, ind, stageCounts, errorMessage, testDirs, testThreeZn, extraBoundaries, erParms, showDenominators, extraDesign,
+                                                    PanelMgr, rowCells, sectionNumber, numScenarios, sections, futilityBinding, definitionType, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat,
+                                                    deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, fractionFormat, testAlpha, testBeta, sectionTitles, gsSubjects, gsDesign, gsMean, designRulers,
                                                     PanForm, report)
                                                 If errorMessage > "" Then GoTo ShowMessage
                                                 stepSize = CInt(stepSize / 2)
@@ -479,11 +479,11 @@ Partial Module DesignReport
                                                     results(5, scenario) = sampleSize
                                                     ReadColumnParameters(colIndex, colCount, scenario, colValue1, colValue2, colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, colValue9, sampleSize, colValue10, results, targetPower, settings)
                                                     BuildSequentialDesign(1, targetPower, finalStep, scenario, lowerLimit, upperLimit, baseValue, altValue, gridPoints, timeFraction, spacingValue, inputList,
-                                                        colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, sampleSize, colValue10, outValue1, outValue2, outValue3, outValue4, power,
-                                                        expectedSampleSize, outValue5, outCount1, outValue6, outValue7, sectionCount, outValue8, looks, outCount2, outCount3, outCount4, outCount5,
-                                                        simulationCount, seed, seedFlag, outList1, outList2, errorMessage, outCount6, outCount7, outCount8, outCount9, outCount10, outCount11,
-                                                        PanelMgr, rowCells, sectionNumber, numScenarios, sections, futilityBinding, definitionType, outText1, outText2, outText3, outText4, outText5,
-                                                        outText6, outText7, outText8, outText9, outText10, outText11, outValue9, outValue10, sectionTitles, gsSubjects, gsDesign, gsMean, designRulers,
+                                                        colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, sampleSize, colValue10, finalPowerA, finalPowerB, powerA, powerB, power,
+                                                        expectedSampleSize, minBndZ, testType, weight1, weight2, sectionCount, mean1, looks, nSt, firstPanel, ja, panNoOBF,
+                                                        simulationCount, seed, seedFlag, ind, stageCounts, errorMessage, testDirs, testThreeZn, extraBoundaries, erParms, showDenominators, extraDesign,
+                                                        PanelMgr, rowCells, sectionNumber, numScenarios, sections, futilityBinding, definitionType, nFormat, alphaFormat, betaFormat, meanFormat, sdFormat,
+                                                        deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, fractionFormat, testAlpha, testBeta, sectionTitles, gsSubjects, gsDesign, gsMean, designRulers,
                                                         PanForm, report)
                                                     If errorMessage > "" Then GoTo ShowMessage
                                                 Loop Until power > targetPower
