@@ -2,31 +2,31 @@ Partial Module GroupSequentialReport
 
     Public Sub BuildPassReport(ByRef procNumber As Integer, ByRef tItems() As PanelObjects.PanelObjType, ByRef frm As Pass2023.PanelFrm)
         Dim solveOption As Integer
-        Dim stageValue8, designValue9, designOutput As Double
+        Dim stageValue8, testAlpha, designOutput As Double
         Dim values3() As Double
-        Dim stageValue9, designValue10, beta As Double
+        Dim stageValue9, testBeta, beta As Double
         Dim values4() As Double
-        Dim stageIndex2() As Integer
+        Dim stageCounts() As Integer
         Dim designType As Integer
         Dim chartTitles As PanelObjects.PassChartTitlesType
-        Dim designValue1, designValue3 As Double
-        Dim designText1, designText2, designText3, designText4, designText5, designText6, designText7, designText8, designText9, designText10, designText11 As String
-        Dim designValue2, designValue4 As Double
+        Dim finalPowerA, powerA As Double
+        Dim nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, fractionFormat As String
+        Dim finalPowerB, powerB As Double
         Dim stageFlag1, finalStep As Integer
         Dim errorMessage As String
-        Dim stageIndex1() As Integer
+        Dim ind() As Integer
         Dim gsDesign As DesignModel.GroupSequentialType
         Dim gsMean As DesignModel.GSMeanType
         Dim gsSubjects() As DesignModel.GSSubjectType
         Dim stepSize As Integer
         Dim report As PanelObjects.HeType
-        Dim designValue8 As Double
+        Dim mean1 As Double
         Dim idx2, idx3, idx4, idx5, idx6, idx7 As Object
-        Dim stageFlag2, designCount2, designCount3, designCount4, designCount5 As Integer
+        Dim stageFlag2, nSt, firstPanel, ja, panNoOBF As Integer
         Dim looks() As DesignModel.LookType
         Dim testKind As Integer
         Dim values1(), values2() As Double
-        Dim stageValue3, stageValue4, designValue5, n1 As Double
+        Dim stageValue3, stageValue4, minBndZ, n1 As Double
         Dim values5() As Double
         Dim n2 As Double
         Dim values6() As Double
@@ -35,17 +35,17 @@ Partial Module GroupSequentialReport
         Dim figureCount, simulations As Integer
         Dim cellValues As Object
         Dim stageValue1, stageValue2 As Double
-        Dim designCount6 As Integer
-        Dim designValue6, targetPower, achievedPower, designValue7 As Double
+        Dim testDirs As Integer
+        Dim weight1, targetPower, achievedPower, weight2 As Double
         Dim stageRulers() As PanelObjects.RulerType
         Dim stageValue6, stageValue7 As Double
         Dim sectionCount As Integer
         Dim useRandomSeed As Boolean
-        Dim designCount7, designCount8, designCount9, designCount10, designCount11 As Integer
+        Dim testThreeZn, extraBoundaries, erParms, showDenominators, extraDesign As Integer
         Dim detailLines() As String
         Dim stageFractions() As Double
         Dim settings As PanelObjects.SettingsSetQ
-        Dim designCount1 As Integer
+        Dim testType As Integer
         Dim inputD As Double
         Dim inputCount As Integer
         Dim baseValue, param3Value, outputValue As Double
@@ -401,12 +401,12 @@ Partial Module GroupSequentialReport
                                         Case 4
                                             InitializeStage(stageFlag1, stageFlag2, row, stageValue1, stageValue2, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, stageValue9, n1, n2, results, targetPower, settings)
                                             BuildGroupSequentialDesign(0, targetPower, finalStep, row, inputA, inputB, baseValue, compareValue, inputCount, inputC, inputD, stageFractions,
-                                                stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, designValue1, designValue2, designValue3, designValue4,
-                                                achievedPower, designOutput, designValue5, designCount1, designValue6, designValue7, rulerCount, designValue8, looks, designCount2, designCount3,
-                                                designCount4, designCount5, simulations, randomSeed, useRandomSeed, stageIndex1, stageIndex2, errorMessage, designCount6, designCount7,
-                                                designCount8, designCount9, designCount10, designCount11, tItems, cellValues, sectionCount, combinationCount, sectionList, designType, testKind,
-                                                designText1, designText2, designText3, designText4, designText5, designText6, designText7, designText8, designText9, designText10, designText11,
-                                                designValue9, designValue10, testNames, gsSubjects, gsDesign, gsMean, stageRulers, frm, report)
+                                                stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, finalPowerA, finalPowerB, powerA, powerB,
+                                                achievedPower, designOutput, minBndZ, testType, weight1, weight2, rulerCount, mean1, looks, nSt, firstPanel,
+                                                ja, panNoOBF, simulations, randomSeed, useRandomSeed, ind, stageCounts, errorMessage, testDirs, testThreeZn,
+                                                extraBoundaries, erParms, showDenominators, extraDesign, tItems, cellValues, sectionCount, combinationCount, sectionList, designType, testKind,
+                                                nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, fractionFormat,
+                                                testAlpha, testBeta, testNames, gsSubjects, gsDesign, gsMean, stageRulers, frm, report)
                                             If errorMessage > "" Then GoTo L6
                                             beta = 1 - achievedPower
                                             lastBeta = beta
@@ -423,12 +423,12 @@ Partial Module GroupSequentialReport
                                                 results(5, row) = n1
                                                 InitializeStage(stageFlag1, stageFlag2, row, stageValue1, stageValue2, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, stageValue9, n1, n2, results, targetPower, settings)
                                                 BuildGroupSequentialDesign(1, targetPower, finalStep, row, inputA, inputB, baseValue, compareValue, inputCount, inputC, inputD, stageFractions,
-                                                    stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, designValue1, designValue2, designValue3, designValue4,
-                                                    achievedPower, designOutput, designValue5, designCount1, designValue6, designValue7, rulerCount, designValue8, looks, designCount2, designCount3,
-                                                    designCount4, designCount5, simulations, randomSeed, useRandomSeed, stageIndex1, stageIndex2, errorMessage, designCount6, designCount7,
-                                                    designCount8, designCount9, designCount10, designCount11, tItems, cellValues, sectionCount, combinationCount, sectionList, designType, testKind,
-                                                    designText1, designText2, designText3, designText4, designText5, designText6, designText7, designText8, designText9, designText10, designText11,
-                                                    designValue9, designValue10, testNames, gsSubjects, gsDesign, gsMean, stageRulers, frm, report)
+                                                    stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, finalPowerA, finalPowerB, powerA, powerB,
+                                                    achievedPower, designOutput, minBndZ, testType, weight1, weight2, rulerCount, mean1, looks, nSt, firstPanel,
+                                                    ja, panNoOBF, simulations, randomSeed, useRandomSeed, ind, stageCounts, errorMessage, testDirs, testThreeZn,
+                                                    extraBoundaries, erParms, showDenominators, extraDesign, tItems, cellValues, sectionCount, combinationCount, sectionList, designType, testKind,
+                                                    nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, fractionFormat,
+                                                    testAlpha, testBeta, testNames, gsSubjects, gsDesign, gsMean, stageRulers, frm, report)
                                                 If errorMessage > "" Then GoTo L6
                                                 If achievedPower < targetPower Then
                                                     If n1 > maxSampleSize Then
@@ -455,12 +455,12 @@ Partial Module GroupSequentialReport
                                                     results(5, row) = n1
                                                     InitializeStage(stageFlag1, stageFlag2, row, stageValue1, stageValue2, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, stageValue9, n1, n2, results, targetPower, settings)
                                                     BuildGroupSequentialDesign(1, targetPower, finalStep, row, inputA, inputB, baseValue, compareValue, inputCount, inputC, inputD, stageFractions,
-                                                        stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, designValue1, designValue2, designValue3, designValue4,
-                                                        achievedPower, designOutput, designValue5, designCount1, designValue6, designValue7, rulerCount, designValue8, looks, designCount2, designCount3,
-                                                        designCount4, designCount5, simulations, randomSeed, useRandomSeed, stageIndex1, stageIndex2, errorMessage, designCount6, designCount7,
-                                                        designCount8, designCount9, designCount10, designCount11, tItems, cellValues, sectionCount, combinationCount, sectionList, designType, testKind,
-                                                        designText1, designText2, designText3, designText4, designText5, designText6, designText7, designText8, designText9, designText10, designText11,
-                                                        designValue9, designValue10, testNames, gsSubjects, gsDesign, gsMean, stageRulers, frm, report)
+                                                        stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, finalPowerA, finalPowerB, powerA, powerB,
+                                                        achievedPower, designOutput, minBndZ, testType, weight1, weight2, rulerCount, mean1, looks, nSt, firstPanel,
+                                                        ja, panNoOBF, simulations, randomSeed, useRandomSeed, ind, stageCounts, errorMessage, testDirs, testThreeZn,
+                                                        extraBoundaries, erParms, showDenominators, extraDesign, tItems, cellValues, sectionCount, combinationCount, sectionList, designType, testKind,
+                                                        nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, fractionFormat,
+                                                        testAlpha, testBeta, testNames, gsSubjects, gsDesign, gsMean, stageRulers, frm, report)
                                                     If errorMessage > "" Then GoTo L6
                                                     stepSize = CInt(stepSize / 2)
                                                     If achievedPower > targetPower Then
@@ -481,12 +481,12 @@ Partial Module GroupSequentialReport
                                                         results(5, row) = n1
                                                         InitializeStage(stageFlag1, stageFlag2, row, stageValue1, stageValue2, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, stageValue9, n1, n2, results, targetPower, settings)
                                                         BuildGroupSequentialDesign(1, targetPower, finalStep, row, inputA, inputB, baseValue, compareValue, inputCount, inputC, inputD, stageFractions,
-                                                            stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, designValue1, designValue2, designValue3, designValue4,
-                                                            achievedPower, designOutput, designValue5, designCount1, designValue6, designValue7, rulerCount, designValue8, looks, designCount2, designCount3,
-                                                            designCount4, designCount5, simulations, randomSeed, useRandomSeed, stageIndex1, stageIndex2, errorMessage, designCount6, designCount7,
-                                                            designCount8, designCount9, designCount10, designCount11, tItems, cellValues, sectionCount, combinationCount, sectionList, designType, testKind,
-                                                            designText1, designText2, designText3, designText4, designText5, designText6, designText7, designText8, designText9, designText10, designText11,
-                                                            designValue9, designValue10, testNames, gsSubjects, gsDesign, gsMean, stageRulers, frm, report)
+                                                            stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, finalPowerA, finalPowerB, powerA, powerB,
+                                                            achievedPower, designOutput, minBndZ, testType, weight1, weight2, rulerCount, mean1, looks, nSt, firstPanel,
+                                                            ja, panNoOBF, simulations, randomSeed, useRandomSeed, ind, stageCounts, errorMessage, testDirs, testThreeZn,
+                                                            extraBoundaries, erParms, showDenominators, extraDesign, tItems, cellValues, sectionCount, combinationCount, sectionList, designType, testKind,
+                                                            nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, fractionFormat,
+                                                            testAlpha, testBeta, testNames, gsSubjects, gsDesign, gsMean, stageRulers, frm, report)
                                                         If errorMessage > "" Then GoTo L6
                                                     Loop Until achievedPower > targetPower
                                                 End If
@@ -504,12 +504,12 @@ Partial Module GroupSequentialReport
                                                 results(6, row) = n2
                                                 InitializeStage(stageFlag1, stageFlag2, row, stageValue1, stageValue2, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, stageValue9, n1, n2, results, targetPower, settings)
                                                 BuildGroupSequentialDesign(1, targetPower, finalStep, row, inputA, inputB, baseValue, compareValue, inputCount, inputC, inputD, stageFractions,
-                                                    stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, designValue1, designValue2, designValue3, designValue4,
-                                                    achievedPower, designOutput, designValue5, designCount1, designValue6, designValue7, rulerCount, designValue8, looks, designCount2, designCount3,
-                                                    designCount4, designCount5, simulations, randomSeed, useRandomSeed, stageIndex1, stageIndex2, errorMessage, designCount6, designCount7,
-                                                    designCount8, designCount9, designCount10, designCount11, tItems, cellValues, sectionCount, combinationCount, sectionList, designType, testKind,
-                                                    designText1, designText2, designText3, designText4, designText5, designText6, designText7, designText8, designText9, designText10, designText11,
-                                                    designValue9, designValue10, testNames, gsSubjects, gsDesign, gsMean, stageRulers, frm, report)
+                                                    stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, finalPowerA, finalPowerB, powerA, powerB,
+                                                    achievedPower, designOutput, minBndZ, testType, weight1, weight2, rulerCount, mean1, looks, nSt, firstPanel,
+                                                    ja, panNoOBF, simulations, randomSeed, useRandomSeed, ind, stageCounts, errorMessage, testDirs, testThreeZn,
+                                                    extraBoundaries, erParms, showDenominators, extraDesign, tItems, cellValues, sectionCount, combinationCount, sectionList, designType, testKind,
+                                                    nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, fractionFormat,
+                                                    testAlpha, testBeta, testNames, gsSubjects, gsDesign, gsMean, stageRulers, frm, report)
                                                 If errorMessage > "" Then GoTo L6
                                                 If achievedPower < targetPower Then
                                                     If n2 > maxSampleSize Then
@@ -536,12 +536,12 @@ Partial Module GroupSequentialReport
                                                     results(6, row) = n2
                                                     InitializeStage(stageFlag1, stageFlag2, row, stageValue1, stageValue2, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, stageValue9, n1, n2, results, targetPower, settings)
                                                     BuildGroupSequentialDesign(1, targetPower, finalStep, row, inputA, inputB, baseValue, compareValue, inputCount, inputC, inputD, stageFractions,
-                                                        stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, designValue1, designValue2, designValue3, designValue4,
-                                                        achievedPower, designOutput, designValue5, designCount1, designValue6, designValue7, rulerCount, designValue8, looks, designCount2, designCount3,
-                                                        designCount4, designCount5, simulations, randomSeed, useRandomSeed, stageIndex1, stageIndex2, errorMessage, designCount6, designCount7,
-                                                        designCount8, designCount9, designCount10, designCount11, tItems, cellValues, sectionCount, combinationCount, sectionList, designType, testKind,
-                                                        designText1, designText2, designText3, designText4, designText5, designText6, designText7, designText8, designText9, designText10, designText11,
-                                                        designValue9, designValue10, testNames, gsSubjects, gsDesign, gsMean, stageRulers, frm, report)
+                                                        stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, finalPowerA, finalPowerB, powerA, powerB,
+                                                        achievedPower, designOutput, minBndZ, testType, weight1, weight2, rulerCount, mean1, looks, nSt, firstPanel,
+                                                        ja, panNoOBF, simulations, randomSeed, useRandomSeed, ind, stageCounts, errorMessage, testDirs, testThreeZn,
+                                                        extraBoundaries, erParms, showDenominators, extraDesign, tItems, cellValues, sectionCount, combinationCount, sectionList, designType, testKind,
+                                                        nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, fractionFormat,
+                                                        testAlpha, testBeta, testNames, gsSubjects, gsDesign, gsMean, stageRulers, frm, report)
                                                     If errorMessage > "" Then GoTo L6
                                                     stepSize = CInt(stepSize / 2)
                                                     If achievedPower > targetPower Then
@@ -562,12 +562,12 @@ Partial Module GroupSequentialReport
                                                         results(6, row) = n2
                                                         InitializeStage(stageFlag1, stageFlag2, row, stageValue1, stageValue2, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, stageValue9, n1, n2, results, targetPower, settings)
                                                         BuildGroupSequentialDesign(1, targetPower, finalStep, row, inputA, inputB, baseValue, compareValue, inputCount, inputC, inputD, stageFractions,
-                                                            stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, designValue1, designValue2, designValue3, designValue4,
-                                                            achievedPower, designOutput, designValue5, designCount1, designValue6, designValue7, rulerCount, designValue8, looks, designCount2, designCount3,
-                                                            designCount4, designCount5, simulations, randomSeed, useRandomSeed, stageIndex1, stageIndex2, errorMessage, designCount6, designCount7,
-                                                            designCount8, designCount9, designCount10, designCount11, tItems, cellValues, sectionCount, combinationCount, sectionList, designType, testKind,
-                                                            designText1, designText2, designText3, designText4, designText5, designText6, designText7, designText8, designText9, designText10, designText11,
-                                                            designValue9, designValue10, testNames, gsSubjects, gsDesign, gsMean, stageRulers, frm, report)
+                                                            stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, finalPowerA, finalPowerB, powerA, powerB,
+                                                            achievedPower, designOutput, minBndZ, testType, weight1, weight2, rulerCount, mean1, looks, nSt, firstPanel,
+                                                            ja, panNoOBF, simulations, randomSeed, useRandomSeed, ind, stageCounts, errorMessage, testDirs, testThreeZn,
+                                                            extraBoundaries, erParms, showDenominators, extraDesign, tItems, cellValues, sectionCount, combinationCount, sectionList, designType, testKind,
+                                                            nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, fractionFormat,
+                                                            testAlpha, testBeta, testNames, gsSubjects, gsDesign, gsMean, stageRulers, frm, report)
                                                         If errorMessage > "" Then GoTo L6
                                                     Loop Until achievedPower > targetPower
                                                 End If
