@@ -10,44 +10,44 @@ Partial Module BoundaryTableWriter
     Public Sub BuildReport(ByRef b As Integer, ByRef d() As PanelObjects.PanelObjType, ByRef e As Pass2023.PanelFrm)
 
         Dim IterationParm As Integer
-        Dim DriftVal, ExtraValue1, ExpectedN As Double
+        Dim DriftVal, TestAlpha, ExpectedN As Double
         Dim Param3Vals() As Double
-        Dim InfoVal, ExtraValue2, P5 As Double
+        Dim InfoVal, TestBeta, P5 As Double
         Dim Param4Vals() As Double
         Dim StageCounts() As Integer
         Dim RejectCount As Integer
         Dim ChartTitles As PanelObjects.PassChartTitlesType
-        Dim BoundValue1, BoundValue3 As Double
-        Dim BoundText1, BoundText2, BoundText3, BoundText4, BoundText5, BoundText6, BoundText7, BoundText8, BoundText9, BoundText10 As String
-        Dim BoundValue2, BoundValue4 As Double
+        Dim FinalPowerA, PowerA As Double
+        Dim NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat As String
+        Dim FinalPowerB, PowerB As Double
         Dim BoundFlag, FinalStep As Integer
         Dim TestSubTitle As String
-        Dim StageFlags() As Integer
+        Dim Ind() As Integer
         Dim GSType As DesignModel.GroupSequentialType
-        Dim SPGSType As DesignModel.GSMeanType
+        Dim MeanType As DesignModel.GSMeanType
         Dim GSSubject() As DesignModel.GSSubjectType
         Dim N456 As Integer
         Dim Hdr As PanelObjects.HeType
-        Dim BoundValue6 As Double
+        Dim Mean1 As Double
         Dim i1, J1, k1, l1, i1x As Object
-        Dim BoundCount, LookCount3, LookCount4, LookCount2, LookCount1 As Integer
+        Dim BoundCount, Ja, PanNoOBF, FirstPanel, NSt As Integer
         Dim Looks() As DesignModel.LookType
         Dim SplitProbs As Integer
         Dim Param1Vals(), Param2Vals() As Double
-        Dim AlphaVal, BetaVal, BoundValue5, N1nF As Double
+        Dim AlphaVal, BetaVal, MinBndZ, N1nF As Double
         Dim Param5Vals() As Double
         Dim N2nF_R As Double
         Dim Param6Vals() As Double
         Dim LastSectionHeaderDescRow, LookNumber As Integer
         Dim ResultRow As Object
         Dim SpentAlpha, SpentBeta As Double
-        Dim ResultInt1 As Integer
+        Dim TestDirs As Integer
         Dim Power, Prob As Double
         Dim BoundRulers() As PanelObjects.RulerType
         Dim UpperBound, LowerBound As Double
         Dim NumSections As Integer
         Dim UseRandomSeed As Boolean
-        Dim ResultInt5, ResultInt6, ResultInt4, ResultInt3, ResultInt2 As Integer
+        Dim ShowDenominators, ExtraDesign, ErParms, ExtraBoundaries, TestThreeZn As Integer
         Dim MultipleValuesPerHdrStr() As String
         Dim PanelSettings As PanelObjects.SettingsSetQ
         Dim Param3Value, ExpectedValue As Double
@@ -431,11 +431,11 @@ Partial Module BoundaryTableWriter
                                     Case 4
                                         Call ComputeStageBounds(BoundFlag, BoundCount, WeChanged, SpentAlpha, SpentBeta, AlphaVal, BetaVal, UpperBound, LowerBound, DriftVal, InfoVal, N1nF, N2nF_R, X, Power, PanelSettings)
                                         Call ComputeDesignBounds(0, Power, FinalStep, WeChanged, AlphaVal, BetaVal, UpperBound, LowerBound, DriftVal, N1nF, N2nF_R,
-                                            BoundValue1, BoundValue2, BoundValue3, BoundValue4, Prob, ExpectedN, BoundValue5, CurTableRow, BoundValue6,
-                                            Looks, LookCount1, LookCount2, LookCount3, LookCount4, LookNumber, RandomSeed, UseRandomSeed, StageFlags, StageCounts,
-                                            TestSubTitle, ResultInt1, ResultInt2, ResultInt3, ResultInt4, ResultInt5, ResultInt6, d, ResultRow, NumSections, TableRow,
-                                            SectionListed, RejectCount, SplitProbs, BoundText1, BoundText2, BoundText3, BoundText4, BoundText5, BoundText6, BoundText7,
-                                            BoundText8, BoundText9, BoundText10, ExtraValue1, ExtraValue2, TStr, GSSubject, GSType, SPGSType, BoundRulers, e, Hdr)
+                                            FinalPowerA, FinalPowerB, PowerA, PowerB, Prob, ExpectedN, MinBndZ, CurTableRow, Mean1,
+                                            Looks, NSt, FirstPanel, Ja, PanNoOBF, LookNumber, RandomSeed, UseRandomSeed, Ind, StageCounts,
+                                            TestSubTitle, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, ResultRow, NumSections, TableRow,
+                                            SectionListed, RejectCount, SplitProbs, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat,
+                                            PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, TStr, GSSubject, GSType, MeanType, BoundRulers, e, Hdr)
                                         If TestSubTitle > "" Then GoTo EndPanelProc5
                                         ' P5 is 1 - Prob. Column 1 later shows 1 - P5, which is
                                         ' Prob again, and column 10 shows P5.
@@ -462,11 +462,11 @@ Partial Module BoundaryTableWriter
                                             X(5, WeChanged) = N1nF
                                             Call ComputeStageBounds(BoundFlag, BoundCount, WeChanged, SpentAlpha, SpentBeta, AlphaVal, BetaVal, UpperBound, LowerBound, DriftVal, InfoVal, N1nF, N2nF_R, X, Power, PanelSettings)
                                             Call ComputeDesignBounds(1, Power, FinalStep, WeChanged, AlphaVal, BetaVal, UpperBound, LowerBound, DriftVal, N1nF, N2nF_R,
-                                                BoundValue1, BoundValue2, BoundValue3, BoundValue4, Prob, ExpectedN, BoundValue5, CurTableRow, BoundValue6,
-                                                Looks, LookCount1, LookCount2, LookCount3, LookCount4, LookNumber, RandomSeed, UseRandomSeed, StageFlags, StageCounts,
-                                                TestSubTitle, ResultInt1, ResultInt2, ResultInt3, ResultInt4, ResultInt5, ResultInt6, d, ResultRow, NumSections, TableRow,
-                                                SectionListed, RejectCount, SplitProbs, BoundText1, BoundText2, BoundText3, BoundText4, BoundText5, BoundText6, BoundText7,
-                                                BoundText8, BoundText9, BoundText10, ExtraValue1, ExtraValue2, TStr, GSSubject, GSType, SPGSType, BoundRulers, e, Hdr)
+                                                FinalPowerA, FinalPowerB, PowerA, PowerB, Prob, ExpectedN, MinBndZ, CurTableRow, Mean1,
+                                                Looks, NSt, FirstPanel, Ja, PanNoOBF, LookNumber, RandomSeed, UseRandomSeed, Ind, StageCounts,
+                                                TestSubTitle, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, ResultRow, NumSections, TableRow,
+                                                SectionListed, RejectCount, SplitProbs, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat,
+                                                PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, TStr, GSSubject, GSType, MeanType, BoundRulers, e, Hdr)
                                             If TestSubTitle > "" Then GoTo EndPanelProc5
 
                                             ' In this phase Prob equal to Power already counts as
@@ -514,11 +514,11 @@ Partial Module BoundaryTableWriter
                                                 X(5, WeChanged) = N1nF
                                                 Call ComputeStageBounds(BoundFlag, BoundCount, WeChanged, SpentAlpha, SpentBeta, AlphaVal, BetaVal, UpperBound, LowerBound, DriftVal, InfoVal, N1nF, N2nF_R, X, Power, PanelSettings)
                                                 Call ComputeDesignBounds(1, Power, FinalStep, WeChanged, AlphaVal, BetaVal, UpperBound, LowerBound, DriftVal, N1nF, N2nF_R,
-                                                    BoundValue1, BoundValue2, BoundValue3, BoundValue4, Prob, ExpectedN, BoundValue5, CurTableRow, BoundValue6,
-                                                    Looks, LookCount1, LookCount2, LookCount3, LookCount4, LookNumber, RandomSeed, UseRandomSeed, StageFlags, StageCounts,
-                                                    TestSubTitle, ResultInt1, ResultInt2, ResultInt3, ResultInt4, ResultInt5, ResultInt6, d, ResultRow, NumSections, TableRow,
-                                                    SectionListed, RejectCount, SplitProbs, BoundText1, BoundText2, BoundText3, BoundText4, BoundText5, BoundText6, BoundText7,
-                                                    BoundText8, BoundText9, BoundText10, ExtraValue1, ExtraValue2, TStr, GSSubject, GSType, SPGSType, BoundRulers, e, Hdr)
+                                                    FinalPowerA, FinalPowerB, PowerA, PowerB, Prob, ExpectedN, MinBndZ, CurTableRow, Mean1,
+                                                    Looks, NSt, FirstPanel, Ja, PanNoOBF, LookNumber, RandomSeed, UseRandomSeed, Ind, StageCounts,
+                                                    TestSubTitle, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, ResultRow, NumSections, TableRow,
+                                                    SectionListed, RejectCount, SplitProbs, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat,
+                                                    PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, TStr, GSSubject, GSType, MeanType, BoundRulers, e, Hdr)
                                                 If TestSubTitle > "" Then GoTo EndPanelProc5
                                                 ' CInt rounds 0.5 to the even value 0. After the
                                                 ' step-1 evaluation, N1nF therefore moves by 0 and
@@ -552,11 +552,11 @@ Partial Module BoundaryTableWriter
                                                     X(5, WeChanged) = N1nF
                                                     Call ComputeStageBounds(BoundFlag, BoundCount, WeChanged, SpentAlpha, SpentBeta, AlphaVal, BetaVal, UpperBound, LowerBound, DriftVal, InfoVal, N1nF, N2nF_R, X, Power, PanelSettings)
                                                     Call ComputeDesignBounds(1, Power, FinalStep, WeChanged, AlphaVal, BetaVal, UpperBound, LowerBound, DriftVal, N1nF, N2nF_R,
-                                                        BoundValue1, BoundValue2, BoundValue3, BoundValue4, Prob, ExpectedN, BoundValue5, CurTableRow, BoundValue6,
-                                                        Looks, LookCount1, LookCount2, LookCount3, LookCount4, LookNumber, RandomSeed, UseRandomSeed, StageFlags, StageCounts,
-                                                        TestSubTitle, ResultInt1, ResultInt2, ResultInt3, ResultInt4, ResultInt5, ResultInt6, d, ResultRow, NumSections, TableRow,
-                                                        SectionListed, RejectCount, SplitProbs, BoundText1, BoundText2, BoundText3, BoundText4, BoundText5, BoundText6, BoundText7,
-                                                        BoundText8, BoundText9, BoundText10, ExtraValue1, ExtraValue2, TStr, GSSubject, GSType, SPGSType, BoundRulers, e, Hdr)
+                                                        FinalPowerA, FinalPowerB, PowerA, PowerB, Prob, ExpectedN, MinBndZ, CurTableRow, Mean1,
+                                                        Looks, NSt, FirstPanel, Ja, PanNoOBF, LookNumber, RandomSeed, UseRandomSeed, Ind, StageCounts,
+                                                        TestSubTitle, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, ResultRow, NumSections, TableRow,
+                                                        SectionListed, RejectCount, SplitProbs, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat,
+                                                        PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, TStr, GSSubject, GSType, MeanType, BoundRulers, e, Hdr)
                                                     If TestSubTitle > "" Then GoTo EndPanelProc5
                                                 Loop Until Prob > Power
                                             End If
@@ -580,11 +580,11 @@ Partial Module BoundaryTableWriter
                                             X(6, WeChanged) = N2nF_R
                                             Call ComputeStageBounds(BoundFlag, BoundCount, WeChanged, SpentAlpha, SpentBeta, AlphaVal, BetaVal, UpperBound, LowerBound, DriftVal, InfoVal, N1nF, N2nF_R, X, Power, PanelSettings)
                                             Call ComputeDesignBounds(1, Power, FinalStep, WeChanged, AlphaVal, BetaVal, UpperBound, LowerBound, DriftVal, N1nF, N2nF_R,
-                                                BoundValue1, BoundValue2, BoundValue3, BoundValue4, Prob, ExpectedN, BoundValue5, CurTableRow, BoundValue6,
-                                                Looks, LookCount1, LookCount2, LookCount3, LookCount4, LookNumber, RandomSeed, UseRandomSeed, StageFlags, StageCounts,
-                                                TestSubTitle, ResultInt1, ResultInt2, ResultInt3, ResultInt4, ResultInt5, ResultInt6, d, ResultRow, NumSections, TableRow,
-                                                SectionListed, RejectCount, SplitProbs, BoundText1, BoundText2, BoundText3, BoundText4, BoundText5, BoundText6, BoundText7,
-                                                BoundText8, BoundText9, BoundText10, ExtraValue1, ExtraValue2, TStr, GSSubject, GSType, SPGSType, BoundRulers, e, Hdr)
+                                                FinalPowerA, FinalPowerB, PowerA, PowerB, Prob, ExpectedN, MinBndZ, CurTableRow, Mean1,
+                                                Looks, NSt, FirstPanel, Ja, PanNoOBF, LookNumber, RandomSeed, UseRandomSeed, Ind, StageCounts,
+                                                TestSubTitle, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, ResultRow, NumSections, TableRow,
+                                                SectionListed, RejectCount, SplitProbs, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat,
+                                                PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, TStr, GSSubject, GSType, MeanType, BoundRulers, e, Hdr)
                                             If TestSubTitle > "" Then GoTo EndPanelProc5
 
                                             If Prob < Power Then
@@ -617,11 +617,11 @@ Partial Module BoundaryTableWriter
                                                 X(6, WeChanged) = N2nF_R
                                                 Call ComputeStageBounds(BoundFlag, BoundCount, WeChanged, SpentAlpha, SpentBeta, AlphaVal, BetaVal, UpperBound, LowerBound, DriftVal, InfoVal, N1nF, N2nF_R, X, Power, PanelSettings)
                                                 Call ComputeDesignBounds(1, Power, FinalStep, WeChanged, AlphaVal, BetaVal, UpperBound, LowerBound, DriftVal, N1nF, N2nF_R,
-                                                    BoundValue1, BoundValue2, BoundValue3, BoundValue4, Prob, ExpectedN, BoundValue5, CurTableRow, BoundValue6,
-                                                    Looks, LookCount1, LookCount2, LookCount3, LookCount4, LookNumber, RandomSeed, UseRandomSeed, StageFlags, StageCounts,
-                                                    TestSubTitle, ResultInt1, ResultInt2, ResultInt3, ResultInt4, ResultInt5, ResultInt6, d, ResultRow, NumSections, TableRow,
-                                                    SectionListed, RejectCount, SplitProbs, BoundText1, BoundText2, BoundText3, BoundText4, BoundText5, BoundText6, BoundText7,
-                                                    BoundText8, BoundText9, BoundText10, ExtraValue1, ExtraValue2, TStr, GSSubject, GSType, SPGSType, BoundRulers, e, Hdr)
+                                                    FinalPowerA, FinalPowerB, PowerA, PowerB, Prob, ExpectedN, MinBndZ, CurTableRow, Mean1,
+                                                    Looks, NSt, FirstPanel, Ja, PanNoOBF, LookNumber, RandomSeed, UseRandomSeed, Ind, StageCounts,
+                                                    TestSubTitle, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, ResultRow, NumSections, TableRow,
+                                                    SectionListed, RejectCount, SplitProbs, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat,
+                                                    PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, TStr, GSSubject, GSType, MeanType, BoundRulers, e, Hdr)
                                                 If TestSubTitle > "" Then GoTo EndPanelProc5
                                                 ' CInt(0.5) is 0, so after the step-1 evaluation
                                                 ' N2nF_R stays on the size just evaluated.
@@ -646,11 +646,11 @@ Partial Module BoundaryTableWriter
                                                     X(6, WeChanged) = N2nF_R
                                                     Call ComputeStageBounds(BoundFlag, BoundCount, WeChanged, SpentAlpha, SpentBeta, AlphaVal, BetaVal, UpperBound, LowerBound, DriftVal, InfoVal, N1nF, N2nF_R, X, Power, PanelSettings)
                                                     Call ComputeDesignBounds(1, Power, FinalStep, WeChanged, AlphaVal, BetaVal, UpperBound, LowerBound, DriftVal, N1nF, N2nF_R,
-                                                        BoundValue1, BoundValue2, BoundValue3, BoundValue4, Prob, ExpectedN, BoundValue5, CurTableRow, BoundValue6,
-                                                        Looks, LookCount1, LookCount2, LookCount3, LookCount4, LookNumber, RandomSeed, UseRandomSeed, StageFlags, StageCounts,
-                                                        TestSubTitle, ResultInt1, ResultInt2, ResultInt3, ResultInt4, ResultInt5, ResultInt6, d, ResultRow, NumSections, TableRow,
-                                                        SectionListed, RejectCount, SplitProbs, BoundText1, BoundText2, BoundText3, BoundText4, BoundText5, BoundText6, BoundText7,
-                                                        BoundText8, BoundText9, BoundText10, ExtraValue1, ExtraValue2, TStr, GSSubject, GSType, SPGSType, BoundRulers, e, Hdr)
+                                                        FinalPowerA, FinalPowerB, PowerA, PowerB, Prob, ExpectedN, MinBndZ, CurTableRow, Mean1,
+                                                        Looks, NSt, FirstPanel, Ja, PanNoOBF, LookNumber, RandomSeed, UseRandomSeed, Ind, StageCounts,
+                                                        TestSubTitle, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, ResultRow, NumSections, TableRow,
+                                                        SectionListed, RejectCount, SplitProbs, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat,
+                                                        PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, TStr, GSSubject, GSType, MeanType, BoundRulers, e, Hdr)
                                                     If TestSubTitle > "" Then GoTo EndPanelProc5
                                                 Loop Until Prob > Power
                                             End If
