@@ -11,58 +11,58 @@ Partial Module SpendingTableBuilder
     ''' <remarks></remarks>
     Public Sub GenerateSequentialReport(ByRef ProcCode As Integer, ByRef MainUnitRef() As PanelObjects.PanelObjType, ByRef MainFormRef As Pass2023.PanelFrm)
         Dim Mu20 As Double
-        Dim PassV3 As Double
+        Dim TestAlpha As Double
         Dim Crit As Double
         Dim Sig2Array() As Double
         Dim RVal As Double
-        Dim PassV4 As Double
+        Dim TestBeta As Double
         Dim BetaErr As Double
         Dim SampSizeArrayRD() As Double
         Dim StageSizes() As Integer
         Dim SingleSideFlag As Integer
         Dim PassChartTitles As PanelObjects.PassChartTitlesType
-        Dim EstVar1 As Double
-        Dim Crit2 As Double
-        Dim StartStr As String
-        Dim AlphaAdjustLk As String
-        Dim FloatOnlyStr As String
-        Dim AltHypoStr As String
-        Dim EndCrtVStr As String
-        Dim BetaAdjustStr As String
-        Dim ActualBetaStr As String
-        Dim ActualAlphaStr As String
-        Dim LookStr As String
-        Dim SingleSideStr As String
-        Dim SampSizeNVStr As String
-        Dim EstVar2 As Double
-        Dim Actual As Double
+        Dim FinalPowerA As Double
+        Dim PowerA As Double
+        Dim NFormat As String
+        Dim PowerFormat As String
+        Dim MeanFormat As String
+        Dim AlphaFormat As String
+        Dim SdFormat As String
+        Dim InfoFormat As String
+        Dim FractionFormat As String
+        Dim TimeFormat As String
+        Dim ZFormat As String
+        Dim DeltaFormat As String
+        Dim BetaFormat As String
+        Dim FinalPowerB As Double
+        Dim PowerB As Double
         Dim StageCode As Integer
         Dim DeltaAdjust As Integer
         Dim ErrMes As String
-        Dim NAuto() As Integer
+        Dim Ind() As Integer
         Dim GSDesignInfo As DesignModel.GroupSequentialType
         Dim GSMean As DesignModel.GSMeanType
         Dim GSSubjects() As DesignModel.GSSubjectType
         Dim PowerDecrease As Integer
         Dim Report As PanelObjects.HeType
-        Dim MeanQ As Double
+        Dim Mean1 As Double
         Dim DyIndex As Object
         Dim DzIndex As Object
         Dim DIndex As Object
         Dim LIndex As Object
         Dim DeltaIndex As Object
         Dim StageCount As Integer
-        Dim SingleSideTestCorrect As Integer
-        Dim TwoSideTestCorrect As Integer
-        Dim LastCorrectAt As Integer
-        Dim FirstCorrectAt As Integer
+        Dim Ja As Integer
+        Dim PanNoOBF As Integer
+        Dim FirstPanel As Integer
+        Dim NSt As Integer
         Dim Looks() As DesignModel.LookType
         Dim BoundaryType As Integer
         Dim n1Array() As Double
         Dim SampSizeArray() As Double
         Dim SigVar1 As Double
         Dim SigVar2 As Double
-        Dim CrtValOrgParts As Double
+        Dim MinBndZ As Double
         Dim TrialN As Double
         Dim RDelta() As Double
         Dim R As Double
@@ -73,25 +73,25 @@ Partial Module SpendingTableBuilder
         Dim DynamicArray As Object
         Dim Delta1 As Double
         Dim Delta2 As Double
-        Dim PowerLoopCt As Integer
-        Dim CurrentAlphaCrit As Double
+        Dim TestDirs As Integer
+        Dim Weight1 As Double
         Dim TargetPower As Double
         Dim ActualPower1 As Double
-        Dim PrevCritValue As Double
+        Dim Weight2 As Double
         Dim DesignRulers() As PanelObjects.RulerType
         Dim DeltaPerc As Double
         Dim Mu20Perc As Double
         Dim SectionCount As Integer
         Dim RandomSeedFlag As Boolean
-        Dim NLow As Integer
-        Dim NHigh As Integer
-        Dim Resolution As Integer
-        Dim PowerIncrease As Integer
-        Dim HighPower As Integer
+        Dim ShowDenominators As Integer
+        Dim ExtraDesign As Integer
+        Dim ErParms As Integer
+        Dim ExtraBoundaries As Integer
+        Dim TestThreeZn As Integer
         Dim StrArray() As String
-        Dim SigMeanArray() As Double
+        Dim LookTimes() As Double
         Dim ProcessPlotInfo As PanelObjects.SettingsSetQ
-        Dim RepeatPoint As Integer
+        Dim TestType As Integer
         Dim LastN1Value As Double
         Dim LookTypeCode As Integer
         Dim PrevpPw1One As Double
@@ -400,7 +400,7 @@ Partial Module SpendingTableBuilder
                                 Select Case ProcessPlotInfo.SolveFor
                                     Case 4
                                         InitializeStage(StageCode, StageCount, Counter, Delta1, Delta2, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, RVal, TrialN, R, ResultMatrix, TargetPower, ProcessPlotInfo)
-                                        ConfigureDesign(0, TargetPower, DeltaAdjust, Counter, CrVAmtLow, CrVAmtHigh, PrevpPw1One, CritN, LookTypeCode, GSAlpha, LastN1Value, SigMeanArray, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, TrialN, R, EstVar1, EstVar2, Crit2, Actual, ActualPower1, Crit, CrtValOrgParts, RepeatPoint, CurrentAlphaCrit, PrevCritValue, ChartCount, MeanQ, Looks, FirstCorrectAt, LastCorrectAt, SingleSideTestCorrect, TwoSideTestCorrect, NumLookGS, SeedValue, RandomSeedFlag, NAuto, StageSizes, ErrMes, PowerLoopCt, HighPower, PowerIncrease, Resolution, NLow, NHigh, MainUnitRef, DynamicArray, SectionCount, NumCombinations, SectionList, SingleSideFlag, BoundaryType, StartStr, AltHypoStr, SampSizeNVStr, FloatOnlyStr, EndCrtVStr, SingleSideStr, LookStr, AlphaAdjustLk, BetaAdjustStr, ActualAlphaStr, ActualBetaStr, PassV3, PassV4, AStr, GSSubjects, GSDesignInfo, GSMean, DesignRulers, MainFormRef, Report)
+                                        ConfigureDesign(0, TargetPower, DeltaAdjust, Counter, CrVAmtLow, CrVAmtHigh, PrevpPw1One, CritN, LookTypeCode, GSAlpha, LastN1Value, LookTimes, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, TrialN, R, FinalPowerA, FinalPowerB, PowerA, PowerB, ActualPower1, Crit, MinBndZ, TestType, Weight1, Weight2, ChartCount, Mean1, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLookGS, SeedValue, RandomSeedFlag, Ind, StageSizes, ErrMes, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, MainUnitRef, DynamicArray, SectionCount, NumCombinations, SectionList, SingleSideFlag, BoundaryType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, FractionFormat, TestAlpha, TestBeta, AStr, GSSubjects, GSDesignInfo, GSMean, DesignRulers, MainFormRef, Report)
                                         If ErrMes > "" Then GoTo ErrorFound
 
                                         ' Solve-for-power. Row 4 changes from the entered value to
@@ -424,7 +424,7 @@ Partial Module SpendingTableBuilder
                                             NTry += 1
                                             ResultMatrix(5, Counter) = TrialN
                                             InitializeStage(StageCode, StageCount, Counter, Delta1, Delta2, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, RVal, TrialN, R, ResultMatrix, TargetPower, ProcessPlotInfo)
-                                            ConfigureDesign(1, TargetPower, DeltaAdjust, Counter, CrVAmtLow, CrVAmtHigh, PrevpPw1One, CritN, LookTypeCode, GSAlpha, LastN1Value, SigMeanArray, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, TrialN, R, EstVar1, EstVar2, Crit2, Actual, ActualPower1, Crit, CrtValOrgParts, RepeatPoint, CurrentAlphaCrit, PrevCritValue, ChartCount, MeanQ, Looks, FirstCorrectAt, LastCorrectAt, SingleSideTestCorrect, TwoSideTestCorrect, NumLookGS, SeedValue, RandomSeedFlag, NAuto, StageSizes, ErrMes, PowerLoopCt, HighPower, PowerIncrease, Resolution, NLow, NHigh, MainUnitRef, DynamicArray, SectionCount, NumCombinations, SectionList, SingleSideFlag, BoundaryType, StartStr, AltHypoStr, SampSizeNVStr, FloatOnlyStr, EndCrtVStr, SingleSideStr, LookStr, AlphaAdjustLk, BetaAdjustStr, ActualAlphaStr, ActualBetaStr, PassV3, PassV4, AStr, GSSubjects, GSDesignInfo, GSMean, DesignRulers, MainFormRef, Report)
+                                            ConfigureDesign(1, TargetPower, DeltaAdjust, Counter, CrVAmtLow, CrVAmtHigh, PrevpPw1One, CritN, LookTypeCode, GSAlpha, LastN1Value, LookTimes, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, TrialN, R, FinalPowerA, FinalPowerB, PowerA, PowerB, ActualPower1, Crit, MinBndZ, TestType, Weight1, Weight2, ChartCount, Mean1, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLookGS, SeedValue, RandomSeedFlag, Ind, StageSizes, ErrMes, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, MainUnitRef, DynamicArray, SectionCount, NumCombinations, SectionList, SingleSideFlag, BoundaryType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, FractionFormat, TestAlpha, TestBeta, AStr, GSSubjects, GSDesignInfo, GSMean, DesignRulers, MainFormRef, Report)
                                             If ErrMes > "" Then GoTo ErrorFound
 
                                             ' Doubling phase. Power at or above target ends it
@@ -471,7 +471,7 @@ Partial Module SpendingTableBuilder
                                                 ResultMatrix(5, Counter) = TrialN
 
                                                 InitializeStage(StageCode, StageCount, Counter, Delta1, Delta2, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, RVal, TrialN, R, ResultMatrix, TargetPower, ProcessPlotInfo)
-                                                ConfigureDesign(1, TargetPower, DeltaAdjust, Counter, CrVAmtLow, CrVAmtHigh, PrevpPw1One, CritN, LookTypeCode, GSAlpha, LastN1Value, SigMeanArray, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, TrialN, R, EstVar1, EstVar2, Crit2, Actual, ActualPower1, Crit, CrtValOrgParts, RepeatPoint, CurrentAlphaCrit, PrevCritValue, ChartCount, MeanQ, Looks, FirstCorrectAt, LastCorrectAt, SingleSideTestCorrect, TwoSideTestCorrect, NumLookGS, SeedValue, RandomSeedFlag, NAuto, StageSizes, ErrMes, PowerLoopCt, HighPower, PowerIncrease, Resolution, NLow, NHigh, MainUnitRef, DynamicArray, SectionCount, NumCombinations, SectionList, SingleSideFlag, BoundaryType, StartStr, AltHypoStr, SampSizeNVStr, FloatOnlyStr, EndCrtVStr, SingleSideStr, LookStr, AlphaAdjustLk, BetaAdjustStr, ActualAlphaStr, ActualBetaStr, PassV3, PassV4, AStr, GSSubjects, GSDesignInfo, GSMean, DesignRulers, MainFormRef, Report)
+                                                ConfigureDesign(1, TargetPower, DeltaAdjust, Counter, CrVAmtLow, CrVAmtHigh, PrevpPw1One, CritN, LookTypeCode, GSAlpha, LastN1Value, LookTimes, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, TrialN, R, FinalPowerA, FinalPowerB, PowerA, PowerB, ActualPower1, Crit, MinBndZ, TestType, Weight1, Weight2, ChartCount, Mean1, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLookGS, SeedValue, RandomSeedFlag, Ind, StageSizes, ErrMes, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, MainUnitRef, DynamicArray, SectionCount, NumCombinations, SectionList, SingleSideFlag, BoundaryType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, FractionFormat, TestAlpha, TestBeta, AStr, GSSubjects, GSDesignInfo, GSMean, DesignRulers, MainFormRef, Report)
                                                 If ErrMes > "" Then GoTo ErrorFound
 
                                                 PowerDecrease = CInt(PowerDecrease / 2)
@@ -497,7 +497,7 @@ Partial Module SpendingTableBuilder
                                                     ResultMatrix(5, Counter) = TrialN
 
                                                     InitializeStage(StageCode, StageCount, Counter, Delta1, Delta2, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, RVal, TrialN, R, ResultMatrix, TargetPower, ProcessPlotInfo)
-                                                    ConfigureDesign(1, TargetPower, DeltaAdjust, Counter, CrVAmtLow, CrVAmtHigh, PrevpPw1One, CritN, LookTypeCode, GSAlpha, LastN1Value, SigMeanArray, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, TrialN, R, EstVar1, EstVar2, Crit2, Actual, ActualPower1, Crit, CrtValOrgParts, RepeatPoint, CurrentAlphaCrit, PrevCritValue, ChartCount, MeanQ, Looks, FirstCorrectAt, LastCorrectAt, SingleSideTestCorrect, TwoSideTestCorrect, NumLookGS, SeedValue, RandomSeedFlag, NAuto, StageSizes, ErrMes, PowerLoopCt, HighPower, PowerIncrease, Resolution, NLow, NHigh, MainUnitRef, DynamicArray, SectionCount, NumCombinations, SectionList, SingleSideFlag, BoundaryType, StartStr, AltHypoStr, SampSizeNVStr, FloatOnlyStr, EndCrtVStr, SingleSideStr, LookStr, AlphaAdjustLk, BetaAdjustStr, ActualAlphaStr, ActualBetaStr, PassV3, PassV4, AStr, GSSubjects, GSDesignInfo, GSMean, DesignRulers, MainFormRef, Report)
+                                                    ConfigureDesign(1, TargetPower, DeltaAdjust, Counter, CrVAmtLow, CrVAmtHigh, PrevpPw1One, CritN, LookTypeCode, GSAlpha, LastN1Value, LookTimes, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, TrialN, R, FinalPowerA, FinalPowerB, PowerA, PowerB, ActualPower1, Crit, MinBndZ, TestType, Weight1, Weight2, ChartCount, Mean1, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLookGS, SeedValue, RandomSeedFlag, Ind, StageSizes, ErrMes, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, MainUnitRef, DynamicArray, SectionCount, NumCombinations, SectionList, SingleSideFlag, BoundaryType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, FractionFormat, TestAlpha, TestBeta, AStr, GSSubjects, GSDesignInfo, GSMean, DesignRulers, MainFormRef, Report)
                                                     If ErrMes > "" Then GoTo ErrorFound
                                                 Loop Until ActualPower1 > TargetPower
                                             End If
