@@ -12,25 +12,25 @@ Partial Module SpendingTableWriter
     Public Sub BuildPlotReport(ByRef Id As Integer, ByRef PanObj() As PanelObjects.PanelObjType, ByRef PanelForm As Pass2023.PanelFrm)
 
         Dim SelectOpt As Integer, StageIdx As Integer, StageCount As Integer, RowNum As Integer, ktr As Integer
-        Dim BoundaryMode As Integer, DivSubFirst As Integer, Kmax As Integer, NumIntegers As Integer, xji As Integer, nprevd As Integer
-        Dim ReportStyle As Integer, Fdc As Integer, PageNum As Integer, Denom As Integer, FP As Integer, NumRowsGrid As Integer
-        Dim Gb As Integer, Gc As Integer, Gd As Integer, Ge As Integer, Gf As Integer
+        Dim BoundaryMode As Integer, DivSubFirst As Integer, NSt As Integer, FirstPanel As Integer, ja As Integer, panNoOBF As Integer
+        Dim ReportStyle As Integer, Fdc As Integer, PageNum As Integer, Denom As Integer, TestDirs As Integer, NumRowsGrid As Integer
+        Dim ShowDenominators As Integer, ExtraDesign As Integer, ErParms As Integer, ExtraBoundaries As Integer, TestThreeZn As Integer
         Dim PlotMode As Integer, di As Integer, irow As Integer, Tries As Integer, NumSizes As Integer, Maxarray As Integer
         Dim TestSel As Integer, First As Integer, FoundZero As Integer, mi As Integer, RowIdx As Integer
-        Dim BCrit As Double, Ns As Double, N As Double, RelRate As Double, xl2 As Double, x1 As Double
-        Dim RelBe As Double, RelBeF As Double, RelBh As Double, RelBhF As Double, TotalNtoReport As Double
-        Dim ReceiveRatio As Double, AllocRatio As Double, kmu As Double, N1Search As Double, N2Search As Double
+        Dim BCrit As Double, TestAlpha As Double, N As Double, RelRate As Double, testBeta As Double, x1 As Double
+        Dim FinalPowerA As Double, PowerA As Double, FinalPowerB As Double, PowerB As Double, Mean1 As Double
+        Dim ReceiveRatio As Double, AllocRatio As Double, minBndZ As Double, N1Search As Double, N2Search As Double
         Dim CritVal As Double, Fd As Double, FdCrit As Double, FdcVar As Double, UdCrit As Double, DropOut As Double, FCrit As Double
         Dim ProcNum As Double, y1 As Double, MinN As Double, LastNum As Double, HighN As Double
         Dim N1 As Double, N2Temp As Double, Total_Number_of_Cases As Double, TotalCases As Double, Bc As Double, Revised As Double
         Dim vArray1() As Double, vArray2() As Double, vArray3() As Double, vArray4() As Double, vArray5() As Double
         Dim vArray6() As Double, vArray7() As Double, vArray8() As Double, vArray9() As Double
         Dim poArray2() As Double, lpoArray2() As Double, poArray2Redo() As Integer
-        Dim poArray() As Integer, poLArray() As Integer, lRange() As Integer, ColDigits() As Integer
+        Dim stageCounts() As Integer, ind() As Integer, lRange() As Integer, ColDigits() As Integer
         Dim ColNum(,) As Integer, yArray(,) As Double
         Dim Str2 As String = ""
-        Dim kstr As String, rc As String, ShortStr As String, indexstr As String, tstr As String
-        Dim FirstRowStr As String, s1 As String, temp3 As String, TempStr As String, r1 As String
+        Dim nFormat As String, zFormat As String, MeanFormat As String, alphaFormat As String, sdFormat As String
+        Dim PowerFormat As String, timeFormat As String, deltaFormat As String, InfoFormat As String, betaFormat As String
         Dim SubTitle As String, CellStr As String
         Dim mStr() As String, mheading() As String, Namarray() As String, GlossStr() As String, TestArray() As String
         Dim LegendArray(1) As String
@@ -40,7 +40,7 @@ Partial Module SpendingTableWriter
         Dim iProc As PanelObjects.PassChartTitlesType
         Dim GsDesign As DesignModel.GroupSequentialType
         Dim GsMean As DesignModel.GSMeanType
-        Dim GscArray() As DesignModel.GSSubjectType
+        Dim Subjects() As DesignModel.GSSubjectType
         Dim Looks() As DesignModel.LookType
         Dim He As PanelObjects.HeType
         Dim DesignRulers() As PanelObjects.RulerType, PlotRulers() As PanelObjects.RulerType
@@ -392,7 +392,7 @@ t19:
                                             Select Case Settings.SolveFor
                                                 Case 6
                                                     Call ComputeStageMetrics(StageIdx, StageCount, RowNum, Fd, FdCrit, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, RelRate, N1Search, N2Search, yArray, FdcVar, Settings)
-                                                    Call RunDesign(0, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, RelBe, RelBh, RelBeF, RelBhF, UdCrit, N, kmu, PlotMode, TotalNtoReport, Looks, Kmax, NumIntegers, xji, nprevd, Denom, ProcNum, bErr, poLArray, poArray, Str2, FP, Gf, Ge, Gd, Gb, Gc, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, kstr, indexstr, r1, ShortStr, tstr, temp3, rc, FirstRowStr, TempStr, s1, Ns, xl2, mheading, GscArray, GsDesign, GsMean, DesignRulers, PanelForm, He)
+                                                    Call RunDesign(0, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, FinalPowerA, FinalPowerB, PowerA, PowerB, UdCrit, N, minBndZ, PlotMode, Mean1, Looks, NSt, FirstPanel, ja, panNoOBF, Denom, ProcNum, bErr, ind, stageCounts, Str2, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, nFormat, alphaFormat, betaFormat, MeanFormat, sdFormat, deltaFormat, zFormat, PowerFormat, InfoFormat, timeFormat, TestAlpha, testBeta, mheading, Subjects, GsDesign, GsMean, DesignRulers, PanelForm, He)
                                                     If Str2 > "" Then GoTo e0
                                                     ' Row 6 now holds 1 minus UdCrit; the requested
                                                     ' value survives in row 10.
@@ -422,7 +422,7 @@ t19:
                                                         ' size reported.
                                                         yArray(7, RowNum) = N1Search
                                                         Call ComputeStageMetrics(StageIdx, StageCount, RowNum, Fd, FdCrit, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, RelRate, N1Search, N2Search, yArray, FdcVar, Settings)
-                                                        Call RunDesign(1, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, RelBe, RelBh, RelBeF, RelBhF, UdCrit, N, kmu, PlotMode, TotalNtoReport, Looks, Kmax, NumIntegers, xji, nprevd, Denom, ProcNum, bErr, poLArray, poArray, Str2, FP, Gf, Ge, Gd, Gb, Gc, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, kstr, indexstr, r1, ShortStr, tstr, temp3, rc, FirstRowStr, TempStr, s1, Ns, xl2, mheading, GscArray, GsDesign, GsMean, DesignRulers, PanelForm, He)
+                                                        Call RunDesign(1, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, FinalPowerA, FinalPowerB, PowerA, PowerB, UdCrit, N, minBndZ, PlotMode, Mean1, Looks, NSt, FirstPanel, ja, panNoOBF, Denom, ProcNum, bErr, ind, stageCounts, Str2, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, nFormat, alphaFormat, betaFormat, MeanFormat, sdFormat, deltaFormat, zFormat, PowerFormat, InfoFormat, timeFormat, TestAlpha, testBeta, mheading, Subjects, GsDesign, GsMean, DesignRulers, PanelForm, He)
                                                         If Str2 > "" Then GoTo e0
                                                         If UdCrit < FdcVar Then
                                                             ' Fdc caps the doubling. The test comes before the
@@ -462,7 +462,7 @@ t19:
                                                             End If
                                                             yArray(7, RowNum) = N1Search
                                                             Call ComputeStageMetrics(StageIdx, StageCount, RowNum, Fd, FdCrit, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, RelRate, N1Search, N2Search, yArray, FdcVar, Settings)
-                                                            Call RunDesign(1, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, RelBe, RelBh, RelBeF, RelBhF, UdCrit, N, kmu, PlotMode, TotalNtoReport, Looks, Kmax, NumIntegers, xji, nprevd, Denom, ProcNum, bErr, poLArray, poArray, Str2, FP, Gf, Ge, Gd, Gb, Gc, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, kstr, indexstr, r1, ShortStr, tstr, temp3, rc, FirstRowStr, TempStr, s1, Ns, xl2, mheading, GscArray, GsDesign, GsMean, DesignRulers, PanelForm, He)
+                                                            Call RunDesign(1, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, FinalPowerA, FinalPowerB, PowerA, PowerB, UdCrit, N, minBndZ, PlotMode, Mean1, Looks, NSt, FirstPanel, ja, panNoOBF, Denom, ProcNum, bErr, ind, stageCounts, Str2, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, nFormat, alphaFormat, betaFormat, MeanFormat, sdFormat, deltaFormat, zFormat, PowerFormat, InfoFormat, timeFormat, TestAlpha, testBeta, mheading, Subjects, GsDesign, GsMean, DesignRulers, PanelForm, He)
                                                             If Str2 > "" Then GoTo e0
                                                             ' CInt rounds halves to even, so the step shrinks
                                                             ' 32, 16, 8, 4, 2, 1, 0; from 3 it goes to 2, and
@@ -494,7 +494,7 @@ t19:
                                                                 N1Search = N1Search + 1
                                                                 yArray(7, RowNum) = N1Search
                                                                 Call ComputeStageMetrics(StageIdx, StageCount, RowNum, Fd, FdCrit, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, RelRate, N1Search, N2Search, yArray, FdcVar, Settings)
-                                                                Call RunDesign(1, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, RelBe, RelBh, RelBeF, RelBhF, UdCrit, N, kmu, PlotMode, TotalNtoReport, Looks, Kmax, NumIntegers, xji, nprevd, Denom, ProcNum, bErr, poLArray, poArray, Str2, FP, Gf, Ge, Gd, Gb, Gc, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, kstr, indexstr, r1, ShortStr, tstr, temp3, rc, FirstRowStr, TempStr, s1, Ns, xl2, mheading, GscArray, GsDesign, GsMean, DesignRulers, PanelForm, He)
+                                                                Call RunDesign(1, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, FinalPowerA, FinalPowerB, PowerA, PowerB, UdCrit, N, minBndZ, PlotMode, Mean1, Looks, NSt, FirstPanel, ja, panNoOBF, Denom, ProcNum, bErr, ind, stageCounts, Str2, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, nFormat, alphaFormat, betaFormat, MeanFormat, sdFormat, deltaFormat, zFormat, PowerFormat, InfoFormat, timeFormat, TestAlpha, testBeta, mheading, Subjects, GsDesign, GsMean, DesignRulers, PanelForm, He)
                                                                 If Str2 > "" Then GoTo e0
                                                             Loop Until UdCrit > FdcVar
                                                         End If
@@ -512,7 +512,7 @@ t19:
                                                         Tries = Tries + 1
                                                         yArray(8, RowNum) = N2Search
                                                         Call ComputeStageMetrics(StageIdx, StageCount, RowNum, Fd, FdCrit, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, RelRate, N1Search, N2Search, yArray, FdcVar, Settings)
-                                                        Call RunDesign(1, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, RelBe, RelBh, RelBeF, RelBhF, UdCrit, N, kmu, PlotMode, TotalNtoReport, Looks, Kmax, NumIntegers, xji, nprevd, Denom, ProcNum, bErr, poLArray, poArray, Str2, FP, Gf, Ge, Gd, Gb, Gc, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, kstr, indexstr, r1, ShortStr, tstr, temp3, rc, FirstRowStr, TempStr, s1, Ns, xl2, mheading, GscArray, GsDesign, GsMean, DesignRulers, PanelForm, He)
+                                                        Call RunDesign(1, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, FinalPowerA, FinalPowerB, PowerA, PowerB, UdCrit, N, minBndZ, PlotMode, Mean1, Looks, NSt, FirstPanel, ja, panNoOBF, Denom, ProcNum, bErr, ind, stageCounts, Str2, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, nFormat, alphaFormat, betaFormat, MeanFormat, sdFormat, deltaFormat, zFormat, PowerFormat, InfoFormat, timeFormat, TestAlpha, testBeta, mheading, Subjects, GsDesign, GsMean, DesignRulers, PanelForm, He)
                                                         If Str2 > "" Then GoTo e0
                                                         If UdCrit < FdcVar Then
                                                             If N2Search > Fdc Then
@@ -537,7 +537,7 @@ t19:
                                                             End If
                                                             yArray(8, RowNum) = N2Search
                                                             Call ComputeStageMetrics(StageIdx, StageCount, RowNum, Fd, FdCrit, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, RelRate, N1Search, N2Search, yArray, FdcVar, Settings)
-                                                            Call RunDesign(1, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, RelBe, RelBh, RelBeF, RelBhF, UdCrit, N, kmu, PlotMode, TotalNtoReport, Looks, Kmax, NumIntegers, xji, nprevd, Denom, ProcNum, bErr, poLArray, poArray, Str2, FP, Gf, Ge, Gd, Gb, Gc, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, kstr, indexstr, r1, ShortStr, tstr, temp3, rc, FirstRowStr, TempStr, s1, Ns, xl2, mheading, GscArray, GsDesign, GsMean, DesignRulers, PanelForm, He)
+                                                            Call RunDesign(1, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, FinalPowerA, FinalPowerB, PowerA, PowerB, UdCrit, N, minBndZ, PlotMode, Mean1, Looks, NSt, FirstPanel, ja, panNoOBF, Denom, ProcNum, bErr, ind, stageCounts, Str2, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, nFormat, alphaFormat, betaFormat, MeanFormat, sdFormat, deltaFormat, zFormat, PowerFormat, InfoFormat, timeFormat, TestAlpha, testBeta, mheading, Subjects, GsDesign, GsMean, DesignRulers, PanelForm, He)
                                                             If Str2 > "" Then GoTo e0
                                                             DivSubFirst = CInt(DivSubFirst / 2.0)
                                                             If UdCrit > FdcVar Then
@@ -556,7 +556,7 @@ t19:
                                                                 N2Search = N2Search + 1
                                                                 yArray(8, RowNum) = N2Search
                                                                 Call ComputeStageMetrics(StageIdx, StageCount, RowNum, Fd, FdCrit, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, RelRate, N1Search, N2Search, yArray, FdcVar, Settings)
-                                                                Call RunDesign(1, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, RelBe, RelBh, RelBeF, RelBhF, UdCrit, N, kmu, PlotMode, TotalNtoReport, Looks, Kmax, NumIntegers, xji, nprevd, Denom, ProcNum, bErr, poLArray, poArray, Str2, FP, Gf, Ge, Gd, Gb, Gc, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, kstr, indexstr, r1, ShortStr, tstr, temp3, rc, FirstRowStr, TempStr, s1, Ns, xl2, mheading, GscArray, GsDesign, GsMean, DesignRulers, PanelForm, He)
+                                                                Call RunDesign(1, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, FinalPowerA, FinalPowerB, PowerA, PowerB, UdCrit, N, minBndZ, PlotMode, Mean1, Looks, NSt, FirstPanel, ja, panNoOBF, Denom, ProcNum, bErr, ind, stageCounts, Str2, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, nFormat, alphaFormat, betaFormat, MeanFormat, sdFormat, deltaFormat, zFormat, PowerFormat, InfoFormat, timeFormat, TestAlpha, testBeta, mheading, Subjects, GsDesign, GsMean, DesignRulers, PanelForm, He)
                                                                 If Str2 > "" Then GoTo e0
                                                             Loop Until UdCrit > FdcVar
                                                         End If
