@@ -20,28 +20,28 @@ Partial Module GroupSequentialReport2
 		Dim StageCounts() As Integer
 		Dim Fail As Integer
 		Dim PlotTitles As PanelObjects.PassChartTitlesType
-		Dim StartLow As Double
-		Dim StartHi As Double
+		Dim FinalPowerA As Double
+		Dim PowerA As Double
 		Dim NFormat, ZFormat, MeanFormat, TimeFormat, AlphaFormat, SdFormat, PowerFormat, DfFormat, DeltaFormat, InfoFormat, BetaFormat As String
-		Dim mWhatVar As Double
-		Dim mShowRtoAlt As Double
+		Dim finalPowerB As Double
+		Dim powerB As Double
 		Dim MaxIt As Integer
 		Dim TermInd As Integer
 		Dim ErrorText As String
-		Dim StageIndex() As Integer
+		Dim Ind() As Integer
 		Dim GSDesign As DesignModel.GroupSequentialType
 		Dim MeanType As DesignModel.GSMeanType
 		Dim Subjects() As DesignModel.GSSubjectType
 		Dim delaux1 As Integer
 		Dim Doc As PanelObjects.HeType
-		Dim iProb As Double
+		Dim mean1 As Double
 		Dim chocnt, nc1cnt, nc2cnt, movcnt, progcnt, etecnt, blacnt, deltacnt As Object
-		Dim IterInfo, ZParm, DimVal, fPadz, CritPType As Integer
+		Dim IterInfo, Ja, PanNoOBF, firstPanel, NSt As Integer
 		Dim GSLook() As DesignModel.LookType
 		Dim BoundMode As Integer
 		Dim eArr() As Double
 		Dim vOmega() As Double
-		Dim Ea, Zalpha, FinalPwr, Param7Value As Double
+		Dim Ea, Zalpha, MinBndZ, Param7Value As Double
 		Dim Param7Values() As Double
 		Dim Param8Value As Double
 		Dim Param8Values() As Double
@@ -59,7 +59,7 @@ Partial Module GroupSequentialReport2
 		Dim vK() As Double
 		Dim NumCritVals As Integer
 		Dim IprSignPrint As Boolean
-		Dim ExtraDesign, ARatio, ShowDenominators, ErParms, TestThreeZn, ExtraBoundaries As Integer
+		Dim ExtraDesign, TMode, ShowDenominators, ErParms, TestThreeZn, ExtraBoundaries As Integer
 		Dim Plnotes() As String
 		Dim Settings As PanelObjects.SettingsSetQ
 		Dim print2, print3 As Double
@@ -417,7 +417,7 @@ Partial Module GroupSequentialReport2
 													' column Count as it stands, including any trial
 													' size just written to row 7 or 8.
 													LoadStageValues(MaxIt, IterInfo, Count, SS2, SampSize1, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Delta, Param7Value, Param8Value, LookVarArr, TargetPower, Settings)
-													BuildSequentialDesign(0, TargetPower, TermInd, Count, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Param7Value, Param8Value, StartLow, mWhatVar, StartHi, mShowRtoAlt, Beta, TotalN, FinalPwr, XParm, iProb, GSLook, CritPType, fPadz, ZParm, DimVal, StageCount, ReqPtsPerX, IprSignPrint, StageIndex, StageCounts, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ARatio, pPanel, ParamArr, NumCritVals, SubSampSize, SectionList, Fail, BoundMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, DfFormat, TestAlpha, TestBeta, Alpha2, Subjects, GSDesign, MeanType, Rulers, PanelDlg, Doc)
+													BuildSequentialDesign(0, TargetPower, TermInd, Count, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Param7Value, Param8Value, FinalPowerA, finalPowerB, PowerA, powerB, Beta, TotalN, MinBndZ, XParm, mean1, GSLook, NSt, firstPanel, Ja, PanNoOBF, StageCount, ReqPtsPerX, IprSignPrint, Ind, StageCounts, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, TMode, pPanel, ParamArr, NumCritVals, SubSampSize, SectionList, Fail, BoundMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, DfFormat, TestAlpha, TestBeta, Alpha2, Subjects, GSDesign, MeanType, Rulers, PanelDlg, Doc)
 													If ErrorText > "" Then GoTo ShowInputError
 													' Power mode takes power as 1 - Beta and stores it
 													' in row 6.
@@ -436,7 +436,7 @@ Partial Module GroupSequentialReport2
 														itercnt = itercnt + 1
 														LookVarArr(7, Count) = Param7Value
 														LoadStageValues(MaxIt, IterInfo, Count, SS2, SampSize1, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Delta, Param7Value, Param8Value, LookVarArr, TargetPower, Settings)
-														BuildSequentialDesign(1, TargetPower, TermInd, Count, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Param7Value, Param8Value, StartLow, mWhatVar, StartHi, mShowRtoAlt, Beta, TotalN, FinalPwr, XParm, iProb, GSLook, CritPType, fPadz, ZParm, DimVal, StageCount, ReqPtsPerX, IprSignPrint, StageIndex, StageCounts, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ARatio, pPanel, ParamArr, NumCritVals, SubSampSize, SectionList, Fail, BoundMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, DfFormat, TestAlpha, TestBeta, Alpha2, Subjects, GSDesign, MeanType, Rulers, PanelDlg, Doc)
+														BuildSequentialDesign(1, TargetPower, TermInd, Count, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Param7Value, Param8Value, FinalPowerA, finalPowerB, PowerA, powerB, Beta, TotalN, MinBndZ, XParm, mean1, GSLook, NSt, firstPanel, Ja, PanNoOBF, StageCount, ReqPtsPerX, IprSignPrint, Ind, StageCounts, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, TMode, pPanel, ParamArr, NumCritVals, SubSampSize, SectionList, Fail, BoundMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, DfFormat, TestAlpha, TestBeta, Alpha2, Subjects, GSDesign, MeanType, Rulers, PanelDlg, Doc)
 														If ErrorText > "" Then GoTo ShowInputError
 														' Doubling stops with loopcnt1 = 2 once a size above
 														' MaxSearch still falls short. The check runs before
@@ -481,7 +481,7 @@ Partial Module GroupSequentialReport2
 															If delaux1 = 1 Then TermInd = 1
 															LookVarArr(7, Count) = Param7Value
 															LoadStageValues(MaxIt, IterInfo, Count, SS2, SampSize1, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Delta, Param7Value, Param8Value, LookVarArr, TargetPower, Settings)
-															BuildSequentialDesign(1, TargetPower, TermInd, Count, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Param7Value, Param8Value, StartLow, mWhatVar, StartHi, mShowRtoAlt, Beta, TotalN, FinalPwr, XParm, iProb, GSLook, CritPType, fPadz, ZParm, DimVal, StageCount, ReqPtsPerX, IprSignPrint, StageIndex, StageCounts, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ARatio, pPanel, ParamArr, NumCritVals, SubSampSize, SectionList, Fail, BoundMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, DfFormat, TestAlpha, TestBeta, Alpha2, Subjects, GSDesign, MeanType, Rulers, PanelDlg, Doc)
+															BuildSequentialDesign(1, TargetPower, TermInd, Count, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Param7Value, Param8Value, FinalPowerA, finalPowerB, PowerA, powerB, Beta, TotalN, MinBndZ, XParm, mean1, GSLook, NSt, firstPanel, Ja, PanNoOBF, StageCount, ReqPtsPerX, IprSignPrint, Ind, StageCounts, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, TMode, pPanel, ParamArr, NumCritVals, SubSampSize, SectionList, Fail, BoundMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, DfFormat, TestAlpha, TestBeta, Alpha2, Subjects, GSDesign, MeanType, Rulers, PanelDlg, Doc)
 															If ErrorText > "" Then GoTo ShowInputError
 															delaux1 = CInt(delaux1 / 2)
 															If Beta > TargetPower Then
@@ -503,7 +503,7 @@ Partial Module GroupSequentialReport2
 																Param7Value = Param7Value + 1
 																LookVarArr(7, Count) = Param7Value
 																LoadStageValues(MaxIt, IterInfo, Count, SS2, SampSize1, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Delta, Param7Value, Param8Value, LookVarArr, TargetPower, Settings)
-																BuildSequentialDesign(1, TargetPower, TermInd, Count, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Param7Value, Param8Value, StartLow, mWhatVar, StartHi, mShowRtoAlt, Beta, TotalN, FinalPwr, XParm, iProb, GSLook, CritPType, fPadz, ZParm, DimVal, StageCount, ReqPtsPerX, IprSignPrint, StageIndex, StageCounts, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ARatio, pPanel, ParamArr, NumCritVals, SubSampSize, SectionList, Fail, BoundMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, DfFormat, TestAlpha, TestBeta, Alpha2, Subjects, GSDesign, MeanType, Rulers, PanelDlg, Doc)
+																BuildSequentialDesign(1, TargetPower, TermInd, Count, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Param7Value, Param8Value, FinalPowerA, finalPowerB, PowerA, powerB, Beta, TotalN, MinBndZ, XParm, mean1, GSLook, NSt, firstPanel, Ja, PanNoOBF, StageCount, ReqPtsPerX, IprSignPrint, Ind, StageCounts, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, TMode, pPanel, ParamArr, NumCritVals, SubSampSize, SectionList, Fail, BoundMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, DfFormat, TestAlpha, TestBeta, Alpha2, Subjects, GSDesign, MeanType, Rulers, PanelDlg, Doc)
 																If ErrorText > "" Then GoTo ShowInputError
 															Loop Until Beta > TargetPower
 														End If
@@ -524,7 +524,7 @@ Partial Module GroupSequentialReport2
 														itercnt = itercnt + 1
 														LookVarArr(8, Count) = Param8Value
 														LoadStageValues(MaxIt, IterInfo, Count, SS2, SampSize1, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Delta, Param7Value, Param8Value, LookVarArr, TargetPower, Settings)
-														BuildSequentialDesign(1, TargetPower, TermInd, Count, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Param7Value, Param8Value, StartLow, mWhatVar, StartHi, mShowRtoAlt, Beta, TotalN, FinalPwr, XParm, iProb, GSLook, CritPType, fPadz, ZParm, DimVal, StageCount, ReqPtsPerX, IprSignPrint, StageIndex, StageCounts, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ARatio, pPanel, ParamArr, NumCritVals, SubSampSize, SectionList, Fail, BoundMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, DfFormat, TestAlpha, TestBeta, Alpha2, Subjects, GSDesign, MeanType, Rulers, PanelDlg, Doc)
+														BuildSequentialDesign(1, TargetPower, TermInd, Count, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Param7Value, Param8Value, FinalPowerA, finalPowerB, PowerA, powerB, Beta, TotalN, MinBndZ, XParm, mean1, GSLook, NSt, firstPanel, Ja, PanNoOBF, StageCount, ReqPtsPerX, IprSignPrint, Ind, StageCounts, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, TMode, pPanel, ParamArr, NumCritVals, SubSampSize, SectionList, Fail, BoundMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, DfFormat, TestAlpha, TestBeta, Alpha2, Subjects, GSDesign, MeanType, Rulers, PanelDlg, Doc)
 														If ErrorText > "" Then GoTo ShowInputError
 														If Beta < TargetPower Then
 															If Param8Value > MaxSearch Then loopcnt1 = 2
@@ -545,7 +545,7 @@ Partial Module GroupSequentialReport2
 															If delaux1 = 1 Then TermInd = 1
 															LookVarArr(8, Count) = Param8Value
 															LoadStageValues(MaxIt, IterInfo, Count, SS2, SampSize1, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Delta, Param7Value, Param8Value, LookVarArr, TargetPower, Settings)
-															BuildSequentialDesign(1, TargetPower, TermInd, Count, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Param7Value, Param8Value, StartLow, mWhatVar, StartHi, mShowRtoAlt, Beta, TotalN, FinalPwr, XParm, iProb, GSLook, CritPType, fPadz, ZParm, DimVal, StageCount, ReqPtsPerX, IprSignPrint, StageIndex, StageCounts, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ARatio, pPanel, ParamArr, NumCritVals, SubSampSize, SectionList, Fail, BoundMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, DfFormat, TestAlpha, TestBeta, Alpha2, Subjects, GSDesign, MeanType, Rulers, PanelDlg, Doc)
+															BuildSequentialDesign(1, TargetPower, TermInd, Count, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Param7Value, Param8Value, FinalPowerA, finalPowerB, PowerA, powerB, Beta, TotalN, MinBndZ, XParm, mean1, GSLook, NSt, firstPanel, Ja, PanNoOBF, StageCount, ReqPtsPerX, IprSignPrint, Ind, StageCounts, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, TMode, pPanel, ParamArr, NumCritVals, SubSampSize, SectionList, Fail, BoundMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, DfFormat, TestAlpha, TestBeta, Alpha2, Subjects, GSDesign, MeanType, Rulers, PanelDlg, Doc)
 															If ErrorText > "" Then GoTo ShowInputError
 															delaux1 = CInt(delaux1 / 2)
 															If Beta > TargetPower Then
@@ -564,7 +564,7 @@ Partial Module GroupSequentialReport2
 																Param8Value = Param8Value + 1
 																LookVarArr(8, Count) = Param8Value
 																LoadStageValues(MaxIt, IterInfo, Count, SS2, SampSize1, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Delta, Param7Value, Param8Value, LookVarArr, TargetPower, Settings)
-																BuildSequentialDesign(1, TargetPower, TermInd, Count, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Param7Value, Param8Value, StartLow, mWhatVar, StartHi, mShowRtoAlt, Beta, TotalN, FinalPwr, XParm, iProb, GSLook, CritPType, fPadz, ZParm, DimVal, StageCount, ReqPtsPerX, IprSignPrint, StageIndex, StageCounts, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ARatio, pPanel, ParamArr, NumCritVals, SubSampSize, SectionList, Fail, BoundMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, DfFormat, TestAlpha, TestBeta, Alpha2, Subjects, GSDesign, MeanType, Rulers, PanelDlg, Doc)
+																BuildSequentialDesign(1, TargetPower, TermInd, Count, Ea, Zalpha, mtemp, ReqSamplePct, SubIndex, Theta, Param7Value, Param8Value, FinalPowerA, finalPowerB, PowerA, powerB, Beta, TotalN, MinBndZ, XParm, mean1, GSLook, NSt, firstPanel, Ja, PanNoOBF, StageCount, ReqPtsPerX, IprSignPrint, Ind, StageCounts, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, TMode, pPanel, ParamArr, NumCritVals, SubSampSize, SectionList, Fail, BoundMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, DfFormat, TestAlpha, TestBeta, Alpha2, Subjects, GSDesign, MeanType, Rulers, PanelDlg, Doc)
 																If ErrorText > "" Then GoTo ShowInputError
 															Loop Until Beta > TargetPower
 														End If
