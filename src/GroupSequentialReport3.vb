@@ -20,18 +20,18 @@ Partial Module GroupSequentialReport3
         Dim TestBeta As Double
         Dim gamma As Double
         Dim Param4Values() As Double
-        Dim StageSizes2() As Integer
+        Dim StageCounts() As Integer
         Dim SpendingType As Integer
         Dim RPlotType As PanelObjects.PassChartTitlesType
-        Dim ExpN As Double
-        Dim MaxN1 As Double
+        Dim FinalPowerA As Double
+        Dim PowerA As Double
         Dim NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat As String
-        Dim ExpN2 As Double
-        Dim MaxN2 As Double
+        Dim FinalPowerB As Double
+        Dim PowerB As Double
         Dim InterimCount As Integer
         Dim Converged As Integer
         Dim Failure As String
-        Dim StageSizes1() As Integer
+        Dim Ind() As Integer
         Dim GSType As DesignModel.GroupSequentialType
         Dim GSMean As DesignModel.GSMeanType
         Dim GSSubjects() As DesignModel.GSSubjectType
@@ -40,11 +40,11 @@ Partial Module GroupSequentialReport3
         Dim TAlphaF As Double
         Dim N21, N22, N32, N_Stage_Fact, I_Add_fact As Object
         Dim InterimIndex As Integer
-        Dim StageA, StageB, StageC, StageD As Integer
+        Dim NSt, FirstPanel, Ja, PanNoOBF As Integer
         Dim Looks() As DesignModel.LookType
         Dim TestType As Integer
         Dim Param1Values(), Param2Values() As Double
-        Dim Alpha, Beta, sdev, N1s As Double
+        Dim Alpha, Beta, minBndZ, N1s As Double
         Dim Param5Values() As Double
         Dim N2s As Double
         Dim Param6Values() As Double
@@ -483,7 +483,7 @@ Partial Module GroupSequentialReport3
                                         ' - PowerOrProb.
                                         ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                        BuildDesignReport(0, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
+                                        BuildDesignReport(0, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, FinalPowerA, FinalPowerB, PowerA, PowerB, PowerOrProb, AchievedAlpha, minBndZ, LineCount, TAlphaF, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLooks, RandomSeed, UseRandomSeed, Ind, StageCounts, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                         If Failure > "" Then GoTo ShowFailure
 
@@ -511,7 +511,7 @@ EOS_R:
 
                                         ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                        BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
+                                        BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, FinalPowerA, FinalPowerB, PowerA, PowerB, PowerOrProb, AchievedAlpha, minBndZ, LineCount, TAlphaF, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLooks, RandomSeed, UseRandomSeed, Ind, StageCounts, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                         If Failure > "" Then GoTo ShowFailure
 
@@ -583,7 +583,7 @@ EOS_R:
 
                                                 ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                                BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
+                                                BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, FinalPowerA, FinalPowerB, PowerA, PowerB, PowerOrProb, AchievedAlpha, minBndZ, LineCount, TAlphaF, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLooks, RandomSeed, UseRandomSeed, Ind, StageCounts, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                                 If Failure > "" Then GoTo ShowFailure
 
@@ -615,7 +615,7 @@ EOS_R:
 
                                                     ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                                    BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
+                                                    BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, FinalPowerA, FinalPowerB, PowerA, PowerB, PowerOrProb, AchievedAlpha, minBndZ, LineCount, TAlphaF, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLooks, RandomSeed, UseRandomSeed, Ind, StageCounts, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                                     If Failure > "" Then GoTo ShowFailure
 
@@ -648,7 +648,7 @@ EOS_O:
 
                                         ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                        BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
+                                        BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, FinalPowerA, FinalPowerB, PowerA, PowerB, PowerOrProb, AchievedAlpha, minBndZ, LineCount, TAlphaF, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLooks, RandomSeed, UseRandomSeed, Ind, StageCounts, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                         If Failure > "" Then GoTo ShowFailure
 
@@ -695,7 +695,7 @@ EOS_O:
 
                                                 ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                                BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
+                                                BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, FinalPowerA, FinalPowerB, PowerA, PowerB, PowerOrProb, AchievedAlpha, minBndZ, LineCount, TAlphaF, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLooks, RandomSeed, UseRandomSeed, Ind, StageCounts, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                                 If Failure > "" Then GoTo ShowFailure
 
@@ -725,7 +725,7 @@ EOS_O:
 
                                                     ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
-                                                    BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, ExpN, ExpN2, MaxN1, MaxN2, PowerOrProb, AchievedAlpha, sdev, LineCount, TAlphaF, Looks, StageA, StageB, StageC, StageD, NumLooks, RandomSeed, UseRandomSeed, StageSizes1, StageSizes2, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
+                                                    BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, FinalPowerA, FinalPowerB, PowerA, PowerB, PowerOrProb, AchievedAlpha, minBndZ, LineCount, TAlphaF, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLooks, RandomSeed, UseRandomSeed, Ind, StageCounts, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
                                                     If Failure > "" Then GoTo ShowFailure
 
