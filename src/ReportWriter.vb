@@ -15,11 +15,11 @@ Partial Friend Module ReportWriter
         Dim TestBeta As Double
         Dim BetaValue As Double
         Dim Param5Values() As Double
-        Dim StageFlags() As Integer
+        Dim StageCounts() As Integer
         Dim BoundaryMode As Integer
         Dim ChartTitles As PanelObjects.PassChartTitlesType
-        Dim Result1 As Double
-        Dim Result3 As Double
+        Dim FinalPowerA As Double
+        Dim PowerA As Double
         Dim NFormat As String
         Dim ZFormat As String
         Dim MeanFormat As String
@@ -30,18 +30,18 @@ Partial Friend Module ReportWriter
         Dim DeltaFormat As String
         Dim InfoFormat As String
         Dim BetaFormat As String
-        Dim Result2 As Double
-        Dim Result4 As Double
+        Dim FinalPowerB As Double
+        Dim PowerB As Double
         Dim StageIndex As Integer
         Dim Converged As Integer
         Dim ErrorText As String
-        Dim StageSizes() As Integer
+        Dim Ind() As Integer
         Dim GroupSeq As DesignModel.GroupSequentialType
-        Dim Mean As DesignModel.GSMeanType
+        Dim MeanType As DesignModel.GSMeanType
         Dim Subjects() As DesignModel.GSSubjectType
         Dim StepSize As Integer
         Dim Doc As PanelObjects.HeType
-        Dim Result6 As Double
+        Dim Mean1 As Double
         Dim I2 As Object
         Dim I3 As Object
         Dim I4 As Object
@@ -49,17 +49,17 @@ Partial Friend Module ReportWriter
         Dim I6 As Object
         Dim I7 As Object
         Dim StageCount As Integer
-        Dim LookInt3 As Integer
-        Dim LookInt4 As Integer
-        Dim LookInt2 As Integer
-        Dim LookInt1 As Integer
+        Dim Ja As Integer
+        Dim PanNoOBF As Integer
+        Dim FirstPanel As Integer
+        Dim NSt As Integer
         Dim Looks() As DesignModel.LookType
         Dim SideMode As Integer
         Dim Param1Values() As Double
         Dim Param2Values() As Double
         Dim ParamValue1 As Double
         Dim ParamValue2 As Double
-        Dim Result5 As Double
+        Dim MinBndZ As Double
         Dim SampleSize As Double
         Dim Param6Values() As Double
         Dim ParamValue8 As Double
@@ -371,7 +371,7 @@ Partial Friend Module ReportWriter
                                     Select Case Settings.FindType
                                         Case 5
                                             ReadStageParameters(StageIndex, StageCount, Count, StageValueA, StageValueB, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, ParamValue7, SampleSize, ParamValue8, SampleArray, TargetPower, Settings)
-                                            BuildGroupSequentialDesign(0, TargetPower, Converged, Count, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, SampleSize, ParamValue8, Result1, Result2, Result3, Result4, AchievedPower, AchievedAlpha, Result5, ReportCount, Result6, Looks, LookInt1, LookInt2, LookInt3, LookInt4, Simulations, RandomSeed, UseClockSeed, StageSizes, StageFlags, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ProcDataGrids, RowValues, SectionCount, TotalCombinations, SectionList, BoundaryMode, SideMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, SectionTitles, Subjects, GroupSeq, Mean, Rulers, PanelDef2, Doc)
+                                            BuildGroupSequentialDesign(0, TargetPower, Converged, Count, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, SampleSize, ParamValue8, FinalPowerA, FinalPowerB, PowerA, PowerB, AchievedPower, AchievedAlpha, MinBndZ, ReportCount, Mean1, Looks, NSt, FirstPanel, Ja, PanNoOBF, Simulations, RandomSeed, UseClockSeed, Ind, StageCounts, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ProcDataGrids, RowValues, SectionCount, TotalCombinations, SectionList, BoundaryMode, SideMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, SectionTitles, Subjects, GroupSeq, MeanType, Rulers, PanelDef2, Doc)
                                             If ErrorText > "" Then GoTo NoErrors
                                             ' In solve-for-power mode, row 5 holds beta (1 minus
                                             ' achieved power) from here on, not the entered
@@ -398,7 +398,7 @@ Partial Friend Module ReportWriter
                                                 ' which is what the table prints.
                                                 SampleArray(6, Count) = SampleSize
                                                 ReadStageParameters(StageIndex, StageCount, Count, StageValueA, StageValueB, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, ParamValue7, SampleSize, ParamValue8, SampleArray, TargetPower, Settings)
-                                                BuildGroupSequentialDesign(1, TargetPower, Converged, Count, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, SampleSize, ParamValue8, Result1, Result2, Result3, Result4, AchievedPower, AchievedAlpha, Result5, ReportCount, Result6, Looks, LookInt1, LookInt2, LookInt3, LookInt4, Simulations, RandomSeed, UseClockSeed, StageSizes, StageFlags, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ProcDataGrids, RowValues, SectionCount, TotalCombinations, SectionList, BoundaryMode, SideMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, SectionTitles, Subjects, GroupSeq, Mean, Rulers, PanelDef2, Doc)
+                                                BuildGroupSequentialDesign(1, TargetPower, Converged, Count, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, SampleSize, ParamValue8, FinalPowerA, FinalPowerB, PowerA, PowerB, AchievedPower, AchievedAlpha, MinBndZ, ReportCount, Mean1, Looks, NSt, FirstPanel, Ja, PanNoOBF, Simulations, RandomSeed, UseClockSeed, Ind, StageCounts, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ProcDataGrids, RowValues, SectionCount, TotalCombinations, SectionList, BoundaryMode, SideMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, SectionTitles, Subjects, GroupSeq, MeanType, Rulers, PanelDef2, Doc)
                                                 If ErrorText > "" Then GoTo NoErrors
                                                 ' The doubling phase counts power equal to the
                                                 ' target as reached. Bisection and the unit-step
@@ -445,7 +445,7 @@ Partial Friend Module ReportWriter
                                                     End If
                                                     SampleArray(6, Count) = SampleSize
                                                     ReadStageParameters(StageIndex, StageCount, Count, StageValueA, StageValueB, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, ParamValue7, SampleSize, ParamValue8, SampleArray, TargetPower, Settings)
-                                                    BuildGroupSequentialDesign(1, TargetPower, Converged, Count, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, SampleSize, ParamValue8, Result1, Result2, Result3, Result4, AchievedPower, AchievedAlpha, Result5, ReportCount, Result6, Looks, LookInt1, LookInt2, LookInt3, LookInt4, Simulations, RandomSeed, UseClockSeed, StageSizes, StageFlags, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ProcDataGrids, RowValues, SectionCount, TotalCombinations, SectionList, BoundaryMode, SideMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, SectionTitles, Subjects, GroupSeq, Mean, Rulers, PanelDef2, Doc)
+                                                    BuildGroupSequentialDesign(1, TargetPower, Converged, Count, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, SampleSize, ParamValue8, FinalPowerA, FinalPowerB, PowerA, PowerB, AchievedPower, AchievedAlpha, MinBndZ, ReportCount, Mean1, Looks, NSt, FirstPanel, Ja, PanNoOBF, Simulations, RandomSeed, UseClockSeed, Ind, StageCounts, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ProcDataGrids, RowValues, SectionCount, TotalCombinations, SectionList, BoundaryMode, SideMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, SectionTitles, Subjects, GroupSeq, MeanType, Rulers, PanelDef2, Doc)
                                                     If ErrorText > "" Then GoTo NoErrors
                                                     ' Halving happens after the run, so a size reached
                                                     ' by step S moves next by S/2. For example, 192
@@ -472,7 +472,7 @@ Partial Friend Module ReportWriter
                                                         SampleSize += 1
                                                         SampleArray(6, Count) = SampleSize
                                                         ReadStageParameters(StageIndex, StageCount, Count, StageValueA, StageValueB, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, ParamValue7, SampleSize, ParamValue8, SampleArray, TargetPower, Settings)
-                                                        BuildGroupSequentialDesign(1, TargetPower, Converged, Count, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, SampleSize, ParamValue8, Result1, Result2, Result3, Result4, AchievedPower, AchievedAlpha, Result5, ReportCount, Result6, Looks, LookInt1, LookInt2, LookInt3, LookInt4, Simulations, RandomSeed, UseClockSeed, StageSizes, StageFlags, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ProcDataGrids, RowValues, SectionCount, TotalCombinations, SectionList, BoundaryMode, SideMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, SectionTitles, Subjects, GroupSeq, Mean, Rulers, PanelDef2, Doc)
+                                                        BuildGroupSequentialDesign(1, TargetPower, Converged, Count, ParamValue1, ParamValue2, ParamValue3, ParamValue4, ParamValue5, ParamValue6, SampleSize, ParamValue8, FinalPowerA, FinalPowerB, PowerA, PowerB, AchievedPower, AchievedAlpha, MinBndZ, ReportCount, Mean1, Looks, NSt, FirstPanel, Ja, PanNoOBF, Simulations, RandomSeed, UseClockSeed, Ind, StageCounts, ErrorText, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, ProcDataGrids, RowValues, SectionCount, TotalCombinations, SectionList, BoundaryMode, SideMode, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, SectionTitles, Subjects, GroupSeq, MeanType, Rulers, PanelDef2, Doc)
                                                         If ErrorText > "" Then GoTo NoErrors
                                                     Loop Until AchievedPower > TargetPower
                                                 End If
