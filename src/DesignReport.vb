@@ -52,7 +52,7 @@ Partial Module DesignReport
         Dim seedFlag As Boolean
         Dim showDenominators As Integer, extraDesign As Integer, erParms As Integer, extraBoundaries As Integer, testThreeZn As Integer
         Dim summaryLines() As String
-        Dim inputList() As Double
+        Dim lookTimes() As Double
         Dim settings As PanelObjects.SettingsSetQ
         Dim testType As Integer
         Dim spacingValue As Double
@@ -369,7 +369,7 @@ Partial Module DesignReport
                                         ' definitionType and simulationCount set; those values
                                         ' from the last call are what the summaries, report header
                                         ' and definitions later use.
-                                        BuildSequentialDesign(0, targetPower, finalStep, scenario, lowerLimit, upperLimit, baseValue, altValue, gridPoints, timeFraction, spacingValue, inputList,
+                                        BuildSequentialDesign(0, targetPower, finalStep, scenario, lowerLimit, upperLimit, baseValue, altValue, gridPoints, timeFraction, spacingValue, lookTimes,
                                             colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, sampleSize, colValue10, finalPowerA, finalPowerB, powerA, powerB, power,
                                             expectedSampleSize, minBndZ, testType, weight1, weight2, sectionCount, mean1, looks, nSt, firstPanel, ja, panNoOBF,
                                             simulationCount, seed, seedFlag, ind, stageCounts, errorMessage, testDirs, testThreeZn, extraBoundaries, erParms, showDenominators, extraDesign,
@@ -396,7 +396,7 @@ Partial Module DesignReport
                                             iteration = iteration + 1
                                             results(5, scenario) = sampleSize
                                             ReadColumnParameters(colIndex, colCount, scenario, colValue1, colValue2, colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, colValue9, sampleSize, colValue10, results, targetPower, settings)
-                                            BuildSequentialDesign(1, targetPower, finalStep, scenario, lowerLimit, upperLimit, baseValue, altValue, gridPoints, timeFraction, spacingValue, inputList,
+                                            BuildSequentialDesign(1, targetPower, finalStep, scenario, lowerLimit, upperLimit, baseValue, altValue, gridPoints, timeFraction, spacingValue, lookTimes,
                                                 colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, sampleSize, colValue10, finalPowerA, finalPowerB, powerA, powerB, power,
                                                 expectedSampleSize, minBndZ, testType, weight1, weight2, sectionCount, mean1, looks, nSt, firstPanel, ja, panNoOBF,
                                                 simulationCount, seed, seedFlag, ind, stageCounts, errorMessage, testDirs, testThreeZn, extraBoundaries, erParms, showDenominators, extraDesign,
@@ -447,7 +447,7 @@ Partial Module DesignReport
                                                 End If
                                                 results(5, scenario) = sampleSize
                                                 ReadColumnParameters(colIndex, colCount, scenario, colValue1, colValue2, colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, colValue9, sampleSize, colValue10, results, targetPower, settings)
-                                                BuildSequentialDesign(1, targetPower, finalStep, scenario, lowerLimit, upperLimit, baseValue, altValue, gridPoints, timeFraction, spacingValue, inputList,
+                                                BuildSequentialDesign(1, targetPower, finalStep, scenario, lowerLimit, upperLimit, baseValue, altValue, gridPoints, timeFraction, spacingValue, lookTimes,
                                                     colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, sampleSize, colValue10, finalPowerA, finalPowerB, powerA, powerB, power,
                                                     expectedSampleSize, minBndZ, testType, weight1, weight2, sectionCount, mean1, looks, nSt, firstPanel, ja, panNoOBF,
                                                     simulationCount, seed, seedFlag, ind, stageCounts, errorMessage, testDirs, testThreeZn, extraBoundaries, erParms, showDenominators, extraDesign,
@@ -478,7 +478,7 @@ Partial Module DesignReport
                                                     sampleSize += 1
                                                     results(5, scenario) = sampleSize
                                                     ReadColumnParameters(colIndex, colCount, scenario, colValue1, colValue2, colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, colValue9, sampleSize, colValue10, results, targetPower, settings)
-                                                    BuildSequentialDesign(1, targetPower, finalStep, scenario, lowerLimit, upperLimit, baseValue, altValue, gridPoints, timeFraction, spacingValue, inputList,
+                                                    BuildSequentialDesign(1, targetPower, finalStep, scenario, lowerLimit, upperLimit, baseValue, altValue, gridPoints, timeFraction, spacingValue, lookTimes,
                                                         colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, sampleSize, colValue10, finalPowerA, finalPowerB, powerA, powerB, power,
                                                         expectedSampleSize, minBndZ, testType, weight1, weight2, sectionCount, mean1, looks, nSt, firstPanel, ja, panNoOBF,
                                                         simulationCount, seed, seedFlag, ind, stageCounts, errorMessage, testDirs, testThreeZn, extraBoundaries, erParms, showDenominators, extraDesign,
