@@ -28,7 +28,7 @@ Partial Module GroupSequentialReport3
         Dim NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat As String
         Dim FinalPowerB As Double
         Dim PowerB As Double
-        Dim InterimCount As Integer
+        Dim ResultCode As Integer
         Dim Converged As Integer
         Dim Failure As String
         Dim Ind() As Integer
@@ -39,7 +39,7 @@ Partial Module GroupSequentialReport3
         Dim Doc As PanelObjects.HeType
         Dim TAlphaF As Double
         Dim N21, N22, N32, N_Stage_Fact, I_Add_fact As Object
-        Dim InterimIndex As Integer
+        Dim ErrorCode As Integer
         Dim NSt, FirstPanel, Ja, PanNoOBF As Integer
         Dim Looks() As DesignModel.LookType
         Dim TestType As Integer
@@ -51,7 +51,7 @@ Partial Module GroupSequentialReport3
         Dim pq As Integer
         Dim NumLooks As Integer
         Dim xp As Object
-        Dim ZUpper, ZLower As Double
+        Dim LowerBound, UpperBound As Double
         Dim TestDirs As Integer
         Dim LevelOfSig, PowerOrProb As Double
         Dim DesignRulers() As PanelObjects.RulerType
@@ -481,7 +481,7 @@ Partial Module GroupSequentialReport3
                                         ' Power mode evaluates each combination once, with
                                         ' mode 0 for BuildDesignReport, and reports gamma = 1
                                         ' - PowerOrProb.
-                                        ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
+                                        ComputeInterimValues(ResultCode, ErrorCode, i5, LowerBound, UpperBound, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
                                         BuildDesignReport(0, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, FinalPowerA, FinalPowerB, PowerA, PowerB, PowerOrProb, AchievedAlpha, minBndZ, LineCount, TAlphaF, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLooks, RandomSeed, UseRandomSeed, Ind, StageCounts, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
@@ -509,7 +509,7 @@ EOS_R:
 
                                         pltprbs(5, i5) = N1s
 
-                                        ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
+                                        ComputeInterimValues(ResultCode, ErrorCode, i5, LowerBound, UpperBound, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
                                         BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, FinalPowerA, FinalPowerB, PowerA, PowerB, PowerOrProb, AchievedAlpha, minBndZ, LineCount, TAlphaF, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLooks, RandomSeed, UseRandomSeed, Ind, StageCounts, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
@@ -581,7 +581,7 @@ EOS_R:
 
                                                 pltprbs(5, i5) = N1s
 
-                                                ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
+                                                ComputeInterimValues(ResultCode, ErrorCode, i5, LowerBound, UpperBound, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
                                                 BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, FinalPowerA, FinalPowerB, PowerA, PowerB, PowerOrProb, AchievedAlpha, minBndZ, LineCount, TAlphaF, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLooks, RandomSeed, UseRandomSeed, Ind, StageCounts, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
@@ -613,7 +613,7 @@ EOS_R:
 
                                                     pltprbs(5, i5) = N1s
 
-                                                    ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
+                                                    ComputeInterimValues(ResultCode, ErrorCode, i5, LowerBound, UpperBound, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
                                                     BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, FinalPowerA, FinalPowerB, PowerA, PowerB, PowerOrProb, AchievedAlpha, minBndZ, LineCount, TAlphaF, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLooks, RandomSeed, UseRandomSeed, Ind, StageCounts, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
@@ -646,7 +646,7 @@ EOS_O:
 
                                         pltprbs(6, i5) = N2s
 
-                                        ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
+                                        ComputeInterimValues(ResultCode, ErrorCode, i5, LowerBound, UpperBound, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
                                         BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, FinalPowerA, FinalPowerB, PowerA, PowerB, PowerOrProb, AchievedAlpha, minBndZ, LineCount, TAlphaF, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLooks, RandomSeed, UseRandomSeed, Ind, StageCounts, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
@@ -693,7 +693,7 @@ EOS_O:
 
                                                 pltprbs(6, i5) = N2s
 
-                                                ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
+                                                ComputeInterimValues(ResultCode, ErrorCode, i5, LowerBound, UpperBound, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
                                                 BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, FinalPowerA, FinalPowerB, PowerA, PowerB, PowerOrProb, AchievedAlpha, minBndZ, LineCount, TAlphaF, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLooks, RandomSeed, UseRandomSeed, Ind, StageCounts, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
@@ -723,7 +723,7 @@ EOS_O:
 
                                                     pltprbs(6, i5) = N2s
 
-                                                    ComputeInterimValues(InterimCount, InterimIndex, i5, ZUpper, ZLower, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
+                                                    ComputeInterimValues(ResultCode, ErrorCode, i5, LowerBound, UpperBound, Alpha, Beta, Mean1, Mean2, StdDev, Delta, N1s, N2s, pltprbs, LevelOfSig, Settings)
 
                                                     BuildDesignReport(1, LevelOfSig, Converged, i5, Alpha, Beta, Mean1, Mean2, StdDev, N1s, N2s, FinalPowerA, FinalPowerB, PowerA, PowerB, PowerOrProb, AchievedAlpha, minBndZ, LineCount, TAlphaF, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLooks, RandomSeed, UseRandomSeed, Ind, StageCounts, Failure, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, d, xp, SectionCount, TotalSampleSize, SectionList, SpendingType, TestType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, TestAlpha, TestBeta, MsgLn, GSSubjects, GSType, GSMean, DesignRulers, PanelFormG, Doc)
 
