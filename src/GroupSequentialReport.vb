@@ -4,7 +4,7 @@ Partial Module GroupSequentialReport
         Dim solveOption As Integer
         Dim stageValue8, testAlpha, designOutput As Double
         Dim values3() As Double
-        Dim stageValue9, testBeta, beta As Double
+        Dim power, testBeta, beta As Double
         Dim values4() As Double
         Dim stageCounts() As Integer
         Dim designType As Integer
@@ -12,7 +12,7 @@ Partial Module GroupSequentialReport
         Dim finalPowerA, powerA As Double
         Dim nFormat, alphaFormat, betaFormat, meanFormat, sdFormat, deltaFormat, zFormat, powerFormat, infoFormat, timeFormat, fractionFormat As String
         Dim finalPowerB, powerB As Double
-        Dim stageFlag1, finalStep As Integer
+        Dim iteration, finalStep As Integer
         Dim errorMessage As String
         Dim ind() As Integer
         Dim gsDesign As DesignModel.GroupSequentialType
@@ -22,7 +22,7 @@ Partial Module GroupSequentialReport
         Dim report As PanelObjects.HeType
         Dim mean1 As Double
         Dim idx2, idx3, idx4, idx5, idx6, idx7 As Object
-        Dim stageFlag2, nSt, firstPanel, ja, panNoOBF As Integer
+        Dim errorCode, nSt, firstPanel, ja, panNoOBF As Integer
         Dim looks() As DesignModel.LookType
         Dim testKind As Integer
         Dim values1(), values2() As Double
@@ -34,7 +34,7 @@ Partial Module GroupSequentialReport
         Dim values7() As Double
         Dim figureCount, simulations As Integer
         Dim cellValues As Object
-        Dim stageValue1, stageValue2 As Double
+        Dim lowerResult, upperResult As Double
         Dim testDirs As Integer
         Dim weight1, targetPower, achievedPower, weight2 As Double
         Dim stageRulers() As PanelObjects.RulerType
@@ -399,7 +399,7 @@ Partial Module GroupSequentialReport
 
                                     Select Case settings.SolveFor
                                         Case 4
-                                            InitializeStage(stageFlag1, stageFlag2, row, stageValue1, stageValue2, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, stageValue9, n1, n2, results, targetPower, settings)
+                                            InitializeStage(iteration, errorCode, row, lowerResult, upperResult, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, power, n1, n2, results, targetPower, settings)
                                             BuildGroupSequentialDesign(0, targetPower, finalStep, row, inputA, inputB, baseValue, compareValue, inputCount, inputC, inputD, stageFractions,
                                                 stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, finalPowerA, finalPowerB, powerA, powerB,
                                                 achievedPower, designOutput, minBndZ, testType, weight1, weight2, rulerCount, mean1, looks, nSt, firstPanel,
@@ -421,7 +421,7 @@ Partial Module GroupSequentialReport
                                             Do
                                                 iterations += 1
                                                 results(5, row) = n1
-                                                InitializeStage(stageFlag1, stageFlag2, row, stageValue1, stageValue2, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, stageValue9, n1, n2, results, targetPower, settings)
+                                                InitializeStage(iteration, errorCode, row, lowerResult, upperResult, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, power, n1, n2, results, targetPower, settings)
                                                 BuildGroupSequentialDesign(1, targetPower, finalStep, row, inputA, inputB, baseValue, compareValue, inputCount, inputC, inputD, stageFractions,
                                                     stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, finalPowerA, finalPowerB, powerA, powerB,
                                                     achievedPower, designOutput, minBndZ, testType, weight1, weight2, rulerCount, mean1, looks, nSt, firstPanel,
@@ -453,7 +453,7 @@ Partial Module GroupSequentialReport
                                                         finalStep = 1
                                                     End If
                                                     results(5, row) = n1
-                                                    InitializeStage(stageFlag1, stageFlag2, row, stageValue1, stageValue2, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, stageValue9, n1, n2, results, targetPower, settings)
+                                                    InitializeStage(iteration, errorCode, row, lowerResult, upperResult, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, power, n1, n2, results, targetPower, settings)
                                                     BuildGroupSequentialDesign(1, targetPower, finalStep, row, inputA, inputB, baseValue, compareValue, inputCount, inputC, inputD, stageFractions,
                                                         stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, finalPowerA, finalPowerB, powerA, powerB,
                                                         achievedPower, designOutput, minBndZ, testType, weight1, weight2, rulerCount, mean1, looks, nSt, firstPanel,
@@ -479,7 +479,7 @@ Partial Module GroupSequentialReport
                                                         iterations += 1
                                                         n1 += 1
                                                         results(5, row) = n1
-                                                        InitializeStage(stageFlag1, stageFlag2, row, stageValue1, stageValue2, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, stageValue9, n1, n2, results, targetPower, settings)
+                                                        InitializeStage(iteration, errorCode, row, lowerResult, upperResult, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, power, n1, n2, results, targetPower, settings)
                                                         BuildGroupSequentialDesign(1, targetPower, finalStep, row, inputA, inputB, baseValue, compareValue, inputCount, inputC, inputD, stageFractions,
                                                             stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, finalPowerA, finalPowerB, powerA, powerB,
                                                             achievedPower, designOutput, minBndZ, testType, weight1, weight2, rulerCount, mean1, looks, nSt, firstPanel,
@@ -502,7 +502,7 @@ Partial Module GroupSequentialReport
                                             Do
                                                 iterations += 1
                                                 results(6, row) = n2
-                                                InitializeStage(stageFlag1, stageFlag2, row, stageValue1, stageValue2, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, stageValue9, n1, n2, results, targetPower, settings)
+                                                InitializeStage(iteration, errorCode, row, lowerResult, upperResult, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, power, n1, n2, results, targetPower, settings)
                                                 BuildGroupSequentialDesign(1, targetPower, finalStep, row, inputA, inputB, baseValue, compareValue, inputCount, inputC, inputD, stageFractions,
                                                     stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, finalPowerA, finalPowerB, powerA, powerB,
                                                     achievedPower, designOutput, minBndZ, testType, weight1, weight2, rulerCount, mean1, looks, nSt, firstPanel,
@@ -534,7 +534,7 @@ Partial Module GroupSequentialReport
                                                         finalStep = 1
                                                     End If
                                                     results(6, row) = n2
-                                                    InitializeStage(stageFlag1, stageFlag2, row, stageValue1, stageValue2, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, stageValue9, n1, n2, results, targetPower, settings)
+                                                    InitializeStage(iteration, errorCode, row, lowerResult, upperResult, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, power, n1, n2, results, targetPower, settings)
                                                     BuildGroupSequentialDesign(1, targetPower, finalStep, row, inputA, inputB, baseValue, compareValue, inputCount, inputC, inputD, stageFractions,
                                                         stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, finalPowerA, finalPowerB, powerA, powerB,
                                                         achievedPower, designOutput, minBndZ, testType, weight1, weight2, rulerCount, mean1, looks, nSt, firstPanel,
@@ -560,7 +560,7 @@ Partial Module GroupSequentialReport
                                                         iterations += 1
                                                         n2 += 1
                                                         results(6, row) = n2
-                                                        InitializeStage(stageFlag1, stageFlag2, row, stageValue1, stageValue2, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, stageValue9, n1, n2, results, targetPower, settings)
+                                                        InitializeStage(iteration, errorCode, row, lowerResult, upperResult, stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, power, n1, n2, results, targetPower, settings)
                                                         BuildGroupSequentialDesign(1, targetPower, finalStep, row, inputA, inputB, baseValue, compareValue, inputCount, inputC, inputD, stageFractions,
                                                             stageValue3, stageValue4, stageValue5, stageValue6, stageValue7, stageValue8, n1, n2, finalPowerA, finalPowerB, powerA, powerB,
                                                             achievedPower, designOutput, minBndZ, testType, weight1, weight2, rulerCount, mean1, looks, nSt, firstPanel,
