@@ -11,16 +11,16 @@ Partial Module SpendingTableWriter
     ''' </summary>
     Public Sub BuildPlotReport(ByRef Id As Integer, ByRef PanObj() As PanelObjects.PanelObjType, ByRef PanelForm As Pass2023.PanelFrm)
 
-        Dim SelectOpt As Integer, StageIdx As Integer, StageCount As Integer, RowNum As Integer, ktr As Integer
+        Dim SelectOpt As Integer, ErrorNumber As Integer, WarningNumber As Integer, RowNum As Integer, ktr As Integer
         Dim BoundaryMode As Integer, DivSubFirst As Integer, NSt As Integer, FirstPanel As Integer, ja As Integer, panNoOBF As Integer
         Dim ReportStyle As Integer, Fdc As Integer, PageNum As Integer, Denom As Integer, TestDirs As Integer, NumRowsGrid As Integer
         Dim ShowDenominators As Integer, ExtraDesign As Integer, ErParms As Integer, ExtraBoundaries As Integer, TestThreeZn As Integer
         Dim PlotMode As Integer, di As Integer, irow As Integer, Tries As Integer, NumSizes As Integer, Maxarray As Integer
         Dim TestSel As Integer, First As Integer, FoundZero As Integer, mi As Integer, RowIdx As Integer
-        Dim BCrit As Double, TestAlpha As Double, N As Double, RelRate As Double, testBeta As Double, x1 As Double
+        Dim BCrit As Double, TestAlpha As Double, N As Double, Beta As Double, testBeta As Double, x1 As Double
         Dim FinalPowerA As Double, PowerA As Double, FinalPowerB As Double, PowerB As Double, Mean1 As Double
         Dim ReceiveRatio As Double, AllocRatio As Double, minBndZ As Double, N1Search As Double, N2Search As Double
-        Dim CritVal As Double, Fd As Double, FdCrit As Double, FdcVar As Double, UdCrit As Double, DropOut As Double, FCrit As Double
+        Dim CritVal As Double, LowerResult As Double, UpperResult As Double, FdcVar As Double, UdCrit As Double, DropOut As Double, FCrit As Double
         Dim ProcNum As Double, y1 As Double, MinN As Double, LastNum As Double, HighN As Double
         Dim N1 As Double, N2Temp As Double, Total_Number_of_Cases As Double, TotalCases As Double, Bc As Double, Revised As Double
         Dim vArray1() As Double, vArray2() As Double, vArray3() As Double, vArray4() As Double, vArray5() As Double
@@ -391,7 +391,7 @@ t19:
                                             yArray(NumSizes, RowNum) = vArray6(CInt(i3))
                                             Select Case Settings.SolveFor
                                                 Case 6
-                                                    Call ComputeStageMetrics(StageIdx, StageCount, RowNum, Fd, FdCrit, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, RelRate, N1Search, N2Search, yArray, FdcVar, Settings)
+                                                    Call ComputeStageMetrics(ErrorNumber, WarningNumber, RowNum, LowerResult, UpperResult, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, Beta, N1Search, N2Search, yArray, FdcVar, Settings)
                                                     Call RunDesign(0, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, FinalPowerA, FinalPowerB, PowerA, PowerB, UdCrit, N, minBndZ, PlotMode, Mean1, Looks, NSt, FirstPanel, ja, panNoOBF, Denom, ProcNum, bErr, ind, stageCounts, Str2, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, nFormat, alphaFormat, betaFormat, MeanFormat, sdFormat, deltaFormat, zFormat, PowerFormat, InfoFormat, timeFormat, TestAlpha, testBeta, mheading, Subjects, GsDesign, GsMean, DesignRulers, PanelForm, He)
                                                     If Str2 > "" Then GoTo e0
                                                     ' Row 6 now holds 1 minus UdCrit; the requested
@@ -421,7 +421,7 @@ t19:
                                                         ' holds the last size evaluated, and that is the
                                                         ' size reported.
                                                         yArray(7, RowNum) = N1Search
-                                                        Call ComputeStageMetrics(StageIdx, StageCount, RowNum, Fd, FdCrit, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, RelRate, N1Search, N2Search, yArray, FdcVar, Settings)
+                                                        Call ComputeStageMetrics(ErrorNumber, WarningNumber, RowNum, LowerResult, UpperResult, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, Beta, N1Search, N2Search, yArray, FdcVar, Settings)
                                                         Call RunDesign(1, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, FinalPowerA, FinalPowerB, PowerA, PowerB, UdCrit, N, minBndZ, PlotMode, Mean1, Looks, NSt, FirstPanel, ja, panNoOBF, Denom, ProcNum, bErr, ind, stageCounts, Str2, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, nFormat, alphaFormat, betaFormat, MeanFormat, sdFormat, deltaFormat, zFormat, PowerFormat, InfoFormat, timeFormat, TestAlpha, testBeta, mheading, Subjects, GsDesign, GsMean, DesignRulers, PanelForm, He)
                                                         If Str2 > "" Then GoTo e0
                                                         If UdCrit < FdcVar Then
@@ -461,7 +461,7 @@ t19:
                                                                 ktr = 1
                                                             End If
                                                             yArray(7, RowNum) = N1Search
-                                                            Call ComputeStageMetrics(StageIdx, StageCount, RowNum, Fd, FdCrit, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, RelRate, N1Search, N2Search, yArray, FdcVar, Settings)
+                                                            Call ComputeStageMetrics(ErrorNumber, WarningNumber, RowNum, LowerResult, UpperResult, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, Beta, N1Search, N2Search, yArray, FdcVar, Settings)
                                                             Call RunDesign(1, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, FinalPowerA, FinalPowerB, PowerA, PowerB, UdCrit, N, minBndZ, PlotMode, Mean1, Looks, NSt, FirstPanel, ja, panNoOBF, Denom, ProcNum, bErr, ind, stageCounts, Str2, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, nFormat, alphaFormat, betaFormat, MeanFormat, sdFormat, deltaFormat, zFormat, PowerFormat, InfoFormat, timeFormat, TestAlpha, testBeta, mheading, Subjects, GsDesign, GsMean, DesignRulers, PanelForm, He)
                                                             If Str2 > "" Then GoTo e0
                                                             ' CInt rounds halves to even, so the step shrinks
@@ -493,7 +493,7 @@ t19:
                                                                 Tries = Tries + 1
                                                                 N1Search = N1Search + 1
                                                                 yArray(7, RowNum) = N1Search
-                                                                Call ComputeStageMetrics(StageIdx, StageCount, RowNum, Fd, FdCrit, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, RelRate, N1Search, N2Search, yArray, FdcVar, Settings)
+                                                                Call ComputeStageMetrics(ErrorNumber, WarningNumber, RowNum, LowerResult, UpperResult, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, Beta, N1Search, N2Search, yArray, FdcVar, Settings)
                                                                 Call RunDesign(1, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, FinalPowerA, FinalPowerB, PowerA, PowerB, UdCrit, N, minBndZ, PlotMode, Mean1, Looks, NSt, FirstPanel, ja, panNoOBF, Denom, ProcNum, bErr, ind, stageCounts, Str2, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, nFormat, alphaFormat, betaFormat, MeanFormat, sdFormat, deltaFormat, zFormat, PowerFormat, InfoFormat, timeFormat, TestAlpha, testBeta, mheading, Subjects, GsDesign, GsMean, DesignRulers, PanelForm, He)
                                                                 If Str2 > "" Then GoTo e0
                                                             Loop Until UdCrit > FdcVar
@@ -511,7 +511,7 @@ t19:
                                                     Do
                                                         Tries = Tries + 1
                                                         yArray(8, RowNum) = N2Search
-                                                        Call ComputeStageMetrics(StageIdx, StageCount, RowNum, Fd, FdCrit, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, RelRate, N1Search, N2Search, yArray, FdcVar, Settings)
+                                                        Call ComputeStageMetrics(ErrorNumber, WarningNumber, RowNum, LowerResult, UpperResult, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, Beta, N1Search, N2Search, yArray, FdcVar, Settings)
                                                         Call RunDesign(1, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, FinalPowerA, FinalPowerB, PowerA, PowerB, UdCrit, N, minBndZ, PlotMode, Mean1, Looks, NSt, FirstPanel, ja, panNoOBF, Denom, ProcNum, bErr, ind, stageCounts, Str2, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, nFormat, alphaFormat, betaFormat, MeanFormat, sdFormat, deltaFormat, zFormat, PowerFormat, InfoFormat, timeFormat, TestAlpha, testBeta, mheading, Subjects, GsDesign, GsMean, DesignRulers, PanelForm, He)
                                                         If Str2 > "" Then GoTo e0
                                                         If UdCrit < FdcVar Then
@@ -536,7 +536,7 @@ t19:
                                                                 ktr = 1
                                                             End If
                                                             yArray(8, RowNum) = N2Search
-                                                            Call ComputeStageMetrics(StageIdx, StageCount, RowNum, Fd, FdCrit, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, RelRate, N1Search, N2Search, yArray, FdcVar, Settings)
+                                                            Call ComputeStageMetrics(ErrorNumber, WarningNumber, RowNum, LowerResult, UpperResult, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, Beta, N1Search, N2Search, yArray, FdcVar, Settings)
                                                             Call RunDesign(1, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, FinalPowerA, FinalPowerB, PowerA, PowerB, UdCrit, N, minBndZ, PlotMode, Mean1, Looks, NSt, FirstPanel, ja, panNoOBF, Denom, ProcNum, bErr, ind, stageCounts, Str2, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, nFormat, alphaFormat, betaFormat, MeanFormat, sdFormat, deltaFormat, zFormat, PowerFormat, InfoFormat, timeFormat, TestAlpha, testBeta, mheading, Subjects, GsDesign, GsMean, DesignRulers, PanelForm, He)
                                                             If Str2 > "" Then GoTo e0
                                                             DivSubFirst = CInt(DivSubFirst / 2.0)
@@ -555,7 +555,7 @@ t19:
                                                                 Tries = Tries + 1
                                                                 N2Search = N2Search + 1
                                                                 yArray(8, RowNum) = N2Search
-                                                                Call ComputeStageMetrics(StageIdx, StageCount, RowNum, Fd, FdCrit, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, RelRate, N1Search, N2Search, yArray, FdcVar, Settings)
+                                                                Call ComputeStageMetrics(ErrorNumber, WarningNumber, RowNum, LowerResult, UpperResult, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, Beta, N1Search, N2Search, yArray, FdcVar, Settings)
                                                                 Call RunDesign(1, FdcVar, ktr, RowNum, ReceiveRatio, AllocRatio, CritVal, DropOut, FCrit, BCrit, N1Search, N2Search, FinalPowerA, FinalPowerB, PowerA, PowerB, UdCrit, N, minBndZ, PlotMode, Mean1, Looks, NSt, FirstPanel, ja, panNoOBF, Denom, ProcNum, bErr, ind, stageCounts, Str2, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, PanObj, Nvals, NumRowsGrid, TotalCases, sectionlist, BoundaryMode, ReportStyle, nFormat, alphaFormat, betaFormat, MeanFormat, sdFormat, deltaFormat, zFormat, PowerFormat, InfoFormat, timeFormat, TestAlpha, testBeta, mheading, Subjects, GsDesign, GsMean, DesignRulers, PanelForm, He)
                                                                 If Str2 > "" Then GoTo e0
                                                             Loop Until UdCrit > FdcVar
