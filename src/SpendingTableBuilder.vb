@@ -71,8 +71,8 @@ Partial Module SpendingTableBuilder
         Dim TitleCount As Integer
         Dim NumLookGS As Integer
         Dim DynamicArray As Object
-        Dim Delta1 As Double
-        Dim Delta2 As Double
+        Dim LowerValue As Double
+        Dim UpperValue As Double
         Dim TestDirs As Integer
         Dim Weight1 As Double
         Dim TargetPower As Double
@@ -399,7 +399,7 @@ Partial Module SpendingTableBuilder
 
                                 Select Case ProcessPlotInfo.SolveFor
                                     Case 4
-                                        InitializeStage(StageCode, StageCount, Counter, Delta1, Delta2, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, RVal, TrialN, R, ResultMatrix, TargetPower, ProcessPlotInfo)
+                                        InitializeStage(StageCode, StageCount, Counter, LowerValue, UpperValue, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, RVal, TrialN, R, ResultMatrix, TargetPower, ProcessPlotInfo)
                                         ConfigureDesign(0, TargetPower, DeltaAdjust, Counter, CrVAmtLow, CrVAmtHigh, PrevpPw1One, CritN, LookTypeCode, GSAlpha, LastN1Value, LookTimes, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, TrialN, R, FinalPowerA, FinalPowerB, PowerA, PowerB, ActualPower1, Crit, MinBndZ, TestType, Weight1, Weight2, ChartCount, Mean1, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLookGS, SeedValue, RandomSeedFlag, Ind, StageSizes, ErrMes, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, MainUnitRef, DynamicArray, SectionCount, NumCombinations, SectionList, SingleSideFlag, BoundaryType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, FractionFormat, TestAlpha, TestBeta, AStr, GSSubjects, GSDesignInfo, GSMean, DesignRulers, MainFormRef, Report)
                                         If ErrMes > "" Then GoTo ErrorFound
 
@@ -423,7 +423,7 @@ Partial Module SpendingTableBuilder
                                         Do
                                             NTry += 1
                                             ResultMatrix(5, Counter) = TrialN
-                                            InitializeStage(StageCode, StageCount, Counter, Delta1, Delta2, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, RVal, TrialN, R, ResultMatrix, TargetPower, ProcessPlotInfo)
+                                            InitializeStage(StageCode, StageCount, Counter, LowerValue, UpperValue, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, RVal, TrialN, R, ResultMatrix, TargetPower, ProcessPlotInfo)
                                             ConfigureDesign(1, TargetPower, DeltaAdjust, Counter, CrVAmtLow, CrVAmtHigh, PrevpPw1One, CritN, LookTypeCode, GSAlpha, LastN1Value, LookTimes, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, TrialN, R, FinalPowerA, FinalPowerB, PowerA, PowerB, ActualPower1, Crit, MinBndZ, TestType, Weight1, Weight2, ChartCount, Mean1, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLookGS, SeedValue, RandomSeedFlag, Ind, StageSizes, ErrMes, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, MainUnitRef, DynamicArray, SectionCount, NumCombinations, SectionList, SingleSideFlag, BoundaryType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, FractionFormat, TestAlpha, TestBeta, AStr, GSSubjects, GSDesignInfo, GSMean, DesignRulers, MainFormRef, Report)
                                             If ErrMes > "" Then GoTo ErrorFound
 
@@ -470,7 +470,7 @@ Partial Module SpendingTableBuilder
 
                                                 ResultMatrix(5, Counter) = TrialN
 
-                                                InitializeStage(StageCode, StageCount, Counter, Delta1, Delta2, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, RVal, TrialN, R, ResultMatrix, TargetPower, ProcessPlotInfo)
+                                                InitializeStage(StageCode, StageCount, Counter, LowerValue, UpperValue, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, RVal, TrialN, R, ResultMatrix, TargetPower, ProcessPlotInfo)
                                                 ConfigureDesign(1, TargetPower, DeltaAdjust, Counter, CrVAmtLow, CrVAmtHigh, PrevpPw1One, CritN, LookTypeCode, GSAlpha, LastN1Value, LookTimes, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, TrialN, R, FinalPowerA, FinalPowerB, PowerA, PowerB, ActualPower1, Crit, MinBndZ, TestType, Weight1, Weight2, ChartCount, Mean1, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLookGS, SeedValue, RandomSeedFlag, Ind, StageSizes, ErrMes, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, MainUnitRef, DynamicArray, SectionCount, NumCombinations, SectionList, SingleSideFlag, BoundaryType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, FractionFormat, TestAlpha, TestBeta, AStr, GSSubjects, GSDesignInfo, GSMean, DesignRulers, MainFormRef, Report)
                                                 If ErrMes > "" Then GoTo ErrorFound
 
@@ -496,7 +496,7 @@ Partial Module SpendingTableBuilder
                                                     TrialN += 1
                                                     ResultMatrix(5, Counter) = TrialN
 
-                                                    InitializeStage(StageCode, StageCount, Counter, Delta1, Delta2, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, RVal, TrialN, R, ResultMatrix, TargetPower, ProcessPlotInfo)
+                                                    InitializeStage(StageCode, StageCount, Counter, LowerValue, UpperValue, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, RVal, TrialN, R, ResultMatrix, TargetPower, ProcessPlotInfo)
                                                     ConfigureDesign(1, TargetPower, DeltaAdjust, Counter, CrVAmtLow, CrVAmtHigh, PrevpPw1One, CritN, LookTypeCode, GSAlpha, LastN1Value, LookTimes, SigVar1, SigVar2, Delta, DeltaPerc, Mu20Perc, Mu20, TrialN, R, FinalPowerA, FinalPowerB, PowerA, PowerB, ActualPower1, Crit, MinBndZ, TestType, Weight1, Weight2, ChartCount, Mean1, Looks, NSt, FirstPanel, Ja, PanNoOBF, NumLookGS, SeedValue, RandomSeedFlag, Ind, StageSizes, ErrMes, TestDirs, TestThreeZn, ExtraBoundaries, ErParms, ShowDenominators, ExtraDesign, MainUnitRef, DynamicArray, SectionCount, NumCombinations, SectionList, SingleSideFlag, BoundaryType, NFormat, AlphaFormat, BetaFormat, MeanFormat, SdFormat, DeltaFormat, ZFormat, PowerFormat, InfoFormat, TimeFormat, FractionFormat, TestAlpha, TestBeta, AStr, GSSubjects, GSDesignInfo, GSMean, DesignRulers, MainFormRef, Report)
                                                     If ErrMes > "" Then GoTo ErrorFound
                                                 Loop Until ActualPower1 > TargetPower
