@@ -21,7 +21,7 @@ Partial Module DesignReport
         Dim finalPowerA As Double, powerA As Double
         Dim nFormat As String, powerFormat As String, meanFormat As String, alphaFormat As String, sdFormat As String, infoFormat As String, fractionFormat As String, timeFormat As String, zFormat As String, deltaFormat As String, betaFormat As String
         Dim finalPowerB As Double, powerB As Double
-        Dim colIndex As Integer, finalStep As Integer
+        Dim status As Integer, finalStep As Integer
         Dim errorMessage As String
         Dim ind() As Integer
         Dim gsDesign As DesignModel.GroupSequentialType
@@ -33,7 +33,7 @@ Partial Module DesignReport
         ' These five loop counters are declared As Object, so the nested loops below run
         ' late-bound and every use of them is wrapped in CInt before it indexes an array.
         Dim index2 As Object, index3 As Object, index4 As Object, index5 As Object, index6 As Object
-        Dim colCount As Integer, ja As Integer, panNoOBF As Integer, firstPanel As Integer, nSt As Integer
+        Dim count As Integer, ja As Integer, panNoOBF As Integer, firstPanel As Integer, nSt As Integer
         Dim looks() As DesignModel.LookType
         Dim definitionType As Integer
         Dim param1Values() As Double, param2Values() As Double
@@ -363,7 +363,7 @@ Partial Module DesignReport
                                         ' other column values; it runs before every
                                         ' BuildSequentialDesign call so each call sees the latest
                                         ' results(5, scenario).
-                                        ReadColumnParameters(colIndex, colCount, scenario, colValue1, colValue2, colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, colValue9, sampleSize, colValue10, results, targetPower, settings)
+                                        ReadColumnParameters(status, count, scenario, colValue1, colValue2, colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, colValue9, sampleSize, colValue10, results, targetPower, settings)
                                         ' A single run in mode 0 returns power for the listed
                                         ' sample size. It also leaves looks, futilityBinding,
                                         ' definitionType and simulationCount set; those values
@@ -395,7 +395,7 @@ Partial Module DesignReport
                                         Do
                                             iteration = iteration + 1
                                             results(5, scenario) = sampleSize
-                                            ReadColumnParameters(colIndex, colCount, scenario, colValue1, colValue2, colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, colValue9, sampleSize, colValue10, results, targetPower, settings)
+                                            ReadColumnParameters(status, count, scenario, colValue1, colValue2, colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, colValue9, sampleSize, colValue10, results, targetPower, settings)
                                             BuildSequentialDesign(1, targetPower, finalStep, scenario, lowerLimit, upperLimit, baseValue, altValue, gridPoints, timeFraction, spacingValue, lookTimes,
                                                 colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, sampleSize, colValue10, finalPowerA, finalPowerB, powerA, powerB, power,
                                                 expectedSampleSize, minBndZ, testType, weight1, weight2, sectionCount, mean1, looks, nSt, firstPanel, ja, panNoOBF,
@@ -446,7 +446,7 @@ Partial Module DesignReport
                                                     finalStep = 1
                                                 End If
                                                 results(5, scenario) = sampleSize
-                                                ReadColumnParameters(colIndex, colCount, scenario, colValue1, colValue2, colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, colValue9, sampleSize, colValue10, results, targetPower, settings)
+                                                ReadColumnParameters(status, count, scenario, colValue1, colValue2, colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, colValue9, sampleSize, colValue10, results, targetPower, settings)
                                                 BuildSequentialDesign(1, targetPower, finalStep, scenario, lowerLimit, upperLimit, baseValue, altValue, gridPoints, timeFraction, spacingValue, lookTimes,
                                                     colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, sampleSize, colValue10, finalPowerA, finalPowerB, powerA, powerB, power,
                                                     expectedSampleSize, minBndZ, testType, weight1, weight2, sectionCount, mean1, looks, nSt, firstPanel, ja, panNoOBF,
@@ -477,7 +477,7 @@ Partial Module DesignReport
                                                     iteration = iteration + 1
                                                     sampleSize += 1
                                                     results(5, scenario) = sampleSize
-                                                    ReadColumnParameters(colIndex, colCount, scenario, colValue1, colValue2, colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, colValue9, sampleSize, colValue10, results, targetPower, settings)
+                                                    ReadColumnParameters(status, count, scenario, colValue1, colValue2, colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, colValue9, sampleSize, colValue10, results, targetPower, settings)
                                                     BuildSequentialDesign(1, targetPower, finalStep, scenario, lowerLimit, upperLimit, baseValue, altValue, gridPoints, timeFraction, spacingValue, lookTimes,
                                                         colValue3, colValue4, colValue5, colValue6, colValue7, colValue8, sampleSize, colValue10, finalPowerA, finalPowerB, powerA, powerB, power,
                                                         expectedSampleSize, minBndZ, testType, weight1, weight2, sectionCount, mean1, looks, nSt, firstPanel, ja, panNoOBF,
