@@ -2,57 +2,57 @@ Option Strict Off
 Option Explicit On
 Partial Module BoundaryProbabilities
 	
-    Private Sub RenderDesignSteps(ByRef x1 As Integer, ByRef y1 As Integer, ByRef LookUp() As DesignModel.LookType, ByRef Lang As Integer, ByRef Block As Integer, ByRef Scale As Double, ByRef Stamp As String, ByRef Identity As String, ByRef Database As String, ByRef Stages As String, ByRef Stock As String, ByRef Charge() As Object, ByRef Ruler() As PanelObjects.RulerType, ByRef HeFlag As PanelObjects.HeType)
-    	Dim x As Integer
+    Private Sub RenderDesignSteps(ByRef lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef spentFormat As String, ByRef boundaryFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
+    	Dim boundaryKind As Integer
 		
-        Select Case LookUp(0).GSDesign
+        Select Case looks(0).GSDesign
             Case 1
-                x = 0
-                WriteSpendingRows(x, x1, y1, LookUp, Lang, Block, Scale, Stamp, Identity, Database, Stages, Stock, Charge, Ruler, HeFlag)
+                boundaryKind = 0
+                WriteSpendingRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 2
-                x = 0
-                WriteSpendingRows(x, x1, y1, LookUp, Lang, Block, Scale, Stamp, Identity, Database, Stages, Stock, Charge, Ruler, HeFlag)
+                boundaryKind = 0
+                WriteSpendingRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 3
-                If Block = 0 Then
-                    x = 1
-                    WriteSpendingRows(x, x1, y1, LookUp, Lang, Block, Scale, Stamp, Identity, Database, Stages, Stock, Charge, Ruler, HeFlag)
-                    x = 2
-                    WriteSpendingRows(x, x1, y1, LookUp, Lang, Block, Scale, Stamp, Identity, Database, Stages, Stock, Charge, Ruler, HeFlag)
+                If errorCode = 0 Then
+                    boundaryKind = 1
+                    WriteSpendingRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
+                    boundaryKind = 2
+                    WriteSpendingRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 Else
-                    x = 1
-                    WriteSpendingRows(x, x1, y1, LookUp, Lang, Block, Scale, Stamp, Identity, Database, Stages, Stock, Charge, Ruler, HeFlag)
+                    boundaryKind = 1
+                    WriteSpendingRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 End If
             Case 4
-                x = 0
-                WriteSpendingRows(x, x1, y1, LookUp, Lang, Block, Scale, Stamp, Identity, Database, Stages, Stock, Charge, Ruler, HeFlag)
+                boundaryKind = 0
+                WriteSpendingRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 5
-                x = 0
-                WriteSpendingRows(x, x1, y1, LookUp, Lang, Block, Scale, Stamp, Identity, Database, Stages, Stock, Charge, Ruler, HeFlag)
+                boundaryKind = 0
+                WriteSpendingRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 6
-                If Block = 0 Then
-                    x = 1
-                    WriteSpendingRows(x, x1, y1, LookUp, Lang, Block, Scale, Stamp, Identity, Database, Stages, Stock, Charge, Ruler, HeFlag)
-                    x = 2
-                    WriteSpendingRows(x, x1, y1, LookUp, Lang, Block, Scale, Stamp, Identity, Database, Stages, Stock, Charge, Ruler, HeFlag)
+                If errorCode = 0 Then
+                    boundaryKind = 1
+                    WriteSpendingRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
+                    boundaryKind = 2
+                    WriteSpendingRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 Else
-                    x = 1
-                    WriteSpendingRows(x, x1, y1, LookUp, Lang, Block, Scale, Stamp, Identity, Database, Stages, Stock, Charge, Ruler, HeFlag)
+                    boundaryKind = 1
+                    WriteSpendingRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 End If
             Case 7
-                x = 0
-                WriteSpendingRows(x, x1, y1, LookUp, Lang, Block, Scale, Stamp, Identity, Database, Stages, Stock, Charge, Ruler, HeFlag)
+                boundaryKind = 0
+                WriteSpendingRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 8
-                x = 0
-                WriteSpendingRows(x, x1, y1, LookUp, Lang, Block, Scale, Stamp, Identity, Database, Stages, Stock, Charge, Ruler, HeFlag)
+                boundaryKind = 0
+                WriteSpendingRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 9
-                If Block = 0 Then
-                    x = 1
-                    WriteSpendingRows(x, x1, y1, LookUp, Lang, Block, Scale, Stamp, Identity, Database, Stages, Stock, Charge, Ruler, HeFlag)
-                    x = 2
-                    WriteSpendingRows(x, x1, y1, LookUp, Lang, Block, Scale, Stamp, Identity, Database, Stages, Stock, Charge, Ruler, HeFlag)
+                If errorCode = 0 Then
+                    boundaryKind = 1
+                    WriteSpendingRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
+                    boundaryKind = 2
+                    WriteSpendingRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 Else
-                    x = 1
-                    WriteSpendingRows(x, x1, y1, LookUp, Lang, Block, Scale, Stamp, Identity, Database, Stages, Stock, Charge, Ruler, HeFlag)
+                    boundaryKind = 1
+                    WriteSpendingRows(boundaryKind, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 End If
         End Select
     End Sub
