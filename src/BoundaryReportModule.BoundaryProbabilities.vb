@@ -1,14 +1,14 @@
 Partial Module BoundaryReportModule
 
     ''' <summary>
-    ''' Simulates NumSeqIn trials from look Stage through FinalAnal, counts how often the
+    ''' Simulates numSims trials from look currentLook through numLooks, counts how often the
     ''' simulated statistic crosses each boundary at every later look, and writes one report row
-    ''' per look into thedata. Results leave through the ByRef arguments: CumpowZIn (summed
-    ''' crossing fraction of BE, plus BH where the design has it), CumpowPZIn (that fraction at
-    ''' the final look alone), and CumLoIn and CumHiIn (N1- and N2-weighted sums). CaseIn(0)
-    ''' supplies design-wide settings and CaseIn(Stage) the per-look sizes and bounds.
+    ''' per look into report. Results leave through the ByRef arguments: cumStop (summed
+    ''' crossing fraction of BE, plus BH where the design has it), lastStop (that fraction at
+    ''' the final look alone), and expectedN1 and expectedN2 (N1- and N2-weighted sums). looks(0)
+    ''' supplies design-wide settings and looks(currentLook) the per-look sizes and bounds.
     ''' </summary>
-    Private Sub ComputeBoundaryProbabilities(ByRef L As Integer, ByRef Stage As Integer, ByRef FinalAnal As Integer, ByRef CaseIn() As DesignModel.LookType, ByRef NumRes As Integer, ByRef CumpowZIn As Double, ByRef CumpowPZIn As Double, ByRef CumLoIn As Double, ByRef CumHiIn As Double, ByRef NumSeqIn As Integer, ByRef FormIn As Pass2023.PanelFrm, ByRef CaseMeanType As DesignModel.GSMeanType, ByRef ZUpIn As Integer, ByRef AlphaNumeric As Double, ByRef LoWord As String, ByRef HiWord As String, ByRef OneSided As String, ByRef Sided As String, ByRef thedata(,) As Object, ByRef RulerData() As PanelObjects.RulerType, ByRef HeaderTypeData As PanelObjects.HeType)
+    Private Sub ComputeBoundaryProbabilities(ByRef hypothesis As Integer, ByRef currentLook As Integer, ByRef numLooks As Integer, ByRef looks() As DesignModel.LookType, ByRef mode As Integer, ByRef cumStop As Double, ByRef lastStop As Double, ByRef expectedN1 As Double, ByRef expectedN2 As Double, ByRef numSims As Integer, ByRef panel As Pass2023.PanelFrm, ByRef meanInfo As DesignModel.GSMeanType, ByRef independent As Integer, ByRef scale As Double, ByRef probFormat As String, ByRef boundFormat As String, ByRef zFormat As String, ByRef nFormat As String, ByRef report(,) As Object, ByRef rulers() As PanelObjects.RulerType, ByRef header As PanelObjects.HeType)
 
         Dim jz As Integer
         Dim k As Integer
@@ -22,38 +22,38 @@ Partial Module BoundaryReportModule
         Dim Z(,,) As Double
 
         ' Draw counts come from the final look's N1 and N2 through MathHelper.RoundSampleSize. Each later
-        ' aq and bq is taken the same way from look Stage + s.
-        Dim NumXi As Integer = MathHelper.RoundSampleSize(CaseIn(Stage).N1(FinalAnal))
-        Dim NumXj As Integer = MathHelper.RoundSampleSize(CaseIn(Stage).N2(FinalAnal))
+        ' aq and bq is taken the same way from look currentLook + s.
+        Dim NumXi As Integer = MathHelper.RoundSampleSize(looks(currentLook).N1(numLooks))
+        Dim NumXj As Integer = MathHelper.RoundSampleSize(looks(currentLook).N2(numLooks))
         ' CInt rounds to the nearest integer with ties to even, so an N of 2.5 gives 2 and 3.5
         ' gives 4.
-        Dim NumX1 As Integer = CInt(CaseIn(Stage).M1.N)
-        Dim NumX2 As Integer = CInt(CaseIn(Stage).M2.N)
+        Dim NumX1 As Integer = CInt(looks(currentLook).M1.N)
+        Dim NumX2 As Integer = CInt(looks(currentLook).M2.N)
 
         'Set points for quadrature
         Dim XI(NumX1) As Double
         Dim XJ(NumX2) As Double
         ' Filled from index 1 upward, so element 0 keeps 0.
         For jz = 1 To NumX1
-            XI(jz) = CaseIn(Stage).X1(jz)
+            XI(jz) = looks(currentLook).X1(jz)
         Next jz
         For k = 1 To NumX2
-            XJ(k) = CaseIn(Stage).X2(k)
+            XJ(k) = looks(currentLook).X2(k)
         Next k
 
         'Dimension array (number of deltas, remaining looks, number of simulations).
-        ReDim Z(CaseIn(0).NumDels, FinalAnal - Stage, NumSeqIn)
+        ReDim Z(looks(0).NumDels, numLooks - currentLook, numSims)
         ' delcounter selects the delta slot written into Z, and FirstSet below must name the
         ' same slot because all counting reads Z(FirstSet, ...). Z's second index is the look
-        ' minus Stage: with Stage = 2 and FinalAnal = 5, s runs 1 to 3 for looks 3 to 5.
+        ' minus currentLook: with currentLook = 2 and numLooks = 5, s runs 1 to 3 for looks 3 to 5.
         Dim delcounter As Integer = 1
         'Do for each simulation
         Dim h As Integer
-        For h = 1 To NumSeqIn
-            ' Progress is written to the notes box once every 1000 simulations. With NumSeqIn
+        For h = 1 To numSims
+            ' Progress is written to the notes box once every 1000 simulations. With numSims
             ' below 1000 nothing is written.
             If h Mod 1000 = 0 Then
-                RtfFormatting.AppendText(FormIn.RichTextBox_Notes, String.Concat(StringTable.GetResourceString(1943926), h.ToString, StringTable.GetResourceString(71072), NumSeqIn.ToString, StringTable.GetResourceString(39297)))
+                RtfFormatting.AppendText(panel.RichTextBox_Notes, String.Concat(StringTable.GetResourceString(1943926), h.ToString, StringTable.GetResourceString(71072), numSims.ToString, StringTable.GetResourceString(39297)))
             End If
 
             'Dimension deltas for quadrature.
@@ -65,104 +65,104 @@ Partial Module BoundaryReportModule
 
             Dim p As Integer
             For p = 1 To NumXi
-                ' With L = 0 the first group is drawn from the second group's Del M2, shifted
+                ' With hypothesis = 0 the first group is drawn from the second group's Del M2, shifted
                 ' by NIM: minus NIM when AlternativeHypo = 1, plus NIM for any other value.
                 ' Otherwise the first group uses Del M1. AlternativeHypo is read here, before
                 ' the design cases below may force it to 2, so on that call the draws follow
                 ' the value passed in.
-                If L = 0 Then
-                    Select Case CaseIn(0).AlternativeHypo
+                If hypothesis = 0 Then
+                    Select Case looks(0).AlternativeHypo
                         Case 1
-                            Xis(p) = MixtureSimulator.SampleChiSquared(CaseIn(0).Del(delcounter).M2 - CaseIn(0).NIM)
+                            Xis(p) = MixtureSimulator.SampleChiSquared(looks(0).Del(delcounter).M2 - looks(0).NIM)
                         Case Else
-                            Xis(p) = MixtureSimulator.SampleChiSquared(CaseIn(0).Del(delcounter).M2 + CaseIn(0).NIM)
+                            Xis(p) = MixtureSimulator.SampleChiSquared(looks(0).Del(delcounter).M2 + looks(0).NIM)
                     End Select
                 Else
-                    Xis(p) = MixtureSimulator.SampleChiSquared(CaseIn(0).Del(delcounter).M1)
+                    Xis(p) = MixtureSimulator.SampleChiSquared(looks(0).Del(delcounter).M1)
                 End If
             Next p
 
             Dim q As Integer
-            ' The second group always uses Del M2, whatever L is.
+            ' The second group always uses Del M2, whatever hypothesis is.
             For q = 1 To NumXj
-                Xjs(q) = MixtureSimulator.SampleChiSquared(CaseIn(0).Del(delcounter).M2)
+                Xjs(q) = MixtureSimulator.SampleChiSquared(looks(0).Del(delcounter).M2)
             Next q
 
             Dim s As Integer
-            For s = 1 To FinalAnal - Stage
-                Dim aq As Integer = MathHelper.RoundSampleSize(CaseIn(Stage).N1(Stage + s))
-                Dim bq As Integer = MathHelper.RoundSampleSize(CaseIn(Stage).N2(Stage + s))
+            For s = 1 To numLooks - currentLook
+                Dim aq As Integer = MathHelper.RoundSampleSize(looks(currentLook).N1(currentLook + s))
+                Dim bq As Integer = MathHelper.RoundSampleSize(looks(currentLook).N2(currentLook + s))
 
-                Dim xn As Double = CDbl(DesignModel.Obj_GSProb(aq, bq, Xis, Xjs, CaseIn(0).AlternativeHypo, CaseIn(0).NIM))
+                Dim xn As Double = CDbl(DesignModel.Obj_GSProb(aq, bq, Xis, Xjs, looks(0).AlternativeHypo, looks(0).NIM))
 
-                ' Slot s holds look Stage + s, and the counting below reads it back as
-                ' stagecounter - Stage.
+                ' Slot s holds look currentLook + s, and the counting below reads it back as
+                ' stagecounter - currentLook.
                 Z(delcounter, s, h) = xn
             Next s
         Next h
 
         ' Only the look-0 entry of BE.LoSpentCum is written in this method.
-        CaseIn(Stage).BE.LoSpentCum(0) = 0.0#
+        looks(currentLook).BE.LoSpentCum(0) = 0.0#
 
-        Dim LastLevel As Object = MathHelper.LookRange(Stage, FinalAnal - 1)
+        Dim LastLevel As Object = MathHelper.LookRange(currentLook, numLooks - 1)
         SumZTypeI = 0
 
         'cell for first looped response set
         Dim FirstSet As Integer = 1
 
-        ' These hold one flag per simulated trial, indexed 1 to NumSeqIn. With ZUpIn = 0 a
+        ' These hold one flag per simulated trial, indexed 1 to numSims. With independent = 0 a
         ' trial is counted at the first look where it crosses, and its flag then keeps it out
-        ' of later counts. ZUpIn = 1 counts every look on its own and never reads these
+        ' of later counts. independent = 1 counts every look on its own and never reads these
         ' arrays.
-        If ZUpIn = 0 Then
-            ReDim LoPast(NumSeqIn)
-            ReDim HiPast(NumSeqIn)
-            ReDim FLo(NumSeqIn)
-            ReDim FHi(NumSeqIn)
+        If independent = 0 Then
+            ReDim LoPast(numSims)
+            ReDim HiPast(numSims)
+            ReDim FLo(numSims)
+            ReDim FHi(numSims)
         End If
 
-        ' Per-look crossing fractions, indexed 1 to FinalAnal: CurRspRst for BE, CurRspRst2
+        ' Per-look crossing fractions, indexed 1 to numLooks: CurRspRst for BE, CurRspRst2
         ' for BH, CurRspRst3 for BFE and CurRspRst4 for BFH.
         Dim CurRspRst() As Double
         Dim CurRspRst2() As Double
         Dim CurRspRst3() As Double
         Dim CurRspRst4() As Double
-        ReDim CurRspRst(FinalAnal)
-        ReDim CurRspRst2(FinalAnal)
-        ReDim CurRspRst3(FinalAnal)
-        ReDim CurRspRst4(FinalAnal)
-        ' Only CumpowZIn is reset here. CumLoIn and CumHiIn are added onto whatever the caller
-        ' passes in, and CumpowPZIn is assigned only inside a design case at the final look.
-        CumpowZIn = 0.0#
+        ReDim CurRspRst(numLooks)
+        ReDim CurRspRst2(numLooks)
+        ReDim CurRspRst3(numLooks)
+        ReDim CurRspRst4(numLooks)
+        ' Only cumStop is reset here. expectedN1 and expectedN2 are added onto whatever the caller
+        ' passes in, and lastStop is assigned only inside a design case at the final look.
+        cumStop = 0.0#
 
-        ' ReDim replaces the caller's array. Rows 1 to FinalAnal hold looks and row 0 stays
+        ' ReDim replaces the caller's array. Rows 1 to numLooks hold looks and row 0 stays
         ' empty. Columns are 0 look, 1 N1, 2 N2, 3 Z, then bound and crossing-fraction pairs.
-        ReDim thedata(FinalAnal, 20)
+        ReDim report(numLooks, 20)
         Dim stagecounter As Integer
 
-        For stagecounter = 1 To FinalAnal
+        For stagecounter = 1 To numLooks
             Dim rowcontent(20) As Object
             Dim addtext As String
 
-            ' Looks after Stage get resource string 81221 as a prefix on their N1 and N2
+            ' Looks after currentLook get resource string 81221 as a prefix on their N1 and N2
             ' cells.
-            If stagecounter > Stage Then
+            If stagecounter > currentLook Then
                 addtext = StringTable.GetResourceString(81221)
             Else
                 addtext = ""
             End If
 
             rowcontent(0) = stagecounter.ToString
-            rowcontent(1) = addtext & NumberFormatter.FormatValue(CaseIn(Stage).N1(stagecounter), Sided)
-            rowcontent(2) = addtext & NumberFormatter.FormatValue(CaseIn(Stage).N2(stagecounter), Sided)
-            ' Looks after Stage get no Z. Looks up to Stage show their own
-            ' CaseIn(stagecounter).Z, but the whole column stays empty while CaseIn(Stage).Z
+            rowcontent(1) = addtext & NumberFormatter.FormatValue(looks(currentLook).N1(stagecounter), nFormat)
+            rowcontent(2) = addtext & NumberFormatter.FormatValue(looks(currentLook).N2(stagecounter), nFormat)
+            ' Looks after currentLook get no Z. Looks up to currentLook show their own
+            ' looks(stagecounter).Z, but the whole column stays empty while looks(currentLook).Z
             ' equals -1.7E+308.
-            If stagecounter > Stage Then
+            If stagecounter > currentLook Then
                 rowcontent(3) = ""
             Else
-                If CaseIn(Stage).Z <> -1.7E+308 Then
-                    rowcontent(3) = NumberFormatter.FormatValue(CaseIn(stagecounter).Z, OneSided) 'Z value
+                If looks(currentLook).Z <> -1.7E+308 Then
+                    rowcontent(3) = NumberFormatter.FormatValue(looks(stagecounter).Z, zFormat) 'Z value
                 End If
             End If
 
@@ -171,25 +171,25 @@ Partial Module BoundaryReportModule
             ' for BH and 10-11 for BFH. Any other GSDesign fills only columns 0 to 3 and adds
             ' nothing to the totals. All crossings are strict, so a Z equal to a bound never
             ' counts.
-            Select Case CaseIn(0).GSDesign
+            Select Case looks(0).GSDesign
                 Case 1
                     ' AlternativeHypo = 2 tests above BE's upper bound. Any other value tests
                     ' below BE's lower bound, and each other bound switches between HiBndZ and
                     ' LoBndZ the same way.
-                    If CaseIn(0).AlternativeHypo = 2 Then
-                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BE.HiBndZ(stagecounter), AlphaNumeric), HiWord)
-                        ' Looks up to Stage are not counted, so their CurRspRst entries stay 0
+                    If looks(0).AlternativeHypo = 2 Then
+                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BE.HiBndZ(stagecounter), scale), boundFormat)
+                        ' Looks up to currentLook are not counted, so their CurRspRst entries stay 0
                         ' from the ReDim and add nothing to the sums.
-                        If stagecounter > Stage Then
+                        If stagecounter > currentLook Then
                             SumZTypeII = 0
-                            If ZUpIn = 1 Then
-                                For k = 1 To NumSeqIn
-                                    If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BE.HiBndZ(stagecounter) Then SumZTypeII = SumZTypeII + 1
+                            If independent = 1 Then
+                                For k = 1 To numSims
+                                    If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BE.HiBndZ(stagecounter) Then SumZTypeII = SumZTypeII + 1
                                 Next k
                             Else
-                                For k = 1 To NumSeqIn
+                                For k = 1 To numSims
                                     If LoPast(k) = 0 Then
-                                        If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BE.HiBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BE.HiBndZ(stagecounter) Then
                                             SumZTypeII = SumZTypeII + 1
                                             LoPast(k) = 1
                                         End If
@@ -197,76 +197,76 @@ Partial Module BoundaryReportModule
                                 Next k
                             End If
                             ' Integer divided by Integer with / gives a Double in Visual
-                            ' Basic, so 250 crossings out of 1000 give 0.25. NumSeqIn = 0
+                            ' Basic, so 250 crossings out of 1000 give 0.25. numSims = 0
                             ' makes this 0/0, which is NaN rather than an error.
-                            CurRspRst(stagecounter) = SumZTypeII / NumSeqIn
+                            CurRspRst(stagecounter) = SumZTypeII / numSims
                         End If
                     Else
-                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BE.LoBndZ(stagecounter), AlphaNumeric), HiWord)
-                        If stagecounter > Stage Then
+                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BE.LoBndZ(stagecounter), scale), boundFormat)
+                        If stagecounter > currentLook Then
                             SumZTypeII = 0
-                            If ZUpIn = 1 Then
-                                For k = 1 To NumSeqIn
-                                    If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BE.LoBndZ(stagecounter) Then SumZTypeII = SumZTypeII + 1
+                            If independent = 1 Then
+                                For k = 1 To numSims
+                                    If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BE.LoBndZ(stagecounter) Then SumZTypeII = SumZTypeII + 1
                                 Next k
                             Else
-                                For k = 1 To NumSeqIn
+                                For k = 1 To numSims
                                     If LoPast(k) = 0 Then
-                                        If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BE.LoBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BE.LoBndZ(stagecounter) Then
                                             SumZTypeII = SumZTypeII + 1
                                             LoPast(k) = 1
                                         End If
                                     End If
                                 Next k
                             End If
-                            CurRspRst(stagecounter) = SumZTypeII / NumSeqIn
+                            CurRspRst(stagecounter) = SumZTypeII / numSims
                         End If
                     End If
                     ' The same CurRspRst entry feeds the report cell, both size sums and
-                    ' CumpowZIn.
-                    rowcontent(5) = CumProbUp(stagecounter, Stage, CurRspRst(stagecounter), LoWord)
+                    ' cumStop.
+                    rowcontent(5) = CumProbUp(stagecounter, currentLook, CurRspRst(stagecounter), probFormat)
                     ' Each look adds its size times the fraction of trials stopping there.
-                    ' Example: Stage = 1, N1 = 40, 80, 120, with fractions 0.25 at look 2 and
+                    ' Example: currentLook = 1, N1 = 40, 80, 120, with fractions 0.25 at look 2 and
                     ' 0.5 at look 3. That gives 80 × 0.25 = 20 and 120 × 0.5 = 60, then the
                     ' final step adds 120 × (1 − 0.75) = 30 for trials that never crossed, 110
                     ' in all.
-                    CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst(stagecounter)
-                    CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst(stagecounter)
-                    CumpowZIn = CumpowZIn + CurRspRst(stagecounter)
-                    ' Trials that never crossed are charged the final look's size. CumpowPZIn
+                    expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst(stagecounter)
+                    expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst(stagecounter)
+                    cumStop = cumStop + CurRspRst(stagecounter)
+                    ' Trials that never crossed are charged the final look's size. lastStop
                     ' keeps only the final look's own fraction, not the running total.
-                    If stagecounter = FinalAnal Then
-                        CumpowPZIn = CurRspRst(stagecounter)
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(FinalAnal) * (1 - CumpowZIn)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(FinalAnal) * (1 - CumpowZIn)
+                    If stagecounter = numLooks Then
+                        lastStop = CurRspRst(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(numLooks) * (1 - cumStop)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(numLooks) * (1 - cumStop)
                     End If
 
                 Case 2, 3
-                    ' This write stays in CaseIn(0) after the call and is repeated at every
+                    ' This write stays in looks(0) after the call and is repeated at every
                     ' look, so design 2 always ends up with AlternativeHypo = 2. Designs 5 and
                     ' 8 do the same below.
-                    If CaseIn(0).GSDesign = 2 Then
-                        CaseIn(0).AlternativeHypo = 2
+                    If looks(0).GSDesign = 2 Then
+                        looks(0).AlternativeHypo = 2
                     End If
-                    If CaseIn(0).AlternativeHypo = 2 Then
+                    If looks(0).AlternativeHypo = 2 Then
 
-                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BE.HiBndZ(stagecounter), AlphaNumeric), HiWord)
-                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BH.LoBndZ(stagecounter), AlphaNumeric), HiWord)
+                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BE.HiBndZ(stagecounter), scale), boundFormat)
+                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BH.LoBndZ(stagecounter), scale), boundFormat)
 
-                        If stagecounter > Stage Then
+                        If stagecounter > currentLook Then
                             SumZTypeII = 0
                             SumZTypeII2 = 0
                             'add up those outside the boundaries.
 
-                            If ZUpIn = 1 Then
-                                ' With ZUpIn = 1 a trial counts toward BH at this look only if
+                            If independent = 1 Then
+                                ' With independent = 1 a trial counts toward BH at this look only if
                                 ' it did not cross BE, so one look's two fractions never
                                 ' overlap. Across looks the same trial can be counted again.
-                                For k = 1 To NumSeqIn
-                                    If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BE.HiBndZ(stagecounter) Then
+                                For k = 1 To numSims
+                                    If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BE.HiBndZ(stagecounter) Then
                                         SumZTypeII = SumZTypeII + 1
                                     Else
-                                        If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BH.LoBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BH.LoBndZ(stagecounter) Then
                                             SumZTypeII2 = SumZTypeII2 + 1
                                         End If
                                     End If
@@ -275,54 +275,54 @@ Partial Module BoundaryReportModule
                                 ' LoPast follows BE and HiPast follows BH separately. A trial
                                 ' already counted on one bound can still be counted once on
                                 ' the other at a later look.
-                                For k = 1 To NumSeqIn
+                                For k = 1 To numSims
                                     If LoPast(k) = 0 Then
-                                        If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BE.HiBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BE.HiBndZ(stagecounter) Then
                                             SumZTypeII = SumZTypeII + 1
                                             LoPast(k) = 1
                                         End If
                                     End If
                                     If HiPast(k) = 0 Then
-                                        If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BH.LoBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BH.LoBndZ(stagecounter) Then
                                             SumZTypeII2 = SumZTypeII2 + 1
                                             HiPast(k) = 1
                                         End If
                                     End If
                                 Next k
                             End If
-                            CurRspRst(stagecounter) = SumZTypeII / NumSeqIn
-                            CurRspRst2(stagecounter) = SumZTypeII2 / NumSeqIn
+                            CurRspRst(stagecounter) = SumZTypeII / numSims
+                            CurRspRst2(stagecounter) = SumZTypeII2 / numSims
                         End If
-                        rowcontent(5) = CumProbUp(stagecounter, Stage, CurRspRst(stagecounter), LoWord)
-                        rowcontent(7) = CumProbUp(stagecounter, Stage, CurRspRst2(stagecounter), LoWord)
+                        rowcontent(5) = CumProbUp(stagecounter, currentLook, CurRspRst(stagecounter), probFormat)
+                        rowcontent(7) = CumProbUp(stagecounter, currentLook, CurRspRst2(stagecounter), probFormat)
                     Else
-                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BE.LoBndZ(stagecounter), AlphaNumeric), HiWord)
-                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BH.HiBndZ(stagecounter), AlphaNumeric), HiWord)
-                        If stagecounter > Stage Then
+                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BE.LoBndZ(stagecounter), scale), boundFormat)
+                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BH.HiBndZ(stagecounter), scale), boundFormat)
+                        If stagecounter > currentLook Then
                             SumZTypeII = 0
                             SumZTypeII2 = 0
                             'add up those outside the boundaries.
 
-                            If ZUpIn = 1 Then
-                                For k = 1 To NumSeqIn
-                                    If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BE.LoBndZ(stagecounter) Then
+                            If independent = 1 Then
+                                For k = 1 To numSims
+                                    If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BE.LoBndZ(stagecounter) Then
                                         SumZTypeII = SumZTypeII + 1
                                     Else
-                                        If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BH.HiBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BH.HiBndZ(stagecounter) Then
                                             SumZTypeII2 = SumZTypeII2 + 1
                                         End If
                                     End If
                                 Next k
                             Else
-                                For k = 1 To NumSeqIn
+                                For k = 1 To numSims
                                     If LoPast(k) = 0 Then
-                                        If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BE.LoBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BE.LoBndZ(stagecounter) Then
                                             SumZTypeII = SumZTypeII + 1
                                             LoPast(k) = 1
                                         End If
                                     End If
                                     If HiPast(k) = 0 Then
-                                        If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BH.HiBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BH.HiBndZ(stagecounter) Then
                                             SumZTypeII2 = SumZTypeII2 + 1
                                             HiPast(k) = 1
                                         End If
@@ -330,52 +330,52 @@ Partial Module BoundaryReportModule
                                 Next k
 
                             End If
-                            CurRspRst(stagecounter) = SumZTypeII / NumSeqIn
-                            CurRspRst2(stagecounter) = SumZTypeII2 / NumSeqIn
+                            CurRspRst(stagecounter) = SumZTypeII / numSims
+                            CurRspRst2(stagecounter) = SumZTypeII2 / numSims
                         End If
-                        rowcontent(5) = CumProbUp(stagecounter, Stage, CurRspRst(stagecounter), LoWord)
-                        rowcontent(7) = CumProbUp(stagecounter, Stage, CurRspRst2(stagecounter), LoWord)
+                        rowcontent(5) = CumProbUp(stagecounter, currentLook, CurRspRst(stagecounter), probFormat)
+                        rowcontent(7) = CumProbUp(stagecounter, currentLook, CurRspRst2(stagecounter), probFormat)
                     End If
 
                     ' Both bounds stop a trial in designs 2 and 3, so both fractions are
-                    ' charged this look's size and both go into CumpowZIn.
-                    CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * (CurRspRst(stagecounter) + CurRspRst2(stagecounter))
-                    CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * (CurRspRst(stagecounter) + CurRspRst2(stagecounter))
-                    CumpowZIn = CumpowZIn + (CurRspRst(stagecounter) + CurRspRst2(stagecounter))
-                    If stagecounter = FinalAnal Then
-                        CumpowPZIn = CurRspRst(stagecounter) + CurRspRst2(stagecounter)
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(FinalAnal) * (1 - CumpowZIn)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(FinalAnal) * (1 - CumpowZIn)
+                    ' charged this look's size and both go into cumStop.
+                    expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * (CurRspRst(stagecounter) + CurRspRst2(stagecounter))
+                    expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * (CurRspRst(stagecounter) + CurRspRst2(stagecounter))
+                    cumStop = cumStop + (CurRspRst(stagecounter) + CurRspRst2(stagecounter))
+                    If stagecounter = numLooks Then
+                        lastStop = CurRspRst(stagecounter) + CurRspRst2(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(numLooks) * (1 - cumStop)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(numLooks) * (1 - cumStop)
                     End If
 
                 Case 4
-                    If CaseIn(0).AlternativeHypo = 2 Then
+                    If looks(0).AlternativeHypo = 2 Then
 
-                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BE.HiBndZ(stagecounter), AlphaNumeric), HiWord)
+                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BE.HiBndZ(stagecounter), scale), boundFormat)
                         ' BFE fills columns 6-7 in design 4. With AlternativeHypo = 2 it is
                         ' tested below its lower bound.
-                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BFE.LoBndZ(stagecounter), AlphaNumeric), HiWord)
+                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BFE.LoBndZ(stagecounter), scale), boundFormat)
 
-                        If stagecounter > Stage Then
+                        If stagecounter > currentLook Then
                             SumZTypeII = 0
                             SumZTypeII3 = 0
                             'add up those outside the boundaries.
-                            If ZUpIn = 1 Then
-                                ' Binding is not consulted when ZUpIn = 1. BFE counts only
+                            If independent = 1 Then
+                                ' Binding is not consulted when independent = 1. BFE counts only
                                 ' trials that did not cross BE at the same look.
-                                For k = 1 To NumSeqIn
-                                    If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BE.HiBndZ(stagecounter) Then
+                                For k = 1 To numSims
+                                    If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BE.HiBndZ(stagecounter) Then
                                         SumZTypeII = SumZTypeII + 1
                                     Else
-                                        If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFE.LoBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFE.LoBndZ(stagecounter) Then
                                             SumZTypeII3 = SumZTypeII3 + 1
                                         End If
                                     End If
                                 Next k
                             Else
-                                For k = 1 To NumSeqIn
+                                For k = 1 To numSims
                                     If LoPast(k) = 0 Then
-                                        If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BE.HiBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BE.HiBndZ(stagecounter) Then
                                             SumZTypeII = SumZTypeII + 1
                                             LoPast(k) = 1
                                         End If
@@ -386,62 +386,62 @@ Partial Module BoundaryReportModule
                                     ' most one of the two. With any other Binding every trial
                                     ' below the bound is counted at every look, including
                                     ' trials already counted on BE, and none is stopped by it.
-                                    If CaseIn(0).BFE.Binding = 0 Then
+                                    If looks(0).BFE.Binding = 0 Then
                                         If LoPast(k) = 0 Then
-                                            If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFE.LoBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFE.LoBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                                 LoPast(k) = 1
                                             End If
                                         End If
                                     Else
-                                        If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFE.LoBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFE.LoBndZ(stagecounter) Then
                                             SumZTypeII3 = SumZTypeII3 + 1
                                         End If
                                     End If
 
                                 Next k
                             End If
-                            CurRspRst(stagecounter) = SumZTypeII / NumSeqIn
-                            CurRspRst3(stagecounter) = SumZTypeII3 / NumSeqIn
+                            CurRspRst(stagecounter) = SumZTypeII / numSims
+                            CurRspRst3(stagecounter) = SumZTypeII3 / numSims
                         End If
-                        rowcontent(5) = CumProbUp(stagecounter, Stage, CurRspRst(stagecounter), LoWord)
-                        rowcontent(7) = CumProbUp(stagecounter, Stage, CurRspRst3(stagecounter), LoWord)
+                        rowcontent(5) = CumProbUp(stagecounter, currentLook, CurRspRst(stagecounter), probFormat)
+                        rowcontent(7) = CumProbUp(stagecounter, currentLook, CurRspRst3(stagecounter), probFormat)
                     Else
-                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BE.LoBndZ(stagecounter), AlphaNumeric), HiWord)
-                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BFE.HiBndZ(stagecounter), AlphaNumeric), HiWord)
+                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BE.LoBndZ(stagecounter), scale), boundFormat)
+                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BFE.HiBndZ(stagecounter), scale), boundFormat)
 
-                        If stagecounter > Stage Then
+                        If stagecounter > currentLook Then
                             SumZTypeII = 0
                             SumZTypeII3 = 0
                             'add up those outside the boundaries.
-                            If ZUpIn = 1 Then
-                                For k = 1 To NumSeqIn
-                                    If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BE.LoBndZ(stagecounter) Then
+                            If independent = 1 Then
+                                For k = 1 To numSims
+                                    If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BE.LoBndZ(stagecounter) Then
                                         SumZTypeII = SumZTypeII + 1
                                     Else
-                                        If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFE.HiBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFE.HiBndZ(stagecounter) Then
                                             SumZTypeII3 = SumZTypeII3 + 1
                                         End If
                                     End If
                                 Next k
                             Else
-                                For k = 1 To NumSeqIn
+                                For k = 1 To numSims
                                     If LoPast(k) = 0 Then
-                                        If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BE.LoBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BE.LoBndZ(stagecounter) Then
                                             SumZTypeII = SumZTypeII + 1
                                             LoPast(k) = 1
                                         End If
                                     End If
 
-                                    If CaseIn(0).BFE.Binding = 0 Then
+                                    If looks(0).BFE.Binding = 0 Then
                                         If LoPast(k) = 0 Then
-                                            If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFE.HiBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFE.HiBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                                 LoPast(k) = 1
                                             End If
                                         End If
                                     Else
-                                        If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFE.HiBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFE.HiBndZ(stagecounter) Then
                                             SumZTypeII3 = SumZTypeII3 + 1
                                         End If
 
@@ -450,50 +450,50 @@ Partial Module BoundaryReportModule
                                 Next k
 
                             End If
-                            CurRspRst(stagecounter) = SumZTypeII / NumSeqIn
-                            CurRspRst3(stagecounter) = SumZTypeII3 / NumSeqIn
+                            CurRspRst(stagecounter) = SumZTypeII / numSims
+                            CurRspRst3(stagecounter) = SumZTypeII3 / numSims
                         End If
 
-                        rowcontent(5) = CumProbUp(stagecounter, Stage, CurRspRst(stagecounter), LoWord)
-                        rowcontent(7) = CumProbUp(stagecounter, Stage, CurRspRst3(stagecounter), LoWord)
+                        rowcontent(5) = CumProbUp(stagecounter, currentLook, CurRspRst(stagecounter), probFormat)
+                        rowcontent(7) = CumProbUp(stagecounter, currentLook, CurRspRst3(stagecounter), probFormat)
                     End If
 
                     ' Only a BFE crossing with Binding = 0 ends a trial, so only then is its
-                    ' fraction charged this look's size. CumpowZIn adds only the BE fraction
+                    ' fraction charged this look's size. cumStop adds only the BE fraction
                     ' either way.
-                    If CaseIn(0).BFE.Binding = 0 Then
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * (CurRspRst(stagecounter) + CurRspRst3(stagecounter))
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * (CurRspRst(stagecounter) + CurRspRst3(stagecounter))
+                    If looks(0).BFE.Binding = 0 Then
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * (CurRspRst(stagecounter) + CurRspRst3(stagecounter))
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * (CurRspRst(stagecounter) + CurRspRst3(stagecounter))
                     Else
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst(stagecounter)
                     End If
 
-                    CumpowZIn = CumpowZIn + CurRspRst(stagecounter)
-                    If stagecounter = FinalAnal Then
-                        CumpowPZIn = CurRspRst(stagecounter)
+                    cumStop = cumStop + CurRspRst(stagecounter)
+                    If stagecounter = numLooks Then
+                        lastStop = CurRspRst(stagecounter)
                         ' With Binding = 0 no remainder is added, so trials that cross neither
-                        ' bound by the final look add nothing to CumLoIn or CumHiIn. With any
-                        ' other Binding only BE stops a trial, and under ZUpIn = 0, 1 −
-                        ' CumpowZIn is the share never stopped.
-                        If CaseIn(0).BFE.Binding <> 0 Then
-                            CumLoIn = CumLoIn + CaseIn(Stage).N1(FinalAnal) * (1 - CumpowZIn)
-                            CumHiIn = CumHiIn + CaseIn(Stage).N2(FinalAnal) * (1 - CumpowZIn)
+                        ' bound by the final look add nothing to expectedN1 or expectedN2. With any
+                        ' other Binding only BE stops a trial, and under independent = 0, 1 −
+                        ' cumStop is the share never stopped.
+                        If looks(0).BFE.Binding <> 0 Then
+                            expectedN1 = expectedN1 + looks(currentLook).N1(numLooks) * (1 - cumStop)
+                            expectedN2 = expectedN2 + looks(currentLook).N2(numLooks) * (1 - cumStop)
                         End If
                     End If
 
                 Case 5, 6
-                    If CaseIn(0).GSDesign = 5 Then
-                        CaseIn(0).AlternativeHypo = 2
+                    If looks(0).GSDesign = 5 Then
+                        looks(0).AlternativeHypo = 2
                     End If
-                    If CaseIn(0).AlternativeHypo = 2 Then
+                    If looks(0).AlternativeHypo = 2 Then
 
-                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BE.HiBndZ(stagecounter), AlphaNumeric), HiWord)
-                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BFE.LoBndZ(stagecounter), AlphaNumeric), HiWord)
-                        rowcontent(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BH.LoBndZ(stagecounter), AlphaNumeric), HiWord)
-                        rowcontent(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BFH.HiBndZ(stagecounter), AlphaNumeric), HiWord)
+                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BE.HiBndZ(stagecounter), scale), boundFormat)
+                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BFE.LoBndZ(stagecounter), scale), boundFormat)
+                        rowcontent(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BH.LoBndZ(stagecounter), scale), boundFormat)
+                        rowcontent(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BFH.HiBndZ(stagecounter), scale), boundFormat)
 
-                        If stagecounter > Stage Then
+                        If stagecounter > currentLook Then
                             SumZTypeII = 0
 
                             'add up those outside the boundaries.
@@ -501,44 +501,44 @@ Partial Module BoundaryReportModule
                             SumZTypeII3 = 0
                             SumZTypeII2 = 0
                             SumZTypeII4 = 0
-                            ' ZUpIn = 1 treats BE/BFE and BH/BFH as two separate pairs. Within
+                            ' independent = 1 treats BE/BFE and BH/BFH as two separate pairs. Within
                             ' a pair the second bound counts only if the first was not
                             ' crossed, but one trial can be counted in both pairs at the same
                             ' look.
-                            If ZUpIn = 1 Then
-                                For k = 1 To NumSeqIn
+                            If independent = 1 Then
+                                For k = 1 To numSims
 
-                                    If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BE.HiBndZ(stagecounter) Then
+                                    If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BE.HiBndZ(stagecounter) Then
                                         SumZTypeII = SumZTypeII + 1
                                     Else
-                                        If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFE.LoBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFE.LoBndZ(stagecounter) Then
                                             SumZTypeII3 = SumZTypeII3 + 1
                                         End If
                                     End If
-                                    If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BH.LoBndZ(stagecounter) Then
+                                    If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BH.LoBndZ(stagecounter) Then
                                         SumZTypeII2 = SumZTypeII2 + 1
                                     Else
-                                        If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFH.HiBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFH.HiBndZ(stagecounter) Then
                                             SumZTypeII4 = SumZTypeII4 + 1
                                         End If
                                     End If
                                 Next k
                             Else
-                                ' ZUpIn = 0 shares a single LoPast flag across all four
+                                ' independent = 0 shares a single LoPast flag across all four
                                 ' bounds, tested in order BE, BH, then the BFE/BFH pair. A
                                 ' trial stopped by BE is therefore not tested against BH at
                                 ' the same look.
-                                For k = 1 To NumSeqIn
+                                For k = 1 To numSims
 
                                     If LoPast(k) = 0 Then
-                                        If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BE.HiBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BE.HiBndZ(stagecounter) Then
                                             SumZTypeII = SumZTypeII + 1
                                             LoPast(k) = 1
                                         End If
                                     End If
 
                                     If LoPast(k) = 0 Then
-                                        If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BH.LoBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BH.LoBndZ(stagecounter) Then
                                             SumZTypeII2 = SumZTypeII2 + 1
                                             LoPast(k) = 1
                                         End If
@@ -555,41 +555,41 @@ Partial Module BoundaryReportModule
                                     ' stops it. Any other pair counts both bounds and stops
                                     ' nothing.
                                     If LoPast(k) = 0 Then
-                                        If CaseIn(0).BFE.Binding = 0 And CaseIn(0).BFH.Binding = 0 Then
-                                            If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFE.LoBndZ(stagecounter) And Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFH.HiBndZ(stagecounter) Then
+                                        If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFE.LoBndZ(stagecounter) And Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFH.HiBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                                 SumZTypeII4 = SumZTypeII4 + 1
                                                 LoPast(k) = 1
                                             End If
-                                        ElseIf CaseIn(0).BFE.Binding = 0 And CaseIn(0).BFH.Binding = 1 Then
+                                        ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
                                             ' The LoPast test for this block is made once, on
                                             ' entry. So the test that follows still runs for a
                                             ' trial the band test has just flagged, and because
                                             ' that trial lies above the BFH upper bound it is
                                             ' also counted in SumZTypeII4.
-                                            If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFE.LoBndZ(stagecounter) And Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFH.HiBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFE.LoBndZ(stagecounter) And Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFH.HiBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                                 LoPast(k) = 1
                                             End If
-                                            If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFH.HiBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFH.HiBndZ(stagecounter) Then
                                                 SumZTypeII4 = SumZTypeII4 + 1
                                             End If
-                                        ElseIf CaseIn(0).BFE.Binding = 1 And CaseIn(0).BFH.Binding = 0 Then
-                                            If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFE.LoBndZ(stagecounter) Then
+                                        ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFE.LoBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                             End If
                                             ' The plain BFE test above has already run, so a
                                             ' trial stopped by this band test is counted in
                                             ' SumZTypeII3 as well as in SumZTypeII4.
-                                            If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFE.LoBndZ(stagecounter) And Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFH.HiBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFE.LoBndZ(stagecounter) And Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFH.HiBndZ(stagecounter) Then
                                                 SumZTypeII4 = SumZTypeII4 + 1
                                                 LoPast(k) = 1
                                             End If
                                         Else
-                                            If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFE.LoBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFE.LoBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                             End If
-                                            If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFH.HiBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFH.HiBndZ(stagecounter) Then
                                                 SumZTypeII4 = SumZTypeII4 + 1
                                             End If
                                         End If
@@ -597,25 +597,25 @@ Partial Module BoundaryReportModule
                                 Next k
                             End If
 
-                            CurRspRst(stagecounter) = SumZTypeII / NumSeqIn
-                            CurRspRst3(stagecounter) = SumZTypeII3 / NumSeqIn
-                            CurRspRst2(stagecounter) = SumZTypeII2 / NumSeqIn
-                            CurRspRst4(stagecounter) = SumZTypeII4 / NumSeqIn
+                            CurRspRst(stagecounter) = SumZTypeII / numSims
+                            CurRspRst3(stagecounter) = SumZTypeII3 / numSims
+                            CurRspRst2(stagecounter) = SumZTypeII2 / numSims
+                            CurRspRst4(stagecounter) = SumZTypeII4 / numSims
                         End If
-                        rowcontent(5) = CumProbUp(stagecounter, Stage, CurRspRst(stagecounter), LoWord)
-                        rowcontent(7) = CumProbUp(stagecounter, Stage, CurRspRst3(stagecounter), LoWord)
-                        rowcontent(9) = CumProbUp(stagecounter, Stage, CurRspRst2(stagecounter), LoWord)
-                        rowcontent(11) = CumProbUp(stagecounter, Stage, CurRspRst4(stagecounter), LoWord)
+                        rowcontent(5) = CumProbUp(stagecounter, currentLook, CurRspRst(stagecounter), probFormat)
+                        rowcontent(7) = CumProbUp(stagecounter, currentLook, CurRspRst3(stagecounter), probFormat)
+                        rowcontent(9) = CumProbUp(stagecounter, currentLook, CurRspRst2(stagecounter), probFormat)
+                        rowcontent(11) = CumProbUp(stagecounter, currentLook, CurRspRst4(stagecounter), probFormat)
                     Else
                         ' This mirrors the AlternativeHypo = 2 branch: BE and BFH switch to
                         ' lower bounds, BFE and BH to upper bounds. The band becomes Z above
                         ' the BFE upper bound and below the BFH lower bound.
-                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BE.LoBndZ(stagecounter), AlphaNumeric), HiWord)
-                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BFE.HiBndZ(stagecounter), AlphaNumeric), HiWord)
-                        rowcontent(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BH.HiBndZ(stagecounter), AlphaNumeric), HiWord)
-                        rowcontent(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BFH.LoBndZ(stagecounter), AlphaNumeric), HiWord)
+                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BE.LoBndZ(stagecounter), scale), boundFormat)
+                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BFE.HiBndZ(stagecounter), scale), boundFormat)
+                        rowcontent(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BH.HiBndZ(stagecounter), scale), boundFormat)
+                        rowcontent(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BFH.LoBndZ(stagecounter), scale), boundFormat)
 
-                        If stagecounter > Stage Then
+                        If stagecounter > currentLook Then
                             SumZTypeII = 0
 
                             'add up those outside the boundaries.
@@ -623,36 +623,36 @@ Partial Module BoundaryReportModule
                             SumZTypeII3 = 0
                             SumZTypeII2 = 0
                             SumZTypeII4 = 0
-                            If ZUpIn = 1 Then
-                                For k = 1 To NumSeqIn
+                            If independent = 1 Then
+                                For k = 1 To numSims
 
-                                    If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BE.LoBndZ(stagecounter) Then
+                                    If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BE.LoBndZ(stagecounter) Then
                                         SumZTypeII = SumZTypeII + 1
                                     Else
-                                        If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFE.HiBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFE.HiBndZ(stagecounter) Then
                                             SumZTypeII3 = SumZTypeII3 + 1
                                         End If
                                     End If
-                                    If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BH.HiBndZ(stagecounter) Then
+                                    If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BH.HiBndZ(stagecounter) Then
                                         SumZTypeII2 = SumZTypeII2 + 1
                                     Else
-                                        If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFH.LoBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFH.LoBndZ(stagecounter) Then
                                             SumZTypeII4 = SumZTypeII4 + 1
                                         End If
                                     End If
                                 Next k
                             Else
-                                ' ZUpIn = 0 uses the same shared LoPast order as the branch
+                                ' independent = 0 uses the same shared LoPast order as the branch
                                 ' above: BE, then BH, then the BFE/BFH band.
-                                For k = 1 To NumSeqIn
+                                For k = 1 To numSims
                                     If LoPast(k) = 0 Then
-                                        If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BE.LoBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BE.LoBndZ(stagecounter) Then
                                             SumZTypeII = SumZTypeII + 1
                                             LoPast(k) = 1
                                         End If
                                     End If
                                     If LoPast(k) = 0 Then
-                                        If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BH.HiBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BH.HiBndZ(stagecounter) Then
                                             SumZTypeII2 = SumZTypeII2 + 1
                                             LoPast(k) = 1
                                         End If
@@ -660,144 +660,144 @@ Partial Module BoundaryReportModule
                                     If LoPast(k) = 0 Then
                                         ' The Binding rules match the AlternativeHypo = 2
                                         ' branch, applied to the mirrored band.
-                                        If CaseIn(0).BFE.Binding = 0 And CaseIn(0).BFH.Binding = 0 Then
-                                            If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFE.HiBndZ(stagecounter) And Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFH.LoBndZ(stagecounter) Then
+                                        If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFE.HiBndZ(stagecounter) And Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFH.LoBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                                 SumZTypeII4 = SumZTypeII4 + 1
                                                 LoPast(k) = 1
                                             End If
-                                        ElseIf CaseIn(0).BFE.Binding = 0 And CaseIn(0).BFH.Binding = 1 Then
+                                        ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
                                             ' This mirrors design 5 with the inequalities
                                             ' flipped. A trial stopped by the band is also below
                                             ' the BFH lower bound, so the next test counts it in
                                             ' SumZTypeII4 too.
-                                            If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFE.HiBndZ(stagecounter) And Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFH.LoBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFE.HiBndZ(stagecounter) And Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFH.LoBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                                 LoPast(k) = 1
                                             End If
-                                            If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFH.LoBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFH.LoBndZ(stagecounter) Then
                                                 SumZTypeII4 = SumZTypeII4 + 1
                                             End If
-                                        ElseIf CaseIn(0).BFE.Binding = 1 And CaseIn(0).BFH.Binding = 0 Then
-                                            If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFE.HiBndZ(stagecounter) Then
+                                        ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFE.HiBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                             End If
                                             ' The plain BFE test above has already counted any
                                             ' trial stopped by this band in SumZTypeII3.
-                                            If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFE.HiBndZ(stagecounter) And Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFH.LoBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFE.HiBndZ(stagecounter) And Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFH.LoBndZ(stagecounter) Then
                                                 SumZTypeII4 = SumZTypeII4 + 1
                                                 LoPast(k) = 1
                                             End If
                                         Else
-                                            If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFE.HiBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFE.HiBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                             End If
-                                            If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFH.LoBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFH.LoBndZ(stagecounter) Then
                                                 SumZTypeII4 = SumZTypeII4 + 1
                                             End If
                                         End If
                                     End If
                                 Next k
                             End If
-                            CurRspRst(stagecounter) = SumZTypeII / NumSeqIn
-                            CurRspRst3(stagecounter) = SumZTypeII3 / NumSeqIn
-                            CurRspRst2(stagecounter) = SumZTypeII2 / NumSeqIn
-                            CurRspRst4(stagecounter) = SumZTypeII4 / NumSeqIn
+                            CurRspRst(stagecounter) = SumZTypeII / numSims
+                            CurRspRst3(stagecounter) = SumZTypeII3 / numSims
+                            CurRspRst2(stagecounter) = SumZTypeII2 / numSims
+                            CurRspRst4(stagecounter) = SumZTypeII4 / numSims
                         End If
-                        rowcontent(5) = CumProbUp(stagecounter, Stage, CurRspRst(stagecounter), LoWord)
-                        rowcontent(7) = CumProbUp(stagecounter, Stage, CurRspRst3(stagecounter), LoWord)
-                        rowcontent(9) = CumProbUp(stagecounter, Stage, CurRspRst2(stagecounter), LoWord)
-                        rowcontent(11) = CumProbUp(stagecounter, Stage, CurRspRst4(stagecounter), LoWord)
+                        rowcontent(5) = CumProbUp(stagecounter, currentLook, CurRspRst(stagecounter), probFormat)
+                        rowcontent(7) = CumProbUp(stagecounter, currentLook, CurRspRst3(stagecounter), probFormat)
+                        rowcontent(9) = CumProbUp(stagecounter, currentLook, CurRspRst2(stagecounter), probFormat)
+                        rowcontent(11) = CumProbUp(stagecounter, currentLook, CurRspRst4(stagecounter), probFormat)
                     End If
                     ' Each branch charges this look's size for the fractions whose trials were
                     ' stopped: BE and BH always, plus SumZTypeII3's fraction when BFE.Binding
                     ' = 0, or SumZTypeII4's when the pair is 1/0. Under 0/0 the band is
                     ' counted in both SumZTypeII3 and SumZTypeII4 but only SumZTypeII3 is
                     ' charged, so no trial is charged twice.
-                    If CaseIn(0).BFE.Binding = 0 And CaseIn(0).BFH.Binding = 0 Then
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst(stagecounter)
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst3(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst3(stagecounter)
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst2(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst2(stagecounter)
-                    ElseIf CaseIn(0).BFE.Binding = 0 And CaseIn(0).BFH.Binding = 1 Then
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst(stagecounter)
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst3(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst3(stagecounter)
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst2(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst2(stagecounter)
-                    ElseIf CaseIn(0).BFE.Binding = 1 And CaseIn(0).BFH.Binding = 0 Then
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst(stagecounter)
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst4(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst4(stagecounter)
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst2(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst2(stagecounter)
+                    If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst3(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst3(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst2(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst2(stagecounter)
+                    ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst3(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst3(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst2(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst2(stagecounter)
+                    ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst4(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst4(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst2(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst2(stagecounter)
                     Else
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst(stagecounter)
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst2(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst2(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst2(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst2(stagecounter)
                     End If
 
                     'If we are on the last stage, then add the remaining sample size for the sequences that did not stop.
-                    CumpowZIn = CumpowZIn + (CurRspRst(stagecounter) + CurRspRst2(stagecounter))
-                    ' CumpowZIn sums only the BE and BH fractions. The three empty branches
+                    cumStop = cumStop + (CurRspRst(stagecounter) + CurRspRst2(stagecounter))
+                    ' cumStop sums only the BE and BH fractions. The three empty branches
                     ' add no remainder. Only the last case, where no BFE or BFH crossing stops
-                    ' a trial, charges the final look's size for 1 − CumpowZIn.
-                    If stagecounter = FinalAnal Then
-                        CumpowPZIn = CurRspRst(stagecounter) + CurRspRst2(stagecounter)
-                        If CaseIn(0).BFE.Binding = 0 And CaseIn(0).BFH.Binding = 0 Then
-                        ElseIf CaseIn(0).BFE.Binding = 0 And CaseIn(0).BFH.Binding = 1 Then
-                        ElseIf CaseIn(0).BFE.Binding = 1 And CaseIn(0).BFH.Binding = 0 Then
+                    ' a trial, charges the final look's size for 1 − cumStop.
+                    If stagecounter = numLooks Then
+                        lastStop = CurRspRst(stagecounter) + CurRspRst2(stagecounter)
+                        If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
+                        ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
+                        ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
                         Else
-                            CumLoIn = CumLoIn + CaseIn(Stage).N1(FinalAnal) * (1 - CumpowZIn)
-                            CumHiIn = CumHiIn + CaseIn(Stage).N2(FinalAnal) * (1 - CumpowZIn)
+                            expectedN1 = expectedN1 + looks(currentLook).N1(numLooks) * (1 - cumStop)
+                            expectedN2 = expectedN2 + looks(currentLook).N2(numLooks) * (1 - cumStop)
                         End If
                     End If
 
                 ' Design 7 follows the same bounds, counting and sample-size rules as design
                 ' 4.
                 Case 7
-                    If CaseIn(0).AlternativeHypo = 2 Then
+                    If looks(0).AlternativeHypo = 2 Then
 
-                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BE.HiBndZ(stagecounter), AlphaNumeric), HiWord)
-                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BFE.LoBndZ(stagecounter), AlphaNumeric), HiWord)
+                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BE.HiBndZ(stagecounter), scale), boundFormat)
+                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BFE.LoBndZ(stagecounter), scale), boundFormat)
 
-                        If stagecounter > Stage Then
+                        If stagecounter > currentLook Then
                             SumZTypeII = 0
                             SumZTypeII3 = 0
                             'add up those outside the boundaries.
-                            If ZUpIn = 1 Then
-                                For k = 1 To NumSeqIn
-                                    If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BE.HiBndZ(stagecounter) Then
+                            If independent = 1 Then
+                                For k = 1 To numSims
+                                    If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BE.HiBndZ(stagecounter) Then
                                         SumZTypeII = SumZTypeII + 1
                                     Else
-                                        If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFE.LoBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFE.LoBndZ(stagecounter) Then
                                             SumZTypeII3 = SumZTypeII3 + 1
                                         End If
                                     End If
                                 Next k
                             Else
-                                For k = 1 To NumSeqIn
+                                For k = 1 To numSims
                                     If LoPast(k) = 0 Then
-                                        If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BE.HiBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BE.HiBndZ(stagecounter) Then
                                             SumZTypeII = SumZTypeII + 1
                                             LoPast(k) = 1
                                         End If
                                     End If
 
-                                    If CaseIn(0).BFE.Binding = 0 Then
+                                    If looks(0).BFE.Binding = 0 Then
                                         If LoPast(k) = 0 Then
-                                            If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFE.LoBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFE.LoBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                                 LoPast(k) = 1
                                             End If
                                         End If
                                     Else
-                                        If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFE.LoBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFE.LoBndZ(stagecounter) Then
                                             SumZTypeII3 = SumZTypeII3 + 1
                                         End If
                                     End If
@@ -805,48 +805,48 @@ Partial Module BoundaryReportModule
                                 Next k
 
                             End If
-                            CurRspRst(stagecounter) = SumZTypeII / NumSeqIn
-                            CurRspRst3(stagecounter) = SumZTypeII3 / NumSeqIn
+                            CurRspRst(stagecounter) = SumZTypeII / numSims
+                            CurRspRst3(stagecounter) = SumZTypeII3 / numSims
                         End If
 
-                        rowcontent(5) = CumProbUp(stagecounter, Stage, CurRspRst(stagecounter), LoWord)
-                        rowcontent(7) = CumProbUp(stagecounter, Stage, CurRspRst3(stagecounter), LoWord)
+                        rowcontent(5) = CumProbUp(stagecounter, currentLook, CurRspRst(stagecounter), probFormat)
+                        rowcontent(7) = CumProbUp(stagecounter, currentLook, CurRspRst3(stagecounter), probFormat)
                     Else
-                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BE.LoBndZ(stagecounter), AlphaNumeric), HiWord)
-                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BFE.HiBndZ(stagecounter), AlphaNumeric), HiWord)
+                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BE.LoBndZ(stagecounter), scale), boundFormat)
+                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BFE.HiBndZ(stagecounter), scale), boundFormat)
 
-                        If stagecounter > Stage Then
+                        If stagecounter > currentLook Then
                             SumZTypeII = 0
                             SumZTypeII3 = 0
                             'add up those outside the boundaries.
-                            If ZUpIn = 1 Then
-                                For k = 1 To NumSeqIn
-                                    If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BE.LoBndZ(stagecounter) Then
+                            If independent = 1 Then
+                                For k = 1 To numSims
+                                    If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BE.LoBndZ(stagecounter) Then
                                         SumZTypeII = SumZTypeII + 1
                                     Else
-                                        If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFE.HiBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFE.HiBndZ(stagecounter) Then
                                             SumZTypeII3 = SumZTypeII3 + 1
                                         End If
                                     End If
                                 Next k
                             Else
-                                For k = 1 To NumSeqIn
+                                For k = 1 To numSims
                                     If LoPast(k) = 0 Then
-                                        If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BE.LoBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BE.LoBndZ(stagecounter) Then
                                             SumZTypeII = SumZTypeII + 1
                                             LoPast(k) = 1
                                         End If
                                     End If
 
-                                    If CaseIn(0).BFE.Binding = 0 Then
+                                    If looks(0).BFE.Binding = 0 Then
                                         If LoPast(k) = 0 Then
-                                            If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFE.HiBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFE.HiBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                                 LoPast(k) = 1
                                             End If
                                         End If
                                     Else
-                                        If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFE.HiBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFE.HiBndZ(stagecounter) Then
                                             SumZTypeII3 = SumZTypeII3 + 1
                                         End If
                                     End If
@@ -854,45 +854,45 @@ Partial Module BoundaryReportModule
                                 Next k
 
                             End If
-                            CurRspRst(stagecounter) = SumZTypeII / NumSeqIn
-                            CurRspRst3(stagecounter) = SumZTypeII3 / NumSeqIn
+                            CurRspRst(stagecounter) = SumZTypeII / numSims
+                            CurRspRst3(stagecounter) = SumZTypeII3 / numSims
                         End If
 
-                        rowcontent(5) = CumProbUp(stagecounter, Stage, CurRspRst(stagecounter), LoWord)
-                        rowcontent(7) = CumProbUp(stagecounter, Stage, CurRspRst3(stagecounter), LoWord)
+                        rowcontent(5) = CumProbUp(stagecounter, currentLook, CurRspRst(stagecounter), probFormat)
+                        rowcontent(7) = CumProbUp(stagecounter, currentLook, CurRspRst3(stagecounter), probFormat)
                     End If
 
-                    If CaseIn(0).BFE.Binding = 0 Then
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * (CurRspRst(stagecounter) + CurRspRst3(stagecounter))
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * (CurRspRst(stagecounter) + CurRspRst3(stagecounter))
+                    If looks(0).BFE.Binding = 0 Then
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * (CurRspRst(stagecounter) + CurRspRst3(stagecounter))
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * (CurRspRst(stagecounter) + CurRspRst3(stagecounter))
                     Else
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst(stagecounter)
                     End If
 
-                    CumpowZIn = CumpowZIn + CurRspRst(stagecounter)
-                    If stagecounter = FinalAnal Then
-                        CumpowPZIn = CurRspRst(stagecounter)
-                        If CaseIn(0).BFE.Binding <> 0 Then
-                            CumLoIn = CumLoIn + CaseIn(Stage).N1(FinalAnal) * (1 - CumpowZIn)
-                            CumHiIn = CumHiIn + CaseIn(Stage).N2(FinalAnal) * (1 - CumpowZIn)
+                    cumStop = cumStop + CurRspRst(stagecounter)
+                    If stagecounter = numLooks Then
+                        lastStop = CurRspRst(stagecounter)
+                        If looks(0).BFE.Binding <> 0 Then
+                            expectedN1 = expectedN1 + looks(currentLook).N1(numLooks) * (1 - cumStop)
+                            expectedN2 = expectedN2 + looks(currentLook).N2(numLooks) * (1 - cumStop)
                         End If
                     End If
 
                 ' Designs 8 and 9 repeat the rules of designs 5 and 6. Design 8 forces
                 ' AlternativeHypo = 2 just as design 5 does.
                 Case 8, 9
-                    If CaseIn(0).GSDesign = 8 Then
-                        CaseIn(0).AlternativeHypo = 2
+                    If looks(0).GSDesign = 8 Then
+                        looks(0).AlternativeHypo = 2
                     End If
-                    If CaseIn(0).AlternativeHypo = 2 Then
+                    If looks(0).AlternativeHypo = 2 Then
 
-                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BE.HiBndZ(stagecounter), AlphaNumeric), HiWord)
-                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BFE.LoBndZ(stagecounter), AlphaNumeric), HiWord)
-                        rowcontent(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BH.LoBndZ(stagecounter), AlphaNumeric), HiWord)
-                        rowcontent(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BFH.HiBndZ(stagecounter), AlphaNumeric), HiWord)
+                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BE.HiBndZ(stagecounter), scale), boundFormat)
+                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BFE.LoBndZ(stagecounter), scale), boundFormat)
+                        rowcontent(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BH.LoBndZ(stagecounter), scale), boundFormat)
+                        rowcontent(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BFH.HiBndZ(stagecounter), scale), boundFormat)
 
-                        If stagecounter > Stage Then
+                        If stagecounter > currentLook Then
                             SumZTypeII = 0
 
                             'add up those outside the boundaries.
@@ -900,69 +900,69 @@ Partial Module BoundaryReportModule
                             SumZTypeII3 = 0
                             SumZTypeII2 = 0
                             SumZTypeII4 = 0
-                            If ZUpIn = 1 Then
-                                For k = 1 To NumSeqIn
+                            If independent = 1 Then
+                                For k = 1 To numSims
 
-                                    If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BE.HiBndZ(stagecounter) Then
+                                    If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BE.HiBndZ(stagecounter) Then
                                         SumZTypeII = SumZTypeII + 1
                                     Else
-                                        If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFE.LoBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFE.LoBndZ(stagecounter) Then
                                             SumZTypeII3 = SumZTypeII3 + 1
                                         End If
                                     End If
-                                    If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BH.LoBndZ(stagecounter) Then
+                                    If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BH.LoBndZ(stagecounter) Then
                                         SumZTypeII2 = SumZTypeII2 + 1
                                     Else
-                                        If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFH.HiBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFH.HiBndZ(stagecounter) Then
                                             SumZTypeII4 = SumZTypeII4 + 1
                                         End If
                                     End If
                                 Next k
                             Else
-                                For k = 1 To NumSeqIn
+                                For k = 1 To numSims
 
                                     If LoPast(k) = 0 Then
-                                        If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BE.HiBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BE.HiBndZ(stagecounter) Then
                                             SumZTypeII = SumZTypeII + 1
                                             LoPast(k) = 1
                                         End If
                                     End If
 
                                     If LoPast(k) = 0 Then
-                                        If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BH.LoBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BH.LoBndZ(stagecounter) Then
                                             SumZTypeII2 = SumZTypeII2 + 1
                                             LoPast(k) = 1
                                         End If
                                     End If
 
                                     If LoPast(k) = 0 Then
-                                        If CaseIn(0).BFE.Binding = 0 And CaseIn(0).BFH.Binding = 0 Then
-                                            If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFE.LoBndZ(stagecounter) And Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFH.HiBndZ(stagecounter) Then
+                                        If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFE.LoBndZ(stagecounter) And Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFH.HiBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                                 SumZTypeII4 = SumZTypeII4 + 1
                                                 LoPast(k) = 1
                                             End If
-                                        ElseIf CaseIn(0).BFE.Binding = 0 And CaseIn(0).BFH.Binding = 1 Then
-                                            If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFE.LoBndZ(stagecounter) And Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFH.HiBndZ(stagecounter) Then
+                                        ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFE.LoBndZ(stagecounter) And Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFH.HiBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                                 LoPast(k) = 1
                                             End If
-                                            If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFH.HiBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFH.HiBndZ(stagecounter) Then
                                                 SumZTypeII4 = SumZTypeII4 + 1
                                             End If
-                                        ElseIf CaseIn(0).BFE.Binding = 1 And CaseIn(0).BFH.Binding = 0 Then
-                                            If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFE.LoBndZ(stagecounter) Then
+                                        ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFE.LoBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                             End If
-                                            If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFE.LoBndZ(stagecounter) And Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFH.HiBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFE.LoBndZ(stagecounter) And Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFH.HiBndZ(stagecounter) Then
                                                 SumZTypeII4 = SumZTypeII4 + 1
                                                 LoPast(k) = 1
                                             End If
                                         Else
-                                            If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFE.LoBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFE.LoBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                             End If
-                                            If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFH.HiBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFH.HiBndZ(stagecounter) Then
                                                 SumZTypeII4 = SumZTypeII4 + 1
                                             End If
                                         End If
@@ -970,22 +970,22 @@ Partial Module BoundaryReportModule
                                 Next k
                             End If
 
-                            CurRspRst(stagecounter) = SumZTypeII / NumSeqIn
-                            CurRspRst3(stagecounter) = SumZTypeII3 / NumSeqIn
-                            CurRspRst2(stagecounter) = SumZTypeII2 / NumSeqIn
-                            CurRspRst4(stagecounter) = SumZTypeII4 / NumSeqIn
+                            CurRspRst(stagecounter) = SumZTypeII / numSims
+                            CurRspRst3(stagecounter) = SumZTypeII3 / numSims
+                            CurRspRst2(stagecounter) = SumZTypeII2 / numSims
+                            CurRspRst4(stagecounter) = SumZTypeII4 / numSims
                         End If
-                        rowcontent(5) = CumProbUp(stagecounter, Stage, CurRspRst(stagecounter), LoWord)
-                        rowcontent(7) = CumProbUp(stagecounter, Stage, CurRspRst3(stagecounter), LoWord)
-                        rowcontent(9) = CumProbUp(stagecounter, Stage, CurRspRst2(stagecounter), LoWord)
-                        rowcontent(11) = CumProbUp(stagecounter, Stage, CurRspRst4(stagecounter), LoWord)
+                        rowcontent(5) = CumProbUp(stagecounter, currentLook, CurRspRst(stagecounter), probFormat)
+                        rowcontent(7) = CumProbUp(stagecounter, currentLook, CurRspRst3(stagecounter), probFormat)
+                        rowcontent(9) = CumProbUp(stagecounter, currentLook, CurRspRst2(stagecounter), probFormat)
+                        rowcontent(11) = CumProbUp(stagecounter, currentLook, CurRspRst4(stagecounter), probFormat)
                     Else
-                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BE.LoBndZ(stagecounter), AlphaNumeric), HiWord)
-                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BFE.HiBndZ(stagecounter), AlphaNumeric), HiWord)
-                        rowcontent(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BH.HiBndZ(stagecounter), AlphaNumeric), HiWord)
-                        rowcontent(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(CaseIn(Stage).BFH.LoBndZ(stagecounter), AlphaNumeric), HiWord)
+                        rowcontent(4) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BE.LoBndZ(stagecounter), scale), boundFormat)
+                        rowcontent(6) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BFE.HiBndZ(stagecounter), scale), boundFormat)
+                        rowcontent(8) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BH.HiBndZ(stagecounter), scale), boundFormat)
+                        rowcontent(10) = NumberFormatter.FormatValue(DesignModel.FormatBound(looks(currentLook).BFH.LoBndZ(stagecounter), scale), boundFormat)
 
-                        If stagecounter > Stage Then
+                        If stagecounter > currentLook Then
                             SumZTypeII = 0
 
                             'add up those outside the boundaries.
@@ -993,136 +993,136 @@ Partial Module BoundaryReportModule
                             SumZTypeII3 = 0
                             SumZTypeII2 = 0
                             SumZTypeII4 = 0
-                            If ZUpIn = 1 Then
-                                For k = 1 To NumSeqIn
+                            If independent = 1 Then
+                                For k = 1 To numSims
 
-                                    If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BE.LoBndZ(stagecounter) Then
+                                    If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BE.LoBndZ(stagecounter) Then
                                         SumZTypeII = SumZTypeII + 1
                                     Else
-                                        If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFE.HiBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFE.HiBndZ(stagecounter) Then
                                             SumZTypeII3 = SumZTypeII3 + 1
                                         End If
                                     End If
-                                    If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BH.HiBndZ(stagecounter) Then
+                                    If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BH.HiBndZ(stagecounter) Then
                                         SumZTypeII2 = SumZTypeII2 + 1
                                     Else
-                                        If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFH.LoBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFH.LoBndZ(stagecounter) Then
                                             SumZTypeII4 = SumZTypeII4 + 1
                                         End If
                                     End If
                                 Next k
                             Else
-                                For k = 1 To NumSeqIn
+                                For k = 1 To numSims
                                     If LoPast(k) = 0 Then
-                                        If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BE.LoBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BE.LoBndZ(stagecounter) Then
                                             SumZTypeII = SumZTypeII + 1
                                             LoPast(k) = 1
                                         End If
                                     End If
                                     If LoPast(k) = 0 Then
-                                        If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BH.HiBndZ(stagecounter) Then
+                                        If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BH.HiBndZ(stagecounter) Then
                                             SumZTypeII2 = SumZTypeII2 + 1
                                             LoPast(k) = 1
                                         End If
                                     End If
 
                                     If LoPast(k) = 0 Then
-                                        If CaseIn(0).BFE.Binding = 0 And CaseIn(0).BFH.Binding = 0 Then
-                                            If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFE.HiBndZ(stagecounter) And Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFH.LoBndZ(stagecounter) Then
+                                        If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFE.HiBndZ(stagecounter) And Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFH.LoBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                                 SumZTypeII4 = SumZTypeII4 + 1
                                                 LoPast(k) = 1
                                             End If
-                                        ElseIf CaseIn(0).BFE.Binding = 0 And CaseIn(0).BFH.Binding = 1 Then
-                                            If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFE.HiBndZ(stagecounter) And Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFH.LoBndZ(stagecounter) Then
+                                        ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFE.HiBndZ(stagecounter) And Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFH.LoBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                                 LoPast(k) = 1
                                             End If
-                                            If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFH.LoBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFH.LoBndZ(stagecounter) Then
                                                 SumZTypeII4 = SumZTypeII4 + 1
                                             End If
-                                        ElseIf CaseIn(0).BFE.Binding = 1 And CaseIn(0).BFH.Binding = 0 Then
-                                            If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFE.HiBndZ(stagecounter) Then
+                                        ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFE.HiBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                             End If
-                                            If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFE.HiBndZ(stagecounter) And Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFH.LoBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFE.HiBndZ(stagecounter) And Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFH.LoBndZ(stagecounter) Then
                                                 SumZTypeII4 = SumZTypeII4 + 1
                                                 LoPast(k) = 1
                                             End If
                                         Else
-                                            If Z(FirstSet, (stagecounter - Stage), k) > CaseIn(Stage).BFE.HiBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) > looks(currentLook).BFE.HiBndZ(stagecounter) Then
                                                 SumZTypeII3 = SumZTypeII3 + 1
                                             End If
-                                            If Z(FirstSet, (stagecounter - Stage), k) < CaseIn(Stage).BFH.LoBndZ(stagecounter) Then
+                                            If Z(FirstSet, (stagecounter - currentLook), k) < looks(currentLook).BFH.LoBndZ(stagecounter) Then
                                                 SumZTypeII4 = SumZTypeII4 + 1
                                             End If
                                         End If
                                     End If
                                 Next k
                             End If
-                            CurRspRst(stagecounter) = SumZTypeII / NumSeqIn
-                            CurRspRst3(stagecounter) = SumZTypeII3 / NumSeqIn
-                            CurRspRst2(stagecounter) = SumZTypeII2 / NumSeqIn
-                            CurRspRst4(stagecounter) = SumZTypeII4 / NumSeqIn
+                            CurRspRst(stagecounter) = SumZTypeII / numSims
+                            CurRspRst3(stagecounter) = SumZTypeII3 / numSims
+                            CurRspRst2(stagecounter) = SumZTypeII2 / numSims
+                            CurRspRst4(stagecounter) = SumZTypeII4 / numSims
                         End If
-                        rowcontent(5) = CumProbUp(stagecounter, Stage, CurRspRst(stagecounter), LoWord)
-                        rowcontent(7) = CumProbUp(stagecounter, Stage, CurRspRst3(stagecounter), LoWord)
-                        rowcontent(9) = CumProbUp(stagecounter, Stage, CurRspRst2(stagecounter), LoWord)
-                        rowcontent(11) = CumProbUp(stagecounter, Stage, CurRspRst4(stagecounter), LoWord)
+                        rowcontent(5) = CumProbUp(stagecounter, currentLook, CurRspRst(stagecounter), probFormat)
+                        rowcontent(7) = CumProbUp(stagecounter, currentLook, CurRspRst3(stagecounter), probFormat)
+                        rowcontent(9) = CumProbUp(stagecounter, currentLook, CurRspRst2(stagecounter), probFormat)
+                        rowcontent(11) = CumProbUp(stagecounter, currentLook, CurRspRst4(stagecounter), probFormat)
                     End If
-                    If CaseIn(0).BFE.Binding = 0 And CaseIn(0).BFH.Binding = 0 Then
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst(stagecounter)
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst3(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst3(stagecounter)
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst2(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst2(stagecounter)
-                    ElseIf CaseIn(0).BFE.Binding = 0 And CaseIn(0).BFH.Binding = 1 Then
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst(stagecounter)
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst3(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst3(stagecounter)
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst2(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst2(stagecounter)
-                    ElseIf CaseIn(0).BFE.Binding = 1 And CaseIn(0).BFH.Binding = 0 Then
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst(stagecounter)
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst4(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst4(stagecounter)
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst2(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst2(stagecounter)
+                    If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst3(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst3(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst2(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst2(stagecounter)
+                    ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst3(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst3(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst2(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst2(stagecounter)
+                    ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst4(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst4(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst2(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst2(stagecounter)
                     Else
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst(stagecounter)
-                        CumLoIn = CumLoIn + CaseIn(Stage).N1(stagecounter) * CurRspRst2(stagecounter)
-                        CumHiIn = CumHiIn + CaseIn(Stage).N2(stagecounter) * CurRspRst2(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst(stagecounter)
+                        expectedN1 = expectedN1 + looks(currentLook).N1(stagecounter) * CurRspRst2(stagecounter)
+                        expectedN2 = expectedN2 + looks(currentLook).N2(stagecounter) * CurRspRst2(stagecounter)
                     End If
 
                     'If we are on the last stage, then add the remaining sample size for the sequences that did not stop.
-                    CumpowZIn = CumpowZIn + (CurRspRst(stagecounter) + CurRspRst2(stagecounter))
-                    If stagecounter = FinalAnal Then
-                        CumpowPZIn = CurRspRst(stagecounter) + CurRspRst2(stagecounter)
-                        If CaseIn(0).BFE.Binding = 0 And CaseIn(0).BFH.Binding = 0 Then
+                    cumStop = cumStop + (CurRspRst(stagecounter) + CurRspRst2(stagecounter))
+                    If stagecounter = numLooks Then
+                        lastStop = CurRspRst(stagecounter) + CurRspRst2(stagecounter)
+                        If looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 0 Then
                             ' Exit Select leaves only the Select Case on GSDesign, so the row
-                            ' is still copied into thedata below. These three branches match
+                            ' is still copied into report below. These three branches match
                             ' the empty ones in designs 5 and 6.
                             Exit Select
-                        ElseIf CaseIn(0).BFE.Binding = 0 And CaseIn(0).BFH.Binding = 1 Then
+                        ElseIf looks(0).BFE.Binding = 0 And looks(0).BFH.Binding = 1 Then
                             Exit Select
-                        ElseIf CaseIn(0).BFE.Binding = 1 And CaseIn(0).BFH.Binding = 0 Then
+                        ElseIf looks(0).BFE.Binding = 1 And looks(0).BFH.Binding = 0 Then
                             Exit Select
                         Else
-                            CumLoIn = CumLoIn + CaseIn(Stage).N1(FinalAnal) * (1 - CumpowZIn)
-                            CumHiIn = CumHiIn + CaseIn(Stage).N2(FinalAnal) * (1 - CumpowZIn)
+                            expectedN1 = expectedN1 + looks(currentLook).N1(numLooks) * (1 - cumStop)
+                            expectedN2 = expectedN2 + looks(currentLook).N2(numLooks) * (1 - cumStop)
                         End If
                     End If
             End Select
 
             Dim resultsboxer As Integer
             ' All 21 cells are copied, so columns never set in this row become Nothing in
-            ' thedata rather than empty strings.
+            ' report rather than empty strings.
             For resultsboxer = 0 To 20
-                thedata(stagecounter, resultsboxer) = rowcontent(resultsboxer)
+                report(stagecounter, resultsboxer) = rowcontent(resultsboxer)
             Next resultsboxer
 
         Next stagecounter
