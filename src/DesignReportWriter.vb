@@ -2,7 +2,7 @@ Imports Microsoft.VisualBasic.CompilerServices
 Imports Pass2023.Enums
 Partial Module DesignReportWriter
 
-    Public Sub GeneratePassReport(ByRef Index As Integer, ByRef GP() As PanelObjects.PanelObjType, ByRef PF As Pass2023.PanelFrm) 'Computes the group sequential designs and writes the report.
+    Public Sub GeneratePassReport(ByRef procedureId As Integer, ByRef panelObjs() As PanelObjects.PanelObjType, ByRef panel As Pass2023.PanelFrm) 'Computes the group sequential designs and writes the report.
         Dim DesignOption As Integer
         Dim Alpha, OutDbl1, ActualAlpha As Double
         Dim Vals5() As Double
@@ -87,7 +87,7 @@ Partial Module DesignReportWriter
         Globals.ProgressCount = 0
         Cursor.Current = Cursors.WaitCursor
         Globals.ProgressCount = 0
-        RtfFormatting.AppendText(PF.RichTextBox_Notes, Globals.InfoMessages(53))
+        RtfFormatting.AppendText(panel.RichTextBox_Notes, Globals.InfoMessages(53))
         ' Only statements after this line are covered by the handler; errors in the steps above
         ' propagate to the caller.
         On Error GoTo ErrHandler
@@ -99,7 +99,7 @@ Partial Module DesignReportWriter
         ReDim StatsTitles(Settings.PlotSettings.NumParameters + 1)
         ' If CheckSeed reports a problem in ErrStr, the run stops before any setting is read or
         ' any design is computed.
-        RandomSeed = MathHelper.GetDoubleValue(GP(40).Values2(0))
+        RandomSeed = MathHelper.GetDoubleValue(panelObjs(40).Values2(0))
         RandomSource.CheckSeed(RandomSeed, SeedFlag, ErrStr)
         If ErrStr <> "" Then
             GoTo ShowErr
@@ -107,13 +107,13 @@ Partial Module DesignReportWriter
 
         ' The flag comes from a Math member named in the string table, called late-bound on the
         ' panel value. The other on/off settings below use the same pattern.
-        Settings.ShowNotes = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {GP(196).Values2(0)}, Nothing, Nothing, Nothing))
-        Settings.Param1Spec = UCase(Trim(CStr(GP(2).Values2(0))))
-        Settings.Param2Spec = UCase(Trim(CStr(GP(3).Values2(0))))
-        Settings.Param5Spec = UCase(Trim(CStr(GP(8).Values2(0))))
-        Settings.Param6Spec = UCase(Trim(CStr(GP(9).Values2(0))))
-        Settings.Param3Spec = UCase(Trim(CStr(GP(10).Values2(0))))
-        Settings.Param4Spec = UCase(Trim(CStr(GP(11).Values2(0))))
+        Settings.ShowNotes = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {panelObjs(196).Values2(0)}, Nothing, Nothing, Nothing))
+        Settings.Param1Spec = UCase(Trim(CStr(panelObjs(2).Values2(0))))
+        Settings.Param2Spec = UCase(Trim(CStr(panelObjs(3).Values2(0))))
+        Settings.Param5Spec = UCase(Trim(CStr(panelObjs(8).Values2(0))))
+        Settings.Param6Spec = UCase(Trim(CStr(panelObjs(9).Values2(0))))
+        Settings.Param3Spec = UCase(Trim(CStr(panelObjs(10).Values2(0))))
+        Settings.Param4Spec = UCase(Trim(CStr(panelObjs(11).Values2(0))))
         ' Either marker in the parameter-4 entry means no list is parsed and one value is used.
         ' Vals4 is only resized, so that value is 0 for every point.
         If InStr(Settings.Param4Spec, StringTable.GetResourceString(323506)) > 0 Or InStr(Settings.Param4Spec, StringTable.GetResourceString(1968131)) > 0 Then
@@ -121,52 +121,52 @@ Partial Module DesignReportWriter
         Else
             Settings.SkipParam4 = 0
         End If
-        ' The list position in GP(23) selects one character of a string-table entry, and Val turns
+        ' The list position in panelObjs(23) selects one character of a string-table entry, and Val turns
         ' it into a parameter index. A position past the end of that entry gives an empty string
         ' and index 0. A zero panel value leaves the index at its default.
-        If GP(23).Values2(0) > 0 Then
-            Settings.XAxisIndex = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(GP(23).Values2(0)), 1)))
+        If panelObjs(23).Values2(0) > 0 Then
+            Settings.XAxisIndex = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(panelObjs(23).Values2(0)), 1)))
         End If
-        If GP(24).Values2(0) > 0 Then
-            Settings.LegendIndex = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(GP(24).Values2(0)), 1)))
+        If panelObjs(24).Values2(0) > 0 Then
+            Settings.LegendIndex = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(panelObjs(24).Values2(0)), 1)))
         End If
         ' MaxN bounds the doubling phase of the size searches.
-        MaxN = CInt(MathHelper.GetNumericValue(GP(1045).Values2(0)))
-        Settings.ShowReport = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {GP(180).Values2(0)}, Nothing, Nothing, Nothing))
-        Settings.ShowDefinitions = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {GP(20).Values2(0)}, Nothing, Nothing, Nothing))
-        Settings.PlotSettings.ShowPlots = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {GP(12).Values2(0)}, Nothing, Nothing, Nothing))
-        Settings.PlotSettings.Show3VarPlots = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {GP(56).Values2(0)}, Nothing, Nothing, Nothing))
-        Settings.PlotSettings.Show4VarPlots = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {GP(57).Values2(0)}, Nothing, Nothing, Nothing))
-        Settings.ProbDecimals = CInt(GP(46).Values2(0))
-        Settings.PowerDecimals = CInt(GP(46).Values2(0))
-        Settings.AlphaDecimals = CInt(GP(308).Values2(0))
-        Settings.MeanDecimals = CInt(GP(166).Values2(0))
-        Settings.SigmaDecimals = CInt(GP(309).Values2(0))
-        Settings.RatioDecimals = CInt(GP(145).Values2(0))
-        Settings.PercentDecimals = CInt(GP(331).Values2(0))
-        Settings.BetaDecimals = CInt(GP(342).Values2(0))
-        Settings.Format6 = CInt(GP(47).Values2(0))
-        Settings.Format5 = CInt(GP(343).Values2(0))
-        Settings.Format12 = CInt(GP(311).Values2(0))
-        Settings.Format34 = CInt(GP(312).Values2(0))
-        Settings.Format8Ratio = CInt(GP(339).Values2(0))
-        Settings.Format8Percent = CInt(GP(340).Values2(0))
+        MaxN = CInt(MathHelper.GetNumericValue(panelObjs(1045).Values2(0)))
+        Settings.ShowReport = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {panelObjs(180).Values2(0)}, Nothing, Nothing, Nothing))
+        Settings.ShowDefinitions = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {panelObjs(20).Values2(0)}, Nothing, Nothing, Nothing))
+        Settings.PlotSettings.ShowPlots = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {panelObjs(12).Values2(0)}, Nothing, Nothing, Nothing))
+        Settings.PlotSettings.Show3VarPlots = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {panelObjs(56).Values2(0)}, Nothing, Nothing, Nothing))
+        Settings.PlotSettings.Show4VarPlots = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {panelObjs(57).Values2(0)}, Nothing, Nothing, Nothing))
+        Settings.ProbDecimals = CInt(panelObjs(46).Values2(0))
+        Settings.PowerDecimals = CInt(panelObjs(46).Values2(0))
+        Settings.AlphaDecimals = CInt(panelObjs(308).Values2(0))
+        Settings.MeanDecimals = CInt(panelObjs(166).Values2(0))
+        Settings.SigmaDecimals = CInt(panelObjs(309).Values2(0))
+        Settings.RatioDecimals = CInt(panelObjs(145).Values2(0))
+        Settings.PercentDecimals = CInt(panelObjs(331).Values2(0))
+        Settings.BetaDecimals = CInt(panelObjs(342).Values2(0))
+        Settings.Format6 = CInt(panelObjs(47).Values2(0))
+        Settings.Format5 = CInt(panelObjs(343).Values2(0))
+        Settings.Format12 = CInt(panelObjs(311).Values2(0))
+        Settings.Format34 = CInt(panelObjs(312).Values2(0))
+        Settings.Format8Ratio = CInt(panelObjs(339).Values2(0))
+        Settings.Format8Percent = CInt(panelObjs(340).Values2(0))
         ' One special entry means the largest count, 5000, the same as the limit on the number of
         ' points. Otherwise the absolute value of the entry is used.
-        If GP(179).Values2(0) = StringTable.GetResourceString(246387) Then
+        If panelObjs(179).Values2(0) = StringTable.GetResourceString(246387) Then
             Settings.MaxSummaries = 5000
         Else
-            Settings.MaxSummaries = Math.Abs(CInt(GP(179).Values2(0)))
+            Settings.MaxSummaries = Math.Abs(CInt(panelObjs(179).Values2(0)))
         End If
-        ' A zero flag from GP(28) turns statements off whatever count was entered.
-        If NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {GP(28).Values2(0)}, Nothing, Nothing, Nothing) = 0 Then
+        ' A zero flag from panelObjs(28) turns statements off whatever count was entered.
+        If NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {panelObjs(28).Values2(0)}, Nothing, Nothing, Nothing) = 0 Then
             Settings.MaxSummaries = 0
         End If
-        Settings.PlotSettings.DecimalPltProbs = CInt(GP(47).Values2(0))
-        TitleLine = Trim(CStr(GP(22).Values2(0)))
+        Settings.PlotSettings.DecimalPltProbs = CInt(panelObjs(47).Values2(0))
+        TitleLine = Trim(CStr(panelObjs(22).Values2(0)))
         ' SolveChoice 1 computes power (SolveFor 6, the beta row). Any other choice solves a
         ' sample size: SolveFor 7 searches N1 (row 7) and SolveFor 8 searches N2 (row 8).
-        SolveChoice = CInt(GP(1).Values2(0) + 1)
+        SolveChoice = CInt(panelObjs(1).Values2(0) + 1)
 
         Select Case SolveChoice
             Case 1
@@ -176,7 +176,7 @@ Partial Module DesignReportWriter
                 ' as the percent of the total in group 1. SampleSizeKind picks the matching
                 ' titles, formats and headings. Only DesignOption 1 searches N2; the other options
                 ' search N1.
-                DesignOption = CInt(GP(323).Values2(0))
+                DesignOption = CInt(panelObjs(323).Values2(0))
                 Select Case DesignOption
                     Case 0
                         Settings.SolveFor = 7
@@ -188,83 +188,83 @@ Partial Module DesignReportWriter
                     Case 1
                         Settings.SolveFor = 8
                         Settings.GroupAllocation = 0
-                        Settings.N1Spec = UCase(Trim(CStr(GP(320).Values2(0))))
+                        Settings.N1Spec = UCase(Trim(CStr(panelObjs(320).Values2(0))))
                         Settings.N2Spec = StringTable.GetResourceString(2681)
                         Settings.SampleSizeKind = 0
                     Case 2
                         Settings.SolveFor = 7
                         Settings.GroupAllocation = 0
                         Settings.N1Spec = StringTable.GetResourceString(2681)
-                        Settings.N2Spec = UCase(Trim(CStr(GP(321).Values2(0))))
+                        Settings.N2Spec = UCase(Trim(CStr(panelObjs(321).Values2(0))))
                         Settings.SampleSizeKind = 0
                     Case 3
                         Settings.SolveFor = 7
                         Settings.GroupAllocation = 1
                         Settings.N1Spec = StringTable.GetResourceString(2681)
-                        Settings.N2Spec = UCase(Trim(CStr(GP(322).Values2(0))))
+                        Settings.N2Spec = UCase(Trim(CStr(panelObjs(322).Values2(0))))
                         ShowRatioCols = _YesNo.Yes
                         Settings.SampleSizeKind = 1
                     Case 4
                         Settings.SolveFor = 7
                         Settings.GroupAllocation = 2
                         Settings.N1Spec = StringTable.GetResourceString(2681)
-                        Settings.N2Spec = UCase(Trim(CStr(GP(328).Values2(0))))
+                        Settings.N2Spec = UCase(Trim(CStr(panelObjs(328).Values2(0))))
                         ShowRatioCols = _YesNo.Yes
                         Settings.SampleSizeKind = 2
                 End Select
         End Select
 
-        ' Power mode takes its allocation from a different panel option, GP(313), and reads its
+        ' Power mode takes its allocation from a different panel option, panelObjs(313), and reads its
         ' size lists from fields that depend on that option.
         If Settings.SolveFor < 7 Then
-            DesignOption = CInt(GP(313).Values2(0))
+            DesignOption = CInt(panelObjs(313).Values2(0))
             Select Case DesignOption
                 Case 0
                     Settings.GroupAllocation = 1
                     ChartTitles.ARatio = 8
-                    Settings.N1Spec = UCase(Trim(CStr(GP(6).Values2(0))))
+                    Settings.N1Spec = UCase(Trim(CStr(panelObjs(6).Values2(0))))
                     Settings.N2Spec = StringTable.GetResourceString(21503)
                     Settings.SampleSizeKind = 0
                 Case 1
                     Settings.GroupAllocation = 0
-                    Settings.N1Spec = UCase(Trim(CStr(GP(317).Values2(0))))
-                    Settings.N2Spec = UCase(Trim(CStr(GP(117).Values2(0))))
+                    Settings.N1Spec = UCase(Trim(CStr(panelObjs(317).Values2(0))))
+                    Settings.N2Spec = UCase(Trim(CStr(panelObjs(117).Values2(0))))
                     Settings.SampleSizeKind = 0
                 Case 2
                     Settings.GroupAllocation = 1
-                    Settings.N1Spec = UCase(Trim(CStr(GP(317).Values2(0))))
-                    Settings.N2Spec = UCase(Trim(CStr(GP(118).Values2(0))))
+                    Settings.N1Spec = UCase(Trim(CStr(panelObjs(317).Values2(0))))
+                    Settings.N2Spec = UCase(Trim(CStr(panelObjs(118).Values2(0))))
                     ShowRatioCols = _YesNo.Yes
                     Settings.SampleSizeKind = 1
                 Case Else
                     Settings.GroupAllocation = 2
-                    Settings.N1Spec = UCase(Trim(CStr(GP(329).Values2(0))))
-                    Settings.N2Spec = UCase(Trim(CStr(GP(330).Values2(0))))
+                    Settings.N1Spec = UCase(Trim(CStr(panelObjs(329).Values2(0))))
+                    Settings.N2Spec = UCase(Trim(CStr(panelObjs(330).Values2(0))))
                     ShowRatioCols = _YesNo.Yes
                     Settings.SampleSizeKind = 2
             End Select
         End If
 
-        PlotHelpers.SetChartDisplayFlags(2, Settings.ChartSettings, Settings.PlotSettings, GP)
+        PlotHelpers.SetChartDisplayFlags(2, Settings.ChartSettings, Settings.PlotSettings, panelObjs)
         DesignMode = 2
         ReDim Rulers(4)
         ' Titles 0–6 come from consecutive panel fields. Titles 7 and 8 change with SampleSizeKind
         ' so that plot titles match what rows 7 and 8 hold.
         For Idx = 0 To 6
-            StatsTitles(Idx) = CStr(GP(150 + Idx).Values2(0))
+            StatsTitles(Idx) = CStr(panelObjs(150 + Idx).Values2(0))
         Next
         Select Case Settings.SampleSizeKind
             Case 0
-                StatsTitles(7) = CStr(GP(157).Values2(0))
-                StatsTitles(8) = CStr(GP(158).Values2(0))
+                StatsTitles(7) = CStr(panelObjs(157).Values2(0))
+                StatsTitles(8) = CStr(panelObjs(158).Values2(0))
             Case 1
-                StatsTitles(7) = CStr(GP(157).Values2(0))
-                StatsTitles(8) = CStr(GP(337).Values2(0))
+                StatsTitles(7) = CStr(panelObjs(157).Values2(0))
+                StatsTitles(8) = CStr(panelObjs(337).Values2(0))
             Case 2
-                StatsTitles(7) = CStr(GP(336).Values2(0))
-                StatsTitles(8) = CStr(GP(338).Values2(0))
+                StatsTitles(7) = CStr(panelObjs(336).Values2(0))
+                StatsTitles(8) = CStr(panelObjs(338).Values2(0))
         End Select
-        StatsTitles(9) = CStr(GP(159).Values2(0))
+        StatsTitles(9) = CStr(panelObjs(159).Values2(0))
         ' Format entries are indexed like the PlotValues rows. Entry 8 depends on whether row 8
         ' holds a size, a ratio or a percent.
         Formats(1) = Settings.Format12
@@ -422,7 +422,7 @@ Partial Module DesignReportWriter
                                     For A8 = 1 To NumVals(8)
                                         PointNo = PointNo + 1
                                         ' One progress note per point, numbered from 1.
-                                        RtfFormatting.AppendText(PF.RichTextBox_Notes, StringTable.GetResourceString(1881014) & PointNo)
+                                        RtfFormatting.AppendText(panel.RichTextBox_Notes, StringTable.GetResourceString(1881014) & PointNo)
                                         IndexArray(1, PointNo) = A1
                                         IndexArray(2, PointNo) = CInt(A2)
                                         IndexArray(3, PointNo) = CInt(A3)
@@ -448,7 +448,7 @@ Partial Module DesignReportWriter
                                                 ' Power mode calls BuildDesign once, with 0 as the
                                                 ' first argument. The size searches pass 1.
                                                 LoadStageParameters(ExtraInt1, ExtraInt2, PointNo, ExtraDbl1, ExtraDbl2, Mean1, Mean2, SD1, SD2, Alpha, BetaValue, N1, N2, PlotValues, TargetPower, Settings)
-                                                BuildDesign(0, TargetPower, SearchDone, PointNo, Mean1, Mean2, SD1, SD2, Alpha, N1, N2, Res1, Res2, Res3, Res4, AchievedPower, ActualAlpha, ResDbl1, DesignMode, ResDbl2, Looks, StatInt1, StatInt2, StatInt3, StatInt4, StatInt5, RandomSeed, SeedFlag, IntArray1, IntArray2, ErrStr, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, GP, RowValues, NumSections, NumPoints, SectionTitles, BoundaryMode, NoteVariant, DesignStr1, DesignStr5, DesignStr11, DesignStr3, DesignStr6, DesignStr9, DesignStr2, DesignStr7, DesignStr10, DesignStr4, DesignStr8, OutDbl1, OutDbl2, TitleStrings, Subjects, GroupSeq, GSMeans, DesignRulers, PF, HeInfo)
+                                                BuildDesign(0, TargetPower, SearchDone, PointNo, Mean1, Mean2, SD1, SD2, Alpha, N1, N2, Res1, Res2, Res3, Res4, AchievedPower, ActualAlpha, ResDbl1, DesignMode, ResDbl2, Looks, StatInt1, StatInt2, StatInt3, StatInt4, StatInt5, RandomSeed, SeedFlag, IntArray1, IntArray2, ErrStr, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, panelObjs, RowValues, NumSections, NumPoints, SectionTitles, BoundaryMode, NoteVariant, DesignStr1, DesignStr5, DesignStr11, DesignStr3, DesignStr6, DesignStr9, DesignStr2, DesignStr7, DesignStr10, DesignStr4, DesignStr8, OutDbl1, OutDbl2, TitleStrings, Subjects, GroupSeq, GSMeans, DesignRulers, panel, HeInfo)
                                                 If ErrStr > "" Then
                                                     GoTo ShowErr
                                                 End If
@@ -476,7 +476,7 @@ Partial Module DesignReportWriter
                                                     ' each trial overwrites row 7.
                                                     PlotValues(7, PointNo) = N1
                                                     LoadStageParameters(ExtraInt1, ExtraInt2, PointNo, ExtraDbl1, ExtraDbl2, Mean1, Mean2, SD1, SD2, Alpha, BetaValue, N1, N2, PlotValues, TargetPower, Settings)
-                                                    BuildDesign(1, TargetPower, SearchDone, PointNo, Mean1, Mean2, SD1, SD2, Alpha, N1, N2, Res1, Res2, Res3, Res4, AchievedPower, ActualAlpha, ResDbl1, DesignMode, ResDbl2, Looks, StatInt1, StatInt2, StatInt3, StatInt4, StatInt5, RandomSeed, SeedFlag, IntArray1, IntArray2, ErrStr, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, GP, RowValues, NumSections, NumPoints, SectionTitles, BoundaryMode, NoteVariant, DesignStr1, DesignStr5, DesignStr11, DesignStr3, DesignStr6, DesignStr9, DesignStr2, DesignStr7, DesignStr10, DesignStr4, DesignStr8, OutDbl1, OutDbl2, TitleStrings, Subjects, GroupSeq, GSMeans, DesignRulers, PF, HeInfo)
+                                                    BuildDesign(1, TargetPower, SearchDone, PointNo, Mean1, Mean2, SD1, SD2, Alpha, N1, N2, Res1, Res2, Res3, Res4, AchievedPower, ActualAlpha, ResDbl1, DesignMode, ResDbl2, Looks, StatInt1, StatInt2, StatInt3, StatInt4, StatInt5, RandomSeed, SeedFlag, IntArray1, IntArray2, ErrStr, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, panelObjs, RowValues, NumSections, NumPoints, SectionTitles, BoundaryMode, NoteVariant, DesignStr1, DesignStr5, DesignStr11, DesignStr3, DesignStr6, DesignStr9, DesignStr2, DesignStr7, DesignStr10, DesignStr4, DesignStr8, OutDbl1, OutDbl2, TitleStrings, Subjects, GroupSeq, GSMeans, DesignRulers, panel, HeInfo)
                                                     If ErrStr > "" Then
                                                         GoTo ShowErr
                                                     End If
@@ -527,7 +527,7 @@ Partial Module DesignReportWriter
                                                         ' This keeps the row and N1 in step for the call.
                                                         PlotValues(7, PointNo) = N1
                                                         LoadStageParameters(ExtraInt1, ExtraInt2, PointNo, ExtraDbl1, ExtraDbl2, Mean1, Mean2, SD1, SD2, Alpha, BetaValue, N1, N2, PlotValues, TargetPower, Settings)
-                                                        BuildDesign(1, TargetPower, SearchDone, PointNo, Mean1, Mean2, SD1, SD2, Alpha, N1, N2, Res1, Res2, Res3, Res4, AchievedPower, ActualAlpha, ResDbl1, DesignMode, ResDbl2, Looks, StatInt1, StatInt2, StatInt3, StatInt4, StatInt5, RandomSeed, SeedFlag, IntArray1, IntArray2, ErrStr, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, GP, RowValues, NumSections, NumPoints, SectionTitles, BoundaryMode, NoteVariant, DesignStr1, DesignStr5, DesignStr11, DesignStr3, DesignStr6, DesignStr9, DesignStr2, DesignStr7, DesignStr10, DesignStr4, DesignStr8, OutDbl1, OutDbl2, TitleStrings, Subjects, GroupSeq, GSMeans, DesignRulers, PF, HeInfo)
+                                                        BuildDesign(1, TargetPower, SearchDone, PointNo, Mean1, Mean2, SD1, SD2, Alpha, N1, N2, Res1, Res2, Res3, Res4, AchievedPower, ActualAlpha, ResDbl1, DesignMode, ResDbl2, Looks, StatInt1, StatInt2, StatInt3, StatInt4, StatInt5, RandomSeed, SeedFlag, IntArray1, IntArray2, ErrStr, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, panelObjs, RowValues, NumSections, NumPoints, SectionTitles, BoundaryMode, NoteVariant, DesignStr1, DesignStr5, DesignStr11, DesignStr3, DesignStr6, DesignStr9, DesignStr2, DesignStr7, DesignStr10, DesignStr4, DesignStr8, OutDbl1, OutDbl2, TitleStrings, Subjects, GroupSeq, GSMeans, DesignRulers, panel, HeInfo)
                                                         If ErrStr > "" Then
                                                             GoTo ShowErr
                                                         End If
@@ -555,7 +555,7 @@ Partial Module DesignReportWriter
                                                             N1 = N1 + 1
                                                             PlotValues(7, PointNo) = N1
                                                             LoadStageParameters(ExtraInt1, ExtraInt2, PointNo, ExtraDbl1, ExtraDbl2, Mean1, Mean2, SD1, SD2, Alpha, BetaValue, N1, N2, PlotValues, TargetPower, Settings)
-                                                            BuildDesign(1, TargetPower, SearchDone, PointNo, Mean1, Mean2, SD1, SD2, Alpha, N1, N2, Res1, Res2, Res3, Res4, AchievedPower, ActualAlpha, ResDbl1, DesignMode, ResDbl2, Looks, StatInt1, StatInt2, StatInt3, StatInt4, StatInt5, RandomSeed, SeedFlag, IntArray1, IntArray2, ErrStr, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, GP, RowValues, NumSections, NumPoints, SectionTitles, BoundaryMode, NoteVariant, DesignStr1, DesignStr5, DesignStr11, DesignStr3, DesignStr6, DesignStr9, DesignStr2, DesignStr7, DesignStr10, DesignStr4, DesignStr8, OutDbl1, OutDbl2, TitleStrings, Subjects, GroupSeq, GSMeans, DesignRulers, PF, HeInfo)
+                                                            BuildDesign(1, TargetPower, SearchDone, PointNo, Mean1, Mean2, SD1, SD2, Alpha, N1, N2, Res1, Res2, Res3, Res4, AchievedPower, ActualAlpha, ResDbl1, DesignMode, ResDbl2, Looks, StatInt1, StatInt2, StatInt3, StatInt4, StatInt5, RandomSeed, SeedFlag, IntArray1, IntArray2, ErrStr, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, panelObjs, RowValues, NumSections, NumPoints, SectionTitles, BoundaryMode, NoteVariant, DesignStr1, DesignStr5, DesignStr11, DesignStr3, DesignStr6, DesignStr9, DesignStr2, DesignStr7, DesignStr10, DesignStr4, DesignStr8, OutDbl1, OutDbl2, TitleStrings, Subjects, GroupSeq, GSMeans, DesignRulers, panel, HeInfo)
                                                             If ErrStr > "" Then
                                                                 GoTo ShowErr
                                                             End If
@@ -579,7 +579,7 @@ Partial Module DesignReportWriter
                                                     Iter = Iter + 1
                                                     PlotValues(8, PointNo) = N2
                                                     LoadStageParameters(ExtraInt1, ExtraInt2, PointNo, ExtraDbl1, ExtraDbl2, Mean1, Mean2, SD1, SD2, Alpha, BetaValue, N1, N2, PlotValues, TargetPower, Settings)
-                                                    BuildDesign(1, TargetPower, SearchDone, PointNo, Mean1, Mean2, SD1, SD2, Alpha, N1, N2, Res1, Res2, Res3, Res4, AchievedPower, ActualAlpha, ResDbl1, DesignMode, ResDbl2, Looks, StatInt1, StatInt2, StatInt3, StatInt4, StatInt5, RandomSeed, SeedFlag, IntArray1, IntArray2, ErrStr, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, GP, RowValues, NumSections, NumPoints, SectionTitles, BoundaryMode, NoteVariant, DesignStr1, DesignStr5, DesignStr11, DesignStr3, DesignStr6, DesignStr9, DesignStr2, DesignStr7, DesignStr10, DesignStr4, DesignStr8, OutDbl1, OutDbl2, TitleStrings, Subjects, GroupSeq, GSMeans, DesignRulers, PF, HeInfo)
+                                                    BuildDesign(1, TargetPower, SearchDone, PointNo, Mean1, Mean2, SD1, SD2, Alpha, N1, N2, Res1, Res2, Res3, Res4, AchievedPower, ActualAlpha, ResDbl1, DesignMode, ResDbl2, Looks, StatInt1, StatInt2, StatInt3, StatInt4, StatInt5, RandomSeed, SeedFlag, IntArray1, IntArray2, ErrStr, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, panelObjs, RowValues, NumSections, NumPoints, SectionTitles, BoundaryMode, NoteVariant, DesignStr1, DesignStr5, DesignStr11, DesignStr3, DesignStr6, DesignStr9, DesignStr2, DesignStr7, DesignStr10, DesignStr4, DesignStr8, OutDbl1, OutDbl2, TitleStrings, Subjects, GroupSeq, GSMeans, DesignRulers, panel, HeInfo)
                                                     If ErrStr > "" Then
                                                         GoTo ShowErr
                                                     End If
@@ -606,7 +606,7 @@ Partial Module DesignReportWriter
                                                         End If
                                                         PlotValues(8, PointNo) = N2
                                                         LoadStageParameters(ExtraInt1, ExtraInt2, PointNo, ExtraDbl1, ExtraDbl2, Mean1, Mean2, SD1, SD2, Alpha, BetaValue, N1, N2, PlotValues, TargetPower, Settings)
-                                                        BuildDesign(1, TargetPower, SearchDone, PointNo, Mean1, Mean2, SD1, SD2, Alpha, N1, N2, Res1, Res2, Res3, Res4, AchievedPower, ActualAlpha, ResDbl1, DesignMode, ResDbl2, Looks, StatInt1, StatInt2, StatInt3, StatInt4, StatInt5, RandomSeed, SeedFlag, IntArray1, IntArray2, ErrStr, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, GP, RowValues, NumSections, NumPoints, SectionTitles, BoundaryMode, NoteVariant, DesignStr1, DesignStr5, DesignStr11, DesignStr3, DesignStr6, DesignStr9, DesignStr2, DesignStr7, DesignStr10, DesignStr4, DesignStr8, OutDbl1, OutDbl2, TitleStrings, Subjects, GroupSeq, GSMeans, DesignRulers, PF, HeInfo)
+                                                        BuildDesign(1, TargetPower, SearchDone, PointNo, Mean1, Mean2, SD1, SD2, Alpha, N1, N2, Res1, Res2, Res3, Res4, AchievedPower, ActualAlpha, ResDbl1, DesignMode, ResDbl2, Looks, StatInt1, StatInt2, StatInt3, StatInt4, StatInt5, RandomSeed, SeedFlag, IntArray1, IntArray2, ErrStr, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, panelObjs, RowValues, NumSections, NumPoints, SectionTitles, BoundaryMode, NoteVariant, DesignStr1, DesignStr5, DesignStr11, DesignStr3, DesignStr6, DesignStr9, DesignStr2, DesignStr7, DesignStr10, DesignStr4, DesignStr8, OutDbl1, OutDbl2, TitleStrings, Subjects, GroupSeq, GSMeans, DesignRulers, panel, HeInfo)
                                                         If ErrStr > "" Then
                                                             GoTo ShowErr
                                                         End If
@@ -627,7 +627,7 @@ Partial Module DesignReportWriter
                                                             N2 = N2 + 1
                                                             PlotValues(8, PointNo) = N2
                                                             LoadStageParameters(ExtraInt1, ExtraInt2, PointNo, ExtraDbl1, ExtraDbl2, Mean1, Mean2, SD1, SD2, Alpha, BetaValue, N1, N2, PlotValues, TargetPower, Settings)
-                                                            BuildDesign(1, TargetPower, SearchDone, PointNo, Mean1, Mean2, SD1, SD2, Alpha, N1, N2, Res1, Res2, Res3, Res4, AchievedPower, ActualAlpha, ResDbl1, DesignMode, ResDbl2, Looks, StatInt1, StatInt2, StatInt3, StatInt4, StatInt5, RandomSeed, SeedFlag, IntArray1, IntArray2, ErrStr, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, GP, RowValues, NumSections, NumPoints, SectionTitles, BoundaryMode, NoteVariant, DesignStr1, DesignStr5, DesignStr11, DesignStr3, DesignStr6, DesignStr9, DesignStr2, DesignStr7, DesignStr10, DesignStr4, DesignStr8, OutDbl1, OutDbl2, TitleStrings, Subjects, GroupSeq, GSMeans, DesignRulers, PF, HeInfo)
+                                                            BuildDesign(1, TargetPower, SearchDone, PointNo, Mean1, Mean2, SD1, SD2, Alpha, N1, N2, Res1, Res2, Res3, Res4, AchievedPower, ActualAlpha, ResDbl1, DesignMode, ResDbl2, Looks, StatInt1, StatInt2, StatInt3, StatInt4, StatInt5, RandomSeed, SeedFlag, IntArray1, IntArray2, ErrStr, Opt1, Opt2, Opt3, Opt4, Opt5, Opt6, Opt7, panelObjs, RowValues, NumSections, NumPoints, SectionTitles, BoundaryMode, NoteVariant, DesignStr1, DesignStr5, DesignStr11, DesignStr3, DesignStr6, DesignStr9, DesignStr2, DesignStr7, DesignStr10, DesignStr4, DesignStr8, OutDbl1, OutDbl2, TitleStrings, Subjects, GroupSeq, GSMeans, DesignRulers, panel, HeInfo)
                                                             If ErrStr > "" Then
                                                                 GoTo ShowErr
                                                             End If
@@ -796,7 +796,7 @@ Partial Module DesignReportWriter
         ' Export mode sends only the power of point 1 (1 − row 6). It skips the report,
         ' definitions, summaries, notes and plots.
         If Globals.Flags.IsEnabled Then
-            Globals.Flags.ExportPlot(Index, 1 - PlotValues(6, 1))
+            Globals.Flags.ExportPlot(procedureId, 1 - PlotValues(6, 1))
         Else
             If Settings.ShowReport = 1 Then
                 HeaderDone = 0
@@ -807,68 +807,68 @@ Partial Module DesignReportWriter
                     If HeaderDone = 0 Then
                         HeInfo.PageTitle.Line1a = TitleLine
                         ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1935272), 0, HeInfo)
-                        ArgumentBridge.WritePanelValue(GP, HeInfo, True, "")
+                        ArgumentBridge.WritePanelValue(panelObjs, HeInfo, True, "")
                         ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935331), 0, Looks(0).NumStages.ToString(), 0, HeInfo, 3)
                         ' Each boundary family adds a subheading only when it has skipped looks.
-                        ' The panel field shown for it is GP(1058) for BE, GP(1059) for BH,
-                        ' GP(1060) for BFE and GP(1061) for BFH.
+                        ' The panel field shown for it is panelObjs(1058) for BE, panelObjs(1059) for BH,
+                        ' panelObjs(1060) for BFE and panelObjs(1061) for BFH.
                         Select Case Looks(0).GSDesign
                             Case 1
                                 If Looks(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, GP(1058).Values2(0), 0, HeInfo, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, panelObjs(1058).Values2(0), 0, HeInfo, 3)
                                 End If
                             Case 2
                                 If Looks(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, GP(1058).Values2(0), 0, HeInfo, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, panelObjs(1058).Values2(0), 0, HeInfo, 3)
                                 End If
                             Case 3
                                 If Looks(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, GP(1058).Values2(0), 0, HeInfo, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, panelObjs(1058).Values2(0), 0, HeInfo, 3)
                                 End If
                                 If Looks(0).BH.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, GP(1059).Values2(0), 0, HeInfo, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, panelObjs(1059).Values2(0), 0, HeInfo, 3)
                                 End If
                             Case 4
                                 If Looks(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, GP(1058).Values2(0), 0, HeInfo, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, panelObjs(1058).Values2(0), 0, HeInfo, 3)
                                 End If
                                 If Looks(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, GP(1060).Values2(0), 0, HeInfo, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, panelObjs(1060).Values2(0), 0, HeInfo, 3)
                                 End If
                             Case 5
                                 If Looks(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, GP(1058).Values2(0), 0, HeInfo, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935380), 0, panelObjs(1058).Values2(0), 0, HeInfo, 3)
                                 End If
                                 If Looks(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, GP(1060).Values2(0), 0, HeInfo, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, panelObjs(1060).Values2(0), 0, HeInfo, 3)
                                 End If
                             Case 6
                                 If Looks(0).BE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, GP(1058).Values2(0), 0, HeInfo, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935431), 0, panelObjs(1058).Values2(0), 0, HeInfo, 3)
                                 End If
                                 If Looks(0).BH.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, GP(1059).Values2(0), 0, HeInfo, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935486), 0, panelObjs(1059).Values2(0), 0, HeInfo, 3)
                                 End If
                                 If Looks(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, GP(1060).Values2(0), 0, HeInfo, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, panelObjs(1060).Values2(0), 0, HeInfo, 3)
                                 End If
                                 If Looks(0).BFH.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, GP(1061).Values2(0), 0, HeInfo, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, panelObjs(1061).Values2(0), 0, HeInfo, 3)
                                 End If
                             Case 7
                                 If Looks(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, GP(1060).Values2(0), 0, HeInfo, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, panelObjs(1060).Values2(0), 0, HeInfo, 3)
                                 End If
                             Case 8
                                 If Looks(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, GP(1060).Values2(0), 0, HeInfo, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935541), 0, panelObjs(1060).Values2(0), 0, HeInfo, 3)
                                 End If
                             Case 9
                                 If Looks(0).BFE.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, GP(1060).Values2(0), 0, HeInfo, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935592), 0, panelObjs(1060).Values2(0), 0, HeInfo, 3)
                                 End If
                                 If Looks(0).BFH.NumSkipped > 0 Then
-                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, GP(1061).Values2(0), 0, HeInfo, 3)
+                                    ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935647), 0, panelObjs(1061).Values2(0), 0, HeInfo, 3)
                                 End If
                         End Select
                         ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1935702), 0, Looks(0).AltHypoStr, 0, HeInfo, 3)
@@ -942,7 +942,7 @@ Partial Module DesignReportWriter
                         End Select
                         ' Highlights the solved-for column. In power mode this is the power
                         ' heading. Otherwise it is one fixed heading plus the size heading or
-                        ' headings chosen by DesignOption, which was read from GP(323) when
+                        ' headings chosen by DesignOption, which was read from panelObjs(323) when
                         ' solving.
                         Select Case Settings.SolveFor
                             Case 6
@@ -1147,19 +1147,19 @@ Partial Module DesignReportWriter
 
             'Plots
             If Settings.PlotSettings.ShowPlots = 1 Or Settings.PlotSettings.Show3VarPlots = 1 Or Settings.PlotSettings.Show4VarPlots = 1 Then
-                ' The three plot passes share PlotSettings. Scatter takes its axes from GP(23) and
-                ' GP(24); line and bar take theirs from GP(62)–GP(64). Each pass overwrites the
+                ' The three plot passes share PlotSettings. Scatter takes its axes from panelObjs(23) and
+                ' panelObjs(24); line and bar take theirs from panelObjs(62)–panelObjs(64). Each pass overwrites the
                 ' axis, interactive and show-when fields, so every field must be set again before
                 ' its ApplyPlotOption call.
                 ChartTitles.TestName = StatsTitles(0)
-                Settings.PlotSettings.ProcIDNum = CType(Index, ProcId)
+                Settings.PlotSettings.ProcIDNum = CType(procedureId, ProcId)
                 Settings.PlotSettings.PowerDisplay = ChartBuilder.PowerDisplayModes.Power
                 Settings.PlotSettings.PlotDataInputType = _PlotDataInputType.TwoSample
                 Settings.PlotSettings.SampleSize1Index = 7
                 Settings.PlotSettings.iN2_R_Perc = 8
                 Settings.PlotSettings.SampleSizeType = CType(Settings.SampleSizeKind, _SampleSizeType)
-                Settings.PlotSettings.DisplayTotalN = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {GP(101).Values2(0)}, Nothing, Nothing, Nothing))
-                Settings.PlotSettings.TotalNTitle = CStr(GP(336).Values2(0))
+                Settings.PlotSettings.DisplayTotalN = CInt(NewLateBinding.LateGet(Nothing, GetType(Math), StringTable.GetResourceString(245132), New Object() {panelObjs(101).Values2(0)}, Nothing, Nothing, Nothing))
+                Settings.PlotSettings.TotalNTitle = CStr(panelObjs(336).Values2(0))
                 Settings.PlotSettings.UseR = CType(Settings.GroupAllocation, _UseRType)
                 ' Vals6 is passed alongside the arrays because row 6 no longer holds the entered
                 ' beta values.
@@ -1169,67 +1169,67 @@ Partial Module DesignReportWriter
                 ' The y axis is row SolveFor: 6 (beta, shown as power) in power mode, or 7 or 8
                 ' (the solved size) otherwise.
                 Settings.PlotSettings.iYAxisParm = Settings.SolveFor
-                If GP(23).Values2(0) > 0 Then
-                    Settings.PlotSettings.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(GP(23).Values2(0)), 1)))
+                If panelObjs(23).Values2(0) > 0 Then
+                    Settings.PlotSettings.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(panelObjs(23).Values2(0)), 1)))
                 Else
                     Settings.PlotSettings.iXAxisParm = 0
                 End If
-                If GP(24).Values2(0) > 0 Then
-                    Settings.PlotSettings.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(GP(24).Values2(0)), 1)))
+                If panelObjs(24).Values2(0) > 0 Then
+                    Settings.PlotSettings.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(panelObjs(24).Values2(0)), 1)))
                 Else
                     Settings.PlotSettings.iLegendParm = 0
                 End If
-                Settings.PlotSettings.Interactive = CInt(GP(25).Values2(0))
-                Settings.PlotSettings.ShowWhen = CType(CInt(GP(70).Values2(0)), ChartBuilder.ShowWhenMode)
-                ChartBuilder.ApplyPlotOption(GP(17).Values2(0), Settings.PlotSettings, PF)
+                Settings.PlotSettings.Interactive = CInt(panelObjs(25).Values2(0))
+                Settings.PlotSettings.ShowWhen = CType(CInt(panelObjs(70).Values2(0)), ChartBuilder.ShowWhenMode)
+                ChartBuilder.ApplyPlotOption(panelObjs(17).Values2(0), Settings.PlotSettings, panel)
 
                 Settings.PlotSettings.PlotSubType = ChartBuilder.PlotSubTypeKind.LineSubType
                 Settings.PlotSettings.iYAxisParm = Settings.SolveFor
-                If GP(62).Values2(0) > 0 Then
-                    Settings.PlotSettings.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(GP(62).Values2(0)), 1)))
+                If panelObjs(62).Values2(0) > 0 Then
+                    Settings.PlotSettings.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(panelObjs(62).Values2(0)), 1)))
                 Else
                     Settings.PlotSettings.iXAxisParm = 0
                 End If
-                If GP(63).Values2(0) > 0 Then
-                    Settings.PlotSettings.iZAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(GP(63).Values2(0)), 1)))
+                If panelObjs(63).Values2(0) > 0 Then
+                    Settings.PlotSettings.iZAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(panelObjs(63).Values2(0)), 1)))
                 Else
                     Settings.PlotSettings.iZAxisParm = 0
                 End If
-                If GP(64).Values2(0) > 0 Then
-                    Settings.PlotSettings.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(GP(64).Values2(0)), 1)))
+                If panelObjs(64).Values2(0) > 0 Then
+                    Settings.PlotSettings.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(panelObjs(64).Values2(0)), 1)))
                 Else
                     Settings.PlotSettings.iLegendParm = 0
                 End If
-                Settings.PlotSettings.Interactive = CInt(GP(53).Values2(0))
-                Settings.PlotSettings.ShowWhen = CType(CInt(GP(71).Values2(0)), ChartBuilder.ShowWhenMode)
-                ChartBuilder.ApplyPlotOption(GP(52).Values2(0), Settings.PlotSettings, PF)
+                Settings.PlotSettings.Interactive = CInt(panelObjs(53).Values2(0))
+                Settings.PlotSettings.ShowWhen = CType(CInt(panelObjs(71).Values2(0)), ChartBuilder.ShowWhenMode)
+                ChartBuilder.ApplyPlotOption(panelObjs(52).Values2(0), Settings.PlotSettings, panel)
 
                 Settings.PlotSettings.PlotSubType = ChartBuilder.PlotSubTypeKind.BarSubType
                 Settings.PlotSettings.iYAxisParm = Settings.SolveFor
-                If GP(62).Values2(0) > 0 Then
-                    Settings.PlotSettings.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(GP(62).Values2(0)), 1)))
+                If panelObjs(62).Values2(0) > 0 Then
+                    Settings.PlotSettings.iXAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(panelObjs(62).Values2(0)), 1)))
                 Else
                     Settings.PlotSettings.iXAxisParm = 0
                 End If
-                If GP(63).Values2(0) > 0 Then
-                    Settings.PlotSettings.iZAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(GP(63).Values2(0)), 1)))
+                If panelObjs(63).Values2(0) > 0 Then
+                    Settings.PlotSettings.iZAxisParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(panelObjs(63).Values2(0)), 1)))
                 Else
                     Settings.PlotSettings.iZAxisParm = 0
                 End If
-                If GP(64).Values2(0) > 0 Then
-                    Settings.PlotSettings.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(GP(64).Values2(0)), 1)))
+                If panelObjs(64).Values2(0) > 0 Then
+                    Settings.PlotSettings.iLegendParm = CInt(Val(Mid(StringTable.GetResourceString(1968134), CInt(panelObjs(64).Values2(0)), 1)))
                 Else
                     Settings.PlotSettings.iLegendParm = 0
                 End If
-                Settings.PlotSettings.Interactive = CInt(GP(55).Values2(0))
-                Settings.PlotSettings.ShowWhen = CType(CInt(GP(72).Values2(0)), ChartBuilder.ShowWhenMode)
-                ChartBuilder.ApplyPlotOption(GP(54).Values2(0), Settings.PlotSettings, PF)
+                Settings.PlotSettings.Interactive = CInt(panelObjs(55).Values2(0))
+                Settings.PlotSettings.ShowWhen = CType(CInt(panelObjs(72).Values2(0)), ChartBuilder.ShowWhenMode)
+                ChartBuilder.ApplyPlotOption(panelObjs(54).Values2(0), Settings.PlotSettings, panel)
             End If
 
             ' Ruler and section layout are added only when some plot was requested. A blank line
             ' separates them from the table only when a table was written.
             If Settings.PlotSettings.ShowPlots = 1 Or Settings.PlotSettings.Show3VarPlots = 1 Or Settings.PlotSettings.Show4VarPlots = 1 Then
-                RtfFormatting.AppendText(PF.RichTextBox_Notes, TitleStrings(6))
+                RtfFormatting.AppendText(panel.RichTextBox_Notes, TitleStrings(6))
                 HeInfo.PictureSizeFlag = 1
                 HeInfo.FirstSectionTitle = 1
                 If Settings.ShowReport = 1 Then
@@ -1241,7 +1241,7 @@ Partial Module DesignReportWriter
             ' Section lists and panel notes are handled on every non-export run, with or without
             ' plots.
             ArgumentBridge.ReadSectionLists(0, NumSections, SectionTitles, TitleStrings)
-            PF.ShowPanelNotes(CInt(GP(90).Values2(0)), HeInfo)
+            panel.ShowPanelNotes(CInt(panelObjs(90).Values2(0)), HeInfo)
         End If
 
 ' Both the normal end and ErrHandler (through Resume) arrive here, which restores editing and the
