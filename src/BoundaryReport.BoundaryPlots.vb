@@ -2,11 +2,11 @@ Imports RENLEVO1
 Partial Module BoundaryReport
 
     ''' <summary>
-    ''' Plots each look's z-statistic and its bounds against information level. Stage, GSSub and
-    ''' ZType are read at indices 1 to Stage(0).NumStages. Bounds always come from the row
-    ''' Stage(N1), so N1 must be a valid index into Stage.
+    ''' Plots each look's z-statistic and its bounds against information level. looks, subjects and
+    ''' zTypes are read at indices 1 to looks(0).NumStages. Bounds always come from the row
+    ''' looks(currentLook), so currentLook must be a valid index into looks.
     ''' </summary>
-    Private Sub BuildInfoBoundaryPlot(ByRef N1 As Integer, ByRef Stage As DesignModel.LookType(), ByRef P1 As PanelObjects.PanelObjType(), ByRef GS As DesignModel.GroupSequentialType, ByRef GSSub As DesignModel.GSSubjectType(), ByRef LB As Double, ByRef ZType As Integer(), ByRef W1 As Pass2023.PanelFrm)
+    Private Sub BuildInfoBoundaryPlot(ByRef currentLook As Integer, ByRef looks As DesignModel.LookType(), ByRef panelObjs As PanelObjects.PanelObjType(), ByRef design As DesignModel.GroupSequentialType, ByRef subjects As DesignModel.GSSubjectType(), ByRef boundLimit As Double, ByRef zTypes As Integer(), ByRef panel As Pass2023.PanelFrm)
         'z-statistic versus information within pass
         'includes data and graph
         'x=information, y=z-statistic(effect size if poissontest), group=zbound 
@@ -20,7 +20,7 @@ Partial Module BoundaryReport
         Dim NumCol As Integer
         Dim ss As Integer 'setup size flag
 
-        NumStages = Stage(0).NumStages
+        NumStages = looks(0).NumStages
         If NumStages < 0 Then Exit Sub
 
         SPIn2.CurveFitFlag = 3
@@ -29,7 +29,7 @@ Partial Module BoundaryReport
 
         ' NumIter is always Key + 1. Key picks the panel whose plot settings and Values2(0) feed
         ' the output. NumIter picks the panel whose Values2(0) sets EditInteractive.
-        Select Case Stage(0).GSDesign
+        Select Case looks(0).GSDesign
             Case 1
                 Key = 1167
                 NumIter = 1168
@@ -62,7 +62,7 @@ Partial Module BoundaryReport
         ' The ReDim gives indices 0 and 1. Only index 1 is named, matching Group = 1 on every row.
         ReDim SPIn2.GroupName(SPIn2.NumGroups)
         SPIn2.GroupName(1) = StringTable.GetResourceString(268918)
-        SPIn2.EditInteractive = P1(NumIter).Values2(0)
+        SPIn2.EditInteractive = panelObjs(NumIter).Values2(0)
         SPIn2.Overlay = 0
         SPIn2.Labels.XVar = StringTable.GetResourceString(74411)
         SPIn2.Labels.YVar = StringTable.GetResourceString(268933)
@@ -77,20 +77,20 @@ Partial Module BoundaryReport
         SPIn2.Labels.YVarDataType = PlotDrawing.VariableDataType.Numeric
 
 
-        SPIn2.PlotSubType = P1(Key).PlotSubType
-        SPIn2.ShowRadiusPct = P1(Key).ShowRadiusPct
-        SPIn2.ShowNoInt = P1(Key).ShowNoInt
+        SPIn2.PlotSubType = panelObjs(Key).PlotSubType
+        SPIn2.ShowRadiusPct = panelObjs(Key).ShowRadiusPct
+        SPIn2.ShowNoInt = panelObjs(Key).ShowNoInt
         SPIn2.NumRows = NumStages
         ' Data2 runs 0 to NumStages, but rows start at 1, so element 0 is never filled.
         ReDim Data2(NumStages)
 
-        SPIn2.GSParms = GS.GSParms.Clone
+        SPIn2.GSParms = design.GSParms.Clone
         ' The information plot uses 3. The time and look plots use 4 and 1.
         SPIn2.GSParms.GSPlotType = 3
         SPIn2.GSParms.CrossedEfficacy = 3
         SPIn2.GSParms.CrossedFutility = 2
-        SPIn2.GSParms.GSDesign = Stage(0).GSDesign
-        SPIn2.GSParms.GSDirection = Stage(0).AlternativeHypo
+        SPIn2.GSParms.GSDesign = looks(0).GSDesign
+        SPIn2.GSParms.GSDirection = looks(0).AlternativeHypo
         ReDim SPIn2.GSParms.OrigLabel(9)
         ReDim SPIn2.GSParms.ActiveLabel(9)
         SPIn2.GSParms.OrigLabel(1) = StringTable.GetResourceString(55286)
@@ -103,20 +103,20 @@ Partial Module BoundaryReport
 
         ' Design 4 gets both label overrides, slots 2 and 4. Slots 8 and 9 of the 0-to-9 label
         ' arrays are never filled here.
-        If Stage(0).GSDesign = 1 Or Stage(0).GSDesign = 4 Then SPIn2.GSParms.OrigLabel(2) = StringTable.GetResourceString(74792)
-        If Stage(0).GSDesign = 7 Or Stage(0).GSDesign = 4 Then SPIn2.GSParms.OrigLabel(4) = StringTable.GetResourceString(74827)
+        If looks(0).GSDesign = 1 Or looks(0).GSDesign = 4 Then SPIn2.GSParms.OrigLabel(2) = StringTable.GetResourceString(74792)
+        If looks(0).GSDesign = 7 Or looks(0).GSDesign = 4 Then SPIn2.GSParms.OrigLabel(4) = StringTable.GetResourceString(74827)
         SPIn2.GSParms.BuildActiveLabels()
         ReDim SPIn2.GSParms.LineUpDown(9)
-        SetLineUpDown(SPIn2, Stage)
+        SetLineUpDown(SPIn2, looks)
         For i = 1 To NumStages
             With Data2(i)
-                .Text = GSSub(i).Row.ToString
+                .Text = subjects(i).Row.ToString
                 .W = 1.0
                 .F = 1.0
-                ' Only looks 1 to N1 have an observed statistic. Later looks get -1.7E+308, the
-                ' same value given below to bounds equal to plus or minus LB.
-                If i <= N1 Then
-                    .Y = Stage(i).Z
+                ' Only looks 1 to currentLook have an observed statistic. Later looks get -1.7E+308, the
+                ' same value given below to bounds equal to plus or minus boundLimit.
+                If i <= currentLook Then
+                    .Y = looks(i).Z
                 Else
                     .Y = -1.7E+308
                 End If
@@ -124,39 +124,39 @@ Partial Module BoundaryReport
                 ReDim .GS(0)
                 ' Hi and Lo bounds swap roles with the test direction. For any direction other
                 ' than LOWER or UPPER, none of the four bounds is assigned here.
-                Select Case Stage(N1).BE.TestDirection
+                Select Case looks(currentLook).BE.TestDirection
                     Case DesignModel.CRITICALVALUE1SIDEDTYPE.LOWER
-                        .GS(0).Eff1 = Stage(N1).BE.HiBndZ(i)
-                        .GS(0).Eff2 = Stage(N1).BH.LoBndZ(i)
+                        .GS(0).Eff1 = looks(currentLook).BE.HiBndZ(i)
+                        .GS(0).Eff2 = looks(currentLook).BH.LoBndZ(i)
 
-                        .GS(0).Fut1 = Stage(N1).BFE.LoBndZ(i)
-                        .GS(0).Fut2 = Stage(N1).BFH.HiBndZ(i)
+                        .GS(0).Fut1 = looks(currentLook).BFE.LoBndZ(i)
+                        .GS(0).Fut2 = looks(currentLook).BFH.HiBndZ(i)
                     Case DesignModel.CRITICALVALUE1SIDEDTYPE.UPPER
-                        .GS(0).Eff1 = Stage(N1).BE.LoBndZ(i)
-                        .GS(0).Eff2 = Stage(N1).BH.HiBndZ(i)
+                        .GS(0).Eff1 = looks(currentLook).BE.LoBndZ(i)
+                        .GS(0).Eff2 = looks(currentLook).BH.HiBndZ(i)
 
-                        .GS(0).Fut1 = Stage(N1).BFE.HiBndZ(i)
-                        .GS(0).Fut2 = Stage(N1).BFH.LoBndZ(i)
+                        .GS(0).Fut1 = looks(currentLook).BFE.HiBndZ(i)
+                        .GS(0).Fut2 = looks(currentLook).BFH.LoBndZ(i)
                 End Select
-                ' These are exact equality tests against +LB and -LB. A bound is replaced by
-                ' -1.7E+308 only if it holds LB exactly: with LB = 1000, a bound of 999.9999 is
+                ' These are exact equality tests against +boundLimit and -boundLimit. A bound is replaced by
+                ' -1.7E+308 only if it holds boundLimit exactly: with boundLimit = 1000, a bound of 999.9999 is
                 ' kept.
-                If .GS(0).Fut1 = LB Or .GS(0).Fut1 = -LB Then .GS(0).Fut1 = -1.7E+308
-                If .GS(0).Fut2 = LB Or .GS(0).Fut2 = -LB Then .GS(0).Fut2 = -1.7E+308
-                If .GS(0).Eff1 = LB Or .GS(0).Eff1 = -LB Then .GS(0).Eff1 = -1.7E+308
-                If .GS(0).Eff2 = LB Or .GS(0).Eff2 = -LB Then .GS(0).Eff2 = -1.7E+308
-                .GS(0).Info = Stage(N1).InfoVal(i)
-                .GS(0).Time = Stage(N1).TimeVal(i)
+                If .GS(0).Fut1 = boundLimit Or .GS(0).Fut1 = -boundLimit Then .GS(0).Fut1 = -1.7E+308
+                If .GS(0).Fut2 = boundLimit Or .GS(0).Fut2 = -boundLimit Then .GS(0).Fut2 = -1.7E+308
+                If .GS(0).Eff1 = boundLimit Or .GS(0).Eff1 = -boundLimit Then .GS(0).Eff1 = -1.7E+308
+                If .GS(0).Eff2 = boundLimit Or .GS(0).Eff2 = -boundLimit Then .GS(0).Eff2 = -1.7E+308
+                .GS(0).Info = looks(currentLook).InfoVal(i)
+                .GS(0).Time = looks(currentLook).TimeVal(i)
                 ' Total subjects at the look: N1(i) = 40 and N2(i) = 45 give N = 85.
-                .GS(0).N = Stage(N1).N1(i) + Stage(N1).N2(i)
-                .GS(0).N1 = Stage(N1).N1(i)
-                .GS(0).N2 = Stage(N1).N2(i)
+                .GS(0).N = looks(currentLook).N1(i) + looks(currentLook).N2(i)
+                .GS(0).N1 = looks(currentLook).N1(i)
+                .GS(0).N2 = looks(currentLook).N2(i)
                 .GS(0).Look = i
-                .GS(0).ZType = ZType(i)
-                ' Both branches resolve to Stage(N1).InfoVal(i), so reached and later looks share
+                .GS(0).ZType = zTypes(i)
+                ' Both branches resolve to looks(currentLook).InfoVal(i), so reached and later looks share
                 ' one information scale.
-                If i > N1 Then
-                    .X = Stage(N1).InfoVal(i)
+                If i > currentLook Then
+                    .X = looks(currentLook).InfoVal(i)
                 Else
                     .X = .GS(0).Info
                 End If
@@ -168,7 +168,7 @@ Partial Module BoundaryReport
         If NumStages > 0 Then
             SPIn2.NumRows = NumStages
             ss = 0
-            Call BuildPanelOutput(ss, SPIn2, Data2, GS.NumPlots1, GS.WmfName1, P1(Key).Values2(0), W1)
+            Call BuildPanelOutput(ss, SPIn2, Data2, design.NumPlots1, design.WmfName1, panelObjs(Key).Values2(0), panel)
         End If
     End Sub
 
@@ -176,7 +176,7 @@ Partial Module BoundaryReport
     ''' Same data and preconditions as BuildInfoBoundaryPlot, except X is elapsed time, GSPlotType
     ''' is 4 and the setup size flag is 3.
     ''' </summary>
-    Private Sub BuildTimeBoundaryPlot(ByRef N1 As Integer, ByRef Stage As DesignModel.LookType(), ByRef P1 As PanelObjects.PanelObjType(), ByRef GS As DesignModel.GroupSequentialType, ByRef GSSub As DesignModel.GSSubjectType(), ByRef LB As Double, ByRef ZType As Integer(), ByRef W1 As Pass2023.PanelFrm)
+    Private Sub BuildTimeBoundaryPlot(ByRef currentLook As Integer, ByRef looks As DesignModel.LookType(), ByRef panelObjs As PanelObjects.PanelObjType(), ByRef design As DesignModel.GroupSequentialType, ByRef subjects As DesignModel.GSSubjectType(), ByRef boundLimit As Double, ByRef zTypes As Integer(), ByRef panel As Pass2023.PanelFrm)
         'z-statistic versus time within pass
         'includes data and graph
         'x=time, y=z-statistic(effect size if poissontest), group=zbound 
@@ -190,7 +190,7 @@ Partial Module BoundaryReport
         Dim NumCol As Integer
         Dim ss As Integer 'setup size flag
 
-        NumStages = Stage(0).NumStages
+        NumStages = looks(0).NumStages
         If NumStages < 0 Then Exit Sub
 
         SPIn2.CurveFitFlag = 3
@@ -199,7 +199,7 @@ Partial Module BoundaryReport
 
         ' NumIter is always Key + 1, as in the information plot, but over a separate range of
         ' panel indices.
-        Select Case Stage(0).GSDesign
+        Select Case looks(0).GSDesign
             Case 1
                 Key = 1334
                 NumIter = 1335
@@ -231,7 +231,7 @@ Partial Module BoundaryReport
         SPIn2.NumGroups = 1
         ReDim SPIn2.GroupName(SPIn2.NumGroups)
         SPIn2.GroupName(1) = StringTable.GetResourceString(268918)
-        SPIn2.EditInteractive = P1(NumIter).Values2(0)
+        SPIn2.EditInteractive = panelObjs(NumIter).Values2(0)
         SPIn2.Overlay = 0
         SPIn2.Labels.XVar = StringTable.GetResourceString(74457)
         SPIn2.Labels.YVar = StringTable.GetResourceString(268933)
@@ -246,18 +246,18 @@ Partial Module BoundaryReport
         SPIn2.Labels.YVarDataType = PlotDrawing.VariableDataType.Numeric
 
 
-        SPIn2.PlotSubType = P1(Key).PlotSubType
-        SPIn2.ShowRadiusPct = P1(Key).ShowRadiusPct
-        SPIn2.ShowNoInt = P1(Key).ShowNoInt
+        SPIn2.PlotSubType = panelObjs(Key).PlotSubType
+        SPIn2.ShowRadiusPct = panelObjs(Key).ShowRadiusPct
+        SPIn2.ShowNoInt = panelObjs(Key).ShowNoInt
         SPIn2.NumRows = NumStages
         ReDim Data2(NumStages)
 
-        SPIn2.GSParms = GS.GSParms.Clone
+        SPIn2.GSParms = design.GSParms.Clone
         SPIn2.GSParms.GSPlotType = 4
         SPIn2.GSParms.CrossedEfficacy = 3
         SPIn2.GSParms.CrossedFutility = 2
-        SPIn2.GSParms.GSDesign = Stage(0).GSDesign
-        SPIn2.GSParms.GSDirection = Stage(0).AlternativeHypo
+        SPIn2.GSParms.GSDesign = looks(0).GSDesign
+        SPIn2.GSParms.GSDirection = looks(0).AlternativeHypo
         ReDim SPIn2.GSParms.OrigLabel(9)
         ReDim SPIn2.GSParms.ActiveLabel(9)
         SPIn2.GSParms.OrigLabel(1) = StringTable.GetResourceString(55286)
@@ -268,18 +268,18 @@ Partial Module BoundaryReport
         SPIn2.GSParms.OrigLabel(6) = StringTable.GetResourceString(269006)
         SPIn2.GSParms.OrigLabel(7) = StringTable.GetResourceString(269045)
 
-        If Stage(0).GSDesign = 1 Or Stage(0).GSDesign = 4 Then SPIn2.GSParms.OrigLabel(2) = StringTable.GetResourceString(74792)
-        If Stage(0).GSDesign = 7 Or Stage(0).GSDesign = 4 Then SPIn2.GSParms.OrigLabel(4) = StringTable.GetResourceString(74827)
+        If looks(0).GSDesign = 1 Or looks(0).GSDesign = 4 Then SPIn2.GSParms.OrigLabel(2) = StringTable.GetResourceString(74792)
+        If looks(0).GSDesign = 7 Or looks(0).GSDesign = 4 Then SPIn2.GSParms.OrigLabel(4) = StringTable.GetResourceString(74827)
         SPIn2.GSParms.BuildActiveLabels()
         ReDim SPIn2.GSParms.LineUpDown(9)
-        SetLineUpDown(SPIn2, Stage)
+        SetLineUpDown(SPIn2, looks)
         For i = 1 To NumStages
             With Data2(i)
-                .Text = GSSub(i).Row.ToString
+                .Text = subjects(i).Row.ToString
                 .W = 1.0
                 .F = 1.0
-                If i <= N1 Then
-                    .Y = Stage(i).Z
+                If i <= currentLook Then
+                    .Y = looks(i).Z
                 Else
                     .Y = -1.7E+308
                 End If
@@ -287,36 +287,36 @@ Partial Module BoundaryReport
                 ReDim .GS(0)
                 ' Same direction-dependent swap of Hi and Lo bounds as in the information plot.
                 ' Other directions leave the bounds unassigned.
-                Select Case Stage(N1).BE.TestDirection
+                Select Case looks(currentLook).BE.TestDirection
                     Case DesignModel.CRITICALVALUE1SIDEDTYPE.LOWER
-                        .GS(0).Eff1 = Stage(N1).BE.HiBndZ(i)
-                        .GS(0).Eff2 = Stage(N1).BH.LoBndZ(i)
+                        .GS(0).Eff1 = looks(currentLook).BE.HiBndZ(i)
+                        .GS(0).Eff2 = looks(currentLook).BH.LoBndZ(i)
 
-                        .GS(0).Fut1 = Stage(N1).BFE.LoBndZ(i)
-                        .GS(0).Fut2 = Stage(N1).BFH.HiBndZ(i)
+                        .GS(0).Fut1 = looks(currentLook).BFE.LoBndZ(i)
+                        .GS(0).Fut2 = looks(currentLook).BFH.HiBndZ(i)
                     Case DesignModel.CRITICALVALUE1SIDEDTYPE.UPPER
-                        .GS(0).Eff1 = Stage(N1).BE.LoBndZ(i)
-                        .GS(0).Eff2 = Stage(N1).BH.HiBndZ(i)
+                        .GS(0).Eff1 = looks(currentLook).BE.LoBndZ(i)
+                        .GS(0).Eff2 = looks(currentLook).BH.HiBndZ(i)
 
-                        .GS(0).Fut1 = Stage(N1).BFE.HiBndZ(i)
-                        .GS(0).Fut2 = Stage(N1).BFH.LoBndZ(i)
+                        .GS(0).Fut1 = looks(currentLook).BFE.HiBndZ(i)
+                        .GS(0).Fut2 = looks(currentLook).BFH.LoBndZ(i)
                 End Select
-                ' Same exact-equality test against plus or minus LB as in the information plot.
-                If .GS(0).Fut1 = LB Or .GS(0).Fut1 = -LB Then .GS(0).Fut1 = -1.7E+308
-                If .GS(0).Fut2 = LB Or .GS(0).Fut2 = -LB Then .GS(0).Fut2 = -1.7E+308
-                If .GS(0).Eff1 = LB Or .GS(0).Eff1 = -LB Then .GS(0).Eff1 = -1.7E+308
-                If .GS(0).Eff2 = LB Or .GS(0).Eff2 = -LB Then .GS(0).Eff2 = -1.7E+308
-                .GS(0).Info = Stage(N1).InfoVal(i)
-                .GS(0).Time = Stage(N1).TimeVal(i)
-                .GS(0).N = Stage(N1).N1(i) + Stage(N1).N2(i)
-                .GS(0).N1 = Stage(N1).N1(i)
-                .GS(0).N2 = Stage(N1).N2(i)
+                ' Same exact-equality test against plus or minus boundLimit as in the information plot.
+                If .GS(0).Fut1 = boundLimit Or .GS(0).Fut1 = -boundLimit Then .GS(0).Fut1 = -1.7E+308
+                If .GS(0).Fut2 = boundLimit Or .GS(0).Fut2 = -boundLimit Then .GS(0).Fut2 = -1.7E+308
+                If .GS(0).Eff1 = boundLimit Or .GS(0).Eff1 = -boundLimit Then .GS(0).Eff1 = -1.7E+308
+                If .GS(0).Eff2 = boundLimit Or .GS(0).Eff2 = -boundLimit Then .GS(0).Eff2 = -1.7E+308
+                .GS(0).Info = looks(currentLook).InfoVal(i)
+                .GS(0).Time = looks(currentLook).TimeVal(i)
+                .GS(0).N = looks(currentLook).N1(i) + looks(currentLook).N2(i)
+                .GS(0).N1 = looks(currentLook).N1(i)
+                .GS(0).N2 = looks(currentLook).N2(i)
                 .GS(0).Look = i
-                .GS(0).ZType = ZType(i)
-                ' Both branches resolve to Stage(N1).TimeVal(i), so reached and later looks share
+                .GS(0).ZType = zTypes(i)
+                ' Both branches resolve to looks(currentLook).TimeVal(i), so reached and later looks share
                 ' one time scale.
-                If i > N1 Then
-                    .X = Stage(N1).TimeVal(i)
+                If i > currentLook Then
+                    .X = looks(currentLook).TimeVal(i)
                 Else
                     .X = .GS(0).Time
                 End If
@@ -327,15 +327,15 @@ Partial Module BoundaryReport
         If NumStages > 0 Then
             SPIn2.NumRows = NumStages
             ss = 3
-            Call BuildPanelOutput(ss, SPIn2, Data2, GS.NumPlots1, GS.WmfName1, P1(Key).Values2(0), W1)
+            Call BuildPanelOutput(ss, SPIn2, Data2, design.NumPlots1, design.WmfName1, panelObjs(Key).Values2(0), panel)
         End If
     End Sub
 
     ''' <summary>
-    ''' X is the look number itself. This sub has the same preconditions on Stage, GSSub, ZType and
-    ''' N1 as the other two, with GSPlotType 1 and setup size flag 1.
+    ''' X is the look number itself. This sub has the same preconditions on looks, subjects, zTypes and
+    ''' currentLook as the other two, with GSPlotType 1 and setup size flag 1.
     ''' </summary>
-    Private Sub BuildGroupSeqPlotOne(ByRef N1 As Integer, ByRef Stage As DesignModel.LookType(), ByRef P1 As PanelObjects.PanelObjType(), ByRef GS As DesignModel.GroupSequentialType, ByRef GSSub As DesignModel.GSSubjectType(), ByRef LB As Double, ByRef ZType As Integer(), ByRef W1 As Pass2023.PanelFrm)
+    Private Sub BuildGroupSeqPlotOne(ByRef currentLook As Integer, ByRef looks As DesignModel.LookType(), ByRef panelObjs As PanelObjects.PanelObjType(), ByRef design As DesignModel.GroupSequentialType, ByRef subjects As DesignModel.GSSubjectType(), ByRef boundLimit As Double, ByRef zTypes As Integer(), ByRef panel As Pass2023.PanelFrm)
         'z-statistic versus look within pass
         'includes data and graph
         'x=look, y=z-statistic(effect size if poissontest), group=zbound 
@@ -349,7 +349,7 @@ Partial Module BoundaryReport
         Dim NumCol As Integer
         Dim ss As Integer 'setup size flag
 
-        NumStages = Stage(0).NumStages
+        NumStages = looks(0).NumStages
         If NumStages < 0 Then Exit Sub
 
         SPIn2.CurveFitFlag = 3
@@ -357,7 +357,7 @@ Partial Module BoundaryReport
         SPIn2.VariableLabels = 0
 
         ' NumIter is always Key + 1 here as well.
-        Select Case Stage(0).GSDesign
+        Select Case looks(0).GSDesign
             Case 1
                 Key = 1110
                 NumIter = 1111
@@ -389,7 +389,7 @@ Partial Module BoundaryReport
         SPIn2.NumGroups = 1
         ReDim SPIn2.GroupName(SPIn2.NumGroups)
         SPIn2.GroupName(1) = StringTable.GetResourceString(268918)
-        SPIn2.EditInteractive = P1(NumIter).Values2(0)
+        SPIn2.EditInteractive = panelObjs(NumIter).Values2(0)
         SPIn2.Overlay = 0
         SPIn2.Labels.XVar = StringTable.GetResourceString(74400)
         SPIn2.Labels.YVar = StringTable.GetResourceString(268933)
@@ -404,18 +404,18 @@ Partial Module BoundaryReport
         SPIn2.Labels.YVarDataType = PlotDrawing.VariableDataType.Numeric
 
 
-        SPIn2.PlotSubType = P1(Key).PlotSubType
-        SPIn2.ShowRadiusPct = P1(Key).ShowRadiusPct
-        SPIn2.ShowNoInt = P1(Key).ShowNoInt
+        SPIn2.PlotSubType = panelObjs(Key).PlotSubType
+        SPIn2.ShowRadiusPct = panelObjs(Key).ShowRadiusPct
+        SPIn2.ShowNoInt = panelObjs(Key).ShowNoInt
         SPIn2.NumRows = NumStages
         ReDim Data2(NumStages)
 
-        SPIn2.GSParms = GS.GSParms.Clone
+        SPIn2.GSParms = design.GSParms.Clone
         SPIn2.GSParms.GSPlotType = 1
         SPIn2.GSParms.CrossedEfficacy = 3
         SPIn2.GSParms.CrossedFutility = 2
-        SPIn2.GSParms.GSDesign = Stage(0).GSDesign
-        SPIn2.GSParms.GSDirection = Stage(0).AlternativeHypo
+        SPIn2.GSParms.GSDesign = looks(0).GSDesign
+        SPIn2.GSParms.GSDirection = looks(0).AlternativeHypo
         ReDim SPIn2.GSParms.OrigLabel(9)
         ReDim SPIn2.GSParms.ActiveLabel(9)
         SPIn2.GSParms.OrigLabel(1) = StringTable.GetResourceString(55286)
@@ -426,62 +426,62 @@ Partial Module BoundaryReport
         SPIn2.GSParms.OrigLabel(6) = StringTable.GetResourceString(269006)
         SPIn2.GSParms.OrigLabel(7) = StringTable.GetResourceString(269045)
 
-        If Stage(0).GSDesign = 1 Or Stage(0).GSDesign = 4 Then SPIn2.GSParms.OrigLabel(2) = StringTable.GetResourceString(74792)
-        If Stage(0).GSDesign = 7 Or Stage(0).GSDesign = 4 Then SPIn2.GSParms.OrigLabel(4) = StringTable.GetResourceString(74827)
+        If looks(0).GSDesign = 1 Or looks(0).GSDesign = 4 Then SPIn2.GSParms.OrigLabel(2) = StringTable.GetResourceString(74792)
+        If looks(0).GSDesign = 7 Or looks(0).GSDesign = 4 Then SPIn2.GSParms.OrigLabel(4) = StringTable.GetResourceString(74827)
         SPIn2.GSParms.BuildActiveLabels()
         ReDim SPIn2.GSParms.LineUpDown(9)
-        SetLineUpDown(SPIn2, Stage)
+        SetLineUpDown(SPIn2, looks)
 
         For i = 1 To NumStages
             With Data2(i)
-                .Text = GSSub(i).Row.ToString
+                .Text = subjects(i).Row.ToString
                 .W = 1.0
                 .F = 1.0
                 ' Looks are evenly spaced at 1, 2, 3, and so on, whatever their information or
                 ' time values. Those values are still carried in GS(0).Info and GS(0).Time.
                 .X = i
-                ' Only looks 1 to N1 have an observed statistic. Later looks get -1.7E+308.
-                If i <= N1 Then
-                    .Y = Stage(i).Z
+                ' Only looks 1 to currentLook have an observed statistic. Later looks get -1.7E+308.
+                If i <= currentLook Then
+                    .Y = looks(i).Z
                 Else
                     .Y = -1.7E+308
                 End If
                 .Group = 1 'C1 and Fut is group 1
                 ReDim .GS(0)
                 ' Same direction-dependent choice of bounds as in the information plot.
-                Select Case Stage(N1).BE.TestDirection
+                Select Case looks(currentLook).BE.TestDirection
                     Case DesignModel.CRITICALVALUE1SIDEDTYPE.LOWER
-                        .GS(0).Eff1 = Stage(N1).BE.HiBndZ(i)
-                        .GS(0).Eff2 = Stage(N1).BH.LoBndZ(i)
+                        .GS(0).Eff1 = looks(currentLook).BE.HiBndZ(i)
+                        .GS(0).Eff2 = looks(currentLook).BH.LoBndZ(i)
 
-                        .GS(0).Fut1 = Stage(N1).BFE.LoBndZ(i)
-                        .GS(0).Fut2 = Stage(N1).BFH.HiBndZ(i)
+                        .GS(0).Fut1 = looks(currentLook).BFE.LoBndZ(i)
+                        .GS(0).Fut2 = looks(currentLook).BFH.HiBndZ(i)
                     Case DesignModel.CRITICALVALUE1SIDEDTYPE.UPPER
-                        .GS(0).Eff1 = Stage(N1).BE.LoBndZ(i)
-                        .GS(0).Eff2 = Stage(N1).BH.HiBndZ(i)
+                        .GS(0).Eff1 = looks(currentLook).BE.LoBndZ(i)
+                        .GS(0).Eff2 = looks(currentLook).BH.HiBndZ(i)
 
-                        .GS(0).Fut1 = Stage(N1).BFE.HiBndZ(i)
-                        .GS(0).Fut2 = Stage(N1).BFH.LoBndZ(i)
+                        .GS(0).Fut1 = looks(currentLook).BFE.HiBndZ(i)
+                        .GS(0).Fut2 = looks(currentLook).BFH.LoBndZ(i)
                 End Select
-                ' Exact equality against plus or minus LB, as in the other two plots.
-                If .GS(0).Fut1 = LB Or .GS(0).Fut1 = -LB Then .GS(0).Fut1 = -1.7E+308
-                If .GS(0).Fut2 = LB Or .GS(0).Fut2 = -LB Then .GS(0).Fut2 = -1.7E+308
-                If .GS(0).Eff1 = LB Or .GS(0).Eff1 = -LB Then .GS(0).Eff1 = -1.7E+308
-                If .GS(0).Eff2 = LB Or .GS(0).Eff2 = -LB Then .GS(0).Eff2 = -1.7E+308
-                .GS(0).Info = Stage(N1).InfoVal(i)
-                .GS(0).Time = Stage(N1).TimeVal(i)
-                .GS(0).N = Stage(N1).N1(i) + Stage(N1).N2(i)
-                .GS(0).N1 = Stage(N1).N1(i)
-                .GS(0).N2 = Stage(N1).N2(i)
+                ' Exact equality against plus or minus boundLimit, as in the other two plots.
+                If .GS(0).Fut1 = boundLimit Or .GS(0).Fut1 = -boundLimit Then .GS(0).Fut1 = -1.7E+308
+                If .GS(0).Fut2 = boundLimit Or .GS(0).Fut2 = -boundLimit Then .GS(0).Fut2 = -1.7E+308
+                If .GS(0).Eff1 = boundLimit Or .GS(0).Eff1 = -boundLimit Then .GS(0).Eff1 = -1.7E+308
+                If .GS(0).Eff2 = boundLimit Or .GS(0).Eff2 = -boundLimit Then .GS(0).Eff2 = -1.7E+308
+                .GS(0).Info = looks(currentLook).InfoVal(i)
+                .GS(0).Time = looks(currentLook).TimeVal(i)
+                .GS(0).N = looks(currentLook).N1(i) + looks(currentLook).N2(i)
+                .GS(0).N1 = looks(currentLook).N1(i)
+                .GS(0).N2 = looks(currentLook).N2(i)
                 .GS(0).Look = i
-                .GS(0).ZType = ZType(i)
+                .GS(0).ZType = zTypes(i)
             End With
         Next i
         ' With zero stages nothing is passed to BuildPanelOutput.
         If NumStages > 0 Then
             SPIn2.NumRows = NumStages
             ss = 1
-            Call BuildPanelOutput(ss, SPIn2, Data2, GS.NumPlots1, GS.WmfName1, P1(Key).Values2(0), W1)
+            Call BuildPanelOutput(ss, SPIn2, Data2, design.NumPlots1, design.WmfName1, panelObjs(Key).Values2(0), panel)
         End If
     End Sub
 
