@@ -57,49 +57,49 @@ Partial Module BoundaryProbabilityCalculator
 
     ''' <summary>
     ''' Picks the spending tables by design. Designs 1, 2, 4, 5, 7 and 8 write table 0. Designs 3, 6
-    ''' and 9 write tables 1, 2 and 3 in that order when boundaryOption is 0, otherwise only table
+    ''' and 9 write tables 1, 2 and 3 in that order when errorCode is 0, otherwise only table
     ''' 1. Any other design value writes nothing.
     ''' </summary>
-    Private Sub DispatchByDesign(ByRef lookIndex As Integer, ByRef rowCount As Integer, ByRef looks() As DesignModel.LookType, ByRef lookCount As Integer, ByRef boundaryOption As Integer, ByRef designValue As Double, ByRef valueFormat As String, ByRef textFormat As String, ByRef labelFormat As String, ByRef proportionFormat As String, ByRef extraFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
+    Private Sub DispatchByDesign(ByRef lookIndex As Integer, ByRef lookCount As Integer, ByRef looks() As DesignModel.LookType, ByRef rowCount As Integer, ByRef errorCode As Integer, ByRef alpha As Double, ByRef spentFormat As String, ByRef boundaryFormat As String, ByRef infoFormat As String, ByRef nominalFormat As String, ByRef percentFormat As String, ByRef rowValues() As Object, ByRef rulers() As PanelObjects.RulerType, ByRef report As PanelObjects.HeType)
         Select Case looks(0).GSDesign
             Case 1
-                FillSpendingRows(0, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)
+                FillSpendingRows(0, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 2
-                FillSpendingRows(0, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)
+                FillSpendingRows(0, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 3
-                If boundaryOption = 0 Then
-                    FillSpendingRows(1, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)
-                    FillSpendingRows(2, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)
-                    FillSpendingRows(3, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)
+                If errorCode = 0 Then
+                    FillSpendingRows(1, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
+                    FillSpendingRows(2, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
+                    FillSpendingRows(3, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 Else
-                    FillSpendingRows(1, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)
+                    FillSpendingRows(1, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
 
                 End If
             Case 4
-                FillSpendingRows(0, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)
+                FillSpendingRows(0, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 5
-                FillSpendingRows(0, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)
+                FillSpendingRows(0, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 6
-                If boundaryOption = 0 Then
-                    FillSpendingRows(1, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)
-                    FillSpendingRows(2, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)
-                    FillSpendingRows(3, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)
+                If errorCode = 0 Then
+                    FillSpendingRows(1, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
+                    FillSpendingRows(2, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
+                    FillSpendingRows(3, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 Else
-                    FillSpendingRows(1, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)
+                    FillSpendingRows(1, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
 
                 End If
 
             Case 7
-                FillSpendingRows(0, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)
+                FillSpendingRows(0, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 8
-                FillSpendingRows(0, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)
+                FillSpendingRows(0, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
             Case 9
-                If boundaryOption = 0 Then
-                    FillSpendingRows(1, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)
-                    FillSpendingRows(2, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)
-                    FillSpendingRows(3, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)
+                If errorCode = 0 Then
+                    FillSpendingRows(1, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
+                    FillSpendingRows(2, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
+                    FillSpendingRows(3, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
                 Else
-                    FillSpendingRows(1, lookIndex, rowCount, looks, lookCount, boundaryOption, designValue, valueFormat, textFormat, labelFormat, proportionFormat, extraFormat, rowValues, rulers, report)
+                    FillSpendingRows(1, lookIndex, lookCount, looks, rowCount, errorCode, alpha, spentFormat, boundaryFormat, infoFormat, nominalFormat, percentFormat, rowValues, rulers, report)
 
                 End If
         End Select
