@@ -14,7 +14,7 @@ Partial Module SpendingReport
         ' Together with analysisCounter, this flag means the heading block runs only on the first
         ' pass of the loop. If stageCount is below 1, no heading and no rows are written, but the
         ' settings are still applied.
-        Dim HoldChk As Integer = 0
+        Dim headerWritten As Integer = 0
 
         ' Index 0 of the cumulative spent array is set to zero before the loop, which starts at 1
         ' and never touches index 0.
@@ -23,8 +23,8 @@ Partial Module SpendingReport
         ' Stage numbers run from 1, so slot 0 of every bound and information array is never
         ' printed.
         For l As Integer = 1 To stageCount
-            If analysisCounter = 0 Or HoldChk = 0 Then
-                HoldChk = 1
+            If analysisCounter = 0 Or headerWritten = 0 Then
+                headerWritten = 1
                 ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1941536), 0, report)
                 ArgumentBridge.AddFirstSubheading(StringTable.GetResourceString(1941573), 0, NumberFormatter.FormatValue(looks(lookIndex).InfoMaxVal(lookIndex), infoFormat), 0, report, 3)
                 ' The hypothesis text comes from looks(0), whatever lookIndex is.
