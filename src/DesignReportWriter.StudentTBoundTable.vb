@@ -7,9 +7,9 @@ Partial Module DesignReportWriter
 ''' </summary>
 Private Sub WriteBoundaryReport(ByRef designIndex As Integer,ByRef rowCount As Integer,ByRef lookCount As Integer,ByRef designs() As DesignModel.LookType,ByRef rulers() As PanelObjects.RulerType,ByRef boundScale as Double,ByRef stepCount As Integer,ByRef maxInfoFormat As String,ByRef spareFormat As String,ByRef boundFormat As String,ByRef infoFormat As String,ByRef cells() As Object,ByRef report As PanelObjects.HeType)
 rowCount = 0
-            Dim ccdc, xctr As Integer
+            Dim ccdc, headerWritten As Integer
             Dim strDF As String
-            xctr = 0
+            headerWritten = 0
             ' Sets the cumulative lower spend at index 0 to zero, so the series that starts at
             ' look 1 builds on a zero base.
             designs(designIndex).BE.LoSpentCum(0) = 0.0#
@@ -20,8 +20,8 @@ rowCount = 0
             For ccdc = 1 To lookCount
           ' Both counters are zero only on the first pass, so the heading block is written exactly
           ' once per call.
-          If (rowCount = 0) Or (xctr = 0) Then
-                    xctr = 1
+          If (rowCount = 0) Or (headerWritten = 0) Then
+                    headerWritten = 1
                     ArgumentBridge.SetReportTitle(StringTable.GetResourceString(1955824), 0, report)
                     ' The maximum information is read at designIndex in both the design array and
                     ' InfoMaxVal.
