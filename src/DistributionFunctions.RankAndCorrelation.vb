@@ -311,9 +311,8 @@ Partial Module DistributionFunctions
             total = total + weightUp * betaUpper
             bound = remaining * betaUpper
             remaining = remaining - weightUp
-            ' With centerIndex 0 there is no downward side, and the loop ends after one upward
-            ' term.
-            If centerIndex < 1 Then Exit Do
+            ' With centerIndex 0 there is no downward side, so every term takes the upward
+            ' branch.
             If term > centerIndex Then
                 If (bound <= errorBound) Or (term > maxTerms) Then Exit Do
             Else
